@@ -2,7 +2,6 @@ using System;
 using System.Collections.Generic;
 using System.Windows.Forms;
 using GardeniaBeam.ReBarV831;
-using UnitConversion;
 
 namespace GardeniaBeam.ReBarV831
 {

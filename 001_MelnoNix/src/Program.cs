@@ -1,0 +1,19 @@
+using System;
+using System.Windows.Forms;
+
+namespace MelnoNix
+{
+    /// <summary>
+    /// The program's start: runs the main window.
+    /// </summary>
+    static class Program
+    {
+        [STAThread]
+        static void Main()
+        {
+            Application.EnableVisualStyles();
+            Application.SetCompatibleTextRenderingDefault(false);
+            Application.Run(new Form { Text = "MelnoNix" });
+        }
+    }
+}
