@@ -645,13 +645,13 @@ namespace MelnoNix {
         }
         [global::System.Serializable()]
         public partial class FDDataTable : TypedTableBase<FDRow> {
+            private DataColumn columnID;
+            private DataColumn columnFN;
             private DataColumn columnBLF;
             private DataColumn columnBLT;
             private DataColumn columnBT;
             private DataColumn columnCLF;
             private DataColumn columnCLT;
-            private DataColumn columnFN;
-            private DataColumn columnID;
             private DataColumn columnSET;
             private DataColumn columnSLF;
             private DataColumn columnSLT;
@@ -672,13 +672,13 @@ namespace MelnoNix {
                 this.MinimumCapacity = table.MinimumCapacity;
             }
             protected FDDataTable(global::System.Runtime.Serialization.SerializationInfo info, global::System.Runtime.Serialization.StreamingContext context) : base(info, context) { this.InitVars(); }
+            public DataColumn IDColumn { get { return this.columnID; } }
+            public DataColumn FNColumn { get { return this.columnFN; } }
             public DataColumn BLFColumn { get { return this.columnBLF; } }
             public DataColumn BLTColumn { get { return this.columnBLT; } }
             public DataColumn BTColumn { get { return this.columnBT; } }
             public DataColumn CLFColumn { get { return this.columnCLF; } }
             public DataColumn CLTColumn { get { return this.columnCLT; } }
-            public DataColumn FNColumn { get { return this.columnFN; } }
-            public DataColumn IDColumn { get { return this.columnID; } }
             public DataColumn SETColumn { get { return this.columnSET; } }
             public DataColumn SLFColumn { get { return this.columnSLF; } }
             public DataColumn SLTColumn { get { return this.columnSLT; } }
@@ -696,13 +696,13 @@ namespace MelnoNix {
             }
             protected override DataTable CreateInstance() { return new FDDataTable(); }
             internal void InitVars() {
+                this.columnID = base.Columns["ID"];
+                this.columnFN = base.Columns["FN"];
                 this.columnBLF = base.Columns["BLF"];
                 this.columnBLT = base.Columns["BLT"];
                 this.columnBT = base.Columns["BT"];
                 this.columnCLF = base.Columns["CLF"];
                 this.columnCLT = base.Columns["CLT"];
-                this.columnFN = base.Columns["FN"];
-                this.columnID = base.Columns["ID"];
                 this.columnSET = base.Columns["SET"];
                 this.columnSLF = base.Columns["SLF"];
                 this.columnSLT = base.Columns["SLT"];
@@ -710,19 +710,21 @@ namespace MelnoNix {
                 this.columnSST = base.Columns["SST"];
             }
             private void InitClass() {
+                base.Columns.Add(this.columnID = new DataColumn("ID", typeof(int)));
+                base.Columns.Add(this.columnFN = new DataColumn("FN", typeof(string)) { DefaultValue = "" });
                 base.Columns.Add(this.columnBLF = new DataColumn("BLF", typeof(double)) { DefaultValue = 0D });
                 base.Columns.Add(this.columnBLT = new DataColumn("BLT", typeof(double)) { DefaultValue = 0D });
                 base.Columns.Add(this.columnBT = new DataColumn("BT", typeof(double)) { DefaultValue = 0D });
                 base.Columns.Add(this.columnCLF = new DataColumn("CLF", typeof(double)) { DefaultValue = 0D });
                 base.Columns.Add(this.columnCLT = new DataColumn("CLT", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(this.columnFN = new DataColumn("FN", typeof(string)) { DefaultValue = "" });
-                base.Columns.Add(this.columnID = new DataColumn("ID", typeof(int)));
                 base.Columns.Add(this.columnSET = new DataColumn("SET", typeof(double)) { DefaultValue = 0D });
                 base.Columns.Add(this.columnSLF = new DataColumn("SLF", typeof(double)) { DefaultValue = 0D });
                 base.Columns.Add(this.columnSLT = new DataColumn("SLT", typeof(double)) { DefaultValue = 0D });
                 base.Columns.Add(this.columnSP = new DataColumn("SP", typeof(double)) { DefaultValue = 0D });
                 base.Columns.Add(this.columnSST = new DataColumn("SST", typeof(double)) { DefaultValue = 0D });
-                this.Constraints.Add(new UniqueConstraint("Constraint1", new DataColumn[] {this.columnID}, true));
+                this.Constraints.Add(new UniqueConstraint("FD_Key", new DataColumn[] {this.columnID}, true));
+                this.columnID.AutoIncrement = true;
+                this.columnID.AutoIncrementSeed = 1;
                 this.columnID.AllowDBNull = false;
                 this.columnID.Unique = true;
             }
@@ -734,13 +736,13 @@ namespace MelnoNix {
         public partial class FDRow : DataRow {
             private FDDataTable tableFD;
             internal FDRow(DataRowBuilder rb) : base(rb) { this.tableFD = ((FDDataTable)(this.Table)); }
+            public int ID { get { return ((int)(this[this.tableFD.IDColumn])); } set { this[this.tableFD.IDColumn] = value; } }
+            public string FN { get { return ((string)(this[this.tableFD.FNColumn])); } set { this[this.tableFD.FNColumn] = value; } }
             public double BLF { get { return ((double)(this[this.tableFD.BLFColumn])); } set { this[this.tableFD.BLFColumn] = value; } }
             public double BLT { get { return ((double)(this[this.tableFD.BLTColumn])); } set { this[this.tableFD.BLTColumn] = value; } }
             public double BT { get { return ((double)(this[this.tableFD.BTColumn])); } set { this[this.tableFD.BTColumn] = value; } }
             public double CLF { get { return ((double)(this[this.tableFD.CLFColumn])); } set { this[this.tableFD.CLFColumn] = value; } }
             public double CLT { get { return ((double)(this[this.tableFD.CLTColumn])); } set { this[this.tableFD.CLTColumn] = value; } }
-            public string FN { get { return ((string)(this[this.tableFD.FNColumn])); } set { this[this.tableFD.FNColumn] = value; } }
-            public int ID { get { return ((int)(this[this.tableFD.IDColumn])); } set { this[this.tableFD.IDColumn] = value; } }
             public double SET { get { return ((double)(this[this.tableFD.SETColumn])); } set { this[this.tableFD.SETColumn] = value; } }
             public double SLF { get { return ((double)(this[this.tableFD.SLFColumn])); } set { this[this.tableFD.SLFColumn] = value; } }
             public double SLT { get { return ((double)(this[this.tableFD.SLTColumn])); } set { this[this.tableFD.SLTColumn] = value; } }
@@ -841,22 +843,21 @@ namespace MelnoNix {
         }
         [global::System.Serializable()]
         public partial class LINEDataTable : TypedTableBase<LINERow> {
-            private DataColumn columnACT;
-            private DataColumn columnCat;
-            private DataColumn columnD1;
-            private DataColumn columnEX;
-            private DataColumn columnEY;
-            private DataColumn columnEZ;
-            private DataColumn columnH;
             private DataColumn columnID;
-            private DataColumn columnL;
-            private DataColumn columnLN;
-            private DataColumn columnMidPoint;
-            private DataColumn columnSID;
+            private DataColumn columnCat;
             private DataColumn columnSX;
             private DataColumn columnSY;
             private DataColumn columnSZ;
+            private DataColumn columnEX;
+            private DataColumn columnEY;
+            private DataColumn columnEZ;
             private DataColumn columnView;
+            private DataColumn columnLN;
+            private DataColumn columnH;
+            private DataColumn columnL;
+            private DataColumn columnSID;
+            private DataColumn columnD1;
+            private DataColumn columnACT;
             public LINEDataTable() {
                 this.TableName = "LINE";
                 this.BeginInit();
@@ -872,29 +873,28 @@ namespace MelnoNix {
                 this.MinimumCapacity = table.MinimumCapacity;
             }
             protected LINEDataTable(global::System.Runtime.Serialization.SerializationInfo info, global::System.Runtime.Serialization.StreamingContext context) : base(info, context) { this.InitVars(); }
-            public DataColumn ACTColumn { get { return this.columnACT; } }
-            public DataColumn CatColumn { get { return this.columnCat; } }
-            public DataColumn D1Column { get { return this.columnD1; } }
-            public DataColumn EXColumn { get { return this.columnEX; } }
-            public DataColumn EYColumn { get { return this.columnEY; } }
-            public DataColumn EZColumn { get { return this.columnEZ; } }
-            public DataColumn HColumn { get { return this.columnH; } }
             public DataColumn IDColumn { get { return this.columnID; } }
-            public DataColumn LColumn { get { return this.columnL; } }
-            public DataColumn LNColumn { get { return this.columnLN; } }
-            public DataColumn MidPointColumn { get { return this.columnMidPoint; } }
-            public DataColumn SIDColumn { get { return this.columnSID; } }
+            public DataColumn CatColumn { get { return this.columnCat; } }
             public DataColumn SXColumn { get { return this.columnSX; } }
             public DataColumn SYColumn { get { return this.columnSY; } }
             public DataColumn SZColumn { get { return this.columnSZ; } }
+            public DataColumn EXColumn { get { return this.columnEX; } }
+            public DataColumn EYColumn { get { return this.columnEY; } }
+            public DataColumn EZColumn { get { return this.columnEZ; } }
             public DataColumn ViewColumn { get { return this.columnView; } }
+            public DataColumn LNColumn { get { return this.columnLN; } }
+            public DataColumn HColumn { get { return this.columnH; } }
+            public DataColumn LColumn { get { return this.columnL; } }
+            public DataColumn SIDColumn { get { return this.columnSID; } }
+            public DataColumn D1Column { get { return this.columnD1; } }
+            public DataColumn ACTColumn { get { return this.columnACT; } }
             [global::System.ComponentModel.Browsable(false)]
             public int Count { get { return this.Rows.Count; } }
             public LINERow this[int index] { get { return ((LINERow)(this.Rows[index])); } }
             public void AddLINERow(LINERow row) { this.Rows.Add(row); }
-            public LINERow AddLINERow(string C0, double C1, double C2, double C3, double C4, double C5, double C6, string C7, string C8, double C9, double C10, double C11, int C12, int C13, string C14, string C15, string C16, string C17, string C18, double C19, int C20, int C21, double C22, int C23, bool C24, bool C25, bool C26) {
+            public LINERow AddLINERow(string Cat, double SX, double SY, double SZ, double EX, double EY, double EZ, string View, string LN, string H, double L, int SID, int C12, int C13, string C14, string C15, string C16, string C17, string C18, double D1, double C20, double C21, double C22, double C23, bool C24, bool C25, bool ACT) {
                 LINERow rowLINERow = ((LINERow)(this.NewRow()));
-                object[] columnValuesArray = new object[] {C0, C1, C2, C3, C4, C5, C6, C7, C8, C9, C10, C11, C12, C13, C14, C15, C16, C17, C18, C19, C20, C21, C22, C23, C24, C25, C26};
+                object[] columnValuesArray = new object[] {null, Cat, SX, SY, SZ, EX, EY, EZ, View, LN, H, L, SID, C12, C13, C14, C15, C16, C17, C18, D1, C20, C21, C22, C23, C24, C25, ACT};
                 rowLINERow.ItemArray = columnValuesArray;
                 this.Rows.Add(rowLINERow);
                 return rowLINERow;
@@ -907,36 +907,36 @@ namespace MelnoNix {
             }
             protected override DataTable CreateInstance() { return new LINEDataTable(); }
             internal void InitVars() {
-                this.columnACT = base.Columns["ACT"];
-                this.columnCat = base.Columns["Cat"];
-                this.columnD1 = base.Columns["D1"];
-                this.columnEX = base.Columns["EX"];
-                this.columnEY = base.Columns["EY"];
-                this.columnEZ = base.Columns["EZ"];
-                this.columnH = base.Columns["H"];
                 this.columnID = base.Columns["ID"];
-                this.columnL = base.Columns["L"];
-                this.columnLN = base.Columns["LN"];
-                this.columnMidPoint = base.Columns["MidPoint"];
-                this.columnSID = base.Columns["SID"];
+                this.columnCat = base.Columns["Cat"];
                 this.columnSX = base.Columns["SX"];
                 this.columnSY = base.Columns["SY"];
                 this.columnSZ = base.Columns["SZ"];
+                this.columnEX = base.Columns["EX"];
+                this.columnEY = base.Columns["EY"];
+                this.columnEZ = base.Columns["EZ"];
                 this.columnView = base.Columns["View"];
+                this.columnLN = base.Columns["LN"];
+                this.columnH = base.Columns["H"];
+                this.columnL = base.Columns["L"];
+                this.columnSID = base.Columns["SID"];
+                this.columnD1 = base.Columns["D1"];
+                this.columnACT = base.Columns["ACT"];
             }
             private void InitClass() {
-                base.Columns.Add(new DataColumn("C0", typeof(string)) { DefaultValue = "" });
-                base.Columns.Add(new DataColumn("C1", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(new DataColumn("C2", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(new DataColumn("C3", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(new DataColumn("C4", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(new DataColumn("C5", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(new DataColumn("C6", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(new DataColumn("C7", typeof(string)) { DefaultValue = "" });
-                base.Columns.Add(new DataColumn("C8", typeof(string)) { DefaultValue = "" });
-                base.Columns.Add(new DataColumn("C9", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(new DataColumn("C10", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(new DataColumn("C11", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(this.columnID = new DataColumn("ID", typeof(int)));
+                base.Columns.Add(this.columnCat = new DataColumn("Cat", typeof(string)) { DefaultValue = "" });
+                base.Columns.Add(this.columnSX = new DataColumn("SX", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(this.columnSY = new DataColumn("SY", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(this.columnSZ = new DataColumn("SZ", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(this.columnEX = new DataColumn("EX", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(this.columnEY = new DataColumn("EY", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(this.columnEZ = new DataColumn("EZ", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(this.columnView = new DataColumn("View", typeof(string)) { DefaultValue = "" });
+                base.Columns.Add(this.columnLN = new DataColumn("LN", typeof(string)) { DefaultValue = "" });
+                base.Columns.Add(this.columnH = new DataColumn("H", typeof(string)) { DefaultValue = "" });
+                base.Columns.Add(this.columnL = new DataColumn("L", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(this.columnSID = new DataColumn("SID", typeof(int)) { DefaultValue = 0 });
                 base.Columns.Add(new DataColumn("C12", typeof(int)) { DefaultValue = 0 });
                 base.Columns.Add(new DataColumn("C13", typeof(int)) { DefaultValue = 0 });
                 base.Columns.Add(new DataColumn("C14", typeof(string)) { DefaultValue = "" });
@@ -944,31 +944,15 @@ namespace MelnoNix {
                 base.Columns.Add(new DataColumn("C16", typeof(string)) { DefaultValue = "" });
                 base.Columns.Add(new DataColumn("C17", typeof(string)) { DefaultValue = "" });
                 base.Columns.Add(new DataColumn("C18", typeof(string)) { DefaultValue = "" });
-                base.Columns.Add(new DataColumn("C19", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(new DataColumn("C20", typeof(int)) { DefaultValue = 0 });
-                base.Columns.Add(new DataColumn("C21", typeof(int)) { DefaultValue = 0 });
+                base.Columns.Add(this.columnD1 = new DataColumn("D1", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(new DataColumn("C20", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(new DataColumn("C21", typeof(double)) { DefaultValue = 0D });
                 base.Columns.Add(new DataColumn("C22", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(new DataColumn("C23", typeof(int)) { DefaultValue = 0 });
+                base.Columns.Add(new DataColumn("C23", typeof(double)) { DefaultValue = 0D });
                 base.Columns.Add(new DataColumn("C24", typeof(bool)) { DefaultValue = false });
                 base.Columns.Add(new DataColumn("C25", typeof(bool)) { DefaultValue = false });
-                base.Columns.Add(new DataColumn("C26", typeof(bool)) { DefaultValue = false });
                 base.Columns.Add(this.columnACT = new DataColumn("ACT", typeof(bool)) { DefaultValue = false });
-                base.Columns.Add(this.columnCat = new DataColumn("Cat", typeof(string)) { DefaultValue = "" });
-                base.Columns.Add(this.columnD1 = new DataColumn("D1", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(this.columnEX = new DataColumn("EX", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(this.columnEY = new DataColumn("EY", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(this.columnEZ = new DataColumn("EZ", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(this.columnH = new DataColumn("H", typeof(string)) { DefaultValue = "" });
-                base.Columns.Add(this.columnID = new DataColumn("ID", typeof(int)));
-                base.Columns.Add(this.columnL = new DataColumn("L", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(this.columnLN = new DataColumn("LN", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(this.columnMidPoint = new DataColumn("MidPoint", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(this.columnSID = new DataColumn("SID", typeof(int)) { DefaultValue = 0 });
-                base.Columns.Add(this.columnSX = new DataColumn("SX", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(this.columnSY = new DataColumn("SY", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(this.columnSZ = new DataColumn("SZ", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(this.columnView = new DataColumn("View", typeof(double)) { DefaultValue = 0D });
-                this.Constraints.Add(new UniqueConstraint("Constraint1", new DataColumn[] {this.columnID}, true));
+                this.Constraints.Add(new UniqueConstraint("LINE_Key", new DataColumn[] {this.columnID}, true));
                 this.columnID.AutoIncrement = true;
                 this.columnID.AutoIncrementSeed = 1;
                 this.columnID.AllowDBNull = false;
@@ -982,22 +966,21 @@ namespace MelnoNix {
         public partial class LINERow : DataRow {
             private LINEDataTable tableLINE;
             internal LINERow(DataRowBuilder rb) : base(rb) { this.tableLINE = ((LINEDataTable)(this.Table)); }
-            public bool ACT { get { return ((bool)(this[this.tableLINE.ACTColumn])); } set { this[this.tableLINE.ACTColumn] = value; } }
-            public string Cat { get { return ((string)(this[this.tableLINE.CatColumn])); } set { this[this.tableLINE.CatColumn] = value; } }
-            public double D1 { get { return ((double)(this[this.tableLINE.D1Column])); } set { this[this.tableLINE.D1Column] = value; } }
-            public double EX { get { return ((double)(this[this.tableLINE.EXColumn])); } set { this[this.tableLINE.EXColumn] = value; } }
-            public double EY { get { return ((double)(this[this.tableLINE.EYColumn])); } set { this[this.tableLINE.EYColumn] = value; } }
-            public double EZ { get { return ((double)(this[this.tableLINE.EZColumn])); } set { this[this.tableLINE.EZColumn] = value; } }
-            public string H { get { return ((string)(this[this.tableLINE.HColumn])); } set { this[this.tableLINE.HColumn] = value; } }
             public int ID { get { return ((int)(this[this.tableLINE.IDColumn])); } set { this[this.tableLINE.IDColumn] = value; } }
-            public double L { get { return ((double)(this[this.tableLINE.LColumn])); } set { this[this.tableLINE.LColumn] = value; } }
-            public double LN { get { return ((double)(this[this.tableLINE.LNColumn])); } set { this[this.tableLINE.LNColumn] = value; } }
-            public double MidPoint { get { return ((double)(this[this.tableLINE.MidPointColumn])); } set { this[this.tableLINE.MidPointColumn] = value; } }
-            public int SID { get { return ((int)(this[this.tableLINE.SIDColumn])); } set { this[this.tableLINE.SIDColumn] = value; } }
+            public string Cat { get { return ((string)(this[this.tableLINE.CatColumn])); } set { this[this.tableLINE.CatColumn] = value; } }
             public double SX { get { return ((double)(this[this.tableLINE.SXColumn])); } set { this[this.tableLINE.SXColumn] = value; } }
             public double SY { get { return ((double)(this[this.tableLINE.SYColumn])); } set { this[this.tableLINE.SYColumn] = value; } }
             public double SZ { get { return ((double)(this[this.tableLINE.SZColumn])); } set { this[this.tableLINE.SZColumn] = value; } }
-            public double View { get { return ((double)(this[this.tableLINE.ViewColumn])); } set { this[this.tableLINE.ViewColumn] = value; } }
+            public double EX { get { return ((double)(this[this.tableLINE.EXColumn])); } set { this[this.tableLINE.EXColumn] = value; } }
+            public double EY { get { return ((double)(this[this.tableLINE.EYColumn])); } set { this[this.tableLINE.EYColumn] = value; } }
+            public double EZ { get { return ((double)(this[this.tableLINE.EZColumn])); } set { this[this.tableLINE.EZColumn] = value; } }
+            public string View { get { return ((string)(this[this.tableLINE.ViewColumn])); } set { this[this.tableLINE.ViewColumn] = value; } }
+            public string LN { get { return ((string)(this[this.tableLINE.LNColumn])); } set { this[this.tableLINE.LNColumn] = value; } }
+            public string H { get { return ((string)(this[this.tableLINE.HColumn])); } set { this[this.tableLINE.HColumn] = value; } }
+            public double L { get { return ((double)(this[this.tableLINE.LColumn])); } set { this[this.tableLINE.LColumn] = value; } }
+            public int SID { get { return ((int)(this[this.tableLINE.SIDColumn])); } set { this[this.tableLINE.SIDColumn] = value; } }
+            public double D1 { get { return ((double)(this[this.tableLINE.D1Column])); } set { this[this.tableLINE.D1Column] = value; } }
+            public bool ACT { get { return ((bool)(this[this.tableLINE.ACTColumn])); } set { this[this.tableLINE.ACTColumn] = value; } }
             public BEAMRow BEAMRow {
                 get { return ((BEAMRow)(this.GetParentRow(this.Table.ParentRelations["BEAM_LINE"]))); }
                 set { this.SetParentRow(value, this.Table.ParentRelations["BEAM_LINE"]); }
@@ -1037,22 +1020,23 @@ namespace MelnoNix {
         }
         [global::System.Serializable()]
         public partial class ARCDataTable : TypedTableBase<ARCRow> {
-            private DataColumn columnBX;
-            private DataColumn columnBY;
-            private DataColumn columnBZ;
+            private DataColumn columnID;
+            private DataColumn columnCat;
+            private DataColumn columnSA;
+            private DataColumn columnEA;
+            private DataColumn columnR;
             private DataColumn columnCX;
             private DataColumn columnCY;
             private DataColumn columnCZ;
-            private DataColumn columnCat;
-            private DataColumn columnEA;
-            private DataColumn columnH;
-            private DataColumn columnID;
-            private DataColumn columnL;
-            private DataColumn columnLN;
-            private DataColumn columnR;
-            private DataColumn columnSA;
-            private DataColumn columnTotA;
             private DataColumn columnView;
+            private DataColumn columnLN;
+            private DataColumn columnH;
+            private DataColumn columnL;
+            private DataColumn columnBX;
+            private DataColumn columnBY;
+            private DataColumn columnBZ;
+            private DataColumn columnTotA;
+            private DataColumn columnACT;
             public ARCDataTable() {
                 this.TableName = "ARC";
                 this.BeginInit();
@@ -1068,29 +1052,30 @@ namespace MelnoNix {
                 this.MinimumCapacity = table.MinimumCapacity;
             }
             protected ARCDataTable(global::System.Runtime.Serialization.SerializationInfo info, global::System.Runtime.Serialization.StreamingContext context) : base(info, context) { this.InitVars(); }
-            public DataColumn BXColumn { get { return this.columnBX; } }
-            public DataColumn BYColumn { get { return this.columnBY; } }
-            public DataColumn BZColumn { get { return this.columnBZ; } }
+            public DataColumn IDColumn { get { return this.columnID; } }
+            public DataColumn CatColumn { get { return this.columnCat; } }
+            public DataColumn SAColumn { get { return this.columnSA; } }
+            public DataColumn EAColumn { get { return this.columnEA; } }
+            public DataColumn RColumn { get { return this.columnR; } }
             public DataColumn CXColumn { get { return this.columnCX; } }
             public DataColumn CYColumn { get { return this.columnCY; } }
             public DataColumn CZColumn { get { return this.columnCZ; } }
-            public DataColumn CatColumn { get { return this.columnCat; } }
-            public DataColumn EAColumn { get { return this.columnEA; } }
-            public DataColumn HColumn { get { return this.columnH; } }
-            public DataColumn IDColumn { get { return this.columnID; } }
-            public DataColumn LColumn { get { return this.columnL; } }
-            public DataColumn LNColumn { get { return this.columnLN; } }
-            public DataColumn RColumn { get { return this.columnR; } }
-            public DataColumn SAColumn { get { return this.columnSA; } }
-            public DataColumn TotAColumn { get { return this.columnTotA; } }
             public DataColumn ViewColumn { get { return this.columnView; } }
+            public DataColumn LNColumn { get { return this.columnLN; } }
+            public DataColumn HColumn { get { return this.columnH; } }
+            public DataColumn LColumn { get { return this.columnL; } }
+            public DataColumn BXColumn { get { return this.columnBX; } }
+            public DataColumn BYColumn { get { return this.columnBY; } }
+            public DataColumn BZColumn { get { return this.columnBZ; } }
+            public DataColumn TotAColumn { get { return this.columnTotA; } }
+            public DataColumn ACTColumn { get { return this.columnACT; } }
             [global::System.ComponentModel.Browsable(false)]
             public int Count { get { return this.Rows.Count; } }
             public ARCRow this[int index] { get { return ((ARCRow)(this.Rows[index])); } }
             public void AddARCRow(ARCRow row) { this.Rows.Add(row); }
-            public ARCRow AddARCRow(string C0, double C1, double C2, double C3, double C4, double C5, double C6, string C7, string C8, double C9, double C10, int C11, int C12, int C13, string C14, string C15, string C16, string C17, string C18, int C19, int C20, int C21, int C22, int C23, bool C24, bool C25, bool C26) {
+            public ARCRow AddARCRow(string Cat, double SA, double EA, double R, double CX, double CY, double CZ, string View, string LN, string H, double L, int C11, int C12, int C13, string C14, string C15, string C16, string C17, string C18, double BX, double BY, double BZ, double TotA, double C23, bool C24, bool C25, bool ACT) {
                 ARCRow rowARCRow = ((ARCRow)(this.NewRow()));
-                object[] columnValuesArray = new object[] {C0, C1, C2, C3, C4, C5, C6, C7, C8, C9, C10, C11, C12, C13, C14, C15, C16, C17, C18, C19, C20, C21, C22, C23, C24, C25, C26};
+                object[] columnValuesArray = new object[] {null, Cat, SA, EA, R, CX, CY, CZ, View, LN, H, L, C11, C12, C13, C14, C15, C16, C17, C18, BX, BY, BZ, TotA, C23, C24, C25, ACT};
                 rowARCRow.ItemArray = columnValuesArray;
                 this.Rows.Add(rowARCRow);
                 return rowARCRow;
@@ -1103,35 +1088,37 @@ namespace MelnoNix {
             }
             protected override DataTable CreateInstance() { return new ARCDataTable(); }
             internal void InitVars() {
-                this.columnBX = base.Columns["BX"];
-                this.columnBY = base.Columns["BY"];
-                this.columnBZ = base.Columns["BZ"];
+                this.columnID = base.Columns["ID"];
+                this.columnCat = base.Columns["Cat"];
+                this.columnSA = base.Columns["SA"];
+                this.columnEA = base.Columns["EA"];
+                this.columnR = base.Columns["R"];
                 this.columnCX = base.Columns["CX"];
                 this.columnCY = base.Columns["CY"];
                 this.columnCZ = base.Columns["CZ"];
-                this.columnCat = base.Columns["Cat"];
-                this.columnEA = base.Columns["EA"];
-                this.columnH = base.Columns["H"];
-                this.columnID = base.Columns["ID"];
-                this.columnL = base.Columns["L"];
-                this.columnLN = base.Columns["LN"];
-                this.columnR = base.Columns["R"];
-                this.columnSA = base.Columns["SA"];
-                this.columnTotA = base.Columns["TotA"];
                 this.columnView = base.Columns["View"];
+                this.columnLN = base.Columns["LN"];
+                this.columnH = base.Columns["H"];
+                this.columnL = base.Columns["L"];
+                this.columnBX = base.Columns["BX"];
+                this.columnBY = base.Columns["BY"];
+                this.columnBZ = base.Columns["BZ"];
+                this.columnTotA = base.Columns["TotA"];
+                this.columnACT = base.Columns["ACT"];
             }
             private void InitClass() {
-                base.Columns.Add(new DataColumn("C0", typeof(string)) { DefaultValue = "" });
-                base.Columns.Add(new DataColumn("C1", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(new DataColumn("C2", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(new DataColumn("C3", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(new DataColumn("C4", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(new DataColumn("C5", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(new DataColumn("C6", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(new DataColumn("C7", typeof(string)) { DefaultValue = "" });
-                base.Columns.Add(new DataColumn("C8", typeof(string)) { DefaultValue = "" });
-                base.Columns.Add(new DataColumn("C9", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(new DataColumn("C10", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(this.columnID = new DataColumn("ID", typeof(int)));
+                base.Columns.Add(this.columnCat = new DataColumn("Cat", typeof(string)) { DefaultValue = "" });
+                base.Columns.Add(this.columnSA = new DataColumn("SA", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(this.columnEA = new DataColumn("EA", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(this.columnR = new DataColumn("R", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(this.columnCX = new DataColumn("CX", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(this.columnCY = new DataColumn("CY", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(this.columnCZ = new DataColumn("CZ", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(this.columnView = new DataColumn("View", typeof(string)) { DefaultValue = "" });
+                base.Columns.Add(this.columnLN = new DataColumn("LN", typeof(string)) { DefaultValue = "" });
+                base.Columns.Add(this.columnH = new DataColumn("H", typeof(string)) { DefaultValue = "" });
+                base.Columns.Add(this.columnL = new DataColumn("L", typeof(double)) { DefaultValue = 0D });
                 base.Columns.Add(new DataColumn("C11", typeof(int)) { DefaultValue = 0 });
                 base.Columns.Add(new DataColumn("C12", typeof(int)) { DefaultValue = 0 });
                 base.Columns.Add(new DataColumn("C13", typeof(int)) { DefaultValue = 0 });
@@ -1140,31 +1127,15 @@ namespace MelnoNix {
                 base.Columns.Add(new DataColumn("C16", typeof(string)) { DefaultValue = "" });
                 base.Columns.Add(new DataColumn("C17", typeof(string)) { DefaultValue = "" });
                 base.Columns.Add(new DataColumn("C18", typeof(string)) { DefaultValue = "" });
-                base.Columns.Add(new DataColumn("C19", typeof(int)) { DefaultValue = 0 });
-                base.Columns.Add(new DataColumn("C20", typeof(int)) { DefaultValue = 0 });
-                base.Columns.Add(new DataColumn("C21", typeof(int)) { DefaultValue = 0 });
-                base.Columns.Add(new DataColumn("C22", typeof(int)) { DefaultValue = 0 });
-                base.Columns.Add(new DataColumn("C23", typeof(int)) { DefaultValue = 0 });
-                base.Columns.Add(new DataColumn("C24", typeof(bool)) { DefaultValue = false });
-                base.Columns.Add(new DataColumn("C25", typeof(bool)) { DefaultValue = false });
-                base.Columns.Add(new DataColumn("C26", typeof(bool)) { DefaultValue = false });
                 base.Columns.Add(this.columnBX = new DataColumn("BX", typeof(double)) { DefaultValue = 0D });
                 base.Columns.Add(this.columnBY = new DataColumn("BY", typeof(double)) { DefaultValue = 0D });
                 base.Columns.Add(this.columnBZ = new DataColumn("BZ", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(this.columnCX = new DataColumn("CX", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(this.columnCY = new DataColumn("CY", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(this.columnCZ = new DataColumn("CZ", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(this.columnCat = new DataColumn("Cat", typeof(string)) { DefaultValue = "" });
-                base.Columns.Add(this.columnEA = new DataColumn("EA", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(this.columnH = new DataColumn("H", typeof(string)) { DefaultValue = "" });
-                base.Columns.Add(this.columnID = new DataColumn("ID", typeof(int)));
-                base.Columns.Add(this.columnL = new DataColumn("L", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(this.columnLN = new DataColumn("LN", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(this.columnR = new DataColumn("R", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(this.columnSA = new DataColumn("SA", typeof(double)) { DefaultValue = 0D });
                 base.Columns.Add(this.columnTotA = new DataColumn("TotA", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(this.columnView = new DataColumn("View", typeof(double)) { DefaultValue = 0D });
-                this.Constraints.Add(new UniqueConstraint("Constraint1", new DataColumn[] {this.columnID}, true));
+                base.Columns.Add(new DataColumn("C23", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(new DataColumn("C24", typeof(bool)) { DefaultValue = false });
+                base.Columns.Add(new DataColumn("C25", typeof(bool)) { DefaultValue = false });
+                base.Columns.Add(this.columnACT = new DataColumn("ACT", typeof(bool)) { DefaultValue = false });
+                this.Constraints.Add(new UniqueConstraint("ARC_Key", new DataColumn[] {this.columnID}, true));
                 this.columnID.AutoIncrement = true;
                 this.columnID.AutoIncrementSeed = 1;
                 this.columnID.AllowDBNull = false;
@@ -1178,22 +1149,23 @@ namespace MelnoNix {
         public partial class ARCRow : DataRow {
             private ARCDataTable tableARC;
             internal ARCRow(DataRowBuilder rb) : base(rb) { this.tableARC = ((ARCDataTable)(this.Table)); }
-            public double BX { get { return ((double)(this[this.tableARC.BXColumn])); } set { this[this.tableARC.BXColumn] = value; } }
-            public double BY { get { return ((double)(this[this.tableARC.BYColumn])); } set { this[this.tableARC.BYColumn] = value; } }
-            public double BZ { get { return ((double)(this[this.tableARC.BZColumn])); } set { this[this.tableARC.BZColumn] = value; } }
+            public int ID { get { return ((int)(this[this.tableARC.IDColumn])); } set { this[this.tableARC.IDColumn] = value; } }
+            public string Cat { get { return ((string)(this[this.tableARC.CatColumn])); } set { this[this.tableARC.CatColumn] = value; } }
+            public double SA { get { return ((double)(this[this.tableARC.SAColumn])); } set { this[this.tableARC.SAColumn] = value; } }
+            public double EA { get { return ((double)(this[this.tableARC.EAColumn])); } set { this[this.tableARC.EAColumn] = value; } }
+            public double R { get { return ((double)(this[this.tableARC.RColumn])); } set { this[this.tableARC.RColumn] = value; } }
             public double CX { get { return ((double)(this[this.tableARC.CXColumn])); } set { this[this.tableARC.CXColumn] = value; } }
             public double CY { get { return ((double)(this[this.tableARC.CYColumn])); } set { this[this.tableARC.CYColumn] = value; } }
             public double CZ { get { return ((double)(this[this.tableARC.CZColumn])); } set { this[this.tableARC.CZColumn] = value; } }
-            public string Cat { get { return ((string)(this[this.tableARC.CatColumn])); } set { this[this.tableARC.CatColumn] = value; } }
-            public double EA { get { return ((double)(this[this.tableARC.EAColumn])); } set { this[this.tableARC.EAColumn] = value; } }
+            public string View { get { return ((string)(this[this.tableARC.ViewColumn])); } set { this[this.tableARC.ViewColumn] = value; } }
+            public string LN { get { return ((string)(this[this.tableARC.LNColumn])); } set { this[this.tableARC.LNColumn] = value; } }
             public string H { get { return ((string)(this[this.tableARC.HColumn])); } set { this[this.tableARC.HColumn] = value; } }
-            public int ID { get { return ((int)(this[this.tableARC.IDColumn])); } set { this[this.tableARC.IDColumn] = value; } }
             public double L { get { return ((double)(this[this.tableARC.LColumn])); } set { this[this.tableARC.LColumn] = value; } }
-            public double LN { get { return ((double)(this[this.tableARC.LNColumn])); } set { this[this.tableARC.LNColumn] = value; } }
-            public double R { get { return ((double)(this[this.tableARC.RColumn])); } set { this[this.tableARC.RColumn] = value; } }
-            public double SA { get { return ((double)(this[this.tableARC.SAColumn])); } set { this[this.tableARC.SAColumn] = value; } }
+            public double BX { get { return ((double)(this[this.tableARC.BXColumn])); } set { this[this.tableARC.BXColumn] = value; } }
+            public double BY { get { return ((double)(this[this.tableARC.BYColumn])); } set { this[this.tableARC.BYColumn] = value; } }
+            public double BZ { get { return ((double)(this[this.tableARC.BZColumn])); } set { this[this.tableARC.BZColumn] = value; } }
             public double TotA { get { return ((double)(this[this.tableARC.TotAColumn])); } set { this[this.tableARC.TotAColumn] = value; } }
-            public double View { get { return ((double)(this[this.tableARC.ViewColumn])); } set { this[this.tableARC.ViewColumn] = value; } }
+            public bool ACT { get { return ((bool)(this[this.tableARC.ACTColumn])); } set { this[this.tableARC.ACTColumn] = value; } }
             public RampRow[] GetRampRows() {
                 if ((this.Table.ChildRelations["ARC_Ramp"] == null)) { return new RampRow[0]; }
                 return ((RampRow[])(base.GetChildRows(this.Table.ChildRelations["ARC_Ramp"])));
@@ -1213,24 +1185,24 @@ namespace MelnoNix {
         }
         [global::System.Serializable()]
         public partial class PLINEDataTable : TypedTableBase<PLINERow> {
+            private DataColumn columnID;
+            private DataColumn columnCat;
+            private DataColumn columnVtx;
+            private DataColumn columnBlg;
+            private DataColumn columnH;
             private DataColumn columnA;
-            private DataColumn columnACT;
+            private DataColumn columnP;
+            private DataColumn columnL;
             private DataColumn columnB;
-            private DataColumn columnB2;
+            private DataColumn columnType;
+            private DataColumn columnSelf;
             private DataColumn columnBX;
             private DataColumn columnBY;
             private DataColumn columnBZ;
-            private DataColumn columnBlg;
-            private DataColumn columnCat;
-            private DataColumn columnH;
-            private DataColumn columnID;
-            private DataColumn columnL;
-            private DataColumn columnP;
             private DataColumn columnPN;
-            private DataColumn columnSelf;
+            private DataColumn columnACT;
+            private DataColumn columnB2;
             private DataColumn columnSide;
-            private DataColumn columnType;
-            private DataColumn columnVtx;
             public PLINEDataTable() {
                 this.TableName = "PLINE";
                 this.BeginInit();
@@ -1246,31 +1218,31 @@ namespace MelnoNix {
                 this.MinimumCapacity = table.MinimumCapacity;
             }
             protected PLINEDataTable(global::System.Runtime.Serialization.SerializationInfo info, global::System.Runtime.Serialization.StreamingContext context) : base(info, context) { this.InitVars(); }
+            public DataColumn IDColumn { get { return this.columnID; } }
+            public DataColumn CatColumn { get { return this.columnCat; } }
+            public DataColumn VtxColumn { get { return this.columnVtx; } }
+            public DataColumn BlgColumn { get { return this.columnBlg; } }
+            public DataColumn HColumn { get { return this.columnH; } }
             public DataColumn AColumn { get { return this.columnA; } }
-            public DataColumn ACTColumn { get { return this.columnACT; } }
+            public DataColumn PColumn { get { return this.columnP; } }
+            public DataColumn LColumn { get { return this.columnL; } }
             public DataColumn BColumn { get { return this.columnB; } }
-            public DataColumn B2Column { get { return this.columnB2; } }
+            public DataColumn TypeColumn { get { return this.columnType; } }
+            public DataColumn SelfColumn { get { return this.columnSelf; } }
             public DataColumn BXColumn { get { return this.columnBX; } }
             public DataColumn BYColumn { get { return this.columnBY; } }
             public DataColumn BZColumn { get { return this.columnBZ; } }
-            public DataColumn BlgColumn { get { return this.columnBlg; } }
-            public DataColumn CatColumn { get { return this.columnCat; } }
-            public DataColumn HColumn { get { return this.columnH; } }
-            public DataColumn IDColumn { get { return this.columnID; } }
-            public DataColumn LColumn { get { return this.columnL; } }
-            public DataColumn PColumn { get { return this.columnP; } }
             public DataColumn PNColumn { get { return this.columnPN; } }
-            public DataColumn SelfColumn { get { return this.columnSelf; } }
+            public DataColumn ACTColumn { get { return this.columnACT; } }
+            public DataColumn B2Column { get { return this.columnB2; } }
             public DataColumn SideColumn { get { return this.columnSide; } }
-            public DataColumn TypeColumn { get { return this.columnType; } }
-            public DataColumn VtxColumn { get { return this.columnVtx; } }
             [global::System.ComponentModel.Browsable(false)]
             public int Count { get { return this.Rows.Count; } }
             public PLINERow this[int index] { get { return ((PLINERow)(this.Rows[index])); } }
             public void AddPLINERow(PLINERow row) { this.Rows.Add(row); }
-            public PLINERow AddPLINERow(string C0, string C1, string C2, double C3, double C4, double C5, double C6, double C7, string C8, string C9, string C10, double C11, string C12, double C13, double C14, double C15, double C16, double C17, bool C18, bool C19, string C20, string C21, bool C22) {
+            public PLINERow AddPLINERow(string Cat, string Vtx, string Blg, string H, double A, double P, double L, double B, string Type, string C9, string C10, int Self, string C12, double BX, double BY, double BZ, double C16, double C17, bool C18, bool C19, string C20, string PN, bool ACT) {
                 PLINERow rowPLINERow = ((PLINERow)(this.NewRow()));
-                object[] columnValuesArray = new object[] {C0, C1, C2, C3, C4, C5, C6, C7, C8, C9, C10, C11, C12, C13, C14, C15, C16, C17, C18, C19, C20, C21, C22};
+                object[] columnValuesArray = new object[] {null, Cat, Vtx, Blg, H, A, P, L, B, Type, C9, C10, Self, C12, BX, BY, BZ, C16, C17, C18, C19, C20, PN, ACT};
                 rowPLINERow.ItemArray = columnValuesArray;
                 this.Rows.Add(rowPLINERow);
                 return rowPLINERow;
@@ -1283,68 +1255,53 @@ namespace MelnoNix {
             }
             protected override DataTable CreateInstance() { return new PLINEDataTable(); }
             internal void InitVars() {
+                this.columnID = base.Columns["ID"];
+                this.columnCat = base.Columns["Cat"];
+                this.columnVtx = base.Columns["Vtx"];
+                this.columnBlg = base.Columns["Blg"];
+                this.columnH = base.Columns["H"];
                 this.columnA = base.Columns["A"];
-                this.columnACT = base.Columns["ACT"];
+                this.columnP = base.Columns["P"];
+                this.columnL = base.Columns["L"];
                 this.columnB = base.Columns["B"];
-                this.columnB2 = base.Columns["B2"];
+                this.columnType = base.Columns["Type"];
+                this.columnSelf = base.Columns["Self"];
                 this.columnBX = base.Columns["BX"];
                 this.columnBY = base.Columns["BY"];
                 this.columnBZ = base.Columns["BZ"];
-                this.columnBlg = base.Columns["Blg"];
-                this.columnCat = base.Columns["Cat"];
-                this.columnH = base.Columns["H"];
-                this.columnID = base.Columns["ID"];
-                this.columnL = base.Columns["L"];
-                this.columnP = base.Columns["P"];
                 this.columnPN = base.Columns["PN"];
-                this.columnSelf = base.Columns["Self"];
+                this.columnACT = base.Columns["ACT"];
+                this.columnB2 = base.Columns["B2"];
                 this.columnSide = base.Columns["Side"];
-                this.columnType = base.Columns["Type"];
-                this.columnVtx = base.Columns["Vtx"];
             }
             private void InitClass() {
-                base.Columns.Add(new DataColumn("C0", typeof(string)) { DefaultValue = "" });
-                base.Columns.Add(new DataColumn("C1", typeof(string)) { DefaultValue = "" });
-                base.Columns.Add(new DataColumn("C2", typeof(string)) { DefaultValue = "" });
-                base.Columns.Add(new DataColumn("C3", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(new DataColumn("C4", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(new DataColumn("C5", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(new DataColumn("C6", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(new DataColumn("C7", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(new DataColumn("C8", typeof(string)) { DefaultValue = "" });
+                base.Columns.Add(this.columnID = new DataColumn("ID", typeof(int)));
+                base.Columns.Add(this.columnCat = new DataColumn("Cat", typeof(string)) { DefaultValue = "" });
+                base.Columns.Add(this.columnVtx = new DataColumn("Vtx", typeof(string)) { DefaultValue = "" });
+                base.Columns.Add(this.columnBlg = new DataColumn("Blg", typeof(string)) { DefaultValue = "" });
+                base.Columns.Add(this.columnH = new DataColumn("H", typeof(string)) { DefaultValue = "" });
+                base.Columns.Add(this.columnA = new DataColumn("A", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(this.columnP = new DataColumn("P", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(this.columnL = new DataColumn("L", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(this.columnB = new DataColumn("B", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(this.columnType = new DataColumn("Type", typeof(string)) { DefaultValue = "" });
                 base.Columns.Add(new DataColumn("C9", typeof(string)) { DefaultValue = "" });
                 base.Columns.Add(new DataColumn("C10", typeof(string)) { DefaultValue = "" });
-                base.Columns.Add(new DataColumn("C11", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(this.columnSelf = new DataColumn("Self", typeof(int)) { DefaultValue = 0 });
                 base.Columns.Add(new DataColumn("C12", typeof(string)) { DefaultValue = "" });
-                base.Columns.Add(new DataColumn("C13", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(new DataColumn("C14", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(new DataColumn("C15", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(this.columnBX = new DataColumn("BX", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(this.columnBY = new DataColumn("BY", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(this.columnBZ = new DataColumn("BZ", typeof(double)) { DefaultValue = 0D });
                 base.Columns.Add(new DataColumn("C16", typeof(double)) { DefaultValue = 0D });
                 base.Columns.Add(new DataColumn("C17", typeof(double)) { DefaultValue = 0D });
                 base.Columns.Add(new DataColumn("C18", typeof(bool)) { DefaultValue = false });
                 base.Columns.Add(new DataColumn("C19", typeof(bool)) { DefaultValue = false });
                 base.Columns.Add(new DataColumn("C20", typeof(string)) { DefaultValue = "" });
-                base.Columns.Add(new DataColumn("C21", typeof(string)) { DefaultValue = "" });
-                base.Columns.Add(new DataColumn("C22", typeof(bool)) { DefaultValue = false });
-                base.Columns.Add(this.columnA = new DataColumn("A", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(this.columnPN = new DataColumn("PN", typeof(string)) { DefaultValue = "" });
                 base.Columns.Add(this.columnACT = new DataColumn("ACT", typeof(bool)) { DefaultValue = false });
-                base.Columns.Add(this.columnB = new DataColumn("B", typeof(int)) { DefaultValue = 0 });
                 base.Columns.Add(this.columnB2 = new DataColumn("B2", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(this.columnBX = new DataColumn("BX", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(this.columnBY = new DataColumn("BY", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(this.columnBZ = new DataColumn("BZ", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(this.columnBlg = new DataColumn("Blg", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(this.columnCat = new DataColumn("Cat", typeof(string)) { DefaultValue = "" });
-                base.Columns.Add(this.columnH = new DataColumn("H", typeof(string)) { DefaultValue = "" });
-                base.Columns.Add(this.columnID = new DataColumn("ID", typeof(int)));
-                base.Columns.Add(this.columnL = new DataColumn("L", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(this.columnP = new DataColumn("P", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(this.columnPN = new DataColumn("PN", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(this.columnSelf = new DataColumn("Self", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(this.columnSide = new DataColumn("Side", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(this.columnType = new DataColumn("Type", typeof(string)) { DefaultValue = "" });
-                base.Columns.Add(this.columnVtx = new DataColumn("Vtx", typeof(string)) { DefaultValue = "" });
-                this.Constraints.Add(new UniqueConstraint("Constraint1", new DataColumn[] {this.columnID}, true));
+                base.Columns.Add(this.columnSide = new DataColumn("Side", typeof(string)) { DefaultValue = "" });
+                this.Constraints.Add(new UniqueConstraint("PLINE_Key", new DataColumn[] {this.columnID}, true));
                 this.columnID.AutoIncrement = true;
                 this.columnID.AutoIncrementSeed = 1;
                 this.columnID.AllowDBNull = false;
@@ -1358,24 +1315,24 @@ namespace MelnoNix {
         public partial class PLINERow : DataRow {
             private PLINEDataTable tablePLINE;
             internal PLINERow(DataRowBuilder rb) : base(rb) { this.tablePLINE = ((PLINEDataTable)(this.Table)); }
+            public int ID { get { return ((int)(this[this.tablePLINE.IDColumn])); } set { this[this.tablePLINE.IDColumn] = value; } }
+            public string Cat { get { return ((string)(this[this.tablePLINE.CatColumn])); } set { this[this.tablePLINE.CatColumn] = value; } }
+            public string Vtx { get { return ((string)(this[this.tablePLINE.VtxColumn])); } set { this[this.tablePLINE.VtxColumn] = value; } }
+            public string Blg { get { return ((string)(this[this.tablePLINE.BlgColumn])); } set { this[this.tablePLINE.BlgColumn] = value; } }
+            public string H { get { return ((string)(this[this.tablePLINE.HColumn])); } set { this[this.tablePLINE.HColumn] = value; } }
             public double A { get { return ((double)(this[this.tablePLINE.AColumn])); } set { this[this.tablePLINE.AColumn] = value; } }
-            public bool ACT { get { return ((bool)(this[this.tablePLINE.ACTColumn])); } set { this[this.tablePLINE.ACTColumn] = value; } }
-            public int B { get { return ((int)(this[this.tablePLINE.BColumn])); } set { this[this.tablePLINE.BColumn] = value; } }
-            public double B2 { get { return ((double)(this[this.tablePLINE.B2Column])); } set { this[this.tablePLINE.B2Column] = value; } }
+            public double P { get { return ((double)(this[this.tablePLINE.PColumn])); } set { this[this.tablePLINE.PColumn] = value; } }
+            public double L { get { return ((double)(this[this.tablePLINE.LColumn])); } set { this[this.tablePLINE.LColumn] = value; } }
+            public double B { get { return ((double)(this[this.tablePLINE.BColumn])); } set { this[this.tablePLINE.BColumn] = value; } }
+            public string Type { get { return ((string)(this[this.tablePLINE.TypeColumn])); } set { this[this.tablePLINE.TypeColumn] = value; } }
+            public int Self { get { return ((int)(this[this.tablePLINE.SelfColumn])); } set { this[this.tablePLINE.SelfColumn] = value; } }
             public double BX { get { return ((double)(this[this.tablePLINE.BXColumn])); } set { this[this.tablePLINE.BXColumn] = value; } }
             public double BY { get { return ((double)(this[this.tablePLINE.BYColumn])); } set { this[this.tablePLINE.BYColumn] = value; } }
             public double BZ { get { return ((double)(this[this.tablePLINE.BZColumn])); } set { this[this.tablePLINE.BZColumn] = value; } }
-            public double Blg { get { return ((double)(this[this.tablePLINE.BlgColumn])); } set { this[this.tablePLINE.BlgColumn] = value; } }
-            public string Cat { get { return ((string)(this[this.tablePLINE.CatColumn])); } set { this[this.tablePLINE.CatColumn] = value; } }
-            public string H { get { return ((string)(this[this.tablePLINE.HColumn])); } set { this[this.tablePLINE.HColumn] = value; } }
-            public int ID { get { return ((int)(this[this.tablePLINE.IDColumn])); } set { this[this.tablePLINE.IDColumn] = value; } }
-            public double L { get { return ((double)(this[this.tablePLINE.LColumn])); } set { this[this.tablePLINE.LColumn] = value; } }
-            public double P { get { return ((double)(this[this.tablePLINE.PColumn])); } set { this[this.tablePLINE.PColumn] = value; } }
-            public double PN { get { return ((double)(this[this.tablePLINE.PNColumn])); } set { this[this.tablePLINE.PNColumn] = value; } }
-            public double Self { get { return ((double)(this[this.tablePLINE.SelfColumn])); } set { this[this.tablePLINE.SelfColumn] = value; } }
-            public double Side { get { return ((double)(this[this.tablePLINE.SideColumn])); } set { this[this.tablePLINE.SideColumn] = value; } }
-            public string Type { get { return ((string)(this[this.tablePLINE.TypeColumn])); } set { this[this.tablePLINE.TypeColumn] = value; } }
-            public string Vtx { get { return ((string)(this[this.tablePLINE.VtxColumn])); } set { this[this.tablePLINE.VtxColumn] = value; } }
+            public string PN { get { return ((string)(this[this.tablePLINE.PNColumn])); } set { this[this.tablePLINE.PNColumn] = value; } }
+            public bool ACT { get { return ((bool)(this[this.tablePLINE.ACTColumn])); } set { this[this.tablePLINE.ACTColumn] = value; } }
+            public double B2 { get { return ((double)(this[this.tablePLINE.B2Column])); } set { this[this.tablePLINE.B2Column] = value; } }
+            public string Side { get { return ((string)(this[this.tablePLINE.SideColumn])); } set { this[this.tablePLINE.SideColumn] = value; } }
             public COLRow[] GetCOLRows() {
                 if ((this.Table.ChildRelations["FK_PLINE_COL"] == null)) { return new COLRow[0]; }
                 return ((COLRow[])(base.GetChildRows(this.Table.ChildRelations["FK_PLINE_COL"])));
@@ -1484,26 +1441,26 @@ namespace MelnoNix {
         }
         [global::System.Serializable()]
         public partial class COLDataTable : TypedTableBase<COLRow> {
+            private DataColumn columnID;
             private DataColumn columnFID;
-            private DataColumn columnPID;
-            private DataColumn columnA;
-            private DataColumn columnACT;
-            private DataColumn columnB;
-            private DataColumn columnCHet;
             private DataColumn columnCN;
+            private DataColumn columnLF;
+            private DataColumn columnLT;
+            private DataColumn columnA;
+            private DataColumn columnCoords;
+            private DataColumn columnPID;
             private DataColumn columnCX;
             private DataColumn columnCY;
             private DataColumn columnCZ;
-            private DataColumn columnCat;
-            private DataColumn columnCoords;
-            private DataColumn columnD5;
-            private DataColumn columnID;
-            private DataColumn columnL;
-            private DataColumn columnLF;
-            private DataColumn columnLT;
-            private DataColumn columnShape;
             private DataColumn columnTa;
+            private DataColumn columnShape;
             private DataColumn columnType;
+            private DataColumn columnCat;
+            private DataColumn columnL;
+            private DataColumn columnB;
+            private DataColumn columnCHet;
+            private DataColumn columnACT;
+            private DataColumn columnD5;
             public COLDataTable() {
                 this.TableName = "COL";
                 this.BeginInit();
@@ -1519,35 +1476,35 @@ namespace MelnoNix {
                 this.MinimumCapacity = table.MinimumCapacity;
             }
             protected COLDataTable(global::System.Runtime.Serialization.SerializationInfo info, global::System.Runtime.Serialization.StreamingContext context) : base(info, context) { this.InitVars(); }
+            public DataColumn IDColumn { get { return this.columnID; } }
             public DataColumn FIDColumn { get { return this.columnFID; } }
-            public DataColumn PIDColumn { get { return this.columnPID; } }
-            public DataColumn AColumn { get { return this.columnA; } }
-            public DataColumn ACTColumn { get { return this.columnACT; } }
-            public DataColumn BColumn { get { return this.columnB; } }
-            public DataColumn CHetColumn { get { return this.columnCHet; } }
             public DataColumn CNColumn { get { return this.columnCN; } }
+            public DataColumn LFColumn { get { return this.columnLF; } }
+            public DataColumn LTColumn { get { return this.columnLT; } }
+            public DataColumn AColumn { get { return this.columnA; } }
+            public DataColumn CoordsColumn { get { return this.columnCoords; } }
+            public DataColumn PIDColumn { get { return this.columnPID; } }
             public DataColumn CXColumn { get { return this.columnCX; } }
             public DataColumn CYColumn { get { return this.columnCY; } }
             public DataColumn CZColumn { get { return this.columnCZ; } }
-            public DataColumn CatColumn { get { return this.columnCat; } }
-            public DataColumn CoordsColumn { get { return this.columnCoords; } }
-            public DataColumn D5Column { get { return this.columnD5; } }
-            public DataColumn IDColumn { get { return this.columnID; } }
-            public DataColumn LColumn { get { return this.columnL; } }
-            public DataColumn LFColumn { get { return this.columnLF; } }
-            public DataColumn LTColumn { get { return this.columnLT; } }
-            public DataColumn ShapeColumn { get { return this.columnShape; } }
             public DataColumn TaColumn { get { return this.columnTa; } }
+            public DataColumn ShapeColumn { get { return this.columnShape; } }
             public DataColumn TypeColumn { get { return this.columnType; } }
+            public DataColumn CatColumn { get { return this.columnCat; } }
+            public DataColumn LColumn { get { return this.columnL; } }
+            public DataColumn BColumn { get { return this.columnB; } }
+            public DataColumn CHetColumn { get { return this.columnCHet; } }
+            public DataColumn ACTColumn { get { return this.columnACT; } }
+            public DataColumn D5Column { get { return this.columnD5; } }
             [global::System.ComponentModel.Browsable(false)]
             public int Count { get { return this.Rows.Count; } }
             public COLRow this[int index] { get { return ((COLRow)(this.Rows[index])); } }
             public void AddCOLRow(COLRow row) { this.Rows.Add(row); }
-            public COLRow AddCOLRow(FDRow parentFDRowByFK_FD_COL, string C1, double C2, double C3, double C4, string C5, PLINERow parentPLINERowByFK_PLINE_COL, double C7, double C8, double C9, double C10, string C11, string C12, string C13, string C14, string C15, double C16, double C17, double C18, double C19, int C20, bool C21, bool C22, bool C23, double C24) {
+            public COLRow AddCOLRow(FDRow parentFDRowByFK_FD_COL, string CN, double LF, double LT, double A, string Coords, PLINERow parentPLINERowByFK_PLINE_COL, double CX, double CY, double CZ, double Ta, string C11, string Shape, string Type, string Cat, string C15, double L, double B, double CHet, double C19, double C20, bool C21, bool C22, bool ACT, double D5) {
                 COLRow rowCOLRow = ((COLRow)(this.NewRow()));
-                object[] columnValuesArray = new object[] {null, C1, C2, C3, C4, C5, null, C7, C8, C9, C10, C11, C12, C13, C14, C15, C16, C17, C18, C19, C20, C21, C22, C23, C24};
-                if ((parentFDRowByFK_FD_COL != null)) { columnValuesArray[0] = parentFDRowByFK_FD_COL["ID"]; }
-                if ((parentPLINERowByFK_PLINE_COL != null)) { columnValuesArray[6] = parentPLINERowByFK_PLINE_COL["ID"]; }
+                object[] columnValuesArray = new object[] {null, null, CN, LF, LT, A, Coords, null, CX, CY, CZ, Ta, C11, Shape, Type, Cat, C15, L, B, CHet, C19, C20, C21, C22, ACT, D5};
+                if ((parentFDRowByFK_FD_COL != null)) { columnValuesArray[1] = parentFDRowByFK_FD_COL["ID"]; }
+                if ((parentPLINERowByFK_PLINE_COL != null)) { columnValuesArray[7] = parentPLINERowByFK_PLINE_COL["ID"]; }
                 rowCOLRow.ItemArray = columnValuesArray;
                 this.Rows.Add(rowCOLRow);
                 return rowCOLRow;
@@ -1560,72 +1517,55 @@ namespace MelnoNix {
             }
             protected override DataTable CreateInstance() { return new COLDataTable(); }
             internal void InitVars() {
+                this.columnID = base.Columns["ID"];
                 this.columnFID = base.Columns["FID"];
-                this.columnPID = base.Columns["PID"];
-                this.columnA = base.Columns["A"];
-                this.columnACT = base.Columns["ACT"];
-                this.columnB = base.Columns["B"];
-                this.columnCHet = base.Columns["CHet"];
                 this.columnCN = base.Columns["CN"];
+                this.columnLF = base.Columns["LF"];
+                this.columnLT = base.Columns["LT"];
+                this.columnA = base.Columns["A"];
+                this.columnCoords = base.Columns["Coords"];
+                this.columnPID = base.Columns["PID"];
                 this.columnCX = base.Columns["CX"];
                 this.columnCY = base.Columns["CY"];
                 this.columnCZ = base.Columns["CZ"];
-                this.columnCat = base.Columns["Cat"];
-                this.columnCoords = base.Columns["Coords"];
-                this.columnD5 = base.Columns["D5"];
-                this.columnID = base.Columns["ID"];
-                this.columnL = base.Columns["L"];
-                this.columnLF = base.Columns["LF"];
-                this.columnLT = base.Columns["LT"];
-                this.columnShape = base.Columns["Shape"];
                 this.columnTa = base.Columns["Ta"];
+                this.columnShape = base.Columns["Shape"];
                 this.columnType = base.Columns["Type"];
+                this.columnCat = base.Columns["Cat"];
+                this.columnL = base.Columns["L"];
+                this.columnB = base.Columns["B"];
+                this.columnCHet = base.Columns["CHet"];
+                this.columnACT = base.Columns["ACT"];
+                this.columnD5 = base.Columns["D5"];
             }
             private void InitClass() {
+                base.Columns.Add(this.columnID = new DataColumn("ID", typeof(int)));
                 base.Columns.Add(this.columnFID = new DataColumn("FID", typeof(int)));
-                base.Columns.Add(new DataColumn("C1", typeof(string)) { DefaultValue = "" });
-                base.Columns.Add(new DataColumn("C2", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(new DataColumn("C3", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(new DataColumn("C4", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(new DataColumn("C5", typeof(string)) { DefaultValue = "" });
-                base.Columns.Add(this.columnPID = new DataColumn("PID", typeof(int)));
-                base.Columns.Add(new DataColumn("C7", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(new DataColumn("C8", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(new DataColumn("C9", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(new DataColumn("C10", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(new DataColumn("C11", typeof(string)) { DefaultValue = "" });
-                base.Columns.Add(new DataColumn("C12", typeof(string)) { DefaultValue = "" });
-                base.Columns.Add(new DataColumn("C13", typeof(string)) { DefaultValue = "" });
-                base.Columns.Add(new DataColumn("C14", typeof(string)) { DefaultValue = "" });
-                base.Columns.Add(new DataColumn("C15", typeof(string)) { DefaultValue = "" });
-                base.Columns.Add(new DataColumn("C16", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(new DataColumn("C17", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(new DataColumn("C18", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(new DataColumn("C19", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(new DataColumn("C20", typeof(int)) { DefaultValue = 0 });
-                base.Columns.Add(new DataColumn("C21", typeof(bool)) { DefaultValue = false });
-                base.Columns.Add(new DataColumn("C22", typeof(bool)) { DefaultValue = false });
-                base.Columns.Add(new DataColumn("C23", typeof(bool)) { DefaultValue = false });
-                base.Columns.Add(new DataColumn("C24", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(this.columnA = new DataColumn("A", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(this.columnACT = new DataColumn("ACT", typeof(bool)) { DefaultValue = false });
-                base.Columns.Add(this.columnB = new DataColumn("B", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(this.columnCHet = new DataColumn("CHet", typeof(double)) { DefaultValue = 0D });
                 base.Columns.Add(this.columnCN = new DataColumn("CN", typeof(string)) { DefaultValue = "" });
+                base.Columns.Add(this.columnLF = new DataColumn("LF", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(this.columnLT = new DataColumn("LT", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(this.columnA = new DataColumn("A", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(this.columnCoords = new DataColumn("Coords", typeof(string)) { DefaultValue = "" });
+                base.Columns.Add(this.columnPID = new DataColumn("PID", typeof(int)));
                 base.Columns.Add(this.columnCX = new DataColumn("CX", typeof(double)) { DefaultValue = 0D });
                 base.Columns.Add(this.columnCY = new DataColumn("CY", typeof(double)) { DefaultValue = 0D });
                 base.Columns.Add(this.columnCZ = new DataColumn("CZ", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(this.columnCat = new DataColumn("Cat", typeof(string)) { DefaultValue = "" });
-                base.Columns.Add(this.columnCoords = new DataColumn("Coords", typeof(string)) { DefaultValue = "" });
-                base.Columns.Add(this.columnD5 = new DataColumn("D5", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(this.columnID = new DataColumn("ID", typeof(int)));
-                base.Columns.Add(this.columnL = new DataColumn("L", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(this.columnLF = new DataColumn("LF", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(this.columnLT = new DataColumn("LT", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(this.columnShape = new DataColumn("Shape", typeof(string)) { DefaultValue = "" });
                 base.Columns.Add(this.columnTa = new DataColumn("Ta", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(new DataColumn("C11", typeof(string)) { DefaultValue = "" });
+                base.Columns.Add(this.columnShape = new DataColumn("Shape", typeof(string)) { DefaultValue = "" });
                 base.Columns.Add(this.columnType = new DataColumn("Type", typeof(string)) { DefaultValue = "" });
-                this.Constraints.Add(new UniqueConstraint("Constraint1", new DataColumn[] {this.columnID}, true));
+                base.Columns.Add(this.columnCat = new DataColumn("Cat", typeof(string)) { DefaultValue = "" });
+                base.Columns.Add(new DataColumn("C15", typeof(string)) { DefaultValue = "" });
+                base.Columns.Add(this.columnL = new DataColumn("L", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(this.columnB = new DataColumn("B", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(this.columnCHet = new DataColumn("CHet", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(new DataColumn("C19", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(new DataColumn("C20", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(new DataColumn("C21", typeof(bool)) { DefaultValue = false });
+                base.Columns.Add(new DataColumn("C22", typeof(bool)) { DefaultValue = false });
+                base.Columns.Add(this.columnACT = new DataColumn("ACT", typeof(bool)) { DefaultValue = false });
+                base.Columns.Add(this.columnD5 = new DataColumn("D5", typeof(double)) { DefaultValue = 0D });
+                this.Constraints.Add(new UniqueConstraint("COL_Key", new DataColumn[] {this.columnID}, true));
                 this.columnID.AutoIncrement = true;
                 this.columnID.AutoIncrementSeed = 1;
                 this.columnID.AllowDBNull = false;
@@ -1639,6 +1579,7 @@ namespace MelnoNix {
         public partial class COLRow : DataRow {
             private COLDataTable tableCOL;
             internal COLRow(DataRowBuilder rb) : base(rb) { this.tableCOL = ((COLDataTable)(this.Table)); }
+            public int ID { get { return ((int)(this[this.tableCOL.IDColumn])); } set { this[this.tableCOL.IDColumn] = value; } }
             public int FID {
                 get {
                     try { return ((int)(this[this.tableCOL.FIDColumn])); }
@@ -1646,6 +1587,11 @@ namespace MelnoNix {
                 }
                 set { this[this.tableCOL.FIDColumn] = value; }
             }
+            public string CN { get { return ((string)(this[this.tableCOL.CNColumn])); } set { this[this.tableCOL.CNColumn] = value; } }
+            public double LF { get { return ((double)(this[this.tableCOL.LFColumn])); } set { this[this.tableCOL.LFColumn] = value; } }
+            public double LT { get { return ((double)(this[this.tableCOL.LTColumn])); } set { this[this.tableCOL.LTColumn] = value; } }
+            public double A { get { return ((double)(this[this.tableCOL.AColumn])); } set { this[this.tableCOL.AColumn] = value; } }
+            public string Coords { get { return ((string)(this[this.tableCOL.CoordsColumn])); } set { this[this.tableCOL.CoordsColumn] = value; } }
             public int PID {
                 get {
                     try { return ((int)(this[this.tableCOL.PIDColumn])); }
@@ -1653,24 +1599,18 @@ namespace MelnoNix {
                 }
                 set { this[this.tableCOL.PIDColumn] = value; }
             }
-            public double A { get { return ((double)(this[this.tableCOL.AColumn])); } set { this[this.tableCOL.AColumn] = value; } }
-            public bool ACT { get { return ((bool)(this[this.tableCOL.ACTColumn])); } set { this[this.tableCOL.ACTColumn] = value; } }
-            public double B { get { return ((double)(this[this.tableCOL.BColumn])); } set { this[this.tableCOL.BColumn] = value; } }
-            public double CHet { get { return ((double)(this[this.tableCOL.CHetColumn])); } set { this[this.tableCOL.CHetColumn] = value; } }
-            public string CN { get { return ((string)(this[this.tableCOL.CNColumn])); } set { this[this.tableCOL.CNColumn] = value; } }
             public double CX { get { return ((double)(this[this.tableCOL.CXColumn])); } set { this[this.tableCOL.CXColumn] = value; } }
             public double CY { get { return ((double)(this[this.tableCOL.CYColumn])); } set { this[this.tableCOL.CYColumn] = value; } }
             public double CZ { get { return ((double)(this[this.tableCOL.CZColumn])); } set { this[this.tableCOL.CZColumn] = value; } }
-            public string Cat { get { return ((string)(this[this.tableCOL.CatColumn])); } set { this[this.tableCOL.CatColumn] = value; } }
-            public string Coords { get { return ((string)(this[this.tableCOL.CoordsColumn])); } set { this[this.tableCOL.CoordsColumn] = value; } }
-            public double D5 { get { return ((double)(this[this.tableCOL.D5Column])); } set { this[this.tableCOL.D5Column] = value; } }
-            public int ID { get { return ((int)(this[this.tableCOL.IDColumn])); } set { this[this.tableCOL.IDColumn] = value; } }
-            public double L { get { return ((double)(this[this.tableCOL.LColumn])); } set { this[this.tableCOL.LColumn] = value; } }
-            public double LF { get { return ((double)(this[this.tableCOL.LFColumn])); } set { this[this.tableCOL.LFColumn] = value; } }
-            public double LT { get { return ((double)(this[this.tableCOL.LTColumn])); } set { this[this.tableCOL.LTColumn] = value; } }
-            public string Shape { get { return ((string)(this[this.tableCOL.ShapeColumn])); } set { this[this.tableCOL.ShapeColumn] = value; } }
             public double Ta { get { return ((double)(this[this.tableCOL.TaColumn])); } set { this[this.tableCOL.TaColumn] = value; } }
+            public string Shape { get { return ((string)(this[this.tableCOL.ShapeColumn])); } set { this[this.tableCOL.ShapeColumn] = value; } }
             public string Type { get { return ((string)(this[this.tableCOL.TypeColumn])); } set { this[this.tableCOL.TypeColumn] = value; } }
+            public string Cat { get { return ((string)(this[this.tableCOL.CatColumn])); } set { this[this.tableCOL.CatColumn] = value; } }
+            public double L { get { return ((double)(this[this.tableCOL.LColumn])); } set { this[this.tableCOL.LColumn] = value; } }
+            public double B { get { return ((double)(this[this.tableCOL.BColumn])); } set { this[this.tableCOL.BColumn] = value; } }
+            public double CHet { get { return ((double)(this[this.tableCOL.CHetColumn])); } set { this[this.tableCOL.CHetColumn] = value; } }
+            public bool ACT { get { return ((bool)(this[this.tableCOL.ACTColumn])); } set { this[this.tableCOL.ACTColumn] = value; } }
+            public double D5 { get { return ((double)(this[this.tableCOL.D5Column])); } set { this[this.tableCOL.D5Column] = value; } }
             public PLINERow PLINERow {
                 get { return ((PLINERow)(this.GetParentRow(this.Table.ParentRelations["FK_PLINE_COL"]))); }
                 set { this.SetParentRow(value, this.Table.ParentRelations["FK_PLINE_COL"]); }
@@ -1706,28 +1646,22 @@ namespace MelnoNix {
         }
         [global::System.Serializable()]
         public partial class BEAMDataTable : TypedTableBase<BEAMRow> {
-            private DataColumn columnFID;
-            private DataColumn columnACT;
-            private DataColumn columnAngleinDeg;
-            private DataColumn columnB;
-            private DataColumn columnBN;
-            private DataColumn columnD;
-            private DataColumn columnEndColumn;
-            private DataColumn columnEndPoint;
-            private DataColumn columnEndingSupport;
-            private DataColumn columnEndingSupprotWidth;
             private DataColumn columnID;
-            private DataColumn columnL;
+            private DataColumn columnFID;
+            private DataColumn columnTbl;
+            private DataColumn columnRID;
+            private DataColumn columnBN;
             private DataColumn columnLF;
             private DataColumn columnLT;
+            private DataColumn columnL;
+            private DataColumn columnB;
+            private DataColumn columnACT;
             private DataColumn columnNBC;
             private DataColumn columnPBC;
-            private DataColumn columnRID;
+            private DataColumn columnD;
+            private DataColumn columnAngleinDeg;
+            private DataColumn columnEndingSupprotWidth;
             private DataColumn columnStaringSupprotWidth;
-            private DataColumn columnStartColumn;
-            private DataColumn columnStartPoint;
-            private DataColumn columnStartingSupport;
-            private DataColumn columnTbl;
             public BEAMDataTable() {
                 this.TableName = "BEAM";
                 this.BeginInit();
@@ -1743,36 +1677,30 @@ namespace MelnoNix {
                 this.MinimumCapacity = table.MinimumCapacity;
             }
             protected BEAMDataTable(global::System.Runtime.Serialization.SerializationInfo info, global::System.Runtime.Serialization.StreamingContext context) : base(info, context) { this.InitVars(); }
-            public DataColumn FIDColumn { get { return this.columnFID; } }
-            public DataColumn ACTColumn { get { return this.columnACT; } }
-            public DataColumn AngleinDegColumn { get { return this.columnAngleinDeg; } }
-            public DataColumn BColumn { get { return this.columnB; } }
-            public DataColumn BNColumn { get { return this.columnBN; } }
-            public DataColumn DColumn { get { return this.columnD; } }
-            public DataColumn EndColumnColumn { get { return this.columnEndColumn; } }
-            public DataColumn EndPointColumn { get { return this.columnEndPoint; } }
-            public DataColumn EndingSupportColumn { get { return this.columnEndingSupport; } }
-            public DataColumn EndingSupprotWidthColumn { get { return this.columnEndingSupprotWidth; } }
             public DataColumn IDColumn { get { return this.columnID; } }
-            public DataColumn LColumn { get { return this.columnL; } }
+            public DataColumn FIDColumn { get { return this.columnFID; } }
+            public DataColumn TblColumn { get { return this.columnTbl; } }
+            public DataColumn RIDColumn { get { return this.columnRID; } }
+            public DataColumn BNColumn { get { return this.columnBN; } }
             public DataColumn LFColumn { get { return this.columnLF; } }
             public DataColumn LTColumn { get { return this.columnLT; } }
+            public DataColumn LColumn { get { return this.columnL; } }
+            public DataColumn BColumn { get { return this.columnB; } }
+            public DataColumn ACTColumn { get { return this.columnACT; } }
             public DataColumn NBCColumn { get { return this.columnNBC; } }
             public DataColumn PBCColumn { get { return this.columnPBC; } }
-            public DataColumn RIDColumn { get { return this.columnRID; } }
+            public DataColumn DColumn { get { return this.columnD; } }
+            public DataColumn AngleinDegColumn { get { return this.columnAngleinDeg; } }
+            public DataColumn EndingSupprotWidthColumn { get { return this.columnEndingSupprotWidth; } }
             public DataColumn StaringSupprotWidthColumn { get { return this.columnStaringSupprotWidth; } }
-            public DataColumn StartColumnColumn { get { return this.columnStartColumn; } }
-            public DataColumn StartPointColumn { get { return this.columnStartPoint; } }
-            public DataColumn StartingSupportColumn { get { return this.columnStartingSupport; } }
-            public DataColumn TblColumn { get { return this.columnTbl; } }
             [global::System.ComponentModel.Browsable(false)]
             public int Count { get { return this.Rows.Count; } }
             public BEAMRow this[int index] { get { return ((BEAMRow)(this.Rows[index])); } }
             public void AddBEAMRow(BEAMRow row) { this.Rows.Add(row); }
-            public BEAMRow AddBEAMRow(FDRow parentFDRowByFK_FD_BEAM, string C1, double C2, double C3, double C4, double C5, double C6, double C7, string C8, int C9, int C10, int C11, int C12, int C13, string C14, string C15, string C16, string C17, string C18, int C19, double C20, int C21, int C22, int C23, bool C24, bool C25, bool C26, bool C27, bool C28, double C29) {
+            public BEAMRow AddBEAMRow(FDRow parentFDRowByFK_FD_BEAM, string Tbl, int RID, string BN, double LF, double LT, double L, double B, string C8, int C9, int C10, int C11, int C12, int C13, string C14, string C15, string C16, string C17, string C18, double C19, double C20, double C21, double C22, double C23, bool C24, bool C25, bool ACT, bool NBC, bool PBC, double D) {
                 BEAMRow rowBEAMRow = ((BEAMRow)(this.NewRow()));
-                object[] columnValuesArray = new object[] {null, C1, C2, C3, C4, C5, C6, C7, C8, C9, C10, C11, C12, C13, C14, C15, C16, C17, C18, C19, C20, C21, C22, C23, C24, C25, C26, C27, C28, C29};
-                if ((parentFDRowByFK_FD_BEAM != null)) { columnValuesArray[0] = parentFDRowByFK_FD_BEAM["ID"]; }
+                object[] columnValuesArray = new object[] {null, null, Tbl, RID, BN, LF, LT, L, B, C8, C9, C10, C11, C12, C13, C14, C15, C16, C17, C18, C19, C20, C21, C22, C23, C24, C25, ACT, NBC, PBC, D};
+                if ((parentFDRowByFK_FD_BEAM != null)) { columnValuesArray[1] = parentFDRowByFK_FD_BEAM["ID"]; }
                 rowBEAMRow.ItemArray = columnValuesArray;
                 this.Rows.Add(rowBEAMRow);
                 return rowBEAMRow;
@@ -1785,38 +1713,33 @@ namespace MelnoNix {
             }
             protected override DataTable CreateInstance() { return new BEAMDataTable(); }
             internal void InitVars() {
-                this.columnFID = base.Columns["FID"];
-                this.columnACT = base.Columns["ACT"];
-                this.columnAngleinDeg = base.Columns["AngleinDeg"];
-                this.columnB = base.Columns["B"];
-                this.columnBN = base.Columns["BN"];
-                this.columnD = base.Columns["D"];
-                this.columnEndColumn = base.Columns["EndColumn"];
-                this.columnEndPoint = base.Columns["EndPoint"];
-                this.columnEndingSupport = base.Columns["EndingSupport"];
-                this.columnEndingSupprotWidth = base.Columns["EndingSupprotWidth"];
                 this.columnID = base.Columns["ID"];
-                this.columnL = base.Columns["L"];
+                this.columnFID = base.Columns["FID"];
+                this.columnTbl = base.Columns["Tbl"];
+                this.columnRID = base.Columns["RID"];
+                this.columnBN = base.Columns["BN"];
                 this.columnLF = base.Columns["LF"];
                 this.columnLT = base.Columns["LT"];
+                this.columnL = base.Columns["L"];
+                this.columnB = base.Columns["B"];
+                this.columnACT = base.Columns["ACT"];
                 this.columnNBC = base.Columns["NBC"];
                 this.columnPBC = base.Columns["PBC"];
-                this.columnRID = base.Columns["RID"];
+                this.columnD = base.Columns["D"];
+                this.columnAngleinDeg = base.Columns["AngleinDeg"];
+                this.columnEndingSupprotWidth = base.Columns["EndingSupprotWidth"];
                 this.columnStaringSupprotWidth = base.Columns["StaringSupprotWidth"];
-                this.columnStartColumn = base.Columns["StartColumn"];
-                this.columnStartPoint = base.Columns["StartPoint"];
-                this.columnStartingSupport = base.Columns["StartingSupport"];
-                this.columnTbl = base.Columns["Tbl"];
             }
             private void InitClass() {
+                base.Columns.Add(this.columnID = new DataColumn("ID", typeof(int)));
                 base.Columns.Add(this.columnFID = new DataColumn("FID", typeof(int)));
-                base.Columns.Add(new DataColumn("C1", typeof(string)) { DefaultValue = "" });
-                base.Columns.Add(new DataColumn("C2", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(new DataColumn("C3", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(new DataColumn("C4", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(new DataColumn("C5", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(new DataColumn("C6", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(new DataColumn("C7", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(this.columnTbl = new DataColumn("Tbl", typeof(string)) { DefaultValue = "" });
+                base.Columns.Add(this.columnRID = new DataColumn("RID", typeof(int)) { DefaultValue = 0 });
+                base.Columns.Add(this.columnBN = new DataColumn("BN", typeof(string)) { DefaultValue = "" });
+                base.Columns.Add(this.columnLF = new DataColumn("LF", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(this.columnLT = new DataColumn("LT", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(this.columnL = new DataColumn("L", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(this.columnB = new DataColumn("B", typeof(double)) { DefaultValue = 0D });
                 base.Columns.Add(new DataColumn("C8", typeof(string)) { DefaultValue = "" });
                 base.Columns.Add(new DataColumn("C9", typeof(int)) { DefaultValue = 0 });
                 base.Columns.Add(new DataColumn("C10", typeof(int)) { DefaultValue = 0 });
@@ -1828,39 +1751,21 @@ namespace MelnoNix {
                 base.Columns.Add(new DataColumn("C16", typeof(string)) { DefaultValue = "" });
                 base.Columns.Add(new DataColumn("C17", typeof(string)) { DefaultValue = "" });
                 base.Columns.Add(new DataColumn("C18", typeof(string)) { DefaultValue = "" });
-                base.Columns.Add(new DataColumn("C19", typeof(int)) { DefaultValue = 0 });
+                base.Columns.Add(new DataColumn("C19", typeof(double)) { DefaultValue = 0D });
                 base.Columns.Add(new DataColumn("C20", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(new DataColumn("C21", typeof(int)) { DefaultValue = 0 });
-                base.Columns.Add(new DataColumn("C22", typeof(int)) { DefaultValue = 0 });
-                base.Columns.Add(new DataColumn("C23", typeof(int)) { DefaultValue = 0 });
+                base.Columns.Add(new DataColumn("C21", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(new DataColumn("C22", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(new DataColumn("C23", typeof(double)) { DefaultValue = 0D });
                 base.Columns.Add(new DataColumn("C24", typeof(bool)) { DefaultValue = false });
                 base.Columns.Add(new DataColumn("C25", typeof(bool)) { DefaultValue = false });
-                base.Columns.Add(new DataColumn("C26", typeof(bool)) { DefaultValue = false });
-                base.Columns.Add(new DataColumn("C27", typeof(bool)) { DefaultValue = false });
-                base.Columns.Add(new DataColumn("C28", typeof(bool)) { DefaultValue = false });
-                base.Columns.Add(new DataColumn("C29", typeof(double)) { DefaultValue = 0D });
                 base.Columns.Add(this.columnACT = new DataColumn("ACT", typeof(bool)) { DefaultValue = false });
-                base.Columns.Add(this.columnAngleinDeg = new DataColumn("AngleinDeg", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(this.columnB = new DataColumn("B", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(this.columnBN = new DataColumn("BN", typeof(string)) { DefaultValue = "" });
-                base.Columns.Add(this.columnD = new DataColumn("D", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(this.columnEndColumn = new DataColumn("EndColumn", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(this.columnEndPoint = new DataColumn("EndPoint", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(this.columnEndingSupport = new DataColumn("EndingSupport", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(this.columnEndingSupprotWidth = new DataColumn("EndingSupprotWidth", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(this.columnID = new DataColumn("ID", typeof(int)));
-                base.Columns.Add(this.columnL = new DataColumn("L", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(this.columnLF = new DataColumn("LF", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(this.columnLT = new DataColumn("LT", typeof(double)) { DefaultValue = 0D });
                 base.Columns.Add(this.columnNBC = new DataColumn("NBC", typeof(bool)) { DefaultValue = false });
                 base.Columns.Add(this.columnPBC = new DataColumn("PBC", typeof(bool)) { DefaultValue = false });
-                base.Columns.Add(this.columnRID = new DataColumn("RID", typeof(int)) { DefaultValue = 0 });
+                base.Columns.Add(this.columnD = new DataColumn("D", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(this.columnAngleinDeg = new DataColumn("AngleinDeg", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(this.columnEndingSupprotWidth = new DataColumn("EndingSupprotWidth", typeof(double)) { DefaultValue = 0D });
                 base.Columns.Add(this.columnStaringSupprotWidth = new DataColumn("StaringSupprotWidth", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(this.columnStartColumn = new DataColumn("StartColumn", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(this.columnStartPoint = new DataColumn("StartPoint", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(this.columnStartingSupport = new DataColumn("StartingSupport", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(this.columnTbl = new DataColumn("Tbl", typeof(string)) { DefaultValue = "" });
-                this.Constraints.Add(new UniqueConstraint("Constraint1", new DataColumn[] {this.columnID}, true));
+                this.Constraints.Add(new UniqueConstraint("BEAM_Key", new DataColumn[] {this.columnID}, true));
                 this.columnID.AutoIncrement = true;
                 this.columnID.AutoIncrementSeed = 1;
                 this.columnID.AllowDBNull = false;
@@ -1874,6 +1779,7 @@ namespace MelnoNix {
         public partial class BEAMRow : DataRow {
             private BEAMDataTable tableBEAM;
             internal BEAMRow(DataRowBuilder rb) : base(rb) { this.tableBEAM = ((BEAMDataTable)(this.Table)); }
+            public int ID { get { return ((int)(this[this.tableBEAM.IDColumn])); } set { this[this.tableBEAM.IDColumn] = value; } }
             public int FID {
                 get {
                     try { return ((int)(this[this.tableBEAM.FIDColumn])); }
@@ -1881,27 +1787,20 @@ namespace MelnoNix {
                 }
                 set { this[this.tableBEAM.FIDColumn] = value; }
             }
-            public bool ACT { get { return ((bool)(this[this.tableBEAM.ACTColumn])); } set { this[this.tableBEAM.ACTColumn] = value; } }
-            public double AngleinDeg { get { return ((double)(this[this.tableBEAM.AngleinDegColumn])); } set { this[this.tableBEAM.AngleinDegColumn] = value; } }
-            public double B { get { return ((double)(this[this.tableBEAM.BColumn])); } set { this[this.tableBEAM.BColumn] = value; } }
+            public string Tbl { get { return ((string)(this[this.tableBEAM.TblColumn])); } set { this[this.tableBEAM.TblColumn] = value; } }
+            public int RID { get { return ((int)(this[this.tableBEAM.RIDColumn])); } set { this[this.tableBEAM.RIDColumn] = value; } }
             public string BN { get { return ((string)(this[this.tableBEAM.BNColumn])); } set { this[this.tableBEAM.BNColumn] = value; } }
-            public double D { get { return ((double)(this[this.tableBEAM.DColumn])); } set { this[this.tableBEAM.DColumn] = value; } }
-            public double EndColumn { get { return ((double)(this[this.tableBEAM.EndColumnColumn])); } set { this[this.tableBEAM.EndColumnColumn] = value; } }
-            public double EndPoint { get { return ((double)(this[this.tableBEAM.EndPointColumn])); } set { this[this.tableBEAM.EndPointColumn] = value; } }
-            public double EndingSupport { get { return ((double)(this[this.tableBEAM.EndingSupportColumn])); } set { this[this.tableBEAM.EndingSupportColumn] = value; } }
-            public double EndingSupprotWidth { get { return ((double)(this[this.tableBEAM.EndingSupprotWidthColumn])); } set { this[this.tableBEAM.EndingSupprotWidthColumn] = value; } }
-            public int ID { get { return ((int)(this[this.tableBEAM.IDColumn])); } set { this[this.tableBEAM.IDColumn] = value; } }
-            public double L { get { return ((double)(this[this.tableBEAM.LColumn])); } set { this[this.tableBEAM.LColumn] = value; } }
             public double LF { get { return ((double)(this[this.tableBEAM.LFColumn])); } set { this[this.tableBEAM.LFColumn] = value; } }
             public double LT { get { return ((double)(this[this.tableBEAM.LTColumn])); } set { this[this.tableBEAM.LTColumn] = value; } }
+            public double L { get { return ((double)(this[this.tableBEAM.LColumn])); } set { this[this.tableBEAM.LColumn] = value; } }
+            public double B { get { return ((double)(this[this.tableBEAM.BColumn])); } set { this[this.tableBEAM.BColumn] = value; } }
+            public bool ACT { get { return ((bool)(this[this.tableBEAM.ACTColumn])); } set { this[this.tableBEAM.ACTColumn] = value; } }
             public bool NBC { get { return ((bool)(this[this.tableBEAM.NBCColumn])); } set { this[this.tableBEAM.NBCColumn] = value; } }
             public bool PBC { get { return ((bool)(this[this.tableBEAM.PBCColumn])); } set { this[this.tableBEAM.PBCColumn] = value; } }
-            public int RID { get { return ((int)(this[this.tableBEAM.RIDColumn])); } set { this[this.tableBEAM.RIDColumn] = value; } }
+            public double D { get { return ((double)(this[this.tableBEAM.DColumn])); } set { this[this.tableBEAM.DColumn] = value; } }
+            public double AngleinDeg { get { return ((double)(this[this.tableBEAM.AngleinDegColumn])); } set { this[this.tableBEAM.AngleinDegColumn] = value; } }
+            public double EndingSupprotWidth { get { return ((double)(this[this.tableBEAM.EndingSupprotWidthColumn])); } set { this[this.tableBEAM.EndingSupprotWidthColumn] = value; } }
             public double StaringSupprotWidth { get { return ((double)(this[this.tableBEAM.StaringSupprotWidthColumn])); } set { this[this.tableBEAM.StaringSupprotWidthColumn] = value; } }
-            public double StartColumn { get { return ((double)(this[this.tableBEAM.StartColumnColumn])); } set { this[this.tableBEAM.StartColumnColumn] = value; } }
-            public double StartPoint { get { return ((double)(this[this.tableBEAM.StartPointColumn])); } set { this[this.tableBEAM.StartPointColumn] = value; } }
-            public double StartingSupport { get { return ((double)(this[this.tableBEAM.StartingSupportColumn])); } set { this[this.tableBEAM.StartingSupportColumn] = value; } }
-            public string Tbl { get { return ((string)(this[this.tableBEAM.TblColumn])); } set { this[this.tableBEAM.TblColumn] = value; } }
             public FDRow FDRow {
                 get { return ((FDRow)(this.GetParentRow(this.Table.ParentRelations["FK_FD_BEAM"]))); }
                 set { this.SetParentRow(value, this.Table.ParentRelations["FK_FD_BEAM"]); }
@@ -1935,7 +1834,6 @@ namespace MelnoNix {
         public partial class WALLDataTable : TypedTableBase<WALLRow> {
             private DataColumn columnACT;
             private DataColumn columnB;
-            private DataColumn columnEndPoint;
             private DataColumn columnFID;
             private DataColumn columnHt;
             private DataColumn columnID;
@@ -1943,7 +1841,6 @@ namespace MelnoNix {
             private DataColumn columnLF;
             private DataColumn columnLT;
             private DataColumn columnRID;
-            private DataColumn columnStartPoint;
             private DataColumn columnTbl;
             private DataColumn columnWN;
             private DataColumn columnWW;
@@ -1964,7 +1861,6 @@ namespace MelnoNix {
             protected WALLDataTable(global::System.Runtime.Serialization.SerializationInfo info, global::System.Runtime.Serialization.StreamingContext context) : base(info, context) { this.InitVars(); }
             public DataColumn ACTColumn { get { return this.columnACT; } }
             public DataColumn BColumn { get { return this.columnB; } }
-            public DataColumn EndPointColumn { get { return this.columnEndPoint; } }
             public DataColumn FIDColumn { get { return this.columnFID; } }
             public DataColumn HtColumn { get { return this.columnHt; } }
             public DataColumn IDColumn { get { return this.columnID; } }
@@ -1972,7 +1868,6 @@ namespace MelnoNix {
             public DataColumn LFColumn { get { return this.columnLF; } }
             public DataColumn LTColumn { get { return this.columnLT; } }
             public DataColumn RIDColumn { get { return this.columnRID; } }
-            public DataColumn StartPointColumn { get { return this.columnStartPoint; } }
             public DataColumn TblColumn { get { return this.columnTbl; } }
             public DataColumn WNColumn { get { return this.columnWN; } }
             public DataColumn WWColumn { get { return this.columnWW; } }
@@ -1990,7 +1885,6 @@ namespace MelnoNix {
             internal void InitVars() {
                 this.columnACT = base.Columns["ACT"];
                 this.columnB = base.Columns["B"];
-                this.columnEndPoint = base.Columns["EndPoint"];
                 this.columnFID = base.Columns["FID"];
                 this.columnHt = base.Columns["Ht"];
                 this.columnID = base.Columns["ID"];
@@ -1998,7 +1892,6 @@ namespace MelnoNix {
                 this.columnLF = base.Columns["LF"];
                 this.columnLT = base.Columns["LT"];
                 this.columnRID = base.Columns["RID"];
-                this.columnStartPoint = base.Columns["StartPoint"];
                 this.columnTbl = base.Columns["Tbl"];
                 this.columnWN = base.Columns["WN"];
                 this.columnWW = base.Columns["WW"];
@@ -2006,7 +1899,6 @@ namespace MelnoNix {
             private void InitClass() {
                 base.Columns.Add(this.columnACT = new DataColumn("ACT", typeof(bool)) { DefaultValue = false });
                 base.Columns.Add(this.columnB = new DataColumn("B", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(this.columnEndPoint = new DataColumn("EndPoint", typeof(double)) { DefaultValue = 0D });
                 base.Columns.Add(this.columnFID = new DataColumn("FID", typeof(int)));
                 base.Columns.Add(this.columnHt = new DataColumn("Ht", typeof(double)) { DefaultValue = 0D });
                 base.Columns.Add(this.columnID = new DataColumn("ID", typeof(int)));
@@ -2014,11 +1906,12 @@ namespace MelnoNix {
                 base.Columns.Add(this.columnLF = new DataColumn("LF", typeof(double)) { DefaultValue = 0D });
                 base.Columns.Add(this.columnLT = new DataColumn("LT", typeof(double)) { DefaultValue = 0D });
                 base.Columns.Add(this.columnRID = new DataColumn("RID", typeof(int)) { DefaultValue = 0 });
-                base.Columns.Add(this.columnStartPoint = new DataColumn("StartPoint", typeof(double)) { DefaultValue = 0D });
                 base.Columns.Add(this.columnTbl = new DataColumn("Tbl", typeof(string)) { DefaultValue = "" });
-                base.Columns.Add(this.columnWN = new DataColumn("WN", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(this.columnWN = new DataColumn("WN", typeof(string)) { DefaultValue = "" });
                 base.Columns.Add(this.columnWW = new DataColumn("WW", typeof(double)) { DefaultValue = 0D });
-                this.Constraints.Add(new UniqueConstraint("Constraint1", new DataColumn[] {this.columnID}, true));
+                this.Constraints.Add(new UniqueConstraint("WALL_Key", new DataColumn[] {this.columnID}, true));
+                this.columnID.AutoIncrement = true;
+                this.columnID.AutoIncrementSeed = 1;
                 this.columnID.AllowDBNull = false;
                 this.columnID.Unique = true;
             }
@@ -2032,7 +1925,6 @@ namespace MelnoNix {
             internal WALLRow(DataRowBuilder rb) : base(rb) { this.tableWALL = ((WALLDataTable)(this.Table)); }
             public bool ACT { get { return ((bool)(this[this.tableWALL.ACTColumn])); } set { this[this.tableWALL.ACTColumn] = value; } }
             public double B { get { return ((double)(this[this.tableWALL.BColumn])); } set { this[this.tableWALL.BColumn] = value; } }
-            public double EndPoint { get { return ((double)(this[this.tableWALL.EndPointColumn])); } set { this[this.tableWALL.EndPointColumn] = value; } }
             public int FID {
                 get {
                     try { return ((int)(this[this.tableWALL.FIDColumn])); }
@@ -2046,9 +1938,8 @@ namespace MelnoNix {
             public double LF { get { return ((double)(this[this.tableWALL.LFColumn])); } set { this[this.tableWALL.LFColumn] = value; } }
             public double LT { get { return ((double)(this[this.tableWALL.LTColumn])); } set { this[this.tableWALL.LTColumn] = value; } }
             public int RID { get { return ((int)(this[this.tableWALL.RIDColumn])); } set { this[this.tableWALL.RIDColumn] = value; } }
-            public double StartPoint { get { return ((double)(this[this.tableWALL.StartPointColumn])); } set { this[this.tableWALL.StartPointColumn] = value; } }
             public string Tbl { get { return ((string)(this[this.tableWALL.TblColumn])); } set { this[this.tableWALL.TblColumn] = value; } }
-            public double WN { get { return ((double)(this[this.tableWALL.WNColumn])); } set { this[this.tableWALL.WNColumn] = value; } }
+            public string WN { get { return ((string)(this[this.tableWALL.WNColumn])); } set { this[this.tableWALL.WNColumn] = value; } }
             public double WW { get { return ((double)(this[this.tableWALL.WWColumn])); } set { this[this.tableWALL.WWColumn] = value; } }
             public FDRow FDRow {
                 get { return ((FDRow)(this.GetParentRow(this.Table.ParentRelations["FK_FD_WALL"]))); }
@@ -2061,15 +1952,15 @@ namespace MelnoNix {
         }
         [global::System.Serializable()]
         public partial class SLABDataTable : TypedTableBase<SLABRow> {
+            private DataColumn columnID;
             private DataColumn columnFID;
-            private DataColumn columnPID;
+            private DataColumn columnSN;
+            private DataColumn columnLF;
+            private DataColumn columnLT;
             private DataColumn columnA;
             private DataColumn columnACT;
             private DataColumn columnCat;
-            private DataColumn columnID;
-            private DataColumn columnLF;
-            private DataColumn columnLT;
-            private DataColumn columnSN;
+            private DataColumn columnPID;
             public SLABDataTable() {
                 this.TableName = "SLAB";
                 this.BeginInit();
@@ -2085,24 +1976,24 @@ namespace MelnoNix {
                 this.MinimumCapacity = table.MinimumCapacity;
             }
             protected SLABDataTable(global::System.Runtime.Serialization.SerializationInfo info, global::System.Runtime.Serialization.StreamingContext context) : base(info, context) { this.InitVars(); }
+            public DataColumn IDColumn { get { return this.columnID; } }
             public DataColumn FIDColumn { get { return this.columnFID; } }
-            public DataColumn PIDColumn { get { return this.columnPID; } }
+            public DataColumn SNColumn { get { return this.columnSN; } }
+            public DataColumn LFColumn { get { return this.columnLF; } }
+            public DataColumn LTColumn { get { return this.columnLT; } }
             public DataColumn AColumn { get { return this.columnA; } }
             public DataColumn ACTColumn { get { return this.columnACT; } }
             public DataColumn CatColumn { get { return this.columnCat; } }
-            public DataColumn IDColumn { get { return this.columnID; } }
-            public DataColumn LFColumn { get { return this.columnLF; } }
-            public DataColumn LTColumn { get { return this.columnLT; } }
-            public DataColumn SNColumn { get { return this.columnSN; } }
+            public DataColumn PIDColumn { get { return this.columnPID; } }
             [global::System.ComponentModel.Browsable(false)]
             public int Count { get { return this.Rows.Count; } }
             public SLABRow this[int index] { get { return ((SLABRow)(this.Rows[index])); } }
             public void AddSLABRow(SLABRow row) { this.Rows.Add(row); }
-            public SLABRow AddSLABRow(FDRow parentFDRowByFK_FD_SLAB, string C1, double C2, double C3, double C4, double C5, bool C6, double C7, string C8, string C9, PLINERow parentPLINERowByFK_PLINE_SLAB, string C11, double C12) {
+            public SLABRow AddSLABRow(FDRow parentFDRowByFK_FD_SLAB, string SN, double LF, double LT, double C4, double A, bool ACT, double C7, string Cat, string C9, PLINERow parentPLINERowByFK_PLINE_SLAB, string C11, double C12) {
                 SLABRow rowSLABRow = ((SLABRow)(this.NewRow()));
-                object[] columnValuesArray = new object[] {null, C1, C2, C3, C4, C5, C6, C7, C8, C9, null, C11, C12};
-                if ((parentFDRowByFK_FD_SLAB != null)) { columnValuesArray[0] = parentFDRowByFK_FD_SLAB["ID"]; }
-                if ((parentPLINERowByFK_PLINE_SLAB != null)) { columnValuesArray[10] = parentPLINERowByFK_PLINE_SLAB["ID"]; }
+                object[] columnValuesArray = new object[] {null, null, SN, LF, LT, C4, A, ACT, C7, Cat, C9, null, C11, C12};
+                if ((parentFDRowByFK_FD_SLAB != null)) { columnValuesArray[1] = parentFDRowByFK_FD_SLAB["ID"]; }
+                if ((parentPLINERowByFK_PLINE_SLAB != null)) { columnValuesArray[11] = parentPLINERowByFK_PLINE_SLAB["ID"]; }
                 rowSLABRow.ItemArray = columnValuesArray;
                 this.Rows.Add(rowSLABRow);
                 return rowSLABRow;
@@ -2115,38 +2006,32 @@ namespace MelnoNix {
             }
             protected override DataTable CreateInstance() { return new SLABDataTable(); }
             internal void InitVars() {
+                this.columnID = base.Columns["ID"];
                 this.columnFID = base.Columns["FID"];
-                this.columnPID = base.Columns["PID"];
+                this.columnSN = base.Columns["SN"];
+                this.columnLF = base.Columns["LF"];
+                this.columnLT = base.Columns["LT"];
                 this.columnA = base.Columns["A"];
                 this.columnACT = base.Columns["ACT"];
                 this.columnCat = base.Columns["Cat"];
-                this.columnID = base.Columns["ID"];
-                this.columnLF = base.Columns["LF"];
-                this.columnLT = base.Columns["LT"];
-                this.columnSN = base.Columns["SN"];
+                this.columnPID = base.Columns["PID"];
             }
             private void InitClass() {
+                base.Columns.Add(this.columnID = new DataColumn("ID", typeof(int)));
                 base.Columns.Add(this.columnFID = new DataColumn("FID", typeof(int)));
-                base.Columns.Add(new DataColumn("C1", typeof(string)) { DefaultValue = "" });
-                base.Columns.Add(new DataColumn("C2", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(new DataColumn("C3", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(this.columnSN = new DataColumn("SN", typeof(string)) { DefaultValue = "" });
+                base.Columns.Add(this.columnLF = new DataColumn("LF", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(this.columnLT = new DataColumn("LT", typeof(double)) { DefaultValue = 0D });
                 base.Columns.Add(new DataColumn("C4", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(new DataColumn("C5", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(new DataColumn("C6", typeof(bool)) { DefaultValue = false });
+                base.Columns.Add(this.columnA = new DataColumn("A", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(this.columnACT = new DataColumn("ACT", typeof(bool)) { DefaultValue = false });
                 base.Columns.Add(new DataColumn("C7", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(new DataColumn("C8", typeof(string)) { DefaultValue = "" });
+                base.Columns.Add(this.columnCat = new DataColumn("Cat", typeof(string)) { DefaultValue = "" });
                 base.Columns.Add(new DataColumn("C9", typeof(string)) { DefaultValue = "" });
                 base.Columns.Add(this.columnPID = new DataColumn("PID", typeof(int)));
                 base.Columns.Add(new DataColumn("C11", typeof(string)) { DefaultValue = "" });
                 base.Columns.Add(new DataColumn("C12", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(this.columnA = new DataColumn("A", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(this.columnACT = new DataColumn("ACT", typeof(bool)) { DefaultValue = false });
-                base.Columns.Add(this.columnCat = new DataColumn("Cat", typeof(string)) { DefaultValue = "" });
-                base.Columns.Add(this.columnID = new DataColumn("ID", typeof(int)));
-                base.Columns.Add(this.columnLF = new DataColumn("LF", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(this.columnLT = new DataColumn("LT", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(this.columnSN = new DataColumn("SN", typeof(string)) { DefaultValue = "" });
-                this.Constraints.Add(new UniqueConstraint("Constraint1", new DataColumn[] {this.columnID}, true));
+                this.Constraints.Add(new UniqueConstraint("SLAB_Key", new DataColumn[] {this.columnID}, true));
                 this.columnID.AutoIncrement = true;
                 this.columnID.AutoIncrementSeed = 1;
                 this.columnID.AllowDBNull = false;
@@ -2160,6 +2045,7 @@ namespace MelnoNix {
         public partial class SLABRow : DataRow {
             private SLABDataTable tableSLAB;
             internal SLABRow(DataRowBuilder rb) : base(rb) { this.tableSLAB = ((SLABDataTable)(this.Table)); }
+            public int ID { get { return ((int)(this[this.tableSLAB.IDColumn])); } set { this[this.tableSLAB.IDColumn] = value; } }
             public int FID {
                 get {
                     try { return ((int)(this[this.tableSLAB.FIDColumn])); }
@@ -2167,6 +2053,12 @@ namespace MelnoNix {
                 }
                 set { this[this.tableSLAB.FIDColumn] = value; }
             }
+            public string SN { get { return ((string)(this[this.tableSLAB.SNColumn])); } set { this[this.tableSLAB.SNColumn] = value; } }
+            public double LF { get { return ((double)(this[this.tableSLAB.LFColumn])); } set { this[this.tableSLAB.LFColumn] = value; } }
+            public double LT { get { return ((double)(this[this.tableSLAB.LTColumn])); } set { this[this.tableSLAB.LTColumn] = value; } }
+            public double A { get { return ((double)(this[this.tableSLAB.AColumn])); } set { this[this.tableSLAB.AColumn] = value; } }
+            public bool ACT { get { return ((bool)(this[this.tableSLAB.ACTColumn])); } set { this[this.tableSLAB.ACTColumn] = value; } }
+            public string Cat { get { return ((string)(this[this.tableSLAB.CatColumn])); } set { this[this.tableSLAB.CatColumn] = value; } }
             public int PID {
                 get {
                     try { return ((int)(this[this.tableSLAB.PIDColumn])); }
@@ -2174,13 +2066,6 @@ namespace MelnoNix {
                 }
                 set { this[this.tableSLAB.PIDColumn] = value; }
             }
-            public double A { get { return ((double)(this[this.tableSLAB.AColumn])); } set { this[this.tableSLAB.AColumn] = value; } }
-            public bool ACT { get { return ((bool)(this[this.tableSLAB.ACTColumn])); } set { this[this.tableSLAB.ACTColumn] = value; } }
-            public string Cat { get { return ((string)(this[this.tableSLAB.CatColumn])); } set { this[this.tableSLAB.CatColumn] = value; } }
-            public int ID { get { return ((int)(this[this.tableSLAB.IDColumn])); } set { this[this.tableSLAB.IDColumn] = value; } }
-            public double LF { get { return ((double)(this[this.tableSLAB.LFColumn])); } set { this[this.tableSLAB.LFColumn] = value; } }
-            public double LT { get { return ((double)(this[this.tableSLAB.LTColumn])); } set { this[this.tableSLAB.LTColumn] = value; } }
-            public string SN { get { return ((string)(this[this.tableSLAB.SNColumn])); } set { this[this.tableSLAB.SNColumn] = value; } }
             public PLINERow PLINERow {
                 get { return ((PLINERow)(this.GetParentRow(this.Table.ParentRelations["FK_PLINE_SLAB"]))); }
                 set { this.SetParentRow(value, this.Table.ParentRelations["FK_PLINE_SLAB"]); }
@@ -2471,8 +2356,10 @@ namespace MelnoNix {
                 base.Columns.Add(this.columnSReq = new DataColumn("SReq", typeof(bool)) { DefaultValue = false });
                 base.Columns.Add(this.columnTbl = new DataColumn("Tbl", typeof(string)) { DefaultValue = "" });
                 base.Columns.Add(this.columnView = new DataColumn("View", typeof(string)) { DefaultValue = "" });
-                base.Columns.Add(this.columnWN = new DataColumn("WN", typeof(double)) { DefaultValue = 0D });
-                this.Constraints.Add(new UniqueConstraint("Constraint1", new DataColumn[] {this.columnID}, true));
+                base.Columns.Add(this.columnWN = new DataColumn("WN", typeof(string)) { DefaultValue = "" });
+                this.Constraints.Add(new UniqueConstraint("ExtWall_Key", new DataColumn[] {this.columnID}, true));
+                this.columnID.AutoIncrement = true;
+                this.columnID.AutoIncrementSeed = 1;
                 this.columnID.AllowDBNull = false;
                 this.columnID.Unique = true;
             }
@@ -2501,7 +2388,7 @@ namespace MelnoNix {
             public bool SReq { get { return ((bool)(this[this.tableExtWall.SReqColumn])); } set { this[this.tableExtWall.SReqColumn] = value; } }
             public string Tbl { get { return ((string)(this[this.tableExtWall.TblColumn])); } set { this[this.tableExtWall.TblColumn] = value; } }
             public string View { get { return ((string)(this[this.tableExtWall.ViewColumn])); } set { this[this.tableExtWall.ViewColumn] = value; } }
-            public double WN { get { return ((double)(this[this.tableExtWall.WNColumn])); } set { this[this.tableExtWall.WNColumn] = value; } }
+            public string WN { get { return ((string)(this[this.tableExtWall.WNColumn])); } set { this[this.tableExtWall.WNColumn] = value; } }
             public FDRow FDRow {
                 get { return ((FDRow)(this.GetParentRow(this.Table.ParentRelations["FK_FD_ExtWall"]))); }
                 set { this.SetParentRow(value, this.Table.ParentRelations["FK_FD_ExtWall"]); }
@@ -2842,7 +2729,9 @@ namespace MelnoNix {
                 base.Columns.Add(this.columnLF = new DataColumn("LF", typeof(double)) { DefaultValue = 0D });
                 base.Columns.Add(this.columnLT = new DataColumn("LT", typeof(double)) { DefaultValue = 0D });
                 base.Columns.Add(this.columnPID = new DataColumn("PID", typeof(int)));
-                this.Constraints.Add(new UniqueConstraint("Constraint1", new DataColumn[] {this.columnID}, true));
+                this.Constraints.Add(new UniqueConstraint("CAPS_Key", new DataColumn[] {this.columnID}, true));
+                this.columnID.AutoIncrement = true;
+                this.columnID.AutoIncrementSeed = 1;
                 this.columnID.AllowDBNull = false;
                 this.columnID.Unique = true;
             }
@@ -6390,13 +6279,12 @@ namespace MelnoNix {
         }
         [global::System.Serializable()]
         public partial class NodesDataTable : TypedTableBase<NodesRow> {
-            private DataColumn columnPLineID;
-            private DataColumn columnFID;
             private DataColumn columnNID;
-            private DataColumn columnPoint;
             private DataColumn columnX;
             private DataColumn columnY;
             private DataColumn columnZ;
+            private DataColumn columnPLineID;
+            private DataColumn columnFID;
             public NodesDataTable() {
                 this.TableName = "Nodes";
                 this.BeginInit();
@@ -6412,21 +6300,20 @@ namespace MelnoNix {
                 this.MinimumCapacity = table.MinimumCapacity;
             }
             protected NodesDataTable(global::System.Runtime.Serialization.SerializationInfo info, global::System.Runtime.Serialization.StreamingContext context) : base(info, context) { this.InitVars(); }
-            public DataColumn PLineIDColumn { get { return this.columnPLineID; } }
-            public DataColumn FIDColumn { get { return this.columnFID; } }
             public DataColumn NIDColumn { get { return this.columnNID; } }
-            public DataColumn PointColumn { get { return this.columnPoint; } }
             public DataColumn XColumn { get { return this.columnX; } }
             public DataColumn YColumn { get { return this.columnY; } }
             public DataColumn ZColumn { get { return this.columnZ; } }
+            public DataColumn PLineIDColumn { get { return this.columnPLineID; } }
+            public DataColumn FIDColumn { get { return this.columnFID; } }
             [global::System.ComponentModel.Browsable(false)]
             public int Count { get { return this.Rows.Count; } }
             public NodesRow this[int index] { get { return ((NodesRow)(this.Rows[index])); } }
             public void AddNodesRow(NodesRow row) { this.Rows.Add(row); }
-            public NodesRow AddNodesRow(double C0, double C1, double C2, PLINERow parentPLINERowByPLINE_Nodes, double C4) {
+            public NodesRow AddNodesRow(double X, double Y, double Z, PLINERow parentPLINERowByPLINE_Nodes, int FID) {
                 NodesRow rowNodesRow = ((NodesRow)(this.NewRow()));
-                object[] columnValuesArray = new object[] {C0, C1, C2, null, C4};
-                if ((parentPLINERowByPLINE_Nodes != null)) { columnValuesArray[3] = parentPLINERowByPLINE_Nodes["ID"]; }
+                object[] columnValuesArray = new object[] {null, X, Y, Z, null, FID};
+                if ((parentPLINERowByPLINE_Nodes != null)) { columnValuesArray[4] = parentPLINERowByPLINE_Nodes["ID"]; }
                 rowNodesRow.ItemArray = columnValuesArray;
                 this.Rows.Add(rowNodesRow);
                 return rowNodesRow;
@@ -6438,26 +6325,25 @@ namespace MelnoNix {
             }
             protected override DataTable CreateInstance() { return new NodesDataTable(); }
             internal void InitVars() {
-                this.columnPLineID = base.Columns["PLineID"];
-                this.columnFID = base.Columns["FID"];
                 this.columnNID = base.Columns["NID"];
-                this.columnPoint = base.Columns["Point"];
                 this.columnX = base.Columns["X"];
                 this.columnY = base.Columns["Y"];
                 this.columnZ = base.Columns["Z"];
+                this.columnPLineID = base.Columns["PLineID"];
+                this.columnFID = base.Columns["FID"];
             }
             private void InitClass() {
-                base.Columns.Add(new DataColumn("C0", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(new DataColumn("C1", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(new DataColumn("C2", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(this.columnPLineID = new DataColumn("PLineID", typeof(int)));
-                base.Columns.Add(new DataColumn("C4", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(this.columnFID = new DataColumn("FID", typeof(int)) { DefaultValue = 0 });
-                base.Columns.Add(this.columnNID = new DataColumn("NID", typeof(int)) { DefaultValue = 0 });
-                base.Columns.Add(this.columnPoint = new DataColumn("Point", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(this.columnNID = new DataColumn("NID", typeof(int)));
                 base.Columns.Add(this.columnX = new DataColumn("X", typeof(double)) { DefaultValue = 0D });
                 base.Columns.Add(this.columnY = new DataColumn("Y", typeof(double)) { DefaultValue = 0D });
                 base.Columns.Add(this.columnZ = new DataColumn("Z", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(this.columnPLineID = new DataColumn("PLineID", typeof(int)));
+                base.Columns.Add(this.columnFID = new DataColumn("FID", typeof(int)) { DefaultValue = 0 });
+                this.Constraints.Add(new UniqueConstraint("Nodes_Key", new DataColumn[] {this.columnNID}, true));
+                this.columnNID.AutoIncrement = true;
+                this.columnNID.AutoIncrementSeed = 1;
+                this.columnNID.AllowDBNull = false;
+                this.columnNID.Unique = true;
             }
             public NodesRow NewNodesRow() { return ((NodesRow)(this.NewRow())); }
             protected override DataRow NewRowFromBuilder(DataRowBuilder builder) { return new NodesRow(builder); }
@@ -6467,6 +6353,10 @@ namespace MelnoNix {
         public partial class NodesRow : DataRow {
             private NodesDataTable tableNodes;
             internal NodesRow(DataRowBuilder rb) : base(rb) { this.tableNodes = ((NodesDataTable)(this.Table)); }
+            public int NID { get { return ((int)(this[this.tableNodes.NIDColumn])); } set { this[this.tableNodes.NIDColumn] = value; } }
+            public double X { get { return ((double)(this[this.tableNodes.XColumn])); } set { this[this.tableNodes.XColumn] = value; } }
+            public double Y { get { return ((double)(this[this.tableNodes.YColumn])); } set { this[this.tableNodes.YColumn] = value; } }
+            public double Z { get { return ((double)(this[this.tableNodes.ZColumn])); } set { this[this.tableNodes.ZColumn] = value; } }
             public int PLineID {
                 get {
                     try { return ((int)(this[this.tableNodes.PLineIDColumn])); }
@@ -6475,11 +6365,6 @@ namespace MelnoNix {
                 set { this[this.tableNodes.PLineIDColumn] = value; }
             }
             public int FID { get { return ((int)(this[this.tableNodes.FIDColumn])); } set { this[this.tableNodes.FIDColumn] = value; } }
-            public int NID { get { return ((int)(this[this.tableNodes.NIDColumn])); } set { this[this.tableNodes.NIDColumn] = value; } }
-            public double Point { get { return ((double)(this[this.tableNodes.PointColumn])); } set { this[this.tableNodes.PointColumn] = value; } }
-            public double X { get { return ((double)(this[this.tableNodes.XColumn])); } set { this[this.tableNodes.XColumn] = value; } }
-            public double Y { get { return ((double)(this[this.tableNodes.YColumn])); } set { this[this.tableNodes.YColumn] = value; } }
-            public double Z { get { return ((double)(this[this.tableNodes.ZColumn])); } set { this[this.tableNodes.ZColumn] = value; } }
             public PLINERow PLINERow {
                 get { return ((PLINERow)(this.GetParentRow(this.Table.ParentRelations["PLINE_Nodes"]))); }
                 set { this.SetParentRow(value, this.Table.ParentRelations["PLINE_Nodes"]); }
@@ -6503,22 +6388,22 @@ namespace MelnoNix {
         }
         [global::System.Serializable()]
         public partial class ColumnMemberDataTable : TypedTableBase<ColumnMemberRow> {
+            private DataColumn columnCMID;
             private DataColumn columnSNID;
             private DataColumn columnENID;
-            private DataColumn columnCID;
-            private DataColumn columnC;
-            private DataColumn columnCMID;
-            private DataColumn columnCN;
             private DataColumn columnCS1;
             private DataColumn columnCS2;
-            private DataColumn columnFID;
-            private DataColumn columnGOSMain;
-            private DataColumn columnGOSSec;
-            private DataColumn columnL;
+            private DataColumn columnbeta;
+            private DataColumn columnCID;
             private DataColumn columnMID;
+            private DataColumn columnGOSMain;
             private DataColumn columnYD;
             private DataColumn columnZD;
-            private DataColumn columnbeta;
+            private DataColumn columnC;
+            private DataColumn columnL;
+            private DataColumn columnCN;
+            private DataColumn columnFID;
+            private DataColumn columnGOSSec;
             public ColumnMemberDataTable() {
                 this.TableName = "ColumnMember";
                 this.BeginInit();
@@ -6534,32 +6419,32 @@ namespace MelnoNix {
                 this.MinimumCapacity = table.MinimumCapacity;
             }
             protected ColumnMemberDataTable(global::System.Runtime.Serialization.SerializationInfo info, global::System.Runtime.Serialization.StreamingContext context) : base(info, context) { this.InitVars(); }
+            public DataColumn CMIDColumn { get { return this.columnCMID; } }
             public DataColumn SNIDColumn { get { return this.columnSNID; } }
             public DataColumn ENIDColumn { get { return this.columnENID; } }
-            public DataColumn CIDColumn { get { return this.columnCID; } }
-            public DataColumn CColumn { get { return this.columnC; } }
-            public DataColumn CMIDColumn { get { return this.columnCMID; } }
-            public DataColumn CNColumn { get { return this.columnCN; } }
             public DataColumn CS1Column { get { return this.columnCS1; } }
             public DataColumn CS2Column { get { return this.columnCS2; } }
-            public DataColumn FIDColumn { get { return this.columnFID; } }
-            public DataColumn GOSMainColumn { get { return this.columnGOSMain; } }
-            public DataColumn GOSSecColumn { get { return this.columnGOSSec; } }
-            public DataColumn LColumn { get { return this.columnL; } }
+            public DataColumn betaColumn { get { return this.columnbeta; } }
+            public DataColumn CIDColumn { get { return this.columnCID; } }
             public DataColumn MIDColumn { get { return this.columnMID; } }
+            public DataColumn GOSMainColumn { get { return this.columnGOSMain; } }
             public DataColumn YDColumn { get { return this.columnYD; } }
             public DataColumn ZDColumn { get { return this.columnZD; } }
-            public DataColumn betaColumn { get { return this.columnbeta; } }
+            public DataColumn CColumn { get { return this.columnC; } }
+            public DataColumn LColumn { get { return this.columnL; } }
+            public DataColumn CNColumn { get { return this.columnCN; } }
+            public DataColumn FIDColumn { get { return this.columnFID; } }
+            public DataColumn GOSSecColumn { get { return this.columnGOSSec; } }
             [global::System.ComponentModel.Browsable(false)]
             public int Count { get { return this.Rows.Count; } }
             public ColumnMemberRow this[int index] { get { return ((ColumnMemberRow)(this.Rows[index])); } }
             public void AddColumnMemberRow(ColumnMemberRow row) { this.Rows.Add(row); }
-            public ColumnMemberRow AddColumnMemberRow(NodesRow parentNodesRowByColStartNode, NodesRow parentNodesRowByColEndNode, double C2, double C3, double C4, COLRow parentCOLRowByCOL_ColumnMember, string C6, string C7, string C8, int C9, int C10, int C11, int C12, double C13, double C14) {
+            public ColumnMemberRow AddColumnMemberRow(NodesRow parentNodesRowByColStartNode, NodesRow parentNodesRowByColEndNode, double CS1, double CS2, double beta, COLRow parentCOLRowByCOL_ColumnMember, string MID, string GOSMain, string C8, double YD, double ZD, double C, double L, string CN, int FID) {
                 ColumnMemberRow rowColumnMemberRow = ((ColumnMemberRow)(this.NewRow()));
-                object[] columnValuesArray = new object[] {null, null, C2, C3, C4, null, C6, C7, C8, C9, C10, C11, C12, C13, C14};
-                if ((parentNodesRowByColStartNode != null)) { columnValuesArray[0] = parentNodesRowByColStartNode["NID"]; }
-                if ((parentNodesRowByColEndNode != null)) { columnValuesArray[1] = parentNodesRowByColEndNode["NID"]; }
-                if ((parentCOLRowByCOL_ColumnMember != null)) { columnValuesArray[5] = parentCOLRowByCOL_ColumnMember["ID"]; }
+                object[] columnValuesArray = new object[] {null, null, null, CS1, CS2, beta, null, MID, GOSMain, C8, YD, ZD, C, L, CN, FID};
+                if ((parentNodesRowByColStartNode != null)) { columnValuesArray[1] = parentNodesRowByColStartNode["NID"]; }
+                if ((parentNodesRowByColEndNode != null)) { columnValuesArray[2] = parentNodesRowByColEndNode["NID"]; }
+                if ((parentCOLRowByCOL_ColumnMember != null)) { columnValuesArray[6] = parentCOLRowByCOL_ColumnMember["ID"]; }
                 rowColumnMemberRow.ItemArray = columnValuesArray;
                 this.Rows.Add(rowColumnMemberRow);
                 return rowColumnMemberRow;
@@ -6572,53 +6457,42 @@ namespace MelnoNix {
             }
             protected override DataTable CreateInstance() { return new ColumnMemberDataTable(); }
             internal void InitVars() {
+                this.columnCMID = base.Columns["CMID"];
                 this.columnSNID = base.Columns["SNID"];
                 this.columnENID = base.Columns["ENID"];
-                this.columnCID = base.Columns["CID"];
-                this.columnC = base.Columns["C"];
-                this.columnCMID = base.Columns["CMID"];
-                this.columnCN = base.Columns["CN"];
                 this.columnCS1 = base.Columns["CS1"];
                 this.columnCS2 = base.Columns["CS2"];
-                this.columnFID = base.Columns["FID"];
-                this.columnGOSMain = base.Columns["GOSMain"];
-                this.columnGOSSec = base.Columns["GOSSec"];
-                this.columnL = base.Columns["L"];
+                this.columnbeta = base.Columns["beta"];
+                this.columnCID = base.Columns["CID"];
                 this.columnMID = base.Columns["MID"];
+                this.columnGOSMain = base.Columns["GOSMain"];
                 this.columnYD = base.Columns["YD"];
                 this.columnZD = base.Columns["ZD"];
-                this.columnbeta = base.Columns["beta"];
+                this.columnC = base.Columns["C"];
+                this.columnL = base.Columns["L"];
+                this.columnCN = base.Columns["CN"];
+                this.columnFID = base.Columns["FID"];
+                this.columnGOSSec = base.Columns["GOSSec"];
             }
             private void InitClass() {
+                base.Columns.Add(this.columnCMID = new DataColumn("CMID", typeof(int)));
                 base.Columns.Add(this.columnSNID = new DataColumn("SNID", typeof(int)));
                 base.Columns.Add(this.columnENID = new DataColumn("ENID", typeof(int)));
-                base.Columns.Add(new DataColumn("C2", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(new DataColumn("C3", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(new DataColumn("C4", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(this.columnCID = new DataColumn("CID", typeof(int)));
-                base.Columns.Add(new DataColumn("C6", typeof(string)) { DefaultValue = "" });
-                base.Columns.Add(new DataColumn("C7", typeof(string)) { DefaultValue = "" });
-                base.Columns.Add(new DataColumn("C8", typeof(string)) { DefaultValue = "" });
-                base.Columns.Add(new DataColumn("C9", typeof(int)) { DefaultValue = 0 });
-                base.Columns.Add(new DataColumn("C10", typeof(int)) { DefaultValue = 0 });
-                base.Columns.Add(new DataColumn("C11", typeof(int)) { DefaultValue = 0 });
-                base.Columns.Add(new DataColumn("C12", typeof(int)) { DefaultValue = 0 });
-                base.Columns.Add(new DataColumn("C13", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(new DataColumn("C14", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(this.columnC = new DataColumn("C", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(this.columnCMID = new DataColumn("CMID", typeof(int)));
-                base.Columns.Add(this.columnCN = new DataColumn("CN", typeof(string)) { DefaultValue = "" });
                 base.Columns.Add(this.columnCS1 = new DataColumn("CS1", typeof(double)) { DefaultValue = 0D });
                 base.Columns.Add(this.columnCS2 = new DataColumn("CS2", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(this.columnFID = new DataColumn("FID", typeof(int)) { DefaultValue = 0 });
-                base.Columns.Add(this.columnGOSMain = new DataColumn("GOSMain", typeof(string)) { DefaultValue = "" });
-                base.Columns.Add(this.columnGOSSec = new DataColumn("GOSSec", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(this.columnL = new DataColumn("L", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(this.columnbeta = new DataColumn("beta", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(this.columnCID = new DataColumn("CID", typeof(int)));
                 base.Columns.Add(this.columnMID = new DataColumn("MID", typeof(string)) { DefaultValue = "" });
-                base.Columns.Add(this.columnYD = new DataColumn("YD", typeof(int)) { DefaultValue = 0 });
-                base.Columns.Add(this.columnZD = new DataColumn("ZD", typeof(int)) { DefaultValue = 0 });
-                base.Columns.Add(this.columnbeta = new DataColumn("beta", typeof(int)) { DefaultValue = 0 });
-                this.Constraints.Add(new UniqueConstraint("Constraint1", new DataColumn[] {this.columnCMID}, true));
+                base.Columns.Add(this.columnGOSMain = new DataColumn("GOSMain", typeof(string)) { DefaultValue = "" });
+                base.Columns.Add(new DataColumn("C8", typeof(string)) { DefaultValue = "" });
+                base.Columns.Add(this.columnYD = new DataColumn("YD", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(this.columnZD = new DataColumn("ZD", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(this.columnC = new DataColumn("C", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(this.columnL = new DataColumn("L", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(this.columnCN = new DataColumn("CN", typeof(string)) { DefaultValue = "" });
+                base.Columns.Add(this.columnFID = new DataColumn("FID", typeof(int)) { DefaultValue = 0 });
+                base.Columns.Add(this.columnGOSSec = new DataColumn("GOSSec", typeof(double)) { DefaultValue = 0D });
+                this.Constraints.Add(new UniqueConstraint("ColumnMember_Key", new DataColumn[] {this.columnCMID}, true));
                 this.columnCMID.AutoIncrement = true;
                 this.columnCMID.AutoIncrementSeed = 1;
                 this.columnCMID.AllowDBNull = false;
@@ -6632,6 +6506,7 @@ namespace MelnoNix {
         public partial class ColumnMemberRow : DataRow {
             private ColumnMemberDataTable tableColumnMember;
             internal ColumnMemberRow(DataRowBuilder rb) : base(rb) { this.tableColumnMember = ((ColumnMemberDataTable)(this.Table)); }
+            public int CMID { get { return ((int)(this[this.tableColumnMember.CMIDColumn])); } set { this[this.tableColumnMember.CMIDColumn] = value; } }
             public int SNID {
                 get {
                     try { return ((int)(this[this.tableColumnMember.SNIDColumn])); }
@@ -6646,6 +6521,9 @@ namespace MelnoNix {
                 }
                 set { this[this.tableColumnMember.ENIDColumn] = value; }
             }
+            public double CS1 { get { return ((double)(this[this.tableColumnMember.CS1Column])); } set { this[this.tableColumnMember.CS1Column] = value; } }
+            public double CS2 { get { return ((double)(this[this.tableColumnMember.CS2Column])); } set { this[this.tableColumnMember.CS2Column] = value; } }
+            public double beta { get { return ((double)(this[this.tableColumnMember.betaColumn])); } set { this[this.tableColumnMember.betaColumn] = value; } }
             public int CID {
                 get {
                     try { return ((int)(this[this.tableColumnMember.CIDColumn])); }
@@ -6653,19 +6531,15 @@ namespace MelnoNix {
                 }
                 set { this[this.tableColumnMember.CIDColumn] = value; }
             }
-            public double C { get { return ((double)(this[this.tableColumnMember.CColumn])); } set { this[this.tableColumnMember.CColumn] = value; } }
-            public int CMID { get { return ((int)(this[this.tableColumnMember.CMIDColumn])); } set { this[this.tableColumnMember.CMIDColumn] = value; } }
-            public string CN { get { return ((string)(this[this.tableColumnMember.CNColumn])); } set { this[this.tableColumnMember.CNColumn] = value; } }
-            public double CS1 { get { return ((double)(this[this.tableColumnMember.CS1Column])); } set { this[this.tableColumnMember.CS1Column] = value; } }
-            public double CS2 { get { return ((double)(this[this.tableColumnMember.CS2Column])); } set { this[this.tableColumnMember.CS2Column] = value; } }
-            public int FID { get { return ((int)(this[this.tableColumnMember.FIDColumn])); } set { this[this.tableColumnMember.FIDColumn] = value; } }
-            public string GOSMain { get { return ((string)(this[this.tableColumnMember.GOSMainColumn])); } set { this[this.tableColumnMember.GOSMainColumn] = value; } }
-            public double GOSSec { get { return ((double)(this[this.tableColumnMember.GOSSecColumn])); } set { this[this.tableColumnMember.GOSSecColumn] = value; } }
-            public double L { get { return ((double)(this[this.tableColumnMember.LColumn])); } set { this[this.tableColumnMember.LColumn] = value; } }
             public string MID { get { return ((string)(this[this.tableColumnMember.MIDColumn])); } set { this[this.tableColumnMember.MIDColumn] = value; } }
-            public int YD { get { return ((int)(this[this.tableColumnMember.YDColumn])); } set { this[this.tableColumnMember.YDColumn] = value; } }
-            public int ZD { get { return ((int)(this[this.tableColumnMember.ZDColumn])); } set { this[this.tableColumnMember.ZDColumn] = value; } }
-            public int beta { get { return ((int)(this[this.tableColumnMember.betaColumn])); } set { this[this.tableColumnMember.betaColumn] = value; } }
+            public string GOSMain { get { return ((string)(this[this.tableColumnMember.GOSMainColumn])); } set { this[this.tableColumnMember.GOSMainColumn] = value; } }
+            public double YD { get { return ((double)(this[this.tableColumnMember.YDColumn])); } set { this[this.tableColumnMember.YDColumn] = value; } }
+            public double ZD { get { return ((double)(this[this.tableColumnMember.ZDColumn])); } set { this[this.tableColumnMember.ZDColumn] = value; } }
+            public double C { get { return ((double)(this[this.tableColumnMember.CColumn])); } set { this[this.tableColumnMember.CColumn] = value; } }
+            public double L { get { return ((double)(this[this.tableColumnMember.LColumn])); } set { this[this.tableColumnMember.LColumn] = value; } }
+            public string CN { get { return ((string)(this[this.tableColumnMember.CNColumn])); } set { this[this.tableColumnMember.CNColumn] = value; } }
+            public int FID { get { return ((int)(this[this.tableColumnMember.FIDColumn])); } set { this[this.tableColumnMember.FIDColumn] = value; } }
+            public double GOSSec { get { return ((double)(this[this.tableColumnMember.GOSSecColumn])); } set { this[this.tableColumnMember.GOSSecColumn] = value; } }
             public NodesRow NodesRowByColStartNode {
                 get { return ((NodesRow)(this.GetParentRow(this.Table.ParentRelations["ColStartNode"]))); }
                 set { this.SetParentRow(value, this.Table.ParentRelations["ColStartNode"]); }
@@ -6697,30 +6571,28 @@ namespace MelnoNix {
         }
         [global::System.Serializable()]
         public partial class BeamMemberDataTable : TypedTableBase<BeamMemberRow> {
+            private DataColumn columnCMID;
             private DataColumn columnSNID;
             private DataColumn columnENID;
-            private DataColumn columnBID;
-            private DataColumn columnBN;
-            private DataColumn columnC;
-            private DataColumn columnCMID;
-            private DataColumn columnEdX;
-            private DataColumn columnEdY;
-            private DataColumn columnEdZ;
-            private DataColumn columnEndPoint;
-            private DataColumn columnFID;
-            private DataColumn columnGOSMain;
-            private DataColumn columnGOSSec;
-            private DataColumn columnL;
-            private DataColumn columnMID;
+            private DataColumn columnSize1;
+            private DataColumn columnSize2;
+            private DataColumn columnbeta;
             private DataColumn columnSdX;
             private DataColumn columnSdY;
             private DataColumn columnSdZ;
-            private DataColumn columnSize1;
-            private DataColumn columnSize2;
-            private DataColumn columnStartPoint;
+            private DataColumn columnEdX;
+            private DataColumn columnEdY;
+            private DataColumn columnEdZ;
+            private DataColumn columnBID;
             private DataColumn columnYD;
             private DataColumn columnZD;
-            private DataColumn columnbeta;
+            private DataColumn columnC;
+            private DataColumn columnL;
+            private DataColumn columnBN;
+            private DataColumn columnFID;
+            private DataColumn columnGOSMain;
+            private DataColumn columnGOSSec;
+            private DataColumn columnMID;
             public BeamMemberDataTable() {
                 this.TableName = "BeamMember";
                 this.BeginInit();
@@ -6736,40 +6608,38 @@ namespace MelnoNix {
                 this.MinimumCapacity = table.MinimumCapacity;
             }
             protected BeamMemberDataTable(global::System.Runtime.Serialization.SerializationInfo info, global::System.Runtime.Serialization.StreamingContext context) : base(info, context) { this.InitVars(); }
+            public DataColumn CMIDColumn { get { return this.columnCMID; } }
             public DataColumn SNIDColumn { get { return this.columnSNID; } }
             public DataColumn ENIDColumn { get { return this.columnENID; } }
-            public DataColumn BIDColumn { get { return this.columnBID; } }
-            public DataColumn BNColumn { get { return this.columnBN; } }
-            public DataColumn CColumn { get { return this.columnC; } }
-            public DataColumn CMIDColumn { get { return this.columnCMID; } }
-            public DataColumn EdXColumn { get { return this.columnEdX; } }
-            public DataColumn EdYColumn { get { return this.columnEdY; } }
-            public DataColumn EdZColumn { get { return this.columnEdZ; } }
-            public DataColumn EndPointColumn { get { return this.columnEndPoint; } }
-            public DataColumn FIDColumn { get { return this.columnFID; } }
-            public DataColumn GOSMainColumn { get { return this.columnGOSMain; } }
-            public DataColumn GOSSecColumn { get { return this.columnGOSSec; } }
-            public DataColumn LColumn { get { return this.columnL; } }
-            public DataColumn MIDColumn { get { return this.columnMID; } }
+            public DataColumn Size1Column { get { return this.columnSize1; } }
+            public DataColumn Size2Column { get { return this.columnSize2; } }
+            public DataColumn betaColumn { get { return this.columnbeta; } }
             public DataColumn SdXColumn { get { return this.columnSdX; } }
             public DataColumn SdYColumn { get { return this.columnSdY; } }
             public DataColumn SdZColumn { get { return this.columnSdZ; } }
-            public DataColumn Size1Column { get { return this.columnSize1; } }
-            public DataColumn Size2Column { get { return this.columnSize2; } }
-            public DataColumn StartPointColumn { get { return this.columnStartPoint; } }
+            public DataColumn EdXColumn { get { return this.columnEdX; } }
+            public DataColumn EdYColumn { get { return this.columnEdY; } }
+            public DataColumn EdZColumn { get { return this.columnEdZ; } }
+            public DataColumn BIDColumn { get { return this.columnBID; } }
             public DataColumn YDColumn { get { return this.columnYD; } }
             public DataColumn ZDColumn { get { return this.columnZD; } }
-            public DataColumn betaColumn { get { return this.columnbeta; } }
+            public DataColumn CColumn { get { return this.columnC; } }
+            public DataColumn LColumn { get { return this.columnL; } }
+            public DataColumn BNColumn { get { return this.columnBN; } }
+            public DataColumn FIDColumn { get { return this.columnFID; } }
+            public DataColumn GOSMainColumn { get { return this.columnGOSMain; } }
+            public DataColumn GOSSecColumn { get { return this.columnGOSSec; } }
+            public DataColumn MIDColumn { get { return this.columnMID; } }
             [global::System.ComponentModel.Browsable(false)]
             public int Count { get { return this.Rows.Count; } }
             public BeamMemberRow this[int index] { get { return ((BeamMemberRow)(this.Rows[index])); } }
             public void AddBeamMemberRow(BeamMemberRow row) { this.Rows.Add(row); }
-            public BeamMemberRow AddBeamMemberRow(NodesRow parentNodesRowByBeamStartNode, NodesRow parentNodesRowByBeamEndNode, double C2, double C3, double C4, double C5, double C6, double C7, double C8, double C9, double C10, BEAMRow parentBEAMRowByBEAM_BeamMember, string C12, string C13, string C14, int C15, int C16, int C17, int C18, double C19, double C20) {
+            public BeamMemberRow AddBeamMemberRow(NodesRow parentNodesRowByBeamStartNode, NodesRow parentNodesRowByBeamEndNode, double Size1, double Size2, double beta, double SdX, double SdY, double SdZ, double EdX, double EdY, double EdZ, BEAMRow parentBEAMRowByBEAM_BeamMember, string C12, string C13, string C14, double YD, double ZD, double C, double L, string BN, int FID) {
                 BeamMemberRow rowBeamMemberRow = ((BeamMemberRow)(this.NewRow()));
-                object[] columnValuesArray = new object[] {null, null, C2, C3, C4, C5, C6, C7, C8, C9, C10, null, C12, C13, C14, C15, C16, C17, C18, C19, C20};
-                if ((parentNodesRowByBeamStartNode != null)) { columnValuesArray[0] = parentNodesRowByBeamStartNode["NID"]; }
-                if ((parentNodesRowByBeamEndNode != null)) { columnValuesArray[1] = parentNodesRowByBeamEndNode["NID"]; }
-                if ((parentBEAMRowByBEAM_BeamMember != null)) { columnValuesArray[11] = parentBEAMRowByBEAM_BeamMember["ID"]; }
+                object[] columnValuesArray = new object[] {null, null, null, Size1, Size2, beta, SdX, SdY, SdZ, EdX, EdY, EdZ, null, C12, C13, C14, YD, ZD, C, L, BN, FID};
+                if ((parentNodesRowByBeamStartNode != null)) { columnValuesArray[1] = parentNodesRowByBeamStartNode["NID"]; }
+                if ((parentNodesRowByBeamEndNode != null)) { columnValuesArray[2] = parentNodesRowByBeamEndNode["NID"]; }
+                if ((parentBEAMRowByBEAM_BeamMember != null)) { columnValuesArray[12] = parentBEAMRowByBEAM_BeamMember["ID"]; }
                 rowBeamMemberRow.ItemArray = columnValuesArray;
                 this.Rows.Add(rowBeamMemberRow);
                 return rowBeamMemberRow;
@@ -6781,74 +6651,60 @@ namespace MelnoNix {
             }
             protected override DataTable CreateInstance() { return new BeamMemberDataTable(); }
             internal void InitVars() {
+                this.columnCMID = base.Columns["CMID"];
                 this.columnSNID = base.Columns["SNID"];
                 this.columnENID = base.Columns["ENID"];
-                this.columnBID = base.Columns["BID"];
-                this.columnBN = base.Columns["BN"];
-                this.columnC = base.Columns["C"];
-                this.columnCMID = base.Columns["CMID"];
-                this.columnEdX = base.Columns["EdX"];
-                this.columnEdY = base.Columns["EdY"];
-                this.columnEdZ = base.Columns["EdZ"];
-                this.columnEndPoint = base.Columns["EndPoint"];
-                this.columnFID = base.Columns["FID"];
-                this.columnGOSMain = base.Columns["GOSMain"];
-                this.columnGOSSec = base.Columns["GOSSec"];
-                this.columnL = base.Columns["L"];
-                this.columnMID = base.Columns["MID"];
+                this.columnSize1 = base.Columns["Size1"];
+                this.columnSize2 = base.Columns["Size2"];
+                this.columnbeta = base.Columns["beta"];
                 this.columnSdX = base.Columns["SdX"];
                 this.columnSdY = base.Columns["SdY"];
                 this.columnSdZ = base.Columns["SdZ"];
-                this.columnSize1 = base.Columns["Size1"];
-                this.columnSize2 = base.Columns["Size2"];
-                this.columnStartPoint = base.Columns["StartPoint"];
+                this.columnEdX = base.Columns["EdX"];
+                this.columnEdY = base.Columns["EdY"];
+                this.columnEdZ = base.Columns["EdZ"];
+                this.columnBID = base.Columns["BID"];
                 this.columnYD = base.Columns["YD"];
                 this.columnZD = base.Columns["ZD"];
-                this.columnbeta = base.Columns["beta"];
+                this.columnC = base.Columns["C"];
+                this.columnL = base.Columns["L"];
+                this.columnBN = base.Columns["BN"];
+                this.columnFID = base.Columns["FID"];
+                this.columnGOSMain = base.Columns["GOSMain"];
+                this.columnGOSSec = base.Columns["GOSSec"];
+                this.columnMID = base.Columns["MID"];
             }
             private void InitClass() {
+                base.Columns.Add(this.columnCMID = new DataColumn("CMID", typeof(int)));
                 base.Columns.Add(this.columnSNID = new DataColumn("SNID", typeof(int)));
                 base.Columns.Add(this.columnENID = new DataColumn("ENID", typeof(int)));
-                base.Columns.Add(new DataColumn("C2", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(new DataColumn("C3", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(new DataColumn("C4", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(new DataColumn("C5", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(new DataColumn("C6", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(new DataColumn("C7", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(new DataColumn("C8", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(new DataColumn("C9", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(new DataColumn("C10", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(this.columnSize1 = new DataColumn("Size1", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(this.columnSize2 = new DataColumn("Size2", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(this.columnbeta = new DataColumn("beta", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(this.columnSdX = new DataColumn("SdX", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(this.columnSdY = new DataColumn("SdY", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(this.columnSdZ = new DataColumn("SdZ", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(this.columnEdX = new DataColumn("EdX", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(this.columnEdY = new DataColumn("EdY", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(this.columnEdZ = new DataColumn("EdZ", typeof(double)) { DefaultValue = 0D });
                 base.Columns.Add(this.columnBID = new DataColumn("BID", typeof(int)));
                 base.Columns.Add(new DataColumn("C12", typeof(string)) { DefaultValue = "" });
                 base.Columns.Add(new DataColumn("C13", typeof(string)) { DefaultValue = "" });
                 base.Columns.Add(new DataColumn("C14", typeof(string)) { DefaultValue = "" });
-                base.Columns.Add(new DataColumn("C15", typeof(int)) { DefaultValue = 0 });
-                base.Columns.Add(new DataColumn("C16", typeof(int)) { DefaultValue = 0 });
-                base.Columns.Add(new DataColumn("C17", typeof(int)) { DefaultValue = 0 });
-                base.Columns.Add(new DataColumn("C18", typeof(int)) { DefaultValue = 0 });
-                base.Columns.Add(new DataColumn("C19", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(new DataColumn("C20", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(this.columnBN = new DataColumn("BN", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(this.columnYD = new DataColumn("YD", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(this.columnZD = new DataColumn("ZD", typeof(double)) { DefaultValue = 0D });
                 base.Columns.Add(this.columnC = new DataColumn("C", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(this.columnCMID = new DataColumn("CMID", typeof(int)) { DefaultValue = 0 });
-                base.Columns.Add(this.columnEdX = new DataColumn("EdX", typeof(int)) { DefaultValue = 0 });
-                base.Columns.Add(this.columnEdY = new DataColumn("EdY", typeof(int)) { DefaultValue = 0 });
-                base.Columns.Add(this.columnEdZ = new DataColumn("EdZ", typeof(int)) { DefaultValue = 0 });
-                base.Columns.Add(this.columnEndPoint = new DataColumn("EndPoint", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(this.columnL = new DataColumn("L", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(this.columnBN = new DataColumn("BN", typeof(string)) { DefaultValue = "" });
                 base.Columns.Add(this.columnFID = new DataColumn("FID", typeof(int)) { DefaultValue = 0 });
                 base.Columns.Add(this.columnGOSMain = new DataColumn("GOSMain", typeof(double)) { DefaultValue = 0D });
                 base.Columns.Add(this.columnGOSSec = new DataColumn("GOSSec", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(this.columnL = new DataColumn("L", typeof(double)) { DefaultValue = 0D });
                 base.Columns.Add(this.columnMID = new DataColumn("MID", typeof(int)) { DefaultValue = 0 });
-                base.Columns.Add(this.columnSdX = new DataColumn("SdX", typeof(int)) { DefaultValue = 0 });
-                base.Columns.Add(this.columnSdY = new DataColumn("SdY", typeof(int)) { DefaultValue = 0 });
-                base.Columns.Add(this.columnSdZ = new DataColumn("SdZ", typeof(int)) { DefaultValue = 0 });
-                base.Columns.Add(this.columnSize1 = new DataColumn("Size1", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(this.columnSize2 = new DataColumn("Size2", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(this.columnStartPoint = new DataColumn("StartPoint", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(this.columnYD = new DataColumn("YD", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(this.columnZD = new DataColumn("ZD", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(this.columnbeta = new DataColumn("beta", typeof(int)) { DefaultValue = 0 });
+                this.Constraints.Add(new UniqueConstraint("BeamMember_Key", new DataColumn[] {this.columnCMID}, true));
+                this.columnCMID.AutoIncrement = true;
+                this.columnCMID.AutoIncrementSeed = 1;
+                this.columnCMID.AllowDBNull = false;
+                this.columnCMID.Unique = true;
             }
             public BeamMemberRow NewBeamMemberRow() { return ((BeamMemberRow)(this.NewRow())); }
             protected override DataRow NewRowFromBuilder(DataRowBuilder builder) { return new BeamMemberRow(builder); }
@@ -6858,6 +6714,7 @@ namespace MelnoNix {
         public partial class BeamMemberRow : DataRow {
             private BeamMemberDataTable tableBeamMember;
             internal BeamMemberRow(DataRowBuilder rb) : base(rb) { this.tableBeamMember = ((BeamMemberDataTable)(this.Table)); }
+            public int CMID { get { return ((int)(this[this.tableBeamMember.CMIDColumn])); } set { this[this.tableBeamMember.CMIDColumn] = value; } }
             public int SNID {
                 get {
                     try { return ((int)(this[this.tableBeamMember.SNIDColumn])); }
@@ -6872,6 +6729,15 @@ namespace MelnoNix {
                 }
                 set { this[this.tableBeamMember.ENIDColumn] = value; }
             }
+            public double Size1 { get { return ((double)(this[this.tableBeamMember.Size1Column])); } set { this[this.tableBeamMember.Size1Column] = value; } }
+            public double Size2 { get { return ((double)(this[this.tableBeamMember.Size2Column])); } set { this[this.tableBeamMember.Size2Column] = value; } }
+            public double beta { get { return ((double)(this[this.tableBeamMember.betaColumn])); } set { this[this.tableBeamMember.betaColumn] = value; } }
+            public double SdX { get { return ((double)(this[this.tableBeamMember.SdXColumn])); } set { this[this.tableBeamMember.SdXColumn] = value; } }
+            public double SdY { get { return ((double)(this[this.tableBeamMember.SdYColumn])); } set { this[this.tableBeamMember.SdYColumn] = value; } }
+            public double SdZ { get { return ((double)(this[this.tableBeamMember.SdZColumn])); } set { this[this.tableBeamMember.SdZColumn] = value; } }
+            public double EdX { get { return ((double)(this[this.tableBeamMember.EdXColumn])); } set { this[this.tableBeamMember.EdXColumn] = value; } }
+            public double EdY { get { return ((double)(this[this.tableBeamMember.EdYColumn])); } set { this[this.tableBeamMember.EdYColumn] = value; } }
+            public double EdZ { get { return ((double)(this[this.tableBeamMember.EdZColumn])); } set { this[this.tableBeamMember.EdZColumn] = value; } }
             public int BID {
                 get {
                     try { return ((int)(this[this.tableBeamMember.BIDColumn])); }
@@ -6879,27 +6745,15 @@ namespace MelnoNix {
                 }
                 set { this[this.tableBeamMember.BIDColumn] = value; }
             }
-            public double BN { get { return ((double)(this[this.tableBeamMember.BNColumn])); } set { this[this.tableBeamMember.BNColumn] = value; } }
+            public double YD { get { return ((double)(this[this.tableBeamMember.YDColumn])); } set { this[this.tableBeamMember.YDColumn] = value; } }
+            public double ZD { get { return ((double)(this[this.tableBeamMember.ZDColumn])); } set { this[this.tableBeamMember.ZDColumn] = value; } }
             public double C { get { return ((double)(this[this.tableBeamMember.CColumn])); } set { this[this.tableBeamMember.CColumn] = value; } }
-            public int CMID { get { return ((int)(this[this.tableBeamMember.CMIDColumn])); } set { this[this.tableBeamMember.CMIDColumn] = value; } }
-            public int EdX { get { return ((int)(this[this.tableBeamMember.EdXColumn])); } set { this[this.tableBeamMember.EdXColumn] = value; } }
-            public int EdY { get { return ((int)(this[this.tableBeamMember.EdYColumn])); } set { this[this.tableBeamMember.EdYColumn] = value; } }
-            public int EdZ { get { return ((int)(this[this.tableBeamMember.EdZColumn])); } set { this[this.tableBeamMember.EdZColumn] = value; } }
-            public double EndPoint { get { return ((double)(this[this.tableBeamMember.EndPointColumn])); } set { this[this.tableBeamMember.EndPointColumn] = value; } }
+            public double L { get { return ((double)(this[this.tableBeamMember.LColumn])); } set { this[this.tableBeamMember.LColumn] = value; } }
+            public string BN { get { return ((string)(this[this.tableBeamMember.BNColumn])); } set { this[this.tableBeamMember.BNColumn] = value; } }
             public int FID { get { return ((int)(this[this.tableBeamMember.FIDColumn])); } set { this[this.tableBeamMember.FIDColumn] = value; } }
             public double GOSMain { get { return ((double)(this[this.tableBeamMember.GOSMainColumn])); } set { this[this.tableBeamMember.GOSMainColumn] = value; } }
             public double GOSSec { get { return ((double)(this[this.tableBeamMember.GOSSecColumn])); } set { this[this.tableBeamMember.GOSSecColumn] = value; } }
-            public double L { get { return ((double)(this[this.tableBeamMember.LColumn])); } set { this[this.tableBeamMember.LColumn] = value; } }
             public int MID { get { return ((int)(this[this.tableBeamMember.MIDColumn])); } set { this[this.tableBeamMember.MIDColumn] = value; } }
-            public int SdX { get { return ((int)(this[this.tableBeamMember.SdXColumn])); } set { this[this.tableBeamMember.SdXColumn] = value; } }
-            public int SdY { get { return ((int)(this[this.tableBeamMember.SdYColumn])); } set { this[this.tableBeamMember.SdYColumn] = value; } }
-            public int SdZ { get { return ((int)(this[this.tableBeamMember.SdZColumn])); } set { this[this.tableBeamMember.SdZColumn] = value; } }
-            public double Size1 { get { return ((double)(this[this.tableBeamMember.Size1Column])); } set { this[this.tableBeamMember.Size1Column] = value; } }
-            public double Size2 { get { return ((double)(this[this.tableBeamMember.Size2Column])); } set { this[this.tableBeamMember.Size2Column] = value; } }
-            public double StartPoint { get { return ((double)(this[this.tableBeamMember.StartPointColumn])); } set { this[this.tableBeamMember.StartPointColumn] = value; } }
-            public double YD { get { return ((double)(this[this.tableBeamMember.YDColumn])); } set { this[this.tableBeamMember.YDColumn] = value; } }
-            public double ZD { get { return ((double)(this[this.tableBeamMember.ZDColumn])); } set { this[this.tableBeamMember.ZDColumn] = value; } }
-            public int beta { get { return ((int)(this[this.tableBeamMember.betaColumn])); } set { this[this.tableBeamMember.betaColumn] = value; } }
             public NodesRow NodesRowByBeamStartNode {
                 get { return ((NodesRow)(this.GetParentRow(this.Table.ParentRelations["BeamStartNode"]))); }
                 set { this.SetParentRow(value, this.Table.ParentRelations["BeamStartNode"]); }
@@ -7380,7 +7234,7 @@ namespace MelnoNix {
                 base.Columns.Add(this.columnDisplay = new DataColumn("Display", typeof(string)) { DefaultValue = "" });
                 base.Columns.Add(this.columnID = new DataColumn("ID", typeof(int)));
                 base.Columns.Add(this.columnSpacing = new DataColumn("Spacing", typeof(double)) { DefaultValue = 0D });
-                this.Constraints.Add(new UniqueConstraint("Constraint1", new DataColumn[] {this.columnID}, true));
+                this.Constraints.Add(new UniqueConstraint("BarMark_Key", new DataColumn[] {this.columnID}, true));
                 this.columnID.AutoIncrement = true;
                 this.columnID.AutoIncrementSeed = 1;
                 this.columnID.AllowDBNull = false;
@@ -7852,7 +7706,7 @@ namespace MelnoNix {
                 base.Columns.Add(this.columnBA = new DataColumn("BA", typeof(double)) { DefaultValue = 0D });
                 base.Columns.Add(this.columnBID = new DataColumn("BID", typeof(int)));
                 base.Columns.Add(this.columnBMID = new DataColumn("BMID", typeof(int)));
-                base.Columns.Add(this.columnBN = new DataColumn("BN", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(this.columnBN = new DataColumn("BN", typeof(string)) { DefaultValue = "" });
                 base.Columns.Add(this.columnBR = new DataColumn("BR", typeof(string)) { DefaultValue = "" });
                 base.Columns.Add(this.columnFID = new DataColumn("FID", typeof(int)));
                 base.Columns.Add(this.columnSR = new DataColumn("SR", typeof(string)) { DefaultValue = "" });
@@ -7883,7 +7737,7 @@ namespace MelnoNix {
                 }
                 set { this[this.tableBeamFinalDetailing.BMIDColumn] = value; }
             }
-            public double BN { get { return ((double)(this[this.tableBeamFinalDetailing.BNColumn])); } set { this[this.tableBeamFinalDetailing.BNColumn] = value; } }
+            public string BN { get { return ((string)(this[this.tableBeamFinalDetailing.BNColumn])); } set { this[this.tableBeamFinalDetailing.BNColumn] = value; } }
             public string BR { get { return ((string)(this[this.tableBeamFinalDetailing.BRColumn])); } set { this[this.tableBeamFinalDetailing.BRColumn] = value; } }
             public int FID {
                 get {

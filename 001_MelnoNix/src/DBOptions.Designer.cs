@@ -956,7 +956,9 @@ namespace MelnoNix {
             private void InitClass() {
                 base.Columns.Add(this.columnColor = new DataColumn("Color", typeof(double)) { DefaultValue = 0D });
                 base.Columns.Add(this.columnID = new DataColumn("ID", typeof(int)));
-                this.Constraints.Add(new UniqueConstraint("Constraint1", new DataColumn[] {this.columnID}, true));
+                this.Constraints.Add(new UniqueConstraint("Colors_Key", new DataColumn[] {this.columnID}, true));
+                this.columnID.AutoIncrement = true;
+                this.columnID.AutoIncrementSeed = 1;
                 this.columnID.AllowDBNull = false;
                 this.columnID.Unique = true;
             }
@@ -1932,7 +1934,7 @@ namespace MelnoNix {
                 base.Columns.Add(new DataColumn("C0", typeof(string)) { DefaultValue = "" });
                 base.Columns.Add(this.columnID = new DataColumn("ID", typeof(int)));
                 base.Columns.Add(this.columnType = new DataColumn("Type", typeof(string)) { DefaultValue = "" });
-                this.Constraints.Add(new UniqueConstraint("Constraint1", new DataColumn[] {this.columnID}, true));
+                this.Constraints.Add(new UniqueConstraint("FeatureType_Key", new DataColumn[] {this.columnID}, true));
                 this.columnID.AutoIncrement = true;
                 this.columnID.AutoIncrementSeed = 1;
                 this.columnID.AllowDBNull = false;
@@ -3074,7 +3076,7 @@ namespace MelnoNix {
                 base.Columns.Add(new DataColumn("C1", typeof(int)) { DefaultValue = 0 });
                 base.Columns.Add(new DataColumn("C2", typeof(string)) { DefaultValue = "" });
                 base.Columns.Add(this.columnCode = new DataColumn("Code", typeof(int)));
-                this.Constraints.Add(new UniqueConstraint("Constraint1", new DataColumn[] {this.columnCode}, true));
+                this.Constraints.Add(new UniqueConstraint("RebarShapes_Key", new DataColumn[] {this.columnCode}, true));
                 this.columnCode.AutoIncrement = true;
                 this.columnCode.AutoIncrementSeed = 1;
                 this.columnCode.AllowDBNull = false;
@@ -3825,7 +3827,7 @@ namespace MelnoNix {
                 base.Columns.Add(new DataColumn("C0", typeof(string)) { DefaultValue = "" });
                 base.Columns.Add(this.columnCategory = new DataColumn("Category", typeof(string)) { DefaultValue = "" });
                 base.Columns.Add(this.columnID = new DataColumn("ID", typeof(int)));
-                this.Constraints.Add(new UniqueConstraint("Constraint1", new DataColumn[] {this.columnID}, true));
+                this.Constraints.Add(new UniqueConstraint("TerrainCategory_Key", new DataColumn[] {this.columnID}, true));
                 this.columnID.AutoIncrement = true;
                 this.columnID.AutoIncrementSeed = 1;
                 this.columnID.AllowDBNull = false;
@@ -5352,7 +5354,7 @@ namespace MelnoNix {
                 base.Columns.Add(new DataColumn("C2", typeof(int)) { DefaultValue = 0 });
                 base.Columns.Add(this.columnID = new DataColumn("ID", typeof(int)));
                 base.Columns.Add(this.columnZone = new DataColumn("Zone", typeof(string)) { DefaultValue = "" });
-                this.Constraints.Add(new UniqueConstraint("Constraint1", new DataColumn[] {this.columnID}, true));
+                this.Constraints.Add(new UniqueConstraint("Zones_Key", new DataColumn[] {this.columnID}, true));
                 this.columnID.AutoIncrement = true;
                 this.columnID.AutoIncrementSeed = 1;
                 this.columnID.AllowDBNull = false;
