@@ -8,7 +8,7 @@ using Autodesk.AutoCAD.Interop.Common;
 using AutoCADReports.Design;
 using BuildingDefaults;
 using BelsaToPlus;
-using BuildingDBase;
+using static MelnoNix.BuildingDBase;
 using TerrainLib;
 using System.Security.AccessControl;
 
@@ -106,7 +106,7 @@ namespace MelnoNix
                 ckunter = 0;
                 ukunter = 0;
 
-                BelsaToPlus.PEDefaults.OptionsRow op = (PEDefaults.OptionsRow)((DataTable)ProESTMDI.ME.dsDefaults.Options).Rows[0];
+                ProESTPlus.PEDefaults.OptionsRow op = (PEDefaults.OptionsRow)((DataTable)ProESTMDI.ME.dsDefaults.Options).Rows[0];
 
 
                 Int16[] xtype = new Int16[4];

@@ -13,7 +13,7 @@ using PEFeedback;
 using Microsoft.VisualBasic;
 using TerrainLib;
 using AEC.DelaunayTriangulator;
-using BuildingDBase;
+using static MelnoNix.BuildingDBase;
 using ProESTMDI;
 using PEData;
 using RCDesigner;

@@ -3,12 +3,12 @@ using System.Collections.Generic;
 
 using Autodesk.AutoCAD.Interop;
 using Autodesk.AutoCAD.Interop.Common;
-using BuildingDBase;
+using static MelnoNix.BuildingDBase;
 using BuildingDefaults;
 using RCDesigner;
 using TerrainLib;
 using PESystem.Component;
-using ProESTPlus.ReportSchema;
+using static ProESTPlus.ReportSchema;
 using PEFeedback;
 
 namespace MelnoNix

@@ -6,7 +6,7 @@ using System.Data;
 using Autodesk.AutoCAD.Interop;
 using Autodesk.AutoCAD.Interop.Common;
 
-using ProESTPlus.PEDefaults;
+using static ProESTPlus.PEDefaults;
 
 namespace MelnoNix
 {

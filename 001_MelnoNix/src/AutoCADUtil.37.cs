@@ -8,7 +8,7 @@ using Autodesk.AutoCAD.Interop;
 using Autodesk.AutoCAD.Interop.Common;
 using TriangulationLib;
 
-using DBOptions = RCBuilder.DataSetOptions;
+using DBOptions = MelnoNix.DBOptions;
 using RCBuilder;
 
 namespace MelnoNix

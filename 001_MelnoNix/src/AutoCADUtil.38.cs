@@ -1,7 +1,7 @@
 using System;
 using System.Windows.Forms;
 
-using BuildingDBase;
+using static MelnoNix.BuildingDBase;
 using TerrainLib;
 
 using Autodesk.AutoCAD.Interop;

@@ -4,13 +4,13 @@ using System.Windows.Forms;
 using System.Reflection;
 using Autodesk.AutoCAD.Interop;
 using Autodesk.AutoCAD.Interop.Common;
-using DBOptions;
-using ProESTPlus.ReportSchema;
+using static MelnoNix.DBOptions;
+using static ProESTPlus.ReportSchema;
 using BuildingDefaults;
 using TerrainLib;
 using UnitsConversions;
 using UnitSystems;
-using BuildingDBase;
+using static MelnoNix.BuildingDBase;
 using NewEditorOutputs;
 using AECDrawing;
 

@@ -4,7 +4,7 @@ using System.Windows.Forms;
 using Autodesk.AutoCAD.Interop;
 using Autodesk.AutoCAD.Interop.Common;
 using ProESTPlus;
-using BuildingDBase;
+using static MelnoNix.BuildingDBase;
 using InputBoxGeneric;
 
 namespace MelnoNix

@@ -1998,7 +1998,7 @@ namespace MelnoNix
         protected internal static bool PtMaxCheck(double pt)
         {
             bool isPtMaximum;
-            BuildingDefaults.DBOptions.SlabSpecRow rowPtMax = (BuildingDefaults.DBOptions.SlabSpecRow)ProESTMDI.ME.dsReBarOptions.SlabSpec.Rows[0];
+            MelnoNix.DBOptions.SlabSpecRow rowPtMax = (MelnoNix.DBOptions.SlabSpecRow)ProESTMDI.ME.dsReBarOptions.SlabSpec.Rows[0];
             if (pt > rowPtMax.MinRF)
             {
                 isPtMaximum = true;
@@ -2025,8 +2025,8 @@ namespace MelnoNix
             k1 = 0;
             {
 
-                BuildingDefaults.DBOptions.SlabSpecRow rowSlab = (BuildingDefaults.DBOptions.SlabSpecRow)(ProESTMDI.ME.dsReBarOptions.SlabSpec.Rows[0]);
-                BuildingDefaults.DBOptions.GeneralRow RowGeneral = (BuildingDefaults.DBOptions.GeneralRow)(ProESTMDI.ME.dsReBarOptions.General.Rows[0]);
+                MelnoNix.DBOptions.SlabSpecRow rowSlab = (MelnoNix.DBOptions.SlabSpecRow)(ProESTMDI.ME.dsReBarOptions.SlabSpec.Rows[0]);
+                MelnoNix.DBOptions.GeneralRow RowGeneral = (MelnoNix.DBOptions.GeneralRow)(ProESTMDI.ME.dsReBarOptions.General.Rows[0]);
 
                 fy = RowGeneral.GrdSteel;
                 gs = RowGeneral.MSFS;
@@ -2216,8 +2216,8 @@ namespace MelnoNix
                 emmuSt = 0;
                 xu = 0;
                 xu1 = 0;
-                BuildingDefaults.DBOptions.GeneralRow RowGeneral = (BuildingDefaults.DBOptions.GeneralRow)ProESTMDI.ME.dsReBarOptions.General.Rows[0];
-                BuildingDefaults.DBOptions.SlabSpecRow rowSlab = (BuildingDefaults.DBOptions.SlabSpecRow)ProESTMDI.ME.dsReBarOptions.SlabSpec.Rows[0];
+                MelnoNix.DBOptions.GeneralRow RowGeneral = (MelnoNix.DBOptions.GeneralRow)ProESTMDI.ME.dsReBarOptions.General.Rows[0];
+                MelnoNix.DBOptions.SlabSpecRow rowSlab = (MelnoNix.DBOptions.SlabSpecRow)ProESTMDI.ME.dsReBarOptions.SlabSpec.Rows[0];
                 // Mug comes in kN-m and is converted to N-mm here to compare with EmmuSteel. The
                 // slab is designed per 1000 mm strip, with the effective depth taken from D.
                 Mug = Mug * Math.Pow(10, 6);
@@ -2602,7 +2602,7 @@ namespace MelnoNix
         protected internal static double BarSpacingFromAreaOfSteel(double Ast, double b, double d, double dia)
         {
             double bSpacing;
-            BuildingDefaults.DBOptions.SlabSpecRow rowSlab = (BuildingDefaults.DBOptions.SlabSpecRow)ProESTMDI.ME.dsReBarOptions.SlabSpec.Rows[0];
+            MelnoNix.DBOptions.SlabSpecRow rowSlab = (MelnoNix.DBOptions.SlabSpecRow)ProESTMDI.ME.dsReBarOptions.SlabSpec.Rows[0];
             bSpacing = b / (Ast / (3.141592653589793 * Math.Pow(dia, 2) / 4));
             // Spacing is rounded to the nearest 10 mm through decimal, so midpoint rounding is
             // banker's: 125 mm becomes 120, not 130.
@@ -2668,7 +2668,7 @@ namespace MelnoNix
         {
             double pt1, AsMin, AsMin1, pt1min = 0;
             string HFM;
-            BuildingDefaults.DBOptions.SlabSpecRow rowSlab = (BuildingDefaults.DBOptions.SlabSpecRow)ProESTMDI.ME.dsReBarOptions.SlabSpec.Rows[0];
+            MelnoNix.DBOptions.SlabSpecRow rowSlab = (MelnoNix.DBOptions.SlabSpecRow)ProESTMDI.ME.dsReBarOptions.SlabSpec.Rows[0];
             pt1 = rowSlab.MinRF;
             // The minimum area is the larger of the percentage rule and the area of the smallest
             // bar at maximum spacing. Example: b = 1000, 10 mm at 300 gives 261.8 mm^2.

@@ -53,14 +53,14 @@ namespace MelnoNix
         private void tsmBBSStairCasesAllFloors_Click(object sender, EventArgs e)
         {
             AutoCADUtil AB = new AutoCADUtil();
-            GARDENIA.Database.DBOptions.StairCaseSpecRow BeamSpec = (GARDENIA.Database.DBOptions.StairCaseSpecRow)ME.dsReBarOptions.StairCaseSpec.Rows[0];
-            GARDENIA.Database.DBOptions.StairCaseSpecRow WallSpec = (GARDENIA.Database.DBOptions.StairCaseSpecRow)ME.dsReBarOptions.StairCaseSpec.Rows[0];
+            MelnoNix.DBOptions.StairCaseSpecRow BeamSpec = (MelnoNix.DBOptions.StairCaseSpecRow)ME.dsReBarOptions.StairCaseSpec.Rows[0];
+            MelnoNix.DBOptions.StairCaseSpecRow WallSpec = (MelnoNix.DBOptions.StairCaseSpecRow)ME.dsReBarOptions.StairCaseSpec.Rows[0];
             ArrayList slabTypesList = new ArrayList();
 
             try
             {
 
-                foreach (Buildings.DB.BuildingDBase.StairCaseRow r in ME.dsbuildingDBase.StairCase.Rows)
+                foreach (MelnoNix.BuildingDBase.StairCaseRow r in ME.dsbuildingDBase.StairCase.Rows)
                 {
                     if (r.WReq)
                     {
@@ -77,14 +77,14 @@ namespace MelnoNix
 
                 HTMLUtil.HTMLFileOpenToWrite(itemName, HTMLUtil.FCBSType.StairCase, ProjFK);
                 int g = 0;
-                Buildings.DB.BuildingDBase.StairCaseRow rbfA = null;
+                MelnoNix.BuildingDBase.StairCaseRow rbfA = null;
 
                 foreach (string slabType in slabTypesList)
                 {
                     DataRow[] MyRowS = ME.dsbuildingDBase.StairCase.Select("GP='" + slabTypesList[g] + "'");
                     for (int i = 0; i < MyRowS.Length; i++)
                     {
-                        rbfA = (Buildings.DB.BuildingDBase.StairCaseRow)MyRowS[i];
+                        rbfA = (MelnoNix.BuildingDBase.StairCaseRow)MyRowS[i];
                         try
                         {
                             double Tl = TerrainLib.MathFunctions.GetDistTwoPts2D(rbfA.LINERow.StartPoint, rbfA.LINERow.EndPoint);
@@ -399,7 +399,7 @@ namespace MelnoNix
             BuildingDBase.StairCaseRow rbfA = null;
             ArrayList slabTypesList = new System.Collections.ArrayList();
 
-            foreach (Buildings.DB.BuildingDBase.StairCaseRow r in FD.GetStairCaseRows())
+            foreach (MelnoNix.BuildingDBase.StairCaseRow r in FD.GetStairCaseRows())
             {
 
                 if (r.WReq)
@@ -419,7 +419,7 @@ namespace MelnoNix
 
                 for (int i = 0; i < MyRowS.Length; i++)
                 {
-                    rbfA = (Buildings.DB.BuildingDBase.StairCaseRow)MyRowS[i];
+                    rbfA = (MelnoNix.BuildingDBase.StairCaseRow)MyRowS[i];
                     try
                     {
                     }
@@ -489,7 +489,7 @@ namespace MelnoNix
             try
             {
                 RebarStairCaseDesign RC = new RebarStairCaseDesign();
-                Buildings.DB.BuildingDBase.StairCaseRow AcB = (Buildings.DB.BuildingDBase.StairCaseRow)ME.dsbuildingDBase.StairCase.Rows[1];
+                MelnoNix.BuildingDBase.StairCaseRow AcB = (MelnoNix.BuildingDBase.StairCaseRow)ME.dsbuildingDBase.StairCase.Rows[1];
                 RC.DesignStairCaseHTML(AcB, AutoCADUtil.ReportMode.Design, true);
             }
             catch (Exception err)

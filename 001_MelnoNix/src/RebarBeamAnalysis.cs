@@ -11,7 +11,7 @@ using AEC.PropertiesAndRules;
 using AEC.PEDatumXML;
 using AECReportGeneration;
 using BuildingDefaults;
-using BuildingDBase;
+using static MelnoNix.BuildingDBase;
 
 namespace MelnoNix
 {
