@@ -2623,12 +2623,17 @@ namespace MelnoNix {
                 base.Columns.Add(this.columnA = new DataColumn("A", typeof(double)) { DefaultValue = 0D });
                 base.Columns.Add(this.columnACT = new DataColumn("ACT", typeof(bool)) { DefaultValue = false });
                 base.Columns.Add(this.columnCN = new DataColumn("CN", typeof(string)) { DefaultValue = "" });
-                base.Columns.Add(this.columnID = new DataColumn("ID", typeof(int)) { DefaultValue = 0 });
+                base.Columns.Add(this.columnID = new DataColumn("ID", typeof(int)));
                 base.Columns.Add(this.columnLF = new DataColumn("LF", typeof(double)) { DefaultValue = 0D });
                 base.Columns.Add(this.columnLT = new DataColumn("LT", typeof(double)) { DefaultValue = 0D });
                 base.Columns.Add(this.columnPID = new DataColumn("PID", typeof(int)));
                 base.Columns.Add(this.columnTA = new DataColumn("TA", typeof(double)) { DefaultValue = 0D });
                 base.Columns.Add(this.columnVol = new DataColumn("Vol", typeof(double)) { DefaultValue = 0D });
+                this.Constraints.Add(new UniqueConstraint("Footings_Key", new DataColumn[] {this.columnID}, true));
+                this.columnID.AutoIncrement = true;
+                this.columnID.AutoIncrementSeed = 1;
+                this.columnID.AllowDBNull = false;
+                this.columnID.Unique = true;
             }
             public FootingsRow NewFootingsRow() { return ((FootingsRow)(this.NewRow())); }
             protected override DataRow NewRowFromBuilder(DataRowBuilder builder) { return new FootingsRow(builder); }
@@ -2957,6 +2962,11 @@ namespace MelnoNix {
                 base.Columns.Add(this.columnWSpace = new DataColumn("WSpace", typeof(double)) { DefaultValue = 0D });
                 base.Columns.Add(this.columnWidTop = new DataColumn("WidTop", typeof(double)) { DefaultValue = 0D });
                 base.Columns.Add(this.columnpt = new DataColumn("pt", typeof(double)) { DefaultValue = 0D });
+                this.Constraints.Add(new UniqueConstraint("StairCase_Key", new DataColumn[] {this.columnID}, true));
+                this.columnID.AutoIncrement = true;
+                this.columnID.AutoIncrementSeed = 1;
+                this.columnID.AllowDBNull = false;
+                this.columnID.Unique = true;
             }
             public StairCaseRow NewStairCaseRow() { return ((StairCaseRow)(this.NewRow())); }
             protected override DataRow NewRowFromBuilder(DataRowBuilder builder) { return new StairCaseRow(builder); }
@@ -2991,13 +3001,7 @@ namespace MelnoNix {
             public double FW { get { return ((double)(this[this.tableStairCase.FWColumn])); } set { this[this.tableStairCase.FWColumn] = value; } }
             public double GP { get { return ((double)(this[this.tableStairCase.GPColumn])); } set { this[this.tableStairCase.GPColumn] = value; } }
             public double Hight { get { return ((double)(this[this.tableStairCase.HightColumn])); } set { this[this.tableStairCase.HightColumn] = value; } }
-            public int ID {
-                get {
-                    try { return ((int)(this[this.tableStairCase.IDColumn])); }
-                    catch (global::System.InvalidCastException e) { throw new StrongTypingException("The value for column \'ID\' in table \'StairCase\' is DBNull.", e); }
-                }
-                set { this[this.tableStairCase.IDColumn] = value; }
-            }
+            public int ID { get { return ((int)(this[this.tableStairCase.IDColumn])); } set { this[this.tableStairCase.IDColumn] = value; } }
             public double LF { get { return ((double)(this[this.tableStairCase.LFColumn])); } set { this[this.tableStairCase.LFColumn] = value; } }
             public int LID {
                 get {
@@ -3124,6 +3128,11 @@ namespace MelnoNix {
             private void InitClass() {
                 base.Columns.Add(this.columnID = new DataColumn("ID", typeof(int)));
                 base.Columns.Add(this.columnLID = new DataColumn("LID", typeof(int)));
+                this.Constraints.Add(new UniqueConstraint("RoofSlope_Key", new DataColumn[] {this.columnID}, true));
+                this.columnID.AutoIncrement = true;
+                this.columnID.AutoIncrementSeed = 1;
+                this.columnID.AllowDBNull = false;
+                this.columnID.Unique = true;
             }
             public RoofSlopeRow NewRoofSlopeRow() { return ((RoofSlopeRow)(this.NewRow())); }
             protected override DataRow NewRowFromBuilder(DataRowBuilder builder) { return new RoofSlopeRow(builder); }
@@ -3133,13 +3142,7 @@ namespace MelnoNix {
         public partial class RoofSlopeRow : DataRow {
             private RoofSlopeDataTable tableRoofSlope;
             internal RoofSlopeRow(DataRowBuilder rb) : base(rb) { this.tableRoofSlope = ((RoofSlopeDataTable)(this.Table)); }
-            public int ID {
-                get {
-                    try { return ((int)(this[this.tableRoofSlope.IDColumn])); }
-                    catch (global::System.InvalidCastException e) { throw new StrongTypingException("The value for column \'ID\' in table \'RoofSlope\' is DBNull.", e); }
-                }
-                set { this[this.tableRoofSlope.IDColumn] = value; }
-            }
+            public int ID { get { return ((int)(this[this.tableRoofSlope.IDColumn])); } set { this[this.tableRoofSlope.IDColumn] = value; } }
             public int LID {
                 get {
                     try { return ((int)(this[this.tableRoofSlope.LIDColumn])); }
@@ -3158,15 +3161,15 @@ namespace MelnoNix {
         }
         [global::System.Serializable()]
         public partial class RoofVallyDataTable : TypedTableBase<RoofVallyRow> {
-            private DataColumn columnPID;
-            private DataColumn columnA;
-            private DataColumn columnACT;
             private DataColumn columnID;
+            private DataColumn columnRN;
+            private DataColumn columnPID;
             private DataColumn columnLF;
             private DataColumn columnLT;
-            private DataColumn columnRN;
-            private DataColumn columnT;
+            private DataColumn columnA;
             private DataColumn columnV;
+            private DataColumn columnT;
+            private DataColumn columnACT;
             public RoofVallyDataTable() {
                 this.TableName = "RoofVally";
                 this.BeginInit();
@@ -3182,23 +3185,23 @@ namespace MelnoNix {
                 this.MinimumCapacity = table.MinimumCapacity;
             }
             protected RoofVallyDataTable(global::System.Runtime.Serialization.SerializationInfo info, global::System.Runtime.Serialization.StreamingContext context) : base(info, context) { this.InitVars(); }
-            public DataColumn PIDColumn { get { return this.columnPID; } }
-            public DataColumn AColumn { get { return this.columnA; } }
-            public DataColumn ACTColumn { get { return this.columnACT; } }
             public DataColumn IDColumn { get { return this.columnID; } }
+            public DataColumn RNColumn { get { return this.columnRN; } }
+            public DataColumn PIDColumn { get { return this.columnPID; } }
             public DataColumn LFColumn { get { return this.columnLF; } }
             public DataColumn LTColumn { get { return this.columnLT; } }
-            public DataColumn RNColumn { get { return this.columnRN; } }
-            public DataColumn TColumn { get { return this.columnT; } }
+            public DataColumn AColumn { get { return this.columnA; } }
             public DataColumn VColumn { get { return this.columnV; } }
+            public DataColumn TColumn { get { return this.columnT; } }
+            public DataColumn ACTColumn { get { return this.columnACT; } }
             [global::System.ComponentModel.Browsable(false)]
             public int Count { get { return this.Rows.Count; } }
             public RoofVallyRow this[int index] { get { return ((RoofVallyRow)(this.Rows[index])); } }
             public void AddRoofVallyRow(RoofVallyRow row) { this.Rows.Add(row); }
-            public RoofVallyRow AddRoofVallyRow(double C0, PLINERow parentPLINERowByFK_PLINE_RoofVally, int C2, double C3, double C4, double C5, double C6, double C7, double C8, bool C9, double C10) {
+            public RoofVallyRow AddRoofVallyRow(string RN, PLINERow parentPLINERowByFK_PLINE_RoofVally, int C2, double LF, double LT, double C5, double A, double V, double T, bool ACT, double C10) {
                 RoofVallyRow rowRoofVallyRow = ((RoofVallyRow)(this.NewRow()));
-                object[] columnValuesArray = new object[] {C0, null, C2, C3, C4, C5, C6, C7, C8, C9, C10};
-                if ((parentPLINERowByFK_PLINE_RoofVally != null)) { columnValuesArray[1] = parentPLINERowByFK_PLINE_RoofVally["ID"]; }
+                object[] columnValuesArray = new object[] {null, RN, null, C2, LF, LT, C5, A, V, T, ACT, C10};
+                if ((parentPLINERowByFK_PLINE_RoofVally != null)) { columnValuesArray[2] = parentPLINERowByFK_PLINE_RoofVally["ID"]; }
                 rowRoofVallyRow.ItemArray = columnValuesArray;
                 this.Rows.Add(rowRoofVallyRow);
                 return rowRoofVallyRow;
@@ -3210,36 +3213,34 @@ namespace MelnoNix {
             }
             protected override DataTable CreateInstance() { return new RoofVallyDataTable(); }
             internal void InitVars() {
-                this.columnPID = base.Columns["PID"];
-                this.columnA = base.Columns["A"];
-                this.columnACT = base.Columns["ACT"];
                 this.columnID = base.Columns["ID"];
+                this.columnRN = base.Columns["RN"];
+                this.columnPID = base.Columns["PID"];
                 this.columnLF = base.Columns["LF"];
                 this.columnLT = base.Columns["LT"];
-                this.columnRN = base.Columns["RN"];
-                this.columnT = base.Columns["T"];
+                this.columnA = base.Columns["A"];
                 this.columnV = base.Columns["V"];
+                this.columnT = base.Columns["T"];
+                this.columnACT = base.Columns["ACT"];
             }
             private void InitClass() {
-                base.Columns.Add(new DataColumn("C0", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(this.columnID = new DataColumn("ID", typeof(int)));
+                base.Columns.Add(this.columnRN = new DataColumn("RN", typeof(string)) { DefaultValue = "" });
                 base.Columns.Add(this.columnPID = new DataColumn("PID", typeof(int)));
                 base.Columns.Add(new DataColumn("C2", typeof(int)) { DefaultValue = 0 });
-                base.Columns.Add(new DataColumn("C3", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(new DataColumn("C4", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(new DataColumn("C5", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(new DataColumn("C6", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(new DataColumn("C7", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(new DataColumn("C8", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(new DataColumn("C9", typeof(bool)) { DefaultValue = false });
-                base.Columns.Add(new DataColumn("C10", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(this.columnA = new DataColumn("A", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(this.columnACT = new DataColumn("ACT", typeof(bool)) { DefaultValue = false });
-                base.Columns.Add(this.columnID = new DataColumn("ID", typeof(int)) { DefaultValue = 0 });
                 base.Columns.Add(this.columnLF = new DataColumn("LF", typeof(double)) { DefaultValue = 0D });
                 base.Columns.Add(this.columnLT = new DataColumn("LT", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(this.columnRN = new DataColumn("RN", typeof(string)) { DefaultValue = "" });
-                base.Columns.Add(this.columnT = new DataColumn("T", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(new DataColumn("C5", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(this.columnA = new DataColumn("A", typeof(double)) { DefaultValue = 0D });
                 base.Columns.Add(this.columnV = new DataColumn("V", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(this.columnT = new DataColumn("T", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(this.columnACT = new DataColumn("ACT", typeof(bool)) { DefaultValue = false });
+                base.Columns.Add(new DataColumn("C10", typeof(double)) { DefaultValue = 0D });
+                this.Constraints.Add(new UniqueConstraint("RoofVally_Key", new DataColumn[] {this.columnID}, true));
+                this.columnID.AutoIncrement = true;
+                this.columnID.AutoIncrementSeed = 1;
+                this.columnID.AllowDBNull = false;
+                this.columnID.Unique = true;
             }
             public RoofVallyRow NewRoofVallyRow() { return ((RoofVallyRow)(this.NewRow())); }
             protected override DataRow NewRowFromBuilder(DataRowBuilder builder) { return new RoofVallyRow(builder); }
@@ -3249,6 +3250,8 @@ namespace MelnoNix {
         public partial class RoofVallyRow : DataRow {
             private RoofVallyDataTable tableRoofVally;
             internal RoofVallyRow(DataRowBuilder rb) : base(rb) { this.tableRoofVally = ((RoofVallyDataTable)(this.Table)); }
+            public int ID { get { return ((int)(this[this.tableRoofVally.IDColumn])); } set { this[this.tableRoofVally.IDColumn] = value; } }
+            public string RN { get { return ((string)(this[this.tableRoofVally.RNColumn])); } set { this[this.tableRoofVally.RNColumn] = value; } }
             public int PID {
                 get {
                     try { return ((int)(this[this.tableRoofVally.PIDColumn])); }
@@ -3256,14 +3259,12 @@ namespace MelnoNix {
                 }
                 set { this[this.tableRoofVally.PIDColumn] = value; }
             }
-            public double A { get { return ((double)(this[this.tableRoofVally.AColumn])); } set { this[this.tableRoofVally.AColumn] = value; } }
-            public bool ACT { get { return ((bool)(this[this.tableRoofVally.ACTColumn])); } set { this[this.tableRoofVally.ACTColumn] = value; } }
-            public int ID { get { return ((int)(this[this.tableRoofVally.IDColumn])); } set { this[this.tableRoofVally.IDColumn] = value; } }
             public double LF { get { return ((double)(this[this.tableRoofVally.LFColumn])); } set { this[this.tableRoofVally.LFColumn] = value; } }
             public double LT { get { return ((double)(this[this.tableRoofVally.LTColumn])); } set { this[this.tableRoofVally.LTColumn] = value; } }
-            public string RN { get { return ((string)(this[this.tableRoofVally.RNColumn])); } set { this[this.tableRoofVally.RNColumn] = value; } }
-            public double T { get { return ((double)(this[this.tableRoofVally.TColumn])); } set { this[this.tableRoofVally.TColumn] = value; } }
+            public double A { get { return ((double)(this[this.tableRoofVally.AColumn])); } set { this[this.tableRoofVally.AColumn] = value; } }
             public double V { get { return ((double)(this[this.tableRoofVally.VColumn])); } set { this[this.tableRoofVally.VColumn] = value; } }
+            public double T { get { return ((double)(this[this.tableRoofVally.TColumn])); } set { this[this.tableRoofVally.TColumn] = value; } }
+            public bool ACT { get { return ((bool)(this[this.tableRoofVally.ACTColumn])); } set { this[this.tableRoofVally.ACTColumn] = value; } }
             public PLINERow PLINERow {
                 get { return ((PLINERow)(this.GetParentRow(this.Table.ParentRelations["FK_PLINE_RoofVally"]))); }
                 set { this.SetParentRow(value, this.Table.ParentRelations["FK_PLINE_RoofVally"]); }
@@ -3450,13 +3451,14 @@ namespace MelnoNix {
         }
         [global::System.Serializable()]
         public partial class AreaExcavationDataTable : TypedTableBase<AreaExcavationRow> {
+            private DataColumn columnID;
+            private DataColumn columnCN;
+            private DataColumn columnD;
             private DataColumn columnA;
             private DataColumn columnACT;
-            private DataColumn columnCN;
-            private DataColumn columnCVol;
-            private DataColumn columnD;
-            private DataColumn columnFVol;
             private DataColumn columnTACT;
+            private DataColumn columnCVol;
+            private DataColumn columnFVol;
             public AreaExcavationDataTable() {
                 this.TableName = "AreaExcavation";
                 this.BeginInit();
@@ -3472,20 +3474,21 @@ namespace MelnoNix {
                 this.MinimumCapacity = table.MinimumCapacity;
             }
             protected AreaExcavationDataTable(global::System.Runtime.Serialization.SerializationInfo info, global::System.Runtime.Serialization.StreamingContext context) : base(info, context) { this.InitVars(); }
+            public DataColumn IDColumn { get { return this.columnID; } }
+            public DataColumn CNColumn { get { return this.columnCN; } }
+            public DataColumn DColumn { get { return this.columnD; } }
             public DataColumn AColumn { get { return this.columnA; } }
             public DataColumn ACTColumn { get { return this.columnACT; } }
-            public DataColumn CNColumn { get { return this.columnCN; } }
-            public DataColumn CVolColumn { get { return this.columnCVol; } }
-            public DataColumn DColumn { get { return this.columnD; } }
-            public DataColumn FVolColumn { get { return this.columnFVol; } }
             public DataColumn TACTColumn { get { return this.columnTACT; } }
+            public DataColumn CVolColumn { get { return this.columnCVol; } }
+            public DataColumn FVolColumn { get { return this.columnFVol; } }
             [global::System.ComponentModel.Browsable(false)]
             public int Count { get { return this.Rows.Count; } }
             public AreaExcavationRow this[int index] { get { return ((AreaExcavationRow)(this.Rows[index])); } }
             public void AddAreaExcavationRow(AreaExcavationRow row) { this.Rows.Add(row); }
-            public AreaExcavationRow AddAreaExcavationRow(double C0, double C1, double C2, double C3, string C4, string C5, int C6, int C7, bool C8, bool C9, int C10, int C11) {
+            public AreaExcavationRow AddAreaExcavationRow(string CN, double D, double C2, double A, string C4, string C5, int C6, int C7, bool ACT, bool TACT, int C10, int C11) {
                 AreaExcavationRow rowAreaExcavationRow = ((AreaExcavationRow)(this.NewRow()));
-                object[] columnValuesArray = new object[] {C0, C1, C2, C3, C4, C5, C6, C7, C8, C9, C10, C11};
+                object[] columnValuesArray = new object[] {null, CN, D, C2, A, C4, C5, C6, C7, ACT, TACT, C10, C11};
                 rowAreaExcavationRow.ItemArray = columnValuesArray;
                 this.Rows.Add(rowAreaExcavationRow);
                 return rowAreaExcavationRow;
@@ -3497,34 +3500,36 @@ namespace MelnoNix {
             }
             protected override DataTable CreateInstance() { return new AreaExcavationDataTable(); }
             internal void InitVars() {
+                this.columnID = base.Columns["ID"];
+                this.columnCN = base.Columns["CN"];
+                this.columnD = base.Columns["D"];
                 this.columnA = base.Columns["A"];
                 this.columnACT = base.Columns["ACT"];
-                this.columnCN = base.Columns["CN"];
-                this.columnCVol = base.Columns["CVol"];
-                this.columnD = base.Columns["D"];
-                this.columnFVol = base.Columns["FVol"];
                 this.columnTACT = base.Columns["TACT"];
+                this.columnCVol = base.Columns["CVol"];
+                this.columnFVol = base.Columns["FVol"];
             }
             private void InitClass() {
-                base.Columns.Add(new DataColumn("C0", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(new DataColumn("C1", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(this.columnID = new DataColumn("ID", typeof(int)));
+                base.Columns.Add(this.columnCN = new DataColumn("CN", typeof(string)) { DefaultValue = "" });
+                base.Columns.Add(this.columnD = new DataColumn("D", typeof(double)) { DefaultValue = 0D });
                 base.Columns.Add(new DataColumn("C2", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(new DataColumn("C3", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(this.columnA = new DataColumn("A", typeof(double)) { DefaultValue = 0D });
                 base.Columns.Add(new DataColumn("C4", typeof(string)) { DefaultValue = "" });
                 base.Columns.Add(new DataColumn("C5", typeof(string)) { DefaultValue = "" });
                 base.Columns.Add(new DataColumn("C6", typeof(int)) { DefaultValue = 0 });
                 base.Columns.Add(new DataColumn("C7", typeof(int)) { DefaultValue = 0 });
-                base.Columns.Add(new DataColumn("C8", typeof(bool)) { DefaultValue = false });
-                base.Columns.Add(new DataColumn("C9", typeof(bool)) { DefaultValue = false });
+                base.Columns.Add(this.columnACT = new DataColumn("ACT", typeof(bool)) { DefaultValue = false });
+                base.Columns.Add(this.columnTACT = new DataColumn("TACT", typeof(bool)) { DefaultValue = false });
                 base.Columns.Add(new DataColumn("C10", typeof(int)) { DefaultValue = 0 });
                 base.Columns.Add(new DataColumn("C11", typeof(int)) { DefaultValue = 0 });
-                base.Columns.Add(this.columnA = new DataColumn("A", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(this.columnACT = new DataColumn("ACT", typeof(bool)) { DefaultValue = false });
-                base.Columns.Add(this.columnCN = new DataColumn("CN", typeof(string)) { DefaultValue = "" });
                 base.Columns.Add(this.columnCVol = new DataColumn("CVol", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(this.columnD = new DataColumn("D", typeof(double)) { DefaultValue = 0D });
                 base.Columns.Add(this.columnFVol = new DataColumn("FVol", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(this.columnTACT = new DataColumn("TACT", typeof(bool)) { DefaultValue = false });
+                this.Constraints.Add(new UniqueConstraint("AreaExcavation_Key", new DataColumn[] {this.columnID}, true));
+                this.columnID.AutoIncrement = true;
+                this.columnID.AutoIncrementSeed = 1;
+                this.columnID.AllowDBNull = false;
+                this.columnID.Unique = true;
             }
             public AreaExcavationRow NewAreaExcavationRow() { return ((AreaExcavationRow)(this.NewRow())); }
             protected override DataRow NewRowFromBuilder(DataRowBuilder builder) { return new AreaExcavationRow(builder); }
@@ -3534,13 +3539,14 @@ namespace MelnoNix {
         public partial class AreaExcavationRow : DataRow {
             private AreaExcavationDataTable tableAreaExcavation;
             internal AreaExcavationRow(DataRowBuilder rb) : base(rb) { this.tableAreaExcavation = ((AreaExcavationDataTable)(this.Table)); }
+            public int ID { get { return ((int)(this[this.tableAreaExcavation.IDColumn])); } set { this[this.tableAreaExcavation.IDColumn] = value; } }
+            public string CN { get { return ((string)(this[this.tableAreaExcavation.CNColumn])); } set { this[this.tableAreaExcavation.CNColumn] = value; } }
+            public double D { get { return ((double)(this[this.tableAreaExcavation.DColumn])); } set { this[this.tableAreaExcavation.DColumn] = value; } }
             public double A { get { return ((double)(this[this.tableAreaExcavation.AColumn])); } set { this[this.tableAreaExcavation.AColumn] = value; } }
             public bool ACT { get { return ((bool)(this[this.tableAreaExcavation.ACTColumn])); } set { this[this.tableAreaExcavation.ACTColumn] = value; } }
-            public string CN { get { return ((string)(this[this.tableAreaExcavation.CNColumn])); } set { this[this.tableAreaExcavation.CNColumn] = value; } }
-            public double CVol { get { return ((double)(this[this.tableAreaExcavation.CVolColumn])); } set { this[this.tableAreaExcavation.CVolColumn] = value; } }
-            public double D { get { return ((double)(this[this.tableAreaExcavation.DColumn])); } set { this[this.tableAreaExcavation.DColumn] = value; } }
-            public double FVol { get { return ((double)(this[this.tableAreaExcavation.FVolColumn])); } set { this[this.tableAreaExcavation.FVolColumn] = value; } }
             public bool TACT { get { return ((bool)(this[this.tableAreaExcavation.TACTColumn])); } set { this[this.tableAreaExcavation.TACTColumn] = value; } }
+            public double CVol { get { return ((double)(this[this.tableAreaExcavation.CVolColumn])); } set { this[this.tableAreaExcavation.CVolColumn] = value; } }
+            public double FVol { get { return ((double)(this[this.tableAreaExcavation.FVolColumn])); } set { this[this.tableAreaExcavation.FVolColumn] = value; } }
         }
         [global::System.Serializable()]
         public partial class BillingDataDataTable : TypedTableBase<BillingDataRow> {
@@ -3744,14 +3750,14 @@ namespace MelnoNix {
         }
         [global::System.Serializable()]
         public partial class DiaphragmDataTable : TypedTableBase<DiaphragmRow> {
-            private DataColumn columnPath;
             private DataColumn columnID;
+            private DataColumn columnName;
             private DataColumn columnLF;
             private DataColumn columnLT;
-            private DataColumn columnName;
-            private DataColumn columnQty;
-            private DataColumn columnRequired;
             private DataColumn columnThick;
+            private DataColumn columnPath;
+            private DataColumn columnRequired;
+            private DataColumn columnQty;
             public DiaphragmDataTable() {
                 this.TableName = "Diaphragm";
                 this.BeginInit();
@@ -3767,22 +3773,22 @@ namespace MelnoNix {
                 this.MinimumCapacity = table.MinimumCapacity;
             }
             protected DiaphragmDataTable(global::System.Runtime.Serialization.SerializationInfo info, global::System.Runtime.Serialization.StreamingContext context) : base(info, context) { this.InitVars(); }
-            public DataColumn PathColumn { get { return this.columnPath; } }
             public DataColumn IDColumn { get { return this.columnID; } }
+            public DataColumn NameColumn { get { return this.columnName; } }
             public DataColumn LFColumn { get { return this.columnLF; } }
             public DataColumn LTColumn { get { return this.columnLT; } }
-            public DataColumn NameColumn { get { return this.columnName; } }
-            public DataColumn QtyColumn { get { return this.columnQty; } }
-            public DataColumn RequiredColumn { get { return this.columnRequired; } }
             public DataColumn ThickColumn { get { return this.columnThick; } }
+            public DataColumn PathColumn { get { return this.columnPath; } }
+            public DataColumn RequiredColumn { get { return this.columnRequired; } }
+            public DataColumn QtyColumn { get { return this.columnQty; } }
             [global::System.ComponentModel.Browsable(false)]
             public int Count { get { return this.Rows.Count; } }
             public DiaphragmRow this[int index] { get { return ((DiaphragmRow)(this.Rows[index])); } }
             public void AddDiaphragmRow(DiaphragmRow row) { this.Rows.Add(row); }
-            public DiaphragmRow AddDiaphragmRow(string C0, double C1, double C2, double C3, PLINERow parentPLINERowByFK_PLINE_RetainDiafrom, bool C5, double C6, double C7, double C8) {
+            public DiaphragmRow AddDiaphragmRow(string Name, double LF, double LT, double Thick, PLINERow parentPLINERowByFK_PLINE_RetainDiafrom, bool Required, double Qty, double C7, double C8) {
                 DiaphragmRow rowDiaphragmRow = ((DiaphragmRow)(this.NewRow()));
-                object[] columnValuesArray = new object[] {C0, C1, C2, C3, null, C5, C6, C7, C8};
-                if ((parentPLINERowByFK_PLINE_RetainDiafrom != null)) { columnValuesArray[4] = parentPLINERowByFK_PLINE_RetainDiafrom["ID"]; }
+                object[] columnValuesArray = new object[] {null, Name, LF, LT, Thick, null, Required, Qty, C7, C8};
+                if ((parentPLINERowByFK_PLINE_RetainDiafrom != null)) { columnValuesArray[5] = parentPLINERowByFK_PLINE_RetainDiafrom["ID"]; }
                 rowDiaphragmRow.ItemArray = columnValuesArray;
                 this.Rows.Add(rowDiaphragmRow);
                 return rowDiaphragmRow;
@@ -3794,32 +3800,31 @@ namespace MelnoNix {
             }
             protected override DataTable CreateInstance() { return new DiaphragmDataTable(); }
             internal void InitVars() {
-                this.columnPath = base.Columns["Path"];
                 this.columnID = base.Columns["ID"];
+                this.columnName = base.Columns["Name"];
                 this.columnLF = base.Columns["LF"];
                 this.columnLT = base.Columns["LT"];
-                this.columnName = base.Columns["Name"];
-                this.columnQty = base.Columns["Qty"];
-                this.columnRequired = base.Columns["Required"];
                 this.columnThick = base.Columns["Thick"];
+                this.columnPath = base.Columns["Path"];
+                this.columnRequired = base.Columns["Required"];
+                this.columnQty = base.Columns["Qty"];
             }
             private void InitClass() {
-                base.Columns.Add(new DataColumn("C0", typeof(string)) { DefaultValue = "" });
-                base.Columns.Add(new DataColumn("C1", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(new DataColumn("C2", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(new DataColumn("C3", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(this.columnPath = new DataColumn("Path", typeof(int)));
-                base.Columns.Add(new DataColumn("C5", typeof(bool)) { DefaultValue = false });
-                base.Columns.Add(new DataColumn("C6", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(new DataColumn("C7", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(new DataColumn("C8", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(this.columnID = new DataColumn("ID", typeof(int)) { DefaultValue = 0 });
+                base.Columns.Add(this.columnID = new DataColumn("ID", typeof(int)));
+                base.Columns.Add(this.columnName = new DataColumn("Name", typeof(string)) { DefaultValue = "" });
                 base.Columns.Add(this.columnLF = new DataColumn("LF", typeof(double)) { DefaultValue = 0D });
                 base.Columns.Add(this.columnLT = new DataColumn("LT", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(this.columnName = new DataColumn("Name", typeof(string)) { DefaultValue = "" });
-                base.Columns.Add(this.columnQty = new DataColumn("Qty", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(this.columnRequired = new DataColumn("Required", typeof(bool)) { DefaultValue = false });
                 base.Columns.Add(this.columnThick = new DataColumn("Thick", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(this.columnPath = new DataColumn("Path", typeof(int)));
+                base.Columns.Add(this.columnRequired = new DataColumn("Required", typeof(bool)) { DefaultValue = false });
+                base.Columns.Add(this.columnQty = new DataColumn("Qty", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(new DataColumn("C7", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(new DataColumn("C8", typeof(double)) { DefaultValue = 0D });
+                this.Constraints.Add(new UniqueConstraint("Diaphragm_Key", new DataColumn[] {this.columnID}, true));
+                this.columnID.AutoIncrement = true;
+                this.columnID.AutoIncrementSeed = 1;
+                this.columnID.AllowDBNull = false;
+                this.columnID.Unique = true;
             }
             public DiaphragmRow NewDiaphragmRow() { return ((DiaphragmRow)(this.NewRow())); }
             protected override DataRow NewRowFromBuilder(DataRowBuilder builder) { return new DiaphragmRow(builder); }
@@ -3829,6 +3834,11 @@ namespace MelnoNix {
         public partial class DiaphragmRow : DataRow {
             private DiaphragmDataTable tableDiaphragm;
             internal DiaphragmRow(DataRowBuilder rb) : base(rb) { this.tableDiaphragm = ((DiaphragmDataTable)(this.Table)); }
+            public int ID { get { return ((int)(this[this.tableDiaphragm.IDColumn])); } set { this[this.tableDiaphragm.IDColumn] = value; } }
+            public string Name { get { return ((string)(this[this.tableDiaphragm.NameColumn])); } set { this[this.tableDiaphragm.NameColumn] = value; } }
+            public double LF { get { return ((double)(this[this.tableDiaphragm.LFColumn])); } set { this[this.tableDiaphragm.LFColumn] = value; } }
+            public double LT { get { return ((double)(this[this.tableDiaphragm.LTColumn])); } set { this[this.tableDiaphragm.LTColumn] = value; } }
+            public double Thick { get { return ((double)(this[this.tableDiaphragm.ThickColumn])); } set { this[this.tableDiaphragm.ThickColumn] = value; } }
             public int Path {
                 get {
                     try { return ((int)(this[this.tableDiaphragm.PathColumn])); }
@@ -3836,13 +3846,8 @@ namespace MelnoNix {
                 }
                 set { this[this.tableDiaphragm.PathColumn] = value; }
             }
-            public int ID { get { return ((int)(this[this.tableDiaphragm.IDColumn])); } set { this[this.tableDiaphragm.IDColumn] = value; } }
-            public double LF { get { return ((double)(this[this.tableDiaphragm.LFColumn])); } set { this[this.tableDiaphragm.LFColumn] = value; } }
-            public double LT { get { return ((double)(this[this.tableDiaphragm.LTColumn])); } set { this[this.tableDiaphragm.LTColumn] = value; } }
-            public string Name { get { return ((string)(this[this.tableDiaphragm.NameColumn])); } set { this[this.tableDiaphragm.NameColumn] = value; } }
-            public double Qty { get { return ((double)(this[this.tableDiaphragm.QtyColumn])); } set { this[this.tableDiaphragm.QtyColumn] = value; } }
             public bool Required { get { return ((bool)(this[this.tableDiaphragm.RequiredColumn])); } set { this[this.tableDiaphragm.RequiredColumn] = value; } }
-            public double Thick { get { return ((double)(this[this.tableDiaphragm.ThickColumn])); } set { this[this.tableDiaphragm.ThickColumn] = value; } }
+            public double Qty { get { return ((double)(this[this.tableDiaphragm.QtyColumn])); } set { this[this.tableDiaphragm.QtyColumn] = value; } }
             public PLINERow PLINERow {
                 get { return ((PLINERow)(this.GetParentRow(this.Table.ParentRelations["FK_PLINE_RetainDiafrom"]))); }
                 set { this.SetParentRow(value, this.Table.ParentRelations["FK_PLINE_RetainDiafrom"]); }
@@ -4208,6 +4213,7 @@ namespace MelnoNix {
         }
         [global::System.Serializable()]
         public partial class RfLinesDataTable : TypedTableBase<RfLinesRow> {
+            private DataColumn columnID;
             public RfLinesDataTable() {
                 this.TableName = "RfLines";
                 this.BeginInit();
@@ -4223,13 +4229,14 @@ namespace MelnoNix {
                 this.MinimumCapacity = table.MinimumCapacity;
             }
             protected RfLinesDataTable(global::System.Runtime.Serialization.SerializationInfo info, global::System.Runtime.Serialization.StreamingContext context) : base(info, context) { this.InitVars(); }
+            public DataColumn IDColumn { get { return this.columnID; } }
             [global::System.ComponentModel.Browsable(false)]
             public int Count { get { return this.Rows.Count; } }
             public RfLinesRow this[int index] { get { return ((RfLinesRow)(this.Rows[index])); } }
             public void AddRfLinesRow(RfLinesRow row) { this.Rows.Add(row); }
             public RfLinesRow AddRfLinesRow(string C0, string C1, double C2, string C3, double C4, double C5, double C6, double C7) {
                 RfLinesRow rowRfLinesRow = ((RfLinesRow)(this.NewRow()));
-                object[] columnValuesArray = new object[] {C0, C1, C2, C3, C4, C5, C6, C7};
+                object[] columnValuesArray = new object[] {null, C0, C1, C2, C3, C4, C5, C6, C7};
                 rowRfLinesRow.ItemArray = columnValuesArray;
                 this.Rows.Add(rowRfLinesRow);
                 return rowRfLinesRow;
@@ -4241,8 +4248,10 @@ namespace MelnoNix {
             }
             protected override DataTable CreateInstance() { return new RfLinesDataTable(); }
             internal void InitVars() {
+                this.columnID = base.Columns["ID"];
             }
             private void InitClass() {
+                base.Columns.Add(this.columnID = new DataColumn("ID", typeof(int)));
                 base.Columns.Add(new DataColumn("C0", typeof(string)) { DefaultValue = "" });
                 base.Columns.Add(new DataColumn("C1", typeof(string)) { DefaultValue = "" });
                 base.Columns.Add(new DataColumn("C2", typeof(double)) { DefaultValue = 0D });
@@ -4251,6 +4260,11 @@ namespace MelnoNix {
                 base.Columns.Add(new DataColumn("C5", typeof(double)) { DefaultValue = 0D });
                 base.Columns.Add(new DataColumn("C6", typeof(double)) { DefaultValue = 0D });
                 base.Columns.Add(new DataColumn("C7", typeof(double)) { DefaultValue = 0D });
+                this.Constraints.Add(new UniqueConstraint("RfLines_Key", new DataColumn[] {this.columnID}, true));
+                this.columnID.AutoIncrement = true;
+                this.columnID.AutoIncrementSeed = 1;
+                this.columnID.AllowDBNull = false;
+                this.columnID.Unique = true;
             }
             public RfLinesRow NewRfLinesRow() { return ((RfLinesRow)(this.NewRow())); }
             protected override DataRow NewRowFromBuilder(DataRowBuilder builder) { return new RfLinesRow(builder); }
@@ -4260,6 +4274,7 @@ namespace MelnoNix {
         public partial class RfLinesRow : DataRow {
             private RfLinesDataTable tableRfLines;
             internal RfLinesRow(DataRowBuilder rb) : base(rb) { this.tableRfLines = ((RfLinesDataTable)(this.Table)); }
+            public int ID { get { return ((int)(this[this.tableRfLines.IDColumn])); } set { this[this.tableRfLines.IDColumn] = value; } }
         }
         [global::System.Serializable()]
         public partial class CpwdDataTable : TypedTableBase<CpwdRow> {
@@ -4407,8 +4422,9 @@ namespace MelnoNix {
         }
         [global::System.Serializable()]
         public partial class TempDataTable : TypedTableBase<TempRow> {
-            private DataColumn columnACT;
+            private DataColumn columnID;
             private DataColumn columnString1;
+            private DataColumn columnACT;
             private DataColumn columnTerrain;
             public TempDataTable() {
                 this.TableName = "Temp";
@@ -4425,16 +4441,17 @@ namespace MelnoNix {
                 this.MinimumCapacity = table.MinimumCapacity;
             }
             protected TempDataTable(global::System.Runtime.Serialization.SerializationInfo info, global::System.Runtime.Serialization.StreamingContext context) : base(info, context) { this.InitVars(); }
-            public DataColumn ACTColumn { get { return this.columnACT; } }
+            public DataColumn IDColumn { get { return this.columnID; } }
             public DataColumn String1Column { get { return this.columnString1; } }
+            public DataColumn ACTColumn { get { return this.columnACT; } }
             public DataColumn TerrainColumn { get { return this.columnTerrain; } }
             [global::System.ComponentModel.Browsable(false)]
             public int Count { get { return this.Rows.Count; } }
             public TempRow this[int index] { get { return ((TempRow)(this.Rows[index])); } }
             public void AddTempRow(TempRow row) { this.Rows.Add(row); }
-            public TempRow AddTempRow(string C0, string C1, int C2, double C3, string C4, bool C5, bool C6) {
+            public TempRow AddTempRow(string String1, string C1, int C2, double C3, string C4, bool ACT, bool Terrain) {
                 TempRow rowTempRow = ((TempRow)(this.NewRow()));
-                object[] columnValuesArray = new object[] {C0, C1, C2, C3, C4, C5, C6};
+                object[] columnValuesArray = new object[] {null, String1, C1, C2, C3, C4, ACT, Terrain};
                 rowTempRow.ItemArray = columnValuesArray;
                 this.Rows.Add(rowTempRow);
                 return rowTempRow;
@@ -4446,21 +4463,25 @@ namespace MelnoNix {
             }
             protected override DataTable CreateInstance() { return new TempDataTable(); }
             internal void InitVars() {
-                this.columnACT = base.Columns["ACT"];
+                this.columnID = base.Columns["ID"];
                 this.columnString1 = base.Columns["String1"];
+                this.columnACT = base.Columns["ACT"];
                 this.columnTerrain = base.Columns["Terrain"];
             }
             private void InitClass() {
-                base.Columns.Add(new DataColumn("C0", typeof(string)) { DefaultValue = "" });
+                base.Columns.Add(this.columnID = new DataColumn("ID", typeof(int)));
+                base.Columns.Add(this.columnString1 = new DataColumn("String1", typeof(string)) { DefaultValue = "" });
                 base.Columns.Add(new DataColumn("C1", typeof(string)) { DefaultValue = "" });
                 base.Columns.Add(new DataColumn("C2", typeof(int)) { DefaultValue = 0 });
                 base.Columns.Add(new DataColumn("C3", typeof(double)) { DefaultValue = 0D });
                 base.Columns.Add(new DataColumn("C4", typeof(string)) { DefaultValue = "" });
-                base.Columns.Add(new DataColumn("C5", typeof(bool)) { DefaultValue = false });
-                base.Columns.Add(new DataColumn("C6", typeof(bool)) { DefaultValue = false });
                 base.Columns.Add(this.columnACT = new DataColumn("ACT", typeof(bool)) { DefaultValue = false });
-                base.Columns.Add(this.columnString1 = new DataColumn("String1", typeof(double)) { DefaultValue = 0D });
                 base.Columns.Add(this.columnTerrain = new DataColumn("Terrain", typeof(bool)) { DefaultValue = false });
+                this.Constraints.Add(new UniqueConstraint("Temp_Key", new DataColumn[] {this.columnID}, true));
+                this.columnID.AutoIncrement = true;
+                this.columnID.AutoIncrementSeed = 1;
+                this.columnID.AllowDBNull = false;
+                this.columnID.Unique = true;
             }
             public TempRow NewTempRow() { return ((TempRow)(this.NewRow())); }
             protected override DataRow NewRowFromBuilder(DataRowBuilder builder) { return new TempRow(builder); }
@@ -4470,12 +4491,14 @@ namespace MelnoNix {
         public partial class TempRow : DataRow {
             private TempDataTable tableTemp;
             internal TempRow(DataRowBuilder rb) : base(rb) { this.tableTemp = ((TempDataTable)(this.Table)); }
+            public int ID { get { return ((int)(this[this.tableTemp.IDColumn])); } set { this[this.tableTemp.IDColumn] = value; } }
+            public string String1 { get { return ((string)(this[this.tableTemp.String1Column])); } set { this[this.tableTemp.String1Column] = value; } }
             public bool ACT { get { return ((bool)(this[this.tableTemp.ACTColumn])); } set { this[this.tableTemp.ACTColumn] = value; } }
-            public double String1 { get { return ((double)(this[this.tableTemp.String1Column])); } set { this[this.tableTemp.String1Column] = value; } }
             public bool Terrain { get { return ((bool)(this[this.tableTemp.TerrainColumn])); } set { this[this.tableTemp.TerrainColumn] = value; } }
         }
         [global::System.Serializable()]
         public partial class OpeningDataTable : TypedTableBase<OpeningRow> {
+            private DataColumn columnID;
             private DataColumn columnLId;
             private DataColumn columnAId;
             public OpeningDataTable() {
@@ -4493,17 +4516,18 @@ namespace MelnoNix {
                 this.MinimumCapacity = table.MinimumCapacity;
             }
             protected OpeningDataTable(global::System.Runtime.Serialization.SerializationInfo info, global::System.Runtime.Serialization.StreamingContext context) : base(info, context) { this.InitVars(); }
+            public DataColumn IDColumn { get { return this.columnID; } }
             public DataColumn LIdColumn { get { return this.columnLId; } }
             public DataColumn AIdColumn { get { return this.columnAId; } }
             [global::System.ComponentModel.Browsable(false)]
             public int Count { get { return this.Rows.Count; } }
             public OpeningRow this[int index] { get { return ((OpeningRow)(this.Rows[index])); } }
             public void AddOpeningRow(OpeningRow row) { this.Rows.Add(row); }
-            public OpeningRow AddOpeningRow(LINERow parentLINERowByFK_LINE_Opening, ARCRow parentARCRowByFK_ARC_Opening, double C2, double C3, double C4, double C5, double C6, double C7, double C8) {
+            public OpeningRow AddOpeningRow(LINERow parentLINERowByFK_LINE_Opening, ARCRow parentARCRowByFK_ARC_Opening, double C2, double C3, string C4, double C5, double C6, double C7, double C8) {
                 OpeningRow rowOpeningRow = ((OpeningRow)(this.NewRow()));
-                object[] columnValuesArray = new object[] {null, null, C2, C3, C4, C5, C6, C7, C8};
-                if ((parentLINERowByFK_LINE_Opening != null)) { columnValuesArray[0] = parentLINERowByFK_LINE_Opening["ID"]; }
-                if ((parentARCRowByFK_ARC_Opening != null)) { columnValuesArray[1] = parentARCRowByFK_ARC_Opening["ID"]; }
+                object[] columnValuesArray = new object[] {null, null, null, C2, C3, C4, C5, C6, C7, C8};
+                if ((parentLINERowByFK_LINE_Opening != null)) { columnValuesArray[1] = parentLINERowByFK_LINE_Opening["ID"]; }
+                if ((parentARCRowByFK_ARC_Opening != null)) { columnValuesArray[2] = parentARCRowByFK_ARC_Opening["ID"]; }
                 rowOpeningRow.ItemArray = columnValuesArray;
                 this.Rows.Add(rowOpeningRow);
                 return rowOpeningRow;
@@ -4515,19 +4539,26 @@ namespace MelnoNix {
             }
             protected override DataTable CreateInstance() { return new OpeningDataTable(); }
             internal void InitVars() {
+                this.columnID = base.Columns["ID"];
                 this.columnLId = base.Columns["LId"];
                 this.columnAId = base.Columns["AId"];
             }
             private void InitClass() {
+                base.Columns.Add(this.columnID = new DataColumn("ID", typeof(int)));
                 base.Columns.Add(this.columnLId = new DataColumn("LId", typeof(int)));
                 base.Columns.Add(this.columnAId = new DataColumn("AId", typeof(int)));
                 base.Columns.Add(new DataColumn("C2", typeof(double)) { DefaultValue = 0D });
                 base.Columns.Add(new DataColumn("C3", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(new DataColumn("C4", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(new DataColumn("C4", typeof(string)) { DefaultValue = "" });
                 base.Columns.Add(new DataColumn("C5", typeof(double)) { DefaultValue = 0D });
                 base.Columns.Add(new DataColumn("C6", typeof(double)) { DefaultValue = 0D });
                 base.Columns.Add(new DataColumn("C7", typeof(double)) { DefaultValue = 0D });
                 base.Columns.Add(new DataColumn("C8", typeof(double)) { DefaultValue = 0D });
+                this.Constraints.Add(new UniqueConstraint("Opening_Key", new DataColumn[] {this.columnID}, true));
+                this.columnID.AutoIncrement = true;
+                this.columnID.AutoIncrementSeed = 1;
+                this.columnID.AllowDBNull = false;
+                this.columnID.Unique = true;
             }
             public OpeningRow NewOpeningRow() { return ((OpeningRow)(this.NewRow())); }
             protected override DataRow NewRowFromBuilder(DataRowBuilder builder) { return new OpeningRow(builder); }
@@ -4537,6 +4568,7 @@ namespace MelnoNix {
         public partial class OpeningRow : DataRow {
             private OpeningDataTable tableOpening;
             internal OpeningRow(DataRowBuilder rb) : base(rb) { this.tableOpening = ((OpeningDataTable)(this.Table)); }
+            public int ID { get { return ((int)(this[this.tableOpening.IDColumn])); } set { this[this.tableOpening.IDColumn] = value; } }
             public int LId {
                 get {
                     try { return ((int)(this[this.tableOpening.LIdColumn])); }
@@ -4562,11 +4594,12 @@ namespace MelnoNix {
         }
         [global::System.Serializable()]
         public partial class RailngDataTable : TypedTableBase<RailngRow> {
+            private DataColumn columnID;
             private DataColumn columnPId;
+            private DataColumn columnLF;
             private DataColumn columnBB;
             private DataColumn columnBT;
             private DataColumn columnDI;
-            private DataColumn columnLF;
             public RailngDataTable() {
                 this.TableName = "Railng";
                 this.BeginInit();
@@ -4582,19 +4615,20 @@ namespace MelnoNix {
                 this.MinimumCapacity = table.MinimumCapacity;
             }
             protected RailngDataTable(global::System.Runtime.Serialization.SerializationInfo info, global::System.Runtime.Serialization.StreamingContext context) : base(info, context) { this.InitVars(); }
+            public DataColumn IDColumn { get { return this.columnID; } }
             public DataColumn PIdColumn { get { return this.columnPId; } }
+            public DataColumn LFColumn { get { return this.columnLF; } }
             public DataColumn BBColumn { get { return this.columnBB; } }
             public DataColumn BTColumn { get { return this.columnBT; } }
             public DataColumn DIColumn { get { return this.columnDI; } }
-            public DataColumn LFColumn { get { return this.columnLF; } }
             [global::System.ComponentModel.Browsable(false)]
             public int Count { get { return this.Rows.Count; } }
             public RailngRow this[int index] { get { return ((RailngRow)(this.Rows[index])); } }
             public void AddRailngRow(RailngRow row) { this.Rows.Add(row); }
-            public RailngRow AddRailngRow(string C0, PLINERow parentPLINERowByFK_PLINE_Railng, double C2, double C3, double C4, double C5, double C6, double C7, bool C8) {
+            public RailngRow AddRailngRow(string C0, PLINERow parentPLINERowByFK_PLINE_Railng, double LF, double BB, double BT, double DI, double C6, double C7, bool C8) {
                 RailngRow rowRailngRow = ((RailngRow)(this.NewRow()));
-                object[] columnValuesArray = new object[] {C0, null, C2, C3, C4, C5, C6, C7, C8};
-                if ((parentPLINERowByFK_PLINE_Railng != null)) { columnValuesArray[1] = parentPLINERowByFK_PLINE_Railng["ID"]; }
+                object[] columnValuesArray = new object[] {null, C0, null, LF, BB, BT, DI, C6, C7, C8};
+                if ((parentPLINERowByFK_PLINE_Railng != null)) { columnValuesArray[2] = parentPLINERowByFK_PLINE_Railng["ID"]; }
                 rowRailngRow.ItemArray = columnValuesArray;
                 this.Rows.Add(rowRailngRow);
                 return rowRailngRow;
@@ -4606,26 +4640,29 @@ namespace MelnoNix {
             }
             protected override DataTable CreateInstance() { return new RailngDataTable(); }
             internal void InitVars() {
+                this.columnID = base.Columns["ID"];
                 this.columnPId = base.Columns["PId"];
+                this.columnLF = base.Columns["LF"];
                 this.columnBB = base.Columns["BB"];
                 this.columnBT = base.Columns["BT"];
                 this.columnDI = base.Columns["DI"];
-                this.columnLF = base.Columns["LF"];
             }
             private void InitClass() {
+                base.Columns.Add(this.columnID = new DataColumn("ID", typeof(int)));
                 base.Columns.Add(new DataColumn("C0", typeof(string)) { DefaultValue = "" });
                 base.Columns.Add(this.columnPId = new DataColumn("PId", typeof(int)));
-                base.Columns.Add(new DataColumn("C2", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(new DataColumn("C3", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(new DataColumn("C4", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(new DataColumn("C5", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(new DataColumn("C6", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(new DataColumn("C7", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(new DataColumn("C8", typeof(bool)) { DefaultValue = false });
+                base.Columns.Add(this.columnLF = new DataColumn("LF", typeof(double)) { DefaultValue = 0D });
                 base.Columns.Add(this.columnBB = new DataColumn("BB", typeof(double)) { DefaultValue = 0D });
                 base.Columns.Add(this.columnBT = new DataColumn("BT", typeof(double)) { DefaultValue = 0D });
                 base.Columns.Add(this.columnDI = new DataColumn("DI", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(this.columnLF = new DataColumn("LF", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(new DataColumn("C6", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(new DataColumn("C7", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(new DataColumn("C8", typeof(bool)) { DefaultValue = false });
+                this.Constraints.Add(new UniqueConstraint("Railng_Key", new DataColumn[] {this.columnID}, true));
+                this.columnID.AutoIncrement = true;
+                this.columnID.AutoIncrementSeed = 1;
+                this.columnID.AllowDBNull = false;
+                this.columnID.Unique = true;
             }
             public RailngRow NewRailngRow() { return ((RailngRow)(this.NewRow())); }
             protected override DataRow NewRowFromBuilder(DataRowBuilder builder) { return new RailngRow(builder); }
@@ -4635,6 +4672,7 @@ namespace MelnoNix {
         public partial class RailngRow : DataRow {
             private RailngDataTable tableRailng;
             internal RailngRow(DataRowBuilder rb) : base(rb) { this.tableRailng = ((RailngDataTable)(this.Table)); }
+            public int ID { get { return ((int)(this[this.tableRailng.IDColumn])); } set { this[this.tableRailng.IDColumn] = value; } }
             public int PId {
                 get {
                     try { return ((int)(this[this.tableRailng.PIdColumn])); }
@@ -4642,10 +4680,10 @@ namespace MelnoNix {
                 }
                 set { this[this.tableRailng.PIdColumn] = value; }
             }
+            public double LF { get { return ((double)(this[this.tableRailng.LFColumn])); } set { this[this.tableRailng.LFColumn] = value; } }
             public double BB { get { return ((double)(this[this.tableRailng.BBColumn])); } set { this[this.tableRailng.BBColumn] = value; } }
             public double BT { get { return ((double)(this[this.tableRailng.BTColumn])); } set { this[this.tableRailng.BTColumn] = value; } }
             public double DI { get { return ((double)(this[this.tableRailng.DIColumn])); } set { this[this.tableRailng.DIColumn] = value; } }
-            public double LF { get { return ((double)(this[this.tableRailng.LFColumn])); } set { this[this.tableRailng.LFColumn] = value; } }
             public PLINERow PLINERow {
                 get { return ((PLINERow)(this.GetParentRow(this.Table.ParentRelations["FK_PLINE_Railng"]))); }
                 set { this.SetParentRow(value, this.Table.ParentRelations["FK_PLINE_Railng"]); }
@@ -4693,12 +4731,13 @@ namespace MelnoNix {
         }
         [global::System.Serializable()]
         public partial class PWallDataTable : TypedTableBase<PWallRow> {
+            private DataColumn columnID;
             private DataColumn columnPId;
-            private DataColumn columnAct;
-            private DataColumn columnExt;
-            private DataColumn columnLF;
             private DataColumn columnLT;
             private DataColumn columnTh;
+            private DataColumn columnLF;
+            private DataColumn columnAct;
+            private DataColumn columnExt;
             public PWallDataTable() {
                 this.TableName = "PWall";
                 this.BeginInit();
@@ -4714,20 +4753,21 @@ namespace MelnoNix {
                 this.MinimumCapacity = table.MinimumCapacity;
             }
             protected PWallDataTable(global::System.Runtime.Serialization.SerializationInfo info, global::System.Runtime.Serialization.StreamingContext context) : base(info, context) { this.InitVars(); }
+            public DataColumn IDColumn { get { return this.columnID; } }
             public DataColumn PIdColumn { get { return this.columnPId; } }
-            public DataColumn ActColumn { get { return this.columnAct; } }
-            public DataColumn ExtColumn { get { return this.columnExt; } }
-            public DataColumn LFColumn { get { return this.columnLF; } }
             public DataColumn LTColumn { get { return this.columnLT; } }
             public DataColumn ThColumn { get { return this.columnTh; } }
+            public DataColumn LFColumn { get { return this.columnLF; } }
+            public DataColumn ActColumn { get { return this.columnAct; } }
+            public DataColumn ExtColumn { get { return this.columnExt; } }
             [global::System.ComponentModel.Browsable(false)]
             public int Count { get { return this.Rows.Count; } }
             public PWallRow this[int index] { get { return ((PWallRow)(this.Rows[index])); } }
             public void AddPWallRow(PWallRow row) { this.Rows.Add(row); }
-            public PWallRow AddPWallRow(PLINERow parentPLINERowByFK_PLINE_PWall, double C1, int C2, double C3, int C4, bool C5) {
+            public PWallRow AddPWallRow(PLINERow parentPLINERowByFK_PLINE_PWall, double LT, int C2, double Th, double LF, bool Act) {
                 PWallRow rowPWallRow = ((PWallRow)(this.NewRow()));
-                object[] columnValuesArray = new object[] {null, C1, C2, C3, C4, C5};
-                if ((parentPLINERowByFK_PLINE_PWall != null)) { columnValuesArray[0] = parentPLINERowByFK_PLINE_PWall["ID"]; }
+                object[] columnValuesArray = new object[] {null, null, LT, C2, Th, LF, Act};
+                if ((parentPLINERowByFK_PLINE_PWall != null)) { columnValuesArray[1] = parentPLINERowByFK_PLINE_PWall["ID"]; }
                 rowPWallRow.ItemArray = columnValuesArray;
                 this.Rows.Add(rowPWallRow);
                 return rowPWallRow;
@@ -4739,25 +4779,28 @@ namespace MelnoNix {
             }
             protected override DataTable CreateInstance() { return new PWallDataTable(); }
             internal void InitVars() {
+                this.columnID = base.Columns["ID"];
                 this.columnPId = base.Columns["PId"];
-                this.columnAct = base.Columns["Act"];
-                this.columnExt = base.Columns["Ext"];
-                this.columnLF = base.Columns["LF"];
                 this.columnLT = base.Columns["LT"];
                 this.columnTh = base.Columns["Th"];
+                this.columnLF = base.Columns["LF"];
+                this.columnAct = base.Columns["Act"];
+                this.columnExt = base.Columns["Ext"];
             }
             private void InitClass() {
+                base.Columns.Add(this.columnID = new DataColumn("ID", typeof(int)));
                 base.Columns.Add(this.columnPId = new DataColumn("PId", typeof(int)));
-                base.Columns.Add(new DataColumn("C1", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(this.columnLT = new DataColumn("LT", typeof(double)) { DefaultValue = 0D });
                 base.Columns.Add(new DataColumn("C2", typeof(int)) { DefaultValue = 0 });
-                base.Columns.Add(new DataColumn("C3", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(new DataColumn("C4", typeof(int)) { DefaultValue = 0 });
-                base.Columns.Add(new DataColumn("C5", typeof(bool)) { DefaultValue = false });
+                base.Columns.Add(this.columnTh = new DataColumn("Th", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(this.columnLF = new DataColumn("LF", typeof(double)) { DefaultValue = 0D });
                 base.Columns.Add(this.columnAct = new DataColumn("Act", typeof(bool)) { DefaultValue = false });
                 base.Columns.Add(this.columnExt = new DataColumn("Ext", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(this.columnLF = new DataColumn("LF", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(this.columnLT = new DataColumn("LT", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(this.columnTh = new DataColumn("Th", typeof(double)) { DefaultValue = 0D });
+                this.Constraints.Add(new UniqueConstraint("PWall_Key", new DataColumn[] {this.columnID}, true));
+                this.columnID.AutoIncrement = true;
+                this.columnID.AutoIncrementSeed = 1;
+                this.columnID.AllowDBNull = false;
+                this.columnID.Unique = true;
             }
             public PWallRow NewPWallRow() { return ((PWallRow)(this.NewRow())); }
             protected override DataRow NewRowFromBuilder(DataRowBuilder builder) { return new PWallRow(builder); }
@@ -4767,6 +4810,7 @@ namespace MelnoNix {
         public partial class PWallRow : DataRow {
             private PWallDataTable tablePWall;
             internal PWallRow(DataRowBuilder rb) : base(rb) { this.tablePWall = ((PWallDataTable)(this.Table)); }
+            public int ID { get { return ((int)(this[this.tablePWall.IDColumn])); } set { this[this.tablePWall.IDColumn] = value; } }
             public int PId {
                 get {
                     try { return ((int)(this[this.tablePWall.PIdColumn])); }
@@ -4774,11 +4818,11 @@ namespace MelnoNix {
                 }
                 set { this[this.tablePWall.PIdColumn] = value; }
             }
-            public bool Act { get { return ((bool)(this[this.tablePWall.ActColumn])); } set { this[this.tablePWall.ActColumn] = value; } }
-            public double Ext { get { return ((double)(this[this.tablePWall.ExtColumn])); } set { this[this.tablePWall.ExtColumn] = value; } }
-            public double LF { get { return ((double)(this[this.tablePWall.LFColumn])); } set { this[this.tablePWall.LFColumn] = value; } }
             public double LT { get { return ((double)(this[this.tablePWall.LTColumn])); } set { this[this.tablePWall.LTColumn] = value; } }
             public double Th { get { return ((double)(this[this.tablePWall.ThColumn])); } set { this[this.tablePWall.ThColumn] = value; } }
+            public double LF { get { return ((double)(this[this.tablePWall.LFColumn])); } set { this[this.tablePWall.LFColumn] = value; } }
+            public bool Act { get { return ((bool)(this[this.tablePWall.ActColumn])); } set { this[this.tablePWall.ActColumn] = value; } }
+            public double Ext { get { return ((double)(this[this.tablePWall.ExtColumn])); } set { this[this.tablePWall.ExtColumn] = value; } }
             public PLINERow PLINERow {
                 get { return ((PLINERow)(this.GetParentRow(this.Table.ParentRelations["FK_PLINE_PWall"]))); }
                 set { this.SetParentRow(value, this.Table.ParentRelations["FK_PLINE_PWall"]); }
@@ -5422,9 +5466,9 @@ namespace MelnoNix {
             public int Count { get { return this.Rows.Count; } }
             public ColBarTypesRow this[int index] { get { return ((ColBarTypesRow)(this.Rows[index])); } }
             public void AddColBarTypesRow(ColBarTypesRow row) { this.Rows.Add(row); }
-            public ColBarTypesRow AddColBarTypesRow(int C0, string C1) {
+            public ColBarTypesRow AddColBarTypesRow(int CTID, string C1) {
                 ColBarTypesRow rowColBarTypesRow = ((ColBarTypesRow)(this.NewRow()));
-                object[] columnValuesArray = new object[] {C0, C1};
+                object[] columnValuesArray = new object[] {CTID, C1};
                 rowColBarTypesRow.ItemArray = columnValuesArray;
                 this.Rows.Add(rowColBarTypesRow);
                 return rowColBarTypesRow;
@@ -5439,9 +5483,11 @@ namespace MelnoNix {
                 this.columnCTID = base.Columns["CTID"];
             }
             private void InitClass() {
-                base.Columns.Add(new DataColumn("C0", typeof(int)) { DefaultValue = 0 });
+                base.Columns.Add(this.columnCTID = new DataColumn("CTID", typeof(int)));
                 base.Columns.Add(new DataColumn("C1", typeof(string)) { DefaultValue = "" });
-                base.Columns.Add(this.columnCTID = new DataColumn("CTID", typeof(int)) { DefaultValue = 0 });
+                this.Constraints.Add(new UniqueConstraint("ColBarTypes_Key", new DataColumn[] {this.columnCTID}, true));
+                this.columnCTID.AllowDBNull = false;
+                this.columnCTID.Unique = true;
             }
             public ColBarTypesRow NewColBarTypesRow() { return ((ColBarTypesRow)(this.NewRow())); }
             protected override DataRow NewRowFromBuilder(DataRowBuilder builder) { return new ColBarTypesRow(builder); }
@@ -5484,9 +5530,9 @@ namespace MelnoNix {
             public int Count { get { return this.Rows.Count; } }
             public ColBarPositionsRow this[int index] { get { return ((ColBarPositionsRow)(this.Rows[index])); } }
             public void AddColBarPositionsRow(ColBarPositionsRow row) { this.Rows.Add(row); }
-            public ColBarPositionsRow AddColBarPositionsRow(int C0, string C1) {
+            public ColBarPositionsRow AddColBarPositionsRow(int CTID, string C1) {
                 ColBarPositionsRow rowColBarPositionsRow = ((ColBarPositionsRow)(this.NewRow()));
-                object[] columnValuesArray = new object[] {C0, C1};
+                object[] columnValuesArray = new object[] {CTID, C1};
                 rowColBarPositionsRow.ItemArray = columnValuesArray;
                 this.Rows.Add(rowColBarPositionsRow);
                 return rowColBarPositionsRow;
@@ -5501,9 +5547,11 @@ namespace MelnoNix {
                 this.columnCTID = base.Columns["CTID"];
             }
             private void InitClass() {
-                base.Columns.Add(new DataColumn("C0", typeof(int)) { DefaultValue = 0 });
+                base.Columns.Add(this.columnCTID = new DataColumn("CTID", typeof(int)));
                 base.Columns.Add(new DataColumn("C1", typeof(string)) { DefaultValue = "" });
-                base.Columns.Add(this.columnCTID = new DataColumn("CTID", typeof(int)) { DefaultValue = 0 });
+                this.Constraints.Add(new UniqueConstraint("ColBarPositions_Key", new DataColumn[] {this.columnCTID}, true));
+                this.columnCTID.AllowDBNull = false;
+                this.columnCTID.Unique = true;
             }
             public ColBarPositionsRow NewColBarPositionsRow() { return ((ColBarPositionsRow)(this.NewRow())); }
             protected override DataRow NewRowFromBuilder(DataRowBuilder builder) { return new ColBarPositionsRow(builder); }
@@ -5646,9 +5694,9 @@ namespace MelnoNix {
             public int Count { get { return this.Rows.Count; } }
             public TieHookTypeRow this[int index] { get { return ((TieHookTypeRow)(this.Rows[index])); } }
             public void AddTieHookTypeRow(TieHookTypeRow row) { this.Rows.Add(row); }
-            public TieHookTypeRow AddTieHookTypeRow(int C0, string C1) {
+            public TieHookTypeRow AddTieHookTypeRow(int CTID, string C1) {
                 TieHookTypeRow rowTieHookTypeRow = ((TieHookTypeRow)(this.NewRow()));
-                object[] columnValuesArray = new object[] {C0, C1};
+                object[] columnValuesArray = new object[] {CTID, C1};
                 rowTieHookTypeRow.ItemArray = columnValuesArray;
                 this.Rows.Add(rowTieHookTypeRow);
                 return rowTieHookTypeRow;
@@ -5663,9 +5711,11 @@ namespace MelnoNix {
                 this.columnCTID = base.Columns["CTID"];
             }
             private void InitClass() {
-                base.Columns.Add(new DataColumn("C0", typeof(int)) { DefaultValue = 0 });
+                base.Columns.Add(this.columnCTID = new DataColumn("CTID", typeof(int)));
                 base.Columns.Add(new DataColumn("C1", typeof(string)) { DefaultValue = "" });
-                base.Columns.Add(this.columnCTID = new DataColumn("CTID", typeof(int)) { DefaultValue = 0 });
+                this.Constraints.Add(new UniqueConstraint("TieHookType_Key", new DataColumn[] {this.columnCTID}, true));
+                this.columnCTID.AllowDBNull = false;
+                this.columnCTID.Unique = true;
             }
             public TieHookTypeRow NewTieHookTypeRow() { return ((TieHookTypeRow)(this.NewRow())); }
             protected override DataRow NewRowFromBuilder(DataRowBuilder builder) { return new TieHookTypeRow(builder); }
@@ -5708,9 +5758,9 @@ namespace MelnoNix {
             public int Count { get { return this.Rows.Count; } }
             public TieTypeRow this[int index] { get { return ((TieTypeRow)(this.Rows[index])); } }
             public void AddTieTypeRow(TieTypeRow row) { this.Rows.Add(row); }
-            public TieTypeRow AddTieTypeRow(int C0, string C1) {
+            public TieTypeRow AddTieTypeRow(int CTID, string C1) {
                 TieTypeRow rowTieTypeRow = ((TieTypeRow)(this.NewRow()));
-                object[] columnValuesArray = new object[] {C0, C1};
+                object[] columnValuesArray = new object[] {CTID, C1};
                 rowTieTypeRow.ItemArray = columnValuesArray;
                 this.Rows.Add(rowTieTypeRow);
                 return rowTieTypeRow;
@@ -5725,9 +5775,11 @@ namespace MelnoNix {
                 this.columnCTID = base.Columns["CTID"];
             }
             private void InitClass() {
-                base.Columns.Add(new DataColumn("C0", typeof(int)) { DefaultValue = 0 });
+                base.Columns.Add(this.columnCTID = new DataColumn("CTID", typeof(int)));
                 base.Columns.Add(new DataColumn("C1", typeof(string)) { DefaultValue = "" });
-                base.Columns.Add(this.columnCTID = new DataColumn("CTID", typeof(int)) { DefaultValue = 0 });
+                this.Constraints.Add(new UniqueConstraint("TieType_Key", new DataColumn[] {this.columnCTID}, true));
+                this.columnCTID.AllowDBNull = false;
+                this.columnCTID.Unique = true;
             }
             public TieTypeRow NewTieTypeRow() { return ((TieTypeRow)(this.NewRow())); }
             protected override DataRow NewRowFromBuilder(DataRowBuilder builder) { return new TieTypeRow(builder); }
@@ -7179,10 +7231,10 @@ namespace MelnoNix {
         }
         [global::System.Serializable()]
         public partial class BarMarkDataTable : TypedTableBase<BarMarkRow> {
-            private DataColumn columnDia;
-            private DataColumn columnDisplay;
             private DataColumn columnID;
+            private DataColumn columnDia;
             private DataColumn columnSpacing;
+            private DataColumn columnDisplay;
             public BarMarkDataTable() {
                 this.TableName = "BarMark";
                 this.BeginInit();
@@ -7198,17 +7250,17 @@ namespace MelnoNix {
                 this.MinimumCapacity = table.MinimumCapacity;
             }
             protected BarMarkDataTable(global::System.Runtime.Serialization.SerializationInfo info, global::System.Runtime.Serialization.StreamingContext context) : base(info, context) { this.InitVars(); }
-            public DataColumn DiaColumn { get { return this.columnDia; } }
-            public DataColumn DisplayColumn { get { return this.columnDisplay; } }
             public DataColumn IDColumn { get { return this.columnID; } }
+            public DataColumn DiaColumn { get { return this.columnDia; } }
             public DataColumn SpacingColumn { get { return this.columnSpacing; } }
+            public DataColumn DisplayColumn { get { return this.columnDisplay; } }
             [global::System.ComponentModel.Browsable(false)]
             public int Count { get { return this.Rows.Count; } }
             public BarMarkRow this[int index] { get { return ((BarMarkRow)(this.Rows[index])); } }
             public void AddBarMarkRow(BarMarkRow row) { this.Rows.Add(row); }
-            public BarMarkRow AddBarMarkRow(int C0, int C1, string C2) {
+            public BarMarkRow AddBarMarkRow(double Dia, double Spacing, string Display) {
                 BarMarkRow rowBarMarkRow = ((BarMarkRow)(this.NewRow()));
-                object[] columnValuesArray = new object[] {C0, C1, C2};
+                object[] columnValuesArray = new object[] {null, Dia, Spacing, Display};
                 rowBarMarkRow.ItemArray = columnValuesArray;
                 this.Rows.Add(rowBarMarkRow);
                 return rowBarMarkRow;
@@ -7221,19 +7273,16 @@ namespace MelnoNix {
             }
             protected override DataTable CreateInstance() { return new BarMarkDataTable(); }
             internal void InitVars() {
-                this.columnDia = base.Columns["Dia"];
-                this.columnDisplay = base.Columns["Display"];
                 this.columnID = base.Columns["ID"];
+                this.columnDia = base.Columns["Dia"];
                 this.columnSpacing = base.Columns["Spacing"];
+                this.columnDisplay = base.Columns["Display"];
             }
             private void InitClass() {
-                base.Columns.Add(new DataColumn("C0", typeof(int)) { DefaultValue = 0 });
-                base.Columns.Add(new DataColumn("C1", typeof(int)) { DefaultValue = 0 });
-                base.Columns.Add(new DataColumn("C2", typeof(string)) { DefaultValue = "" });
-                base.Columns.Add(this.columnDia = new DataColumn("Dia", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(this.columnDisplay = new DataColumn("Display", typeof(string)) { DefaultValue = "" });
                 base.Columns.Add(this.columnID = new DataColumn("ID", typeof(int)));
+                base.Columns.Add(this.columnDia = new DataColumn("Dia", typeof(double)) { DefaultValue = 0D });
                 base.Columns.Add(this.columnSpacing = new DataColumn("Spacing", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(this.columnDisplay = new DataColumn("Display", typeof(string)) { DefaultValue = "" });
                 this.Constraints.Add(new UniqueConstraint("BarMark_Key", new DataColumn[] {this.columnID}, true));
                 this.columnID.AutoIncrement = true;
                 this.columnID.AutoIncrementSeed = 1;
@@ -7248,10 +7297,10 @@ namespace MelnoNix {
         public partial class BarMarkRow : DataRow {
             private BarMarkDataTable tableBarMark;
             internal BarMarkRow(DataRowBuilder rb) : base(rb) { this.tableBarMark = ((BarMarkDataTable)(this.Table)); }
-            public double Dia { get { return ((double)(this[this.tableBarMark.DiaColumn])); } set { this[this.tableBarMark.DiaColumn] = value; } }
-            public string Display { get { return ((string)(this[this.tableBarMark.DisplayColumn])); } set { this[this.tableBarMark.DisplayColumn] = value; } }
             public int ID { get { return ((int)(this[this.tableBarMark.IDColumn])); } set { this[this.tableBarMark.IDColumn] = value; } }
+            public double Dia { get { return ((double)(this[this.tableBarMark.DiaColumn])); } set { this[this.tableBarMark.DiaColumn] = value; } }
             public double Spacing { get { return ((double)(this[this.tableBarMark.SpacingColumn])); } set { this[this.tableBarMark.SpacingColumn] = value; } }
+            public string Display { get { return ((string)(this[this.tableBarMark.DisplayColumn])); } set { this[this.tableBarMark.DisplayColumn] = value; } }
             public FinalDetailingLRow FinalDetailingLRow {
                 get { return ((FinalDetailingLRow)(this.GetParentRow(this.Table.ParentRelations["FinalDetailingL_BarMark"]))); }
                 set { this.SetParentRow(value, this.Table.ParentRelations["FinalDetailingL_BarMark"]); }
@@ -7352,6 +7401,11 @@ namespace MelnoNix {
             }
             private void InitClass() {
                 base.Columns.Add(this.columnID = new DataColumn("ID", typeof(int)));
+                this.Constraints.Add(new UniqueConstraint("Lugs_Key", new DataColumn[] {this.columnID}, true));
+                this.columnID.AutoIncrement = true;
+                this.columnID.AutoIncrementSeed = 1;
+                this.columnID.AllowDBNull = false;
+                this.columnID.Unique = true;
             }
             public LugsRow NewLugsRow() { return ((LugsRow)(this.NewRow())); }
             protected override DataRow NewRowFromBuilder(DataRowBuilder builder) { return new LugsRow(builder); }
@@ -7361,13 +7415,7 @@ namespace MelnoNix {
         public partial class LugsRow : DataRow {
             private LugsDataTable tableLugs;
             internal LugsRow(DataRowBuilder rb) : base(rb) { this.tableLugs = ((LugsDataTable)(this.Table)); }
-            public int ID {
-                get {
-                    try { return ((int)(this[this.tableLugs.IDColumn])); }
-                    catch (global::System.InvalidCastException e) { throw new StrongTypingException("The value for column \'ID\' in table \'Lugs\' is DBNull.", e); }
-                }
-                set { this[this.tableLugs.IDColumn] = value; }
-            }
+            public int ID { get { return ((int)(this[this.tableLugs.IDColumn])); } set { this[this.tableLugs.IDColumn] = value; } }
             public RebarShapesRow RebarShapesRow {
                 get { return ((RebarShapesRow)(this.GetParentRow(this.Table.ParentRelations["RebarShapes_Lugs"]))); }
                 set { this.SetParentRow(value, this.Table.ParentRelations["RebarShapes_Lugs"]); }
@@ -7927,6 +7975,11 @@ namespace MelnoNix {
                 base.Columns.Add(this.columnLy = new DataColumn("Ly", typeof(int)) { DefaultValue = 0 });
                 base.Columns.Add(this.columnLyR = new DataColumn("LyR", typeof(string)) { DefaultValue = "" });
                 base.Columns.Add(this.columnMID = new DataColumn("MID", typeof(int)));
+                this.Constraints.Add(new UniqueConstraint("FootingDetailing_Key", new DataColumn[] {this.columnID}, true));
+                this.columnID.AutoIncrement = true;
+                this.columnID.AutoIncrementSeed = 1;
+                this.columnID.AllowDBNull = false;
+                this.columnID.Unique = true;
             }
             public FootingDetailingRow NewFootingDetailingRow() { return ((FootingDetailingRow)(this.NewRow())); }
             protected override DataRow NewRowFromBuilder(DataRowBuilder builder) { return new FootingDetailingRow(builder); }
@@ -7936,13 +7989,7 @@ namespace MelnoNix {
         public partial class FootingDetailingRow : DataRow {
             private FootingDetailingDataTable tableFootingDetailing;
             internal FootingDetailingRow(DataRowBuilder rb) : base(rb) { this.tableFootingDetailing = ((FootingDetailingDataTable)(this.Table)); }
-            public int ID {
-                get {
-                    try { return ((int)(this[this.tableFootingDetailing.IDColumn])); }
-                    catch (global::System.InvalidCastException e) { throw new StrongTypingException("The value for column \'ID\' in table \'FootingDetailing\' is DBNull.", e); }
-                }
-                set { this[this.tableFootingDetailing.IDColumn] = value; }
-            }
+            public int ID { get { return ((int)(this[this.tableFootingDetailing.IDColumn])); } set { this[this.tableFootingDetailing.IDColumn] = value; } }
             public int Lx { get { return ((int)(this[this.tableFootingDetailing.LxColumn])); } set { this[this.tableFootingDetailing.LxColumn] = value; } }
             public string LxR { get { return ((string)(this[this.tableFootingDetailing.LxRColumn])); } set { this[this.tableFootingDetailing.LxRColumn] = value; } }
             public int Ly { get { return ((int)(this[this.tableFootingDetailing.LyColumn])); } set { this[this.tableFootingDetailing.LyColumn] = value; } }
@@ -7965,8 +8012,8 @@ namespace MelnoNix {
         }
         [global::System.Serializable()]
         public partial class FootingMemberDataTable : TypedTableBase<FootingMemberRow> {
-            private DataColumn columnCID;
             private DataColumn columnID;
+            private DataColumn columnCID;
             public FootingMemberDataTable() {
                 this.TableName = "FootingMember";
                 this.BeginInit();
@@ -7982,16 +8029,16 @@ namespace MelnoNix {
                 this.MinimumCapacity = table.MinimumCapacity;
             }
             protected FootingMemberDataTable(global::System.Runtime.Serialization.SerializationInfo info, global::System.Runtime.Serialization.StreamingContext context) : base(info, context) { this.InitVars(); }
-            public DataColumn CIDColumn { get { return this.columnCID; } }
             public DataColumn IDColumn { get { return this.columnID; } }
+            public DataColumn CIDColumn { get { return this.columnCID; } }
             [global::System.ComponentModel.Browsable(false)]
             public int Count { get { return this.Rows.Count; } }
             public FootingMemberRow this[int index] { get { return ((FootingMemberRow)(this.Rows[index])); } }
             public void AddFootingMemberRow(FootingMemberRow row) { this.Rows.Add(row); }
             public FootingMemberRow AddFootingMemberRow(COLRow parentCOLRowByFootings_FootingMember, string C1, string C2) {
                 FootingMemberRow rowFootingMemberRow = ((FootingMemberRow)(this.NewRow()));
-                object[] columnValuesArray = new object[] {null, C1, C2};
-                if ((parentCOLRowByFootings_FootingMember != null)) { columnValuesArray[0] = parentCOLRowByFootings_FootingMember["ID"]; }
+                object[] columnValuesArray = new object[] {null, null, C1, C2};
+                if ((parentCOLRowByFootings_FootingMember != null)) { columnValuesArray[1] = parentCOLRowByFootings_FootingMember["ID"]; }
                 rowFootingMemberRow.ItemArray = columnValuesArray;
                 this.Rows.Add(rowFootingMemberRow);
                 return rowFootingMemberRow;
@@ -8003,14 +8050,19 @@ namespace MelnoNix {
             }
             protected override DataTable CreateInstance() { return new FootingMemberDataTable(); }
             internal void InitVars() {
-                this.columnCID = base.Columns["CID"];
                 this.columnID = base.Columns["ID"];
+                this.columnCID = base.Columns["CID"];
             }
             private void InitClass() {
+                base.Columns.Add(this.columnID = new DataColumn("ID", typeof(int)));
                 base.Columns.Add(this.columnCID = new DataColumn("CID", typeof(int)));
                 base.Columns.Add(new DataColumn("C1", typeof(string)) { DefaultValue = "" });
                 base.Columns.Add(new DataColumn("C2", typeof(string)) { DefaultValue = "" });
-                base.Columns.Add(this.columnID = new DataColumn("ID", typeof(int)) { DefaultValue = 0 });
+                this.Constraints.Add(new UniqueConstraint("FootingMember_Key", new DataColumn[] {this.columnID}, true));
+                this.columnID.AutoIncrement = true;
+                this.columnID.AutoIncrementSeed = 1;
+                this.columnID.AllowDBNull = false;
+                this.columnID.Unique = true;
             }
             public FootingMemberRow NewFootingMemberRow() { return ((FootingMemberRow)(this.NewRow())); }
             protected override DataRow NewRowFromBuilder(DataRowBuilder builder) { return new FootingMemberRow(builder); }
@@ -8020,6 +8072,7 @@ namespace MelnoNix {
         public partial class FootingMemberRow : DataRow {
             private FootingMemberDataTable tableFootingMember;
             internal FootingMemberRow(DataRowBuilder rb) : base(rb) { this.tableFootingMember = ((FootingMemberDataTable)(this.Table)); }
+            public int ID { get { return ((int)(this[this.tableFootingMember.IDColumn])); } set { this[this.tableFootingMember.IDColumn] = value; } }
             public int CID {
                 get {
                     try { return ((int)(this[this.tableFootingMember.CIDColumn])); }
@@ -8027,7 +8080,6 @@ namespace MelnoNix {
                 }
                 set { this[this.tableFootingMember.CIDColumn] = value; }
             }
-            public int ID { get { return ((int)(this[this.tableFootingMember.IDColumn])); } set { this[this.tableFootingMember.IDColumn] = value; } }
             public COLRow COLRow {
                 get { return ((COLRow)(this.GetParentRow(this.Table.ParentRelations["Footings_FootingMember"]))); }
                 set { this.SetParentRow(value, this.Table.ParentRelations["Footings_FootingMember"]); }
@@ -8165,8 +8217,13 @@ namespace MelnoNix {
             }
             private void InitClass() {
                 base.Columns.Add(this.columnFID = new DataColumn("FID", typeof(int)));
-                base.Columns.Add(this.columnID = new DataColumn("ID", typeof(int)) { DefaultValue = 0 });
+                base.Columns.Add(this.columnID = new DataColumn("ID", typeof(int)));
                 base.Columns.Add(this.columnPID = new DataColumn("PID", typeof(int)));
+                this.Constraints.Add(new UniqueConstraint("StairCaseSLAB_Key", new DataColumn[] {this.columnID}, true));
+                this.columnID.AutoIncrement = true;
+                this.columnID.AutoIncrementSeed = 1;
+                this.columnID.AllowDBNull = false;
+                this.columnID.Unique = true;
             }
             public StairCaseSLABRow NewStairCaseSLABRow() { return ((StairCaseSLABRow)(this.NewRow())); }
             protected override DataRow NewRowFromBuilder(DataRowBuilder builder) { return new StairCaseSLABRow(builder); }
@@ -8206,20 +8263,20 @@ namespace MelnoNix {
         }
         [global::System.Serializable()]
         public partial class ClmWrostLoadCasesDataTable : TypedTableBase<ClmWrostLoadCasesRow> {
+            private DataColumn columnID;
             private DataColumn columnMID;
-            private DataColumn columnCN;
             private DataColumn columnFID;
+            private DataColumn columnCN;
+            private DataColumn columnLoadCase;
+            private DataColumn columnLoad;
+            private DataColumn columnJT;
             private DataColumn columnFX;
             private DataColumn columnFY;
             private DataColumn columnFZ;
-            private DataColumn columnID;
-            private DataColumn columnIsMax;
-            private DataColumn columnJT;
-            private DataColumn columnLoad;
-            private DataColumn columnLoadCase;
             private DataColumn columnMX;
             private DataColumn columnMY;
             private DataColumn columnMZ;
+            private DataColumn columnIsMax;
             public ClmWrostLoadCasesDataTable() {
                 this.TableName = "ClmWrostLoadCases";
                 this.BeginInit();
@@ -8235,28 +8292,28 @@ namespace MelnoNix {
                 this.MinimumCapacity = table.MinimumCapacity;
             }
             protected ClmWrostLoadCasesDataTable(global::System.Runtime.Serialization.SerializationInfo info, global::System.Runtime.Serialization.StreamingContext context) : base(info, context) { this.InitVars(); }
+            public DataColumn IDColumn { get { return this.columnID; } }
             public DataColumn MIDColumn { get { return this.columnMID; } }
-            public DataColumn CNColumn { get { return this.columnCN; } }
             public DataColumn FIDColumn { get { return this.columnFID; } }
+            public DataColumn CNColumn { get { return this.columnCN; } }
+            public DataColumn LoadCaseColumn { get { return this.columnLoadCase; } }
+            public DataColumn LoadColumn { get { return this.columnLoad; } }
+            public DataColumn JTColumn { get { return this.columnJT; } }
             public DataColumn FXColumn { get { return this.columnFX; } }
             public DataColumn FYColumn { get { return this.columnFY; } }
             public DataColumn FZColumn { get { return this.columnFZ; } }
-            public DataColumn IDColumn { get { return this.columnID; } }
-            public DataColumn IsMaxColumn { get { return this.columnIsMax; } }
-            public DataColumn JTColumn { get { return this.columnJT; } }
-            public DataColumn LoadColumn { get { return this.columnLoad; } }
-            public DataColumn LoadCaseColumn { get { return this.columnLoadCase; } }
             public DataColumn MXColumn { get { return this.columnMX; } }
             public DataColumn MYColumn { get { return this.columnMY; } }
             public DataColumn MZColumn { get { return this.columnMZ; } }
+            public DataColumn IsMaxColumn { get { return this.columnIsMax; } }
             [global::System.ComponentModel.Browsable(false)]
             public int Count { get { return this.Rows.Count; } }
             public ClmWrostLoadCasesRow this[int index] { get { return ((ClmWrostLoadCasesRow)(this.Rows[index])); } }
             public void AddClmWrostLoadCasesRow(ClmWrostLoadCasesRow row) { this.Rows.Add(row); }
-            public ClmWrostLoadCasesRow AddClmWrostLoadCasesRow(ColumnMemberRow parentColumnMemberRowByColumnMember_ClmWrostLoadCases, double C1, string C2, string C3, double C4, double C5, double C6, double C7, double C8, double C9, double C10, double C11, bool C12) {
+            public ClmWrostLoadCasesRow AddClmWrostLoadCasesRow(ColumnMemberRow parentColumnMemberRowByColumnMember_ClmWrostLoadCases, int FID, string CN, string LoadCase, int Load, double JT, double FX, double FY, double FZ, double MX, double MY, double MZ, bool IsMax) {
                 ClmWrostLoadCasesRow rowClmWrostLoadCasesRow = ((ClmWrostLoadCasesRow)(this.NewRow()));
-                object[] columnValuesArray = new object[] {null, C1, C2, C3, C4, C5, C6, C7, C8, C9, C10, C11, C12};
-                if ((parentColumnMemberRowByColumnMember_ClmWrostLoadCases != null)) { columnValuesArray[0] = parentColumnMemberRowByColumnMember_ClmWrostLoadCases["CMID"]; }
+                object[] columnValuesArray = new object[] {null, null, FID, CN, LoadCase, Load, JT, FX, FY, FZ, MX, MY, MZ, IsMax};
+                if ((parentColumnMemberRowByColumnMember_ClmWrostLoadCases != null)) { columnValuesArray[1] = parentColumnMemberRowByColumnMember_ClmWrostLoadCases["CMID"]; }
                 rowClmWrostLoadCasesRow.ItemArray = columnValuesArray;
                 this.Rows.Add(rowClmWrostLoadCasesRow);
                 return rowClmWrostLoadCasesRow;
@@ -8268,48 +8325,41 @@ namespace MelnoNix {
             }
             protected override DataTable CreateInstance() { return new ClmWrostLoadCasesDataTable(); }
             internal void InitVars() {
+                this.columnID = base.Columns["ID"];
                 this.columnMID = base.Columns["MID"];
-                this.columnCN = base.Columns["CN"];
                 this.columnFID = base.Columns["FID"];
+                this.columnCN = base.Columns["CN"];
+                this.columnLoadCase = base.Columns["LoadCase"];
+                this.columnLoad = base.Columns["Load"];
+                this.columnJT = base.Columns["JT"];
                 this.columnFX = base.Columns["FX"];
                 this.columnFY = base.Columns["FY"];
                 this.columnFZ = base.Columns["FZ"];
-                this.columnID = base.Columns["ID"];
-                this.columnIsMax = base.Columns["IsMax"];
-                this.columnJT = base.Columns["JT"];
-                this.columnLoad = base.Columns["Load"];
-                this.columnLoadCase = base.Columns["LoadCase"];
                 this.columnMX = base.Columns["MX"];
                 this.columnMY = base.Columns["MY"];
                 this.columnMZ = base.Columns["MZ"];
+                this.columnIsMax = base.Columns["IsMax"];
             }
             private void InitClass() {
+                base.Columns.Add(this.columnID = new DataColumn("ID", typeof(int)));
                 base.Columns.Add(this.columnMID = new DataColumn("MID", typeof(int)));
-                base.Columns.Add(new DataColumn("C1", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(new DataColumn("C2", typeof(string)) { DefaultValue = "" });
-                base.Columns.Add(new DataColumn("C3", typeof(string)) { DefaultValue = "" });
-                base.Columns.Add(new DataColumn("C4", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(new DataColumn("C5", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(new DataColumn("C6", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(new DataColumn("C7", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(new DataColumn("C8", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(new DataColumn("C9", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(new DataColumn("C10", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(new DataColumn("C11", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(new DataColumn("C12", typeof(bool)) { DefaultValue = false });
-                base.Columns.Add(this.columnCN = new DataColumn("CN", typeof(string)) { DefaultValue = "" });
                 base.Columns.Add(this.columnFID = new DataColumn("FID", typeof(int)) { DefaultValue = 0 });
+                base.Columns.Add(this.columnCN = new DataColumn("CN", typeof(string)) { DefaultValue = "" });
+                base.Columns.Add(this.columnLoadCase = new DataColumn("LoadCase", typeof(string)) { DefaultValue = "" });
+                base.Columns.Add(this.columnLoad = new DataColumn("Load", typeof(int)) { DefaultValue = 0 });
+                base.Columns.Add(this.columnJT = new DataColumn("JT", typeof(double)) { DefaultValue = 0D });
                 base.Columns.Add(this.columnFX = new DataColumn("FX", typeof(double)) { DefaultValue = 0D });
                 base.Columns.Add(this.columnFY = new DataColumn("FY", typeof(double)) { DefaultValue = 0D });
                 base.Columns.Add(this.columnFZ = new DataColumn("FZ", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(this.columnID = new DataColumn("ID", typeof(int)) { DefaultValue = 0 });
-                base.Columns.Add(this.columnIsMax = new DataColumn("IsMax", typeof(bool)) { DefaultValue = false });
-                base.Columns.Add(this.columnJT = new DataColumn("JT", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(this.columnLoad = new DataColumn("Load", typeof(int)) { DefaultValue = 0 });
-                base.Columns.Add(this.columnLoadCase = new DataColumn("LoadCase", typeof(string)) { DefaultValue = "" });
                 base.Columns.Add(this.columnMX = new DataColumn("MX", typeof(double)) { DefaultValue = 0D });
                 base.Columns.Add(this.columnMY = new DataColumn("MY", typeof(double)) { DefaultValue = 0D });
                 base.Columns.Add(this.columnMZ = new DataColumn("MZ", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(this.columnIsMax = new DataColumn("IsMax", typeof(bool)) { DefaultValue = false });
+                this.Constraints.Add(new UniqueConstraint("ClmWrostLoadCases_Key", new DataColumn[] {this.columnID}, true));
+                this.columnID.AutoIncrement = true;
+                this.columnID.AutoIncrementSeed = 1;
+                this.columnID.AllowDBNull = false;
+                this.columnID.Unique = true;
             }
             public ClmWrostLoadCasesRow NewClmWrostLoadCasesRow() { return ((ClmWrostLoadCasesRow)(this.NewRow())); }
             protected override DataRow NewRowFromBuilder(DataRowBuilder builder) { return new ClmWrostLoadCasesRow(builder); }
@@ -8319,6 +8369,7 @@ namespace MelnoNix {
         public partial class ClmWrostLoadCasesRow : DataRow {
             private ClmWrostLoadCasesDataTable tableClmWrostLoadCases;
             internal ClmWrostLoadCasesRow(DataRowBuilder rb) : base(rb) { this.tableClmWrostLoadCases = ((ClmWrostLoadCasesDataTable)(this.Table)); }
+            public int ID { get { return ((int)(this[this.tableClmWrostLoadCases.IDColumn])); } set { this[this.tableClmWrostLoadCases.IDColumn] = value; } }
             public int MID {
                 get {
                     try { return ((int)(this[this.tableClmWrostLoadCases.MIDColumn])); }
@@ -8326,19 +8377,18 @@ namespace MelnoNix {
                 }
                 set { this[this.tableClmWrostLoadCases.MIDColumn] = value; }
             }
-            public string CN { get { return ((string)(this[this.tableClmWrostLoadCases.CNColumn])); } set { this[this.tableClmWrostLoadCases.CNColumn] = value; } }
             public int FID { get { return ((int)(this[this.tableClmWrostLoadCases.FIDColumn])); } set { this[this.tableClmWrostLoadCases.FIDColumn] = value; } }
+            public string CN { get { return ((string)(this[this.tableClmWrostLoadCases.CNColumn])); } set { this[this.tableClmWrostLoadCases.CNColumn] = value; } }
+            public string LoadCase { get { return ((string)(this[this.tableClmWrostLoadCases.LoadCaseColumn])); } set { this[this.tableClmWrostLoadCases.LoadCaseColumn] = value; } }
+            public int Load { get { return ((int)(this[this.tableClmWrostLoadCases.LoadColumn])); } set { this[this.tableClmWrostLoadCases.LoadColumn] = value; } }
+            public double JT { get { return ((double)(this[this.tableClmWrostLoadCases.JTColumn])); } set { this[this.tableClmWrostLoadCases.JTColumn] = value; } }
             public double FX { get { return ((double)(this[this.tableClmWrostLoadCases.FXColumn])); } set { this[this.tableClmWrostLoadCases.FXColumn] = value; } }
             public double FY { get { return ((double)(this[this.tableClmWrostLoadCases.FYColumn])); } set { this[this.tableClmWrostLoadCases.FYColumn] = value; } }
             public double FZ { get { return ((double)(this[this.tableClmWrostLoadCases.FZColumn])); } set { this[this.tableClmWrostLoadCases.FZColumn] = value; } }
-            public int ID { get { return ((int)(this[this.tableClmWrostLoadCases.IDColumn])); } set { this[this.tableClmWrostLoadCases.IDColumn] = value; } }
-            public bool IsMax { get { return ((bool)(this[this.tableClmWrostLoadCases.IsMaxColumn])); } set { this[this.tableClmWrostLoadCases.IsMaxColumn] = value; } }
-            public double JT { get { return ((double)(this[this.tableClmWrostLoadCases.JTColumn])); } set { this[this.tableClmWrostLoadCases.JTColumn] = value; } }
-            public int Load { get { return ((int)(this[this.tableClmWrostLoadCases.LoadColumn])); } set { this[this.tableClmWrostLoadCases.LoadColumn] = value; } }
-            public string LoadCase { get { return ((string)(this[this.tableClmWrostLoadCases.LoadCaseColumn])); } set { this[this.tableClmWrostLoadCases.LoadCaseColumn] = value; } }
             public double MX { get { return ((double)(this[this.tableClmWrostLoadCases.MXColumn])); } set { this[this.tableClmWrostLoadCases.MXColumn] = value; } }
             public double MY { get { return ((double)(this[this.tableClmWrostLoadCases.MYColumn])); } set { this[this.tableClmWrostLoadCases.MYColumn] = value; } }
             public double MZ { get { return ((double)(this[this.tableClmWrostLoadCases.MZColumn])); } set { this[this.tableClmWrostLoadCases.MZColumn] = value; } }
+            public bool IsMax { get { return ((bool)(this[this.tableClmWrostLoadCases.IsMaxColumn])); } set { this[this.tableClmWrostLoadCases.IsMaxColumn] = value; } }
             public ColumnMemberRow ColumnMemberRow {
                 get { return ((ColumnMemberRow)(this.GetParentRow(this.Table.ParentRelations["ColumnMember_ClmWrostLoadCases"]))); }
                 set { this.SetParentRow(value, this.Table.ParentRelations["ColumnMember_ClmWrostLoadCases"]); }
@@ -8452,9 +8502,9 @@ namespace MelnoNix {
             public int Count { get { return this.Rows.Count; } }
             public DLRow this[int index] { get { return ((DLRow)(this.Rows[index])); } }
             public void AddDLRow(DLRow row) { this.Rows.Add(row); }
-            public DLRow AddDLRow(string C0) {
+            public DLRow AddDLRow(string ID) {
                 DLRow rowDLRow = ((DLRow)(this.NewRow()));
-                object[] columnValuesArray = new object[] {C0};
+                object[] columnValuesArray = new object[] {ID};
                 rowDLRow.ItemArray = columnValuesArray;
                 this.Rows.Add(rowDLRow);
                 return rowDLRow;
@@ -8469,8 +8519,7 @@ namespace MelnoNix {
                 this.columnID = base.Columns["ID"];
             }
             private void InitClass() {
-                base.Columns.Add(new DataColumn("C0", typeof(string)) { DefaultValue = "" });
-                base.Columns.Add(this.columnID = new DataColumn("ID", typeof(int)) { DefaultValue = 0 });
+                base.Columns.Add(this.columnID = new DataColumn("ID", typeof(string)) { DefaultValue = "" });
             }
             public DLRow NewDLRow() { return ((DLRow)(this.NewRow())); }
             protected override DataRow NewRowFromBuilder(DataRowBuilder builder) { return new DLRow(builder); }
@@ -8480,7 +8529,7 @@ namespace MelnoNix {
         public partial class DLRow : DataRow {
             private DLDataTable tableDL;
             internal DLRow(DataRowBuilder rb) : base(rb) { this.tableDL = ((DLDataTable)(this.Table)); }
-            public int ID { get { return ((int)(this[this.tableDL.IDColumn])); } set { this[this.tableDL.IDColumn] = value; } }
+            public string ID { get { return ((string)(this[this.tableDL.IDColumn])); } set { this[this.tableDL.IDColumn] = value; } }
         }
         [global::System.Serializable()]
         public partial class LLDataTable : TypedTableBase<LLRow> {
@@ -8505,9 +8554,9 @@ namespace MelnoNix {
             public int Count { get { return this.Rows.Count; } }
             public LLRow this[int index] { get { return ((LLRow)(this.Rows[index])); } }
             public void AddLLRow(LLRow row) { this.Rows.Add(row); }
-            public LLRow AddLLRow(string C0) {
+            public LLRow AddLLRow(string ID) {
                 LLRow rowLLRow = ((LLRow)(this.NewRow()));
-                object[] columnValuesArray = new object[] {C0};
+                object[] columnValuesArray = new object[] {ID};
                 rowLLRow.ItemArray = columnValuesArray;
                 this.Rows.Add(rowLLRow);
                 return rowLLRow;
@@ -8522,8 +8571,7 @@ namespace MelnoNix {
                 this.columnID = base.Columns["ID"];
             }
             private void InitClass() {
-                base.Columns.Add(new DataColumn("C0", typeof(string)) { DefaultValue = "" });
-                base.Columns.Add(this.columnID = new DataColumn("ID", typeof(int)) { DefaultValue = 0 });
+                base.Columns.Add(this.columnID = new DataColumn("ID", typeof(string)) { DefaultValue = "" });
             }
             public LLRow NewLLRow() { return ((LLRow)(this.NewRow())); }
             protected override DataRow NewRowFromBuilder(DataRowBuilder builder) { return new LLRow(builder); }
@@ -8533,7 +8581,7 @@ namespace MelnoNix {
         public partial class LLRow : DataRow {
             private LLDataTable tableLL;
             internal LLRow(DataRowBuilder rb) : base(rb) { this.tableLL = ((LLDataTable)(this.Table)); }
-            public int ID { get { return ((int)(this[this.tableLL.IDColumn])); } set { this[this.tableLL.IDColumn] = value; } }
+            public string ID { get { return ((string)(this[this.tableLL.IDColumn])); } set { this[this.tableLL.IDColumn] = value; } }
         }
         [global::System.Serializable()]
         public partial class WLDataTable : TypedTableBase<WLRow> {
@@ -8558,9 +8606,9 @@ namespace MelnoNix {
             public int Count { get { return this.Rows.Count; } }
             public WLRow this[int index] { get { return ((WLRow)(this.Rows[index])); } }
             public void AddWLRow(WLRow row) { this.Rows.Add(row); }
-            public WLRow AddWLRow(string C0, bool C1) {
+            public WLRow AddWLRow(string ID, bool C1) {
                 WLRow rowWLRow = ((WLRow)(this.NewRow()));
-                object[] columnValuesArray = new object[] {C0, C1};
+                object[] columnValuesArray = new object[] {ID, C1};
                 rowWLRow.ItemArray = columnValuesArray;
                 this.Rows.Add(rowWLRow);
                 return rowWLRow;
@@ -8575,9 +8623,8 @@ namespace MelnoNix {
                 this.columnID = base.Columns["ID"];
             }
             private void InitClass() {
-                base.Columns.Add(new DataColumn("C0", typeof(string)) { DefaultValue = "" });
+                base.Columns.Add(this.columnID = new DataColumn("ID", typeof(string)) { DefaultValue = "" });
                 base.Columns.Add(new DataColumn("C1", typeof(bool)) { DefaultValue = false });
-                base.Columns.Add(this.columnID = new DataColumn("ID", typeof(int)) { DefaultValue = 0 });
             }
             public WLRow NewWLRow() { return ((WLRow)(this.NewRow())); }
             protected override DataRow NewRowFromBuilder(DataRowBuilder builder) { return new WLRow(builder); }
@@ -8587,7 +8634,7 @@ namespace MelnoNix {
         public partial class WLRow : DataRow {
             private WLDataTable tableWL;
             internal WLRow(DataRowBuilder rb) : base(rb) { this.tableWL = ((WLDataTable)(this.Table)); }
-            public int ID { get { return ((int)(this[this.tableWL.IDColumn])); } set { this[this.tableWL.IDColumn] = value; } }
+            public string ID { get { return ((string)(this[this.tableWL.IDColumn])); } set { this[this.tableWL.IDColumn] = value; } }
         }
         [global::System.Serializable()]
         public partial class EQDataTable : TypedTableBase<EQRow> {
@@ -8612,9 +8659,9 @@ namespace MelnoNix {
             public int Count { get { return this.Rows.Count; } }
             public EQRow this[int index] { get { return ((EQRow)(this.Rows[index])); } }
             public void AddEQRow(EQRow row) { this.Rows.Add(row); }
-            public EQRow AddEQRow(string C0, bool C1) {
+            public EQRow AddEQRow(string ID, bool C1) {
                 EQRow rowEQRow = ((EQRow)(this.NewRow()));
-                object[] columnValuesArray = new object[] {C0, C1};
+                object[] columnValuesArray = new object[] {ID, C1};
                 rowEQRow.ItemArray = columnValuesArray;
                 this.Rows.Add(rowEQRow);
                 return rowEQRow;
@@ -8629,9 +8676,8 @@ namespace MelnoNix {
                 this.columnID = base.Columns["ID"];
             }
             private void InitClass() {
-                base.Columns.Add(new DataColumn("C0", typeof(string)) { DefaultValue = "" });
+                base.Columns.Add(this.columnID = new DataColumn("ID", typeof(string)) { DefaultValue = "" });
                 base.Columns.Add(new DataColumn("C1", typeof(bool)) { DefaultValue = false });
-                base.Columns.Add(this.columnID = new DataColumn("ID", typeof(int)) { DefaultValue = 0 });
             }
             public EQRow NewEQRow() { return ((EQRow)(this.NewRow())); }
             protected override DataRow NewRowFromBuilder(DataRowBuilder builder) { return new EQRow(builder); }
@@ -8641,10 +8687,11 @@ namespace MelnoNix {
         public partial class EQRow : DataRow {
             private EQDataTable tableEQ;
             internal EQRow(DataRowBuilder rb) : base(rb) { this.tableEQ = ((EQDataTable)(this.Table)); }
-            public int ID { get { return ((int)(this[this.tableEQ.IDColumn])); } set { this[this.tableEQ.IDColumn] = value; } }
+            public string ID { get { return ((string)(this[this.tableEQ.IDColumn])); } set { this[this.tableEQ.IDColumn] = value; } }
         }
         [global::System.Serializable()]
         public partial class ClmAECDesignDataTable : TypedTableBase<ClmAECDesignRow> {
+            private DataColumn columnID;
             private DataColumn columnCMID;
             private DataColumn columnFID;
             public ClmAECDesignDataTable() {
@@ -8662,17 +8709,18 @@ namespace MelnoNix {
                 this.MinimumCapacity = table.MinimumCapacity;
             }
             protected ClmAECDesignDataTable(global::System.Runtime.Serialization.SerializationInfo info, global::System.Runtime.Serialization.StreamingContext context) : base(info, context) { this.InitVars(); }
+            public DataColumn IDColumn { get { return this.columnID; } }
             public DataColumn CMIDColumn { get { return this.columnCMID; } }
             public DataColumn FIDColumn { get { return this.columnFID; } }
             [global::System.ComponentModel.Browsable(false)]
             public int Count { get { return this.Rows.Count; } }
             public ClmAECDesignRow this[int index] { get { return ((ClmAECDesignRow)(this.Rows[index])); } }
             public void AddClmAECDesignRow(ClmAECDesignRow row) { this.Rows.Add(row); }
-            public ClmAECDesignRow AddClmAECDesignRow(ColumnMemberRow parentColumnMemberRowByColumnMember_ClmAECDesign, string C1, string C2, string C3, double C4, FDRow parentFDRowByFD_ClmAECDesign, double C6, double C7) {
+            public ClmAECDesignRow AddClmAECDesignRow(ColumnMemberRow parentColumnMemberRowByColumnMember_ClmAECDesign, string C1, string C2, string C3, string C4, FDRow parentFDRowByFD_ClmAECDesign, int C6, string C7) {
                 ClmAECDesignRow rowClmAECDesignRow = ((ClmAECDesignRow)(this.NewRow()));
-                object[] columnValuesArray = new object[] {null, C1, C2, C3, C4, null, C6, C7};
-                if ((parentColumnMemberRowByColumnMember_ClmAECDesign != null)) { columnValuesArray[0] = parentColumnMemberRowByColumnMember_ClmAECDesign["CMID"]; }
-                if ((parentFDRowByFD_ClmAECDesign != null)) { columnValuesArray[5] = parentFDRowByFD_ClmAECDesign["ID"]; }
+                object[] columnValuesArray = new object[] {null, null, C1, C2, C3, C4, null, C6, C7};
+                if ((parentColumnMemberRowByColumnMember_ClmAECDesign != null)) { columnValuesArray[1] = parentColumnMemberRowByColumnMember_ClmAECDesign["CMID"]; }
+                if ((parentFDRowByFD_ClmAECDesign != null)) { columnValuesArray[6] = parentFDRowByFD_ClmAECDesign["ID"]; }
                 rowClmAECDesignRow.ItemArray = columnValuesArray;
                 this.Rows.Add(rowClmAECDesignRow);
                 return rowClmAECDesignRow;
@@ -8684,18 +8732,25 @@ namespace MelnoNix {
             }
             protected override DataTable CreateInstance() { return new ClmAECDesignDataTable(); }
             internal void InitVars() {
+                this.columnID = base.Columns["ID"];
                 this.columnCMID = base.Columns["CMID"];
                 this.columnFID = base.Columns["FID"];
             }
             private void InitClass() {
+                base.Columns.Add(this.columnID = new DataColumn("ID", typeof(int)));
                 base.Columns.Add(this.columnCMID = new DataColumn("CMID", typeof(int)));
                 base.Columns.Add(new DataColumn("C1", typeof(string)) { DefaultValue = "" });
                 base.Columns.Add(new DataColumn("C2", typeof(string)) { DefaultValue = "" });
                 base.Columns.Add(new DataColumn("C3", typeof(string)) { DefaultValue = "" });
-                base.Columns.Add(new DataColumn("C4", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(new DataColumn("C4", typeof(string)) { DefaultValue = "" });
                 base.Columns.Add(this.columnFID = new DataColumn("FID", typeof(int)));
-                base.Columns.Add(new DataColumn("C6", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(new DataColumn("C7", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(new DataColumn("C6", typeof(int)) { DefaultValue = 0 });
+                base.Columns.Add(new DataColumn("C7", typeof(string)) { DefaultValue = "" });
+                this.Constraints.Add(new UniqueConstraint("ClmAECDesign_Key", new DataColumn[] {this.columnID}, true));
+                this.columnID.AutoIncrement = true;
+                this.columnID.AutoIncrementSeed = 1;
+                this.columnID.AllowDBNull = false;
+                this.columnID.Unique = true;
             }
             public ClmAECDesignRow NewClmAECDesignRow() { return ((ClmAECDesignRow)(this.NewRow())); }
             protected override DataRow NewRowFromBuilder(DataRowBuilder builder) { return new ClmAECDesignRow(builder); }
@@ -8705,6 +8760,7 @@ namespace MelnoNix {
         public partial class ClmAECDesignRow : DataRow {
             private ClmAECDesignDataTable tableClmAECDesign;
             internal ClmAECDesignRow(DataRowBuilder rb) : base(rb) { this.tableClmAECDesign = ((ClmAECDesignDataTable)(this.Table)); }
+            public int ID { get { return ((int)(this[this.tableClmAECDesign.IDColumn])); } set { this[this.tableClmAECDesign.IDColumn] = value; } }
             public int CMID {
                 get {
                     try { return ((int)(this[this.tableClmAECDesign.CMIDColumn])); }

@@ -2729,9 +2729,9 @@ namespace MelnoNix {
             public int Count { get { return this.Rows.Count; } }
             public LugsRow this[int index] { get { return ((LugsRow)(this.Rows[index])); } }
             public void AddLugsRow(LugsRow row) { this.Rows.Add(row); }
-            public LugsRow AddLugsRow(int ID, string C1, string C2, double C3, double C4, bool C5) {
+            public LugsRow AddLugsRow(string C1, string C2, double C3, double C4, bool C5) {
                 LugsRow rowLugsRow = ((LugsRow)(this.NewRow()));
-                object[] columnValuesArray = new object[] {ID, C1, C2, C3, C4, C5};
+                object[] columnValuesArray = new object[] {null, C1, C2, C3, C4, C5};
                 rowLugsRow.ItemArray = columnValuesArray;
                 this.Rows.Add(rowLugsRow);
                 return rowLugsRow;
@@ -2749,7 +2749,7 @@ namespace MelnoNix {
                 this.columnP = base.Columns["P"];
             }
             private void InitClass() {
-                base.Columns.Add(this.columnID = new DataColumn("ID", typeof(int)) { DefaultValue = 0 });
+                base.Columns.Add(this.columnID = new DataColumn("ID", typeof(int)));
                 base.Columns.Add(new DataColumn("C1", typeof(string)) { DefaultValue = "" });
                 base.Columns.Add(new DataColumn("C2", typeof(string)) { DefaultValue = "" });
                 base.Columns.Add(new DataColumn("C3", typeof(double)) { DefaultValue = 0D });
@@ -2758,6 +2758,11 @@ namespace MelnoNix {
                 base.Columns.Add(this.columnA = new DataColumn("A", typeof(double)) { DefaultValue = 0D });
                 base.Columns.Add(this.columnOffset = new DataColumn("Offset", typeof(string)) { DefaultValue = "" });
                 base.Columns.Add(this.columnP = new DataColumn("P", typeof(int)) { DefaultValue = 0 });
+                this.Constraints.Add(new UniqueConstraint("Lugs_Key", new DataColumn[] {this.columnID}, true));
+                this.columnID.AutoIncrement = true;
+                this.columnID.AutoIncrementSeed = 1;
+                this.columnID.AllowDBNull = false;
+                this.columnID.Unique = true;
             }
             public LugsRow NewLugsRow() { return ((LugsRow)(this.NewRow())); }
             protected override DataRow NewRowFromBuilder(DataRowBuilder builder) { return new LugsRow(builder); }

@@ -153,9 +153,14 @@ namespace MelnoNix {
                 this.columnStructureIF = base.Columns["StructureIF"];
             }
             private void InitClass() {
-                base.Columns.Add(this.columnID = new DataColumn("ID", typeof(int)) { DefaultValue = 0 });
+                base.Columns.Add(this.columnID = new DataColumn("ID", typeof(int)));
                 base.Columns.Add(this.columnIF = new DataColumn("IF", typeof(double)) { DefaultValue = 0D });
                 base.Columns.Add(this.columnStructureIF = new DataColumn("StructureIF", typeof(double)) { DefaultValue = 0D });
+                this.Constraints.Add(new UniqueConstraint("ImpFactor_Key", new DataColumn[] {this.columnID}, true));
+                this.columnID.AutoIncrement = true;
+                this.columnID.AutoIncrementSeed = 1;
+                this.columnID.AllowDBNull = false;
+                this.columnID.Unique = true;
             }
             public ImpFactorRow NewImpFactorRow() { return ((ImpFactorRow)(this.NewRow())); }
             protected override DataRow NewRowFromBuilder(DataRowBuilder builder) { return new ImpFactorRow(builder); }
