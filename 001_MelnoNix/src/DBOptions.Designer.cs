@@ -57,6 +57,7 @@ namespace MelnoNix {
         private WindSlopedownDataTable tableWindSlopedown;
         private Windk1DataTable tableWindk1;
         private ZonesDataTable tableZones;
+        private DataRelation relationRebarShapes_Lugs;
         private SchemaSerializationMode _schemaSerializationMode = SchemaSerializationMode.IncludeSchema;
         public DBOptions() {
             this.BeginInit();
@@ -492,6 +493,7 @@ namespace MelnoNix {
             if ((initTable == true) && (this.tableWindk1 != null)) { this.tableWindk1.InitVars(); }
             this.tableZones = ((ZonesDataTable)(base.Tables["Zones"]));
             if ((initTable == true) && (this.tableZones != null)) { this.tableZones.InitVars(); }
+            this.relationRebarShapes_Lugs = this.Relations["RebarShapes_Lugs"];
         }
         private void InitClass() {
             this.DataSetName = "DBOptions";
@@ -599,6 +601,8 @@ namespace MelnoNix {
             base.Tables.Add(this.tableWindk1);
             this.tableZones = new ZonesDataTable();
             base.Tables.Add(this.tableZones);
+            this.relationRebarShapes_Lugs = new DataRelation("RebarShapes_Lugs", new DataColumn[] {this.tableRebarShapes.CodeColumn}, new DataColumn[] {this.tableLugs.IDColumn}, false);
+            this.Relations.Add(this.relationRebarShapes_Lugs);
         }
         private bool ShouldSerializeBeam2DScaling() { return false; }
         private bool ShouldSerializeBeamSpec() { return false; }
@@ -655,6 +659,8 @@ namespace MelnoNix {
         }
         [global::System.Serializable()]
         public partial class Beam2DScalingDataTable : TypedTableBase<Beam2DScalingRow> {
+            private DataColumn columnID;
+            private DataColumn columnSF;
             private DataColumn columnTH;
             public Beam2DScalingDataTable() {
                 this.TableName = "Beam2DScaling";
@@ -671,14 +677,16 @@ namespace MelnoNix {
                 this.MinimumCapacity = table.MinimumCapacity;
             }
             protected Beam2DScalingDataTable(global::System.Runtime.Serialization.SerializationInfo info, global::System.Runtime.Serialization.StreamingContext context) : base(info, context) { this.InitVars(); }
+            public DataColumn IDColumn { get { return this.columnID; } }
+            public DataColumn SFColumn { get { return this.columnSF; } }
             public DataColumn THColumn { get { return this.columnTH; } }
             [global::System.ComponentModel.Browsable(false)]
             public int Count { get { return this.Rows.Count; } }
             public Beam2DScalingRow this[int index] { get { return ((Beam2DScalingRow)(this.Rows[index])); } }
             public void AddBeam2DScalingRow(Beam2DScalingRow row) { this.Rows.Add(row); }
-            public Beam2DScalingRow AddBeam2DScalingRow(int C0, double C1, double C2) {
+            public Beam2DScalingRow AddBeam2DScalingRow(int ID, double SF, double TH) {
                 Beam2DScalingRow rowBeam2DScalingRow = ((Beam2DScalingRow)(this.NewRow()));
-                object[] columnValuesArray = new object[] {C0, C1, C2};
+                object[] columnValuesArray = new object[] {ID, SF, TH};
                 rowBeam2DScalingRow.ItemArray = columnValuesArray;
                 this.Rows.Add(rowBeam2DScalingRow);
                 return rowBeam2DScalingRow;
@@ -690,13 +698,17 @@ namespace MelnoNix {
             }
             protected override DataTable CreateInstance() { return new Beam2DScalingDataTable(); }
             internal void InitVars() {
+                this.columnID = base.Columns["ID"];
+                this.columnSF = base.Columns["SF"];
                 this.columnTH = base.Columns["TH"];
             }
             private void InitClass() {
-                base.Columns.Add(new DataColumn("C0", typeof(int)) { DefaultValue = 0 });
-                base.Columns.Add(new DataColumn("C1", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(new DataColumn("C2", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(this.columnID = new DataColumn("ID", typeof(int)));
+                base.Columns.Add(this.columnSF = new DataColumn("SF", typeof(double)) { DefaultValue = 0D });
                 base.Columns.Add(this.columnTH = new DataColumn("TH", typeof(double)) { DefaultValue = 0D });
+                this.Constraints.Add(new UniqueConstraint("Beam2DScaling_Key", new DataColumn[] {this.columnID}, true));
+                this.columnID.AllowDBNull = false;
+                this.columnID.Unique = true;
             }
             public Beam2DScalingRow NewBeam2DScalingRow() { return ((Beam2DScalingRow)(this.NewRow())); }
             protected override DataRow NewRowFromBuilder(DataRowBuilder builder) { return new Beam2DScalingRow(builder); }
@@ -706,25 +718,27 @@ namespace MelnoNix {
         public partial class Beam2DScalingRow : DataRow {
             private Beam2DScalingDataTable tableBeam2DScaling;
             internal Beam2DScalingRow(DataRowBuilder rb) : base(rb) { this.tableBeam2DScaling = ((Beam2DScalingDataTable)(this.Table)); }
+            public int ID { get { return ((int)(this[this.tableBeam2DScaling.IDColumn])); } set { this[this.tableBeam2DScaling.IDColumn] = value; } }
+            public double SF { get { return ((double)(this[this.tableBeam2DScaling.SFColumn])); } set { this[this.tableBeam2DScaling.SFColumn] = value; } }
             public double TH { get { return ((double)(this[this.tableBeam2DScaling.THColumn])); } set { this[this.tableBeam2DScaling.THColumn] = value; } }
         }
         [global::System.Serializable()]
         public partial class BeamSpecDataTable : TypedTableBase<BeamSpecRow> {
-            private DataColumn columnMainBarClr;
-            private DataColumn columnMaxRF;
-            private DataColumn columnMaxSpacEffDepth;
-            private DataColumn columnMinCover;
-            private DataColumn columnMinDiaBar;
             private DataColumn columnMinRF;
-            private DataColumn columnMinStrirrupDia;
-            private DataColumn columnPrfHook;
-            private DataColumn columnSolid;
-            private DataColumn columnSolidClr;
+            private DataColumn columnMaxRF;
+            private DataColumn columnMinDiaBar;
+            private DataColumn columnSpVMin;
+            private DataColumn columnMinCover;
+            private DataColumn columnTTMSL;
             private DataColumn columnSpHMax;
             private DataColumn columnSpHMin;
-            private DataColumn columnSpVMin;
+            private DataColumn columnMinStrirrupDia;
+            private DataColumn columnMaxSpacEffDepth;
+            private DataColumn columnMainBarClr;
             private DataColumn columnStirrupsClr;
-            private DataColumn columnTTMSL;
+            private DataColumn columnSolid;
+            private DataColumn columnSolidClr;
+            private DataColumn columnPrfHook;
             public BeamSpecDataTable() {
                 this.TableName = "BeamSpec";
                 this.BeginInit();
@@ -740,28 +754,28 @@ namespace MelnoNix {
                 this.MinimumCapacity = table.MinimumCapacity;
             }
             protected BeamSpecDataTable(global::System.Runtime.Serialization.SerializationInfo info, global::System.Runtime.Serialization.StreamingContext context) : base(info, context) { this.InitVars(); }
-            public DataColumn MainBarClrColumn { get { return this.columnMainBarClr; } }
-            public DataColumn MaxRFColumn { get { return this.columnMaxRF; } }
-            public DataColumn MaxSpacEffDepthColumn { get { return this.columnMaxSpacEffDepth; } }
-            public DataColumn MinCoverColumn { get { return this.columnMinCover; } }
-            public DataColumn MinDiaBarColumn { get { return this.columnMinDiaBar; } }
             public DataColumn MinRFColumn { get { return this.columnMinRF; } }
-            public DataColumn MinStrirrupDiaColumn { get { return this.columnMinStrirrupDia; } }
-            public DataColumn PrfHookColumn { get { return this.columnPrfHook; } }
-            public DataColumn SolidColumn { get { return this.columnSolid; } }
-            public DataColumn SolidClrColumn { get { return this.columnSolidClr; } }
+            public DataColumn MaxRFColumn { get { return this.columnMaxRF; } }
+            public DataColumn MinDiaBarColumn { get { return this.columnMinDiaBar; } }
+            public DataColumn SpVMinColumn { get { return this.columnSpVMin; } }
+            public DataColumn MinCoverColumn { get { return this.columnMinCover; } }
+            public DataColumn TTMSLColumn { get { return this.columnTTMSL; } }
             public DataColumn SpHMaxColumn { get { return this.columnSpHMax; } }
             public DataColumn SpHMinColumn { get { return this.columnSpHMin; } }
-            public DataColumn SpVMinColumn { get { return this.columnSpVMin; } }
+            public DataColumn MinStrirrupDiaColumn { get { return this.columnMinStrirrupDia; } }
+            public DataColumn MaxSpacEffDepthColumn { get { return this.columnMaxSpacEffDepth; } }
+            public DataColumn MainBarClrColumn { get { return this.columnMainBarClr; } }
             public DataColumn StirrupsClrColumn { get { return this.columnStirrupsClr; } }
-            public DataColumn TTMSLColumn { get { return this.columnTTMSL; } }
+            public DataColumn SolidColumn { get { return this.columnSolid; } }
+            public DataColumn SolidClrColumn { get { return this.columnSolidClr; } }
+            public DataColumn PrfHookColumn { get { return this.columnPrfHook; } }
             [global::System.ComponentModel.Browsable(false)]
             public int Count { get { return this.Rows.Count; } }
             public BeamSpecRow this[int index] { get { return ((BeamSpecRow)(this.Rows[index])); } }
             public void AddBeamSpecRow(BeamSpecRow row) { this.Rows.Add(row); }
-            public BeamSpecRow AddBeamSpecRow(double C0, double C1, double C2, double C3, double C4, double C5, double C6, double C7, int C8, int C9, double C10, double C11, int C12, double C13, int C14, double C15, double C16, double C17, int C18, int C19, int C20, int C21, int C22, int C23, bool C24, int C25, int C26) {
+            public BeamSpecRow AddBeamSpecRow(double MinRF, double MaxRF, double C2, double MinDiaBar, double C4, double SpVMin, double C6, double C7, double MinCover, int C9, double TTMSL, double C11, int SpHMax, double SpHMin, int C14, double C15, double MinStrirrupDia, double MaxSpacEffDepth, int C18, int MainBarClr, int StirrupsClr, int C21, int C22, int C23, bool Solid, int SolidClr, int PrfHook) {
                 BeamSpecRow rowBeamSpecRow = ((BeamSpecRow)(this.NewRow()));
-                object[] columnValuesArray = new object[] {C0, C1, C2, C3, C4, C5, C6, C7, C8, C9, C10, C11, C12, C13, C14, C15, C16, C17, C18, C19, C20, C21, C22, C23, C24, C25, C26};
+                object[] columnValuesArray = new object[] {MinRF, MaxRF, C2, MinDiaBar, C4, SpVMin, C6, C7, MinCover, C9, TTMSL, C11, SpHMax, SpHMin, C14, C15, MinStrirrupDia, MaxSpacEffDepth, C18, MainBarClr, StirrupsClr, C21, C22, C23, Solid, SolidClr, PrfHook};
                 rowBeamSpecRow.ItemArray = columnValuesArray;
                 this.Rows.Add(rowBeamSpecRow);
                 return rowBeamSpecRow;
@@ -773,65 +787,50 @@ namespace MelnoNix {
             }
             protected override DataTable CreateInstance() { return new BeamSpecDataTable(); }
             internal void InitVars() {
-                this.columnMainBarClr = base.Columns["MainBarClr"];
-                this.columnMaxRF = base.Columns["MaxRF"];
-                this.columnMaxSpacEffDepth = base.Columns["MaxSpacEffDepth"];
-                this.columnMinCover = base.Columns["MinCover"];
-                this.columnMinDiaBar = base.Columns["MinDiaBar"];
                 this.columnMinRF = base.Columns["MinRF"];
-                this.columnMinStrirrupDia = base.Columns["MinStrirrupDia"];
-                this.columnPrfHook = base.Columns["PrfHook"];
-                this.columnSolid = base.Columns["Solid"];
-                this.columnSolidClr = base.Columns["SolidClr"];
+                this.columnMaxRF = base.Columns["MaxRF"];
+                this.columnMinDiaBar = base.Columns["MinDiaBar"];
+                this.columnSpVMin = base.Columns["SpVMin"];
+                this.columnMinCover = base.Columns["MinCover"];
+                this.columnTTMSL = base.Columns["TTMSL"];
                 this.columnSpHMax = base.Columns["SpHMax"];
                 this.columnSpHMin = base.Columns["SpHMin"];
-                this.columnSpVMin = base.Columns["SpVMin"];
+                this.columnMinStrirrupDia = base.Columns["MinStrirrupDia"];
+                this.columnMaxSpacEffDepth = base.Columns["MaxSpacEffDepth"];
+                this.columnMainBarClr = base.Columns["MainBarClr"];
                 this.columnStirrupsClr = base.Columns["StirrupsClr"];
-                this.columnTTMSL = base.Columns["TTMSL"];
+                this.columnSolid = base.Columns["Solid"];
+                this.columnSolidClr = base.Columns["SolidClr"];
+                this.columnPrfHook = base.Columns["PrfHook"];
             }
             private void InitClass() {
-                base.Columns.Add(new DataColumn("C0", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(new DataColumn("C1", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(this.columnMinRF = new DataColumn("MinRF", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(this.columnMaxRF = new DataColumn("MaxRF", typeof(double)) { DefaultValue = 0D });
                 base.Columns.Add(new DataColumn("C2", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(new DataColumn("C3", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(this.columnMinDiaBar = new DataColumn("MinDiaBar", typeof(double)) { DefaultValue = 0D });
                 base.Columns.Add(new DataColumn("C4", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(new DataColumn("C5", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(this.columnSpVMin = new DataColumn("SpVMin", typeof(double)) { DefaultValue = 0D });
                 base.Columns.Add(new DataColumn("C6", typeof(double)) { DefaultValue = 0D });
                 base.Columns.Add(new DataColumn("C7", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(new DataColumn("C8", typeof(int)) { DefaultValue = 0 });
+                base.Columns.Add(this.columnMinCover = new DataColumn("MinCover", typeof(double)) { DefaultValue = 0D });
                 base.Columns.Add(new DataColumn("C9", typeof(int)) { DefaultValue = 0 });
-                base.Columns.Add(new DataColumn("C10", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(this.columnTTMSL = new DataColumn("TTMSL", typeof(double)) { DefaultValue = 0D });
                 base.Columns.Add(new DataColumn("C11", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(new DataColumn("C12", typeof(int)) { DefaultValue = 0 });
-                base.Columns.Add(new DataColumn("C13", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(this.columnSpHMax = new DataColumn("SpHMax", typeof(int)) { DefaultValue = 0 });
+                base.Columns.Add(this.columnSpHMin = new DataColumn("SpHMin", typeof(double)) { DefaultValue = 0D });
                 base.Columns.Add(new DataColumn("C14", typeof(int)) { DefaultValue = 0 });
                 base.Columns.Add(new DataColumn("C15", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(new DataColumn("C16", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(new DataColumn("C17", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(this.columnMinStrirrupDia = new DataColumn("MinStrirrupDia", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(this.columnMaxSpacEffDepth = new DataColumn("MaxSpacEffDepth", typeof(double)) { DefaultValue = 0D });
                 base.Columns.Add(new DataColumn("C18", typeof(int)) { DefaultValue = 0 });
-                base.Columns.Add(new DataColumn("C19", typeof(int)) { DefaultValue = 0 });
-                base.Columns.Add(new DataColumn("C20", typeof(int)) { DefaultValue = 0 });
+                base.Columns.Add(this.columnMainBarClr = new DataColumn("MainBarClr", typeof(int)) { DefaultValue = 0 });
+                base.Columns.Add(this.columnStirrupsClr = new DataColumn("StirrupsClr", typeof(int)) { DefaultValue = 0 });
                 base.Columns.Add(new DataColumn("C21", typeof(int)) { DefaultValue = 0 });
                 base.Columns.Add(new DataColumn("C22", typeof(int)) { DefaultValue = 0 });
                 base.Columns.Add(new DataColumn("C23", typeof(int)) { DefaultValue = 0 });
-                base.Columns.Add(new DataColumn("C24", typeof(bool)) { DefaultValue = false });
-                base.Columns.Add(new DataColumn("C25", typeof(int)) { DefaultValue = 0 });
-                base.Columns.Add(new DataColumn("C26", typeof(int)) { DefaultValue = 0 });
-                base.Columns.Add(this.columnMainBarClr = new DataColumn("MainBarClr", typeof(int)) { DefaultValue = 0 });
-                base.Columns.Add(this.columnMaxRF = new DataColumn("MaxRF", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(this.columnMaxSpacEffDepth = new DataColumn("MaxSpacEffDepth", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(this.columnMinCover = new DataColumn("MinCover", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(this.columnMinDiaBar = new DataColumn("MinDiaBar", typeof(int)) { DefaultValue = 0 });
-                base.Columns.Add(this.columnMinRF = new DataColumn("MinRF", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(this.columnMinStrirrupDia = new DataColumn("MinStrirrupDia", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(this.columnPrfHook = new DataColumn("PrfHook", typeof(int)) { DefaultValue = 0 });
                 base.Columns.Add(this.columnSolid = new DataColumn("Solid", typeof(bool)) { DefaultValue = false });
                 base.Columns.Add(this.columnSolidClr = new DataColumn("SolidClr", typeof(int)) { DefaultValue = 0 });
-                base.Columns.Add(this.columnSpHMax = new DataColumn("SpHMax", typeof(int)) { DefaultValue = 0 });
-                base.Columns.Add(this.columnSpHMin = new DataColumn("SpHMin", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(this.columnSpVMin = new DataColumn("SpVMin", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(this.columnStirrupsClr = new DataColumn("StirrupsClr", typeof(int)) { DefaultValue = 0 });
-                base.Columns.Add(this.columnTTMSL = new DataColumn("TTMSL", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(this.columnPrfHook = new DataColumn("PrfHook", typeof(int)) { DefaultValue = 0 });
             }
             public BeamSpecRow NewBeamSpecRow() { return ((BeamSpecRow)(this.NewRow())); }
             protected override DataRow NewRowFromBuilder(DataRowBuilder builder) { return new BeamSpecRow(builder); }
@@ -841,24 +840,25 @@ namespace MelnoNix {
         public partial class BeamSpecRow : DataRow {
             private BeamSpecDataTable tableBeamSpec;
             internal BeamSpecRow(DataRowBuilder rb) : base(rb) { this.tableBeamSpec = ((BeamSpecDataTable)(this.Table)); }
-            public int MainBarClr { get { return ((int)(this[this.tableBeamSpec.MainBarClrColumn])); } set { this[this.tableBeamSpec.MainBarClrColumn] = value; } }
-            public double MaxRF { get { return ((double)(this[this.tableBeamSpec.MaxRFColumn])); } set { this[this.tableBeamSpec.MaxRFColumn] = value; } }
-            public double MaxSpacEffDepth { get { return ((double)(this[this.tableBeamSpec.MaxSpacEffDepthColumn])); } set { this[this.tableBeamSpec.MaxSpacEffDepthColumn] = value; } }
-            public double MinCover { get { return ((double)(this[this.tableBeamSpec.MinCoverColumn])); } set { this[this.tableBeamSpec.MinCoverColumn] = value; } }
-            public int MinDiaBar { get { return ((int)(this[this.tableBeamSpec.MinDiaBarColumn])); } set { this[this.tableBeamSpec.MinDiaBarColumn] = value; } }
             public double MinRF { get { return ((double)(this[this.tableBeamSpec.MinRFColumn])); } set { this[this.tableBeamSpec.MinRFColumn] = value; } }
-            public double MinStrirrupDia { get { return ((double)(this[this.tableBeamSpec.MinStrirrupDiaColumn])); } set { this[this.tableBeamSpec.MinStrirrupDiaColumn] = value; } }
-            public int PrfHook { get { return ((int)(this[this.tableBeamSpec.PrfHookColumn])); } set { this[this.tableBeamSpec.PrfHookColumn] = value; } }
-            public bool Solid { get { return ((bool)(this[this.tableBeamSpec.SolidColumn])); } set { this[this.tableBeamSpec.SolidColumn] = value; } }
-            public int SolidClr { get { return ((int)(this[this.tableBeamSpec.SolidClrColumn])); } set { this[this.tableBeamSpec.SolidClrColumn] = value; } }
+            public double MaxRF { get { return ((double)(this[this.tableBeamSpec.MaxRFColumn])); } set { this[this.tableBeamSpec.MaxRFColumn] = value; } }
+            public double MinDiaBar { get { return ((double)(this[this.tableBeamSpec.MinDiaBarColumn])); } set { this[this.tableBeamSpec.MinDiaBarColumn] = value; } }
+            public double SpVMin { get { return ((double)(this[this.tableBeamSpec.SpVMinColumn])); } set { this[this.tableBeamSpec.SpVMinColumn] = value; } }
+            public double MinCover { get { return ((double)(this[this.tableBeamSpec.MinCoverColumn])); } set { this[this.tableBeamSpec.MinCoverColumn] = value; } }
+            public double TTMSL { get { return ((double)(this[this.tableBeamSpec.TTMSLColumn])); } set { this[this.tableBeamSpec.TTMSLColumn] = value; } }
             public int SpHMax { get { return ((int)(this[this.tableBeamSpec.SpHMaxColumn])); } set { this[this.tableBeamSpec.SpHMaxColumn] = value; } }
             public double SpHMin { get { return ((double)(this[this.tableBeamSpec.SpHMinColumn])); } set { this[this.tableBeamSpec.SpHMinColumn] = value; } }
-            public double SpVMin { get { return ((double)(this[this.tableBeamSpec.SpVMinColumn])); } set { this[this.tableBeamSpec.SpVMinColumn] = value; } }
+            public double MinStrirrupDia { get { return ((double)(this[this.tableBeamSpec.MinStrirrupDiaColumn])); } set { this[this.tableBeamSpec.MinStrirrupDiaColumn] = value; } }
+            public double MaxSpacEffDepth { get { return ((double)(this[this.tableBeamSpec.MaxSpacEffDepthColumn])); } set { this[this.tableBeamSpec.MaxSpacEffDepthColumn] = value; } }
+            public int MainBarClr { get { return ((int)(this[this.tableBeamSpec.MainBarClrColumn])); } set { this[this.tableBeamSpec.MainBarClrColumn] = value; } }
             public int StirrupsClr { get { return ((int)(this[this.tableBeamSpec.StirrupsClrColumn])); } set { this[this.tableBeamSpec.StirrupsClrColumn] = value; } }
-            public double TTMSL { get { return ((double)(this[this.tableBeamSpec.TTMSLColumn])); } set { this[this.tableBeamSpec.TTMSLColumn] = value; } }
+            public bool Solid { get { return ((bool)(this[this.tableBeamSpec.SolidColumn])); } set { this[this.tableBeamSpec.SolidColumn] = value; } }
+            public int SolidClr { get { return ((int)(this[this.tableBeamSpec.SolidClrColumn])); } set { this[this.tableBeamSpec.SolidClrColumn] = value; } }
+            public int PrfHook { get { return ((int)(this[this.tableBeamSpec.PrfHookColumn])); } set { this[this.tableBeamSpec.PrfHookColumn] = value; } }
         }
         [global::System.Serializable()]
         public partial class Col2DScalingDataTable : TypedTableBase<Col2DScalingRow> {
+            private DataColumn columnID;
             private DataColumn columnSF;
             private DataColumn columnTH;
             public Col2DScalingDataTable() {
@@ -876,15 +876,16 @@ namespace MelnoNix {
                 this.MinimumCapacity = table.MinimumCapacity;
             }
             protected Col2DScalingDataTable(global::System.Runtime.Serialization.SerializationInfo info, global::System.Runtime.Serialization.StreamingContext context) : base(info, context) { this.InitVars(); }
+            public DataColumn IDColumn { get { return this.columnID; } }
             public DataColumn SFColumn { get { return this.columnSF; } }
             public DataColumn THColumn { get { return this.columnTH; } }
             [global::System.ComponentModel.Browsable(false)]
             public int Count { get { return this.Rows.Count; } }
             public Col2DScalingRow this[int index] { get { return ((Col2DScalingRow)(this.Rows[index])); } }
             public void AddCol2DScalingRow(Col2DScalingRow row) { this.Rows.Add(row); }
-            public Col2DScalingRow AddCol2DScalingRow(int C0, double C1, double C2) {
+            public Col2DScalingRow AddCol2DScalingRow(int ID, double SF, double TH) {
                 Col2DScalingRow rowCol2DScalingRow = ((Col2DScalingRow)(this.NewRow()));
-                object[] columnValuesArray = new object[] {C0, C1, C2};
+                object[] columnValuesArray = new object[] {ID, SF, TH};
                 rowCol2DScalingRow.ItemArray = columnValuesArray;
                 this.Rows.Add(rowCol2DScalingRow);
                 return rowCol2DScalingRow;
@@ -896,15 +897,17 @@ namespace MelnoNix {
             }
             protected override DataTable CreateInstance() { return new Col2DScalingDataTable(); }
             internal void InitVars() {
+                this.columnID = base.Columns["ID"];
                 this.columnSF = base.Columns["SF"];
                 this.columnTH = base.Columns["TH"];
             }
             private void InitClass() {
-                base.Columns.Add(new DataColumn("C0", typeof(int)) { DefaultValue = 0 });
-                base.Columns.Add(new DataColumn("C1", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(new DataColumn("C2", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(this.columnID = new DataColumn("ID", typeof(int)));
                 base.Columns.Add(this.columnSF = new DataColumn("SF", typeof(double)) { DefaultValue = 0D });
                 base.Columns.Add(this.columnTH = new DataColumn("TH", typeof(double)) { DefaultValue = 0D });
+                this.Constraints.Add(new UniqueConstraint("Col2DScaling_Key", new DataColumn[] {this.columnID}, true));
+                this.columnID.AllowDBNull = false;
+                this.columnID.Unique = true;
             }
             public Col2DScalingRow NewCol2DScalingRow() { return ((Col2DScalingRow)(this.NewRow())); }
             protected override DataRow NewRowFromBuilder(DataRowBuilder builder) { return new Col2DScalingRow(builder); }
@@ -914,13 +917,14 @@ namespace MelnoNix {
         public partial class Col2DScalingRow : DataRow {
             private Col2DScalingDataTable tableCol2DScaling;
             internal Col2DScalingRow(DataRowBuilder rb) : base(rb) { this.tableCol2DScaling = ((Col2DScalingDataTable)(this.Table)); }
+            public int ID { get { return ((int)(this[this.tableCol2DScaling.IDColumn])); } set { this[this.tableCol2DScaling.IDColumn] = value; } }
             public double SF { get { return ((double)(this[this.tableCol2DScaling.SFColumn])); } set { this[this.tableCol2DScaling.SFColumn] = value; } }
             public double TH { get { return ((double)(this[this.tableCol2DScaling.THColumn])); } set { this[this.tableCol2DScaling.THColumn] = value; } }
         }
         [global::System.Serializable()]
         public partial class ColorsDataTable : TypedTableBase<ColorsRow> {
-            private DataColumn columnColor;
             private DataColumn columnID;
+            private DataColumn columnColor;
             public ColorsDataTable() {
                 this.TableName = "Colors";
                 this.BeginInit();
@@ -936,8 +940,8 @@ namespace MelnoNix {
                 this.MinimumCapacity = table.MinimumCapacity;
             }
             protected ColorsDataTable(global::System.Runtime.Serialization.SerializationInfo info, global::System.Runtime.Serialization.StreamingContext context) : base(info, context) { this.InitVars(); }
-            public DataColumn ColorColumn { get { return this.columnColor; } }
             public DataColumn IDColumn { get { return this.columnID; } }
+            public DataColumn ColorColumn { get { return this.columnColor; } }
             [global::System.ComponentModel.Browsable(false)]
             public int Count { get { return this.Rows.Count; } }
             public ColorsRow this[int index] { get { return ((ColorsRow)(this.Rows[index])); } }
@@ -950,12 +954,12 @@ namespace MelnoNix {
             }
             protected override DataTable CreateInstance() { return new ColorsDataTable(); }
             internal void InitVars() {
-                this.columnColor = base.Columns["Color"];
                 this.columnID = base.Columns["ID"];
+                this.columnColor = base.Columns["Color"];
             }
             private void InitClass() {
-                base.Columns.Add(this.columnColor = new DataColumn("Color", typeof(double)) { DefaultValue = 0D });
                 base.Columns.Add(this.columnID = new DataColumn("ID", typeof(int)));
+                base.Columns.Add(this.columnColor = new DataColumn("Color", typeof(int)) { DefaultValue = 0 });
                 this.Constraints.Add(new UniqueConstraint("Colors_Key", new DataColumn[] {this.columnID}, true));
                 this.columnID.AutoIncrement = true;
                 this.columnID.AutoIncrementSeed = 1;
@@ -970,25 +974,25 @@ namespace MelnoNix {
         public partial class ColorsRow : DataRow {
             private ColorsDataTable tableColors;
             internal ColorsRow(DataRowBuilder rb) : base(rb) { this.tableColors = ((ColorsDataTable)(this.Table)); }
-            public double Color { get { return ((double)(this[this.tableColors.ColorColumn])); } set { this[this.tableColors.ColorColumn] = value; } }
             public int ID { get { return ((int)(this[this.tableColors.IDColumn])); } set { this[this.tableColors.IDColumn] = value; } }
+            public int Color { get { return ((int)(this[this.tableColors.ColorColumn])); } set { this[this.tableColors.ColorColumn] = value; } }
         }
         [global::System.Serializable()]
         public partial class ColumnSpecDataTable : TypedTableBase<ColumnSpecRow> {
-            private DataColumn columnLdCompr;
-            private DataColumn columnLsMnBarsPl;
-            private DataColumn columnLsMnCover;
-            private DataColumn columnLsMnDia;
             private DataColumn columnLsMnSteel;
-            private DataColumn columnLsMxSpcing;
             private DataColumn columnLsMxSteel;
-            private DataColumn columnLtMnDia;
-            private DataColumn columnMainBarsClr;
-            private DataColumn columnMpPhook;
+            private DataColumn columnLsMnBarsPl;
+            private DataColumn columnLsMnDia;
+            private DataColumn columnLsMxSpcing;
+            private DataColumn columnLsMnCover;
             private DataColumn columnMpSmMbartied;
+            private DataColumn columnLdCompr;
+            private DataColumn columnMpPhook;
+            private DataColumn columnLtMnDia;
             private DataColumn columnSolid;
-            private DataColumn columnSolidClr;
+            private DataColumn columnMainBarsClr;
             private DataColumn columnTieClr;
+            private DataColumn columnSolidClr;
             public ColumnSpecDataTable() {
                 this.TableName = "ColumnSpec";
                 this.BeginInit();
@@ -1004,27 +1008,27 @@ namespace MelnoNix {
                 this.MinimumCapacity = table.MinimumCapacity;
             }
             protected ColumnSpecDataTable(global::System.Runtime.Serialization.SerializationInfo info, global::System.Runtime.Serialization.StreamingContext context) : base(info, context) { this.InitVars(); }
-            public DataColumn LdComprColumn { get { return this.columnLdCompr; } }
-            public DataColumn LsMnBarsPlColumn { get { return this.columnLsMnBarsPl; } }
-            public DataColumn LsMnCoverColumn { get { return this.columnLsMnCover; } }
-            public DataColumn LsMnDiaColumn { get { return this.columnLsMnDia; } }
             public DataColumn LsMnSteelColumn { get { return this.columnLsMnSteel; } }
-            public DataColumn LsMxSpcingColumn { get { return this.columnLsMxSpcing; } }
             public DataColumn LsMxSteelColumn { get { return this.columnLsMxSteel; } }
-            public DataColumn LtMnDiaColumn { get { return this.columnLtMnDia; } }
-            public DataColumn MainBarsClrColumn { get { return this.columnMainBarsClr; } }
-            public DataColumn MpPhookColumn { get { return this.columnMpPhook; } }
+            public DataColumn LsMnBarsPlColumn { get { return this.columnLsMnBarsPl; } }
+            public DataColumn LsMnDiaColumn { get { return this.columnLsMnDia; } }
+            public DataColumn LsMxSpcingColumn { get { return this.columnLsMxSpcing; } }
+            public DataColumn LsMnCoverColumn { get { return this.columnLsMnCover; } }
             public DataColumn MpSmMbartiedColumn { get { return this.columnMpSmMbartied; } }
+            public DataColumn LdComprColumn { get { return this.columnLdCompr; } }
+            public DataColumn MpPhookColumn { get { return this.columnMpPhook; } }
+            public DataColumn LtMnDiaColumn { get { return this.columnLtMnDia; } }
             public DataColumn SolidColumn { get { return this.columnSolid; } }
-            public DataColumn SolidClrColumn { get { return this.columnSolidClr; } }
+            public DataColumn MainBarsClrColumn { get { return this.columnMainBarsClr; } }
             public DataColumn TieClrColumn { get { return this.columnTieClr; } }
+            public DataColumn SolidClrColumn { get { return this.columnSolidClr; } }
             [global::System.ComponentModel.Browsable(false)]
             public int Count { get { return this.Rows.Count; } }
             public ColumnSpecRow this[int index] { get { return ((ColumnSpecRow)(this.Rows[index])); } }
             public void AddColumnSpecRow(ColumnSpecRow row) { this.Rows.Add(row); }
-            public ColumnSpecRow AddColumnSpecRow(double C0, double C1, int C2, int C3, double C4, double C5, int C6, int C7, int C8, int C9, double C10, string C11, int C12, int C13, int C14, int C15, int C16, int C17, bool C18, int C19, int C20, int C21) {
+            public ColumnSpecRow AddColumnSpecRow(double LsMnSteel, double LsMxSteel, int LsMnBarsPl, int C3, double LsMnDia, double LsMxSpcing, double LsMnCover, double MpSmMbartied, double LdCompr, double MpPhook, double LtMnDia, string C11, int C12, int C13, int C14, int C15, int C16, int C17, bool Solid, int MainBarsClr, int TieClr, int SolidClr) {
                 ColumnSpecRow rowColumnSpecRow = ((ColumnSpecRow)(this.NewRow()));
-                object[] columnValuesArray = new object[] {C0, C1, C2, C3, C4, C5, C6, C7, C8, C9, C10, C11, C12, C13, C14, C15, C16, C17, C18, C19, C20, C21};
+                object[] columnValuesArray = new object[] {LsMnSteel, LsMxSteel, LsMnBarsPl, C3, LsMnDia, LsMxSpcing, LsMnCover, MpSmMbartied, LdCompr, MpPhook, LtMnDia, C11, C12, C13, C14, C15, C16, C17, Solid, MainBarsClr, TieClr, SolidClr};
                 rowColumnSpecRow.ItemArray = columnValuesArray;
                 this.Rows.Add(rowColumnSpecRow);
                 return rowColumnSpecRow;
@@ -1036,33 +1040,33 @@ namespace MelnoNix {
             }
             protected override DataTable CreateInstance() { return new ColumnSpecDataTable(); }
             internal void InitVars() {
-                this.columnLdCompr = base.Columns["LdCompr"];
-                this.columnLsMnBarsPl = base.Columns["LsMnBarsPl"];
-                this.columnLsMnCover = base.Columns["LsMnCover"];
-                this.columnLsMnDia = base.Columns["LsMnDia"];
                 this.columnLsMnSteel = base.Columns["LsMnSteel"];
-                this.columnLsMxSpcing = base.Columns["LsMxSpcing"];
                 this.columnLsMxSteel = base.Columns["LsMxSteel"];
-                this.columnLtMnDia = base.Columns["LtMnDia"];
-                this.columnMainBarsClr = base.Columns["MainBarsClr"];
-                this.columnMpPhook = base.Columns["MpPhook"];
+                this.columnLsMnBarsPl = base.Columns["LsMnBarsPl"];
+                this.columnLsMnDia = base.Columns["LsMnDia"];
+                this.columnLsMxSpcing = base.Columns["LsMxSpcing"];
+                this.columnLsMnCover = base.Columns["LsMnCover"];
                 this.columnMpSmMbartied = base.Columns["MpSmMbartied"];
+                this.columnLdCompr = base.Columns["LdCompr"];
+                this.columnMpPhook = base.Columns["MpPhook"];
+                this.columnLtMnDia = base.Columns["LtMnDia"];
                 this.columnSolid = base.Columns["Solid"];
-                this.columnSolidClr = base.Columns["SolidClr"];
+                this.columnMainBarsClr = base.Columns["MainBarsClr"];
                 this.columnTieClr = base.Columns["TieClr"];
+                this.columnSolidClr = base.Columns["SolidClr"];
             }
             private void InitClass() {
-                base.Columns.Add(new DataColumn("C0", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(new DataColumn("C1", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(new DataColumn("C2", typeof(int)) { DefaultValue = 0 });
+                base.Columns.Add(this.columnLsMnSteel = new DataColumn("LsMnSteel", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(this.columnLsMxSteel = new DataColumn("LsMxSteel", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(this.columnLsMnBarsPl = new DataColumn("LsMnBarsPl", typeof(int)) { DefaultValue = 0 });
                 base.Columns.Add(new DataColumn("C3", typeof(int)) { DefaultValue = 0 });
-                base.Columns.Add(new DataColumn("C4", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(new DataColumn("C5", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(new DataColumn("C6", typeof(int)) { DefaultValue = 0 });
-                base.Columns.Add(new DataColumn("C7", typeof(int)) { DefaultValue = 0 });
-                base.Columns.Add(new DataColumn("C8", typeof(int)) { DefaultValue = 0 });
-                base.Columns.Add(new DataColumn("C9", typeof(int)) { DefaultValue = 0 });
-                base.Columns.Add(new DataColumn("C10", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(this.columnLsMnDia = new DataColumn("LsMnDia", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(this.columnLsMxSpcing = new DataColumn("LsMxSpcing", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(this.columnLsMnCover = new DataColumn("LsMnCover", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(this.columnMpSmMbartied = new DataColumn("MpSmMbartied", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(this.columnLdCompr = new DataColumn("LdCompr", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(this.columnMpPhook = new DataColumn("MpPhook", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(this.columnLtMnDia = new DataColumn("LtMnDia", typeof(double)) { DefaultValue = 0D });
                 base.Columns.Add(new DataColumn("C11", typeof(string)) { DefaultValue = "" });
                 base.Columns.Add(new DataColumn("C12", typeof(int)) { DefaultValue = 0 });
                 base.Columns.Add(new DataColumn("C13", typeof(int)) { DefaultValue = 0 });
@@ -1070,24 +1074,10 @@ namespace MelnoNix {
                 base.Columns.Add(new DataColumn("C15", typeof(int)) { DefaultValue = 0 });
                 base.Columns.Add(new DataColumn("C16", typeof(int)) { DefaultValue = 0 });
                 base.Columns.Add(new DataColumn("C17", typeof(int)) { DefaultValue = 0 });
-                base.Columns.Add(new DataColumn("C18", typeof(bool)) { DefaultValue = false });
-                base.Columns.Add(new DataColumn("C19", typeof(int)) { DefaultValue = 0 });
-                base.Columns.Add(new DataColumn("C20", typeof(int)) { DefaultValue = 0 });
-                base.Columns.Add(new DataColumn("C21", typeof(int)) { DefaultValue = 0 });
-                base.Columns.Add(this.columnLdCompr = new DataColumn("LdCompr", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(this.columnLsMnBarsPl = new DataColumn("LsMnBarsPl", typeof(int)) { DefaultValue = 0 });
-                base.Columns.Add(this.columnLsMnCover = new DataColumn("LsMnCover", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(this.columnLsMnDia = new DataColumn("LsMnDia", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(this.columnLsMnSteel = new DataColumn("LsMnSteel", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(this.columnLsMxSpcing = new DataColumn("LsMxSpcing", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(this.columnLsMxSteel = new DataColumn("LsMxSteel", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(this.columnLtMnDia = new DataColumn("LtMnDia", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(this.columnMainBarsClr = new DataColumn("MainBarsClr", typeof(int)) { DefaultValue = 0 });
-                base.Columns.Add(this.columnMpPhook = new DataColumn("MpPhook", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(this.columnMpSmMbartied = new DataColumn("MpSmMbartied", typeof(double)) { DefaultValue = 0D });
                 base.Columns.Add(this.columnSolid = new DataColumn("Solid", typeof(bool)) { DefaultValue = false });
-                base.Columns.Add(this.columnSolidClr = new DataColumn("SolidClr", typeof(int)) { DefaultValue = 0 });
+                base.Columns.Add(this.columnMainBarsClr = new DataColumn("MainBarsClr", typeof(int)) { DefaultValue = 0 });
                 base.Columns.Add(this.columnTieClr = new DataColumn("TieClr", typeof(int)) { DefaultValue = 0 });
+                base.Columns.Add(this.columnSolidClr = new DataColumn("SolidClr", typeof(int)) { DefaultValue = 0 });
             }
             public ColumnSpecRow NewColumnSpecRow() { return ((ColumnSpecRow)(this.NewRow())); }
             protected override DataRow NewRowFromBuilder(DataRowBuilder builder) { return new ColumnSpecRow(builder); }
@@ -1097,23 +1087,25 @@ namespace MelnoNix {
         public partial class ColumnSpecRow : DataRow {
             private ColumnSpecDataTable tableColumnSpec;
             internal ColumnSpecRow(DataRowBuilder rb) : base(rb) { this.tableColumnSpec = ((ColumnSpecDataTable)(this.Table)); }
-            public double LdCompr { get { return ((double)(this[this.tableColumnSpec.LdComprColumn])); } set { this[this.tableColumnSpec.LdComprColumn] = value; } }
-            public int LsMnBarsPl { get { return ((int)(this[this.tableColumnSpec.LsMnBarsPlColumn])); } set { this[this.tableColumnSpec.LsMnBarsPlColumn] = value; } }
-            public double LsMnCover { get { return ((double)(this[this.tableColumnSpec.LsMnCoverColumn])); } set { this[this.tableColumnSpec.LsMnCoverColumn] = value; } }
-            public double LsMnDia { get { return ((double)(this[this.tableColumnSpec.LsMnDiaColumn])); } set { this[this.tableColumnSpec.LsMnDiaColumn] = value; } }
             public double LsMnSteel { get { return ((double)(this[this.tableColumnSpec.LsMnSteelColumn])); } set { this[this.tableColumnSpec.LsMnSteelColumn] = value; } }
-            public double LsMxSpcing { get { return ((double)(this[this.tableColumnSpec.LsMxSpcingColumn])); } set { this[this.tableColumnSpec.LsMxSpcingColumn] = value; } }
             public double LsMxSteel { get { return ((double)(this[this.tableColumnSpec.LsMxSteelColumn])); } set { this[this.tableColumnSpec.LsMxSteelColumn] = value; } }
-            public double LtMnDia { get { return ((double)(this[this.tableColumnSpec.LtMnDiaColumn])); } set { this[this.tableColumnSpec.LtMnDiaColumn] = value; } }
-            public int MainBarsClr { get { return ((int)(this[this.tableColumnSpec.MainBarsClrColumn])); } set { this[this.tableColumnSpec.MainBarsClrColumn] = value; } }
-            public double MpPhook { get { return ((double)(this[this.tableColumnSpec.MpPhookColumn])); } set { this[this.tableColumnSpec.MpPhookColumn] = value; } }
+            public int LsMnBarsPl { get { return ((int)(this[this.tableColumnSpec.LsMnBarsPlColumn])); } set { this[this.tableColumnSpec.LsMnBarsPlColumn] = value; } }
+            public double LsMnDia { get { return ((double)(this[this.tableColumnSpec.LsMnDiaColumn])); } set { this[this.tableColumnSpec.LsMnDiaColumn] = value; } }
+            public double LsMxSpcing { get { return ((double)(this[this.tableColumnSpec.LsMxSpcingColumn])); } set { this[this.tableColumnSpec.LsMxSpcingColumn] = value; } }
+            public double LsMnCover { get { return ((double)(this[this.tableColumnSpec.LsMnCoverColumn])); } set { this[this.tableColumnSpec.LsMnCoverColumn] = value; } }
             public double MpSmMbartied { get { return ((double)(this[this.tableColumnSpec.MpSmMbartiedColumn])); } set { this[this.tableColumnSpec.MpSmMbartiedColumn] = value; } }
+            public double LdCompr { get { return ((double)(this[this.tableColumnSpec.LdComprColumn])); } set { this[this.tableColumnSpec.LdComprColumn] = value; } }
+            public double MpPhook { get { return ((double)(this[this.tableColumnSpec.MpPhookColumn])); } set { this[this.tableColumnSpec.MpPhookColumn] = value; } }
+            public double LtMnDia { get { return ((double)(this[this.tableColumnSpec.LtMnDiaColumn])); } set { this[this.tableColumnSpec.LtMnDiaColumn] = value; } }
             public bool Solid { get { return ((bool)(this[this.tableColumnSpec.SolidColumn])); } set { this[this.tableColumnSpec.SolidColumn] = value; } }
-            public int SolidClr { get { return ((int)(this[this.tableColumnSpec.SolidClrColumn])); } set { this[this.tableColumnSpec.SolidClrColumn] = value; } }
+            public int MainBarsClr { get { return ((int)(this[this.tableColumnSpec.MainBarsClrColumn])); } set { this[this.tableColumnSpec.MainBarsClrColumn] = value; } }
             public int TieClr { get { return ((int)(this[this.tableColumnSpec.TieClrColumn])); } set { this[this.tableColumnSpec.TieClrColumn] = value; } }
+            public int SolidClr { get { return ((int)(this[this.tableColumnSpec.SolidClrColumn])); } set { this[this.tableColumnSpec.SolidClrColumn] = value; } }
         }
         [global::System.Serializable()]
         public partial class DampingRatiosDataTable : TypedTableBase<DampingRatiosRow> {
+            private DataColumn columnID;
+            private DataColumn columnRatio;
             public DampingRatiosDataTable() {
                 this.TableName = "DampingRatios";
                 this.BeginInit();
@@ -1129,13 +1121,15 @@ namespace MelnoNix {
                 this.MinimumCapacity = table.MinimumCapacity;
             }
             protected DampingRatiosDataTable(global::System.Runtime.Serialization.SerializationInfo info, global::System.Runtime.Serialization.StreamingContext context) : base(info, context) { this.InitVars(); }
+            public DataColumn IDColumn { get { return this.columnID; } }
+            public DataColumn RatioColumn { get { return this.columnRatio; } }
             [global::System.ComponentModel.Browsable(false)]
             public int Count { get { return this.Rows.Count; } }
             public DampingRatiosRow this[int index] { get { return ((DampingRatiosRow)(this.Rows[index])); } }
             public void AddDampingRatiosRow(DampingRatiosRow row) { this.Rows.Add(row); }
-            public DampingRatiosRow AddDampingRatiosRow(string C0, double C1) {
+            public DampingRatiosRow AddDampingRatiosRow(string Ratio, double C1) {
                 DampingRatiosRow rowDampingRatiosRow = ((DampingRatiosRow)(this.NewRow()));
-                object[] columnValuesArray = new object[] {C0, C1};
+                object[] columnValuesArray = new object[] {null, Ratio, C1};
                 rowDampingRatiosRow.ItemArray = columnValuesArray;
                 this.Rows.Add(rowDampingRatiosRow);
                 return rowDampingRatiosRow;
@@ -1147,10 +1141,18 @@ namespace MelnoNix {
             }
             protected override DataTable CreateInstance() { return new DampingRatiosDataTable(); }
             internal void InitVars() {
+                this.columnID = base.Columns["ID"];
+                this.columnRatio = base.Columns["Ratio"];
             }
             private void InitClass() {
-                base.Columns.Add(new DataColumn("C0", typeof(string)) { DefaultValue = "" });
+                base.Columns.Add(this.columnID = new DataColumn("ID", typeof(int)));
+                base.Columns.Add(this.columnRatio = new DataColumn("Ratio", typeof(string)) { DefaultValue = "" });
                 base.Columns.Add(new DataColumn("C1", typeof(double)) { DefaultValue = 0D });
+                this.Constraints.Add(new UniqueConstraint("DampingRatios_Key", new DataColumn[] {this.columnID}, true));
+                this.columnID.AutoIncrement = true;
+                this.columnID.AutoIncrementSeed = 1;
+                this.columnID.AllowDBNull = false;
+                this.columnID.Unique = true;
             }
             public DampingRatiosRow NewDampingRatiosRow() { return ((DampingRatiosRow)(this.NewRow())); }
             protected override DataRow NewRowFromBuilder(DataRowBuilder builder) { return new DampingRatiosRow(builder); }
@@ -1160,6 +1162,8 @@ namespace MelnoNix {
         public partial class DampingRatiosRow : DataRow {
             private DampingRatiosDataTable tableDampingRatios;
             internal DampingRatiosRow(DataRowBuilder rb) : base(rb) { this.tableDampingRatios = ((DampingRatiosDataTable)(this.Table)); }
+            public int ID { get { return ((int)(this[this.tableDampingRatios.IDColumn])); } set { this[this.tableDampingRatios.IDColumn] = value; } }
+            public string Ratio { get { return ((string)(this[this.tableDampingRatios.RatioColumn])); } set { this[this.tableDampingRatios.RatioColumn] = value; } }
         }
         [global::System.Serializable()]
         public partial class DefaultsDataTable : TypedTableBase<DefaultsRow> {
@@ -1248,54 +1252,54 @@ namespace MelnoNix {
         }
         [global::System.Serializable()]
         public partial class DuctileDetailingBeamsDataTable : TypedTableBase<DuctileDetailingBeamsRow> {
-            private DataColumn columnClearSpan;
-            private DataColumn columnClearSpan_CL;
-            private DataColumn columnCriticalSection;
-            private DataColumn columnCriticalSection_CL;
-            private DataColumn columnDepthRatio;
-            private DataColumn columnDepthRatio_CL;
-            private DataColumn columnFirsthoop;
-            private DataColumn columnFirsthoop_CL;
-            private DataColumn columnHookType_CL;
-            private DataColumn columnLap;
-            private DataColumn columnLap_CL;
-            private DataColumn columnLd;
-            private DataColumn columnLd_CL;
-            private DataColumn columnMaxDepth;
-            private DataColumn columnMaxDepth_CL;
-            private DataColumn columnMaxHoopSpacing;
-            private DataColumn columnMaxHoopSpacing_CL;
-            private DataColumn columnMaxfaceSteel;
-            private DataColumn columnMaxfaceSteel_CL;
-            private DataColumn columnMaxofHD;
-            private DataColumn columnMaxofHV;
-            private DataColumn columnMaxofHookValue;
-            private DataColumn columnMaxofHookValue_Cl;
-            private DataColumn columnMaxofHoopDia;
-            private DataColumn columnMaxofHoopDia_Cl;
-            private DataColumn columnMaxofHoopSpacing;
-            private DataColumn columnMaxofHoopSpacing_Cl;
-            private DataColumn columnMinTensionSteel;
-            private DataColumn columnMinTensionSteel_CL;
-            private DataColumn columnMinWidth;
-            private DataColumn columnMinWidth_CL;
-            private DataColumn columnMinfacebars;
-            private DataColumn columnMinfacebars_CL;
-            private DataColumn columnMinofHS1;
-            private DataColumn columnMinofHoopSpacing;
-            private DataColumn columnMinofHoopSpacing_Cl;
-            private DataColumn columnMinofHs2;
-            private DataColumn columnSteel;
-            private DataColumn columnSteelRatio;
-            private DataColumn columnSteelRatio_CL;
-            private DataColumn columnSteel_CL;
             private DataColumn columnStoreys;
             private DataColumn columnStoreys_CL;
+            private DataColumn columnHookType_CL;
+            private DataColumn columnDepthRatio;
+            private DataColumn columnDepthRatio_CL;
+            private DataColumn columnMinTensionSteel;
+            private DataColumn columnMinTensionSteel_CL;
+            private DataColumn columnSteel;
+            private DataColumn columnSteel_CL;
+            private DataColumn columnSteelRatio;
+            private DataColumn columnSteelRatio_CL;
+            private DataColumn columnMaxDepth;
+            private DataColumn columnMaxDepth_CL;
+            private DataColumn columnMinfacebars;
+            private DataColumn columnMinfacebars_CL;
+            private DataColumn columnMaxfaceSteel;
+            private DataColumn columnMaxfaceSteel_CL;
+            private DataColumn columnLd;
+            private DataColumn columnLd_CL;
+            private DataColumn columnMaxHoopSpacing;
+            private DataColumn columnMaxHoopSpacing_CL;
+            private DataColumn columnClearSpan;
+            private DataColumn columnClearSpan_CL;
+            private DataColumn columnMinWidth;
+            private DataColumn columnMinWidth_CL;
+            private DataColumn columnFirsthoop;
+            private DataColumn columnFirsthoop_CL;
+            private DataColumn columnMaxofHoopSpacing;
+            private DataColumn columnMaxofHoopSpacing_Cl;
+            private DataColumn columnCriticalSection;
+            private DataColumn columnCriticalSection_CL;
+            private DataColumn columnMaxofHookValue;
+            private DataColumn columnMaxofHV;
+            private DataColumn columnMaxofHookValue_Cl;
+            private DataColumn columnMaxofHoopDia;
+            private DataColumn columnMaxofHD;
+            private DataColumn columnMaxofHoopDia_Cl;
+            private DataColumn columnLap;
+            private DataColumn columnLap_CL;
             private DataColumn columnfck;
             private DataColumn columnfck1;
             private DataColumn columnfck_Cl;
             private DataColumn columnfy;
             private DataColumn columnfy_Cl;
+            private DataColumn columnMinofHS1;
+            private DataColumn columnMinofHs2;
+            private DataColumn columnMinofHoopSpacing;
+            private DataColumn columnMinofHoopSpacing_Cl;
             public DuctileDetailingBeamsDataTable() {
                 this.TableName = "DuctileDetailingBeams";
                 this.BeginInit();
@@ -1311,61 +1315,61 @@ namespace MelnoNix {
                 this.MinimumCapacity = table.MinimumCapacity;
             }
             protected DuctileDetailingBeamsDataTable(global::System.Runtime.Serialization.SerializationInfo info, global::System.Runtime.Serialization.StreamingContext context) : base(info, context) { this.InitVars(); }
-            public DataColumn ClearSpanColumn { get { return this.columnClearSpan; } }
-            public DataColumn ClearSpan_CLColumn { get { return this.columnClearSpan_CL; } }
-            public DataColumn CriticalSectionColumn { get { return this.columnCriticalSection; } }
-            public DataColumn CriticalSection_CLColumn { get { return this.columnCriticalSection_CL; } }
-            public DataColumn DepthRatioColumn { get { return this.columnDepthRatio; } }
-            public DataColumn DepthRatio_CLColumn { get { return this.columnDepthRatio_CL; } }
-            public DataColumn FirsthoopColumn { get { return this.columnFirsthoop; } }
-            public DataColumn Firsthoop_CLColumn { get { return this.columnFirsthoop_CL; } }
-            public DataColumn HookType_CLColumn { get { return this.columnHookType_CL; } }
-            public DataColumn LapColumn { get { return this.columnLap; } }
-            public DataColumn Lap_CLColumn { get { return this.columnLap_CL; } }
-            public DataColumn LdColumn { get { return this.columnLd; } }
-            public DataColumn Ld_CLColumn { get { return this.columnLd_CL; } }
-            public DataColumn MaxDepthColumn { get { return this.columnMaxDepth; } }
-            public DataColumn MaxDepth_CLColumn { get { return this.columnMaxDepth_CL; } }
-            public DataColumn MaxHoopSpacingColumn { get { return this.columnMaxHoopSpacing; } }
-            public DataColumn MaxHoopSpacing_CLColumn { get { return this.columnMaxHoopSpacing_CL; } }
-            public DataColumn MaxfaceSteelColumn { get { return this.columnMaxfaceSteel; } }
-            public DataColumn MaxfaceSteel_CLColumn { get { return this.columnMaxfaceSteel_CL; } }
-            public DataColumn MaxofHDColumn { get { return this.columnMaxofHD; } }
-            public DataColumn MaxofHVColumn { get { return this.columnMaxofHV; } }
-            public DataColumn MaxofHookValueColumn { get { return this.columnMaxofHookValue; } }
-            public DataColumn MaxofHookValue_ClColumn { get { return this.columnMaxofHookValue_Cl; } }
-            public DataColumn MaxofHoopDiaColumn { get { return this.columnMaxofHoopDia; } }
-            public DataColumn MaxofHoopDia_ClColumn { get { return this.columnMaxofHoopDia_Cl; } }
-            public DataColumn MaxofHoopSpacingColumn { get { return this.columnMaxofHoopSpacing; } }
-            public DataColumn MaxofHoopSpacing_ClColumn { get { return this.columnMaxofHoopSpacing_Cl; } }
-            public DataColumn MinTensionSteelColumn { get { return this.columnMinTensionSteel; } }
-            public DataColumn MinTensionSteel_CLColumn { get { return this.columnMinTensionSteel_CL; } }
-            public DataColumn MinWidthColumn { get { return this.columnMinWidth; } }
-            public DataColumn MinWidth_CLColumn { get { return this.columnMinWidth_CL; } }
-            public DataColumn MinfacebarsColumn { get { return this.columnMinfacebars; } }
-            public DataColumn Minfacebars_CLColumn { get { return this.columnMinfacebars_CL; } }
-            public DataColumn MinofHS1Column { get { return this.columnMinofHS1; } }
-            public DataColumn MinofHoopSpacingColumn { get { return this.columnMinofHoopSpacing; } }
-            public DataColumn MinofHoopSpacing_ClColumn { get { return this.columnMinofHoopSpacing_Cl; } }
-            public DataColumn MinofHs2Column { get { return this.columnMinofHs2; } }
-            public DataColumn SteelColumn { get { return this.columnSteel; } }
-            public DataColumn SteelRatioColumn { get { return this.columnSteelRatio; } }
-            public DataColumn SteelRatio_CLColumn { get { return this.columnSteelRatio_CL; } }
-            public DataColumn Steel_CLColumn { get { return this.columnSteel_CL; } }
             public DataColumn StoreysColumn { get { return this.columnStoreys; } }
             public DataColumn Storeys_CLColumn { get { return this.columnStoreys_CL; } }
+            public DataColumn HookType_CLColumn { get { return this.columnHookType_CL; } }
+            public DataColumn DepthRatioColumn { get { return this.columnDepthRatio; } }
+            public DataColumn DepthRatio_CLColumn { get { return this.columnDepthRatio_CL; } }
+            public DataColumn MinTensionSteelColumn { get { return this.columnMinTensionSteel; } }
+            public DataColumn MinTensionSteel_CLColumn { get { return this.columnMinTensionSteel_CL; } }
+            public DataColumn SteelColumn { get { return this.columnSteel; } }
+            public DataColumn Steel_CLColumn { get { return this.columnSteel_CL; } }
+            public DataColumn SteelRatioColumn { get { return this.columnSteelRatio; } }
+            public DataColumn SteelRatio_CLColumn { get { return this.columnSteelRatio_CL; } }
+            public DataColumn MaxDepthColumn { get { return this.columnMaxDepth; } }
+            public DataColumn MaxDepth_CLColumn { get { return this.columnMaxDepth_CL; } }
+            public DataColumn MinfacebarsColumn { get { return this.columnMinfacebars; } }
+            public DataColumn Minfacebars_CLColumn { get { return this.columnMinfacebars_CL; } }
+            public DataColumn MaxfaceSteelColumn { get { return this.columnMaxfaceSteel; } }
+            public DataColumn MaxfaceSteel_CLColumn { get { return this.columnMaxfaceSteel_CL; } }
+            public DataColumn LdColumn { get { return this.columnLd; } }
+            public DataColumn Ld_CLColumn { get { return this.columnLd_CL; } }
+            public DataColumn MaxHoopSpacingColumn { get { return this.columnMaxHoopSpacing; } }
+            public DataColumn MaxHoopSpacing_CLColumn { get { return this.columnMaxHoopSpacing_CL; } }
+            public DataColumn ClearSpanColumn { get { return this.columnClearSpan; } }
+            public DataColumn ClearSpan_CLColumn { get { return this.columnClearSpan_CL; } }
+            public DataColumn MinWidthColumn { get { return this.columnMinWidth; } }
+            public DataColumn MinWidth_CLColumn { get { return this.columnMinWidth_CL; } }
+            public DataColumn FirsthoopColumn { get { return this.columnFirsthoop; } }
+            public DataColumn Firsthoop_CLColumn { get { return this.columnFirsthoop_CL; } }
+            public DataColumn MaxofHoopSpacingColumn { get { return this.columnMaxofHoopSpacing; } }
+            public DataColumn MaxofHoopSpacing_ClColumn { get { return this.columnMaxofHoopSpacing_Cl; } }
+            public DataColumn CriticalSectionColumn { get { return this.columnCriticalSection; } }
+            public DataColumn CriticalSection_CLColumn { get { return this.columnCriticalSection_CL; } }
+            public DataColumn MaxofHookValueColumn { get { return this.columnMaxofHookValue; } }
+            public DataColumn MaxofHVColumn { get { return this.columnMaxofHV; } }
+            public DataColumn MaxofHookValue_ClColumn { get { return this.columnMaxofHookValue_Cl; } }
+            public DataColumn MaxofHoopDiaColumn { get { return this.columnMaxofHoopDia; } }
+            public DataColumn MaxofHDColumn { get { return this.columnMaxofHD; } }
+            public DataColumn MaxofHoopDia_ClColumn { get { return this.columnMaxofHoopDia_Cl; } }
+            public DataColumn LapColumn { get { return this.columnLap; } }
+            public DataColumn Lap_CLColumn { get { return this.columnLap_CL; } }
             public DataColumn fckColumn { get { return this.columnfck; } }
             public DataColumn fck1Column { get { return this.columnfck1; } }
             public DataColumn fck_ClColumn { get { return this.columnfck_Cl; } }
             public DataColumn fyColumn { get { return this.columnfy; } }
             public DataColumn fy_ClColumn { get { return this.columnfy_Cl; } }
+            public DataColumn MinofHS1Column { get { return this.columnMinofHS1; } }
+            public DataColumn MinofHs2Column { get { return this.columnMinofHs2; } }
+            public DataColumn MinofHoopSpacingColumn { get { return this.columnMinofHoopSpacing; } }
+            public DataColumn MinofHoopSpacing_ClColumn { get { return this.columnMinofHoopSpacing_Cl; } }
             [global::System.ComponentModel.Browsable(false)]
             public int Count { get { return this.Rows.Count; } }
             public DuctileDetailingBeamsRow this[int index] { get { return ((DuctileDetailingBeamsRow)(this.Rows[index])); } }
             public void AddDuctileDetailingBeamsRow(DuctileDetailingBeamsRow row) { this.Rows.Add(row); }
-            public DuctileDetailingBeamsRow AddDuctileDetailingBeamsRow(int C0, string C1, string C2, double C3, string C4, double C5, string C6, double C7, string C8, double C9, string C10, double C11, string C12, int C13, string C14, double C15, string C16, int C17, string C18, double C19, string C20, int C21, string C22, int C23, string C24, int C25, string C26, int C27, string C28, int C29, string C30, int C31, int C32, string C33, int C34, int C35, string C36, int C37, string C38, int C39, int C40, string C41, int C42, string C43, int C44, double C45, int C46, string C47) {
+            public DuctileDetailingBeamsRow AddDuctileDetailingBeamsRow(double Storeys, string Storeys_CL, string HookType_CL, double DepthRatio, string DepthRatio_CL, double MinTensionSteel, string MinTensionSteel_CL, double Steel, string Steel_CL, double SteelRatio, string SteelRatio_CL, double MaxDepth, string MaxDepth_CL, double Minfacebars, string Minfacebars_CL, double MaxfaceSteel, string MaxfaceSteel_CL, double Ld, string Ld_CL, double MaxHoopSpacing, string MaxHoopSpacing_CL, double ClearSpan, string ClearSpan_CL, double MinWidth, string MinWidth_CL, double Firsthoop, string Firsthoop_CL, double MaxofHoopSpacing, string MaxofHoopSpacing_Cl, double CriticalSection, string CriticalSection_CL, double MaxofHookValue, double MaxofHV, string MaxofHookValue_Cl, double MaxofHoopDia, double MaxofHD, string MaxofHoopDia_Cl, double Lap, string Lap_CL, double fck, double fck1, string fck_Cl, double fy, string fy_Cl, double MinofHS1, double MinofHs2, double MinofHoopSpacing, string MinofHoopSpacing_Cl) {
                 DuctileDetailingBeamsRow rowDuctileDetailingBeamsRow = ((DuctileDetailingBeamsRow)(this.NewRow()));
-                object[] columnValuesArray = new object[] {C0, C1, C2, C3, C4, C5, C6, C7, C8, C9, C10, C11, C12, C13, C14, C15, C16, C17, C18, C19, C20, C21, C22, C23, C24, C25, C26, C27, C28, C29, C30, C31, C32, C33, C34, C35, C36, C37, C38, C39, C40, C41, C42, C43, C44, C45, C46, C47};
+                object[] columnValuesArray = new object[] {Storeys, Storeys_CL, HookType_CL, DepthRatio, DepthRatio_CL, MinTensionSteel, MinTensionSteel_CL, Steel, Steel_CL, SteelRatio, SteelRatio_CL, MaxDepth, MaxDepth_CL, Minfacebars, Minfacebars_CL, MaxfaceSteel, MaxfaceSteel_CL, Ld, Ld_CL, MaxHoopSpacing, MaxHoopSpacing_CL, ClearSpan, ClearSpan_CL, MinWidth, MinWidth_CL, Firsthoop, Firsthoop_CL, MaxofHoopSpacing, MaxofHoopSpacing_Cl, CriticalSection, CriticalSection_CL, MaxofHookValue, MaxofHV, MaxofHookValue_Cl, MaxofHoopDia, MaxofHD, MaxofHoopDia_Cl, Lap, Lap_CL, fck, fck1, fck_Cl, fy, fy_Cl, MinofHS1, MinofHs2, MinofHoopSpacing, MinofHoopSpacing_Cl};
                 rowDuctileDetailingBeamsRow.ItemArray = columnValuesArray;
                 this.Rows.Add(rowDuctileDetailingBeamsRow);
                 return rowDuctileDetailingBeamsRow;
@@ -1377,152 +1381,104 @@ namespace MelnoNix {
             }
             protected override DataTable CreateInstance() { return new DuctileDetailingBeamsDataTable(); }
             internal void InitVars() {
-                this.columnClearSpan = base.Columns["ClearSpan"];
-                this.columnClearSpan_CL = base.Columns["ClearSpan_CL"];
-                this.columnCriticalSection = base.Columns["CriticalSection"];
-                this.columnCriticalSection_CL = base.Columns["CriticalSection_CL"];
-                this.columnDepthRatio = base.Columns["DepthRatio"];
-                this.columnDepthRatio_CL = base.Columns["DepthRatio_CL"];
-                this.columnFirsthoop = base.Columns["Firsthoop"];
-                this.columnFirsthoop_CL = base.Columns["Firsthoop_CL"];
-                this.columnHookType_CL = base.Columns["HookType_CL"];
-                this.columnLap = base.Columns["Lap"];
-                this.columnLap_CL = base.Columns["Lap_CL"];
-                this.columnLd = base.Columns["Ld"];
-                this.columnLd_CL = base.Columns["Ld_CL"];
-                this.columnMaxDepth = base.Columns["MaxDepth"];
-                this.columnMaxDepth_CL = base.Columns["MaxDepth_CL"];
-                this.columnMaxHoopSpacing = base.Columns["MaxHoopSpacing"];
-                this.columnMaxHoopSpacing_CL = base.Columns["MaxHoopSpacing_CL"];
-                this.columnMaxfaceSteel = base.Columns["MaxfaceSteel"];
-                this.columnMaxfaceSteel_CL = base.Columns["MaxfaceSteel_CL"];
-                this.columnMaxofHD = base.Columns["MaxofHD"];
-                this.columnMaxofHV = base.Columns["MaxofHV"];
-                this.columnMaxofHookValue = base.Columns["MaxofHookValue"];
-                this.columnMaxofHookValue_Cl = base.Columns["MaxofHookValue_Cl"];
-                this.columnMaxofHoopDia = base.Columns["MaxofHoopDia"];
-                this.columnMaxofHoopDia_Cl = base.Columns["MaxofHoopDia_Cl"];
-                this.columnMaxofHoopSpacing = base.Columns["MaxofHoopSpacing"];
-                this.columnMaxofHoopSpacing_Cl = base.Columns["MaxofHoopSpacing_Cl"];
-                this.columnMinTensionSteel = base.Columns["MinTensionSteel"];
-                this.columnMinTensionSteel_CL = base.Columns["MinTensionSteel_CL"];
-                this.columnMinWidth = base.Columns["MinWidth"];
-                this.columnMinWidth_CL = base.Columns["MinWidth_CL"];
-                this.columnMinfacebars = base.Columns["Minfacebars"];
-                this.columnMinfacebars_CL = base.Columns["Minfacebars_CL"];
-                this.columnMinofHS1 = base.Columns["MinofHS1"];
-                this.columnMinofHoopSpacing = base.Columns["MinofHoopSpacing"];
-                this.columnMinofHoopSpacing_Cl = base.Columns["MinofHoopSpacing_Cl"];
-                this.columnMinofHs2 = base.Columns["MinofHs2"];
-                this.columnSteel = base.Columns["Steel"];
-                this.columnSteelRatio = base.Columns["SteelRatio"];
-                this.columnSteelRatio_CL = base.Columns["SteelRatio_CL"];
-                this.columnSteel_CL = base.Columns["Steel_CL"];
                 this.columnStoreys = base.Columns["Storeys"];
                 this.columnStoreys_CL = base.Columns["Storeys_CL"];
+                this.columnHookType_CL = base.Columns["HookType_CL"];
+                this.columnDepthRatio = base.Columns["DepthRatio"];
+                this.columnDepthRatio_CL = base.Columns["DepthRatio_CL"];
+                this.columnMinTensionSteel = base.Columns["MinTensionSteel"];
+                this.columnMinTensionSteel_CL = base.Columns["MinTensionSteel_CL"];
+                this.columnSteel = base.Columns["Steel"];
+                this.columnSteel_CL = base.Columns["Steel_CL"];
+                this.columnSteelRatio = base.Columns["SteelRatio"];
+                this.columnSteelRatio_CL = base.Columns["SteelRatio_CL"];
+                this.columnMaxDepth = base.Columns["MaxDepth"];
+                this.columnMaxDepth_CL = base.Columns["MaxDepth_CL"];
+                this.columnMinfacebars = base.Columns["Minfacebars"];
+                this.columnMinfacebars_CL = base.Columns["Minfacebars_CL"];
+                this.columnMaxfaceSteel = base.Columns["MaxfaceSteel"];
+                this.columnMaxfaceSteel_CL = base.Columns["MaxfaceSteel_CL"];
+                this.columnLd = base.Columns["Ld"];
+                this.columnLd_CL = base.Columns["Ld_CL"];
+                this.columnMaxHoopSpacing = base.Columns["MaxHoopSpacing"];
+                this.columnMaxHoopSpacing_CL = base.Columns["MaxHoopSpacing_CL"];
+                this.columnClearSpan = base.Columns["ClearSpan"];
+                this.columnClearSpan_CL = base.Columns["ClearSpan_CL"];
+                this.columnMinWidth = base.Columns["MinWidth"];
+                this.columnMinWidth_CL = base.Columns["MinWidth_CL"];
+                this.columnFirsthoop = base.Columns["Firsthoop"];
+                this.columnFirsthoop_CL = base.Columns["Firsthoop_CL"];
+                this.columnMaxofHoopSpacing = base.Columns["MaxofHoopSpacing"];
+                this.columnMaxofHoopSpacing_Cl = base.Columns["MaxofHoopSpacing_Cl"];
+                this.columnCriticalSection = base.Columns["CriticalSection"];
+                this.columnCriticalSection_CL = base.Columns["CriticalSection_CL"];
+                this.columnMaxofHookValue = base.Columns["MaxofHookValue"];
+                this.columnMaxofHV = base.Columns["MaxofHV"];
+                this.columnMaxofHookValue_Cl = base.Columns["MaxofHookValue_Cl"];
+                this.columnMaxofHoopDia = base.Columns["MaxofHoopDia"];
+                this.columnMaxofHD = base.Columns["MaxofHD"];
+                this.columnMaxofHoopDia_Cl = base.Columns["MaxofHoopDia_Cl"];
+                this.columnLap = base.Columns["Lap"];
+                this.columnLap_CL = base.Columns["Lap_CL"];
                 this.columnfck = base.Columns["fck"];
                 this.columnfck1 = base.Columns["fck1"];
                 this.columnfck_Cl = base.Columns["fck_Cl"];
                 this.columnfy = base.Columns["fy"];
                 this.columnfy_Cl = base.Columns["fy_Cl"];
+                this.columnMinofHS1 = base.Columns["MinofHS1"];
+                this.columnMinofHs2 = base.Columns["MinofHs2"];
+                this.columnMinofHoopSpacing = base.Columns["MinofHoopSpacing"];
+                this.columnMinofHoopSpacing_Cl = base.Columns["MinofHoopSpacing_Cl"];
             }
             private void InitClass() {
-                base.Columns.Add(new DataColumn("C0", typeof(int)) { DefaultValue = 0 });
-                base.Columns.Add(new DataColumn("C1", typeof(string)) { DefaultValue = "" });
-                base.Columns.Add(new DataColumn("C2", typeof(string)) { DefaultValue = "" });
-                base.Columns.Add(new DataColumn("C3", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(new DataColumn("C4", typeof(string)) { DefaultValue = "" });
-                base.Columns.Add(new DataColumn("C5", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(new DataColumn("C6", typeof(string)) { DefaultValue = "" });
-                base.Columns.Add(new DataColumn("C7", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(new DataColumn("C8", typeof(string)) { DefaultValue = "" });
-                base.Columns.Add(new DataColumn("C9", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(new DataColumn("C10", typeof(string)) { DefaultValue = "" });
-                base.Columns.Add(new DataColumn("C11", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(new DataColumn("C12", typeof(string)) { DefaultValue = "" });
-                base.Columns.Add(new DataColumn("C13", typeof(int)) { DefaultValue = 0 });
-                base.Columns.Add(new DataColumn("C14", typeof(string)) { DefaultValue = "" });
-                base.Columns.Add(new DataColumn("C15", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(new DataColumn("C16", typeof(string)) { DefaultValue = "" });
-                base.Columns.Add(new DataColumn("C17", typeof(int)) { DefaultValue = 0 });
-                base.Columns.Add(new DataColumn("C18", typeof(string)) { DefaultValue = "" });
-                base.Columns.Add(new DataColumn("C19", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(new DataColumn("C20", typeof(string)) { DefaultValue = "" });
-                base.Columns.Add(new DataColumn("C21", typeof(int)) { DefaultValue = 0 });
-                base.Columns.Add(new DataColumn("C22", typeof(string)) { DefaultValue = "" });
-                base.Columns.Add(new DataColumn("C23", typeof(int)) { DefaultValue = 0 });
-                base.Columns.Add(new DataColumn("C24", typeof(string)) { DefaultValue = "" });
-                base.Columns.Add(new DataColumn("C25", typeof(int)) { DefaultValue = 0 });
-                base.Columns.Add(new DataColumn("C26", typeof(string)) { DefaultValue = "" });
-                base.Columns.Add(new DataColumn("C27", typeof(int)) { DefaultValue = 0 });
-                base.Columns.Add(new DataColumn("C28", typeof(string)) { DefaultValue = "" });
-                base.Columns.Add(new DataColumn("C29", typeof(int)) { DefaultValue = 0 });
-                base.Columns.Add(new DataColumn("C30", typeof(string)) { DefaultValue = "" });
-                base.Columns.Add(new DataColumn("C31", typeof(int)) { DefaultValue = 0 });
-                base.Columns.Add(new DataColumn("C32", typeof(int)) { DefaultValue = 0 });
-                base.Columns.Add(new DataColumn("C33", typeof(string)) { DefaultValue = "" });
-                base.Columns.Add(new DataColumn("C34", typeof(int)) { DefaultValue = 0 });
-                base.Columns.Add(new DataColumn("C35", typeof(int)) { DefaultValue = 0 });
-                base.Columns.Add(new DataColumn("C36", typeof(string)) { DefaultValue = "" });
-                base.Columns.Add(new DataColumn("C37", typeof(int)) { DefaultValue = 0 });
-                base.Columns.Add(new DataColumn("C38", typeof(string)) { DefaultValue = "" });
-                base.Columns.Add(new DataColumn("C39", typeof(int)) { DefaultValue = 0 });
-                base.Columns.Add(new DataColumn("C40", typeof(int)) { DefaultValue = 0 });
-                base.Columns.Add(new DataColumn("C41", typeof(string)) { DefaultValue = "" });
-                base.Columns.Add(new DataColumn("C42", typeof(int)) { DefaultValue = 0 });
-                base.Columns.Add(new DataColumn("C43", typeof(string)) { DefaultValue = "" });
-                base.Columns.Add(new DataColumn("C44", typeof(int)) { DefaultValue = 0 });
-                base.Columns.Add(new DataColumn("C45", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(new DataColumn("C46", typeof(int)) { DefaultValue = 0 });
-                base.Columns.Add(new DataColumn("C47", typeof(string)) { DefaultValue = "" });
-                base.Columns.Add(this.columnClearSpan = new DataColumn("ClearSpan", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(this.columnClearSpan_CL = new DataColumn("ClearSpan_CL", typeof(string)) { DefaultValue = "" });
-                base.Columns.Add(this.columnCriticalSection = new DataColumn("CriticalSection", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(this.columnCriticalSection_CL = new DataColumn("CriticalSection_CL", typeof(string)) { DefaultValue = "" });
-                base.Columns.Add(this.columnDepthRatio = new DataColumn("DepthRatio", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(this.columnDepthRatio_CL = new DataColumn("DepthRatio_CL", typeof(string)) { DefaultValue = "" });
-                base.Columns.Add(this.columnFirsthoop = new DataColumn("Firsthoop", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(this.columnFirsthoop_CL = new DataColumn("Firsthoop_CL", typeof(string)) { DefaultValue = "" });
-                base.Columns.Add(this.columnHookType_CL = new DataColumn("HookType_CL", typeof(string)) { DefaultValue = "" });
-                base.Columns.Add(this.columnLap = new DataColumn("Lap", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(this.columnLap_CL = new DataColumn("Lap_CL", typeof(string)) { DefaultValue = "" });
-                base.Columns.Add(this.columnLd = new DataColumn("Ld", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(this.columnLd_CL = new DataColumn("Ld_CL", typeof(string)) { DefaultValue = "" });
-                base.Columns.Add(this.columnMaxDepth = new DataColumn("MaxDepth", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(this.columnMaxDepth_CL = new DataColumn("MaxDepth_CL", typeof(string)) { DefaultValue = "" });
-                base.Columns.Add(this.columnMaxHoopSpacing = new DataColumn("MaxHoopSpacing", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(this.columnMaxHoopSpacing_CL = new DataColumn("MaxHoopSpacing_CL", typeof(string)) { DefaultValue = "" });
-                base.Columns.Add(this.columnMaxfaceSteel = new DataColumn("MaxfaceSteel", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(this.columnMaxfaceSteel_CL = new DataColumn("MaxfaceSteel_CL", typeof(string)) { DefaultValue = "" });
-                base.Columns.Add(this.columnMaxofHD = new DataColumn("MaxofHD", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(this.columnMaxofHV = new DataColumn("MaxofHV", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(this.columnMaxofHookValue = new DataColumn("MaxofHookValue", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(this.columnMaxofHookValue_Cl = new DataColumn("MaxofHookValue_Cl", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(this.columnMaxofHoopDia = new DataColumn("MaxofHoopDia", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(this.columnMaxofHoopDia_Cl = new DataColumn("MaxofHoopDia_Cl", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(this.columnMaxofHoopSpacing = new DataColumn("MaxofHoopSpacing", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(this.columnMaxofHoopSpacing_Cl = new DataColumn("MaxofHoopSpacing_Cl", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(this.columnMinTensionSteel = new DataColumn("MinTensionSteel", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(this.columnMinTensionSteel_CL = new DataColumn("MinTensionSteel_CL", typeof(string)) { DefaultValue = "" });
-                base.Columns.Add(this.columnMinWidth = new DataColumn("MinWidth", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(this.columnMinWidth_CL = new DataColumn("MinWidth_CL", typeof(string)) { DefaultValue = "" });
-                base.Columns.Add(this.columnMinfacebars = new DataColumn("Minfacebars", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(this.columnMinfacebars_CL = new DataColumn("Minfacebars_CL", typeof(string)) { DefaultValue = "" });
-                base.Columns.Add(this.columnMinofHS1 = new DataColumn("MinofHS1", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(this.columnMinofHoopSpacing = new DataColumn("MinofHoopSpacing", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(this.columnMinofHoopSpacing_Cl = new DataColumn("MinofHoopSpacing_Cl", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(this.columnMinofHs2 = new DataColumn("MinofHs2", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(this.columnSteel = new DataColumn("Steel", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(this.columnSteelRatio = new DataColumn("SteelRatio", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(this.columnSteelRatio_CL = new DataColumn("SteelRatio_CL", typeof(string)) { DefaultValue = "" });
-                base.Columns.Add(this.columnSteel_CL = new DataColumn("Steel_CL", typeof(string)) { DefaultValue = "" });
                 base.Columns.Add(this.columnStoreys = new DataColumn("Storeys", typeof(double)) { DefaultValue = 0D });
                 base.Columns.Add(this.columnStoreys_CL = new DataColumn("Storeys_CL", typeof(string)) { DefaultValue = "" });
+                base.Columns.Add(this.columnHookType_CL = new DataColumn("HookType_CL", typeof(string)) { DefaultValue = "" });
+                base.Columns.Add(this.columnDepthRatio = new DataColumn("DepthRatio", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(this.columnDepthRatio_CL = new DataColumn("DepthRatio_CL", typeof(string)) { DefaultValue = "" });
+                base.Columns.Add(this.columnMinTensionSteel = new DataColumn("MinTensionSteel", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(this.columnMinTensionSteel_CL = new DataColumn("MinTensionSteel_CL", typeof(string)) { DefaultValue = "" });
+                base.Columns.Add(this.columnSteel = new DataColumn("Steel", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(this.columnSteel_CL = new DataColumn("Steel_CL", typeof(string)) { DefaultValue = "" });
+                base.Columns.Add(this.columnSteelRatio = new DataColumn("SteelRatio", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(this.columnSteelRatio_CL = new DataColumn("SteelRatio_CL", typeof(string)) { DefaultValue = "" });
+                base.Columns.Add(this.columnMaxDepth = new DataColumn("MaxDepth", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(this.columnMaxDepth_CL = new DataColumn("MaxDepth_CL", typeof(string)) { DefaultValue = "" });
+                base.Columns.Add(this.columnMinfacebars = new DataColumn("Minfacebars", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(this.columnMinfacebars_CL = new DataColumn("Minfacebars_CL", typeof(string)) { DefaultValue = "" });
+                base.Columns.Add(this.columnMaxfaceSteel = new DataColumn("MaxfaceSteel", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(this.columnMaxfaceSteel_CL = new DataColumn("MaxfaceSteel_CL", typeof(string)) { DefaultValue = "" });
+                base.Columns.Add(this.columnLd = new DataColumn("Ld", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(this.columnLd_CL = new DataColumn("Ld_CL", typeof(string)) { DefaultValue = "" });
+                base.Columns.Add(this.columnMaxHoopSpacing = new DataColumn("MaxHoopSpacing", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(this.columnMaxHoopSpacing_CL = new DataColumn("MaxHoopSpacing_CL", typeof(string)) { DefaultValue = "" });
+                base.Columns.Add(this.columnClearSpan = new DataColumn("ClearSpan", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(this.columnClearSpan_CL = new DataColumn("ClearSpan_CL", typeof(string)) { DefaultValue = "" });
+                base.Columns.Add(this.columnMinWidth = new DataColumn("MinWidth", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(this.columnMinWidth_CL = new DataColumn("MinWidth_CL", typeof(string)) { DefaultValue = "" });
+                base.Columns.Add(this.columnFirsthoop = new DataColumn("Firsthoop", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(this.columnFirsthoop_CL = new DataColumn("Firsthoop_CL", typeof(string)) { DefaultValue = "" });
+                base.Columns.Add(this.columnMaxofHoopSpacing = new DataColumn("MaxofHoopSpacing", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(this.columnMaxofHoopSpacing_Cl = new DataColumn("MaxofHoopSpacing_Cl", typeof(string)) { DefaultValue = "" });
+                base.Columns.Add(this.columnCriticalSection = new DataColumn("CriticalSection", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(this.columnCriticalSection_CL = new DataColumn("CriticalSection_CL", typeof(string)) { DefaultValue = "" });
+                base.Columns.Add(this.columnMaxofHookValue = new DataColumn("MaxofHookValue", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(this.columnMaxofHV = new DataColumn("MaxofHV", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(this.columnMaxofHookValue_Cl = new DataColumn("MaxofHookValue_Cl", typeof(string)) { DefaultValue = "" });
+                base.Columns.Add(this.columnMaxofHoopDia = new DataColumn("MaxofHoopDia", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(this.columnMaxofHD = new DataColumn("MaxofHD", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(this.columnMaxofHoopDia_Cl = new DataColumn("MaxofHoopDia_Cl", typeof(string)) { DefaultValue = "" });
+                base.Columns.Add(this.columnLap = new DataColumn("Lap", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(this.columnLap_CL = new DataColumn("Lap_CL", typeof(string)) { DefaultValue = "" });
                 base.Columns.Add(this.columnfck = new DataColumn("fck", typeof(double)) { DefaultValue = 0D });
                 base.Columns.Add(this.columnfck1 = new DataColumn("fck1", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(this.columnfck_Cl = new DataColumn("fck_Cl", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(this.columnfck_Cl = new DataColumn("fck_Cl", typeof(string)) { DefaultValue = "" });
                 base.Columns.Add(this.columnfy = new DataColumn("fy", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(this.columnfy_Cl = new DataColumn("fy_Cl", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(this.columnfy_Cl = new DataColumn("fy_Cl", typeof(string)) { DefaultValue = "" });
+                base.Columns.Add(this.columnMinofHS1 = new DataColumn("MinofHS1", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(this.columnMinofHs2 = new DataColumn("MinofHs2", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(this.columnMinofHoopSpacing = new DataColumn("MinofHoopSpacing", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(this.columnMinofHoopSpacing_Cl = new DataColumn("MinofHoopSpacing_Cl", typeof(string)) { DefaultValue = "" });
             }
             public DuctileDetailingBeamsRow NewDuctileDetailingBeamsRow() { return ((DuctileDetailingBeamsRow)(this.NewRow())); }
             protected override DataRow NewRowFromBuilder(DataRowBuilder builder) { return new DuctileDetailingBeamsRow(builder); }
@@ -1532,82 +1488,82 @@ namespace MelnoNix {
         public partial class DuctileDetailingBeamsRow : DataRow {
             private DuctileDetailingBeamsDataTable tableDuctileDetailingBeams;
             internal DuctileDetailingBeamsRow(DataRowBuilder rb) : base(rb) { this.tableDuctileDetailingBeams = ((DuctileDetailingBeamsDataTable)(this.Table)); }
-            public double ClearSpan { get { return ((double)(this[this.tableDuctileDetailingBeams.ClearSpanColumn])); } set { this[this.tableDuctileDetailingBeams.ClearSpanColumn] = value; } }
-            public string ClearSpan_CL { get { return ((string)(this[this.tableDuctileDetailingBeams.ClearSpan_CLColumn])); } set { this[this.tableDuctileDetailingBeams.ClearSpan_CLColumn] = value; } }
-            public double CriticalSection { get { return ((double)(this[this.tableDuctileDetailingBeams.CriticalSectionColumn])); } set { this[this.tableDuctileDetailingBeams.CriticalSectionColumn] = value; } }
-            public string CriticalSection_CL { get { return ((string)(this[this.tableDuctileDetailingBeams.CriticalSection_CLColumn])); } set { this[this.tableDuctileDetailingBeams.CriticalSection_CLColumn] = value; } }
-            public double DepthRatio { get { return ((double)(this[this.tableDuctileDetailingBeams.DepthRatioColumn])); } set { this[this.tableDuctileDetailingBeams.DepthRatioColumn] = value; } }
-            public string DepthRatio_CL { get { return ((string)(this[this.tableDuctileDetailingBeams.DepthRatio_CLColumn])); } set { this[this.tableDuctileDetailingBeams.DepthRatio_CLColumn] = value; } }
-            public double Firsthoop { get { return ((double)(this[this.tableDuctileDetailingBeams.FirsthoopColumn])); } set { this[this.tableDuctileDetailingBeams.FirsthoopColumn] = value; } }
-            public string Firsthoop_CL { get { return ((string)(this[this.tableDuctileDetailingBeams.Firsthoop_CLColumn])); } set { this[this.tableDuctileDetailingBeams.Firsthoop_CLColumn] = value; } }
-            public string HookType_CL { get { return ((string)(this[this.tableDuctileDetailingBeams.HookType_CLColumn])); } set { this[this.tableDuctileDetailingBeams.HookType_CLColumn] = value; } }
-            public double Lap { get { return ((double)(this[this.tableDuctileDetailingBeams.LapColumn])); } set { this[this.tableDuctileDetailingBeams.LapColumn] = value; } }
-            public string Lap_CL { get { return ((string)(this[this.tableDuctileDetailingBeams.Lap_CLColumn])); } set { this[this.tableDuctileDetailingBeams.Lap_CLColumn] = value; } }
-            public double Ld { get { return ((double)(this[this.tableDuctileDetailingBeams.LdColumn])); } set { this[this.tableDuctileDetailingBeams.LdColumn] = value; } }
-            public string Ld_CL { get { return ((string)(this[this.tableDuctileDetailingBeams.Ld_CLColumn])); } set { this[this.tableDuctileDetailingBeams.Ld_CLColumn] = value; } }
-            public double MaxDepth { get { return ((double)(this[this.tableDuctileDetailingBeams.MaxDepthColumn])); } set { this[this.tableDuctileDetailingBeams.MaxDepthColumn] = value; } }
-            public string MaxDepth_CL { get { return ((string)(this[this.tableDuctileDetailingBeams.MaxDepth_CLColumn])); } set { this[this.tableDuctileDetailingBeams.MaxDepth_CLColumn] = value; } }
-            public double MaxHoopSpacing { get { return ((double)(this[this.tableDuctileDetailingBeams.MaxHoopSpacingColumn])); } set { this[this.tableDuctileDetailingBeams.MaxHoopSpacingColumn] = value; } }
-            public string MaxHoopSpacing_CL { get { return ((string)(this[this.tableDuctileDetailingBeams.MaxHoopSpacing_CLColumn])); } set { this[this.tableDuctileDetailingBeams.MaxHoopSpacing_CLColumn] = value; } }
-            public double MaxfaceSteel { get { return ((double)(this[this.tableDuctileDetailingBeams.MaxfaceSteelColumn])); } set { this[this.tableDuctileDetailingBeams.MaxfaceSteelColumn] = value; } }
-            public string MaxfaceSteel_CL { get { return ((string)(this[this.tableDuctileDetailingBeams.MaxfaceSteel_CLColumn])); } set { this[this.tableDuctileDetailingBeams.MaxfaceSteel_CLColumn] = value; } }
-            public double MaxofHD { get { return ((double)(this[this.tableDuctileDetailingBeams.MaxofHDColumn])); } set { this[this.tableDuctileDetailingBeams.MaxofHDColumn] = value; } }
-            public double MaxofHV { get { return ((double)(this[this.tableDuctileDetailingBeams.MaxofHVColumn])); } set { this[this.tableDuctileDetailingBeams.MaxofHVColumn] = value; } }
-            public double MaxofHookValue { get { return ((double)(this[this.tableDuctileDetailingBeams.MaxofHookValueColumn])); } set { this[this.tableDuctileDetailingBeams.MaxofHookValueColumn] = value; } }
-            public double MaxofHookValue_Cl { get { return ((double)(this[this.tableDuctileDetailingBeams.MaxofHookValue_ClColumn])); } set { this[this.tableDuctileDetailingBeams.MaxofHookValue_ClColumn] = value; } }
-            public double MaxofHoopDia { get { return ((double)(this[this.tableDuctileDetailingBeams.MaxofHoopDiaColumn])); } set { this[this.tableDuctileDetailingBeams.MaxofHoopDiaColumn] = value; } }
-            public double MaxofHoopDia_Cl { get { return ((double)(this[this.tableDuctileDetailingBeams.MaxofHoopDia_ClColumn])); } set { this[this.tableDuctileDetailingBeams.MaxofHoopDia_ClColumn] = value; } }
-            public double MaxofHoopSpacing { get { return ((double)(this[this.tableDuctileDetailingBeams.MaxofHoopSpacingColumn])); } set { this[this.tableDuctileDetailingBeams.MaxofHoopSpacingColumn] = value; } }
-            public double MaxofHoopSpacing_Cl { get { return ((double)(this[this.tableDuctileDetailingBeams.MaxofHoopSpacing_ClColumn])); } set { this[this.tableDuctileDetailingBeams.MaxofHoopSpacing_ClColumn] = value; } }
-            public double MinTensionSteel { get { return ((double)(this[this.tableDuctileDetailingBeams.MinTensionSteelColumn])); } set { this[this.tableDuctileDetailingBeams.MinTensionSteelColumn] = value; } }
-            public string MinTensionSteel_CL { get { return ((string)(this[this.tableDuctileDetailingBeams.MinTensionSteel_CLColumn])); } set { this[this.tableDuctileDetailingBeams.MinTensionSteel_CLColumn] = value; } }
-            public double MinWidth { get { return ((double)(this[this.tableDuctileDetailingBeams.MinWidthColumn])); } set { this[this.tableDuctileDetailingBeams.MinWidthColumn] = value; } }
-            public string MinWidth_CL { get { return ((string)(this[this.tableDuctileDetailingBeams.MinWidth_CLColumn])); } set { this[this.tableDuctileDetailingBeams.MinWidth_CLColumn] = value; } }
-            public double Minfacebars { get { return ((double)(this[this.tableDuctileDetailingBeams.MinfacebarsColumn])); } set { this[this.tableDuctileDetailingBeams.MinfacebarsColumn] = value; } }
-            public string Minfacebars_CL { get { return ((string)(this[this.tableDuctileDetailingBeams.Minfacebars_CLColumn])); } set { this[this.tableDuctileDetailingBeams.Minfacebars_CLColumn] = value; } }
-            public double MinofHS1 { get { return ((double)(this[this.tableDuctileDetailingBeams.MinofHS1Column])); } set { this[this.tableDuctileDetailingBeams.MinofHS1Column] = value; } }
-            public double MinofHoopSpacing { get { return ((double)(this[this.tableDuctileDetailingBeams.MinofHoopSpacingColumn])); } set { this[this.tableDuctileDetailingBeams.MinofHoopSpacingColumn] = value; } }
-            public double MinofHoopSpacing_Cl { get { return ((double)(this[this.tableDuctileDetailingBeams.MinofHoopSpacing_ClColumn])); } set { this[this.tableDuctileDetailingBeams.MinofHoopSpacing_ClColumn] = value; } }
-            public double MinofHs2 { get { return ((double)(this[this.tableDuctileDetailingBeams.MinofHs2Column])); } set { this[this.tableDuctileDetailingBeams.MinofHs2Column] = value; } }
-            public double Steel { get { return ((double)(this[this.tableDuctileDetailingBeams.SteelColumn])); } set { this[this.tableDuctileDetailingBeams.SteelColumn] = value; } }
-            public double SteelRatio { get { return ((double)(this[this.tableDuctileDetailingBeams.SteelRatioColumn])); } set { this[this.tableDuctileDetailingBeams.SteelRatioColumn] = value; } }
-            public string SteelRatio_CL { get { return ((string)(this[this.tableDuctileDetailingBeams.SteelRatio_CLColumn])); } set { this[this.tableDuctileDetailingBeams.SteelRatio_CLColumn] = value; } }
-            public string Steel_CL { get { return ((string)(this[this.tableDuctileDetailingBeams.Steel_CLColumn])); } set { this[this.tableDuctileDetailingBeams.Steel_CLColumn] = value; } }
             public double Storeys { get { return ((double)(this[this.tableDuctileDetailingBeams.StoreysColumn])); } set { this[this.tableDuctileDetailingBeams.StoreysColumn] = value; } }
             public string Storeys_CL { get { return ((string)(this[this.tableDuctileDetailingBeams.Storeys_CLColumn])); } set { this[this.tableDuctileDetailingBeams.Storeys_CLColumn] = value; } }
+            public string HookType_CL { get { return ((string)(this[this.tableDuctileDetailingBeams.HookType_CLColumn])); } set { this[this.tableDuctileDetailingBeams.HookType_CLColumn] = value; } }
+            public double DepthRatio { get { return ((double)(this[this.tableDuctileDetailingBeams.DepthRatioColumn])); } set { this[this.tableDuctileDetailingBeams.DepthRatioColumn] = value; } }
+            public string DepthRatio_CL { get { return ((string)(this[this.tableDuctileDetailingBeams.DepthRatio_CLColumn])); } set { this[this.tableDuctileDetailingBeams.DepthRatio_CLColumn] = value; } }
+            public double MinTensionSteel { get { return ((double)(this[this.tableDuctileDetailingBeams.MinTensionSteelColumn])); } set { this[this.tableDuctileDetailingBeams.MinTensionSteelColumn] = value; } }
+            public string MinTensionSteel_CL { get { return ((string)(this[this.tableDuctileDetailingBeams.MinTensionSteel_CLColumn])); } set { this[this.tableDuctileDetailingBeams.MinTensionSteel_CLColumn] = value; } }
+            public double Steel { get { return ((double)(this[this.tableDuctileDetailingBeams.SteelColumn])); } set { this[this.tableDuctileDetailingBeams.SteelColumn] = value; } }
+            public string Steel_CL { get { return ((string)(this[this.tableDuctileDetailingBeams.Steel_CLColumn])); } set { this[this.tableDuctileDetailingBeams.Steel_CLColumn] = value; } }
+            public double SteelRatio { get { return ((double)(this[this.tableDuctileDetailingBeams.SteelRatioColumn])); } set { this[this.tableDuctileDetailingBeams.SteelRatioColumn] = value; } }
+            public string SteelRatio_CL { get { return ((string)(this[this.tableDuctileDetailingBeams.SteelRatio_CLColumn])); } set { this[this.tableDuctileDetailingBeams.SteelRatio_CLColumn] = value; } }
+            public double MaxDepth { get { return ((double)(this[this.tableDuctileDetailingBeams.MaxDepthColumn])); } set { this[this.tableDuctileDetailingBeams.MaxDepthColumn] = value; } }
+            public string MaxDepth_CL { get { return ((string)(this[this.tableDuctileDetailingBeams.MaxDepth_CLColumn])); } set { this[this.tableDuctileDetailingBeams.MaxDepth_CLColumn] = value; } }
+            public double Minfacebars { get { return ((double)(this[this.tableDuctileDetailingBeams.MinfacebarsColumn])); } set { this[this.tableDuctileDetailingBeams.MinfacebarsColumn] = value; } }
+            public string Minfacebars_CL { get { return ((string)(this[this.tableDuctileDetailingBeams.Minfacebars_CLColumn])); } set { this[this.tableDuctileDetailingBeams.Minfacebars_CLColumn] = value; } }
+            public double MaxfaceSteel { get { return ((double)(this[this.tableDuctileDetailingBeams.MaxfaceSteelColumn])); } set { this[this.tableDuctileDetailingBeams.MaxfaceSteelColumn] = value; } }
+            public string MaxfaceSteel_CL { get { return ((string)(this[this.tableDuctileDetailingBeams.MaxfaceSteel_CLColumn])); } set { this[this.tableDuctileDetailingBeams.MaxfaceSteel_CLColumn] = value; } }
+            public double Ld { get { return ((double)(this[this.tableDuctileDetailingBeams.LdColumn])); } set { this[this.tableDuctileDetailingBeams.LdColumn] = value; } }
+            public string Ld_CL { get { return ((string)(this[this.tableDuctileDetailingBeams.Ld_CLColumn])); } set { this[this.tableDuctileDetailingBeams.Ld_CLColumn] = value; } }
+            public double MaxHoopSpacing { get { return ((double)(this[this.tableDuctileDetailingBeams.MaxHoopSpacingColumn])); } set { this[this.tableDuctileDetailingBeams.MaxHoopSpacingColumn] = value; } }
+            public string MaxHoopSpacing_CL { get { return ((string)(this[this.tableDuctileDetailingBeams.MaxHoopSpacing_CLColumn])); } set { this[this.tableDuctileDetailingBeams.MaxHoopSpacing_CLColumn] = value; } }
+            public double ClearSpan { get { return ((double)(this[this.tableDuctileDetailingBeams.ClearSpanColumn])); } set { this[this.tableDuctileDetailingBeams.ClearSpanColumn] = value; } }
+            public string ClearSpan_CL { get { return ((string)(this[this.tableDuctileDetailingBeams.ClearSpan_CLColumn])); } set { this[this.tableDuctileDetailingBeams.ClearSpan_CLColumn] = value; } }
+            public double MinWidth { get { return ((double)(this[this.tableDuctileDetailingBeams.MinWidthColumn])); } set { this[this.tableDuctileDetailingBeams.MinWidthColumn] = value; } }
+            public string MinWidth_CL { get { return ((string)(this[this.tableDuctileDetailingBeams.MinWidth_CLColumn])); } set { this[this.tableDuctileDetailingBeams.MinWidth_CLColumn] = value; } }
+            public double Firsthoop { get { return ((double)(this[this.tableDuctileDetailingBeams.FirsthoopColumn])); } set { this[this.tableDuctileDetailingBeams.FirsthoopColumn] = value; } }
+            public string Firsthoop_CL { get { return ((string)(this[this.tableDuctileDetailingBeams.Firsthoop_CLColumn])); } set { this[this.tableDuctileDetailingBeams.Firsthoop_CLColumn] = value; } }
+            public double MaxofHoopSpacing { get { return ((double)(this[this.tableDuctileDetailingBeams.MaxofHoopSpacingColumn])); } set { this[this.tableDuctileDetailingBeams.MaxofHoopSpacingColumn] = value; } }
+            public string MaxofHoopSpacing_Cl { get { return ((string)(this[this.tableDuctileDetailingBeams.MaxofHoopSpacing_ClColumn])); } set { this[this.tableDuctileDetailingBeams.MaxofHoopSpacing_ClColumn] = value; } }
+            public double CriticalSection { get { return ((double)(this[this.tableDuctileDetailingBeams.CriticalSectionColumn])); } set { this[this.tableDuctileDetailingBeams.CriticalSectionColumn] = value; } }
+            public string CriticalSection_CL { get { return ((string)(this[this.tableDuctileDetailingBeams.CriticalSection_CLColumn])); } set { this[this.tableDuctileDetailingBeams.CriticalSection_CLColumn] = value; } }
+            public double MaxofHookValue { get { return ((double)(this[this.tableDuctileDetailingBeams.MaxofHookValueColumn])); } set { this[this.tableDuctileDetailingBeams.MaxofHookValueColumn] = value; } }
+            public double MaxofHV { get { return ((double)(this[this.tableDuctileDetailingBeams.MaxofHVColumn])); } set { this[this.tableDuctileDetailingBeams.MaxofHVColumn] = value; } }
+            public string MaxofHookValue_Cl { get { return ((string)(this[this.tableDuctileDetailingBeams.MaxofHookValue_ClColumn])); } set { this[this.tableDuctileDetailingBeams.MaxofHookValue_ClColumn] = value; } }
+            public double MaxofHoopDia { get { return ((double)(this[this.tableDuctileDetailingBeams.MaxofHoopDiaColumn])); } set { this[this.tableDuctileDetailingBeams.MaxofHoopDiaColumn] = value; } }
+            public double MaxofHD { get { return ((double)(this[this.tableDuctileDetailingBeams.MaxofHDColumn])); } set { this[this.tableDuctileDetailingBeams.MaxofHDColumn] = value; } }
+            public string MaxofHoopDia_Cl { get { return ((string)(this[this.tableDuctileDetailingBeams.MaxofHoopDia_ClColumn])); } set { this[this.tableDuctileDetailingBeams.MaxofHoopDia_ClColumn] = value; } }
+            public double Lap { get { return ((double)(this[this.tableDuctileDetailingBeams.LapColumn])); } set { this[this.tableDuctileDetailingBeams.LapColumn] = value; } }
+            public string Lap_CL { get { return ((string)(this[this.tableDuctileDetailingBeams.Lap_CLColumn])); } set { this[this.tableDuctileDetailingBeams.Lap_CLColumn] = value; } }
             public double fck { get { return ((double)(this[this.tableDuctileDetailingBeams.fckColumn])); } set { this[this.tableDuctileDetailingBeams.fckColumn] = value; } }
             public double fck1 { get { return ((double)(this[this.tableDuctileDetailingBeams.fck1Column])); } set { this[this.tableDuctileDetailingBeams.fck1Column] = value; } }
-            public double fck_Cl { get { return ((double)(this[this.tableDuctileDetailingBeams.fck_ClColumn])); } set { this[this.tableDuctileDetailingBeams.fck_ClColumn] = value; } }
+            public string fck_Cl { get { return ((string)(this[this.tableDuctileDetailingBeams.fck_ClColumn])); } set { this[this.tableDuctileDetailingBeams.fck_ClColumn] = value; } }
             public double fy { get { return ((double)(this[this.tableDuctileDetailingBeams.fyColumn])); } set { this[this.tableDuctileDetailingBeams.fyColumn] = value; } }
-            public double fy_Cl { get { return ((double)(this[this.tableDuctileDetailingBeams.fy_ClColumn])); } set { this[this.tableDuctileDetailingBeams.fy_ClColumn] = value; } }
+            public string fy_Cl { get { return ((string)(this[this.tableDuctileDetailingBeams.fy_ClColumn])); } set { this[this.tableDuctileDetailingBeams.fy_ClColumn] = value; } }
+            public double MinofHS1 { get { return ((double)(this[this.tableDuctileDetailingBeams.MinofHS1Column])); } set { this[this.tableDuctileDetailingBeams.MinofHS1Column] = value; } }
+            public double MinofHs2 { get { return ((double)(this[this.tableDuctileDetailingBeams.MinofHs2Column])); } set { this[this.tableDuctileDetailingBeams.MinofHs2Column] = value; } }
+            public double MinofHoopSpacing { get { return ((double)(this[this.tableDuctileDetailingBeams.MinofHoopSpacingColumn])); } set { this[this.tableDuctileDetailingBeams.MinofHoopSpacingColumn] = value; } }
+            public string MinofHoopSpacing_Cl { get { return ((string)(this[this.tableDuctileDetailingBeams.MinofHoopSpacing_ClColumn])); } set { this[this.tableDuctileDetailingBeams.MinofHoopSpacing_ClColumn] = value; } }
         }
         [global::System.Serializable()]
         public partial class DuctileDetailingColumnsDataTable : TypedTableBase<DuctileDetailingColumnsRow> {
-            private DataColumn columnArchPrjLmt;
-            private DataColumn columnArchPrjLmt_CL;
-            private DataColumn columnCL1;
-            private DataColumn columnCL2;
-            private DataColumn columnCriticalLength;
-            private DataColumn columnCriticalLength_CL;
-            private DataColumn columnDimLmt;
-            private DataColumn columnDimLmt_CL;
-            private DataColumn columnHoopleg;
-            private DataColumn columnHoopleg_CL;
-            private DataColumn columnLD1;
-            private DataColumn columnLD2;
-            private DataColumn columnLapLocation;
-            private DataColumn columnLapLocation_CL;
             private DataColumn columnLeastDim;
             private DataColumn columnLeastDim_CL;
+            private DataColumn columnDimLmt;
+            private DataColumn columnDimLmt_CL;
+            private DataColumn columnLapLocation;
+            private DataColumn columnLapLocation_CL;
             private DataColumn columnMaxHoopSpace;
             private DataColumn columnMaxHoopSpace_CL;
+            private DataColumn columnArchPrjLmt;
+            private DataColumn columnArchPrjLmt_CL;
+            private DataColumn columnHoopleg;
+            private DataColumn columnHoopleg_CL;
+            private DataColumn columnCriticalLength;
+            private DataColumn columnCriticalLength_CL;
+            private DataColumn columnSpecialHoops;
+            private DataColumn columnSpecialHoops_CL;
             private DataColumn columnMinFootingConfig;
             private DataColumn columnMinFootingConfig_CL;
+            private DataColumn columnLD1;
+            private DataColumn columnLD2;
+            private DataColumn columnCL1;
+            private DataColumn columnCL2;
             private DataColumn columnSH1;
             private DataColumn columnSH2;
             private DataColumn columnSeismicZone_CL;
-            private DataColumn columnSpecialHoops;
-            private DataColumn columnSpecialHoops_CL;
             public DuctileDetailingColumnsDataTable() {
                 this.TableName = "DuctileDetailingColumns";
                 this.BeginInit();
@@ -1623,38 +1579,38 @@ namespace MelnoNix {
                 this.MinimumCapacity = table.MinimumCapacity;
             }
             protected DuctileDetailingColumnsDataTable(global::System.Runtime.Serialization.SerializationInfo info, global::System.Runtime.Serialization.StreamingContext context) : base(info, context) { this.InitVars(); }
-            public DataColumn ArchPrjLmtColumn { get { return this.columnArchPrjLmt; } }
-            public DataColumn ArchPrjLmt_CLColumn { get { return this.columnArchPrjLmt_CL; } }
-            public DataColumn CL1Column { get { return this.columnCL1; } }
-            public DataColumn CL2Column { get { return this.columnCL2; } }
-            public DataColumn CriticalLengthColumn { get { return this.columnCriticalLength; } }
-            public DataColumn CriticalLength_CLColumn { get { return this.columnCriticalLength_CL; } }
-            public DataColumn DimLmtColumn { get { return this.columnDimLmt; } }
-            public DataColumn DimLmt_CLColumn { get { return this.columnDimLmt_CL; } }
-            public DataColumn HooplegColumn { get { return this.columnHoopleg; } }
-            public DataColumn Hoopleg_CLColumn { get { return this.columnHoopleg_CL; } }
-            public DataColumn LD1Column { get { return this.columnLD1; } }
-            public DataColumn LD2Column { get { return this.columnLD2; } }
-            public DataColumn LapLocationColumn { get { return this.columnLapLocation; } }
-            public DataColumn LapLocation_CLColumn { get { return this.columnLapLocation_CL; } }
             public DataColumn LeastDimColumn { get { return this.columnLeastDim; } }
             public DataColumn LeastDim_CLColumn { get { return this.columnLeastDim_CL; } }
+            public DataColumn DimLmtColumn { get { return this.columnDimLmt; } }
+            public DataColumn DimLmt_CLColumn { get { return this.columnDimLmt_CL; } }
+            public DataColumn LapLocationColumn { get { return this.columnLapLocation; } }
+            public DataColumn LapLocation_CLColumn { get { return this.columnLapLocation_CL; } }
             public DataColumn MaxHoopSpaceColumn { get { return this.columnMaxHoopSpace; } }
             public DataColumn MaxHoopSpace_CLColumn { get { return this.columnMaxHoopSpace_CL; } }
+            public DataColumn ArchPrjLmtColumn { get { return this.columnArchPrjLmt; } }
+            public DataColumn ArchPrjLmt_CLColumn { get { return this.columnArchPrjLmt_CL; } }
+            public DataColumn HooplegColumn { get { return this.columnHoopleg; } }
+            public DataColumn Hoopleg_CLColumn { get { return this.columnHoopleg_CL; } }
+            public DataColumn CriticalLengthColumn { get { return this.columnCriticalLength; } }
+            public DataColumn CriticalLength_CLColumn { get { return this.columnCriticalLength_CL; } }
+            public DataColumn SpecialHoopsColumn { get { return this.columnSpecialHoops; } }
+            public DataColumn SpecialHoops_CLColumn { get { return this.columnSpecialHoops_CL; } }
             public DataColumn MinFootingConfigColumn { get { return this.columnMinFootingConfig; } }
             public DataColumn MinFootingConfig_CLColumn { get { return this.columnMinFootingConfig_CL; } }
+            public DataColumn LD1Column { get { return this.columnLD1; } }
+            public DataColumn LD2Column { get { return this.columnLD2; } }
+            public DataColumn CL1Column { get { return this.columnCL1; } }
+            public DataColumn CL2Column { get { return this.columnCL2; } }
             public DataColumn SH1Column { get { return this.columnSH1; } }
             public DataColumn SH2Column { get { return this.columnSH2; } }
             public DataColumn SeismicZone_CLColumn { get { return this.columnSeismicZone_CL; } }
-            public DataColumn SpecialHoopsColumn { get { return this.columnSpecialHoops; } }
-            public DataColumn SpecialHoops_CLColumn { get { return this.columnSpecialHoops_CL; } }
             [global::System.ComponentModel.Browsable(false)]
             public int Count { get { return this.Rows.Count; } }
             public DuctileDetailingColumnsRow this[int index] { get { return ((DuctileDetailingColumnsRow)(this.Rows[index])); } }
             public void AddDuctileDetailingColumnsRow(DuctileDetailingColumnsRow row) { this.Rows.Add(row); }
-            public DuctileDetailingColumnsRow AddDuctileDetailingColumnsRow(int C0, string C1, double C2, string C3, double C4, string C5, int C6, string C7, int C8, string C9, double C10, string C11, int C12, string C13, double C14, string C15, int C16, string C17, int C18, int C19, double C20, int C21, int C22, int C23, string C24) {
+            public DuctileDetailingColumnsRow AddDuctileDetailingColumnsRow(double LeastDim, string LeastDim_CL, double DimLmt, string DimLmt_CL, double LapLocation, string LapLocation_CL, double MaxHoopSpace, string MaxHoopSpace_CL, double ArchPrjLmt, string ArchPrjLmt_CL, double Hoopleg, string Hoopleg_CL, double CriticalLength, string CriticalLength_CL, double SpecialHoops, string SpecialHoops_CL, double MinFootingConfig, string MinFootingConfig_CL, double LD1, double LD2, double CL1, double CL2, double SH1, double SH2, string SeismicZone_CL) {
                 DuctileDetailingColumnsRow rowDuctileDetailingColumnsRow = ((DuctileDetailingColumnsRow)(this.NewRow()));
-                object[] columnValuesArray = new object[] {C0, C1, C2, C3, C4, C5, C6, C7, C8, C9, C10, C11, C12, C13, C14, C15, C16, C17, C18, C19, C20, C21, C22, C23, C24};
+                object[] columnValuesArray = new object[] {LeastDim, LeastDim_CL, DimLmt, DimLmt_CL, LapLocation, LapLocation_CL, MaxHoopSpace, MaxHoopSpace_CL, ArchPrjLmt, ArchPrjLmt_CL, Hoopleg, Hoopleg_CL, CriticalLength, CriticalLength_CL, SpecialHoops, SpecialHoops_CL, MinFootingConfig, MinFootingConfig_CL, LD1, LD2, CL1, CL2, SH1, SH2, SeismicZone_CL};
                 rowDuctileDetailingColumnsRow.ItemArray = columnValuesArray;
                 this.Rows.Add(rowDuctileDetailingColumnsRow);
                 return rowDuctileDetailingColumnsRow;
@@ -1666,83 +1622,58 @@ namespace MelnoNix {
             }
             protected override DataTable CreateInstance() { return new DuctileDetailingColumnsDataTable(); }
             internal void InitVars() {
-                this.columnArchPrjLmt = base.Columns["ArchPrjLmt"];
-                this.columnArchPrjLmt_CL = base.Columns["ArchPrjLmt_CL"];
-                this.columnCL1 = base.Columns["CL1"];
-                this.columnCL2 = base.Columns["CL2"];
-                this.columnCriticalLength = base.Columns["CriticalLength"];
-                this.columnCriticalLength_CL = base.Columns["CriticalLength_CL"];
-                this.columnDimLmt = base.Columns["DimLmt"];
-                this.columnDimLmt_CL = base.Columns["DimLmt_CL"];
-                this.columnHoopleg = base.Columns["Hoopleg"];
-                this.columnHoopleg_CL = base.Columns["Hoopleg_CL"];
-                this.columnLD1 = base.Columns["LD1"];
-                this.columnLD2 = base.Columns["LD2"];
-                this.columnLapLocation = base.Columns["LapLocation"];
-                this.columnLapLocation_CL = base.Columns["LapLocation_CL"];
                 this.columnLeastDim = base.Columns["LeastDim"];
                 this.columnLeastDim_CL = base.Columns["LeastDim_CL"];
+                this.columnDimLmt = base.Columns["DimLmt"];
+                this.columnDimLmt_CL = base.Columns["DimLmt_CL"];
+                this.columnLapLocation = base.Columns["LapLocation"];
+                this.columnLapLocation_CL = base.Columns["LapLocation_CL"];
                 this.columnMaxHoopSpace = base.Columns["MaxHoopSpace"];
                 this.columnMaxHoopSpace_CL = base.Columns["MaxHoopSpace_CL"];
+                this.columnArchPrjLmt = base.Columns["ArchPrjLmt"];
+                this.columnArchPrjLmt_CL = base.Columns["ArchPrjLmt_CL"];
+                this.columnHoopleg = base.Columns["Hoopleg"];
+                this.columnHoopleg_CL = base.Columns["Hoopleg_CL"];
+                this.columnCriticalLength = base.Columns["CriticalLength"];
+                this.columnCriticalLength_CL = base.Columns["CriticalLength_CL"];
+                this.columnSpecialHoops = base.Columns["SpecialHoops"];
+                this.columnSpecialHoops_CL = base.Columns["SpecialHoops_CL"];
                 this.columnMinFootingConfig = base.Columns["MinFootingConfig"];
                 this.columnMinFootingConfig_CL = base.Columns["MinFootingConfig_CL"];
+                this.columnLD1 = base.Columns["LD1"];
+                this.columnLD2 = base.Columns["LD2"];
+                this.columnCL1 = base.Columns["CL1"];
+                this.columnCL2 = base.Columns["CL2"];
                 this.columnSH1 = base.Columns["SH1"];
                 this.columnSH2 = base.Columns["SH2"];
                 this.columnSeismicZone_CL = base.Columns["SeismicZone_CL"];
-                this.columnSpecialHoops = base.Columns["SpecialHoops"];
-                this.columnSpecialHoops_CL = base.Columns["SpecialHoops_CL"];
             }
             private void InitClass() {
-                base.Columns.Add(new DataColumn("C0", typeof(int)) { DefaultValue = 0 });
-                base.Columns.Add(new DataColumn("C1", typeof(string)) { DefaultValue = "" });
-                base.Columns.Add(new DataColumn("C2", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(new DataColumn("C3", typeof(string)) { DefaultValue = "" });
-                base.Columns.Add(new DataColumn("C4", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(new DataColumn("C5", typeof(string)) { DefaultValue = "" });
-                base.Columns.Add(new DataColumn("C6", typeof(int)) { DefaultValue = 0 });
-                base.Columns.Add(new DataColumn("C7", typeof(string)) { DefaultValue = "" });
-                base.Columns.Add(new DataColumn("C8", typeof(int)) { DefaultValue = 0 });
-                base.Columns.Add(new DataColumn("C9", typeof(string)) { DefaultValue = "" });
-                base.Columns.Add(new DataColumn("C10", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(new DataColumn("C11", typeof(string)) { DefaultValue = "" });
-                base.Columns.Add(new DataColumn("C12", typeof(int)) { DefaultValue = 0 });
-                base.Columns.Add(new DataColumn("C13", typeof(string)) { DefaultValue = "" });
-                base.Columns.Add(new DataColumn("C14", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(new DataColumn("C15", typeof(string)) { DefaultValue = "" });
-                base.Columns.Add(new DataColumn("C16", typeof(int)) { DefaultValue = 0 });
-                base.Columns.Add(new DataColumn("C17", typeof(string)) { DefaultValue = "" });
-                base.Columns.Add(new DataColumn("C18", typeof(int)) { DefaultValue = 0 });
-                base.Columns.Add(new DataColumn("C19", typeof(int)) { DefaultValue = 0 });
-                base.Columns.Add(new DataColumn("C20", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(new DataColumn("C21", typeof(int)) { DefaultValue = 0 });
-                base.Columns.Add(new DataColumn("C22", typeof(int)) { DefaultValue = 0 });
-                base.Columns.Add(new DataColumn("C23", typeof(int)) { DefaultValue = 0 });
-                base.Columns.Add(new DataColumn("C24", typeof(string)) { DefaultValue = "" });
-                base.Columns.Add(this.columnArchPrjLmt = new DataColumn("ArchPrjLmt", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(this.columnArchPrjLmt_CL = new DataColumn("ArchPrjLmt_CL", typeof(string)) { DefaultValue = "" });
-                base.Columns.Add(this.columnCL1 = new DataColumn("CL1", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(this.columnCL2 = new DataColumn("CL2", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(this.columnCriticalLength = new DataColumn("CriticalLength", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(this.columnCriticalLength_CL = new DataColumn("CriticalLength_CL", typeof(string)) { DefaultValue = "" });
-                base.Columns.Add(this.columnDimLmt = new DataColumn("DimLmt", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(this.columnDimLmt_CL = new DataColumn("DimLmt_CL", typeof(string)) { DefaultValue = "" });
-                base.Columns.Add(this.columnHoopleg = new DataColumn("Hoopleg", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(this.columnHoopleg_CL = new DataColumn("Hoopleg_CL", typeof(string)) { DefaultValue = "" });
-                base.Columns.Add(this.columnLD1 = new DataColumn("LD1", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(this.columnLD2 = new DataColumn("LD2", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(this.columnLapLocation = new DataColumn("LapLocation", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(this.columnLapLocation_CL = new DataColumn("LapLocation_CL", typeof(string)) { DefaultValue = "" });
                 base.Columns.Add(this.columnLeastDim = new DataColumn("LeastDim", typeof(double)) { DefaultValue = 0D });
                 base.Columns.Add(this.columnLeastDim_CL = new DataColumn("LeastDim_CL", typeof(string)) { DefaultValue = "" });
+                base.Columns.Add(this.columnDimLmt = new DataColumn("DimLmt", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(this.columnDimLmt_CL = new DataColumn("DimLmt_CL", typeof(string)) { DefaultValue = "" });
+                base.Columns.Add(this.columnLapLocation = new DataColumn("LapLocation", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(this.columnLapLocation_CL = new DataColumn("LapLocation_CL", typeof(string)) { DefaultValue = "" });
                 base.Columns.Add(this.columnMaxHoopSpace = new DataColumn("MaxHoopSpace", typeof(double)) { DefaultValue = 0D });
                 base.Columns.Add(this.columnMaxHoopSpace_CL = new DataColumn("MaxHoopSpace_CL", typeof(string)) { DefaultValue = "" });
+                base.Columns.Add(this.columnArchPrjLmt = new DataColumn("ArchPrjLmt", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(this.columnArchPrjLmt_CL = new DataColumn("ArchPrjLmt_CL", typeof(string)) { DefaultValue = "" });
+                base.Columns.Add(this.columnHoopleg = new DataColumn("Hoopleg", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(this.columnHoopleg_CL = new DataColumn("Hoopleg_CL", typeof(string)) { DefaultValue = "" });
+                base.Columns.Add(this.columnCriticalLength = new DataColumn("CriticalLength", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(this.columnCriticalLength_CL = new DataColumn("CriticalLength_CL", typeof(string)) { DefaultValue = "" });
+                base.Columns.Add(this.columnSpecialHoops = new DataColumn("SpecialHoops", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(this.columnSpecialHoops_CL = new DataColumn("SpecialHoops_CL", typeof(string)) { DefaultValue = "" });
                 base.Columns.Add(this.columnMinFootingConfig = new DataColumn("MinFootingConfig", typeof(double)) { DefaultValue = 0D });
                 base.Columns.Add(this.columnMinFootingConfig_CL = new DataColumn("MinFootingConfig_CL", typeof(string)) { DefaultValue = "" });
+                base.Columns.Add(this.columnLD1 = new DataColumn("LD1", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(this.columnLD2 = new DataColumn("LD2", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(this.columnCL1 = new DataColumn("CL1", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(this.columnCL2 = new DataColumn("CL2", typeof(double)) { DefaultValue = 0D });
                 base.Columns.Add(this.columnSH1 = new DataColumn("SH1", typeof(double)) { DefaultValue = 0D });
                 base.Columns.Add(this.columnSH2 = new DataColumn("SH2", typeof(double)) { DefaultValue = 0D });
                 base.Columns.Add(this.columnSeismicZone_CL = new DataColumn("SeismicZone_CL", typeof(string)) { DefaultValue = "" });
-                base.Columns.Add(this.columnSpecialHoops = new DataColumn("SpecialHoops", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(this.columnSpecialHoops_CL = new DataColumn("SpecialHoops_CL", typeof(string)) { DefaultValue = "" });
             }
             public DuctileDetailingColumnsRow NewDuctileDetailingColumnsRow() { return ((DuctileDetailingColumnsRow)(this.NewRow())); }
             protected override DataRow NewRowFromBuilder(DataRowBuilder builder) { return new DuctileDetailingColumnsRow(builder); }
@@ -1752,42 +1683,42 @@ namespace MelnoNix {
         public partial class DuctileDetailingColumnsRow : DataRow {
             private DuctileDetailingColumnsDataTable tableDuctileDetailingColumns;
             internal DuctileDetailingColumnsRow(DataRowBuilder rb) : base(rb) { this.tableDuctileDetailingColumns = ((DuctileDetailingColumnsDataTable)(this.Table)); }
-            public double ArchPrjLmt { get { return ((double)(this[this.tableDuctileDetailingColumns.ArchPrjLmtColumn])); } set { this[this.tableDuctileDetailingColumns.ArchPrjLmtColumn] = value; } }
-            public string ArchPrjLmt_CL { get { return ((string)(this[this.tableDuctileDetailingColumns.ArchPrjLmt_CLColumn])); } set { this[this.tableDuctileDetailingColumns.ArchPrjLmt_CLColumn] = value; } }
-            public double CL1 { get { return ((double)(this[this.tableDuctileDetailingColumns.CL1Column])); } set { this[this.tableDuctileDetailingColumns.CL1Column] = value; } }
-            public double CL2 { get { return ((double)(this[this.tableDuctileDetailingColumns.CL2Column])); } set { this[this.tableDuctileDetailingColumns.CL2Column] = value; } }
-            public double CriticalLength { get { return ((double)(this[this.tableDuctileDetailingColumns.CriticalLengthColumn])); } set { this[this.tableDuctileDetailingColumns.CriticalLengthColumn] = value; } }
-            public string CriticalLength_CL { get { return ((string)(this[this.tableDuctileDetailingColumns.CriticalLength_CLColumn])); } set { this[this.tableDuctileDetailingColumns.CriticalLength_CLColumn] = value; } }
-            public double DimLmt { get { return ((double)(this[this.tableDuctileDetailingColumns.DimLmtColumn])); } set { this[this.tableDuctileDetailingColumns.DimLmtColumn] = value; } }
-            public string DimLmt_CL { get { return ((string)(this[this.tableDuctileDetailingColumns.DimLmt_CLColumn])); } set { this[this.tableDuctileDetailingColumns.DimLmt_CLColumn] = value; } }
-            public double Hoopleg { get { return ((double)(this[this.tableDuctileDetailingColumns.HooplegColumn])); } set { this[this.tableDuctileDetailingColumns.HooplegColumn] = value; } }
-            public string Hoopleg_CL { get { return ((string)(this[this.tableDuctileDetailingColumns.Hoopleg_CLColumn])); } set { this[this.tableDuctileDetailingColumns.Hoopleg_CLColumn] = value; } }
-            public double LD1 { get { return ((double)(this[this.tableDuctileDetailingColumns.LD1Column])); } set { this[this.tableDuctileDetailingColumns.LD1Column] = value; } }
-            public double LD2 { get { return ((double)(this[this.tableDuctileDetailingColumns.LD2Column])); } set { this[this.tableDuctileDetailingColumns.LD2Column] = value; } }
-            public double LapLocation { get { return ((double)(this[this.tableDuctileDetailingColumns.LapLocationColumn])); } set { this[this.tableDuctileDetailingColumns.LapLocationColumn] = value; } }
-            public string LapLocation_CL { get { return ((string)(this[this.tableDuctileDetailingColumns.LapLocation_CLColumn])); } set { this[this.tableDuctileDetailingColumns.LapLocation_CLColumn] = value; } }
             public double LeastDim { get { return ((double)(this[this.tableDuctileDetailingColumns.LeastDimColumn])); } set { this[this.tableDuctileDetailingColumns.LeastDimColumn] = value; } }
             public string LeastDim_CL { get { return ((string)(this[this.tableDuctileDetailingColumns.LeastDim_CLColumn])); } set { this[this.tableDuctileDetailingColumns.LeastDim_CLColumn] = value; } }
+            public double DimLmt { get { return ((double)(this[this.tableDuctileDetailingColumns.DimLmtColumn])); } set { this[this.tableDuctileDetailingColumns.DimLmtColumn] = value; } }
+            public string DimLmt_CL { get { return ((string)(this[this.tableDuctileDetailingColumns.DimLmt_CLColumn])); } set { this[this.tableDuctileDetailingColumns.DimLmt_CLColumn] = value; } }
+            public double LapLocation { get { return ((double)(this[this.tableDuctileDetailingColumns.LapLocationColumn])); } set { this[this.tableDuctileDetailingColumns.LapLocationColumn] = value; } }
+            public string LapLocation_CL { get { return ((string)(this[this.tableDuctileDetailingColumns.LapLocation_CLColumn])); } set { this[this.tableDuctileDetailingColumns.LapLocation_CLColumn] = value; } }
             public double MaxHoopSpace { get { return ((double)(this[this.tableDuctileDetailingColumns.MaxHoopSpaceColumn])); } set { this[this.tableDuctileDetailingColumns.MaxHoopSpaceColumn] = value; } }
             public string MaxHoopSpace_CL { get { return ((string)(this[this.tableDuctileDetailingColumns.MaxHoopSpace_CLColumn])); } set { this[this.tableDuctileDetailingColumns.MaxHoopSpace_CLColumn] = value; } }
+            public double ArchPrjLmt { get { return ((double)(this[this.tableDuctileDetailingColumns.ArchPrjLmtColumn])); } set { this[this.tableDuctileDetailingColumns.ArchPrjLmtColumn] = value; } }
+            public string ArchPrjLmt_CL { get { return ((string)(this[this.tableDuctileDetailingColumns.ArchPrjLmt_CLColumn])); } set { this[this.tableDuctileDetailingColumns.ArchPrjLmt_CLColumn] = value; } }
+            public double Hoopleg { get { return ((double)(this[this.tableDuctileDetailingColumns.HooplegColumn])); } set { this[this.tableDuctileDetailingColumns.HooplegColumn] = value; } }
+            public string Hoopleg_CL { get { return ((string)(this[this.tableDuctileDetailingColumns.Hoopleg_CLColumn])); } set { this[this.tableDuctileDetailingColumns.Hoopleg_CLColumn] = value; } }
+            public double CriticalLength { get { return ((double)(this[this.tableDuctileDetailingColumns.CriticalLengthColumn])); } set { this[this.tableDuctileDetailingColumns.CriticalLengthColumn] = value; } }
+            public string CriticalLength_CL { get { return ((string)(this[this.tableDuctileDetailingColumns.CriticalLength_CLColumn])); } set { this[this.tableDuctileDetailingColumns.CriticalLength_CLColumn] = value; } }
+            public double SpecialHoops { get { return ((double)(this[this.tableDuctileDetailingColumns.SpecialHoopsColumn])); } set { this[this.tableDuctileDetailingColumns.SpecialHoopsColumn] = value; } }
+            public string SpecialHoops_CL { get { return ((string)(this[this.tableDuctileDetailingColumns.SpecialHoops_CLColumn])); } set { this[this.tableDuctileDetailingColumns.SpecialHoops_CLColumn] = value; } }
             public double MinFootingConfig { get { return ((double)(this[this.tableDuctileDetailingColumns.MinFootingConfigColumn])); } set { this[this.tableDuctileDetailingColumns.MinFootingConfigColumn] = value; } }
             public string MinFootingConfig_CL { get { return ((string)(this[this.tableDuctileDetailingColumns.MinFootingConfig_CLColumn])); } set { this[this.tableDuctileDetailingColumns.MinFootingConfig_CLColumn] = value; } }
+            public double LD1 { get { return ((double)(this[this.tableDuctileDetailingColumns.LD1Column])); } set { this[this.tableDuctileDetailingColumns.LD1Column] = value; } }
+            public double LD2 { get { return ((double)(this[this.tableDuctileDetailingColumns.LD2Column])); } set { this[this.tableDuctileDetailingColumns.LD2Column] = value; } }
+            public double CL1 { get { return ((double)(this[this.tableDuctileDetailingColumns.CL1Column])); } set { this[this.tableDuctileDetailingColumns.CL1Column] = value; } }
+            public double CL2 { get { return ((double)(this[this.tableDuctileDetailingColumns.CL2Column])); } set { this[this.tableDuctileDetailingColumns.CL2Column] = value; } }
             public double SH1 { get { return ((double)(this[this.tableDuctileDetailingColumns.SH1Column])); } set { this[this.tableDuctileDetailingColumns.SH1Column] = value; } }
             public double SH2 { get { return ((double)(this[this.tableDuctileDetailingColumns.SH2Column])); } set { this[this.tableDuctileDetailingColumns.SH2Column] = value; } }
             public string SeismicZone_CL { get { return ((string)(this[this.tableDuctileDetailingColumns.SeismicZone_CLColumn])); } set { this[this.tableDuctileDetailingColumns.SeismicZone_CLColumn] = value; } }
-            public double SpecialHoops { get { return ((double)(this[this.tableDuctileDetailingColumns.SpecialHoopsColumn])); } set { this[this.tableDuctileDetailingColumns.SpecialHoopsColumn] = value; } }
-            public string SpecialHoops_CL { get { return ((string)(this[this.tableDuctileDetailingColumns.SpecialHoops_CLColumn])); } set { this[this.tableDuctileDetailingColumns.SpecialHoops_CLColumn] = value; } }
         }
         [global::System.Serializable()]
         public partial class EarthQuakeDetailsDataTable : TypedTableBase<EarthQuakeDetailsRow> {
-            private DataColumn columnDM;
-            private DataColumn columnIF;
-            private DataColumn columnLLRedFactor;
             private DataColumn columnRF;
+            private DataColumn columnZone;
+            private DataColumn columnIF;
             private DataColumn columnSS;
             private DataColumn columnST;
+            private DataColumn columnDM;
+            private DataColumn columnLLRedFactor;
             private DataColumn columnVisiable;
-            private DataColumn columnZone;
             public EarthQuakeDetailsDataTable() {
                 this.TableName = "EarthQuakeDetails";
                 this.BeginInit();
@@ -1803,21 +1734,21 @@ namespace MelnoNix {
                 this.MinimumCapacity = table.MinimumCapacity;
             }
             protected EarthQuakeDetailsDataTable(global::System.Runtime.Serialization.SerializationInfo info, global::System.Runtime.Serialization.StreamingContext context) : base(info, context) { this.InitVars(); }
-            public DataColumn DMColumn { get { return this.columnDM; } }
-            public DataColumn IFColumn { get { return this.columnIF; } }
-            public DataColumn LLRedFactorColumn { get { return this.columnLLRedFactor; } }
             public DataColumn RFColumn { get { return this.columnRF; } }
+            public DataColumn ZoneColumn { get { return this.columnZone; } }
+            public DataColumn IFColumn { get { return this.columnIF; } }
             public DataColumn SSColumn { get { return this.columnSS; } }
             public DataColumn STColumn { get { return this.columnST; } }
+            public DataColumn DMColumn { get { return this.columnDM; } }
+            public DataColumn LLRedFactorColumn { get { return this.columnLLRedFactor; } }
             public DataColumn VisiableColumn { get { return this.columnVisiable; } }
-            public DataColumn ZoneColumn { get { return this.columnZone; } }
             [global::System.ComponentModel.Browsable(false)]
             public int Count { get { return this.Rows.Count; } }
             public EarthQuakeDetailsRow this[int index] { get { return ((EarthQuakeDetailsRow)(this.Rows[index])); } }
             public void AddEarthQuakeDetailsRow(EarthQuakeDetailsRow row) { this.Rows.Add(row); }
-            public EarthQuakeDetailsRow AddEarthQuakeDetailsRow(double C0, double C1, int C2, double C3, double C4, int C5, int C6, int C7, double C8, int C9, string C10, string C11, string C12, string C13, string C14, string C15, double C16, double C17, double C18, int C19, double C20, bool C21) {
+            public EarthQuakeDetailsRow AddEarthQuakeDetailsRow(double RF, double Zone, int C2, double IF, double C4, double SS, double ST, int C7, double DM, int C9, string C10, string C11, string C12, string C13, string C14, string C15, double C16, double C17, double C18, int C19, double LLRedFactor, bool Visiable) {
                 EarthQuakeDetailsRow rowEarthQuakeDetailsRow = ((EarthQuakeDetailsRow)(this.NewRow()));
-                object[] columnValuesArray = new object[] {C0, C1, C2, C3, C4, C5, C6, C7, C8, C9, C10, C11, C12, C13, C14, C15, C16, C17, C18, C19, C20, C21};
+                object[] columnValuesArray = new object[] {RF, Zone, C2, IF, C4, SS, ST, C7, DM, C9, C10, C11, C12, C13, C14, C15, C16, C17, C18, C19, LLRedFactor, Visiable};
                 rowEarthQuakeDetailsRow.ItemArray = columnValuesArray;
                 this.Rows.Add(rowEarthQuakeDetailsRow);
                 return rowEarthQuakeDetailsRow;
@@ -1829,25 +1760,25 @@ namespace MelnoNix {
             }
             protected override DataTable CreateInstance() { return new EarthQuakeDetailsDataTable(); }
             internal void InitVars() {
-                this.columnDM = base.Columns["DM"];
-                this.columnIF = base.Columns["IF"];
-                this.columnLLRedFactor = base.Columns["LLRedFactor"];
                 this.columnRF = base.Columns["RF"];
+                this.columnZone = base.Columns["Zone"];
+                this.columnIF = base.Columns["IF"];
                 this.columnSS = base.Columns["SS"];
                 this.columnST = base.Columns["ST"];
+                this.columnDM = base.Columns["DM"];
+                this.columnLLRedFactor = base.Columns["LLRedFactor"];
                 this.columnVisiable = base.Columns["Visiable"];
-                this.columnZone = base.Columns["Zone"];
             }
             private void InitClass() {
-                base.Columns.Add(new DataColumn("C0", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(new DataColumn("C1", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(this.columnRF = new DataColumn("RF", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(this.columnZone = new DataColumn("Zone", typeof(double)) { DefaultValue = 0D });
                 base.Columns.Add(new DataColumn("C2", typeof(int)) { DefaultValue = 0 });
-                base.Columns.Add(new DataColumn("C3", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(this.columnIF = new DataColumn("IF", typeof(double)) { DefaultValue = 0D });
                 base.Columns.Add(new DataColumn("C4", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(new DataColumn("C5", typeof(int)) { DefaultValue = 0 });
-                base.Columns.Add(new DataColumn("C6", typeof(int)) { DefaultValue = 0 });
+                base.Columns.Add(this.columnSS = new DataColumn("SS", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(this.columnST = new DataColumn("ST", typeof(double)) { DefaultValue = 0D });
                 base.Columns.Add(new DataColumn("C7", typeof(int)) { DefaultValue = 0 });
-                base.Columns.Add(new DataColumn("C8", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(this.columnDM = new DataColumn("DM", typeof(double)) { DefaultValue = 0D });
                 base.Columns.Add(new DataColumn("C9", typeof(int)) { DefaultValue = 0 });
                 base.Columns.Add(new DataColumn("C10", typeof(string)) { DefaultValue = "" });
                 base.Columns.Add(new DataColumn("C11", typeof(string)) { DefaultValue = "" });
@@ -1859,16 +1790,8 @@ namespace MelnoNix {
                 base.Columns.Add(new DataColumn("C17", typeof(double)) { DefaultValue = 0D });
                 base.Columns.Add(new DataColumn("C18", typeof(double)) { DefaultValue = 0D });
                 base.Columns.Add(new DataColumn("C19", typeof(int)) { DefaultValue = 0 });
-                base.Columns.Add(new DataColumn("C20", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(new DataColumn("C21", typeof(bool)) { DefaultValue = false });
-                base.Columns.Add(this.columnDM = new DataColumn("DM", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(this.columnIF = new DataColumn("IF", typeof(double)) { DefaultValue = 0D });
                 base.Columns.Add(this.columnLLRedFactor = new DataColumn("LLRedFactor", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(this.columnRF = new DataColumn("RF", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(this.columnSS = new DataColumn("SS", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(this.columnST = new DataColumn("ST", typeof(double)) { DefaultValue = 0D });
                 base.Columns.Add(this.columnVisiable = new DataColumn("Visiable", typeof(bool)) { DefaultValue = false });
-                base.Columns.Add(this.columnZone = new DataColumn("Zone", typeof(double)) { DefaultValue = 0D });
             }
             public EarthQuakeDetailsRow NewEarthQuakeDetailsRow() { return ((EarthQuakeDetailsRow)(this.NewRow())); }
             protected override DataRow NewRowFromBuilder(DataRowBuilder builder) { return new EarthQuakeDetailsRow(builder); }
@@ -1878,14 +1801,14 @@ namespace MelnoNix {
         public partial class EarthQuakeDetailsRow : DataRow {
             private EarthQuakeDetailsDataTable tableEarthQuakeDetails;
             internal EarthQuakeDetailsRow(DataRowBuilder rb) : base(rb) { this.tableEarthQuakeDetails = ((EarthQuakeDetailsDataTable)(this.Table)); }
-            public double DM { get { return ((double)(this[this.tableEarthQuakeDetails.DMColumn])); } set { this[this.tableEarthQuakeDetails.DMColumn] = value; } }
-            public double IF { get { return ((double)(this[this.tableEarthQuakeDetails.IFColumn])); } set { this[this.tableEarthQuakeDetails.IFColumn] = value; } }
-            public double LLRedFactor { get { return ((double)(this[this.tableEarthQuakeDetails.LLRedFactorColumn])); } set { this[this.tableEarthQuakeDetails.LLRedFactorColumn] = value; } }
             public double RF { get { return ((double)(this[this.tableEarthQuakeDetails.RFColumn])); } set { this[this.tableEarthQuakeDetails.RFColumn] = value; } }
+            public double Zone { get { return ((double)(this[this.tableEarthQuakeDetails.ZoneColumn])); } set { this[this.tableEarthQuakeDetails.ZoneColumn] = value; } }
+            public double IF { get { return ((double)(this[this.tableEarthQuakeDetails.IFColumn])); } set { this[this.tableEarthQuakeDetails.IFColumn] = value; } }
             public double SS { get { return ((double)(this[this.tableEarthQuakeDetails.SSColumn])); } set { this[this.tableEarthQuakeDetails.SSColumn] = value; } }
             public double ST { get { return ((double)(this[this.tableEarthQuakeDetails.STColumn])); } set { this[this.tableEarthQuakeDetails.STColumn] = value; } }
+            public double DM { get { return ((double)(this[this.tableEarthQuakeDetails.DMColumn])); } set { this[this.tableEarthQuakeDetails.DMColumn] = value; } }
+            public double LLRedFactor { get { return ((double)(this[this.tableEarthQuakeDetails.LLRedFactorColumn])); } set { this[this.tableEarthQuakeDetails.LLRedFactorColumn] = value; } }
             public bool Visiable { get { return ((bool)(this[this.tableEarthQuakeDetails.VisiableColumn])); } set { this[this.tableEarthQuakeDetails.VisiableColumn] = value; } }
-            public double Zone { get { return ((double)(this[this.tableEarthQuakeDetails.ZoneColumn])); } set { this[this.tableEarthQuakeDetails.ZoneColumn] = value; } }
         }
         [global::System.Serializable()]
         public partial class FeatureTypeDataTable : TypedTableBase<FeatureTypeRow> {
@@ -1912,9 +1835,9 @@ namespace MelnoNix {
             public int Count { get { return this.Rows.Count; } }
             public FeatureTypeRow this[int index] { get { return ((FeatureTypeRow)(this.Rows[index])); } }
             public void AddFeatureTypeRow(FeatureTypeRow row) { this.Rows.Add(row); }
-            public FeatureTypeRow AddFeatureTypeRow(string C0) {
+            public FeatureTypeRow AddFeatureTypeRow(string Type) {
                 FeatureTypeRow rowFeatureTypeRow = ((FeatureTypeRow)(this.NewRow()));
-                object[] columnValuesArray = new object[] {C0};
+                object[] columnValuesArray = new object[] {null, Type};
                 rowFeatureTypeRow.ItemArray = columnValuesArray;
                 this.Rows.Add(rowFeatureTypeRow);
                 return rowFeatureTypeRow;
@@ -1931,7 +1854,6 @@ namespace MelnoNix {
                 this.columnType = base.Columns["Type"];
             }
             private void InitClass() {
-                base.Columns.Add(new DataColumn("C0", typeof(string)) { DefaultValue = "" });
                 base.Columns.Add(this.columnID = new DataColumn("ID", typeof(int)));
                 base.Columns.Add(this.columnType = new DataColumn("Type", typeof(string)) { DefaultValue = "" });
                 this.Constraints.Add(new UniqueConstraint("FeatureType_Key", new DataColumn[] {this.columnID}, true));
@@ -1953,6 +1875,8 @@ namespace MelnoNix {
         }
         [global::System.Serializable()]
         public partial class FetchDataTable : TypedTableBase<FetchRow> {
+            private DataColumn columnID;
+            private DataColumn columnFetch;
             public FetchDataTable() {
                 this.TableName = "Fetch";
                 this.BeginInit();
@@ -1968,13 +1892,15 @@ namespace MelnoNix {
                 this.MinimumCapacity = table.MinimumCapacity;
             }
             protected FetchDataTable(global::System.Runtime.Serialization.SerializationInfo info, global::System.Runtime.Serialization.StreamingContext context) : base(info, context) { this.InitVars(); }
+            public DataColumn IDColumn { get { return this.columnID; } }
+            public DataColumn FetchColumn { get { return this.columnFetch; } }
             [global::System.ComponentModel.Browsable(false)]
             public int Count { get { return this.Rows.Count; } }
             public FetchRow this[int index] { get { return ((FetchRow)(this.Rows[index])); } }
             public void AddFetchRow(FetchRow row) { this.Rows.Add(row); }
-            public FetchRow AddFetchRow(double C0, int C1, int C2, int C3, int C4) {
+            public FetchRow AddFetchRow(double Fetch, double C1, double C2, double C3, double C4) {
                 FetchRow rowFetchRow = ((FetchRow)(this.NewRow()));
-                object[] columnValuesArray = new object[] {C0, C1, C2, C3, C4};
+                object[] columnValuesArray = new object[] {null, Fetch, C1, C2, C3, C4};
                 rowFetchRow.ItemArray = columnValuesArray;
                 this.Rows.Add(rowFetchRow);
                 return rowFetchRow;
@@ -1986,13 +1912,21 @@ namespace MelnoNix {
             }
             protected override DataTable CreateInstance() { return new FetchDataTable(); }
             internal void InitVars() {
+                this.columnID = base.Columns["ID"];
+                this.columnFetch = base.Columns["Fetch"];
             }
             private void InitClass() {
-                base.Columns.Add(new DataColumn("C0", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(new DataColumn("C1", typeof(int)) { DefaultValue = 0 });
-                base.Columns.Add(new DataColumn("C2", typeof(int)) { DefaultValue = 0 });
-                base.Columns.Add(new DataColumn("C3", typeof(int)) { DefaultValue = 0 });
-                base.Columns.Add(new DataColumn("C4", typeof(int)) { DefaultValue = 0 });
+                base.Columns.Add(this.columnID = new DataColumn("ID", typeof(int)));
+                base.Columns.Add(this.columnFetch = new DataColumn("Fetch", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(new DataColumn("C1", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(new DataColumn("C2", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(new DataColumn("C3", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(new DataColumn("C4", typeof(double)) { DefaultValue = 0D });
+                this.Constraints.Add(new UniqueConstraint("Fetch_Key", new DataColumn[] {this.columnID}, true));
+                this.columnID.AutoIncrement = true;
+                this.columnID.AutoIncrementSeed = 1;
+                this.columnID.AllowDBNull = false;
+                this.columnID.Unique = true;
             }
             public FetchRow NewFetchRow() { return ((FetchRow)(this.NewRow())); }
             protected override DataRow NewRowFromBuilder(DataRowBuilder builder) { return new FetchRow(builder); }
@@ -2002,6 +1936,8 @@ namespace MelnoNix {
         public partial class FetchRow : DataRow {
             private FetchDataTable tableFetch;
             internal FetchRow(DataRowBuilder rb) : base(rb) { this.tableFetch = ((FetchDataTable)(this.Table)); }
+            public int ID { get { return ((int)(this[this.tableFetch.IDColumn])); } set { this[this.tableFetch.IDColumn] = value; } }
+            public double Fetch { get { return ((double)(this[this.tableFetch.FetchColumn])); } set { this[this.tableFetch.FetchColumn] = value; } }
         }
         [global::System.Serializable()]
         public partial class FootingDefaultsDataTable : TypedTableBase<FootingDefaultsRow> {
@@ -2066,14 +2002,14 @@ namespace MelnoNix {
             private DataColumn columnLeastCount;
             private DataColumn columnMinCover;
             private DataColumn columnMinDiaStBars;
-            private DataColumn columnMinDimAboutLx;
-            private DataColumn columnMinDimAboutLy;
+            private DataColumn columnXBarDia;
+            private DataColumn columnYBarDia;
             private DataColumn columnNoofSteps;
             private DataColumn columnStepHeight;
             private DataColumn columnStepoffset;
+            private DataColumn columnMinDimAboutLx;
+            private DataColumn columnMinDimAboutLy;
             private DataColumn columnThick;
-            private DataColumn columnXBarDia;
-            private DataColumn columnYBarDia;
             public FootingSpecDataTable() {
                 this.TableName = "FootingSpec";
                 this.BeginInit();
@@ -2092,21 +2028,21 @@ namespace MelnoNix {
             public DataColumn LeastCountColumn { get { return this.columnLeastCount; } }
             public DataColumn MinCoverColumn { get { return this.columnMinCover; } }
             public DataColumn MinDiaStBarsColumn { get { return this.columnMinDiaStBars; } }
-            public DataColumn MinDimAboutLxColumn { get { return this.columnMinDimAboutLx; } }
-            public DataColumn MinDimAboutLyColumn { get { return this.columnMinDimAboutLy; } }
+            public DataColumn XBarDiaColumn { get { return this.columnXBarDia; } }
+            public DataColumn YBarDiaColumn { get { return this.columnYBarDia; } }
             public DataColumn NoofStepsColumn { get { return this.columnNoofSteps; } }
             public DataColumn StepHeightColumn { get { return this.columnStepHeight; } }
             public DataColumn StepoffsetColumn { get { return this.columnStepoffset; } }
+            public DataColumn MinDimAboutLxColumn { get { return this.columnMinDimAboutLx; } }
+            public DataColumn MinDimAboutLyColumn { get { return this.columnMinDimAboutLy; } }
             public DataColumn ThickColumn { get { return this.columnThick; } }
-            public DataColumn XBarDiaColumn { get { return this.columnXBarDia; } }
-            public DataColumn YBarDiaColumn { get { return this.columnYBarDia; } }
             [global::System.ComponentModel.Browsable(false)]
             public int Count { get { return this.Rows.Count; } }
             public FootingSpecRow this[int index] { get { return ((FootingSpecRow)(this.Rows[index])); } }
             public void AddFootingSpecRow(FootingSpecRow row) { this.Rows.Add(row); }
-            public FootingSpecRow AddFootingSpecRow(double C0, double C1, double C2, double C3, double C4, double C5, double C6, double C7, double C8, double C9, int C10, int C11, int C12, string C13, double C14, int C15, double C16, double C17, string C18, double C19, double C20, double C21, int C22, int C23, int C24, bool C25, int C26) {
+            public FootingSpecRow AddFootingSpecRow(double LeastCount, double MinCover, double C2, double C3, double C4, double C5, double C6, double C7, double C8, double C9, int MinDiaStBars, int XBarDia, int YBarDia, string C13, double C14, int NoofSteps, double StepHeight, double Stepoffset, string C18, double MinDimAboutLx, double MinDimAboutLy, double Thick, int C22, int C23, int C24, bool C25, int C26) {
                 FootingSpecRow rowFootingSpecRow = ((FootingSpecRow)(this.NewRow()));
-                object[] columnValuesArray = new object[] {C0, C1, C2, C3, C4, C5, C6, C7, C8, C9, C10, C11, C12, C13, C14, C15, C16, C17, C18, C19, C20, C21, C22, C23, C24, C25, C26};
+                object[] columnValuesArray = new object[] {LeastCount, MinCover, C2, C3, C4, C5, C6, C7, C8, C9, MinDiaStBars, XBarDia, YBarDia, C13, C14, NoofSteps, StepHeight, Stepoffset, C18, MinDimAboutLx, MinDimAboutLy, Thick, C22, C23, C24, C25, C26};
                 rowFootingSpecRow.ItemArray = columnValuesArray;
                 this.Rows.Add(rowFootingSpecRow);
                 return rowFootingSpecRow;
@@ -2121,18 +2057,18 @@ namespace MelnoNix {
                 this.columnLeastCount = base.Columns["LeastCount"];
                 this.columnMinCover = base.Columns["MinCover"];
                 this.columnMinDiaStBars = base.Columns["MinDiaStBars"];
-                this.columnMinDimAboutLx = base.Columns["MinDimAboutLx"];
-                this.columnMinDimAboutLy = base.Columns["MinDimAboutLy"];
+                this.columnXBarDia = base.Columns["XBarDia"];
+                this.columnYBarDia = base.Columns["YBarDia"];
                 this.columnNoofSteps = base.Columns["NoofSteps"];
                 this.columnStepHeight = base.Columns["StepHeight"];
                 this.columnStepoffset = base.Columns["Stepoffset"];
+                this.columnMinDimAboutLx = base.Columns["MinDimAboutLx"];
+                this.columnMinDimAboutLy = base.Columns["MinDimAboutLy"];
                 this.columnThick = base.Columns["Thick"];
-                this.columnXBarDia = base.Columns["XBarDia"];
-                this.columnYBarDia = base.Columns["YBarDia"];
             }
             private void InitClass() {
-                base.Columns.Add(new DataColumn("C0", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(new DataColumn("C1", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(this.columnLeastCount = new DataColumn("LeastCount", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(this.columnMinCover = new DataColumn("MinCover", typeof(double)) { DefaultValue = 0D });
                 base.Columns.Add(new DataColumn("C2", typeof(double)) { DefaultValue = 0D });
                 base.Columns.Add(new DataColumn("C3", typeof(double)) { DefaultValue = 0D });
                 base.Columns.Add(new DataColumn("C4", typeof(double)) { DefaultValue = 0D });
@@ -2141,34 +2077,23 @@ namespace MelnoNix {
                 base.Columns.Add(new DataColumn("C7", typeof(double)) { DefaultValue = 0D });
                 base.Columns.Add(new DataColumn("C8", typeof(double)) { DefaultValue = 0D });
                 base.Columns.Add(new DataColumn("C9", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(new DataColumn("C10", typeof(int)) { DefaultValue = 0 });
-                base.Columns.Add(new DataColumn("C11", typeof(int)) { DefaultValue = 0 });
-                base.Columns.Add(new DataColumn("C12", typeof(int)) { DefaultValue = 0 });
+                base.Columns.Add(this.columnMinDiaStBars = new DataColumn("MinDiaStBars", typeof(int)) { DefaultValue = 0 });
+                base.Columns.Add(this.columnXBarDia = new DataColumn("XBarDia", typeof(int)) { DefaultValue = 0 });
+                base.Columns.Add(this.columnYBarDia = new DataColumn("YBarDia", typeof(int)) { DefaultValue = 0 });
                 base.Columns.Add(new DataColumn("C13", typeof(string)) { DefaultValue = "" });
                 base.Columns.Add(new DataColumn("C14", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(new DataColumn("C15", typeof(int)) { DefaultValue = 0 });
-                base.Columns.Add(new DataColumn("C16", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(new DataColumn("C17", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(this.columnNoofSteps = new DataColumn("NoofSteps", typeof(int)) { DefaultValue = 0 });
+                base.Columns.Add(this.columnStepHeight = new DataColumn("StepHeight", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(this.columnStepoffset = new DataColumn("Stepoffset", typeof(double)) { DefaultValue = 0D });
                 base.Columns.Add(new DataColumn("C18", typeof(string)) { DefaultValue = "" });
-                base.Columns.Add(new DataColumn("C19", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(new DataColumn("C20", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(new DataColumn("C21", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(this.columnMinDimAboutLx = new DataColumn("MinDimAboutLx", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(this.columnMinDimAboutLy = new DataColumn("MinDimAboutLy", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(this.columnThick = new DataColumn("Thick", typeof(double)) { DefaultValue = 0D });
                 base.Columns.Add(new DataColumn("C22", typeof(int)) { DefaultValue = 0 });
                 base.Columns.Add(new DataColumn("C23", typeof(int)) { DefaultValue = 0 });
                 base.Columns.Add(new DataColumn("C24", typeof(int)) { DefaultValue = 0 });
                 base.Columns.Add(new DataColumn("C25", typeof(bool)) { DefaultValue = false });
                 base.Columns.Add(new DataColumn("C26", typeof(int)) { DefaultValue = 0 });
-                base.Columns.Add(this.columnLeastCount = new DataColumn("LeastCount", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(this.columnMinCover = new DataColumn("MinCover", typeof(int)) { DefaultValue = 0 });
-                base.Columns.Add(this.columnMinDiaStBars = new DataColumn("MinDiaStBars", typeof(int)) { DefaultValue = 0 });
-                base.Columns.Add(this.columnMinDimAboutLx = new DataColumn("MinDimAboutLx", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(this.columnMinDimAboutLy = new DataColumn("MinDimAboutLy", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(this.columnNoofSteps = new DataColumn("NoofSteps", typeof(int)) { DefaultValue = 0 });
-                base.Columns.Add(this.columnStepHeight = new DataColumn("StepHeight", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(this.columnStepoffset = new DataColumn("Stepoffset", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(this.columnThick = new DataColumn("Thick", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(this.columnXBarDia = new DataColumn("XBarDia", typeof(int)) { DefaultValue = 0 });
-                base.Columns.Add(this.columnYBarDia = new DataColumn("YBarDia", typeof(int)) { DefaultValue = 0 });
             }
             public FootingSpecRow NewFootingSpecRow() { return ((FootingSpecRow)(this.NewRow())); }
             protected override DataRow NewRowFromBuilder(DataRowBuilder builder) { return new FootingSpecRow(builder); }
@@ -2179,41 +2104,41 @@ namespace MelnoNix {
             private FootingSpecDataTable tableFootingSpec;
             internal FootingSpecRow(DataRowBuilder rb) : base(rb) { this.tableFootingSpec = ((FootingSpecDataTable)(this.Table)); }
             public double LeastCount { get { return ((double)(this[this.tableFootingSpec.LeastCountColumn])); } set { this[this.tableFootingSpec.LeastCountColumn] = value; } }
-            public int MinCover { get { return ((int)(this[this.tableFootingSpec.MinCoverColumn])); } set { this[this.tableFootingSpec.MinCoverColumn] = value; } }
+            public double MinCover { get { return ((double)(this[this.tableFootingSpec.MinCoverColumn])); } set { this[this.tableFootingSpec.MinCoverColumn] = value; } }
             public int MinDiaStBars { get { return ((int)(this[this.tableFootingSpec.MinDiaStBarsColumn])); } set { this[this.tableFootingSpec.MinDiaStBarsColumn] = value; } }
-            public double MinDimAboutLx { get { return ((double)(this[this.tableFootingSpec.MinDimAboutLxColumn])); } set { this[this.tableFootingSpec.MinDimAboutLxColumn] = value; } }
-            public double MinDimAboutLy { get { return ((double)(this[this.tableFootingSpec.MinDimAboutLyColumn])); } set { this[this.tableFootingSpec.MinDimAboutLyColumn] = value; } }
+            public int XBarDia { get { return ((int)(this[this.tableFootingSpec.XBarDiaColumn])); } set { this[this.tableFootingSpec.XBarDiaColumn] = value; } }
+            public int YBarDia { get { return ((int)(this[this.tableFootingSpec.YBarDiaColumn])); } set { this[this.tableFootingSpec.YBarDiaColumn] = value; } }
             public int NoofSteps { get { return ((int)(this[this.tableFootingSpec.NoofStepsColumn])); } set { this[this.tableFootingSpec.NoofStepsColumn] = value; } }
             public double StepHeight { get { return ((double)(this[this.tableFootingSpec.StepHeightColumn])); } set { this[this.tableFootingSpec.StepHeightColumn] = value; } }
             public double Stepoffset { get { return ((double)(this[this.tableFootingSpec.StepoffsetColumn])); } set { this[this.tableFootingSpec.StepoffsetColumn] = value; } }
+            public double MinDimAboutLx { get { return ((double)(this[this.tableFootingSpec.MinDimAboutLxColumn])); } set { this[this.tableFootingSpec.MinDimAboutLxColumn] = value; } }
+            public double MinDimAboutLy { get { return ((double)(this[this.tableFootingSpec.MinDimAboutLyColumn])); } set { this[this.tableFootingSpec.MinDimAboutLyColumn] = value; } }
             public double Thick { get { return ((double)(this[this.tableFootingSpec.ThickColumn])); } set { this[this.tableFootingSpec.ThickColumn] = value; } }
-            public int XBarDia { get { return ((int)(this[this.tableFootingSpec.XBarDiaColumn])); } set { this[this.tableFootingSpec.XBarDiaColumn] = value; } }
-            public int YBarDia { get { return ((int)(this[this.tableFootingSpec.YBarDiaColumn])); } set { this[this.tableFootingSpec.YBarDiaColumn] = value; } }
         }
         [global::System.Serializable()]
         public partial class GeneralDataTable : TypedTableBase<GeneralRow> {
+            private DataColumn columnHT180Bnd;
+            private DataColumn columnHT135Bnd;
+            private DataColumn columnHT90Bnd;
             private DataColumn columnCoCover;
-            private DataColumn columnDeadLoad;
-            private DataColumn columnDensity;
-            private DataColumn columnDrawRefOn3D;
-            private DataColumn columnFtgCover;
             private DataColumn columnGrdConc;
             private DataColumn columnGrdSteel;
-            private DataColumn columnHT135Bnd;
-            private DataColumn columnHT180Bnd;
-            private DataColumn columnHT90Bnd;
+            private DataColumn columnYMConcrete;
+            private DataColumn columnTorSteel_k;
+            private DataColumn columnTieDia;
+            private DataColumn columnMxAgg;
+            private DataColumn columnLdDia;
             private DataColumn columnLdBarStr;
             private DataColumn columnLdBondStr;
-            private DataColumn columnLdDia;
+            private DataColumn columnDeadLoad;
             private DataColumn columnLiveLoad;
-            private DataColumn columnMSFC;
-            private DataColumn columnMSFS;
-            private DataColumn columnMxAgg;
             private DataColumn columnSegAngl;
-            private DataColumn columnTieDia;
-            private DataColumn columnTorSteel_k;
+            private DataColumn columnMSFC;
+            private DataColumn columnDensity;
+            private DataColumn columnMSFS;
             private DataColumn columnYM;
-            private DataColumn columnYMConcrete;
+            private DataColumn columnFtgCover;
+            private DataColumn columnDrawRefOn3D;
             public GeneralDataTable() {
                 this.TableName = "General";
                 this.BeginInit();
@@ -2229,35 +2154,35 @@ namespace MelnoNix {
                 this.MinimumCapacity = table.MinimumCapacity;
             }
             protected GeneralDataTable(global::System.Runtime.Serialization.SerializationInfo info, global::System.Runtime.Serialization.StreamingContext context) : base(info, context) { this.InitVars(); }
+            public DataColumn HT180BndColumn { get { return this.columnHT180Bnd; } }
+            public DataColumn HT135BndColumn { get { return this.columnHT135Bnd; } }
+            public DataColumn HT90BndColumn { get { return this.columnHT90Bnd; } }
             public DataColumn CoCoverColumn { get { return this.columnCoCover; } }
-            public DataColumn DeadLoadColumn { get { return this.columnDeadLoad; } }
-            public DataColumn DensityColumn { get { return this.columnDensity; } }
-            public DataColumn DrawRefOn3DColumn { get { return this.columnDrawRefOn3D; } }
-            public DataColumn FtgCoverColumn { get { return this.columnFtgCover; } }
             public DataColumn GrdConcColumn { get { return this.columnGrdConc; } }
             public DataColumn GrdSteelColumn { get { return this.columnGrdSteel; } }
-            public DataColumn HT135BndColumn { get { return this.columnHT135Bnd; } }
-            public DataColumn HT180BndColumn { get { return this.columnHT180Bnd; } }
-            public DataColumn HT90BndColumn { get { return this.columnHT90Bnd; } }
+            public DataColumn YMConcreteColumn { get { return this.columnYMConcrete; } }
+            public DataColumn TorSteel_kColumn { get { return this.columnTorSteel_k; } }
+            public DataColumn TieDiaColumn { get { return this.columnTieDia; } }
+            public DataColumn MxAggColumn { get { return this.columnMxAgg; } }
+            public DataColumn LdDiaColumn { get { return this.columnLdDia; } }
             public DataColumn LdBarStrColumn { get { return this.columnLdBarStr; } }
             public DataColumn LdBondStrColumn { get { return this.columnLdBondStr; } }
-            public DataColumn LdDiaColumn { get { return this.columnLdDia; } }
+            public DataColumn DeadLoadColumn { get { return this.columnDeadLoad; } }
             public DataColumn LiveLoadColumn { get { return this.columnLiveLoad; } }
-            public DataColumn MSFCColumn { get { return this.columnMSFC; } }
-            public DataColumn MSFSColumn { get { return this.columnMSFS; } }
-            public DataColumn MxAggColumn { get { return this.columnMxAgg; } }
             public DataColumn SegAnglColumn { get { return this.columnSegAngl; } }
-            public DataColumn TieDiaColumn { get { return this.columnTieDia; } }
-            public DataColumn TorSteel_kColumn { get { return this.columnTorSteel_k; } }
+            public DataColumn MSFCColumn { get { return this.columnMSFC; } }
+            public DataColumn DensityColumn { get { return this.columnDensity; } }
+            public DataColumn MSFSColumn { get { return this.columnMSFS; } }
             public DataColumn YMColumn { get { return this.columnYM; } }
-            public DataColumn YMConcreteColumn { get { return this.columnYMConcrete; } }
+            public DataColumn FtgCoverColumn { get { return this.columnFtgCover; } }
+            public DataColumn DrawRefOn3DColumn { get { return this.columnDrawRefOn3D; } }
             [global::System.ComponentModel.Browsable(false)]
             public int Count { get { return this.Rows.Count; } }
             public GeneralRow this[int index] { get { return ((GeneralRow)(this.Rows[index])); } }
             public void AddGeneralRow(GeneralRow row) { this.Rows.Add(row); }
-            public GeneralRow AddGeneralRow(int C0, int C1, int C2, double C3, double C4, double C5, double C6, double C7, double C8, double C9, double C10, double C11, double C12, double C13, double C14, double C15, double C16, double C17, double C18, double C19, double C20, double C21, double C22, double C23, double C24, double C25, double C26, double C27, double C28, double C29, double C30, double C31, double C32, int C33, int C34, double C35, double C36, double C37, bool C38) {
+            public GeneralRow AddGeneralRow(int HT180Bnd, int HT135Bnd, int HT90Bnd, double CoCover, double C4, double C5, double C6, double C7, double GrdConc, double GrdSteel, double C10, double YMConcrete, double C12, double TorSteel_k, double C14, double TieDia, double MxAgg, double LdDia, double LdBarStr, double LdBondStr, double DeadLoad, double LiveLoad, double SegAngl, double MSFC, double Density, double MSFS, double YM, double C27, double C28, double C29, double C30, double C31, double C32, int C33, int FtgCover, double C35, double C36, double C37, bool DrawRefOn3D) {
                 GeneralRow rowGeneralRow = ((GeneralRow)(this.NewRow()));
-                object[] columnValuesArray = new object[] {C0, C1, C2, C3, C4, C5, C6, C7, C8, C9, C10, C11, C12, C13, C14, C15, C16, C17, C18, C19, C20, C21, C22, C23, C24, C25, C26, C27, C28, C29, C30, C31, C32, C33, C34, C35, C36, C37, C38};
+                object[] columnValuesArray = new object[] {HT180Bnd, HT135Bnd, HT90Bnd, CoCover, C4, C5, C6, C7, GrdConc, GrdSteel, C10, YMConcrete, C12, TorSteel_k, C14, TieDia, MxAgg, LdDia, LdBarStr, LdBondStr, DeadLoad, LiveLoad, SegAngl, MSFC, Density, MSFS, YM, C27, C28, C29, C30, C31, C32, C33, FtgCover, C35, C36, C37, DrawRefOn3D};
                 rowGeneralRow.ItemArray = columnValuesArray;
                 this.Rows.Add(rowGeneralRow);
                 return rowGeneralRow;
@@ -2269,57 +2194,57 @@ namespace MelnoNix {
             }
             protected override DataTable CreateInstance() { return new GeneralDataTable(); }
             internal void InitVars() {
+                this.columnHT180Bnd = base.Columns["HT180Bnd"];
+                this.columnHT135Bnd = base.Columns["HT135Bnd"];
+                this.columnHT90Bnd = base.Columns["HT90Bnd"];
                 this.columnCoCover = base.Columns["CoCover"];
-                this.columnDeadLoad = base.Columns["DeadLoad"];
-                this.columnDensity = base.Columns["Density"];
-                this.columnDrawRefOn3D = base.Columns["DrawRefOn3D"];
-                this.columnFtgCover = base.Columns["FtgCover"];
                 this.columnGrdConc = base.Columns["GrdConc"];
                 this.columnGrdSteel = base.Columns["GrdSteel"];
-                this.columnHT135Bnd = base.Columns["HT135Bnd"];
-                this.columnHT180Bnd = base.Columns["HT180Bnd"];
-                this.columnHT90Bnd = base.Columns["HT90Bnd"];
+                this.columnYMConcrete = base.Columns["YMConcrete"];
+                this.columnTorSteel_k = base.Columns["TorSteel_k"];
+                this.columnTieDia = base.Columns["TieDia"];
+                this.columnMxAgg = base.Columns["MxAgg"];
+                this.columnLdDia = base.Columns["LdDia"];
                 this.columnLdBarStr = base.Columns["LdBarStr"];
                 this.columnLdBondStr = base.Columns["LdBondStr"];
-                this.columnLdDia = base.Columns["LdDia"];
+                this.columnDeadLoad = base.Columns["DeadLoad"];
                 this.columnLiveLoad = base.Columns["LiveLoad"];
-                this.columnMSFC = base.Columns["MSFC"];
-                this.columnMSFS = base.Columns["MSFS"];
-                this.columnMxAgg = base.Columns["MxAgg"];
                 this.columnSegAngl = base.Columns["SegAngl"];
-                this.columnTieDia = base.Columns["TieDia"];
-                this.columnTorSteel_k = base.Columns["TorSteel_k"];
+                this.columnMSFC = base.Columns["MSFC"];
+                this.columnDensity = base.Columns["Density"];
+                this.columnMSFS = base.Columns["MSFS"];
                 this.columnYM = base.Columns["YM"];
-                this.columnYMConcrete = base.Columns["YMConcrete"];
+                this.columnFtgCover = base.Columns["FtgCover"];
+                this.columnDrawRefOn3D = base.Columns["DrawRefOn3D"];
             }
             private void InitClass() {
-                base.Columns.Add(new DataColumn("C0", typeof(int)) { DefaultValue = 0 });
-                base.Columns.Add(new DataColumn("C1", typeof(int)) { DefaultValue = 0 });
-                base.Columns.Add(new DataColumn("C2", typeof(int)) { DefaultValue = 0 });
-                base.Columns.Add(new DataColumn("C3", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(this.columnHT180Bnd = new DataColumn("HT180Bnd", typeof(int)) { DefaultValue = 0 });
+                base.Columns.Add(this.columnHT135Bnd = new DataColumn("HT135Bnd", typeof(int)) { DefaultValue = 0 });
+                base.Columns.Add(this.columnHT90Bnd = new DataColumn("HT90Bnd", typeof(int)) { DefaultValue = 0 });
+                base.Columns.Add(this.columnCoCover = new DataColumn("CoCover", typeof(double)) { DefaultValue = 0D });
                 base.Columns.Add(new DataColumn("C4", typeof(double)) { DefaultValue = 0D });
                 base.Columns.Add(new DataColumn("C5", typeof(double)) { DefaultValue = 0D });
                 base.Columns.Add(new DataColumn("C6", typeof(double)) { DefaultValue = 0D });
                 base.Columns.Add(new DataColumn("C7", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(new DataColumn("C8", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(new DataColumn("C9", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(this.columnGrdConc = new DataColumn("GrdConc", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(this.columnGrdSteel = new DataColumn("GrdSteel", typeof(double)) { DefaultValue = 0D });
                 base.Columns.Add(new DataColumn("C10", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(new DataColumn("C11", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(this.columnYMConcrete = new DataColumn("YMConcrete", typeof(double)) { DefaultValue = 0D });
                 base.Columns.Add(new DataColumn("C12", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(new DataColumn("C13", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(this.columnTorSteel_k = new DataColumn("TorSteel_k", typeof(double)) { DefaultValue = 0D });
                 base.Columns.Add(new DataColumn("C14", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(new DataColumn("C15", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(new DataColumn("C16", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(new DataColumn("C17", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(new DataColumn("C18", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(new DataColumn("C19", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(new DataColumn("C20", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(new DataColumn("C21", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(new DataColumn("C22", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(new DataColumn("C23", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(new DataColumn("C24", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(new DataColumn("C25", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(new DataColumn("C26", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(this.columnTieDia = new DataColumn("TieDia", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(this.columnMxAgg = new DataColumn("MxAgg", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(this.columnLdDia = new DataColumn("LdDia", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(this.columnLdBarStr = new DataColumn("LdBarStr", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(this.columnLdBondStr = new DataColumn("LdBondStr", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(this.columnDeadLoad = new DataColumn("DeadLoad", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(this.columnLiveLoad = new DataColumn("LiveLoad", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(this.columnSegAngl = new DataColumn("SegAngl", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(this.columnMSFC = new DataColumn("MSFC", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(this.columnDensity = new DataColumn("Density", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(this.columnMSFS = new DataColumn("MSFS", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(this.columnYM = new DataColumn("YM", typeof(double)) { DefaultValue = 0D });
                 base.Columns.Add(new DataColumn("C27", typeof(double)) { DefaultValue = 0D });
                 base.Columns.Add(new DataColumn("C28", typeof(double)) { DefaultValue = 0D });
                 base.Columns.Add(new DataColumn("C29", typeof(double)) { DefaultValue = 0D });
@@ -2327,33 +2252,11 @@ namespace MelnoNix {
                 base.Columns.Add(new DataColumn("C31", typeof(double)) { DefaultValue = 0D });
                 base.Columns.Add(new DataColumn("C32", typeof(double)) { DefaultValue = 0D });
                 base.Columns.Add(new DataColumn("C33", typeof(int)) { DefaultValue = 0 });
-                base.Columns.Add(new DataColumn("C34", typeof(int)) { DefaultValue = 0 });
+                base.Columns.Add(this.columnFtgCover = new DataColumn("FtgCover", typeof(int)) { DefaultValue = 0 });
                 base.Columns.Add(new DataColumn("C35", typeof(double)) { DefaultValue = 0D });
                 base.Columns.Add(new DataColumn("C36", typeof(double)) { DefaultValue = 0D });
                 base.Columns.Add(new DataColumn("C37", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(new DataColumn("C38", typeof(bool)) { DefaultValue = false });
-                base.Columns.Add(this.columnCoCover = new DataColumn("CoCover", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(this.columnDeadLoad = new DataColumn("DeadLoad", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(this.columnDensity = new DataColumn("Density", typeof(double)) { DefaultValue = 0D });
                 base.Columns.Add(this.columnDrawRefOn3D = new DataColumn("DrawRefOn3D", typeof(bool)) { DefaultValue = false });
-                base.Columns.Add(this.columnFtgCover = new DataColumn("FtgCover", typeof(int)) { DefaultValue = 0 });
-                base.Columns.Add(this.columnGrdConc = new DataColumn("GrdConc", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(this.columnGrdSteel = new DataColumn("GrdSteel", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(this.columnHT135Bnd = new DataColumn("HT135Bnd", typeof(int)) { DefaultValue = 0 });
-                base.Columns.Add(this.columnHT180Bnd = new DataColumn("HT180Bnd", typeof(int)) { DefaultValue = 0 });
-                base.Columns.Add(this.columnHT90Bnd = new DataColumn("HT90Bnd", typeof(int)) { DefaultValue = 0 });
-                base.Columns.Add(this.columnLdBarStr = new DataColumn("LdBarStr", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(this.columnLdBondStr = new DataColumn("LdBondStr", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(this.columnLdDia = new DataColumn("LdDia", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(this.columnLiveLoad = new DataColumn("LiveLoad", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(this.columnMSFC = new DataColumn("MSFC", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(this.columnMSFS = new DataColumn("MSFS", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(this.columnMxAgg = new DataColumn("MxAgg", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(this.columnSegAngl = new DataColumn("SegAngl", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(this.columnTieDia = new DataColumn("TieDia", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(this.columnTorSteel_k = new DataColumn("TorSteel_k", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(this.columnYM = new DataColumn("YM", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(this.columnYMConcrete = new DataColumn("YMConcrete", typeof(double)) { DefaultValue = 0D });
             }
             public GeneralRow NewGeneralRow() { return ((GeneralRow)(this.NewRow())); }
             protected override DataRow NewRowFromBuilder(DataRowBuilder builder) { return new GeneralRow(builder); }
@@ -2363,38 +2266,38 @@ namespace MelnoNix {
         public partial class GeneralRow : DataRow {
             private GeneralDataTable tableGeneral;
             internal GeneralRow(DataRowBuilder rb) : base(rb) { this.tableGeneral = ((GeneralDataTable)(this.Table)); }
+            public int HT180Bnd { get { return ((int)(this[this.tableGeneral.HT180BndColumn])); } set { this[this.tableGeneral.HT180BndColumn] = value; } }
+            public int HT135Bnd { get { return ((int)(this[this.tableGeneral.HT135BndColumn])); } set { this[this.tableGeneral.HT135BndColumn] = value; } }
+            public int HT90Bnd { get { return ((int)(this[this.tableGeneral.HT90BndColumn])); } set { this[this.tableGeneral.HT90BndColumn] = value; } }
             public double CoCover { get { return ((double)(this[this.tableGeneral.CoCoverColumn])); } set { this[this.tableGeneral.CoCoverColumn] = value; } }
-            public double DeadLoad { get { return ((double)(this[this.tableGeneral.DeadLoadColumn])); } set { this[this.tableGeneral.DeadLoadColumn] = value; } }
-            public double Density { get { return ((double)(this[this.tableGeneral.DensityColumn])); } set { this[this.tableGeneral.DensityColumn] = value; } }
-            public bool DrawRefOn3D { get { return ((bool)(this[this.tableGeneral.DrawRefOn3DColumn])); } set { this[this.tableGeneral.DrawRefOn3DColumn] = value; } }
-            public int FtgCover { get { return ((int)(this[this.tableGeneral.FtgCoverColumn])); } set { this[this.tableGeneral.FtgCoverColumn] = value; } }
             public double GrdConc { get { return ((double)(this[this.tableGeneral.GrdConcColumn])); } set { this[this.tableGeneral.GrdConcColumn] = value; } }
             public double GrdSteel { get { return ((double)(this[this.tableGeneral.GrdSteelColumn])); } set { this[this.tableGeneral.GrdSteelColumn] = value; } }
-            public int HT135Bnd { get { return ((int)(this[this.tableGeneral.HT135BndColumn])); } set { this[this.tableGeneral.HT135BndColumn] = value; } }
-            public int HT180Bnd { get { return ((int)(this[this.tableGeneral.HT180BndColumn])); } set { this[this.tableGeneral.HT180BndColumn] = value; } }
-            public int HT90Bnd { get { return ((int)(this[this.tableGeneral.HT90BndColumn])); } set { this[this.tableGeneral.HT90BndColumn] = value; } }
+            public double YMConcrete { get { return ((double)(this[this.tableGeneral.YMConcreteColumn])); } set { this[this.tableGeneral.YMConcreteColumn] = value; } }
+            public double TorSteel_k { get { return ((double)(this[this.tableGeneral.TorSteel_kColumn])); } set { this[this.tableGeneral.TorSteel_kColumn] = value; } }
+            public double TieDia { get { return ((double)(this[this.tableGeneral.TieDiaColumn])); } set { this[this.tableGeneral.TieDiaColumn] = value; } }
+            public double MxAgg { get { return ((double)(this[this.tableGeneral.MxAggColumn])); } set { this[this.tableGeneral.MxAggColumn] = value; } }
+            public double LdDia { get { return ((double)(this[this.tableGeneral.LdDiaColumn])); } set { this[this.tableGeneral.LdDiaColumn] = value; } }
             public double LdBarStr { get { return ((double)(this[this.tableGeneral.LdBarStrColumn])); } set { this[this.tableGeneral.LdBarStrColumn] = value; } }
             public double LdBondStr { get { return ((double)(this[this.tableGeneral.LdBondStrColumn])); } set { this[this.tableGeneral.LdBondStrColumn] = value; } }
-            public double LdDia { get { return ((double)(this[this.tableGeneral.LdDiaColumn])); } set { this[this.tableGeneral.LdDiaColumn] = value; } }
+            public double DeadLoad { get { return ((double)(this[this.tableGeneral.DeadLoadColumn])); } set { this[this.tableGeneral.DeadLoadColumn] = value; } }
             public double LiveLoad { get { return ((double)(this[this.tableGeneral.LiveLoadColumn])); } set { this[this.tableGeneral.LiveLoadColumn] = value; } }
-            public double MSFC { get { return ((double)(this[this.tableGeneral.MSFCColumn])); } set { this[this.tableGeneral.MSFCColumn] = value; } }
-            public double MSFS { get { return ((double)(this[this.tableGeneral.MSFSColumn])); } set { this[this.tableGeneral.MSFSColumn] = value; } }
-            public double MxAgg { get { return ((double)(this[this.tableGeneral.MxAggColumn])); } set { this[this.tableGeneral.MxAggColumn] = value; } }
             public double SegAngl { get { return ((double)(this[this.tableGeneral.SegAnglColumn])); } set { this[this.tableGeneral.SegAnglColumn] = value; } }
-            public double TieDia { get { return ((double)(this[this.tableGeneral.TieDiaColumn])); } set { this[this.tableGeneral.TieDiaColumn] = value; } }
-            public double TorSteel_k { get { return ((double)(this[this.tableGeneral.TorSteel_kColumn])); } set { this[this.tableGeneral.TorSteel_kColumn] = value; } }
+            public double MSFC { get { return ((double)(this[this.tableGeneral.MSFCColumn])); } set { this[this.tableGeneral.MSFCColumn] = value; } }
+            public double Density { get { return ((double)(this[this.tableGeneral.DensityColumn])); } set { this[this.tableGeneral.DensityColumn] = value; } }
+            public double MSFS { get { return ((double)(this[this.tableGeneral.MSFSColumn])); } set { this[this.tableGeneral.MSFSColumn] = value; } }
             public double YM { get { return ((double)(this[this.tableGeneral.YMColumn])); } set { this[this.tableGeneral.YMColumn] = value; } }
-            public double YMConcrete { get { return ((double)(this[this.tableGeneral.YMConcreteColumn])); } set { this[this.tableGeneral.YMConcreteColumn] = value; } }
+            public int FtgCover { get { return ((int)(this[this.tableGeneral.FtgCoverColumn])); } set { this[this.tableGeneral.FtgCoverColumn] = value; } }
+            public bool DrawRefOn3D { get { return ((bool)(this[this.tableGeneral.DrawRefOn3DColumn])); } set { this[this.tableGeneral.DrawRefOn3DColumn] = value; } }
         }
         [global::System.Serializable()]
         public partial class GeneralSpecsDataTable : TypedTableBase<GeneralSpecsRow> {
+            private DataColumn columnDC_SpanLmt;
             private DataColumn columnBasicStress;
             private DataColumn columnBasicStressLmt;
-            private DataColumn columnDC_SpanLmt;
-            private DataColumn columnSC_Agg;
             private DataColumn columnSC_CreepCoeff;
-            private DataColumn columnSC_harmful;
             private DataColumn columnSC_normal;
+            private DataColumn columnSC_harmful;
+            private DataColumn columnSC_Agg;
             private DataColumn columnShearStressLmt;
             private DataColumn columnShearStressMax;
             private DataColumn columnTensile;
@@ -2413,13 +2316,13 @@ namespace MelnoNix {
                 this.MinimumCapacity = table.MinimumCapacity;
             }
             protected GeneralSpecsDataTable(global::System.Runtime.Serialization.SerializationInfo info, global::System.Runtime.Serialization.StreamingContext context) : base(info, context) { this.InitVars(); }
+            public DataColumn DC_SpanLmtColumn { get { return this.columnDC_SpanLmt; } }
             public DataColumn BasicStressColumn { get { return this.columnBasicStress; } }
             public DataColumn BasicStressLmtColumn { get { return this.columnBasicStressLmt; } }
-            public DataColumn DC_SpanLmtColumn { get { return this.columnDC_SpanLmt; } }
-            public DataColumn SC_AggColumn { get { return this.columnSC_Agg; } }
             public DataColumn SC_CreepCoeffColumn { get { return this.columnSC_CreepCoeff; } }
-            public DataColumn SC_harmfulColumn { get { return this.columnSC_harmful; } }
             public DataColumn SC_normalColumn { get { return this.columnSC_normal; } }
+            public DataColumn SC_harmfulColumn { get { return this.columnSC_harmful; } }
+            public DataColumn SC_AggColumn { get { return this.columnSC_Agg; } }
             public DataColumn ShearStressLmtColumn { get { return this.columnShearStressLmt; } }
             public DataColumn ShearStressMaxColumn { get { return this.columnShearStressMax; } }
             public DataColumn TensileColumn { get { return this.columnTensile; } }
@@ -2427,9 +2330,9 @@ namespace MelnoNix {
             public int Count { get { return this.Rows.Count; } }
             public GeneralSpecsRow this[int index] { get { return ((GeneralSpecsRow)(this.Rows[index])); } }
             public void AddGeneralSpecsRow(GeneralSpecsRow row) { this.Rows.Add(row); }
-            public GeneralSpecsRow AddGeneralSpecsRow(int C0, string C1, double C2, int C3, int C4, string C5, double C6, double C7, string C8, double C9, string C10, double C11, string C12, double C13, double C14, double C15, string C16, double C17, double C18, int C19, int C20, string C21, string C22, double C23, string C24, double C25, int C26, string C27) {
+            public GeneralSpecsRow AddGeneralSpecsRow(double DC_SpanLmt, string C1, double BasicStress, int C3, int C4, string C5, double C6, double BasicStressLmt, string C8, double C9, string C10, double SC_CreepCoeff, string C12, double SC_normal, double SC_harmful, double SC_Agg, string C16, double ShearStressLmt, double ShearStressMax, int C19, int C20, string C21, string C22, double Tensile, string C24, double C25, int C26, string C27) {
                 GeneralSpecsRow rowGeneralSpecsRow = ((GeneralSpecsRow)(this.NewRow()));
-                object[] columnValuesArray = new object[] {C0, C1, C2, C3, C4, C5, C6, C7, C8, C9, C10, C11, C12, C13, C14, C15, C16, C17, C18, C19, C20, C21, C22, C23, C24, C25, C26, C27};
+                object[] columnValuesArray = new object[] {DC_SpanLmt, C1, BasicStress, C3, C4, C5, C6, BasicStressLmt, C8, C9, C10, SC_CreepCoeff, C12, SC_normal, SC_harmful, SC_Agg, C16, ShearStressLmt, ShearStressMax, C19, C20, C21, C22, Tensile, C24, C25, C26, C27};
                 rowGeneralSpecsRow.ItemArray = columnValuesArray;
                 this.Rows.Add(rowGeneralSpecsRow);
                 return rowGeneralSpecsRow;
@@ -2441,56 +2344,46 @@ namespace MelnoNix {
             }
             protected override DataTable CreateInstance() { return new GeneralSpecsDataTable(); }
             internal void InitVars() {
+                this.columnDC_SpanLmt = base.Columns["DC_SpanLmt"];
                 this.columnBasicStress = base.Columns["BasicStress"];
                 this.columnBasicStressLmt = base.Columns["BasicStressLmt"];
-                this.columnDC_SpanLmt = base.Columns["DC_SpanLmt"];
-                this.columnSC_Agg = base.Columns["SC_Agg"];
                 this.columnSC_CreepCoeff = base.Columns["SC_CreepCoeff"];
-                this.columnSC_harmful = base.Columns["SC_harmful"];
                 this.columnSC_normal = base.Columns["SC_normal"];
+                this.columnSC_harmful = base.Columns["SC_harmful"];
+                this.columnSC_Agg = base.Columns["SC_Agg"];
                 this.columnShearStressLmt = base.Columns["ShearStressLmt"];
                 this.columnShearStressMax = base.Columns["ShearStressMax"];
                 this.columnTensile = base.Columns["Tensile"];
             }
             private void InitClass() {
-                base.Columns.Add(new DataColumn("C0", typeof(int)) { DefaultValue = 0 });
+                base.Columns.Add(this.columnDC_SpanLmt = new DataColumn("DC_SpanLmt", typeof(double)) { DefaultValue = 0D });
                 base.Columns.Add(new DataColumn("C1", typeof(string)) { DefaultValue = "" });
-                base.Columns.Add(new DataColumn("C2", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(this.columnBasicStress = new DataColumn("BasicStress", typeof(double)) { DefaultValue = 0D });
                 base.Columns.Add(new DataColumn("C3", typeof(int)) { DefaultValue = 0 });
                 base.Columns.Add(new DataColumn("C4", typeof(int)) { DefaultValue = 0 });
                 base.Columns.Add(new DataColumn("C5", typeof(string)) { DefaultValue = "" });
                 base.Columns.Add(new DataColumn("C6", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(new DataColumn("C7", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(this.columnBasicStressLmt = new DataColumn("BasicStressLmt", typeof(double)) { DefaultValue = 0D });
                 base.Columns.Add(new DataColumn("C8", typeof(string)) { DefaultValue = "" });
                 base.Columns.Add(new DataColumn("C9", typeof(double)) { DefaultValue = 0D });
                 base.Columns.Add(new DataColumn("C10", typeof(string)) { DefaultValue = "" });
-                base.Columns.Add(new DataColumn("C11", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(this.columnSC_CreepCoeff = new DataColumn("SC_CreepCoeff", typeof(double)) { DefaultValue = 0D });
                 base.Columns.Add(new DataColumn("C12", typeof(string)) { DefaultValue = "" });
-                base.Columns.Add(new DataColumn("C13", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(new DataColumn("C14", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(new DataColumn("C15", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(this.columnSC_normal = new DataColumn("SC_normal", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(this.columnSC_harmful = new DataColumn("SC_harmful", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(this.columnSC_Agg = new DataColumn("SC_Agg", typeof(double)) { DefaultValue = 0D });
                 base.Columns.Add(new DataColumn("C16", typeof(string)) { DefaultValue = "" });
-                base.Columns.Add(new DataColumn("C17", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(new DataColumn("C18", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(this.columnShearStressLmt = new DataColumn("ShearStressLmt", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(this.columnShearStressMax = new DataColumn("ShearStressMax", typeof(double)) { DefaultValue = 0D });
                 base.Columns.Add(new DataColumn("C19", typeof(int)) { DefaultValue = 0 });
                 base.Columns.Add(new DataColumn("C20", typeof(int)) { DefaultValue = 0 });
                 base.Columns.Add(new DataColumn("C21", typeof(string)) { DefaultValue = "" });
                 base.Columns.Add(new DataColumn("C22", typeof(string)) { DefaultValue = "" });
-                base.Columns.Add(new DataColumn("C23", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(this.columnTensile = new DataColumn("Tensile", typeof(double)) { DefaultValue = 0D });
                 base.Columns.Add(new DataColumn("C24", typeof(string)) { DefaultValue = "" });
                 base.Columns.Add(new DataColumn("C25", typeof(double)) { DefaultValue = 0D });
                 base.Columns.Add(new DataColumn("C26", typeof(int)) { DefaultValue = 0 });
                 base.Columns.Add(new DataColumn("C27", typeof(string)) { DefaultValue = "" });
-                base.Columns.Add(this.columnBasicStress = new DataColumn("BasicStress", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(this.columnBasicStressLmt = new DataColumn("BasicStressLmt", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(this.columnDC_SpanLmt = new DataColumn("DC_SpanLmt", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(this.columnSC_Agg = new DataColumn("SC_Agg", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(this.columnSC_CreepCoeff = new DataColumn("SC_CreepCoeff", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(this.columnSC_harmful = new DataColumn("SC_harmful", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(this.columnSC_normal = new DataColumn("SC_normal", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(this.columnShearStressLmt = new DataColumn("ShearStressLmt", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(this.columnShearStressMax = new DataColumn("ShearStressMax", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(this.columnTensile = new DataColumn("Tensile", typeof(double)) { DefaultValue = 0D });
             }
             public GeneralSpecsRow NewGeneralSpecsRow() { return ((GeneralSpecsRow)(this.NewRow())); }
             protected override DataRow NewRowFromBuilder(DataRowBuilder builder) { return new GeneralSpecsRow(builder); }
@@ -2500,33 +2393,33 @@ namespace MelnoNix {
         public partial class GeneralSpecsRow : DataRow {
             private GeneralSpecsDataTable tableGeneralSpecs;
             internal GeneralSpecsRow(DataRowBuilder rb) : base(rb) { this.tableGeneralSpecs = ((GeneralSpecsDataTable)(this.Table)); }
+            public double DC_SpanLmt { get { return ((double)(this[this.tableGeneralSpecs.DC_SpanLmtColumn])); } set { this[this.tableGeneralSpecs.DC_SpanLmtColumn] = value; } }
             public double BasicStress { get { return ((double)(this[this.tableGeneralSpecs.BasicStressColumn])); } set { this[this.tableGeneralSpecs.BasicStressColumn] = value; } }
             public double BasicStressLmt { get { return ((double)(this[this.tableGeneralSpecs.BasicStressLmtColumn])); } set { this[this.tableGeneralSpecs.BasicStressLmtColumn] = value; } }
-            public double DC_SpanLmt { get { return ((double)(this[this.tableGeneralSpecs.DC_SpanLmtColumn])); } set { this[this.tableGeneralSpecs.DC_SpanLmtColumn] = value; } }
-            public double SC_Agg { get { return ((double)(this[this.tableGeneralSpecs.SC_AggColumn])); } set { this[this.tableGeneralSpecs.SC_AggColumn] = value; } }
             public double SC_CreepCoeff { get { return ((double)(this[this.tableGeneralSpecs.SC_CreepCoeffColumn])); } set { this[this.tableGeneralSpecs.SC_CreepCoeffColumn] = value; } }
-            public double SC_harmful { get { return ((double)(this[this.tableGeneralSpecs.SC_harmfulColumn])); } set { this[this.tableGeneralSpecs.SC_harmfulColumn] = value; } }
             public double SC_normal { get { return ((double)(this[this.tableGeneralSpecs.SC_normalColumn])); } set { this[this.tableGeneralSpecs.SC_normalColumn] = value; } }
+            public double SC_harmful { get { return ((double)(this[this.tableGeneralSpecs.SC_harmfulColumn])); } set { this[this.tableGeneralSpecs.SC_harmfulColumn] = value; } }
+            public double SC_Agg { get { return ((double)(this[this.tableGeneralSpecs.SC_AggColumn])); } set { this[this.tableGeneralSpecs.SC_AggColumn] = value; } }
             public double ShearStressLmt { get { return ((double)(this[this.tableGeneralSpecs.ShearStressLmtColumn])); } set { this[this.tableGeneralSpecs.ShearStressLmtColumn] = value; } }
             public double ShearStressMax { get { return ((double)(this[this.tableGeneralSpecs.ShearStressMaxColumn])); } set { this[this.tableGeneralSpecs.ShearStressMaxColumn] = value; } }
             public double Tensile { get { return ((double)(this[this.tableGeneralSpecs.TensileColumn])); } set { this[this.tableGeneralSpecs.TensileColumn] = value; } }
         }
         [global::System.Serializable()]
         public partial class GeometrySpecDataTable : TypedTableBase<GeometrySpecRow> {
-            private DataColumn columnBeamMaxD;
-            private DataColumn columnBeamMaxL;
-            private DataColumn columnBeamMaxW;
-            private DataColumn columnBeamMinD;
-            private DataColumn columnBeamMinL;
-            private DataColumn columnBeamMinW;
-            private DataColumn columnColMaxD;
-            private DataColumn columnColMaxL;
+            private DataColumn columnColMinW;
             private DataColumn columnColMaxW;
             private DataColumn columnColMinD;
+            private DataColumn columnColMaxD;
             private DataColumn columnColMinL;
-            private DataColumn columnColMinW;
-            private DataColumn columnSlabMaxD;
+            private DataColumn columnColMaxL;
+            private DataColumn columnBeamMinW;
+            private DataColumn columnBeamMaxW;
+            private DataColumn columnBeamMinD;
+            private DataColumn columnBeamMaxD;
+            private DataColumn columnBeamMinL;
+            private DataColumn columnBeamMaxL;
             private DataColumn columnSlabMinD;
+            private DataColumn columnSlabMaxD;
             public GeometrySpecDataTable() {
                 this.TableName = "GeometrySpec";
                 this.BeginInit();
@@ -2542,27 +2435,27 @@ namespace MelnoNix {
                 this.MinimumCapacity = table.MinimumCapacity;
             }
             protected GeometrySpecDataTable(global::System.Runtime.Serialization.SerializationInfo info, global::System.Runtime.Serialization.StreamingContext context) : base(info, context) { this.InitVars(); }
-            public DataColumn BeamMaxDColumn { get { return this.columnBeamMaxD; } }
-            public DataColumn BeamMaxLColumn { get { return this.columnBeamMaxL; } }
-            public DataColumn BeamMaxWColumn { get { return this.columnBeamMaxW; } }
-            public DataColumn BeamMinDColumn { get { return this.columnBeamMinD; } }
-            public DataColumn BeamMinLColumn { get { return this.columnBeamMinL; } }
-            public DataColumn BeamMinWColumn { get { return this.columnBeamMinW; } }
-            public DataColumn ColMaxDColumn { get { return this.columnColMaxD; } }
-            public DataColumn ColMaxLColumn { get { return this.columnColMaxL; } }
+            public DataColumn ColMinWColumn { get { return this.columnColMinW; } }
             public DataColumn ColMaxWColumn { get { return this.columnColMaxW; } }
             public DataColumn ColMinDColumn { get { return this.columnColMinD; } }
+            public DataColumn ColMaxDColumn { get { return this.columnColMaxD; } }
             public DataColumn ColMinLColumn { get { return this.columnColMinL; } }
-            public DataColumn ColMinWColumn { get { return this.columnColMinW; } }
-            public DataColumn SlabMaxDColumn { get { return this.columnSlabMaxD; } }
+            public DataColumn ColMaxLColumn { get { return this.columnColMaxL; } }
+            public DataColumn BeamMinWColumn { get { return this.columnBeamMinW; } }
+            public DataColumn BeamMaxWColumn { get { return this.columnBeamMaxW; } }
+            public DataColumn BeamMinDColumn { get { return this.columnBeamMinD; } }
+            public DataColumn BeamMaxDColumn { get { return this.columnBeamMaxD; } }
+            public DataColumn BeamMinLColumn { get { return this.columnBeamMinL; } }
+            public DataColumn BeamMaxLColumn { get { return this.columnBeamMaxL; } }
             public DataColumn SlabMinDColumn { get { return this.columnSlabMinD; } }
+            public DataColumn SlabMaxDColumn { get { return this.columnSlabMaxD; } }
             [global::System.ComponentModel.Browsable(false)]
             public int Count { get { return this.Rows.Count; } }
             public GeometrySpecRow this[int index] { get { return ((GeometrySpecRow)(this.Rows[index])); } }
             public void AddGeometrySpecRow(GeometrySpecRow row) { this.Rows.Add(row); }
-            public GeometrySpecRow AddGeometrySpecRow(double C0, int C1, double C2, int C3, double C4, int C5, double C6, int C7, double C8, int C9, double C10, int C11, double C12, int C13, double C14, int C15, double C16, int C17, double C18, int C19, double C20, int C21, double C22, int C23, double C24, int C25, double C26, int C27, double C28, int C29, double C30, int C31, double C32, int C33, double C34, int C35, double C36, int C37, double C38, int C39, double C40, int C41, double C42, int C43, double C44, int C45, double C46, int C47, double C48, int C49, double C50, int C51, double C52, int C53, double C54, int C55, double C56, int C57, double C58, int C59, double C60, int C61, double C62, int C63, double C64, int C65, double C66, int C67, double C68, int C69, double C70, int C71) {
+            public GeometrySpecRow AddGeometrySpecRow(double ColMinW, int C1, double ColMaxW, int C3, double ColMinD, int C5, double ColMaxD, int C7, double ColMinL, int C9, double ColMaxL, int C11, double BeamMinW, int C13, double BeamMaxW, int C15, double BeamMinD, int C17, double BeamMaxD, int C19, double BeamMinL, int C21, double BeamMaxL, int C23, double C24, int C25, double C26, int C27, double SlabMinD, int C29, double SlabMaxD, int C31, double C32, int C33, double C34, int C35, double C36, int C37, double C38, int C39, double C40, int C41, double C42, int C43, double C44, int C45, double C46, int C47, double C48, int C49, double C50, int C51, double C52, int C53, double C54, int C55, double C56, int C57, double C58, int C59, double C60, int C61, double C62, int C63, double C64, int C65, double C66, int C67, double C68, int C69, double C70, int C71) {
                 GeometrySpecRow rowGeometrySpecRow = ((GeometrySpecRow)(this.NewRow()));
-                object[] columnValuesArray = new object[] {C0, C1, C2, C3, C4, C5, C6, C7, C8, C9, C10, C11, C12, C13, C14, C15, C16, C17, C18, C19, C20, C21, C22, C23, C24, C25, C26, C27, C28, C29, C30, C31, C32, C33, C34, C35, C36, C37, C38, C39, C40, C41, C42, C43, C44, C45, C46, C47, C48, C49, C50, C51, C52, C53, C54, C55, C56, C57, C58, C59, C60, C61, C62, C63, C64, C65, C66, C67, C68, C69, C70, C71};
+                object[] columnValuesArray = new object[] {ColMinW, C1, ColMaxW, C3, ColMinD, C5, ColMaxD, C7, ColMinL, C9, ColMaxL, C11, BeamMinW, C13, BeamMaxW, C15, BeamMinD, C17, BeamMaxD, C19, BeamMinL, C21, BeamMaxL, C23, C24, C25, C26, C27, SlabMinD, C29, SlabMaxD, C31, C32, C33, C34, C35, C36, C37, C38, C39, C40, C41, C42, C43, C44, C45, C46, C47, C48, C49, C50, C51, C52, C53, C54, C55, C56, C57, C58, C59, C60, C61, C62, C63, C64, C65, C66, C67, C68, C69, C70, C71};
                 rowGeometrySpecRow.ItemArray = columnValuesArray;
                 this.Rows.Add(rowGeometrySpecRow);
                 return rowGeometrySpecRow;
@@ -2574,53 +2467,53 @@ namespace MelnoNix {
             }
             protected override DataTable CreateInstance() { return new GeometrySpecDataTable(); }
             internal void InitVars() {
-                this.columnBeamMaxD = base.Columns["BeamMaxD"];
-                this.columnBeamMaxL = base.Columns["BeamMaxL"];
-                this.columnBeamMaxW = base.Columns["BeamMaxW"];
-                this.columnBeamMinD = base.Columns["BeamMinD"];
-                this.columnBeamMinL = base.Columns["BeamMinL"];
-                this.columnBeamMinW = base.Columns["BeamMinW"];
-                this.columnColMaxD = base.Columns["ColMaxD"];
-                this.columnColMaxL = base.Columns["ColMaxL"];
+                this.columnColMinW = base.Columns["ColMinW"];
                 this.columnColMaxW = base.Columns["ColMaxW"];
                 this.columnColMinD = base.Columns["ColMinD"];
+                this.columnColMaxD = base.Columns["ColMaxD"];
                 this.columnColMinL = base.Columns["ColMinL"];
-                this.columnColMinW = base.Columns["ColMinW"];
-                this.columnSlabMaxD = base.Columns["SlabMaxD"];
+                this.columnColMaxL = base.Columns["ColMaxL"];
+                this.columnBeamMinW = base.Columns["BeamMinW"];
+                this.columnBeamMaxW = base.Columns["BeamMaxW"];
+                this.columnBeamMinD = base.Columns["BeamMinD"];
+                this.columnBeamMaxD = base.Columns["BeamMaxD"];
+                this.columnBeamMinL = base.Columns["BeamMinL"];
+                this.columnBeamMaxL = base.Columns["BeamMaxL"];
                 this.columnSlabMinD = base.Columns["SlabMinD"];
+                this.columnSlabMaxD = base.Columns["SlabMaxD"];
             }
             private void InitClass() {
-                base.Columns.Add(new DataColumn("C0", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(this.columnColMinW = new DataColumn("ColMinW", typeof(double)) { DefaultValue = 0D });
                 base.Columns.Add(new DataColumn("C1", typeof(int)) { DefaultValue = 0 });
-                base.Columns.Add(new DataColumn("C2", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(this.columnColMaxW = new DataColumn("ColMaxW", typeof(double)) { DefaultValue = 0D });
                 base.Columns.Add(new DataColumn("C3", typeof(int)) { DefaultValue = 0 });
-                base.Columns.Add(new DataColumn("C4", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(this.columnColMinD = new DataColumn("ColMinD", typeof(double)) { DefaultValue = 0D });
                 base.Columns.Add(new DataColumn("C5", typeof(int)) { DefaultValue = 0 });
-                base.Columns.Add(new DataColumn("C6", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(this.columnColMaxD = new DataColumn("ColMaxD", typeof(double)) { DefaultValue = 0D });
                 base.Columns.Add(new DataColumn("C7", typeof(int)) { DefaultValue = 0 });
-                base.Columns.Add(new DataColumn("C8", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(this.columnColMinL = new DataColumn("ColMinL", typeof(double)) { DefaultValue = 0D });
                 base.Columns.Add(new DataColumn("C9", typeof(int)) { DefaultValue = 0 });
-                base.Columns.Add(new DataColumn("C10", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(this.columnColMaxL = new DataColumn("ColMaxL", typeof(double)) { DefaultValue = 0D });
                 base.Columns.Add(new DataColumn("C11", typeof(int)) { DefaultValue = 0 });
-                base.Columns.Add(new DataColumn("C12", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(this.columnBeamMinW = new DataColumn("BeamMinW", typeof(double)) { DefaultValue = 0D });
                 base.Columns.Add(new DataColumn("C13", typeof(int)) { DefaultValue = 0 });
-                base.Columns.Add(new DataColumn("C14", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(this.columnBeamMaxW = new DataColumn("BeamMaxW", typeof(double)) { DefaultValue = 0D });
                 base.Columns.Add(new DataColumn("C15", typeof(int)) { DefaultValue = 0 });
-                base.Columns.Add(new DataColumn("C16", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(this.columnBeamMinD = new DataColumn("BeamMinD", typeof(double)) { DefaultValue = 0D });
                 base.Columns.Add(new DataColumn("C17", typeof(int)) { DefaultValue = 0 });
-                base.Columns.Add(new DataColumn("C18", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(this.columnBeamMaxD = new DataColumn("BeamMaxD", typeof(double)) { DefaultValue = 0D });
                 base.Columns.Add(new DataColumn("C19", typeof(int)) { DefaultValue = 0 });
-                base.Columns.Add(new DataColumn("C20", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(this.columnBeamMinL = new DataColumn("BeamMinL", typeof(double)) { DefaultValue = 0D });
                 base.Columns.Add(new DataColumn("C21", typeof(int)) { DefaultValue = 0 });
-                base.Columns.Add(new DataColumn("C22", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(this.columnBeamMaxL = new DataColumn("BeamMaxL", typeof(double)) { DefaultValue = 0D });
                 base.Columns.Add(new DataColumn("C23", typeof(int)) { DefaultValue = 0 });
                 base.Columns.Add(new DataColumn("C24", typeof(double)) { DefaultValue = 0D });
                 base.Columns.Add(new DataColumn("C25", typeof(int)) { DefaultValue = 0 });
                 base.Columns.Add(new DataColumn("C26", typeof(double)) { DefaultValue = 0D });
                 base.Columns.Add(new DataColumn("C27", typeof(int)) { DefaultValue = 0 });
-                base.Columns.Add(new DataColumn("C28", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(this.columnSlabMinD = new DataColumn("SlabMinD", typeof(double)) { DefaultValue = 0D });
                 base.Columns.Add(new DataColumn("C29", typeof(int)) { DefaultValue = 0 });
-                base.Columns.Add(new DataColumn("C30", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(this.columnSlabMaxD = new DataColumn("SlabMaxD", typeof(double)) { DefaultValue = 0D });
                 base.Columns.Add(new DataColumn("C31", typeof(int)) { DefaultValue = 0 });
                 base.Columns.Add(new DataColumn("C32", typeof(double)) { DefaultValue = 0D });
                 base.Columns.Add(new DataColumn("C33", typeof(int)) { DefaultValue = 0 });
@@ -2662,20 +2555,6 @@ namespace MelnoNix {
                 base.Columns.Add(new DataColumn("C69", typeof(int)) { DefaultValue = 0 });
                 base.Columns.Add(new DataColumn("C70", typeof(double)) { DefaultValue = 0D });
                 base.Columns.Add(new DataColumn("C71", typeof(int)) { DefaultValue = 0 });
-                base.Columns.Add(this.columnBeamMaxD = new DataColumn("BeamMaxD", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(this.columnBeamMaxL = new DataColumn("BeamMaxL", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(this.columnBeamMaxW = new DataColumn("BeamMaxW", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(this.columnBeamMinD = new DataColumn("BeamMinD", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(this.columnBeamMinL = new DataColumn("BeamMinL", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(this.columnBeamMinW = new DataColumn("BeamMinW", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(this.columnColMaxD = new DataColumn("ColMaxD", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(this.columnColMaxL = new DataColumn("ColMaxL", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(this.columnColMaxW = new DataColumn("ColMaxW", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(this.columnColMinD = new DataColumn("ColMinD", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(this.columnColMinL = new DataColumn("ColMinL", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(this.columnColMinW = new DataColumn("ColMinW", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(this.columnSlabMaxD = new DataColumn("SlabMaxD", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(this.columnSlabMinD = new DataColumn("SlabMinD", typeof(double)) { DefaultValue = 0D });
             }
             public GeometrySpecRow NewGeometrySpecRow() { return ((GeometrySpecRow)(this.NewRow())); }
             protected override DataRow NewRowFromBuilder(DataRowBuilder builder) { return new GeometrySpecRow(builder); }
@@ -2685,27 +2564,27 @@ namespace MelnoNix {
         public partial class GeometrySpecRow : DataRow {
             private GeometrySpecDataTable tableGeometrySpec;
             internal GeometrySpecRow(DataRowBuilder rb) : base(rb) { this.tableGeometrySpec = ((GeometrySpecDataTable)(this.Table)); }
-            public double BeamMaxD { get { return ((double)(this[this.tableGeometrySpec.BeamMaxDColumn])); } set { this[this.tableGeometrySpec.BeamMaxDColumn] = value; } }
-            public double BeamMaxL { get { return ((double)(this[this.tableGeometrySpec.BeamMaxLColumn])); } set { this[this.tableGeometrySpec.BeamMaxLColumn] = value; } }
-            public double BeamMaxW { get { return ((double)(this[this.tableGeometrySpec.BeamMaxWColumn])); } set { this[this.tableGeometrySpec.BeamMaxWColumn] = value; } }
-            public double BeamMinD { get { return ((double)(this[this.tableGeometrySpec.BeamMinDColumn])); } set { this[this.tableGeometrySpec.BeamMinDColumn] = value; } }
-            public double BeamMinL { get { return ((double)(this[this.tableGeometrySpec.BeamMinLColumn])); } set { this[this.tableGeometrySpec.BeamMinLColumn] = value; } }
-            public double BeamMinW { get { return ((double)(this[this.tableGeometrySpec.BeamMinWColumn])); } set { this[this.tableGeometrySpec.BeamMinWColumn] = value; } }
-            public double ColMaxD { get { return ((double)(this[this.tableGeometrySpec.ColMaxDColumn])); } set { this[this.tableGeometrySpec.ColMaxDColumn] = value; } }
-            public double ColMaxL { get { return ((double)(this[this.tableGeometrySpec.ColMaxLColumn])); } set { this[this.tableGeometrySpec.ColMaxLColumn] = value; } }
+            public double ColMinW { get { return ((double)(this[this.tableGeometrySpec.ColMinWColumn])); } set { this[this.tableGeometrySpec.ColMinWColumn] = value; } }
             public double ColMaxW { get { return ((double)(this[this.tableGeometrySpec.ColMaxWColumn])); } set { this[this.tableGeometrySpec.ColMaxWColumn] = value; } }
             public double ColMinD { get { return ((double)(this[this.tableGeometrySpec.ColMinDColumn])); } set { this[this.tableGeometrySpec.ColMinDColumn] = value; } }
+            public double ColMaxD { get { return ((double)(this[this.tableGeometrySpec.ColMaxDColumn])); } set { this[this.tableGeometrySpec.ColMaxDColumn] = value; } }
             public double ColMinL { get { return ((double)(this[this.tableGeometrySpec.ColMinLColumn])); } set { this[this.tableGeometrySpec.ColMinLColumn] = value; } }
-            public double ColMinW { get { return ((double)(this[this.tableGeometrySpec.ColMinWColumn])); } set { this[this.tableGeometrySpec.ColMinWColumn] = value; } }
-            public double SlabMaxD { get { return ((double)(this[this.tableGeometrySpec.SlabMaxDColumn])); } set { this[this.tableGeometrySpec.SlabMaxDColumn] = value; } }
+            public double ColMaxL { get { return ((double)(this[this.tableGeometrySpec.ColMaxLColumn])); } set { this[this.tableGeometrySpec.ColMaxLColumn] = value; } }
+            public double BeamMinW { get { return ((double)(this[this.tableGeometrySpec.BeamMinWColumn])); } set { this[this.tableGeometrySpec.BeamMinWColumn] = value; } }
+            public double BeamMaxW { get { return ((double)(this[this.tableGeometrySpec.BeamMaxWColumn])); } set { this[this.tableGeometrySpec.BeamMaxWColumn] = value; } }
+            public double BeamMinD { get { return ((double)(this[this.tableGeometrySpec.BeamMinDColumn])); } set { this[this.tableGeometrySpec.BeamMinDColumn] = value; } }
+            public double BeamMaxD { get { return ((double)(this[this.tableGeometrySpec.BeamMaxDColumn])); } set { this[this.tableGeometrySpec.BeamMaxDColumn] = value; } }
+            public double BeamMinL { get { return ((double)(this[this.tableGeometrySpec.BeamMinLColumn])); } set { this[this.tableGeometrySpec.BeamMinLColumn] = value; } }
+            public double BeamMaxL { get { return ((double)(this[this.tableGeometrySpec.BeamMaxLColumn])); } set { this[this.tableGeometrySpec.BeamMaxLColumn] = value; } }
             public double SlabMinD { get { return ((double)(this[this.tableGeometrySpec.SlabMinDColumn])); } set { this[this.tableGeometrySpec.SlabMinDColumn] = value; } }
+            public double SlabMaxD { get { return ((double)(this[this.tableGeometrySpec.SlabMaxDColumn])); } set { this[this.tableGeometrySpec.SlabMaxDColumn] = value; } }
         }
         [global::System.Serializable()]
         public partial class LugsDataTable : TypedTableBase<LugsRow> {
             private DataColumn columnID;
-            private DataColumn columnA;
             private DataColumn columnOffset;
             private DataColumn columnP;
+            private DataColumn columnA;
             public LugsDataTable() {
                 this.TableName = "Lugs";
                 this.BeginInit();
@@ -2722,16 +2601,17 @@ namespace MelnoNix {
             }
             protected LugsDataTable(global::System.Runtime.Serialization.SerializationInfo info, global::System.Runtime.Serialization.StreamingContext context) : base(info, context) { this.InitVars(); }
             public DataColumn IDColumn { get { return this.columnID; } }
-            public DataColumn AColumn { get { return this.columnA; } }
             public DataColumn OffsetColumn { get { return this.columnOffset; } }
             public DataColumn PColumn { get { return this.columnP; } }
+            public DataColumn AColumn { get { return this.columnA; } }
             [global::System.ComponentModel.Browsable(false)]
             public int Count { get { return this.Rows.Count; } }
             public LugsRow this[int index] { get { return ((LugsRow)(this.Rows[index])); } }
             public void AddLugsRow(LugsRow row) { this.Rows.Add(row); }
-            public LugsRow AddLugsRow(string C1, string C2, double C3, double C4, bool C5) {
+            public LugsRow AddLugsRow(RebarShapesRow parentRebarShapesRowByRebarShapes_Lugs, string C1, string Offset, double P, double A, bool C5) {
                 LugsRow rowLugsRow = ((LugsRow)(this.NewRow()));
-                object[] columnValuesArray = new object[] {null, C1, C2, C3, C4, C5};
+                object[] columnValuesArray = new object[] {null, C1, Offset, P, A, C5};
+                if ((parentRebarShapesRowByRebarShapes_Lugs != null)) { columnValuesArray[0] = parentRebarShapesRowByRebarShapes_Lugs["Code"]; }
                 rowLugsRow.ItemArray = columnValuesArray;
                 this.Rows.Add(rowLugsRow);
                 return rowLugsRow;
@@ -2744,25 +2624,17 @@ namespace MelnoNix {
             protected override DataTable CreateInstance() { return new LugsDataTable(); }
             internal void InitVars() {
                 this.columnID = base.Columns["ID"];
-                this.columnA = base.Columns["A"];
                 this.columnOffset = base.Columns["Offset"];
                 this.columnP = base.Columns["P"];
+                this.columnA = base.Columns["A"];
             }
             private void InitClass() {
                 base.Columns.Add(this.columnID = new DataColumn("ID", typeof(int)));
                 base.Columns.Add(new DataColumn("C1", typeof(string)) { DefaultValue = "" });
-                base.Columns.Add(new DataColumn("C2", typeof(string)) { DefaultValue = "" });
-                base.Columns.Add(new DataColumn("C3", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(new DataColumn("C4", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(new DataColumn("C5", typeof(bool)) { DefaultValue = false });
-                base.Columns.Add(this.columnA = new DataColumn("A", typeof(double)) { DefaultValue = 0D });
                 base.Columns.Add(this.columnOffset = new DataColumn("Offset", typeof(string)) { DefaultValue = "" });
-                base.Columns.Add(this.columnP = new DataColumn("P", typeof(int)) { DefaultValue = 0 });
-                this.Constraints.Add(new UniqueConstraint("Lugs_Key", new DataColumn[] {this.columnID}, true));
-                this.columnID.AutoIncrement = true;
-                this.columnID.AutoIncrementSeed = 1;
-                this.columnID.AllowDBNull = false;
-                this.columnID.Unique = true;
+                base.Columns.Add(this.columnP = new DataColumn("P", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(this.columnA = new DataColumn("A", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(new DataColumn("C5", typeof(bool)) { DefaultValue = false });
             }
             public LugsRow NewLugsRow() { return ((LugsRow)(this.NewRow())); }
             protected override DataRow NewRowFromBuilder(DataRowBuilder builder) { return new LugsRow(builder); }
@@ -2772,10 +2644,20 @@ namespace MelnoNix {
         public partial class LugsRow : DataRow {
             private LugsDataTable tableLugs;
             internal LugsRow(DataRowBuilder rb) : base(rb) { this.tableLugs = ((LugsDataTable)(this.Table)); }
-            public int ID { get { return ((int)(this[this.tableLugs.IDColumn])); } set { this[this.tableLugs.IDColumn] = value; } }
-            public double A { get { return ((double)(this[this.tableLugs.AColumn])); } set { this[this.tableLugs.AColumn] = value; } }
+            public int ID {
+                get {
+                    try { return ((int)(this[this.tableLugs.IDColumn])); }
+                    catch (global::System.InvalidCastException e) { throw new StrongTypingException("The value for column \'ID\' in table \'Lugs\' is DBNull.", e); }
+                }
+                set { this[this.tableLugs.IDColumn] = value; }
+            }
             public string Offset { get { return ((string)(this[this.tableLugs.OffsetColumn])); } set { this[this.tableLugs.OffsetColumn] = value; } }
-            public int P { get { return ((int)(this[this.tableLugs.PColumn])); } set { this[this.tableLugs.PColumn] = value; } }
+            public double P { get { return ((double)(this[this.tableLugs.PColumn])); } set { this[this.tableLugs.PColumn] = value; } }
+            public double A { get { return ((double)(this[this.tableLugs.AColumn])); } set { this[this.tableLugs.AColumn] = value; } }
+            public RebarShapesRow RebarShapesRow {
+                get { return ((RebarShapesRow)(this.GetParentRow(this.Table.ParentRelations["RebarShapes_Lugs"]))); }
+                set { this.SetParentRow(value, this.Table.ParentRelations["RebarShapes_Lugs"]); }
+            }
         }
         [global::System.Serializable()]
         public partial class MailInfoDataTable : TypedTableBase<MailInfoRow> {
@@ -2884,12 +2766,12 @@ namespace MelnoNix {
         public partial class OptionsDataTable : TypedTableBase<OptionsRow> {
             private DataColumn columnScale_Default;
             private DataColumn columnVersine;
-            private DataColumn column_3DShowBeams;
             private DataColumn column_3DShowColumns;
-            private DataColumn column_3DShowSlabPanels;
-            private DataColumn column_3DShowSlabs;
-            private DataColumn column_3DShowStaircases;
+            private DataColumn column_3DShowBeams;
             private DataColumn column_3DShowWalls;
+            private DataColumn column_3DShowSlabs;
+            private DataColumn column_3DShowSlabPanels;
+            private DataColumn column_3DShowStaircases;
             public OptionsDataTable() {
                 this.TableName = "Options";
                 this.BeginInit();
@@ -2907,19 +2789,19 @@ namespace MelnoNix {
             protected OptionsDataTable(global::System.Runtime.Serialization.SerializationInfo info, global::System.Runtime.Serialization.StreamingContext context) : base(info, context) { this.InitVars(); }
             public DataColumn Scale_DefaultColumn { get { return this.columnScale_Default; } }
             public DataColumn VersineColumn { get { return this.columnVersine; } }
-            public DataColumn _3DShowBeamsColumn { get { return this.column_3DShowBeams; } }
             public DataColumn _3DShowColumnsColumn { get { return this.column_3DShowColumns; } }
-            public DataColumn _3DShowSlabPanelsColumn { get { return this.column_3DShowSlabPanels; } }
-            public DataColumn _3DShowSlabsColumn { get { return this.column_3DShowSlabs; } }
-            public DataColumn _3DShowStaircasesColumn { get { return this.column_3DShowStaircases; } }
+            public DataColumn _3DShowBeamsColumn { get { return this.column_3DShowBeams; } }
             public DataColumn _3DShowWallsColumn { get { return this.column_3DShowWalls; } }
+            public DataColumn _3DShowSlabsColumn { get { return this.column_3DShowSlabs; } }
+            public DataColumn _3DShowSlabPanelsColumn { get { return this.column_3DShowSlabPanels; } }
+            public DataColumn _3DShowStaircasesColumn { get { return this.column_3DShowStaircases; } }
             [global::System.ComponentModel.Browsable(false)]
             public int Count { get { return this.Rows.Count; } }
             public OptionsRow this[int index] { get { return ((OptionsRow)(this.Rows[index])); } }
             public void AddOptionsRow(OptionsRow row) { this.Rows.Add(row); }
-            public OptionsRow AddOptionsRow(double C0, double C1, double C2, bool C3, bool C4, bool C5, bool C6, bool C7, bool C8, bool C9, bool C10, bool C11, bool C12, bool C13, bool C14, bool C15, bool C16, bool C17) {
+            public OptionsRow AddOptionsRow(double Scale_Default, double C1, double Versine, bool C3, bool _3DShowColumns, bool _3DShowBeams, bool _3DShowWalls, bool _3DShowSlabs, bool _3DShowSlabPanels, bool _3DShowStaircases, bool C10, bool C11, bool C12, bool C13, bool C14, bool C15, bool C16, bool C17) {
                 OptionsRow rowOptionsRow = ((OptionsRow)(this.NewRow()));
-                object[] columnValuesArray = new object[] {C0, C1, C2, C3, C4, C5, C6, C7, C8, C9, C10, C11, C12, C13, C14, C15, C16, C17};
+                object[] columnValuesArray = new object[] {Scale_Default, C1, Versine, C3, _3DShowColumns, _3DShowBeams, _3DShowWalls, _3DShowSlabs, _3DShowSlabPanels, _3DShowStaircases, C10, C11, C12, C13, C14, C15, C16, C17};
                 rowOptionsRow.ItemArray = columnValuesArray;
                 this.Rows.Add(rowOptionsRow);
                 return rowOptionsRow;
@@ -2933,24 +2815,24 @@ namespace MelnoNix {
             internal void InitVars() {
                 this.columnScale_Default = base.Columns["Scale_Default"];
                 this.columnVersine = base.Columns["Versine"];
-                this.column_3DShowBeams = base.Columns["_3DShowBeams"];
                 this.column_3DShowColumns = base.Columns["_3DShowColumns"];
-                this.column_3DShowSlabPanels = base.Columns["_3DShowSlabPanels"];
-                this.column_3DShowSlabs = base.Columns["_3DShowSlabs"];
-                this.column_3DShowStaircases = base.Columns["_3DShowStaircases"];
+                this.column_3DShowBeams = base.Columns["_3DShowBeams"];
                 this.column_3DShowWalls = base.Columns["_3DShowWalls"];
+                this.column_3DShowSlabs = base.Columns["_3DShowSlabs"];
+                this.column_3DShowSlabPanels = base.Columns["_3DShowSlabPanels"];
+                this.column_3DShowStaircases = base.Columns["_3DShowStaircases"];
             }
             private void InitClass() {
-                base.Columns.Add(new DataColumn("C0", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(this.columnScale_Default = new DataColumn("Scale_Default", typeof(double)) { DefaultValue = 0D });
                 base.Columns.Add(new DataColumn("C1", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(new DataColumn("C2", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(this.columnVersine = new DataColumn("Versine", typeof(double)) { DefaultValue = 0D });
                 base.Columns.Add(new DataColumn("C3", typeof(bool)) { DefaultValue = false });
-                base.Columns.Add(new DataColumn("C4", typeof(bool)) { DefaultValue = false });
-                base.Columns.Add(new DataColumn("C5", typeof(bool)) { DefaultValue = false });
-                base.Columns.Add(new DataColumn("C6", typeof(bool)) { DefaultValue = false });
-                base.Columns.Add(new DataColumn("C7", typeof(bool)) { DefaultValue = false });
-                base.Columns.Add(new DataColumn("C8", typeof(bool)) { DefaultValue = false });
-                base.Columns.Add(new DataColumn("C9", typeof(bool)) { DefaultValue = false });
+                base.Columns.Add(this.column_3DShowColumns = new DataColumn("_3DShowColumns", typeof(bool)) { DefaultValue = false });
+                base.Columns.Add(this.column_3DShowBeams = new DataColumn("_3DShowBeams", typeof(bool)) { DefaultValue = false });
+                base.Columns.Add(this.column_3DShowWalls = new DataColumn("_3DShowWalls", typeof(bool)) { DefaultValue = false });
+                base.Columns.Add(this.column_3DShowSlabs = new DataColumn("_3DShowSlabs", typeof(bool)) { DefaultValue = false });
+                base.Columns.Add(this.column_3DShowSlabPanels = new DataColumn("_3DShowSlabPanels", typeof(bool)) { DefaultValue = false });
+                base.Columns.Add(this.column_3DShowStaircases = new DataColumn("_3DShowStaircases", typeof(bool)) { DefaultValue = false });
                 base.Columns.Add(new DataColumn("C10", typeof(bool)) { DefaultValue = false });
                 base.Columns.Add(new DataColumn("C11", typeof(bool)) { DefaultValue = false });
                 base.Columns.Add(new DataColumn("C12", typeof(bool)) { DefaultValue = false });
@@ -2959,14 +2841,6 @@ namespace MelnoNix {
                 base.Columns.Add(new DataColumn("C15", typeof(bool)) { DefaultValue = false });
                 base.Columns.Add(new DataColumn("C16", typeof(bool)) { DefaultValue = false });
                 base.Columns.Add(new DataColumn("C17", typeof(bool)) { DefaultValue = false });
-                base.Columns.Add(this.columnScale_Default = new DataColumn("Scale_Default", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(this.columnVersine = new DataColumn("Versine", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(this.column_3DShowBeams = new DataColumn("_3DShowBeams", typeof(bool)) { DefaultValue = false });
-                base.Columns.Add(this.column_3DShowColumns = new DataColumn("_3DShowColumns", typeof(bool)) { DefaultValue = false });
-                base.Columns.Add(this.column_3DShowSlabPanels = new DataColumn("_3DShowSlabPanels", typeof(bool)) { DefaultValue = false });
-                base.Columns.Add(this.column_3DShowSlabs = new DataColumn("_3DShowSlabs", typeof(bool)) { DefaultValue = false });
-                base.Columns.Add(this.column_3DShowStaircases = new DataColumn("_3DShowStaircases", typeof(bool)) { DefaultValue = false });
-                base.Columns.Add(this.column_3DShowWalls = new DataColumn("_3DShowWalls", typeof(bool)) { DefaultValue = false });
             }
             public OptionsRow NewOptionsRow() { return ((OptionsRow)(this.NewRow())); }
             protected override DataRow NewRowFromBuilder(DataRowBuilder builder) { return new OptionsRow(builder); }
@@ -2978,12 +2852,12 @@ namespace MelnoNix {
             internal OptionsRow(DataRowBuilder rb) : base(rb) { this.tableOptions = ((OptionsDataTable)(this.Table)); }
             public double Scale_Default { get { return ((double)(this[this.tableOptions.Scale_DefaultColumn])); } set { this[this.tableOptions.Scale_DefaultColumn] = value; } }
             public double Versine { get { return ((double)(this[this.tableOptions.VersineColumn])); } set { this[this.tableOptions.VersineColumn] = value; } }
-            public bool _3DShowBeams { get { return ((bool)(this[this.tableOptions._3DShowBeamsColumn])); } set { this[this.tableOptions._3DShowBeamsColumn] = value; } }
             public bool _3DShowColumns { get { return ((bool)(this[this.tableOptions._3DShowColumnsColumn])); } set { this[this.tableOptions._3DShowColumnsColumn] = value; } }
-            public bool _3DShowSlabPanels { get { return ((bool)(this[this.tableOptions._3DShowSlabPanelsColumn])); } set { this[this.tableOptions._3DShowSlabPanelsColumn] = value; } }
-            public bool _3DShowSlabs { get { return ((bool)(this[this.tableOptions._3DShowSlabsColumn])); } set { this[this.tableOptions._3DShowSlabsColumn] = value; } }
-            public bool _3DShowStaircases { get { return ((bool)(this[this.tableOptions._3DShowStaircasesColumn])); } set { this[this.tableOptions._3DShowStaircasesColumn] = value; } }
+            public bool _3DShowBeams { get { return ((bool)(this[this.tableOptions._3DShowBeamsColumn])); } set { this[this.tableOptions._3DShowBeamsColumn] = value; } }
             public bool _3DShowWalls { get { return ((bool)(this[this.tableOptions._3DShowWallsColumn])); } set { this[this.tableOptions._3DShowWallsColumn] = value; } }
+            public bool _3DShowSlabs { get { return ((bool)(this[this.tableOptions._3DShowSlabsColumn])); } set { this[this.tableOptions._3DShowSlabsColumn] = value; } }
+            public bool _3DShowSlabPanels { get { return ((bool)(this[this.tableOptions._3DShowSlabPanelsColumn])); } set { this[this.tableOptions._3DShowSlabPanelsColumn] = value; } }
+            public bool _3DShowStaircases { get { return ((bool)(this[this.tableOptions._3DShowStaircasesColumn])); } set { this[this.tableOptions._3DShowStaircasesColumn] = value; } }
         }
         [global::System.Serializable()]
         public partial class RebarPropsDataTable : TypedTableBase<RebarPropsRow> {
@@ -3059,9 +2933,9 @@ namespace MelnoNix {
             public int Count { get { return this.Rows.Count; } }
             public RebarShapesRow this[int index] { get { return ((RebarShapesRow)(this.Rows[index])); } }
             public void AddRebarShapesRow(RebarShapesRow row) { this.Rows.Add(row); }
-            public RebarShapesRow AddRebarShapesRow(int C0, int C1, string C2) {
+            public RebarShapesRow AddRebarShapesRow(int Code, int C1, string C2) {
                 RebarShapesRow rowRebarShapesRow = ((RebarShapesRow)(this.NewRow()));
-                object[] columnValuesArray = new object[] {C0, C1, C2};
+                object[] columnValuesArray = new object[] {Code, C1, C2};
                 rowRebarShapesRow.ItemArray = columnValuesArray;
                 this.Rows.Add(rowRebarShapesRow);
                 return rowRebarShapesRow;
@@ -3077,13 +2951,10 @@ namespace MelnoNix {
                 this.columnCode = base.Columns["Code"];
             }
             private void InitClass() {
-                base.Columns.Add(new DataColumn("C0", typeof(int)) { DefaultValue = 0 });
+                base.Columns.Add(this.columnCode = new DataColumn("Code", typeof(int)));
                 base.Columns.Add(new DataColumn("C1", typeof(int)) { DefaultValue = 0 });
                 base.Columns.Add(new DataColumn("C2", typeof(string)) { DefaultValue = "" });
-                base.Columns.Add(this.columnCode = new DataColumn("Code", typeof(int)));
                 this.Constraints.Add(new UniqueConstraint("RebarShapes_Key", new DataColumn[] {this.columnCode}, true));
-                this.columnCode.AutoIncrement = true;
-                this.columnCode.AutoIncrementSeed = 1;
                 this.columnCode.AllowDBNull = false;
                 this.columnCode.Unique = true;
             }
@@ -3096,6 +2967,10 @@ namespace MelnoNix {
             private RebarShapesDataTable tableRebarShapes;
             internal RebarShapesRow(DataRowBuilder rb) : base(rb) { this.tableRebarShapes = ((RebarShapesDataTable)(this.Table)); }
             public int Code { get { return ((int)(this[this.tableRebarShapes.CodeColumn])); } set { this[this.tableRebarShapes.CodeColumn] = value; } }
+            public LugsRow[] GetLugsRows() {
+                if ((this.Table.ChildRelations["RebarShapes_Lugs"] == null)) { return new LugsRow[0]; }
+                return ((LugsRow[])(base.GetChildRows(this.Table.ChildRelations["RebarShapes_Lugs"])));
+            }
         }
         [global::System.Serializable()]
         public partial class ScaleFactor2DDataTable : TypedTableBase<ScaleFactor2DRow> {
@@ -3148,6 +3023,7 @@ namespace MelnoNix {
         }
         [global::System.Serializable()]
         public partial class Slab2DScalingDataTable : TypedTableBase<Slab2DScalingRow> {
+            private DataColumn columnID;
             private DataColumn columnSF;
             private DataColumn columnTH;
             public Slab2DScalingDataTable() {
@@ -3165,15 +3041,16 @@ namespace MelnoNix {
                 this.MinimumCapacity = table.MinimumCapacity;
             }
             protected Slab2DScalingDataTable(global::System.Runtime.Serialization.SerializationInfo info, global::System.Runtime.Serialization.StreamingContext context) : base(info, context) { this.InitVars(); }
+            public DataColumn IDColumn { get { return this.columnID; } }
             public DataColumn SFColumn { get { return this.columnSF; } }
             public DataColumn THColumn { get { return this.columnTH; } }
             [global::System.ComponentModel.Browsable(false)]
             public int Count { get { return this.Rows.Count; } }
             public Slab2DScalingRow this[int index] { get { return ((Slab2DScalingRow)(this.Rows[index])); } }
             public void AddSlab2DScalingRow(Slab2DScalingRow row) { this.Rows.Add(row); }
-            public Slab2DScalingRow AddSlab2DScalingRow(int C0, double C1, double C2) {
+            public Slab2DScalingRow AddSlab2DScalingRow(int ID, double SF, double TH) {
                 Slab2DScalingRow rowSlab2DScalingRow = ((Slab2DScalingRow)(this.NewRow()));
-                object[] columnValuesArray = new object[] {C0, C1, C2};
+                object[] columnValuesArray = new object[] {ID, SF, TH};
                 rowSlab2DScalingRow.ItemArray = columnValuesArray;
                 this.Rows.Add(rowSlab2DScalingRow);
                 return rowSlab2DScalingRow;
@@ -3185,15 +3062,17 @@ namespace MelnoNix {
             }
             protected override DataTable CreateInstance() { return new Slab2DScalingDataTable(); }
             internal void InitVars() {
+                this.columnID = base.Columns["ID"];
                 this.columnSF = base.Columns["SF"];
                 this.columnTH = base.Columns["TH"];
             }
             private void InitClass() {
-                base.Columns.Add(new DataColumn("C0", typeof(int)) { DefaultValue = 0 });
-                base.Columns.Add(new DataColumn("C1", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(new DataColumn("C2", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(this.columnID = new DataColumn("ID", typeof(int)));
                 base.Columns.Add(this.columnSF = new DataColumn("SF", typeof(double)) { DefaultValue = 0D });
                 base.Columns.Add(this.columnTH = new DataColumn("TH", typeof(double)) { DefaultValue = 0D });
+                this.Constraints.Add(new UniqueConstraint("Slab2DScaling_Key", new DataColumn[] {this.columnID}, true));
+                this.columnID.AllowDBNull = false;
+                this.columnID.Unique = true;
             }
             public Slab2DScalingRow NewSlab2DScalingRow() { return ((Slab2DScalingRow)(this.NewRow())); }
             protected override DataRow NewRowFromBuilder(DataRowBuilder builder) { return new Slab2DScalingRow(builder); }
@@ -3203,19 +3082,20 @@ namespace MelnoNix {
         public partial class Slab2DScalingRow : DataRow {
             private Slab2DScalingDataTable tableSlab2DScaling;
             internal Slab2DScalingRow(DataRowBuilder rb) : base(rb) { this.tableSlab2DScaling = ((Slab2DScalingDataTable)(this.Table)); }
+            public int ID { get { return ((int)(this[this.tableSlab2DScaling.IDColumn])); } set { this[this.tableSlab2DScaling.IDColumn] = value; } }
             public double SF { get { return ((double)(this[this.tableSlab2DScaling.SFColumn])); } set { this[this.tableSlab2DScaling.SFColumn] = value; } }
             public double TH { get { return ((double)(this[this.tableSlab2DScaling.THColumn])); } set { this[this.tableSlab2DScaling.THColumn] = value; } }
         }
         [global::System.Serializable()]
         public partial class SlabDefaultsDataTable : TypedTableBase<SlabDefaultsRow> {
+            private DataColumn columnMSL;
+            private DataColumn columnMCSL;
+            private DataColumn columnMAASL;
+            private DataColumn columnMSA;
+            private DataColumn columnCSL;
             private DataColumn columnCAASL;
             private DataColumn columnCCSL;
             private DataColumn columnCSA;
-            private DataColumn columnCSL;
-            private DataColumn columnMAASL;
-            private DataColumn columnMCSL;
-            private DataColumn columnMSA;
-            private DataColumn columnMSL;
             public SlabDefaultsDataTable() {
                 this.TableName = "SlabDefaults";
                 this.BeginInit();
@@ -3231,21 +3111,21 @@ namespace MelnoNix {
                 this.MinimumCapacity = table.MinimumCapacity;
             }
             protected SlabDefaultsDataTable(global::System.Runtime.Serialization.SerializationInfo info, global::System.Runtime.Serialization.StreamingContext context) : base(info, context) { this.InitVars(); }
+            public DataColumn MSLColumn { get { return this.columnMSL; } }
+            public DataColumn MCSLColumn { get { return this.columnMCSL; } }
+            public DataColumn MAASLColumn { get { return this.columnMAASL; } }
+            public DataColumn MSAColumn { get { return this.columnMSA; } }
+            public DataColumn CSLColumn { get { return this.columnCSL; } }
             public DataColumn CAASLColumn { get { return this.columnCAASL; } }
             public DataColumn CCSLColumn { get { return this.columnCCSL; } }
             public DataColumn CSAColumn { get { return this.columnCSA; } }
-            public DataColumn CSLColumn { get { return this.columnCSL; } }
-            public DataColumn MAASLColumn { get { return this.columnMAASL; } }
-            public DataColumn MCSLColumn { get { return this.columnMCSL; } }
-            public DataColumn MSAColumn { get { return this.columnMSA; } }
-            public DataColumn MSLColumn { get { return this.columnMSL; } }
             [global::System.ComponentModel.Browsable(false)]
             public int Count { get { return this.Rows.Count; } }
             public SlabDefaultsRow this[int index] { get { return ((SlabDefaultsRow)(this.Rows[index])); } }
             public void AddSlabDefaultsRow(SlabDefaultsRow row) { this.Rows.Add(row); }
-            public SlabDefaultsRow AddSlabDefaultsRow(double C0, double C1, double C2, double C3, double C4, double C5, double C6, double C7, double C8, double C9, double C10, double C11, double C12, double C13) {
+            public SlabDefaultsRow AddSlabDefaultsRow(double MSL, double MCSL, double MAASL, double MSA, double C4, double CSL, double CAASL, double CCSL, double CSA, double C9, double C10, double C11, double C12, double C13) {
                 SlabDefaultsRow rowSlabDefaultsRow = ((SlabDefaultsRow)(this.NewRow()));
-                object[] columnValuesArray = new object[] {C0, C1, C2, C3, C4, C5, C6, C7, C8, C9, C10, C11, C12, C13};
+                object[] columnValuesArray = new object[] {MSL, MCSL, MAASL, MSA, C4, CSL, CAASL, CCSL, CSA, C9, C10, C11, C12, C13};
                 rowSlabDefaultsRow.ItemArray = columnValuesArray;
                 this.Rows.Add(rowSlabDefaultsRow);
                 return rowSlabDefaultsRow;
@@ -3257,38 +3137,30 @@ namespace MelnoNix {
             }
             protected override DataTable CreateInstance() { return new SlabDefaultsDataTable(); }
             internal void InitVars() {
+                this.columnMSL = base.Columns["MSL"];
+                this.columnMCSL = base.Columns["MCSL"];
+                this.columnMAASL = base.Columns["MAASL"];
+                this.columnMSA = base.Columns["MSA"];
+                this.columnCSL = base.Columns["CSL"];
                 this.columnCAASL = base.Columns["CAASL"];
                 this.columnCCSL = base.Columns["CCSL"];
                 this.columnCSA = base.Columns["CSA"];
-                this.columnCSL = base.Columns["CSL"];
-                this.columnMAASL = base.Columns["MAASL"];
-                this.columnMCSL = base.Columns["MCSL"];
-                this.columnMSA = base.Columns["MSA"];
-                this.columnMSL = base.Columns["MSL"];
             }
             private void InitClass() {
-                base.Columns.Add(new DataColumn("C0", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(new DataColumn("C1", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(new DataColumn("C2", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(new DataColumn("C3", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(this.columnMSL = new DataColumn("MSL", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(this.columnMCSL = new DataColumn("MCSL", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(this.columnMAASL = new DataColumn("MAASL", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(this.columnMSA = new DataColumn("MSA", typeof(double)) { DefaultValue = 0D });
                 base.Columns.Add(new DataColumn("C4", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(new DataColumn("C5", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(new DataColumn("C6", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(new DataColumn("C7", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(new DataColumn("C8", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(this.columnCSL = new DataColumn("CSL", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(this.columnCAASL = new DataColumn("CAASL", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(this.columnCCSL = new DataColumn("CCSL", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(this.columnCSA = new DataColumn("CSA", typeof(double)) { DefaultValue = 0D });
                 base.Columns.Add(new DataColumn("C9", typeof(double)) { DefaultValue = 0D });
                 base.Columns.Add(new DataColumn("C10", typeof(double)) { DefaultValue = 0D });
                 base.Columns.Add(new DataColumn("C11", typeof(double)) { DefaultValue = 0D });
                 base.Columns.Add(new DataColumn("C12", typeof(double)) { DefaultValue = 0D });
                 base.Columns.Add(new DataColumn("C13", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(this.columnCAASL = new DataColumn("CAASL", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(this.columnCCSL = new DataColumn("CCSL", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(this.columnCSA = new DataColumn("CSA", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(this.columnCSL = new DataColumn("CSL", typeof(int)) { DefaultValue = 0 });
-                base.Columns.Add(this.columnMAASL = new DataColumn("MAASL", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(this.columnMCSL = new DataColumn("MCSL", typeof(int)) { DefaultValue = 0 });
-                base.Columns.Add(this.columnMSA = new DataColumn("MSA", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(this.columnMSL = new DataColumn("MSL", typeof(double)) { DefaultValue = 0D });
             }
             public SlabDefaultsRow NewSlabDefaultsRow() { return ((SlabDefaultsRow)(this.NewRow())); }
             protected override DataRow NewRowFromBuilder(DataRowBuilder builder) { return new SlabDefaultsRow(builder); }
@@ -3298,34 +3170,34 @@ namespace MelnoNix {
         public partial class SlabDefaultsRow : DataRow {
             private SlabDefaultsDataTable tableSlabDefaults;
             internal SlabDefaultsRow(DataRowBuilder rb) : base(rb) { this.tableSlabDefaults = ((SlabDefaultsDataTable)(this.Table)); }
+            public double MSL { get { return ((double)(this[this.tableSlabDefaults.MSLColumn])); } set { this[this.tableSlabDefaults.MSLColumn] = value; } }
+            public double MCSL { get { return ((double)(this[this.tableSlabDefaults.MCSLColumn])); } set { this[this.tableSlabDefaults.MCSLColumn] = value; } }
+            public double MAASL { get { return ((double)(this[this.tableSlabDefaults.MAASLColumn])); } set { this[this.tableSlabDefaults.MAASLColumn] = value; } }
+            public double MSA { get { return ((double)(this[this.tableSlabDefaults.MSAColumn])); } set { this[this.tableSlabDefaults.MSAColumn] = value; } }
+            public double CSL { get { return ((double)(this[this.tableSlabDefaults.CSLColumn])); } set { this[this.tableSlabDefaults.CSLColumn] = value; } }
             public double CAASL { get { return ((double)(this[this.tableSlabDefaults.CAASLColumn])); } set { this[this.tableSlabDefaults.CAASLColumn] = value; } }
             public double CCSL { get { return ((double)(this[this.tableSlabDefaults.CCSLColumn])); } set { this[this.tableSlabDefaults.CCSLColumn] = value; } }
             public double CSA { get { return ((double)(this[this.tableSlabDefaults.CSAColumn])); } set { this[this.tableSlabDefaults.CSAColumn] = value; } }
-            public int CSL { get { return ((int)(this[this.tableSlabDefaults.CSLColumn])); } set { this[this.tableSlabDefaults.CSLColumn] = value; } }
-            public double MAASL { get { return ((double)(this[this.tableSlabDefaults.MAASLColumn])); } set { this[this.tableSlabDefaults.MAASLColumn] = value; } }
-            public int MCSL { get { return ((int)(this[this.tableSlabDefaults.MCSLColumn])); } set { this[this.tableSlabDefaults.MCSLColumn] = value; } }
-            public double MSA { get { return ((double)(this[this.tableSlabDefaults.MSAColumn])); } set { this[this.tableSlabDefaults.MSAColumn] = value; } }
-            public double MSL { get { return ((double)(this[this.tableSlabDefaults.MSLColumn])); } set { this[this.tableSlabDefaults.MSLColumn] = value; } }
         }
         [global::System.Serializable()]
         public partial class SlabSpecDataTable : TypedTableBase<SlabSpecRow> {
             private DataColumn columnEndCover;
-            private DataColumn columnLSBD;
-            private DataColumn columnLbyDRatio;
-            private DataColumn columnLeastCount;
-            private DataColumn columnLxClr;
-            private DataColumn columnLyClr;
             private DataColumn columnMBMaxSp;
-            private DataColumn columnMSWidth;
             private DataColumn columnMinBarDia;
             private DataColumn columnMinCover;
-            private DataColumn columnMinRF;
             private DataColumn columnMinShortSpan;
+            private DataColumn columnMinRF;
+            private DataColumn columnLxClr;
+            private DataColumn columnLyClr;
             private DataColumn columnSSBD;
-            private DataColumn columnScanRadius;
+            private DataColumn columnLSBD;
             private DataColumn columnSolid;
-            private DataColumn columnSolidClr;
+            private DataColumn columnLbyDRatio;
             private DataColumn columnSpacingLeaseCount;
+            private DataColumn columnMSWidth;
+            private DataColumn columnScanRadius;
+            private DataColumn columnLeastCount;
+            private DataColumn columnSolidClr;
             public SlabSpecDataTable() {
                 this.TableName = "SlabSpec";
                 this.BeginInit();
@@ -3342,29 +3214,29 @@ namespace MelnoNix {
             }
             protected SlabSpecDataTable(global::System.Runtime.Serialization.SerializationInfo info, global::System.Runtime.Serialization.StreamingContext context) : base(info, context) { this.InitVars(); }
             public DataColumn EndCoverColumn { get { return this.columnEndCover; } }
-            public DataColumn LSBDColumn { get { return this.columnLSBD; } }
-            public DataColumn LbyDRatioColumn { get { return this.columnLbyDRatio; } }
-            public DataColumn LeastCountColumn { get { return this.columnLeastCount; } }
-            public DataColumn LxClrColumn { get { return this.columnLxClr; } }
-            public DataColumn LyClrColumn { get { return this.columnLyClr; } }
             public DataColumn MBMaxSpColumn { get { return this.columnMBMaxSp; } }
-            public DataColumn MSWidthColumn { get { return this.columnMSWidth; } }
             public DataColumn MinBarDiaColumn { get { return this.columnMinBarDia; } }
             public DataColumn MinCoverColumn { get { return this.columnMinCover; } }
-            public DataColumn MinRFColumn { get { return this.columnMinRF; } }
             public DataColumn MinShortSpanColumn { get { return this.columnMinShortSpan; } }
+            public DataColumn MinRFColumn { get { return this.columnMinRF; } }
+            public DataColumn LxClrColumn { get { return this.columnLxClr; } }
+            public DataColumn LyClrColumn { get { return this.columnLyClr; } }
             public DataColumn SSBDColumn { get { return this.columnSSBD; } }
-            public DataColumn ScanRadiusColumn { get { return this.columnScanRadius; } }
+            public DataColumn LSBDColumn { get { return this.columnLSBD; } }
             public DataColumn SolidColumn { get { return this.columnSolid; } }
-            public DataColumn SolidClrColumn { get { return this.columnSolidClr; } }
+            public DataColumn LbyDRatioColumn { get { return this.columnLbyDRatio; } }
             public DataColumn SpacingLeaseCountColumn { get { return this.columnSpacingLeaseCount; } }
+            public DataColumn MSWidthColumn { get { return this.columnMSWidth; } }
+            public DataColumn ScanRadiusColumn { get { return this.columnScanRadius; } }
+            public DataColumn LeastCountColumn { get { return this.columnLeastCount; } }
+            public DataColumn SolidClrColumn { get { return this.columnSolidClr; } }
             [global::System.ComponentModel.Browsable(false)]
             public int Count { get { return this.Rows.Count; } }
             public SlabSpecRow this[int index] { get { return ((SlabSpecRow)(this.Rows[index])); } }
             public void AddSlabSpecRow(SlabSpecRow row) { this.Rows.Add(row); }
-            public SlabSpecRow AddSlabSpecRow(double C0, double C1, double C2, double C3, double C4, double C5, double C6, double C7, double C8, double C9, double C10, double C11, double C12, double C13, double C14, double C15, double C16, double C17, string C18, int C19, int C20, int C21, int C22, int C23, int C24, bool C25, int C26, double C27, int C28, int C29, int C30, int C31, int C32, double C33, double C34, double C35, int C36) {
+            public SlabSpecRow AddSlabSpecRow(double C0, double EndCover, double MBMaxSp, double C3, double MinBarDia, double C5, double MinCover, double C7, double MinShortSpan, double MinRF, double C10, double C11, double C12, double C13, double C14, double C15, double C16, double C17, string C18, int LxClr, int LyClr, double SSBD, double LSBD, int C23, int C24, bool Solid, double LbyDRatio, double SpacingLeaseCount, int MSWidth, int C29, int C30, int C31, int C32, double ScanRadius, double C34, double LeastCount, int SolidClr) {
                 SlabSpecRow rowSlabSpecRow = ((SlabSpecRow)(this.NewRow()));
-                object[] columnValuesArray = new object[] {C0, C1, C2, C3, C4, C5, C6, C7, C8, C9, C10, C11, C12, C13, C14, C15, C16, C17, C18, C19, C20, C21, C22, C23, C24, C25, C26, C27, C28, C29, C30, C31, C32, C33, C34, C35, C36};
+                object[] columnValuesArray = new object[] {C0, EndCover, MBMaxSp, C3, MinBarDia, C5, MinCover, C7, MinShortSpan, MinRF, C10, C11, C12, C13, C14, C15, C16, C17, C18, LxClr, LyClr, SSBD, LSBD, C23, C24, Solid, LbyDRatio, SpacingLeaseCount, MSWidth, C29, C30, C31, C32, ScanRadius, C34, LeastCount, SolidClr};
                 rowSlabSpecRow.ItemArray = columnValuesArray;
                 this.Rows.Add(rowSlabSpecRow);
                 return rowSlabSpecRow;
@@ -3377,34 +3249,34 @@ namespace MelnoNix {
             protected override DataTable CreateInstance() { return new SlabSpecDataTable(); }
             internal void InitVars() {
                 this.columnEndCover = base.Columns["EndCover"];
-                this.columnLSBD = base.Columns["LSBD"];
-                this.columnLbyDRatio = base.Columns["LbyDRatio"];
-                this.columnLeastCount = base.Columns["LeastCount"];
-                this.columnLxClr = base.Columns["LxClr"];
-                this.columnLyClr = base.Columns["LyClr"];
                 this.columnMBMaxSp = base.Columns["MBMaxSp"];
-                this.columnMSWidth = base.Columns["MSWidth"];
                 this.columnMinBarDia = base.Columns["MinBarDia"];
                 this.columnMinCover = base.Columns["MinCover"];
-                this.columnMinRF = base.Columns["MinRF"];
                 this.columnMinShortSpan = base.Columns["MinShortSpan"];
+                this.columnMinRF = base.Columns["MinRF"];
+                this.columnLxClr = base.Columns["LxClr"];
+                this.columnLyClr = base.Columns["LyClr"];
                 this.columnSSBD = base.Columns["SSBD"];
-                this.columnScanRadius = base.Columns["ScanRadius"];
+                this.columnLSBD = base.Columns["LSBD"];
                 this.columnSolid = base.Columns["Solid"];
-                this.columnSolidClr = base.Columns["SolidClr"];
+                this.columnLbyDRatio = base.Columns["LbyDRatio"];
                 this.columnSpacingLeaseCount = base.Columns["SpacingLeaseCount"];
+                this.columnMSWidth = base.Columns["MSWidth"];
+                this.columnScanRadius = base.Columns["ScanRadius"];
+                this.columnLeastCount = base.Columns["LeastCount"];
+                this.columnSolidClr = base.Columns["SolidClr"];
             }
             private void InitClass() {
                 base.Columns.Add(new DataColumn("C0", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(new DataColumn("C1", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(new DataColumn("C2", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(this.columnEndCover = new DataColumn("EndCover", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(this.columnMBMaxSp = new DataColumn("MBMaxSp", typeof(double)) { DefaultValue = 0D });
                 base.Columns.Add(new DataColumn("C3", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(new DataColumn("C4", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(this.columnMinBarDia = new DataColumn("MinBarDia", typeof(double)) { DefaultValue = 0D });
                 base.Columns.Add(new DataColumn("C5", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(new DataColumn("C6", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(this.columnMinCover = new DataColumn("MinCover", typeof(double)) { DefaultValue = 0D });
                 base.Columns.Add(new DataColumn("C7", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(new DataColumn("C8", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(new DataColumn("C9", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(this.columnMinShortSpan = new DataColumn("MinShortSpan", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(this.columnMinRF = new DataColumn("MinRF", typeof(double)) { DefaultValue = 0D });
                 base.Columns.Add(new DataColumn("C10", typeof(double)) { DefaultValue = 0D });
                 base.Columns.Add(new DataColumn("C11", typeof(double)) { DefaultValue = 0D });
                 base.Columns.Add(new DataColumn("C12", typeof(double)) { DefaultValue = 0D });
@@ -3414,41 +3286,24 @@ namespace MelnoNix {
                 base.Columns.Add(new DataColumn("C16", typeof(double)) { DefaultValue = 0D });
                 base.Columns.Add(new DataColumn("C17", typeof(double)) { DefaultValue = 0D });
                 base.Columns.Add(new DataColumn("C18", typeof(string)) { DefaultValue = "" });
-                base.Columns.Add(new DataColumn("C19", typeof(int)) { DefaultValue = 0 });
-                base.Columns.Add(new DataColumn("C20", typeof(int)) { DefaultValue = 0 });
-                base.Columns.Add(new DataColumn("C21", typeof(int)) { DefaultValue = 0 });
-                base.Columns.Add(new DataColumn("C22", typeof(int)) { DefaultValue = 0 });
+                base.Columns.Add(this.columnLxClr = new DataColumn("LxClr", typeof(int)) { DefaultValue = 0 });
+                base.Columns.Add(this.columnLyClr = new DataColumn("LyClr", typeof(int)) { DefaultValue = 0 });
+                base.Columns.Add(this.columnSSBD = new DataColumn("SSBD", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(this.columnLSBD = new DataColumn("LSBD", typeof(double)) { DefaultValue = 0D });
                 base.Columns.Add(new DataColumn("C23", typeof(int)) { DefaultValue = 0 });
                 base.Columns.Add(new DataColumn("C24", typeof(int)) { DefaultValue = 0 });
-                base.Columns.Add(new DataColumn("C25", typeof(bool)) { DefaultValue = false });
-                base.Columns.Add(new DataColumn("C26", typeof(int)) { DefaultValue = 0 });
-                base.Columns.Add(new DataColumn("C27", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(new DataColumn("C28", typeof(int)) { DefaultValue = 0 });
+                base.Columns.Add(this.columnSolid = new DataColumn("Solid", typeof(bool)) { DefaultValue = false });
+                base.Columns.Add(this.columnLbyDRatio = new DataColumn("LbyDRatio", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(this.columnSpacingLeaseCount = new DataColumn("SpacingLeaseCount", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(this.columnMSWidth = new DataColumn("MSWidth", typeof(int)) { DefaultValue = 0 });
                 base.Columns.Add(new DataColumn("C29", typeof(int)) { DefaultValue = 0 });
                 base.Columns.Add(new DataColumn("C30", typeof(int)) { DefaultValue = 0 });
                 base.Columns.Add(new DataColumn("C31", typeof(int)) { DefaultValue = 0 });
                 base.Columns.Add(new DataColumn("C32", typeof(int)) { DefaultValue = 0 });
-                base.Columns.Add(new DataColumn("C33", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(new DataColumn("C34", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(new DataColumn("C35", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(new DataColumn("C36", typeof(int)) { DefaultValue = 0 });
-                base.Columns.Add(this.columnEndCover = new DataColumn("EndCover", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(this.columnLSBD = new DataColumn("LSBD", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(this.columnLbyDRatio = new DataColumn("LbyDRatio", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(this.columnLeastCount = new DataColumn("LeastCount", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(this.columnLxClr = new DataColumn("LxClr", typeof(int)) { DefaultValue = 0 });
-                base.Columns.Add(this.columnLyClr = new DataColumn("LyClr", typeof(int)) { DefaultValue = 0 });
-                base.Columns.Add(this.columnMBMaxSp = new DataColumn("MBMaxSp", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(this.columnMSWidth = new DataColumn("MSWidth", typeof(int)) { DefaultValue = 0 });
-                base.Columns.Add(this.columnMinBarDia = new DataColumn("MinBarDia", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(this.columnMinCover = new DataColumn("MinCover", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(this.columnMinRF = new DataColumn("MinRF", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(this.columnMinShortSpan = new DataColumn("MinShortSpan", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(this.columnSSBD = new DataColumn("SSBD", typeof(double)) { DefaultValue = 0D });
                 base.Columns.Add(this.columnScanRadius = new DataColumn("ScanRadius", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(this.columnSolid = new DataColumn("Solid", typeof(bool)) { DefaultValue = false });
+                base.Columns.Add(new DataColumn("C34", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(this.columnLeastCount = new DataColumn("LeastCount", typeof(double)) { DefaultValue = 0D });
                 base.Columns.Add(this.columnSolidClr = new DataColumn("SolidClr", typeof(int)) { DefaultValue = 0 });
-                base.Columns.Add(this.columnSpacingLeaseCount = new DataColumn("SpacingLeaseCount", typeof(double)) { DefaultValue = 0D });
             }
             public SlabSpecRow NewSlabSpecRow() { return ((SlabSpecRow)(this.NewRow())); }
             protected override DataRow NewRowFromBuilder(DataRowBuilder builder) { return new SlabSpecRow(builder); }
@@ -3459,25 +3314,27 @@ namespace MelnoNix {
             private SlabSpecDataTable tableSlabSpec;
             internal SlabSpecRow(DataRowBuilder rb) : base(rb) { this.tableSlabSpec = ((SlabSpecDataTable)(this.Table)); }
             public double EndCover { get { return ((double)(this[this.tableSlabSpec.EndCoverColumn])); } set { this[this.tableSlabSpec.EndCoverColumn] = value; } }
-            public double LSBD { get { return ((double)(this[this.tableSlabSpec.LSBDColumn])); } set { this[this.tableSlabSpec.LSBDColumn] = value; } }
-            public double LbyDRatio { get { return ((double)(this[this.tableSlabSpec.LbyDRatioColumn])); } set { this[this.tableSlabSpec.LbyDRatioColumn] = value; } }
-            public double LeastCount { get { return ((double)(this[this.tableSlabSpec.LeastCountColumn])); } set { this[this.tableSlabSpec.LeastCountColumn] = value; } }
-            public int LxClr { get { return ((int)(this[this.tableSlabSpec.LxClrColumn])); } set { this[this.tableSlabSpec.LxClrColumn] = value; } }
-            public int LyClr { get { return ((int)(this[this.tableSlabSpec.LyClrColumn])); } set { this[this.tableSlabSpec.LyClrColumn] = value; } }
             public double MBMaxSp { get { return ((double)(this[this.tableSlabSpec.MBMaxSpColumn])); } set { this[this.tableSlabSpec.MBMaxSpColumn] = value; } }
-            public int MSWidth { get { return ((int)(this[this.tableSlabSpec.MSWidthColumn])); } set { this[this.tableSlabSpec.MSWidthColumn] = value; } }
             public double MinBarDia { get { return ((double)(this[this.tableSlabSpec.MinBarDiaColumn])); } set { this[this.tableSlabSpec.MinBarDiaColumn] = value; } }
             public double MinCover { get { return ((double)(this[this.tableSlabSpec.MinCoverColumn])); } set { this[this.tableSlabSpec.MinCoverColumn] = value; } }
-            public double MinRF { get { return ((double)(this[this.tableSlabSpec.MinRFColumn])); } set { this[this.tableSlabSpec.MinRFColumn] = value; } }
             public double MinShortSpan { get { return ((double)(this[this.tableSlabSpec.MinShortSpanColumn])); } set { this[this.tableSlabSpec.MinShortSpanColumn] = value; } }
+            public double MinRF { get { return ((double)(this[this.tableSlabSpec.MinRFColumn])); } set { this[this.tableSlabSpec.MinRFColumn] = value; } }
+            public int LxClr { get { return ((int)(this[this.tableSlabSpec.LxClrColumn])); } set { this[this.tableSlabSpec.LxClrColumn] = value; } }
+            public int LyClr { get { return ((int)(this[this.tableSlabSpec.LyClrColumn])); } set { this[this.tableSlabSpec.LyClrColumn] = value; } }
             public double SSBD { get { return ((double)(this[this.tableSlabSpec.SSBDColumn])); } set { this[this.tableSlabSpec.SSBDColumn] = value; } }
-            public double ScanRadius { get { return ((double)(this[this.tableSlabSpec.ScanRadiusColumn])); } set { this[this.tableSlabSpec.ScanRadiusColumn] = value; } }
+            public double LSBD { get { return ((double)(this[this.tableSlabSpec.LSBDColumn])); } set { this[this.tableSlabSpec.LSBDColumn] = value; } }
             public bool Solid { get { return ((bool)(this[this.tableSlabSpec.SolidColumn])); } set { this[this.tableSlabSpec.SolidColumn] = value; } }
-            public int SolidClr { get { return ((int)(this[this.tableSlabSpec.SolidClrColumn])); } set { this[this.tableSlabSpec.SolidClrColumn] = value; } }
+            public double LbyDRatio { get { return ((double)(this[this.tableSlabSpec.LbyDRatioColumn])); } set { this[this.tableSlabSpec.LbyDRatioColumn] = value; } }
             public double SpacingLeaseCount { get { return ((double)(this[this.tableSlabSpec.SpacingLeaseCountColumn])); } set { this[this.tableSlabSpec.SpacingLeaseCountColumn] = value; } }
+            public int MSWidth { get { return ((int)(this[this.tableSlabSpec.MSWidthColumn])); } set { this[this.tableSlabSpec.MSWidthColumn] = value; } }
+            public double ScanRadius { get { return ((double)(this[this.tableSlabSpec.ScanRadiusColumn])); } set { this[this.tableSlabSpec.ScanRadiusColumn] = value; } }
+            public double LeastCount { get { return ((double)(this[this.tableSlabSpec.LeastCountColumn])); } set { this[this.tableSlabSpec.LeastCountColumn] = value; } }
+            public int SolidClr { get { return ((int)(this[this.tableSlabSpec.SolidClrColumn])); } set { this[this.tableSlabSpec.SolidClrColumn] = value; } }
         }
         [global::System.Serializable()]
         public partial class SoilTypesDataTable : TypedTableBase<SoilTypesRow> {
+            private DataColumn columnID;
+            private DataColumn columnType;
             public SoilTypesDataTable() {
                 this.TableName = "SoilTypes";
                 this.BeginInit();
@@ -3493,13 +3350,15 @@ namespace MelnoNix {
                 this.MinimumCapacity = table.MinimumCapacity;
             }
             protected SoilTypesDataTable(global::System.Runtime.Serialization.SerializationInfo info, global::System.Runtime.Serialization.StreamingContext context) : base(info, context) { this.InitVars(); }
+            public DataColumn IDColumn { get { return this.columnID; } }
+            public DataColumn TypeColumn { get { return this.columnType; } }
             [global::System.ComponentModel.Browsable(false)]
             public int Count { get { return this.Rows.Count; } }
             public SoilTypesRow this[int index] { get { return ((SoilTypesRow)(this.Rows[index])); } }
             public void AddSoilTypesRow(SoilTypesRow row) { this.Rows.Add(row); }
-            public SoilTypesRow AddSoilTypesRow(string C0) {
+            public SoilTypesRow AddSoilTypesRow(string Type) {
                 SoilTypesRow rowSoilTypesRow = ((SoilTypesRow)(this.NewRow()));
-                object[] columnValuesArray = new object[] {C0};
+                object[] columnValuesArray = new object[] {null, Type};
                 rowSoilTypesRow.ItemArray = columnValuesArray;
                 this.Rows.Add(rowSoilTypesRow);
                 return rowSoilTypesRow;
@@ -3511,9 +3370,17 @@ namespace MelnoNix {
             }
             protected override DataTable CreateInstance() { return new SoilTypesDataTable(); }
             internal void InitVars() {
+                this.columnID = base.Columns["ID"];
+                this.columnType = base.Columns["Type"];
             }
             private void InitClass() {
-                base.Columns.Add(new DataColumn("C0", typeof(string)) { DefaultValue = "" });
+                base.Columns.Add(this.columnID = new DataColumn("ID", typeof(int)));
+                base.Columns.Add(this.columnType = new DataColumn("Type", typeof(string)) { DefaultValue = "" });
+                this.Constraints.Add(new UniqueConstraint("SoilTypes_Key", new DataColumn[] {this.columnID}, true));
+                this.columnID.AutoIncrement = true;
+                this.columnID.AutoIncrementSeed = 1;
+                this.columnID.AllowDBNull = false;
+                this.columnID.Unique = true;
             }
             public SoilTypesRow NewSoilTypesRow() { return ((SoilTypesRow)(this.NewRow())); }
             protected override DataRow NewRowFromBuilder(DataRowBuilder builder) { return new SoilTypesRow(builder); }
@@ -3523,19 +3390,21 @@ namespace MelnoNix {
         public partial class SoilTypesRow : DataRow {
             private SoilTypesDataTable tableSoilTypes;
             internal SoilTypesRow(DataRowBuilder rb) : base(rb) { this.tableSoilTypes = ((SoilTypesDataTable)(this.Table)); }
+            public int ID { get { return ((int)(this[this.tableSoilTypes.IDColumn])); } set { this[this.tableSoilTypes.IDColumn] = value; } }
+            public string Type { get { return ((string)(this[this.tableSoilTypes.TypeColumn])); } set { this[this.tableSoilTypes.TypeColumn] = value; } }
         }
         [global::System.Serializable()]
         public partial class StairCaseSpecDataTable : TypedTableBase<StairCaseSpecRow> {
-            private DataColumn columnDC;
-            private DataColumn columnDistBarDia;
-            private DataColumn columnDistBarSpacing;
             private DataColumn columnFinishesLoad;
             private DataColumn columnLiveLoad;
-            private DataColumn columnMainBarDia;
             private DataColumn columnMaxRiser;
             private DataColumn columnMinTread;
-            private DataColumn columnStartingSupportBeamWidth;
+            private DataColumn columnMainBarDia;
+            private DataColumn columnDistBarDia;
             private DataColumn columncoverMain;
+            private DataColumn columnDC;
+            private DataColumn columnDistBarSpacing;
+            private DataColumn columnStartingSupportBeamWidth;
             public StairCaseSpecDataTable() {
                 this.TableName = "StairCaseSpec";
                 this.BeginInit();
@@ -3551,23 +3420,23 @@ namespace MelnoNix {
                 this.MinimumCapacity = table.MinimumCapacity;
             }
             protected StairCaseSpecDataTable(global::System.Runtime.Serialization.SerializationInfo info, global::System.Runtime.Serialization.StreamingContext context) : base(info, context) { this.InitVars(); }
-            public DataColumn DCColumn { get { return this.columnDC; } }
-            public DataColumn DistBarDiaColumn { get { return this.columnDistBarDia; } }
-            public DataColumn DistBarSpacingColumn { get { return this.columnDistBarSpacing; } }
             public DataColumn FinishesLoadColumn { get { return this.columnFinishesLoad; } }
             public DataColumn LiveLoadColumn { get { return this.columnLiveLoad; } }
-            public DataColumn MainBarDiaColumn { get { return this.columnMainBarDia; } }
             public DataColumn MaxRiserColumn { get { return this.columnMaxRiser; } }
             public DataColumn MinTreadColumn { get { return this.columnMinTread; } }
-            public DataColumn StartingSupportBeamWidthColumn { get { return this.columnStartingSupportBeamWidth; } }
+            public DataColumn MainBarDiaColumn { get { return this.columnMainBarDia; } }
+            public DataColumn DistBarDiaColumn { get { return this.columnDistBarDia; } }
             public DataColumn coverMainColumn { get { return this.columncoverMain; } }
+            public DataColumn DCColumn { get { return this.columnDC; } }
+            public DataColumn DistBarSpacingColumn { get { return this.columnDistBarSpacing; } }
+            public DataColumn StartingSupportBeamWidthColumn { get { return this.columnStartingSupportBeamWidth; } }
             [global::System.ComponentModel.Browsable(false)]
             public int Count { get { return this.Rows.Count; } }
             public StairCaseSpecRow this[int index] { get { return ((StairCaseSpecRow)(this.Rows[index])); } }
             public void AddStairCaseSpecRow(StairCaseSpecRow row) { this.Rows.Add(row); }
-            public StairCaseSpecRow AddStairCaseSpecRow(double C0, double C1, double C2, double C3, double C4, double C5, double C6, double C7, double C8, double C9, int C10, int C11, int C12, int C13, int C14, int C15, int C16) {
+            public StairCaseSpecRow AddStairCaseSpecRow(double C0, double C1, double FinishesLoad, double LiveLoad, double MaxRiser, double MinTread, double C6, double C7, double MainBarDia, double DistBarDia, int C10, double coverMain, double DC, int C13, int C14, int DistBarSpacing, int StartingSupportBeamWidth) {
                 StairCaseSpecRow rowStairCaseSpecRow = ((StairCaseSpecRow)(this.NewRow()));
-                object[] columnValuesArray = new object[] {C0, C1, C2, C3, C4, C5, C6, C7, C8, C9, C10, C11, C12, C13, C14, C15, C16};
+                object[] columnValuesArray = new object[] {C0, C1, FinishesLoad, LiveLoad, MaxRiser, MinTread, C6, C7, MainBarDia, DistBarDia, C10, coverMain, DC, C13, C14, DistBarSpacing, StartingSupportBeamWidth};
                 rowStairCaseSpecRow.ItemArray = columnValuesArray;
                 this.Rows.Add(rowStairCaseSpecRow);
                 return rowStairCaseSpecRow;
@@ -3579,45 +3448,35 @@ namespace MelnoNix {
             }
             protected override DataTable CreateInstance() { return new StairCaseSpecDataTable(); }
             internal void InitVars() {
-                this.columnDC = base.Columns["DC"];
-                this.columnDistBarDia = base.Columns["DistBarDia"];
-                this.columnDistBarSpacing = base.Columns["DistBarSpacing"];
                 this.columnFinishesLoad = base.Columns["FinishesLoad"];
                 this.columnLiveLoad = base.Columns["LiveLoad"];
-                this.columnMainBarDia = base.Columns["MainBarDia"];
                 this.columnMaxRiser = base.Columns["MaxRiser"];
                 this.columnMinTread = base.Columns["MinTread"];
-                this.columnStartingSupportBeamWidth = base.Columns["StartingSupportBeamWidth"];
+                this.columnMainBarDia = base.Columns["MainBarDia"];
+                this.columnDistBarDia = base.Columns["DistBarDia"];
                 this.columncoverMain = base.Columns["coverMain"];
+                this.columnDC = base.Columns["DC"];
+                this.columnDistBarSpacing = base.Columns["DistBarSpacing"];
+                this.columnStartingSupportBeamWidth = base.Columns["StartingSupportBeamWidth"];
             }
             private void InitClass() {
                 base.Columns.Add(new DataColumn("C0", typeof(double)) { DefaultValue = 0D });
                 base.Columns.Add(new DataColumn("C1", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(new DataColumn("C2", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(new DataColumn("C3", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(new DataColumn("C4", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(new DataColumn("C5", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(new DataColumn("C6", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(new DataColumn("C7", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(new DataColumn("C8", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(new DataColumn("C9", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(new DataColumn("C10", typeof(int)) { DefaultValue = 0 });
-                base.Columns.Add(new DataColumn("C11", typeof(int)) { DefaultValue = 0 });
-                base.Columns.Add(new DataColumn("C12", typeof(int)) { DefaultValue = 0 });
-                base.Columns.Add(new DataColumn("C13", typeof(int)) { DefaultValue = 0 });
-                base.Columns.Add(new DataColumn("C14", typeof(int)) { DefaultValue = 0 });
-                base.Columns.Add(new DataColumn("C15", typeof(int)) { DefaultValue = 0 });
-                base.Columns.Add(new DataColumn("C16", typeof(int)) { DefaultValue = 0 });
-                base.Columns.Add(this.columnDC = new DataColumn("DC", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(this.columnDistBarDia = new DataColumn("DistBarDia", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(this.columnDistBarSpacing = new DataColumn("DistBarSpacing", typeof(int)) { DefaultValue = 0 });
                 base.Columns.Add(this.columnFinishesLoad = new DataColumn("FinishesLoad", typeof(double)) { DefaultValue = 0D });
                 base.Columns.Add(this.columnLiveLoad = new DataColumn("LiveLoad", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(this.columnMainBarDia = new DataColumn("MainBarDia", typeof(double)) { DefaultValue = 0D });
                 base.Columns.Add(this.columnMaxRiser = new DataColumn("MaxRiser", typeof(double)) { DefaultValue = 0D });
                 base.Columns.Add(this.columnMinTread = new DataColumn("MinTread", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(this.columnStartingSupportBeamWidth = new DataColumn("StartingSupportBeamWidth", typeof(int)) { DefaultValue = 0 });
+                base.Columns.Add(new DataColumn("C6", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(new DataColumn("C7", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(this.columnMainBarDia = new DataColumn("MainBarDia", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(this.columnDistBarDia = new DataColumn("DistBarDia", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(new DataColumn("C10", typeof(int)) { DefaultValue = 0 });
                 base.Columns.Add(this.columncoverMain = new DataColumn("coverMain", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(this.columnDC = new DataColumn("DC", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(new DataColumn("C13", typeof(int)) { DefaultValue = 0 });
+                base.Columns.Add(new DataColumn("C14", typeof(int)) { DefaultValue = 0 });
+                base.Columns.Add(this.columnDistBarSpacing = new DataColumn("DistBarSpacing", typeof(int)) { DefaultValue = 0 });
+                base.Columns.Add(this.columnStartingSupportBeamWidth = new DataColumn("StartingSupportBeamWidth", typeof(int)) { DefaultValue = 0 });
             }
             public StairCaseSpecRow NewStairCaseSpecRow() { return ((StairCaseSpecRow)(this.NewRow())); }
             protected override DataRow NewRowFromBuilder(DataRowBuilder builder) { return new StairCaseSpecRow(builder); }
@@ -3627,19 +3486,21 @@ namespace MelnoNix {
         public partial class StairCaseSpecRow : DataRow {
             private StairCaseSpecDataTable tableStairCaseSpec;
             internal StairCaseSpecRow(DataRowBuilder rb) : base(rb) { this.tableStairCaseSpec = ((StairCaseSpecDataTable)(this.Table)); }
-            public double DC { get { return ((double)(this[this.tableStairCaseSpec.DCColumn])); } set { this[this.tableStairCaseSpec.DCColumn] = value; } }
-            public double DistBarDia { get { return ((double)(this[this.tableStairCaseSpec.DistBarDiaColumn])); } set { this[this.tableStairCaseSpec.DistBarDiaColumn] = value; } }
-            public int DistBarSpacing { get { return ((int)(this[this.tableStairCaseSpec.DistBarSpacingColumn])); } set { this[this.tableStairCaseSpec.DistBarSpacingColumn] = value; } }
             public double FinishesLoad { get { return ((double)(this[this.tableStairCaseSpec.FinishesLoadColumn])); } set { this[this.tableStairCaseSpec.FinishesLoadColumn] = value; } }
             public double LiveLoad { get { return ((double)(this[this.tableStairCaseSpec.LiveLoadColumn])); } set { this[this.tableStairCaseSpec.LiveLoadColumn] = value; } }
-            public double MainBarDia { get { return ((double)(this[this.tableStairCaseSpec.MainBarDiaColumn])); } set { this[this.tableStairCaseSpec.MainBarDiaColumn] = value; } }
             public double MaxRiser { get { return ((double)(this[this.tableStairCaseSpec.MaxRiserColumn])); } set { this[this.tableStairCaseSpec.MaxRiserColumn] = value; } }
             public double MinTread { get { return ((double)(this[this.tableStairCaseSpec.MinTreadColumn])); } set { this[this.tableStairCaseSpec.MinTreadColumn] = value; } }
-            public int StartingSupportBeamWidth { get { return ((int)(this[this.tableStairCaseSpec.StartingSupportBeamWidthColumn])); } set { this[this.tableStairCaseSpec.StartingSupportBeamWidthColumn] = value; } }
+            public double MainBarDia { get { return ((double)(this[this.tableStairCaseSpec.MainBarDiaColumn])); } set { this[this.tableStairCaseSpec.MainBarDiaColumn] = value; } }
+            public double DistBarDia { get { return ((double)(this[this.tableStairCaseSpec.DistBarDiaColumn])); } set { this[this.tableStairCaseSpec.DistBarDiaColumn] = value; } }
             public double coverMain { get { return ((double)(this[this.tableStairCaseSpec.coverMainColumn])); } set { this[this.tableStairCaseSpec.coverMainColumn] = value; } }
+            public double DC { get { return ((double)(this[this.tableStairCaseSpec.DCColumn])); } set { this[this.tableStairCaseSpec.DCColumn] = value; } }
+            public int DistBarSpacing { get { return ((int)(this[this.tableStairCaseSpec.DistBarSpacingColumn])); } set { this[this.tableStairCaseSpec.DistBarSpacingColumn] = value; } }
+            public int StartingSupportBeamWidth { get { return ((int)(this[this.tableStairCaseSpec.StartingSupportBeamWidthColumn])); } set { this[this.tableStairCaseSpec.StartingSupportBeamWidthColumn] = value; } }
         }
         [global::System.Serializable()]
         public partial class StructureClassDataTable : TypedTableBase<StructureClassRow> {
+            private DataColumn columnID;
+            private DataColumn columnClass;
             public StructureClassDataTable() {
                 this.TableName = "StructureClass";
                 this.BeginInit();
@@ -3655,13 +3516,15 @@ namespace MelnoNix {
                 this.MinimumCapacity = table.MinimumCapacity;
             }
             protected StructureClassDataTable(global::System.Runtime.Serialization.SerializationInfo info, global::System.Runtime.Serialization.StreamingContext context) : base(info, context) { this.InitVars(); }
+            public DataColumn IDColumn { get { return this.columnID; } }
+            public DataColumn ClassColumn { get { return this.columnClass; } }
             [global::System.ComponentModel.Browsable(false)]
             public int Count { get { return this.Rows.Count; } }
             public StructureClassRow this[int index] { get { return ((StructureClassRow)(this.Rows[index])); } }
             public void AddStructureClassRow(StructureClassRow row) { this.Rows.Add(row); }
-            public StructureClassRow AddStructureClassRow(string C0, int C1, double C2) {
+            public StructureClassRow AddStructureClassRow(string Class, int C1, double C2) {
                 StructureClassRow rowStructureClassRow = ((StructureClassRow)(this.NewRow()));
-                object[] columnValuesArray = new object[] {C0, C1, C2};
+                object[] columnValuesArray = new object[] {null, Class, C1, C2};
                 rowStructureClassRow.ItemArray = columnValuesArray;
                 this.Rows.Add(rowStructureClassRow);
                 return rowStructureClassRow;
@@ -3673,11 +3536,19 @@ namespace MelnoNix {
             }
             protected override DataTable CreateInstance() { return new StructureClassDataTable(); }
             internal void InitVars() {
+                this.columnID = base.Columns["ID"];
+                this.columnClass = base.Columns["Class"];
             }
             private void InitClass() {
-                base.Columns.Add(new DataColumn("C0", typeof(string)) { DefaultValue = "" });
+                base.Columns.Add(this.columnID = new DataColumn("ID", typeof(int)));
+                base.Columns.Add(this.columnClass = new DataColumn("Class", typeof(string)) { DefaultValue = "" });
                 base.Columns.Add(new DataColumn("C1", typeof(int)) { DefaultValue = 0 });
                 base.Columns.Add(new DataColumn("C2", typeof(double)) { DefaultValue = 0D });
+                this.Constraints.Add(new UniqueConstraint("StructureClass_Key", new DataColumn[] {this.columnID}, true));
+                this.columnID.AutoIncrement = true;
+                this.columnID.AutoIncrementSeed = 1;
+                this.columnID.AllowDBNull = false;
+                this.columnID.Unique = true;
             }
             public StructureClassRow NewStructureClassRow() { return ((StructureClassRow)(this.NewRow())); }
             protected override DataRow NewRowFromBuilder(DataRowBuilder builder) { return new StructureClassRow(builder); }
@@ -3687,9 +3558,13 @@ namespace MelnoNix {
         public partial class StructureClassRow : DataRow {
             private StructureClassDataTable tableStructureClass;
             internal StructureClassRow(DataRowBuilder rb) : base(rb) { this.tableStructureClass = ((StructureClassDataTable)(this.Table)); }
+            public int ID { get { return ((int)(this[this.tableStructureClass.IDColumn])); } set { this[this.tableStructureClass.IDColumn] = value; } }
+            public string Class { get { return ((string)(this[this.tableStructureClass.ClassColumn])); } set { this[this.tableStructureClass.ClassColumn] = value; } }
         }
         [global::System.Serializable()]
         public partial class StructureNatureDataTable : TypedTableBase<StructureNatureRow> {
+            private DataColumn columnID;
+            private DataColumn columnNature;
             public StructureNatureDataTable() {
                 this.TableName = "StructureNature";
                 this.BeginInit();
@@ -3705,13 +3580,15 @@ namespace MelnoNix {
                 this.MinimumCapacity = table.MinimumCapacity;
             }
             protected StructureNatureDataTable(global::System.Runtime.Serialization.SerializationInfo info, global::System.Runtime.Serialization.StreamingContext context) : base(info, context) { this.InitVars(); }
+            public DataColumn IDColumn { get { return this.columnID; } }
+            public DataColumn NatureColumn { get { return this.columnNature; } }
             [global::System.ComponentModel.Browsable(false)]
             public int Count { get { return this.Rows.Count; } }
             public StructureNatureRow this[int index] { get { return ((StructureNatureRow)(this.Rows[index])); } }
             public void AddStructureNatureRow(StructureNatureRow row) { this.Rows.Add(row); }
-            public StructureNatureRow AddStructureNatureRow(string C0, double C1) {
+            public StructureNatureRow AddStructureNatureRow(string Nature, double C1) {
                 StructureNatureRow rowStructureNatureRow = ((StructureNatureRow)(this.NewRow()));
-                object[] columnValuesArray = new object[] {C0, C1};
+                object[] columnValuesArray = new object[] {null, Nature, C1};
                 rowStructureNatureRow.ItemArray = columnValuesArray;
                 this.Rows.Add(rowStructureNatureRow);
                 return rowStructureNatureRow;
@@ -3723,10 +3600,18 @@ namespace MelnoNix {
             }
             protected override DataTable CreateInstance() { return new StructureNatureDataTable(); }
             internal void InitVars() {
+                this.columnID = base.Columns["ID"];
+                this.columnNature = base.Columns["Nature"];
             }
             private void InitClass() {
-                base.Columns.Add(new DataColumn("C0", typeof(string)) { DefaultValue = "" });
+                base.Columns.Add(this.columnID = new DataColumn("ID", typeof(int)));
+                base.Columns.Add(this.columnNature = new DataColumn("Nature", typeof(string)) { DefaultValue = "" });
                 base.Columns.Add(new DataColumn("C1", typeof(double)) { DefaultValue = 0D });
+                this.Constraints.Add(new UniqueConstraint("StructureNature_Key", new DataColumn[] {this.columnID}, true));
+                this.columnID.AutoIncrement = true;
+                this.columnID.AutoIncrementSeed = 1;
+                this.columnID.AllowDBNull = false;
+                this.columnID.Unique = true;
             }
             public StructureNatureRow NewStructureNatureRow() { return ((StructureNatureRow)(this.NewRow())); }
             protected override DataRow NewRowFromBuilder(DataRowBuilder builder) { return new StructureNatureRow(builder); }
@@ -3736,9 +3621,13 @@ namespace MelnoNix {
         public partial class StructureNatureRow : DataRow {
             private StructureNatureDataTable tableStructureNature;
             internal StructureNatureRow(DataRowBuilder rb) : base(rb) { this.tableStructureNature = ((StructureNatureDataTable)(this.Table)); }
+            public int ID { get { return ((int)(this[this.tableStructureNature.IDColumn])); } set { this[this.tableStructureNature.IDColumn] = value; } }
+            public string Nature { get { return ((string)(this[this.tableStructureNature.NatureColumn])); } set { this[this.tableStructureNature.NatureColumn] = value; } }
         }
         [global::System.Serializable()]
         public partial class StructureTypesDataTable : TypedTableBase<StructureTypesRow> {
+            private DataColumn columnID;
+            private DataColumn columnType;
             public StructureTypesDataTable() {
                 this.TableName = "StructureTypes";
                 this.BeginInit();
@@ -3754,13 +3643,15 @@ namespace MelnoNix {
                 this.MinimumCapacity = table.MinimumCapacity;
             }
             protected StructureTypesDataTable(global::System.Runtime.Serialization.SerializationInfo info, global::System.Runtime.Serialization.StreamingContext context) : base(info, context) { this.InitVars(); }
+            public DataColumn IDColumn { get { return this.columnID; } }
+            public DataColumn TypeColumn { get { return this.columnType; } }
             [global::System.ComponentModel.Browsable(false)]
             public int Count { get { return this.Rows.Count; } }
             public StructureTypesRow this[int index] { get { return ((StructureTypesRow)(this.Rows[index])); } }
             public void AddStructureTypesRow(StructureTypesRow row) { this.Rows.Add(row); }
-            public StructureTypesRow AddStructureTypesRow(string C0) {
+            public StructureTypesRow AddStructureTypesRow(string Type) {
                 StructureTypesRow rowStructureTypesRow = ((StructureTypesRow)(this.NewRow()));
-                object[] columnValuesArray = new object[] {C0};
+                object[] columnValuesArray = new object[] {null, Type};
                 rowStructureTypesRow.ItemArray = columnValuesArray;
                 this.Rows.Add(rowStructureTypesRow);
                 return rowStructureTypesRow;
@@ -3772,9 +3663,17 @@ namespace MelnoNix {
             }
             protected override DataTable CreateInstance() { return new StructureTypesDataTable(); }
             internal void InitVars() {
+                this.columnID = base.Columns["ID"];
+                this.columnType = base.Columns["Type"];
             }
             private void InitClass() {
-                base.Columns.Add(new DataColumn("C0", typeof(string)) { DefaultValue = "" });
+                base.Columns.Add(this.columnID = new DataColumn("ID", typeof(int)));
+                base.Columns.Add(this.columnType = new DataColumn("Type", typeof(string)) { DefaultValue = "" });
+                this.Constraints.Add(new UniqueConstraint("StructureTypes_Key", new DataColumn[] {this.columnID}, true));
+                this.columnID.AutoIncrement = true;
+                this.columnID.AutoIncrementSeed = 1;
+                this.columnID.AllowDBNull = false;
+                this.columnID.Unique = true;
             }
             public StructureTypesRow NewStructureTypesRow() { return ((StructureTypesRow)(this.NewRow())); }
             protected override DataRow NewRowFromBuilder(DataRowBuilder builder) { return new StructureTypesRow(builder); }
@@ -3784,11 +3683,13 @@ namespace MelnoNix {
         public partial class StructureTypesRow : DataRow {
             private StructureTypesDataTable tableStructureTypes;
             internal StructureTypesRow(DataRowBuilder rb) : base(rb) { this.tableStructureTypes = ((StructureTypesDataTable)(this.Table)); }
+            public int ID { get { return ((int)(this[this.tableStructureTypes.IDColumn])); } set { this[this.tableStructureTypes.IDColumn] = value; } }
+            public string Type { get { return ((string)(this[this.tableStructureTypes.TypeColumn])); } set { this[this.tableStructureTypes.TypeColumn] = value; } }
         }
         [global::System.Serializable()]
         public partial class TerrainCategoryDataTable : TypedTableBase<TerrainCategoryRow> {
-            private DataColumn columnCategory;
             private DataColumn columnID;
+            private DataColumn columnCategory;
             public TerrainCategoryDataTable() {
                 this.TableName = "TerrainCategory";
                 this.BeginInit();
@@ -3804,15 +3705,15 @@ namespace MelnoNix {
                 this.MinimumCapacity = table.MinimumCapacity;
             }
             protected TerrainCategoryDataTable(global::System.Runtime.Serialization.SerializationInfo info, global::System.Runtime.Serialization.StreamingContext context) : base(info, context) { this.InitVars(); }
-            public DataColumn CategoryColumn { get { return this.columnCategory; } }
             public DataColumn IDColumn { get { return this.columnID; } }
+            public DataColumn CategoryColumn { get { return this.columnCategory; } }
             [global::System.ComponentModel.Browsable(false)]
             public int Count { get { return this.Rows.Count; } }
             public TerrainCategoryRow this[int index] { get { return ((TerrainCategoryRow)(this.Rows[index])); } }
             public void AddTerrainCategoryRow(TerrainCategoryRow row) { this.Rows.Add(row); }
-            public TerrainCategoryRow AddTerrainCategoryRow(string C0) {
+            public TerrainCategoryRow AddTerrainCategoryRow(string Category) {
                 TerrainCategoryRow rowTerrainCategoryRow = ((TerrainCategoryRow)(this.NewRow()));
-                object[] columnValuesArray = new object[] {C0};
+                object[] columnValuesArray = new object[] {null, Category};
                 rowTerrainCategoryRow.ItemArray = columnValuesArray;
                 this.Rows.Add(rowTerrainCategoryRow);
                 return rowTerrainCategoryRow;
@@ -3825,13 +3726,12 @@ namespace MelnoNix {
             }
             protected override DataTable CreateInstance() { return new TerrainCategoryDataTable(); }
             internal void InitVars() {
-                this.columnCategory = base.Columns["Category"];
                 this.columnID = base.Columns["ID"];
+                this.columnCategory = base.Columns["Category"];
             }
             private void InitClass() {
-                base.Columns.Add(new DataColumn("C0", typeof(string)) { DefaultValue = "" });
-                base.Columns.Add(this.columnCategory = new DataColumn("Category", typeof(string)) { DefaultValue = "" });
                 base.Columns.Add(this.columnID = new DataColumn("ID", typeof(int)));
+                base.Columns.Add(this.columnCategory = new DataColumn("Category", typeof(string)) { DefaultValue = "" });
                 this.Constraints.Add(new UniqueConstraint("TerrainCategory_Key", new DataColumn[] {this.columnID}, true));
                 this.columnID.AutoIncrement = true;
                 this.columnID.AutoIncrementSeed = 1;
@@ -3846,8 +3746,8 @@ namespace MelnoNix {
         public partial class TerrainCategoryRow : DataRow {
             private TerrainCategoryDataTable tableTerrainCategory;
             internal TerrainCategoryRow(DataRowBuilder rb) : base(rb) { this.tableTerrainCategory = ((TerrainCategoryDataTable)(this.Table)); }
-            public string Category { get { return ((string)(this[this.tableTerrainCategory.CategoryColumn])); } set { this[this.tableTerrainCategory.CategoryColumn] = value; } }
             public int ID { get { return ((int)(this[this.tableTerrainCategory.IDColumn])); } set { this[this.tableTerrainCategory.IDColumn] = value; } }
+            public string Category { get { return ((string)(this[this.tableTerrainCategory.CategoryColumn])); } set { this[this.tableTerrainCategory.CategoryColumn] = value; } }
         }
         [global::System.Serializable()]
         public partial class TextHeight2DDataTable : TypedTableBase<TextHeight2DRow> {
@@ -3900,9 +3800,9 @@ namespace MelnoNix {
         }
         [global::System.Serializable()]
         public partial class UnitSysColumnSpecDataTable : TypedTableBase<UnitSysColumnSpecRow> {
-            private DataColumn columnL_MaxSpacing;
             private DataColumn columnL_MinCover;
             private DataColumn columnL_MinDia;
+            private DataColumn columnL_MaxSpacing;
             private DataColumn columnL_MinDiaMaxof;
             public UnitSysColumnSpecDataTable() {
                 this.TableName = "UnitSysColumnSpec";
@@ -3919,17 +3819,17 @@ namespace MelnoNix {
                 this.MinimumCapacity = table.MinimumCapacity;
             }
             protected UnitSysColumnSpecDataTable(global::System.Runtime.Serialization.SerializationInfo info, global::System.Runtime.Serialization.StreamingContext context) : base(info, context) { this.InitVars(); }
-            public DataColumn L_MaxSpacingColumn { get { return this.columnL_MaxSpacing; } }
             public DataColumn L_MinCoverColumn { get { return this.columnL_MinCover; } }
             public DataColumn L_MinDiaColumn { get { return this.columnL_MinDia; } }
+            public DataColumn L_MaxSpacingColumn { get { return this.columnL_MaxSpacing; } }
             public DataColumn L_MinDiaMaxofColumn { get { return this.columnL_MinDiaMaxof; } }
             [global::System.ComponentModel.Browsable(false)]
             public int Count { get { return this.Rows.Count; } }
             public UnitSysColumnSpecRow this[int index] { get { return ((UnitSysColumnSpecRow)(this.Rows[index])); } }
             public void AddUnitSysColumnSpecRow(UnitSysColumnSpecRow row) { this.Rows.Add(row); }
-            public UnitSysColumnSpecRow AddUnitSysColumnSpecRow(int C0, int C1, int C2, int C3, int C4) {
+            public UnitSysColumnSpecRow AddUnitSysColumnSpecRow(int L_MinCover, int L_MinDia, int L_MaxSpacing, int L_MinDiaMaxof, int C4) {
                 UnitSysColumnSpecRow rowUnitSysColumnSpecRow = ((UnitSysColumnSpecRow)(this.NewRow()));
-                object[] columnValuesArray = new object[] {C0, C1, C2, C3, C4};
+                object[] columnValuesArray = new object[] {L_MinCover, L_MinDia, L_MaxSpacing, L_MinDiaMaxof, C4};
                 rowUnitSysColumnSpecRow.ItemArray = columnValuesArray;
                 this.Rows.Add(rowUnitSysColumnSpecRow);
                 return rowUnitSysColumnSpecRow;
@@ -3941,21 +3841,17 @@ namespace MelnoNix {
             }
             protected override DataTable CreateInstance() { return new UnitSysColumnSpecDataTable(); }
             internal void InitVars() {
-                this.columnL_MaxSpacing = base.Columns["L_MaxSpacing"];
                 this.columnL_MinCover = base.Columns["L_MinCover"];
                 this.columnL_MinDia = base.Columns["L_MinDia"];
+                this.columnL_MaxSpacing = base.Columns["L_MaxSpacing"];
                 this.columnL_MinDiaMaxof = base.Columns["L_MinDiaMaxof"];
             }
             private void InitClass() {
-                base.Columns.Add(new DataColumn("C0", typeof(int)) { DefaultValue = 0 });
-                base.Columns.Add(new DataColumn("C1", typeof(int)) { DefaultValue = 0 });
-                base.Columns.Add(new DataColumn("C2", typeof(int)) { DefaultValue = 0 });
-                base.Columns.Add(new DataColumn("C3", typeof(int)) { DefaultValue = 0 });
-                base.Columns.Add(new DataColumn("C4", typeof(int)) { DefaultValue = 0 });
-                base.Columns.Add(this.columnL_MaxSpacing = new DataColumn("L_MaxSpacing", typeof(int)) { DefaultValue = 0 });
                 base.Columns.Add(this.columnL_MinCover = new DataColumn("L_MinCover", typeof(int)) { DefaultValue = 0 });
                 base.Columns.Add(this.columnL_MinDia = new DataColumn("L_MinDia", typeof(int)) { DefaultValue = 0 });
+                base.Columns.Add(this.columnL_MaxSpacing = new DataColumn("L_MaxSpacing", typeof(int)) { DefaultValue = 0 });
                 base.Columns.Add(this.columnL_MinDiaMaxof = new DataColumn("L_MinDiaMaxof", typeof(int)) { DefaultValue = 0 });
+                base.Columns.Add(new DataColumn("C4", typeof(int)) { DefaultValue = 0 });
             }
             public UnitSysColumnSpecRow NewUnitSysColumnSpecRow() { return ((UnitSysColumnSpecRow)(this.NewRow())); }
             protected override DataRow NewRowFromBuilder(DataRowBuilder builder) { return new UnitSysColumnSpecRow(builder); }
@@ -3965,16 +3861,13 @@ namespace MelnoNix {
         public partial class UnitSysColumnSpecRow : DataRow {
             private UnitSysColumnSpecDataTable tableUnitSysColumnSpec;
             internal UnitSysColumnSpecRow(DataRowBuilder rb) : base(rb) { this.tableUnitSysColumnSpec = ((UnitSysColumnSpecDataTable)(this.Table)); }
-            public int L_MaxSpacing { get { return ((int)(this[this.tableUnitSysColumnSpec.L_MaxSpacingColumn])); } set { this[this.tableUnitSysColumnSpec.L_MaxSpacingColumn] = value; } }
             public int L_MinCover { get { return ((int)(this[this.tableUnitSysColumnSpec.L_MinCoverColumn])); } set { this[this.tableUnitSysColumnSpec.L_MinCoverColumn] = value; } }
             public int L_MinDia { get { return ((int)(this[this.tableUnitSysColumnSpec.L_MinDiaColumn])); } set { this[this.tableUnitSysColumnSpec.L_MinDiaColumn] = value; } }
+            public int L_MaxSpacing { get { return ((int)(this[this.tableUnitSysColumnSpec.L_MaxSpacingColumn])); } set { this[this.tableUnitSysColumnSpec.L_MaxSpacingColumn] = value; } }
             public int L_MinDiaMaxof { get { return ((int)(this[this.tableUnitSysColumnSpec.L_MinDiaMaxofColumn])); } set { this[this.tableUnitSysColumnSpec.L_MinDiaMaxofColumn] = value; } }
         }
         [global::System.Serializable()]
         public partial class UnitSysDDBeamsDataTable : TypedTableBase<UnitSysDDBeamsRow> {
-            private DataColumn columnF_fck;
-            private DataColumn columnF_fck1;
-            private DataColumn columnF_fy;
             private DataColumn columnL_LV_ClearSpan;
             private DataColumn columnL_LV_FirstHoop;
             private DataColumn columnL_LV_Lap;
@@ -3983,13 +3876,16 @@ namespace MelnoNix {
             private DataColumn columnL_Maxof_HookValue;
             private DataColumn columnL_Maxof_HoopDia;
             private DataColumn columnL_Maxof_HoopSpacing;
-            private DataColumn columnL_Minof_HoopSpace;
-            private DataColumn columnL_fck;
-            private DataColumn columnL_fck1;
-            private DataColumn columnL_fy;
+            private DataColumn columnF_fck;
             private DataColumn columnUS_fck;
+            private DataColumn columnL_fck;
+            private DataColumn columnF_fck1;
             private DataColumn columnUS_fck1;
+            private DataColumn columnL_fck1;
+            private DataColumn columnF_fy;
             private DataColumn columnUS_fy;
+            private DataColumn columnL_fy;
+            private DataColumn columnL_Minof_HoopSpace;
             public UnitSysDDBeamsDataTable() {
                 this.TableName = "UnitSysDDBeams";
                 this.BeginInit();
@@ -4005,9 +3901,6 @@ namespace MelnoNix {
                 this.MinimumCapacity = table.MinimumCapacity;
             }
             protected UnitSysDDBeamsDataTable(global::System.Runtime.Serialization.SerializationInfo info, global::System.Runtime.Serialization.StreamingContext context) : base(info, context) { this.InitVars(); }
-            public DataColumn F_fckColumn { get { return this.columnF_fck; } }
-            public DataColumn F_fck1Column { get { return this.columnF_fck1; } }
-            public DataColumn F_fyColumn { get { return this.columnF_fy; } }
             public DataColumn L_LV_ClearSpanColumn { get { return this.columnL_LV_ClearSpan; } }
             public DataColumn L_LV_FirstHoopColumn { get { return this.columnL_LV_FirstHoop; } }
             public DataColumn L_LV_LapColumn { get { return this.columnL_LV_Lap; } }
@@ -4016,20 +3909,23 @@ namespace MelnoNix {
             public DataColumn L_Maxof_HookValueColumn { get { return this.columnL_Maxof_HookValue; } }
             public DataColumn L_Maxof_HoopDiaColumn { get { return this.columnL_Maxof_HoopDia; } }
             public DataColumn L_Maxof_HoopSpacingColumn { get { return this.columnL_Maxof_HoopSpacing; } }
-            public DataColumn L_Minof_HoopSpaceColumn { get { return this.columnL_Minof_HoopSpace; } }
-            public DataColumn L_fckColumn { get { return this.columnL_fck; } }
-            public DataColumn L_fck1Column { get { return this.columnL_fck1; } }
-            public DataColumn L_fyColumn { get { return this.columnL_fy; } }
+            public DataColumn F_fckColumn { get { return this.columnF_fck; } }
             public DataColumn US_fckColumn { get { return this.columnUS_fck; } }
+            public DataColumn L_fckColumn { get { return this.columnL_fck; } }
+            public DataColumn F_fck1Column { get { return this.columnF_fck1; } }
             public DataColumn US_fck1Column { get { return this.columnUS_fck1; } }
+            public DataColumn L_fck1Column { get { return this.columnL_fck1; } }
+            public DataColumn F_fyColumn { get { return this.columnF_fy; } }
             public DataColumn US_fyColumn { get { return this.columnUS_fy; } }
+            public DataColumn L_fyColumn { get { return this.columnL_fy; } }
+            public DataColumn L_Minof_HoopSpaceColumn { get { return this.columnL_Minof_HoopSpace; } }
             [global::System.ComponentModel.Browsable(false)]
             public int Count { get { return this.Rows.Count; } }
             public UnitSysDDBeamsRow this[int index] { get { return ((UnitSysDDBeamsRow)(this.Rows[index])); } }
             public void AddUnitSysDDBeamsRow(UnitSysDDBeamsRow row) { this.Rows.Add(row); }
-            public UnitSysDDBeamsRow AddUnitSysDDBeamsRow(int C0, int C1, int C2, int C3, int C4, int C5, int C6, int C7, int C8, int C9, int C10, int C11, int C12, int C13, int C14, int C15, int C16, int C17) {
+            public UnitSysDDBeamsRow AddUnitSysDDBeamsRow(int L_LV_ClearSpan, int L_LV_FirstHoop, int L_LV_Lap, int L_LV_MinWidth, int L_Maxof_HD1, int L_Maxof_HookValue, int L_Maxof_HoopDia, int L_Maxof_HoopSpacing, int F_fck, int US_fck, int L_fck, int F_fck1, int US_fck1, int L_fck1, int F_fy, int US_fy, int L_fy, int L_Minof_HoopSpace) {
                 UnitSysDDBeamsRow rowUnitSysDDBeamsRow = ((UnitSysDDBeamsRow)(this.NewRow()));
-                object[] columnValuesArray = new object[] {C0, C1, C2, C3, C4, C5, C6, C7, C8, C9, C10, C11, C12, C13, C14, C15, C16, C17};
+                object[] columnValuesArray = new object[] {L_LV_ClearSpan, L_LV_FirstHoop, L_LV_Lap, L_LV_MinWidth, L_Maxof_HD1, L_Maxof_HookValue, L_Maxof_HoopDia, L_Maxof_HoopSpacing, F_fck, US_fck, L_fck, F_fck1, US_fck1, L_fck1, F_fy, US_fy, L_fy, L_Minof_HoopSpace};
                 rowUnitSysDDBeamsRow.ItemArray = columnValuesArray;
                 this.Rows.Add(rowUnitSysDDBeamsRow);
                 return rowUnitSysDDBeamsRow;
@@ -4041,9 +3937,6 @@ namespace MelnoNix {
             }
             protected override DataTable CreateInstance() { return new UnitSysDDBeamsDataTable(); }
             internal void InitVars() {
-                this.columnF_fck = base.Columns["F_fck"];
-                this.columnF_fck1 = base.Columns["F_fck1"];
-                this.columnF_fy = base.Columns["F_fy"];
                 this.columnL_LV_ClearSpan = base.Columns["L_LV_ClearSpan"];
                 this.columnL_LV_FirstHoop = base.Columns["L_LV_FirstHoop"];
                 this.columnL_LV_Lap = base.Columns["L_LV_Lap"];
@@ -4052,36 +3945,18 @@ namespace MelnoNix {
                 this.columnL_Maxof_HookValue = base.Columns["L_Maxof_HookValue"];
                 this.columnL_Maxof_HoopDia = base.Columns["L_Maxof_HoopDia"];
                 this.columnL_Maxof_HoopSpacing = base.Columns["L_Maxof_HoopSpacing"];
-                this.columnL_Minof_HoopSpace = base.Columns["L_Minof_HoopSpace"];
-                this.columnL_fck = base.Columns["L_fck"];
-                this.columnL_fck1 = base.Columns["L_fck1"];
-                this.columnL_fy = base.Columns["L_fy"];
+                this.columnF_fck = base.Columns["F_fck"];
                 this.columnUS_fck = base.Columns["US_fck"];
+                this.columnL_fck = base.Columns["L_fck"];
+                this.columnF_fck1 = base.Columns["F_fck1"];
                 this.columnUS_fck1 = base.Columns["US_fck1"];
+                this.columnL_fck1 = base.Columns["L_fck1"];
+                this.columnF_fy = base.Columns["F_fy"];
                 this.columnUS_fy = base.Columns["US_fy"];
+                this.columnL_fy = base.Columns["L_fy"];
+                this.columnL_Minof_HoopSpace = base.Columns["L_Minof_HoopSpace"];
             }
             private void InitClass() {
-                base.Columns.Add(new DataColumn("C0", typeof(int)) { DefaultValue = 0 });
-                base.Columns.Add(new DataColumn("C1", typeof(int)) { DefaultValue = 0 });
-                base.Columns.Add(new DataColumn("C2", typeof(int)) { DefaultValue = 0 });
-                base.Columns.Add(new DataColumn("C3", typeof(int)) { DefaultValue = 0 });
-                base.Columns.Add(new DataColumn("C4", typeof(int)) { DefaultValue = 0 });
-                base.Columns.Add(new DataColumn("C5", typeof(int)) { DefaultValue = 0 });
-                base.Columns.Add(new DataColumn("C6", typeof(int)) { DefaultValue = 0 });
-                base.Columns.Add(new DataColumn("C7", typeof(int)) { DefaultValue = 0 });
-                base.Columns.Add(new DataColumn("C8", typeof(int)) { DefaultValue = 0 });
-                base.Columns.Add(new DataColumn("C9", typeof(int)) { DefaultValue = 0 });
-                base.Columns.Add(new DataColumn("C10", typeof(int)) { DefaultValue = 0 });
-                base.Columns.Add(new DataColumn("C11", typeof(int)) { DefaultValue = 0 });
-                base.Columns.Add(new DataColumn("C12", typeof(int)) { DefaultValue = 0 });
-                base.Columns.Add(new DataColumn("C13", typeof(int)) { DefaultValue = 0 });
-                base.Columns.Add(new DataColumn("C14", typeof(int)) { DefaultValue = 0 });
-                base.Columns.Add(new DataColumn("C15", typeof(int)) { DefaultValue = 0 });
-                base.Columns.Add(new DataColumn("C16", typeof(int)) { DefaultValue = 0 });
-                base.Columns.Add(new DataColumn("C17", typeof(int)) { DefaultValue = 0 });
-                base.Columns.Add(this.columnF_fck = new DataColumn("F_fck", typeof(int)) { DefaultValue = 0 });
-                base.Columns.Add(this.columnF_fck1 = new DataColumn("F_fck1", typeof(int)) { DefaultValue = 0 });
-                base.Columns.Add(this.columnF_fy = new DataColumn("F_fy", typeof(int)) { DefaultValue = 0 });
                 base.Columns.Add(this.columnL_LV_ClearSpan = new DataColumn("L_LV_ClearSpan", typeof(int)) { DefaultValue = 0 });
                 base.Columns.Add(this.columnL_LV_FirstHoop = new DataColumn("L_LV_FirstHoop", typeof(int)) { DefaultValue = 0 });
                 base.Columns.Add(this.columnL_LV_Lap = new DataColumn("L_LV_Lap", typeof(int)) { DefaultValue = 0 });
@@ -4090,13 +3965,16 @@ namespace MelnoNix {
                 base.Columns.Add(this.columnL_Maxof_HookValue = new DataColumn("L_Maxof_HookValue", typeof(int)) { DefaultValue = 0 });
                 base.Columns.Add(this.columnL_Maxof_HoopDia = new DataColumn("L_Maxof_HoopDia", typeof(int)) { DefaultValue = 0 });
                 base.Columns.Add(this.columnL_Maxof_HoopSpacing = new DataColumn("L_Maxof_HoopSpacing", typeof(int)) { DefaultValue = 0 });
-                base.Columns.Add(this.columnL_Minof_HoopSpace = new DataColumn("L_Minof_HoopSpace", typeof(int)) { DefaultValue = 0 });
-                base.Columns.Add(this.columnL_fck = new DataColumn("L_fck", typeof(int)) { DefaultValue = 0 });
-                base.Columns.Add(this.columnL_fck1 = new DataColumn("L_fck1", typeof(int)) { DefaultValue = 0 });
-                base.Columns.Add(this.columnL_fy = new DataColumn("L_fy", typeof(int)) { DefaultValue = 0 });
+                base.Columns.Add(this.columnF_fck = new DataColumn("F_fck", typeof(int)) { DefaultValue = 0 });
                 base.Columns.Add(this.columnUS_fck = new DataColumn("US_fck", typeof(int)) { DefaultValue = 0 });
+                base.Columns.Add(this.columnL_fck = new DataColumn("L_fck", typeof(int)) { DefaultValue = 0 });
+                base.Columns.Add(this.columnF_fck1 = new DataColumn("F_fck1", typeof(int)) { DefaultValue = 0 });
                 base.Columns.Add(this.columnUS_fck1 = new DataColumn("US_fck1", typeof(int)) { DefaultValue = 0 });
+                base.Columns.Add(this.columnL_fck1 = new DataColumn("L_fck1", typeof(int)) { DefaultValue = 0 });
+                base.Columns.Add(this.columnF_fy = new DataColumn("F_fy", typeof(int)) { DefaultValue = 0 });
                 base.Columns.Add(this.columnUS_fy = new DataColumn("US_fy", typeof(int)) { DefaultValue = 0 });
+                base.Columns.Add(this.columnL_fy = new DataColumn("L_fy", typeof(int)) { DefaultValue = 0 });
+                base.Columns.Add(this.columnL_Minof_HoopSpace = new DataColumn("L_Minof_HoopSpace", typeof(int)) { DefaultValue = 0 });
             }
             public UnitSysDDBeamsRow NewUnitSysDDBeamsRow() { return ((UnitSysDDBeamsRow)(this.NewRow())); }
             protected override DataRow NewRowFromBuilder(DataRowBuilder builder) { return new UnitSysDDBeamsRow(builder); }
@@ -4106,9 +3984,6 @@ namespace MelnoNix {
         public partial class UnitSysDDBeamsRow : DataRow {
             private UnitSysDDBeamsDataTable tableUnitSysDDBeams;
             internal UnitSysDDBeamsRow(DataRowBuilder rb) : base(rb) { this.tableUnitSysDDBeams = ((UnitSysDDBeamsDataTable)(this.Table)); }
-            public int F_fck { get { return ((int)(this[this.tableUnitSysDDBeams.F_fckColumn])); } set { this[this.tableUnitSysDDBeams.F_fckColumn] = value; } }
-            public int F_fck1 { get { return ((int)(this[this.tableUnitSysDDBeams.F_fck1Column])); } set { this[this.tableUnitSysDDBeams.F_fck1Column] = value; } }
-            public int F_fy { get { return ((int)(this[this.tableUnitSysDDBeams.F_fyColumn])); } set { this[this.tableUnitSysDDBeams.F_fyColumn] = value; } }
             public int L_LV_ClearSpan { get { return ((int)(this[this.tableUnitSysDDBeams.L_LV_ClearSpanColumn])); } set { this[this.tableUnitSysDDBeams.L_LV_ClearSpanColumn] = value; } }
             public int L_LV_FirstHoop { get { return ((int)(this[this.tableUnitSysDDBeams.L_LV_FirstHoopColumn])); } set { this[this.tableUnitSysDDBeams.L_LV_FirstHoopColumn] = value; } }
             public int L_LV_Lap { get { return ((int)(this[this.tableUnitSysDDBeams.L_LV_LapColumn])); } set { this[this.tableUnitSysDDBeams.L_LV_LapColumn] = value; } }
@@ -4117,13 +3992,16 @@ namespace MelnoNix {
             public int L_Maxof_HookValue { get { return ((int)(this[this.tableUnitSysDDBeams.L_Maxof_HookValueColumn])); } set { this[this.tableUnitSysDDBeams.L_Maxof_HookValueColumn] = value; } }
             public int L_Maxof_HoopDia { get { return ((int)(this[this.tableUnitSysDDBeams.L_Maxof_HoopDiaColumn])); } set { this[this.tableUnitSysDDBeams.L_Maxof_HoopDiaColumn] = value; } }
             public int L_Maxof_HoopSpacing { get { return ((int)(this[this.tableUnitSysDDBeams.L_Maxof_HoopSpacingColumn])); } set { this[this.tableUnitSysDDBeams.L_Maxof_HoopSpacingColumn] = value; } }
-            public int L_Minof_HoopSpace { get { return ((int)(this[this.tableUnitSysDDBeams.L_Minof_HoopSpaceColumn])); } set { this[this.tableUnitSysDDBeams.L_Minof_HoopSpaceColumn] = value; } }
-            public int L_fck { get { return ((int)(this[this.tableUnitSysDDBeams.L_fckColumn])); } set { this[this.tableUnitSysDDBeams.L_fckColumn] = value; } }
-            public int L_fck1 { get { return ((int)(this[this.tableUnitSysDDBeams.L_fck1Column])); } set { this[this.tableUnitSysDDBeams.L_fck1Column] = value; } }
-            public int L_fy { get { return ((int)(this[this.tableUnitSysDDBeams.L_fyColumn])); } set { this[this.tableUnitSysDDBeams.L_fyColumn] = value; } }
+            public int F_fck { get { return ((int)(this[this.tableUnitSysDDBeams.F_fckColumn])); } set { this[this.tableUnitSysDDBeams.F_fckColumn] = value; } }
             public int US_fck { get { return ((int)(this[this.tableUnitSysDDBeams.US_fckColumn])); } set { this[this.tableUnitSysDDBeams.US_fckColumn] = value; } }
+            public int L_fck { get { return ((int)(this[this.tableUnitSysDDBeams.L_fckColumn])); } set { this[this.tableUnitSysDDBeams.L_fckColumn] = value; } }
+            public int F_fck1 { get { return ((int)(this[this.tableUnitSysDDBeams.F_fck1Column])); } set { this[this.tableUnitSysDDBeams.F_fck1Column] = value; } }
             public int US_fck1 { get { return ((int)(this[this.tableUnitSysDDBeams.US_fck1Column])); } set { this[this.tableUnitSysDDBeams.US_fck1Column] = value; } }
+            public int L_fck1 { get { return ((int)(this[this.tableUnitSysDDBeams.L_fck1Column])); } set { this[this.tableUnitSysDDBeams.L_fck1Column] = value; } }
+            public int F_fy { get { return ((int)(this[this.tableUnitSysDDBeams.F_fyColumn])); } set { this[this.tableUnitSysDDBeams.F_fyColumn] = value; } }
             public int US_fy { get { return ((int)(this[this.tableUnitSysDDBeams.US_fyColumn])); } set { this[this.tableUnitSysDDBeams.US_fyColumn] = value; } }
+            public int L_fy { get { return ((int)(this[this.tableUnitSysDDBeams.L_fyColumn])); } set { this[this.tableUnitSysDDBeams.L_fyColumn] = value; } }
+            public int L_Minof_HoopSpace { get { return ((int)(this[this.tableUnitSysDDBeams.L_Minof_HoopSpaceColumn])); } set { this[this.tableUnitSysDDBeams.L_Minof_HoopSpaceColumn] = value; } }
         }
         [global::System.Serializable()]
         public partial class UnitSysFootingsDataTable : TypedTableBase<UnitSysFootingsRow> {
@@ -4188,28 +4066,28 @@ namespace MelnoNix {
         }
         [global::System.Serializable()]
         public partial class UnitSysGeneralSpecsDataTable : TypedTableBase<UnitSysGeneralSpecsRow> {
-            private DataColumn columnAggressive;
             private DataColumn columnBarDia;
-            private DataColumn columnF_BasicStress;
-            private DataColumn columnF_BasicStressLmt;
-            private DataColumn columnF_ShearStressLmt;
-            private DataColumn columnF_ShearStressMax;
-            private DataColumn columnF_Tensile;
-            private DataColumn columnHarmful;
-            private DataColumn columnL_BasicStress;
-            private DataColumn columnL_BasicStressLmt;
-            private DataColumn columnL_ShearStressLmt;
-            private DataColumn columnL_ShearStressMax;
-            private DataColumn columnL_Tensile;
-            private DataColumn columnMaxSizeAgg;
-            private DataColumn columnNormal;
-            private DataColumn columnSpanLimit;
             private DataColumn columnTieBarDia;
+            private DataColumn columnMaxSizeAgg;
+            private DataColumn columnSpanLimit;
+            private DataColumn columnNormal;
+            private DataColumn columnHarmful;
+            private DataColumn columnAggressive;
+            private DataColumn columnF_BasicStress;
             private DataColumn columnUS_BasicStress;
+            private DataColumn columnL_BasicStress;
+            private DataColumn columnF_BasicStressLmt;
             private DataColumn columnUS_BasicStressLmt;
+            private DataColumn columnL_BasicStressLmt;
+            private DataColumn columnF_ShearStressLmt;
             private DataColumn columnUS_ShearStressLmt;
+            private DataColumn columnL_ShearStressLmt;
+            private DataColumn columnF_ShearStressMax;
             private DataColumn columnUS_ShearStressMax;
+            private DataColumn columnL_ShearStressMax;
+            private DataColumn columnF_Tensile;
             private DataColumn columnUS_Tensile;
+            private DataColumn columnL_Tensile;
             public UnitSysGeneralSpecsDataTable() {
                 this.TableName = "UnitSysGeneralSpecs";
                 this.BeginInit();
@@ -4225,35 +4103,35 @@ namespace MelnoNix {
                 this.MinimumCapacity = table.MinimumCapacity;
             }
             protected UnitSysGeneralSpecsDataTable(global::System.Runtime.Serialization.SerializationInfo info, global::System.Runtime.Serialization.StreamingContext context) : base(info, context) { this.InitVars(); }
-            public DataColumn AggressiveColumn { get { return this.columnAggressive; } }
             public DataColumn BarDiaColumn { get { return this.columnBarDia; } }
-            public DataColumn F_BasicStressColumn { get { return this.columnF_BasicStress; } }
-            public DataColumn F_BasicStressLmtColumn { get { return this.columnF_BasicStressLmt; } }
-            public DataColumn F_ShearStressLmtColumn { get { return this.columnF_ShearStressLmt; } }
-            public DataColumn F_ShearStressMaxColumn { get { return this.columnF_ShearStressMax; } }
-            public DataColumn F_TensileColumn { get { return this.columnF_Tensile; } }
-            public DataColumn HarmfulColumn { get { return this.columnHarmful; } }
-            public DataColumn L_BasicStressColumn { get { return this.columnL_BasicStress; } }
-            public DataColumn L_BasicStressLmtColumn { get { return this.columnL_BasicStressLmt; } }
-            public DataColumn L_ShearStressLmtColumn { get { return this.columnL_ShearStressLmt; } }
-            public DataColumn L_ShearStressMaxColumn { get { return this.columnL_ShearStressMax; } }
-            public DataColumn L_TensileColumn { get { return this.columnL_Tensile; } }
-            public DataColumn MaxSizeAggColumn { get { return this.columnMaxSizeAgg; } }
-            public DataColumn NormalColumn { get { return this.columnNormal; } }
-            public DataColumn SpanLimitColumn { get { return this.columnSpanLimit; } }
             public DataColumn TieBarDiaColumn { get { return this.columnTieBarDia; } }
+            public DataColumn MaxSizeAggColumn { get { return this.columnMaxSizeAgg; } }
+            public DataColumn SpanLimitColumn { get { return this.columnSpanLimit; } }
+            public DataColumn NormalColumn { get { return this.columnNormal; } }
+            public DataColumn HarmfulColumn { get { return this.columnHarmful; } }
+            public DataColumn AggressiveColumn { get { return this.columnAggressive; } }
+            public DataColumn F_BasicStressColumn { get { return this.columnF_BasicStress; } }
             public DataColumn US_BasicStressColumn { get { return this.columnUS_BasicStress; } }
+            public DataColumn L_BasicStressColumn { get { return this.columnL_BasicStress; } }
+            public DataColumn F_BasicStressLmtColumn { get { return this.columnF_BasicStressLmt; } }
             public DataColumn US_BasicStressLmtColumn { get { return this.columnUS_BasicStressLmt; } }
+            public DataColumn L_BasicStressLmtColumn { get { return this.columnL_BasicStressLmt; } }
+            public DataColumn F_ShearStressLmtColumn { get { return this.columnF_ShearStressLmt; } }
             public DataColumn US_ShearStressLmtColumn { get { return this.columnUS_ShearStressLmt; } }
+            public DataColumn L_ShearStressLmtColumn { get { return this.columnL_ShearStressLmt; } }
+            public DataColumn F_ShearStressMaxColumn { get { return this.columnF_ShearStressMax; } }
             public DataColumn US_ShearStressMaxColumn { get { return this.columnUS_ShearStressMax; } }
+            public DataColumn L_ShearStressMaxColumn { get { return this.columnL_ShearStressMax; } }
+            public DataColumn F_TensileColumn { get { return this.columnF_Tensile; } }
             public DataColumn US_TensileColumn { get { return this.columnUS_Tensile; } }
+            public DataColumn L_TensileColumn { get { return this.columnL_Tensile; } }
             [global::System.ComponentModel.Browsable(false)]
             public int Count { get { return this.Rows.Count; } }
             public UnitSysGeneralSpecsRow this[int index] { get { return ((UnitSysGeneralSpecsRow)(this.Rows[index])); } }
             public void AddUnitSysGeneralSpecsRow(UnitSysGeneralSpecsRow row) { this.Rows.Add(row); }
-            public UnitSysGeneralSpecsRow AddUnitSysGeneralSpecsRow(int C0, int C1, int C2, int C3, int C4, int C5, int C6, int C7, int C8, int C9, int C10, int C11, int C12, int C13, int C14, int C15, int C16, int C17, int C18, int C19, int C20, int C21) {
+            public UnitSysGeneralSpecsRow AddUnitSysGeneralSpecsRow(int BarDia, int TieBarDia, int MaxSizeAgg, int SpanLimit, int Normal, int Harmful, int Aggressive, int F_BasicStress, int US_BasicStress, int L_BasicStress, int F_BasicStressLmt, int US_BasicStressLmt, int L_BasicStressLmt, int F_ShearStressLmt, int US_ShearStressLmt, int L_ShearStressLmt, int F_ShearStressMax, int US_ShearStressMax, int L_ShearStressMax, int F_Tensile, int US_Tensile, int L_Tensile) {
                 UnitSysGeneralSpecsRow rowUnitSysGeneralSpecsRow = ((UnitSysGeneralSpecsRow)(this.NewRow()));
-                object[] columnValuesArray = new object[] {C0, C1, C2, C3, C4, C5, C6, C7, C8, C9, C10, C11, C12, C13, C14, C15, C16, C17, C18, C19, C20, C21};
+                object[] columnValuesArray = new object[] {BarDia, TieBarDia, MaxSizeAgg, SpanLimit, Normal, Harmful, Aggressive, F_BasicStress, US_BasicStress, L_BasicStress, F_BasicStressLmt, US_BasicStressLmt, L_BasicStressLmt, F_ShearStressLmt, US_ShearStressLmt, L_ShearStressLmt, F_ShearStressMax, US_ShearStressMax, L_ShearStressMax, F_Tensile, US_Tensile, L_Tensile};
                 rowUnitSysGeneralSpecsRow.ItemArray = columnValuesArray;
                 this.Rows.Add(rowUnitSysGeneralSpecsRow);
                 return rowUnitSysGeneralSpecsRow;
@@ -4265,74 +4143,52 @@ namespace MelnoNix {
             }
             protected override DataTable CreateInstance() { return new UnitSysGeneralSpecsDataTable(); }
             internal void InitVars() {
-                this.columnAggressive = base.Columns["Aggressive"];
                 this.columnBarDia = base.Columns["BarDia"];
-                this.columnF_BasicStress = base.Columns["F_BasicStress"];
-                this.columnF_BasicStressLmt = base.Columns["F_BasicStressLmt"];
-                this.columnF_ShearStressLmt = base.Columns["F_ShearStressLmt"];
-                this.columnF_ShearStressMax = base.Columns["F_ShearStressMax"];
-                this.columnF_Tensile = base.Columns["F_Tensile"];
-                this.columnHarmful = base.Columns["Harmful"];
-                this.columnL_BasicStress = base.Columns["L_BasicStress"];
-                this.columnL_BasicStressLmt = base.Columns["L_BasicStressLmt"];
-                this.columnL_ShearStressLmt = base.Columns["L_ShearStressLmt"];
-                this.columnL_ShearStressMax = base.Columns["L_ShearStressMax"];
-                this.columnL_Tensile = base.Columns["L_Tensile"];
-                this.columnMaxSizeAgg = base.Columns["MaxSizeAgg"];
-                this.columnNormal = base.Columns["Normal"];
-                this.columnSpanLimit = base.Columns["SpanLimit"];
                 this.columnTieBarDia = base.Columns["TieBarDia"];
+                this.columnMaxSizeAgg = base.Columns["MaxSizeAgg"];
+                this.columnSpanLimit = base.Columns["SpanLimit"];
+                this.columnNormal = base.Columns["Normal"];
+                this.columnHarmful = base.Columns["Harmful"];
+                this.columnAggressive = base.Columns["Aggressive"];
+                this.columnF_BasicStress = base.Columns["F_BasicStress"];
                 this.columnUS_BasicStress = base.Columns["US_BasicStress"];
+                this.columnL_BasicStress = base.Columns["L_BasicStress"];
+                this.columnF_BasicStressLmt = base.Columns["F_BasicStressLmt"];
                 this.columnUS_BasicStressLmt = base.Columns["US_BasicStressLmt"];
+                this.columnL_BasicStressLmt = base.Columns["L_BasicStressLmt"];
+                this.columnF_ShearStressLmt = base.Columns["F_ShearStressLmt"];
                 this.columnUS_ShearStressLmt = base.Columns["US_ShearStressLmt"];
+                this.columnL_ShearStressLmt = base.Columns["L_ShearStressLmt"];
+                this.columnF_ShearStressMax = base.Columns["F_ShearStressMax"];
                 this.columnUS_ShearStressMax = base.Columns["US_ShearStressMax"];
+                this.columnL_ShearStressMax = base.Columns["L_ShearStressMax"];
+                this.columnF_Tensile = base.Columns["F_Tensile"];
                 this.columnUS_Tensile = base.Columns["US_Tensile"];
+                this.columnL_Tensile = base.Columns["L_Tensile"];
             }
             private void InitClass() {
-                base.Columns.Add(new DataColumn("C0", typeof(int)) { DefaultValue = 0 });
-                base.Columns.Add(new DataColumn("C1", typeof(int)) { DefaultValue = 0 });
-                base.Columns.Add(new DataColumn("C2", typeof(int)) { DefaultValue = 0 });
-                base.Columns.Add(new DataColumn("C3", typeof(int)) { DefaultValue = 0 });
-                base.Columns.Add(new DataColumn("C4", typeof(int)) { DefaultValue = 0 });
-                base.Columns.Add(new DataColumn("C5", typeof(int)) { DefaultValue = 0 });
-                base.Columns.Add(new DataColumn("C6", typeof(int)) { DefaultValue = 0 });
-                base.Columns.Add(new DataColumn("C7", typeof(int)) { DefaultValue = 0 });
-                base.Columns.Add(new DataColumn("C8", typeof(int)) { DefaultValue = 0 });
-                base.Columns.Add(new DataColumn("C9", typeof(int)) { DefaultValue = 0 });
-                base.Columns.Add(new DataColumn("C10", typeof(int)) { DefaultValue = 0 });
-                base.Columns.Add(new DataColumn("C11", typeof(int)) { DefaultValue = 0 });
-                base.Columns.Add(new DataColumn("C12", typeof(int)) { DefaultValue = 0 });
-                base.Columns.Add(new DataColumn("C13", typeof(int)) { DefaultValue = 0 });
-                base.Columns.Add(new DataColumn("C14", typeof(int)) { DefaultValue = 0 });
-                base.Columns.Add(new DataColumn("C15", typeof(int)) { DefaultValue = 0 });
-                base.Columns.Add(new DataColumn("C16", typeof(int)) { DefaultValue = 0 });
-                base.Columns.Add(new DataColumn("C17", typeof(int)) { DefaultValue = 0 });
-                base.Columns.Add(new DataColumn("C18", typeof(int)) { DefaultValue = 0 });
-                base.Columns.Add(new DataColumn("C19", typeof(int)) { DefaultValue = 0 });
-                base.Columns.Add(new DataColumn("C20", typeof(int)) { DefaultValue = 0 });
-                base.Columns.Add(new DataColumn("C21", typeof(int)) { DefaultValue = 0 });
-                base.Columns.Add(this.columnAggressive = new DataColumn("Aggressive", typeof(int)) { DefaultValue = 0 });
                 base.Columns.Add(this.columnBarDia = new DataColumn("BarDia", typeof(int)) { DefaultValue = 0 });
-                base.Columns.Add(this.columnF_BasicStress = new DataColumn("F_BasicStress", typeof(int)) { DefaultValue = 0 });
-                base.Columns.Add(this.columnF_BasicStressLmt = new DataColumn("F_BasicStressLmt", typeof(int)) { DefaultValue = 0 });
-                base.Columns.Add(this.columnF_ShearStressLmt = new DataColumn("F_ShearStressLmt", typeof(int)) { DefaultValue = 0 });
-                base.Columns.Add(this.columnF_ShearStressMax = new DataColumn("F_ShearStressMax", typeof(int)) { DefaultValue = 0 });
-                base.Columns.Add(this.columnF_Tensile = new DataColumn("F_Tensile", typeof(int)) { DefaultValue = 0 });
-                base.Columns.Add(this.columnHarmful = new DataColumn("Harmful", typeof(int)) { DefaultValue = 0 });
-                base.Columns.Add(this.columnL_BasicStress = new DataColumn("L_BasicStress", typeof(int)) { DefaultValue = 0 });
-                base.Columns.Add(this.columnL_BasicStressLmt = new DataColumn("L_BasicStressLmt", typeof(int)) { DefaultValue = 0 });
-                base.Columns.Add(this.columnL_ShearStressLmt = new DataColumn("L_ShearStressLmt", typeof(int)) { DefaultValue = 0 });
-                base.Columns.Add(this.columnL_ShearStressMax = new DataColumn("L_ShearStressMax", typeof(int)) { DefaultValue = 0 });
-                base.Columns.Add(this.columnL_Tensile = new DataColumn("L_Tensile", typeof(int)) { DefaultValue = 0 });
-                base.Columns.Add(this.columnMaxSizeAgg = new DataColumn("MaxSizeAgg", typeof(int)) { DefaultValue = 0 });
-                base.Columns.Add(this.columnNormal = new DataColumn("Normal", typeof(int)) { DefaultValue = 0 });
-                base.Columns.Add(this.columnSpanLimit = new DataColumn("SpanLimit", typeof(int)) { DefaultValue = 0 });
                 base.Columns.Add(this.columnTieBarDia = new DataColumn("TieBarDia", typeof(int)) { DefaultValue = 0 });
+                base.Columns.Add(this.columnMaxSizeAgg = new DataColumn("MaxSizeAgg", typeof(int)) { DefaultValue = 0 });
+                base.Columns.Add(this.columnSpanLimit = new DataColumn("SpanLimit", typeof(int)) { DefaultValue = 0 });
+                base.Columns.Add(this.columnNormal = new DataColumn("Normal", typeof(int)) { DefaultValue = 0 });
+                base.Columns.Add(this.columnHarmful = new DataColumn("Harmful", typeof(int)) { DefaultValue = 0 });
+                base.Columns.Add(this.columnAggressive = new DataColumn("Aggressive", typeof(int)) { DefaultValue = 0 });
+                base.Columns.Add(this.columnF_BasicStress = new DataColumn("F_BasicStress", typeof(int)) { DefaultValue = 0 });
                 base.Columns.Add(this.columnUS_BasicStress = new DataColumn("US_BasicStress", typeof(int)) { DefaultValue = 0 });
+                base.Columns.Add(this.columnL_BasicStress = new DataColumn("L_BasicStress", typeof(int)) { DefaultValue = 0 });
+                base.Columns.Add(this.columnF_BasicStressLmt = new DataColumn("F_BasicStressLmt", typeof(int)) { DefaultValue = 0 });
                 base.Columns.Add(this.columnUS_BasicStressLmt = new DataColumn("US_BasicStressLmt", typeof(int)) { DefaultValue = 0 });
+                base.Columns.Add(this.columnL_BasicStressLmt = new DataColumn("L_BasicStressLmt", typeof(int)) { DefaultValue = 0 });
+                base.Columns.Add(this.columnF_ShearStressLmt = new DataColumn("F_ShearStressLmt", typeof(int)) { DefaultValue = 0 });
                 base.Columns.Add(this.columnUS_ShearStressLmt = new DataColumn("US_ShearStressLmt", typeof(int)) { DefaultValue = 0 });
+                base.Columns.Add(this.columnL_ShearStressLmt = new DataColumn("L_ShearStressLmt", typeof(int)) { DefaultValue = 0 });
+                base.Columns.Add(this.columnF_ShearStressMax = new DataColumn("F_ShearStressMax", typeof(int)) { DefaultValue = 0 });
                 base.Columns.Add(this.columnUS_ShearStressMax = new DataColumn("US_ShearStressMax", typeof(int)) { DefaultValue = 0 });
+                base.Columns.Add(this.columnL_ShearStressMax = new DataColumn("L_ShearStressMax", typeof(int)) { DefaultValue = 0 });
+                base.Columns.Add(this.columnF_Tensile = new DataColumn("F_Tensile", typeof(int)) { DefaultValue = 0 });
                 base.Columns.Add(this.columnUS_Tensile = new DataColumn("US_Tensile", typeof(int)) { DefaultValue = 0 });
+                base.Columns.Add(this.columnL_Tensile = new DataColumn("L_Tensile", typeof(int)) { DefaultValue = 0 });
             }
             public UnitSysGeneralSpecsRow NewUnitSysGeneralSpecsRow() { return ((UnitSysGeneralSpecsRow)(this.NewRow())); }
             protected override DataRow NewRowFromBuilder(DataRowBuilder builder) { return new UnitSysGeneralSpecsRow(builder); }
@@ -4342,28 +4198,28 @@ namespace MelnoNix {
         public partial class UnitSysGeneralSpecsRow : DataRow {
             private UnitSysGeneralSpecsDataTable tableUnitSysGeneralSpecs;
             internal UnitSysGeneralSpecsRow(DataRowBuilder rb) : base(rb) { this.tableUnitSysGeneralSpecs = ((UnitSysGeneralSpecsDataTable)(this.Table)); }
-            public int Aggressive { get { return ((int)(this[this.tableUnitSysGeneralSpecs.AggressiveColumn])); } set { this[this.tableUnitSysGeneralSpecs.AggressiveColumn] = value; } }
             public int BarDia { get { return ((int)(this[this.tableUnitSysGeneralSpecs.BarDiaColumn])); } set { this[this.tableUnitSysGeneralSpecs.BarDiaColumn] = value; } }
-            public int F_BasicStress { get { return ((int)(this[this.tableUnitSysGeneralSpecs.F_BasicStressColumn])); } set { this[this.tableUnitSysGeneralSpecs.F_BasicStressColumn] = value; } }
-            public int F_BasicStressLmt { get { return ((int)(this[this.tableUnitSysGeneralSpecs.F_BasicStressLmtColumn])); } set { this[this.tableUnitSysGeneralSpecs.F_BasicStressLmtColumn] = value; } }
-            public int F_ShearStressLmt { get { return ((int)(this[this.tableUnitSysGeneralSpecs.F_ShearStressLmtColumn])); } set { this[this.tableUnitSysGeneralSpecs.F_ShearStressLmtColumn] = value; } }
-            public int F_ShearStressMax { get { return ((int)(this[this.tableUnitSysGeneralSpecs.F_ShearStressMaxColumn])); } set { this[this.tableUnitSysGeneralSpecs.F_ShearStressMaxColumn] = value; } }
-            public int F_Tensile { get { return ((int)(this[this.tableUnitSysGeneralSpecs.F_TensileColumn])); } set { this[this.tableUnitSysGeneralSpecs.F_TensileColumn] = value; } }
-            public int Harmful { get { return ((int)(this[this.tableUnitSysGeneralSpecs.HarmfulColumn])); } set { this[this.tableUnitSysGeneralSpecs.HarmfulColumn] = value; } }
-            public int L_BasicStress { get { return ((int)(this[this.tableUnitSysGeneralSpecs.L_BasicStressColumn])); } set { this[this.tableUnitSysGeneralSpecs.L_BasicStressColumn] = value; } }
-            public int L_BasicStressLmt { get { return ((int)(this[this.tableUnitSysGeneralSpecs.L_BasicStressLmtColumn])); } set { this[this.tableUnitSysGeneralSpecs.L_BasicStressLmtColumn] = value; } }
-            public int L_ShearStressLmt { get { return ((int)(this[this.tableUnitSysGeneralSpecs.L_ShearStressLmtColumn])); } set { this[this.tableUnitSysGeneralSpecs.L_ShearStressLmtColumn] = value; } }
-            public int L_ShearStressMax { get { return ((int)(this[this.tableUnitSysGeneralSpecs.L_ShearStressMaxColumn])); } set { this[this.tableUnitSysGeneralSpecs.L_ShearStressMaxColumn] = value; } }
-            public int L_Tensile { get { return ((int)(this[this.tableUnitSysGeneralSpecs.L_TensileColumn])); } set { this[this.tableUnitSysGeneralSpecs.L_TensileColumn] = value; } }
-            public int MaxSizeAgg { get { return ((int)(this[this.tableUnitSysGeneralSpecs.MaxSizeAggColumn])); } set { this[this.tableUnitSysGeneralSpecs.MaxSizeAggColumn] = value; } }
-            public int Normal { get { return ((int)(this[this.tableUnitSysGeneralSpecs.NormalColumn])); } set { this[this.tableUnitSysGeneralSpecs.NormalColumn] = value; } }
-            public int SpanLimit { get { return ((int)(this[this.tableUnitSysGeneralSpecs.SpanLimitColumn])); } set { this[this.tableUnitSysGeneralSpecs.SpanLimitColumn] = value; } }
             public int TieBarDia { get { return ((int)(this[this.tableUnitSysGeneralSpecs.TieBarDiaColumn])); } set { this[this.tableUnitSysGeneralSpecs.TieBarDiaColumn] = value; } }
+            public int MaxSizeAgg { get { return ((int)(this[this.tableUnitSysGeneralSpecs.MaxSizeAggColumn])); } set { this[this.tableUnitSysGeneralSpecs.MaxSizeAggColumn] = value; } }
+            public int SpanLimit { get { return ((int)(this[this.tableUnitSysGeneralSpecs.SpanLimitColumn])); } set { this[this.tableUnitSysGeneralSpecs.SpanLimitColumn] = value; } }
+            public int Normal { get { return ((int)(this[this.tableUnitSysGeneralSpecs.NormalColumn])); } set { this[this.tableUnitSysGeneralSpecs.NormalColumn] = value; } }
+            public int Harmful { get { return ((int)(this[this.tableUnitSysGeneralSpecs.HarmfulColumn])); } set { this[this.tableUnitSysGeneralSpecs.HarmfulColumn] = value; } }
+            public int Aggressive { get { return ((int)(this[this.tableUnitSysGeneralSpecs.AggressiveColumn])); } set { this[this.tableUnitSysGeneralSpecs.AggressiveColumn] = value; } }
+            public int F_BasicStress { get { return ((int)(this[this.tableUnitSysGeneralSpecs.F_BasicStressColumn])); } set { this[this.tableUnitSysGeneralSpecs.F_BasicStressColumn] = value; } }
             public int US_BasicStress { get { return ((int)(this[this.tableUnitSysGeneralSpecs.US_BasicStressColumn])); } set { this[this.tableUnitSysGeneralSpecs.US_BasicStressColumn] = value; } }
+            public int L_BasicStress { get { return ((int)(this[this.tableUnitSysGeneralSpecs.L_BasicStressColumn])); } set { this[this.tableUnitSysGeneralSpecs.L_BasicStressColumn] = value; } }
+            public int F_BasicStressLmt { get { return ((int)(this[this.tableUnitSysGeneralSpecs.F_BasicStressLmtColumn])); } set { this[this.tableUnitSysGeneralSpecs.F_BasicStressLmtColumn] = value; } }
             public int US_BasicStressLmt { get { return ((int)(this[this.tableUnitSysGeneralSpecs.US_BasicStressLmtColumn])); } set { this[this.tableUnitSysGeneralSpecs.US_BasicStressLmtColumn] = value; } }
+            public int L_BasicStressLmt { get { return ((int)(this[this.tableUnitSysGeneralSpecs.L_BasicStressLmtColumn])); } set { this[this.tableUnitSysGeneralSpecs.L_BasicStressLmtColumn] = value; } }
+            public int F_ShearStressLmt { get { return ((int)(this[this.tableUnitSysGeneralSpecs.F_ShearStressLmtColumn])); } set { this[this.tableUnitSysGeneralSpecs.F_ShearStressLmtColumn] = value; } }
             public int US_ShearStressLmt { get { return ((int)(this[this.tableUnitSysGeneralSpecs.US_ShearStressLmtColumn])); } set { this[this.tableUnitSysGeneralSpecs.US_ShearStressLmtColumn] = value; } }
+            public int L_ShearStressLmt { get { return ((int)(this[this.tableUnitSysGeneralSpecs.L_ShearStressLmtColumn])); } set { this[this.tableUnitSysGeneralSpecs.L_ShearStressLmtColumn] = value; } }
+            public int F_ShearStressMax { get { return ((int)(this[this.tableUnitSysGeneralSpecs.F_ShearStressMaxColumn])); } set { this[this.tableUnitSysGeneralSpecs.F_ShearStressMaxColumn] = value; } }
             public int US_ShearStressMax { get { return ((int)(this[this.tableUnitSysGeneralSpecs.US_ShearStressMaxColumn])); } set { this[this.tableUnitSysGeneralSpecs.US_ShearStressMaxColumn] = value; } }
+            public int L_ShearStressMax { get { return ((int)(this[this.tableUnitSysGeneralSpecs.L_ShearStressMaxColumn])); } set { this[this.tableUnitSysGeneralSpecs.L_ShearStressMaxColumn] = value; } }
+            public int F_Tensile { get { return ((int)(this[this.tableUnitSysGeneralSpecs.F_TensileColumn])); } set { this[this.tableUnitSysGeneralSpecs.F_TensileColumn] = value; } }
             public int US_Tensile { get { return ((int)(this[this.tableUnitSysGeneralSpecs.US_TensileColumn])); } set { this[this.tableUnitSysGeneralSpecs.US_TensileColumn] = value; } }
+            public int L_Tensile { get { return ((int)(this[this.tableUnitSysGeneralSpecs.L_TensileColumn])); } set { this[this.tableUnitSysGeneralSpecs.L_TensileColumn] = value; } }
         }
         [global::System.Serializable()]
         public partial class UnitSysGeometryDataTable : TypedTableBase<UnitSysGeometryRow> {
@@ -4473,9 +4329,9 @@ namespace MelnoNix {
             public int Count { get { return this.Rows.Count; } }
             public UnitSysStairCaseRow this[int index] { get { return ((UnitSysStairCaseRow)(this.Rows[index])); } }
             public void AddUnitSysStairCaseRow(UnitSysStairCaseRow row) { this.Rows.Add(row); }
-            public UnitSysStairCaseRow AddUnitSysStairCaseRow(int C0, int C1, int C2, int C3, int C4, int C5, int C6, int C7, int C8, int C9, int C10, int C11, int C12, int C13, int C14, int C15, string C16, string C17, int C18, int C19, int C20, int C21, int C22, int C23) {
+            public UnitSysStairCaseRow AddUnitSysStairCaseRow(int L_CoverMain, int L_MinDiaBar, int C2, int C3, int C4, int C5, int C6, int C7, int C8, int C9, int C10, int C11, int C12, int C13, int C14, int C15, string C16, string C17, int C18, int C19, int C20, int C21, int C22, int C23) {
                 UnitSysStairCaseRow rowUnitSysStairCaseRow = ((UnitSysStairCaseRow)(this.NewRow()));
-                object[] columnValuesArray = new object[] {C0, C1, C2, C3, C4, C5, C6, C7, C8, C9, C10, C11, C12, C13, C14, C15, C16, C17, C18, C19, C20, C21, C22, C23};
+                object[] columnValuesArray = new object[] {L_CoverMain, L_MinDiaBar, C2, C3, C4, C5, C6, C7, C8, C9, C10, C11, C12, C13, C14, C15, C16, C17, C18, C19, C20, C21, C22, C23};
                 rowUnitSysStairCaseRow.ItemArray = columnValuesArray;
                 this.Rows.Add(rowUnitSysStairCaseRow);
                 return rowUnitSysStairCaseRow;
@@ -4491,8 +4347,8 @@ namespace MelnoNix {
                 this.columnL_MinDiaBar = base.Columns["L_MinDiaBar"];
             }
             private void InitClass() {
-                base.Columns.Add(new DataColumn("C0", typeof(int)) { DefaultValue = 0 });
-                base.Columns.Add(new DataColumn("C1", typeof(int)) { DefaultValue = 0 });
+                base.Columns.Add(this.columnL_CoverMain = new DataColumn("L_CoverMain", typeof(int)) { DefaultValue = 0 });
+                base.Columns.Add(this.columnL_MinDiaBar = new DataColumn("L_MinDiaBar", typeof(int)) { DefaultValue = 0 });
                 base.Columns.Add(new DataColumn("C2", typeof(int)) { DefaultValue = 0 });
                 base.Columns.Add(new DataColumn("C3", typeof(int)) { DefaultValue = 0 });
                 base.Columns.Add(new DataColumn("C4", typeof(int)) { DefaultValue = 0 });
@@ -4515,8 +4371,6 @@ namespace MelnoNix {
                 base.Columns.Add(new DataColumn("C21", typeof(int)) { DefaultValue = 0 });
                 base.Columns.Add(new DataColumn("C22", typeof(int)) { DefaultValue = 0 });
                 base.Columns.Add(new DataColumn("C23", typeof(int)) { DefaultValue = 0 });
-                base.Columns.Add(this.columnL_CoverMain = new DataColumn("L_CoverMain", typeof(int)) { DefaultValue = 0 });
-                base.Columns.Add(this.columnL_MinDiaBar = new DataColumn("L_MinDiaBar", typeof(int)) { DefaultValue = 0 });
             }
             public UnitSysStairCaseRow NewUnitSysStairCaseRow() { return ((UnitSysStairCaseRow)(this.NewRow())); }
             protected override DataRow NewRowFromBuilder(DataRowBuilder builder) { return new UnitSysStairCaseRow(builder); }
@@ -4531,11 +4385,11 @@ namespace MelnoNix {
         }
         [global::System.Serializable()]
         public partial class UnitSystemBeamSpecDataTable : TypedTableBase<UnitSystemBeamSpecRow> {
-            private DataColumn columnL_MaxSpacingH;
             private DataColumn columnL_MinCover;
             private DataColumn columnL_MinDia;
             private DataColumn columnL_MinSpacingH;
             private DataColumn columnL_MinSpacingV;
+            private DataColumn columnL_MaxSpacingH;
             private DataColumn columnL_MinStirrupDia;
             public UnitSystemBeamSpecDataTable() {
                 this.TableName = "UnitSystemBeamSpec";
@@ -4552,19 +4406,19 @@ namespace MelnoNix {
                 this.MinimumCapacity = table.MinimumCapacity;
             }
             protected UnitSystemBeamSpecDataTable(global::System.Runtime.Serialization.SerializationInfo info, global::System.Runtime.Serialization.StreamingContext context) : base(info, context) { this.InitVars(); }
-            public DataColumn L_MaxSpacingHColumn { get { return this.columnL_MaxSpacingH; } }
             public DataColumn L_MinCoverColumn { get { return this.columnL_MinCover; } }
             public DataColumn L_MinDiaColumn { get { return this.columnL_MinDia; } }
             public DataColumn L_MinSpacingHColumn { get { return this.columnL_MinSpacingH; } }
             public DataColumn L_MinSpacingVColumn { get { return this.columnL_MinSpacingV; } }
+            public DataColumn L_MaxSpacingHColumn { get { return this.columnL_MaxSpacingH; } }
             public DataColumn L_MinStirrupDiaColumn { get { return this.columnL_MinStirrupDia; } }
             [global::System.ComponentModel.Browsable(false)]
             public int Count { get { return this.Rows.Count; } }
             public UnitSystemBeamSpecRow this[int index] { get { return ((UnitSystemBeamSpecRow)(this.Rows[index])); } }
             public void AddUnitSystemBeamSpecRow(UnitSystemBeamSpecRow row) { this.Rows.Add(row); }
-            public UnitSystemBeamSpecRow AddUnitSystemBeamSpecRow(int C0, int C1, int C2, int C3, int C4, int C5, int C6, int C7, int C8) {
+            public UnitSystemBeamSpecRow AddUnitSystemBeamSpecRow(int L_MinCover, int L_MinDia, int L_MinSpacingH, int L_MinSpacingV, int L_MaxSpacingH, int L_MinStirrupDia, int C6, int C7, int C8) {
                 UnitSystemBeamSpecRow rowUnitSystemBeamSpecRow = ((UnitSystemBeamSpecRow)(this.NewRow()));
-                object[] columnValuesArray = new object[] {C0, C1, C2, C3, C4, C5, C6, C7, C8};
+                object[] columnValuesArray = new object[] {L_MinCover, L_MinDia, L_MinSpacingH, L_MinSpacingV, L_MaxSpacingH, L_MinStirrupDia, C6, C7, C8};
                 rowUnitSystemBeamSpecRow.ItemArray = columnValuesArray;
                 this.Rows.Add(rowUnitSystemBeamSpecRow);
                 return rowUnitSystemBeamSpecRow;
@@ -4576,29 +4430,23 @@ namespace MelnoNix {
             }
             protected override DataTable CreateInstance() { return new UnitSystemBeamSpecDataTable(); }
             internal void InitVars() {
-                this.columnL_MaxSpacingH = base.Columns["L_MaxSpacingH"];
                 this.columnL_MinCover = base.Columns["L_MinCover"];
                 this.columnL_MinDia = base.Columns["L_MinDia"];
                 this.columnL_MinSpacingH = base.Columns["L_MinSpacingH"];
                 this.columnL_MinSpacingV = base.Columns["L_MinSpacingV"];
+                this.columnL_MaxSpacingH = base.Columns["L_MaxSpacingH"];
                 this.columnL_MinStirrupDia = base.Columns["L_MinStirrupDia"];
             }
             private void InitClass() {
-                base.Columns.Add(new DataColumn("C0", typeof(int)) { DefaultValue = 0 });
-                base.Columns.Add(new DataColumn("C1", typeof(int)) { DefaultValue = 0 });
-                base.Columns.Add(new DataColumn("C2", typeof(int)) { DefaultValue = 0 });
-                base.Columns.Add(new DataColumn("C3", typeof(int)) { DefaultValue = 0 });
-                base.Columns.Add(new DataColumn("C4", typeof(int)) { DefaultValue = 0 });
-                base.Columns.Add(new DataColumn("C5", typeof(int)) { DefaultValue = 0 });
-                base.Columns.Add(new DataColumn("C6", typeof(int)) { DefaultValue = 0 });
-                base.Columns.Add(new DataColumn("C7", typeof(int)) { DefaultValue = 0 });
-                base.Columns.Add(new DataColumn("C8", typeof(int)) { DefaultValue = 0 });
-                base.Columns.Add(this.columnL_MaxSpacingH = new DataColumn("L_MaxSpacingH", typeof(int)) { DefaultValue = 0 });
                 base.Columns.Add(this.columnL_MinCover = new DataColumn("L_MinCover", typeof(int)) { DefaultValue = 0 });
                 base.Columns.Add(this.columnL_MinDia = new DataColumn("L_MinDia", typeof(int)) { DefaultValue = 0 });
                 base.Columns.Add(this.columnL_MinSpacingH = new DataColumn("L_MinSpacingH", typeof(int)) { DefaultValue = 0 });
                 base.Columns.Add(this.columnL_MinSpacingV = new DataColumn("L_MinSpacingV", typeof(int)) { DefaultValue = 0 });
+                base.Columns.Add(this.columnL_MaxSpacingH = new DataColumn("L_MaxSpacingH", typeof(int)) { DefaultValue = 0 });
                 base.Columns.Add(this.columnL_MinStirrupDia = new DataColumn("L_MinStirrupDia", typeof(int)) { DefaultValue = 0 });
+                base.Columns.Add(new DataColumn("C6", typeof(int)) { DefaultValue = 0 });
+                base.Columns.Add(new DataColumn("C7", typeof(int)) { DefaultValue = 0 });
+                base.Columns.Add(new DataColumn("C8", typeof(int)) { DefaultValue = 0 });
             }
             public UnitSystemBeamSpecRow NewUnitSystemBeamSpecRow() { return ((UnitSystemBeamSpecRow)(this.NewRow())); }
             protected override DataRow NewRowFromBuilder(DataRowBuilder builder) { return new UnitSystemBeamSpecRow(builder); }
@@ -4608,21 +4456,21 @@ namespace MelnoNix {
         public partial class UnitSystemBeamSpecRow : DataRow {
             private UnitSystemBeamSpecDataTable tableUnitSystemBeamSpec;
             internal UnitSystemBeamSpecRow(DataRowBuilder rb) : base(rb) { this.tableUnitSystemBeamSpec = ((UnitSystemBeamSpecDataTable)(this.Table)); }
-            public int L_MaxSpacingH { get { return ((int)(this[this.tableUnitSystemBeamSpec.L_MaxSpacingHColumn])); } set { this[this.tableUnitSystemBeamSpec.L_MaxSpacingHColumn] = value; } }
             public int L_MinCover { get { return ((int)(this[this.tableUnitSystemBeamSpec.L_MinCoverColumn])); } set { this[this.tableUnitSystemBeamSpec.L_MinCoverColumn] = value; } }
             public int L_MinDia { get { return ((int)(this[this.tableUnitSystemBeamSpec.L_MinDiaColumn])); } set { this[this.tableUnitSystemBeamSpec.L_MinDiaColumn] = value; } }
             public int L_MinSpacingH { get { return ((int)(this[this.tableUnitSystemBeamSpec.L_MinSpacingHColumn])); } set { this[this.tableUnitSystemBeamSpec.L_MinSpacingHColumn] = value; } }
             public int L_MinSpacingV { get { return ((int)(this[this.tableUnitSystemBeamSpec.L_MinSpacingVColumn])); } set { this[this.tableUnitSystemBeamSpec.L_MinSpacingVColumn] = value; } }
+            public int L_MaxSpacingH { get { return ((int)(this[this.tableUnitSystemBeamSpec.L_MaxSpacingHColumn])); } set { this[this.tableUnitSystemBeamSpec.L_MaxSpacingHColumn] = value; } }
             public int L_MinStirrupDia { get { return ((int)(this[this.tableUnitSystemBeamSpec.L_MinStirrupDiaColumn])); } set { this[this.tableUnitSystemBeamSpec.L_MinStirrupDiaColumn] = value; } }
         }
         [global::System.Serializable()]
         public partial class UnitSystemDDDataTable : TypedTableBase<UnitSystemDDRow> {
-            private DataColumn columnL_ArchPrjLmt;
-            private DataColumn columnL_CL2;
-            private DataColumn columnL_HoopLeg;
-            private DataColumn columnL_LD1;
             private DataColumn columnL_LeastDim;
+            private DataColumn columnL_ArchPrjLmt;
+            private DataColumn columnL_HoopLeg;
             private DataColumn columnL_MinFootingConf;
+            private DataColumn columnL_LD1;
+            private DataColumn columnL_CL2;
             private DataColumn columnL_SH1;
             private DataColumn columnL_SH2;
             public UnitSystemDDDataTable() {
@@ -4640,21 +4488,21 @@ namespace MelnoNix {
                 this.MinimumCapacity = table.MinimumCapacity;
             }
             protected UnitSystemDDDataTable(global::System.Runtime.Serialization.SerializationInfo info, global::System.Runtime.Serialization.StreamingContext context) : base(info, context) { this.InitVars(); }
-            public DataColumn L_ArchPrjLmtColumn { get { return this.columnL_ArchPrjLmt; } }
-            public DataColumn L_CL2Column { get { return this.columnL_CL2; } }
-            public DataColumn L_HoopLegColumn { get { return this.columnL_HoopLeg; } }
-            public DataColumn L_LD1Column { get { return this.columnL_LD1; } }
             public DataColumn L_LeastDimColumn { get { return this.columnL_LeastDim; } }
+            public DataColumn L_ArchPrjLmtColumn { get { return this.columnL_ArchPrjLmt; } }
+            public DataColumn L_HoopLegColumn { get { return this.columnL_HoopLeg; } }
             public DataColumn L_MinFootingConfColumn { get { return this.columnL_MinFootingConf; } }
+            public DataColumn L_LD1Column { get { return this.columnL_LD1; } }
+            public DataColumn L_CL2Column { get { return this.columnL_CL2; } }
             public DataColumn L_SH1Column { get { return this.columnL_SH1; } }
             public DataColumn L_SH2Column { get { return this.columnL_SH2; } }
             [global::System.ComponentModel.Browsable(false)]
             public int Count { get { return this.Rows.Count; } }
             public UnitSystemDDRow this[int index] { get { return ((UnitSystemDDRow)(this.Rows[index])); } }
             public void AddUnitSystemDDRow(UnitSystemDDRow row) { this.Rows.Add(row); }
-            public UnitSystemDDRow AddUnitSystemDDRow(int C0, int C1, int C2, int C3, int C4, int C5, int C6, int C7) {
+            public UnitSystemDDRow AddUnitSystemDDRow(int L_LeastDim, int L_ArchPrjLmt, int L_HoopLeg, int L_MinFootingConf, int L_LD1, int L_CL2, int L_SH1, int L_SH2) {
                 UnitSystemDDRow rowUnitSystemDDRow = ((UnitSystemDDRow)(this.NewRow()));
-                object[] columnValuesArray = new object[] {C0, C1, C2, C3, C4, C5, C6, C7};
+                object[] columnValuesArray = new object[] {L_LeastDim, L_ArchPrjLmt, L_HoopLeg, L_MinFootingConf, L_LD1, L_CL2, L_SH1, L_SH2};
                 rowUnitSystemDDRow.ItemArray = columnValuesArray;
                 this.Rows.Add(rowUnitSystemDDRow);
                 return rowUnitSystemDDRow;
@@ -4666,30 +4514,22 @@ namespace MelnoNix {
             }
             protected override DataTable CreateInstance() { return new UnitSystemDDDataTable(); }
             internal void InitVars() {
-                this.columnL_ArchPrjLmt = base.Columns["L_ArchPrjLmt"];
-                this.columnL_CL2 = base.Columns["L_CL2"];
-                this.columnL_HoopLeg = base.Columns["L_HoopLeg"];
-                this.columnL_LD1 = base.Columns["L_LD1"];
                 this.columnL_LeastDim = base.Columns["L_LeastDim"];
+                this.columnL_ArchPrjLmt = base.Columns["L_ArchPrjLmt"];
+                this.columnL_HoopLeg = base.Columns["L_HoopLeg"];
                 this.columnL_MinFootingConf = base.Columns["L_MinFootingConf"];
+                this.columnL_LD1 = base.Columns["L_LD1"];
+                this.columnL_CL2 = base.Columns["L_CL2"];
                 this.columnL_SH1 = base.Columns["L_SH1"];
                 this.columnL_SH2 = base.Columns["L_SH2"];
             }
             private void InitClass() {
-                base.Columns.Add(new DataColumn("C0", typeof(int)) { DefaultValue = 0 });
-                base.Columns.Add(new DataColumn("C1", typeof(int)) { DefaultValue = 0 });
-                base.Columns.Add(new DataColumn("C2", typeof(int)) { DefaultValue = 0 });
-                base.Columns.Add(new DataColumn("C3", typeof(int)) { DefaultValue = 0 });
-                base.Columns.Add(new DataColumn("C4", typeof(int)) { DefaultValue = 0 });
-                base.Columns.Add(new DataColumn("C5", typeof(int)) { DefaultValue = 0 });
-                base.Columns.Add(new DataColumn("C6", typeof(int)) { DefaultValue = 0 });
-                base.Columns.Add(new DataColumn("C7", typeof(int)) { DefaultValue = 0 });
-                base.Columns.Add(this.columnL_ArchPrjLmt = new DataColumn("L_ArchPrjLmt", typeof(int)) { DefaultValue = 0 });
-                base.Columns.Add(this.columnL_CL2 = new DataColumn("L_CL2", typeof(int)) { DefaultValue = 0 });
-                base.Columns.Add(this.columnL_HoopLeg = new DataColumn("L_HoopLeg", typeof(int)) { DefaultValue = 0 });
-                base.Columns.Add(this.columnL_LD1 = new DataColumn("L_LD1", typeof(int)) { DefaultValue = 0 });
                 base.Columns.Add(this.columnL_LeastDim = new DataColumn("L_LeastDim", typeof(int)) { DefaultValue = 0 });
+                base.Columns.Add(this.columnL_ArchPrjLmt = new DataColumn("L_ArchPrjLmt", typeof(int)) { DefaultValue = 0 });
+                base.Columns.Add(this.columnL_HoopLeg = new DataColumn("L_HoopLeg", typeof(int)) { DefaultValue = 0 });
                 base.Columns.Add(this.columnL_MinFootingConf = new DataColumn("L_MinFootingConf", typeof(int)) { DefaultValue = 0 });
+                base.Columns.Add(this.columnL_LD1 = new DataColumn("L_LD1", typeof(int)) { DefaultValue = 0 });
+                base.Columns.Add(this.columnL_CL2 = new DataColumn("L_CL2", typeof(int)) { DefaultValue = 0 });
                 base.Columns.Add(this.columnL_SH1 = new DataColumn("L_SH1", typeof(int)) { DefaultValue = 0 });
                 base.Columns.Add(this.columnL_SH2 = new DataColumn("L_SH2", typeof(int)) { DefaultValue = 0 });
             }
@@ -4701,12 +4541,12 @@ namespace MelnoNix {
         public partial class UnitSystemDDRow : DataRow {
             private UnitSystemDDDataTable tableUnitSystemDD;
             internal UnitSystemDDRow(DataRowBuilder rb) : base(rb) { this.tableUnitSystemDD = ((UnitSystemDDDataTable)(this.Table)); }
-            public int L_ArchPrjLmt { get { return ((int)(this[this.tableUnitSystemDD.L_ArchPrjLmtColumn])); } set { this[this.tableUnitSystemDD.L_ArchPrjLmtColumn] = value; } }
-            public int L_CL2 { get { return ((int)(this[this.tableUnitSystemDD.L_CL2Column])); } set { this[this.tableUnitSystemDD.L_CL2Column] = value; } }
-            public int L_HoopLeg { get { return ((int)(this[this.tableUnitSystemDD.L_HoopLegColumn])); } set { this[this.tableUnitSystemDD.L_HoopLegColumn] = value; } }
-            public int L_LD1 { get { return ((int)(this[this.tableUnitSystemDD.L_LD1Column])); } set { this[this.tableUnitSystemDD.L_LD1Column] = value; } }
             public int L_LeastDim { get { return ((int)(this[this.tableUnitSystemDD.L_LeastDimColumn])); } set { this[this.tableUnitSystemDD.L_LeastDimColumn] = value; } }
+            public int L_ArchPrjLmt { get { return ((int)(this[this.tableUnitSystemDD.L_ArchPrjLmtColumn])); } set { this[this.tableUnitSystemDD.L_ArchPrjLmtColumn] = value; } }
+            public int L_HoopLeg { get { return ((int)(this[this.tableUnitSystemDD.L_HoopLegColumn])); } set { this[this.tableUnitSystemDD.L_HoopLegColumn] = value; } }
             public int L_MinFootingConf { get { return ((int)(this[this.tableUnitSystemDD.L_MinFootingConfColumn])); } set { this[this.tableUnitSystemDD.L_MinFootingConfColumn] = value; } }
+            public int L_LD1 { get { return ((int)(this[this.tableUnitSystemDD.L_LD1Column])); } set { this[this.tableUnitSystemDD.L_LD1Column] = value; } }
+            public int L_CL2 { get { return ((int)(this[this.tableUnitSystemDD.L_CL2Column])); } set { this[this.tableUnitSystemDD.L_CL2Column] = value; } }
             public int L_SH1 { get { return ((int)(this[this.tableUnitSystemDD.L_SH1Column])); } set { this[this.tableUnitSystemDD.L_SH1Column] = value; } }
             public int L_SH2 { get { return ((int)(this[this.tableUnitSystemDD.L_SH2Column])); } set { this[this.tableUnitSystemDD.L_SH2Column] = value; } }
         }
@@ -4805,9 +4645,9 @@ namespace MelnoNix {
             public int Count { get { return this.Rows.Count; } }
             public UnitSystemSlabsRow this[int index] { get { return ((UnitSystemSlabsRow)(this.Rows[index])); } }
             public void AddUnitSystemSlabsRow(UnitSystemSlabsRow row) { this.Rows.Add(row); }
-            public UnitSystemSlabsRow AddUnitSystemSlabsRow(int C0, int C1, int C2, int C3, int C4, int C5, int C6, int C7, int C8, int C9, int C10, int C11, int C12) {
+            public UnitSystemSlabsRow AddUnitSystemSlabsRow(int L_MinCover, int C1, int C2, int C3, int C4, int C5, int C6, int C7, int C8, int C9, int C10, int C11, int C12) {
                 UnitSystemSlabsRow rowUnitSystemSlabsRow = ((UnitSystemSlabsRow)(this.NewRow()));
-                object[] columnValuesArray = new object[] {C0, C1, C2, C3, C4, C5, C6, C7, C8, C9, C10, C11, C12};
+                object[] columnValuesArray = new object[] {L_MinCover, C1, C2, C3, C4, C5, C6, C7, C8, C9, C10, C11, C12};
                 rowUnitSystemSlabsRow.ItemArray = columnValuesArray;
                 this.Rows.Add(rowUnitSystemSlabsRow);
                 return rowUnitSystemSlabsRow;
@@ -4822,7 +4662,7 @@ namespace MelnoNix {
                 this.columnL_MinCover = base.Columns["L_MinCover"];
             }
             private void InitClass() {
-                base.Columns.Add(new DataColumn("C0", typeof(int)) { DefaultValue = 0 });
+                base.Columns.Add(this.columnL_MinCover = new DataColumn("L_MinCover", typeof(int)) { DefaultValue = 0 });
                 base.Columns.Add(new DataColumn("C1", typeof(int)) { DefaultValue = 0 });
                 base.Columns.Add(new DataColumn("C2", typeof(int)) { DefaultValue = 0 });
                 base.Columns.Add(new DataColumn("C3", typeof(int)) { DefaultValue = 0 });
@@ -4835,7 +4675,6 @@ namespace MelnoNix {
                 base.Columns.Add(new DataColumn("C10", typeof(int)) { DefaultValue = 0 });
                 base.Columns.Add(new DataColumn("C11", typeof(int)) { DefaultValue = 0 });
                 base.Columns.Add(new DataColumn("C12", typeof(int)) { DefaultValue = 0 });
-                base.Columns.Add(this.columnL_MinCover = new DataColumn("L_MinCover", typeof(int)) { DefaultValue = 0 });
             }
             public UnitSystemSlabsRow NewUnitSystemSlabsRow() { return ((UnitSystemSlabsRow)(this.NewRow())); }
             protected override DataRow NewRowFromBuilder(DataRowBuilder builder) { return new UnitSystemSlabsRow(builder); }
@@ -4886,9 +4725,9 @@ namespace MelnoNix {
             public int Count { get { return this.Rows.Count; } }
             public WindK2Row this[int index] { get { return ((WindK2Row)(this.Rows[index])); } }
             public void AddWindK2Row(WindK2Row row) { this.Rows.Add(row); }
-            public WindK2Row AddWindK2Row(bool C0, string C1, int C2, int C3, int C4, int C5, int C6, int C7, int C8, int C9, double C10, double C11, double C12, double C13, int C14, int C15, int C16, int C17, string C18, double C19) {
+            public WindK2Row AddWindK2Row(bool IsMultiTerrain, string C1, int Pri_LongSide1, int Pri_LongSide2, int Pri_ShortSide1, int Pri_ShortSide2, int Sec_LongSide1, int Sec_LongSide2, int Sec_ShortSide1, int Sec_ShortSide2, double C10, double C11, double C12, double C13, int C14, int C15, int C16, int C17, string C18, double C19) {
                 WindK2Row rowWindK2Row = ((WindK2Row)(this.NewRow()));
-                object[] columnValuesArray = new object[] {C0, C1, C2, C3, C4, C5, C6, C7, C8, C9, C10, C11, C12, C13, C14, C15, C16, C17, C18, C19};
+                object[] columnValuesArray = new object[] {IsMultiTerrain, C1, Pri_LongSide1, Pri_LongSide2, Pri_ShortSide1, Pri_ShortSide2, Sec_LongSide1, Sec_LongSide2, Sec_ShortSide1, Sec_ShortSide2, C10, C11, C12, C13, C14, C15, C16, C17, C18, C19};
                 rowWindK2Row.ItemArray = columnValuesArray;
                 this.Rows.Add(rowWindK2Row);
                 return rowWindK2Row;
@@ -4911,16 +4750,16 @@ namespace MelnoNix {
                 this.columnSec_ShortSide2 = base.Columns["Sec_ShortSide2"];
             }
             private void InitClass() {
-                base.Columns.Add(new DataColumn("C0", typeof(bool)) { DefaultValue = false });
+                base.Columns.Add(this.columnIsMultiTerrain = new DataColumn("IsMultiTerrain", typeof(bool)) { DefaultValue = false });
                 base.Columns.Add(new DataColumn("C1", typeof(string)) { DefaultValue = "" });
-                base.Columns.Add(new DataColumn("C2", typeof(int)) { DefaultValue = 0 });
-                base.Columns.Add(new DataColumn("C3", typeof(int)) { DefaultValue = 0 });
-                base.Columns.Add(new DataColumn("C4", typeof(int)) { DefaultValue = 0 });
-                base.Columns.Add(new DataColumn("C5", typeof(int)) { DefaultValue = 0 });
-                base.Columns.Add(new DataColumn("C6", typeof(int)) { DefaultValue = 0 });
-                base.Columns.Add(new DataColumn("C7", typeof(int)) { DefaultValue = 0 });
-                base.Columns.Add(new DataColumn("C8", typeof(int)) { DefaultValue = 0 });
-                base.Columns.Add(new DataColumn("C9", typeof(int)) { DefaultValue = 0 });
+                base.Columns.Add(this.columnPri_LongSide1 = new DataColumn("Pri_LongSide1", typeof(int)) { DefaultValue = 0 });
+                base.Columns.Add(this.columnPri_LongSide2 = new DataColumn("Pri_LongSide2", typeof(int)) { DefaultValue = 0 });
+                base.Columns.Add(this.columnPri_ShortSide1 = new DataColumn("Pri_ShortSide1", typeof(int)) { DefaultValue = 0 });
+                base.Columns.Add(this.columnPri_ShortSide2 = new DataColumn("Pri_ShortSide2", typeof(int)) { DefaultValue = 0 });
+                base.Columns.Add(this.columnSec_LongSide1 = new DataColumn("Sec_LongSide1", typeof(int)) { DefaultValue = 0 });
+                base.Columns.Add(this.columnSec_LongSide2 = new DataColumn("Sec_LongSide2", typeof(int)) { DefaultValue = 0 });
+                base.Columns.Add(this.columnSec_ShortSide1 = new DataColumn("Sec_ShortSide1", typeof(int)) { DefaultValue = 0 });
+                base.Columns.Add(this.columnSec_ShortSide2 = new DataColumn("Sec_ShortSide2", typeof(int)) { DefaultValue = 0 });
                 base.Columns.Add(new DataColumn("C10", typeof(double)) { DefaultValue = 0D });
                 base.Columns.Add(new DataColumn("C11", typeof(double)) { DefaultValue = 0D });
                 base.Columns.Add(new DataColumn("C12", typeof(double)) { DefaultValue = 0D });
@@ -4931,15 +4770,6 @@ namespace MelnoNix {
                 base.Columns.Add(new DataColumn("C17", typeof(int)) { DefaultValue = 0 });
                 base.Columns.Add(new DataColumn("C18", typeof(string)) { DefaultValue = "" });
                 base.Columns.Add(new DataColumn("C19", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(this.columnIsMultiTerrain = new DataColumn("IsMultiTerrain", typeof(bool)) { DefaultValue = false });
-                base.Columns.Add(this.columnPri_LongSide1 = new DataColumn("Pri_LongSide1", typeof(int)) { DefaultValue = 0 });
-                base.Columns.Add(this.columnPri_LongSide2 = new DataColumn("Pri_LongSide2", typeof(int)) { DefaultValue = 0 });
-                base.Columns.Add(this.columnPri_ShortSide1 = new DataColumn("Pri_ShortSide1", typeof(int)) { DefaultValue = 0 });
-                base.Columns.Add(this.columnPri_ShortSide2 = new DataColumn("Pri_ShortSide2", typeof(int)) { DefaultValue = 0 });
-                base.Columns.Add(this.columnSec_LongSide1 = new DataColumn("Sec_LongSide1", typeof(int)) { DefaultValue = 0 });
-                base.Columns.Add(this.columnSec_LongSide2 = new DataColumn("Sec_LongSide2", typeof(int)) { DefaultValue = 0 });
-                base.Columns.Add(this.columnSec_ShortSide1 = new DataColumn("Sec_ShortSide1", typeof(int)) { DefaultValue = 0 });
-                base.Columns.Add(this.columnSec_ShortSide2 = new DataColumn("Sec_ShortSide2", typeof(int)) { DefaultValue = 0 });
             }
             public WindK2Row NewWindK2Row() { return ((WindK2Row)(this.NewRow())); }
             protected override DataRow NewRowFromBuilder(DataRowBuilder builder) { return new WindK2Row(builder); }
@@ -4961,21 +4791,21 @@ namespace MelnoNix {
         }
         [global::System.Serializable()]
         public partial class WindK3DataTable : TypedTableBase<WindK3Row> {
-            private DataColumn columnC_down;
-            private DataColumn columnC_up;
-            private DataColumn columnDownSlope;
-            private DataColumn columnFeatureType;
-            private DataColumn columnHdown;
-            private DataColumn columnHup;
-            private DataColumn columnIsTopoEffect;
-            private DataColumn columnLdown;
-            private DataColumn columnLup;
-            private DataColumn columnUpSlope;
-            private DataColumn columnXdown;
-            private DataColumn columnXup;
             private DataColumn columnZ;
-            private DataColumn columns_down;
+            private DataColumn columnHup;
+            private DataColumn columnHdown;
+            private DataColumn columnUpSlope;
+            private DataColumn columnFeatureType;
+            private DataColumn columnLup;
+            private DataColumn columnLdown;
+            private DataColumn columnXup;
+            private DataColumn columnXdown;
+            private DataColumn columnDownSlope;
+            private DataColumn columnC_up;
+            private DataColumn columnC_down;
             private DataColumn columns_up;
+            private DataColumn columns_down;
+            private DataColumn columnIsTopoEffect;
             public WindK3DataTable() {
                 this.TableName = "WindK3";
                 this.BeginInit();
@@ -4991,28 +4821,28 @@ namespace MelnoNix {
                 this.MinimumCapacity = table.MinimumCapacity;
             }
             protected WindK3DataTable(global::System.Runtime.Serialization.SerializationInfo info, global::System.Runtime.Serialization.StreamingContext context) : base(info, context) { this.InitVars(); }
-            public DataColumn C_downColumn { get { return this.columnC_down; } }
-            public DataColumn C_upColumn { get { return this.columnC_up; } }
-            public DataColumn DownSlopeColumn { get { return this.columnDownSlope; } }
-            public DataColumn FeatureTypeColumn { get { return this.columnFeatureType; } }
-            public DataColumn HdownColumn { get { return this.columnHdown; } }
-            public DataColumn HupColumn { get { return this.columnHup; } }
-            public DataColumn IsTopoEffectColumn { get { return this.columnIsTopoEffect; } }
-            public DataColumn LdownColumn { get { return this.columnLdown; } }
-            public DataColumn LupColumn { get { return this.columnLup; } }
-            public DataColumn UpSlopeColumn { get { return this.columnUpSlope; } }
-            public DataColumn XdownColumn { get { return this.columnXdown; } }
-            public DataColumn XupColumn { get { return this.columnXup; } }
             public DataColumn ZColumn { get { return this.columnZ; } }
-            public DataColumn s_downColumn { get { return this.columns_down; } }
+            public DataColumn HupColumn { get { return this.columnHup; } }
+            public DataColumn HdownColumn { get { return this.columnHdown; } }
+            public DataColumn UpSlopeColumn { get { return this.columnUpSlope; } }
+            public DataColumn FeatureTypeColumn { get { return this.columnFeatureType; } }
+            public DataColumn LupColumn { get { return this.columnLup; } }
+            public DataColumn LdownColumn { get { return this.columnLdown; } }
+            public DataColumn XupColumn { get { return this.columnXup; } }
+            public DataColumn XdownColumn { get { return this.columnXdown; } }
+            public DataColumn DownSlopeColumn { get { return this.columnDownSlope; } }
+            public DataColumn C_upColumn { get { return this.columnC_up; } }
+            public DataColumn C_downColumn { get { return this.columnC_down; } }
             public DataColumn s_upColumn { get { return this.columns_up; } }
+            public DataColumn s_downColumn { get { return this.columns_down; } }
+            public DataColumn IsTopoEffectColumn { get { return this.columnIsTopoEffect; } }
             [global::System.ComponentModel.Browsable(false)]
             public int Count { get { return this.Rows.Count; } }
             public WindK3Row this[int index] { get { return ((WindK3Row)(this.Rows[index])); } }
             public void AddWindK3Row(WindK3Row row) { this.Rows.Add(row); }
-            public WindK3Row AddWindK3Row(double C0, double C1, double C2, double C3, double C4, double C5, double C6, double C7, double C8, int C9, double C10, double C11, double C12, double C13, double C14, double C15, double C16, double C17, bool C18, double C19) {
+            public WindK3Row AddWindK3Row(double Z, double Hup, double Hdown, double UpSlope, double FeatureType, double Lup, double Ldown, double Xup, double Xdown, int DownSlope, double C10, double C11, double C_up, double C_down, double s_up, double s_down, double C16, double C17, bool IsTopoEffect, double C19) {
                 WindK3Row rowWindK3Row = ((WindK3Row)(this.NewRow()));
-                object[] columnValuesArray = new object[] {C0, C1, C2, C3, C4, C5, C6, C7, C8, C9, C10, C11, C12, C13, C14, C15, C16, C17, C18, C19};
+                object[] columnValuesArray = new object[] {Z, Hup, Hdown, UpSlope, FeatureType, Lup, Ldown, Xup, Xdown, DownSlope, C10, C11, C_up, C_down, s_up, s_down, C16, C17, IsTopoEffect, C19};
                 rowWindK3Row.ItemArray = columnValuesArray;
                 this.Rows.Add(rowWindK3Row);
                 return rowWindK3Row;
@@ -5024,58 +4854,43 @@ namespace MelnoNix {
             }
             protected override DataTable CreateInstance() { return new WindK3DataTable(); }
             internal void InitVars() {
-                this.columnC_down = base.Columns["C_down"];
-                this.columnC_up = base.Columns["C_up"];
-                this.columnDownSlope = base.Columns["DownSlope"];
-                this.columnFeatureType = base.Columns["FeatureType"];
-                this.columnHdown = base.Columns["Hdown"];
-                this.columnHup = base.Columns["Hup"];
-                this.columnIsTopoEffect = base.Columns["IsTopoEffect"];
-                this.columnLdown = base.Columns["Ldown"];
-                this.columnLup = base.Columns["Lup"];
-                this.columnUpSlope = base.Columns["UpSlope"];
-                this.columnXdown = base.Columns["Xdown"];
-                this.columnXup = base.Columns["Xup"];
                 this.columnZ = base.Columns["Z"];
-                this.columns_down = base.Columns["s_down"];
+                this.columnHup = base.Columns["Hup"];
+                this.columnHdown = base.Columns["Hdown"];
+                this.columnUpSlope = base.Columns["UpSlope"];
+                this.columnFeatureType = base.Columns["FeatureType"];
+                this.columnLup = base.Columns["Lup"];
+                this.columnLdown = base.Columns["Ldown"];
+                this.columnXup = base.Columns["Xup"];
+                this.columnXdown = base.Columns["Xdown"];
+                this.columnDownSlope = base.Columns["DownSlope"];
+                this.columnC_up = base.Columns["C_up"];
+                this.columnC_down = base.Columns["C_down"];
                 this.columns_up = base.Columns["s_up"];
+                this.columns_down = base.Columns["s_down"];
+                this.columnIsTopoEffect = base.Columns["IsTopoEffect"];
             }
             private void InitClass() {
-                base.Columns.Add(new DataColumn("C0", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(new DataColumn("C1", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(new DataColumn("C2", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(new DataColumn("C3", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(new DataColumn("C4", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(new DataColumn("C5", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(new DataColumn("C6", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(new DataColumn("C7", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(new DataColumn("C8", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(new DataColumn("C9", typeof(int)) { DefaultValue = 0 });
+                base.Columns.Add(this.columnZ = new DataColumn("Z", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(this.columnHup = new DataColumn("Hup", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(this.columnHdown = new DataColumn("Hdown", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(this.columnUpSlope = new DataColumn("UpSlope", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(this.columnFeatureType = new DataColumn("FeatureType", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(this.columnLup = new DataColumn("Lup", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(this.columnLdown = new DataColumn("Ldown", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(this.columnXup = new DataColumn("Xup", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(this.columnXdown = new DataColumn("Xdown", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(this.columnDownSlope = new DataColumn("DownSlope", typeof(int)) { DefaultValue = 0 });
                 base.Columns.Add(new DataColumn("C10", typeof(double)) { DefaultValue = 0D });
                 base.Columns.Add(new DataColumn("C11", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(new DataColumn("C12", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(new DataColumn("C13", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(new DataColumn("C14", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(new DataColumn("C15", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(this.columnC_up = new DataColumn("C_up", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(this.columnC_down = new DataColumn("C_down", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(this.columns_up = new DataColumn("s_up", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(this.columns_down = new DataColumn("s_down", typeof(double)) { DefaultValue = 0D });
                 base.Columns.Add(new DataColumn("C16", typeof(double)) { DefaultValue = 0D });
                 base.Columns.Add(new DataColumn("C17", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(new DataColumn("C18", typeof(bool)) { DefaultValue = false });
-                base.Columns.Add(new DataColumn("C19", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(this.columnC_down = new DataColumn("C_down", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(this.columnC_up = new DataColumn("C_up", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(this.columnDownSlope = new DataColumn("DownSlope", typeof(int)) { DefaultValue = 0 });
-                base.Columns.Add(this.columnFeatureType = new DataColumn("FeatureType", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(this.columnHdown = new DataColumn("Hdown", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(this.columnHup = new DataColumn("Hup", typeof(double)) { DefaultValue = 0D });
                 base.Columns.Add(this.columnIsTopoEffect = new DataColumn("IsTopoEffect", typeof(bool)) { DefaultValue = false });
-                base.Columns.Add(this.columnLdown = new DataColumn("Ldown", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(this.columnLup = new DataColumn("Lup", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(this.columnUpSlope = new DataColumn("UpSlope", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(this.columnXdown = new DataColumn("Xdown", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(this.columnXup = new DataColumn("Xup", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(this.columnZ = new DataColumn("Z", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(this.columns_down = new DataColumn("s_down", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(this.columns_up = new DataColumn("s_up", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(new DataColumn("C19", typeof(double)) { DefaultValue = 0D });
             }
             public WindK3Row NewWindK3Row() { return ((WindK3Row)(this.NewRow())); }
             protected override DataRow NewRowFromBuilder(DataRowBuilder builder) { return new WindK3Row(builder); }
@@ -5085,21 +4900,21 @@ namespace MelnoNix {
         public partial class WindK3Row : DataRow {
             private WindK3DataTable tableWindK3;
             internal WindK3Row(DataRowBuilder rb) : base(rb) { this.tableWindK3 = ((WindK3DataTable)(this.Table)); }
-            public double C_down { get { return ((double)(this[this.tableWindK3.C_downColumn])); } set { this[this.tableWindK3.C_downColumn] = value; } }
-            public double C_up { get { return ((double)(this[this.tableWindK3.C_upColumn])); } set { this[this.tableWindK3.C_upColumn] = value; } }
-            public int DownSlope { get { return ((int)(this[this.tableWindK3.DownSlopeColumn])); } set { this[this.tableWindK3.DownSlopeColumn] = value; } }
-            public double FeatureType { get { return ((double)(this[this.tableWindK3.FeatureTypeColumn])); } set { this[this.tableWindK3.FeatureTypeColumn] = value; } }
-            public double Hdown { get { return ((double)(this[this.tableWindK3.HdownColumn])); } set { this[this.tableWindK3.HdownColumn] = value; } }
-            public double Hup { get { return ((double)(this[this.tableWindK3.HupColumn])); } set { this[this.tableWindK3.HupColumn] = value; } }
-            public bool IsTopoEffect { get { return ((bool)(this[this.tableWindK3.IsTopoEffectColumn])); } set { this[this.tableWindK3.IsTopoEffectColumn] = value; } }
-            public double Ldown { get { return ((double)(this[this.tableWindK3.LdownColumn])); } set { this[this.tableWindK3.LdownColumn] = value; } }
-            public double Lup { get { return ((double)(this[this.tableWindK3.LupColumn])); } set { this[this.tableWindK3.LupColumn] = value; } }
-            public double UpSlope { get { return ((double)(this[this.tableWindK3.UpSlopeColumn])); } set { this[this.tableWindK3.UpSlopeColumn] = value; } }
-            public double Xdown { get { return ((double)(this[this.tableWindK3.XdownColumn])); } set { this[this.tableWindK3.XdownColumn] = value; } }
-            public double Xup { get { return ((double)(this[this.tableWindK3.XupColumn])); } set { this[this.tableWindK3.XupColumn] = value; } }
             public double Z { get { return ((double)(this[this.tableWindK3.ZColumn])); } set { this[this.tableWindK3.ZColumn] = value; } }
-            public double s_down { get { return ((double)(this[this.tableWindK3.s_downColumn])); } set { this[this.tableWindK3.s_downColumn] = value; } }
+            public double Hup { get { return ((double)(this[this.tableWindK3.HupColumn])); } set { this[this.tableWindK3.HupColumn] = value; } }
+            public double Hdown { get { return ((double)(this[this.tableWindK3.HdownColumn])); } set { this[this.tableWindK3.HdownColumn] = value; } }
+            public double UpSlope { get { return ((double)(this[this.tableWindK3.UpSlopeColumn])); } set { this[this.tableWindK3.UpSlopeColumn] = value; } }
+            public double FeatureType { get { return ((double)(this[this.tableWindK3.FeatureTypeColumn])); } set { this[this.tableWindK3.FeatureTypeColumn] = value; } }
+            public double Lup { get { return ((double)(this[this.tableWindK3.LupColumn])); } set { this[this.tableWindK3.LupColumn] = value; } }
+            public double Ldown { get { return ((double)(this[this.tableWindK3.LdownColumn])); } set { this[this.tableWindK3.LdownColumn] = value; } }
+            public double Xup { get { return ((double)(this[this.tableWindK3.XupColumn])); } set { this[this.tableWindK3.XupColumn] = value; } }
+            public double Xdown { get { return ((double)(this[this.tableWindK3.XdownColumn])); } set { this[this.tableWindK3.XdownColumn] = value; } }
+            public int DownSlope { get { return ((int)(this[this.tableWindK3.DownSlopeColumn])); } set { this[this.tableWindK3.DownSlopeColumn] = value; } }
+            public double C_up { get { return ((double)(this[this.tableWindK3.C_upColumn])); } set { this[this.tableWindK3.C_upColumn] = value; } }
+            public double C_down { get { return ((double)(this[this.tableWindK3.C_downColumn])); } set { this[this.tableWindK3.C_downColumn] = value; } }
             public double s_up { get { return ((double)(this[this.tableWindK3.s_upColumn])); } set { this[this.tableWindK3.s_upColumn] = value; } }
+            public double s_down { get { return ((double)(this[this.tableWindK3.s_downColumn])); } set { this[this.tableWindK3.s_downColumn] = value; } }
+            public bool IsTopoEffect { get { return ((bool)(this[this.tableWindK3.IsTopoEffectColumn])); } set { this[this.tableWindK3.IsTopoEffectColumn] = value; } }
         }
         [global::System.Serializable()]
         public partial class WindSlopeUpDataTable : TypedTableBase<WindSlopeUpRow> {
@@ -5203,15 +5018,15 @@ namespace MelnoNix {
         }
         [global::System.Serializable()]
         public partial class Windk1DataTable : TypedTableBase<Windk1Row> {
-            private DataColumn columnIsCircular;
-            private DataColumn columnIsCycloneAffected;
-            private DataColumn columnIsFrameStructure;
-            private DataColumn columnOpeningAreas;
-            private DataColumn columnVisiable;
             private DataColumn columnWindZone;
             private DataColumn columnWindZoneId;
             private DataColumn columnk1_Id;
             private DataColumn columnk4_Id;
+            private DataColumn columnIsCycloneAffected;
+            private DataColumn columnIsCircular;
+            private DataColumn columnIsFrameStructure;
+            private DataColumn columnOpeningAreas;
+            private DataColumn columnVisiable;
             public Windk1DataTable() {
                 this.TableName = "Windk1";
                 this.BeginInit();
@@ -5227,22 +5042,22 @@ namespace MelnoNix {
                 this.MinimumCapacity = table.MinimumCapacity;
             }
             protected Windk1DataTable(global::System.Runtime.Serialization.SerializationInfo info, global::System.Runtime.Serialization.StreamingContext context) : base(info, context) { this.InitVars(); }
-            public DataColumn IsCircularColumn { get { return this.columnIsCircular; } }
-            public DataColumn IsCycloneAffectedColumn { get { return this.columnIsCycloneAffected; } }
-            public DataColumn IsFrameStructureColumn { get { return this.columnIsFrameStructure; } }
-            public DataColumn OpeningAreasColumn { get { return this.columnOpeningAreas; } }
-            public DataColumn VisiableColumn { get { return this.columnVisiable; } }
             public DataColumn WindZoneColumn { get { return this.columnWindZone; } }
             public DataColumn WindZoneIdColumn { get { return this.columnWindZoneId; } }
             public DataColumn k1_IdColumn { get { return this.columnk1_Id; } }
             public DataColumn k4_IdColumn { get { return this.columnk4_Id; } }
+            public DataColumn IsCycloneAffectedColumn { get { return this.columnIsCycloneAffected; } }
+            public DataColumn IsCircularColumn { get { return this.columnIsCircular; } }
+            public DataColumn IsFrameStructureColumn { get { return this.columnIsFrameStructure; } }
+            public DataColumn OpeningAreasColumn { get { return this.columnOpeningAreas; } }
+            public DataColumn VisiableColumn { get { return this.columnVisiable; } }
             [global::System.ComponentModel.Browsable(false)]
             public int Count { get { return this.Rows.Count; } }
             public Windk1Row this[int index] { get { return ((Windk1Row)(this.Rows[index])); } }
             public void AddWindk1Row(Windk1Row row) { this.Rows.Add(row); }
-            public Windk1Row AddWindk1Row(double C0, int C1, double C2, int C3, double C4, double C5, int C6, bool C7, bool C8, double C9, double C10, bool C11, double C12, string C13, string C14, string C15, bool C16) {
+            public Windk1Row AddWindk1Row(double WindZone, int WindZoneId, double C2, int k1_Id, double C4, double C5, int k4_Id, bool IsCycloneAffected, bool IsCircular, double C9, double C10, bool IsFrameStructure, double OpeningAreas, string C13, string C14, string C15, bool Visiable) {
                 Windk1Row rowWindk1Row = ((Windk1Row)(this.NewRow()));
-                object[] columnValuesArray = new object[] {C0, C1, C2, C3, C4, C5, C6, C7, C8, C9, C10, C11, C12, C13, C14, C15, C16};
+                object[] columnValuesArray = new object[] {WindZone, WindZoneId, C2, k1_Id, C4, C5, k4_Id, IsCycloneAffected, IsCircular, C9, C10, IsFrameStructure, OpeningAreas, C13, C14, C15, Visiable};
                 rowWindk1Row.ItemArray = columnValuesArray;
                 this.Rows.Add(rowWindk1Row);
                 return rowWindk1Row;
@@ -5254,43 +5069,34 @@ namespace MelnoNix {
             }
             protected override DataTable CreateInstance() { return new Windk1DataTable(); }
             internal void InitVars() {
-                this.columnIsCircular = base.Columns["IsCircular"];
-                this.columnIsCycloneAffected = base.Columns["IsCycloneAffected"];
-                this.columnIsFrameStructure = base.Columns["IsFrameStructure"];
-                this.columnOpeningAreas = base.Columns["OpeningAreas"];
-                this.columnVisiable = base.Columns["Visiable"];
                 this.columnWindZone = base.Columns["WindZone"];
                 this.columnWindZoneId = base.Columns["WindZoneId"];
                 this.columnk1_Id = base.Columns["k1_Id"];
                 this.columnk4_Id = base.Columns["k4_Id"];
+                this.columnIsCycloneAffected = base.Columns["IsCycloneAffected"];
+                this.columnIsCircular = base.Columns["IsCircular"];
+                this.columnIsFrameStructure = base.Columns["IsFrameStructure"];
+                this.columnOpeningAreas = base.Columns["OpeningAreas"];
+                this.columnVisiable = base.Columns["Visiable"];
             }
             private void InitClass() {
-                base.Columns.Add(new DataColumn("C0", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(new DataColumn("C1", typeof(int)) { DefaultValue = 0 });
+                base.Columns.Add(this.columnWindZone = new DataColumn("WindZone", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(this.columnWindZoneId = new DataColumn("WindZoneId", typeof(int)) { DefaultValue = 0 });
                 base.Columns.Add(new DataColumn("C2", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(new DataColumn("C3", typeof(int)) { DefaultValue = 0 });
+                base.Columns.Add(this.columnk1_Id = new DataColumn("k1_Id", typeof(int)) { DefaultValue = 0 });
                 base.Columns.Add(new DataColumn("C4", typeof(double)) { DefaultValue = 0D });
                 base.Columns.Add(new DataColumn("C5", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(new DataColumn("C6", typeof(int)) { DefaultValue = 0 });
-                base.Columns.Add(new DataColumn("C7", typeof(bool)) { DefaultValue = false });
-                base.Columns.Add(new DataColumn("C8", typeof(bool)) { DefaultValue = false });
+                base.Columns.Add(this.columnk4_Id = new DataColumn("k4_Id", typeof(int)) { DefaultValue = 0 });
+                base.Columns.Add(this.columnIsCycloneAffected = new DataColumn("IsCycloneAffected", typeof(bool)) { DefaultValue = false });
+                base.Columns.Add(this.columnIsCircular = new DataColumn("IsCircular", typeof(bool)) { DefaultValue = false });
                 base.Columns.Add(new DataColumn("C9", typeof(double)) { DefaultValue = 0D });
                 base.Columns.Add(new DataColumn("C10", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(new DataColumn("C11", typeof(bool)) { DefaultValue = false });
-                base.Columns.Add(new DataColumn("C12", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(this.columnIsFrameStructure = new DataColumn("IsFrameStructure", typeof(bool)) { DefaultValue = false });
+                base.Columns.Add(this.columnOpeningAreas = new DataColumn("OpeningAreas", typeof(double)) { DefaultValue = 0D });
                 base.Columns.Add(new DataColumn("C13", typeof(string)) { DefaultValue = "" });
                 base.Columns.Add(new DataColumn("C14", typeof(string)) { DefaultValue = "" });
                 base.Columns.Add(new DataColumn("C15", typeof(string)) { DefaultValue = "" });
-                base.Columns.Add(new DataColumn("C16", typeof(bool)) { DefaultValue = false });
-                base.Columns.Add(this.columnIsCircular = new DataColumn("IsCircular", typeof(bool)) { DefaultValue = false });
-                base.Columns.Add(this.columnIsCycloneAffected = new DataColumn("IsCycloneAffected", typeof(bool)) { DefaultValue = false });
-                base.Columns.Add(this.columnIsFrameStructure = new DataColumn("IsFrameStructure", typeof(bool)) { DefaultValue = false });
-                base.Columns.Add(this.columnOpeningAreas = new DataColumn("OpeningAreas", typeof(double)) { DefaultValue = 0D });
                 base.Columns.Add(this.columnVisiable = new DataColumn("Visiable", typeof(bool)) { DefaultValue = false });
-                base.Columns.Add(this.columnWindZone = new DataColumn("WindZone", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(this.columnWindZoneId = new DataColumn("WindZoneId", typeof(int)) { DefaultValue = 0 });
-                base.Columns.Add(this.columnk1_Id = new DataColumn("k1_Id", typeof(int)) { DefaultValue = 0 });
-                base.Columns.Add(this.columnk4_Id = new DataColumn("k4_Id", typeof(int)) { DefaultValue = 0 });
             }
             public Windk1Row NewWindk1Row() { return ((Windk1Row)(this.NewRow())); }
             protected override DataRow NewRowFromBuilder(DataRowBuilder builder) { return new Windk1Row(builder); }
@@ -5300,15 +5106,15 @@ namespace MelnoNix {
         public partial class Windk1Row : DataRow {
             private Windk1DataTable tableWindk1;
             internal Windk1Row(DataRowBuilder rb) : base(rb) { this.tableWindk1 = ((Windk1DataTable)(this.Table)); }
-            public bool IsCircular { get { return ((bool)(this[this.tableWindk1.IsCircularColumn])); } set { this[this.tableWindk1.IsCircularColumn] = value; } }
-            public bool IsCycloneAffected { get { return ((bool)(this[this.tableWindk1.IsCycloneAffectedColumn])); } set { this[this.tableWindk1.IsCycloneAffectedColumn] = value; } }
-            public bool IsFrameStructure { get { return ((bool)(this[this.tableWindk1.IsFrameStructureColumn])); } set { this[this.tableWindk1.IsFrameStructureColumn] = value; } }
-            public double OpeningAreas { get { return ((double)(this[this.tableWindk1.OpeningAreasColumn])); } set { this[this.tableWindk1.OpeningAreasColumn] = value; } }
-            public bool Visiable { get { return ((bool)(this[this.tableWindk1.VisiableColumn])); } set { this[this.tableWindk1.VisiableColumn] = value; } }
             public double WindZone { get { return ((double)(this[this.tableWindk1.WindZoneColumn])); } set { this[this.tableWindk1.WindZoneColumn] = value; } }
             public int WindZoneId { get { return ((int)(this[this.tableWindk1.WindZoneIdColumn])); } set { this[this.tableWindk1.WindZoneIdColumn] = value; } }
             public int k1_Id { get { return ((int)(this[this.tableWindk1.k1_IdColumn])); } set { this[this.tableWindk1.k1_IdColumn] = value; } }
             public int k4_Id { get { return ((int)(this[this.tableWindk1.k4_IdColumn])); } set { this[this.tableWindk1.k4_IdColumn] = value; } }
+            public bool IsCycloneAffected { get { return ((bool)(this[this.tableWindk1.IsCycloneAffectedColumn])); } set { this[this.tableWindk1.IsCycloneAffectedColumn] = value; } }
+            public bool IsCircular { get { return ((bool)(this[this.tableWindk1.IsCircularColumn])); } set { this[this.tableWindk1.IsCircularColumn] = value; } }
+            public bool IsFrameStructure { get { return ((bool)(this[this.tableWindk1.IsFrameStructureColumn])); } set { this[this.tableWindk1.IsFrameStructureColumn] = value; } }
+            public double OpeningAreas { get { return ((double)(this[this.tableWindk1.OpeningAreasColumn])); } set { this[this.tableWindk1.OpeningAreasColumn] = value; } }
+            public bool Visiable { get { return ((bool)(this[this.tableWindk1.VisiableColumn])); } set { this[this.tableWindk1.VisiableColumn] = value; } }
         }
         [global::System.Serializable()]
         public partial class ZonesDataTable : TypedTableBase<ZonesRow> {
@@ -5335,9 +5141,9 @@ namespace MelnoNix {
             public int Count { get { return this.Rows.Count; } }
             public ZonesRow this[int index] { get { return ((ZonesRow)(this.Rows[index])); } }
             public void AddZonesRow(ZonesRow row) { this.Rows.Add(row); }
-            public ZonesRow AddZonesRow(string C0, double C1, int C2) {
+            public ZonesRow AddZonesRow(string Zone, double C1, int C2) {
                 ZonesRow rowZonesRow = ((ZonesRow)(this.NewRow()));
-                object[] columnValuesArray = new object[] {C0, C1, C2};
+                object[] columnValuesArray = new object[] {null, Zone, C1, C2};
                 rowZonesRow.ItemArray = columnValuesArray;
                 this.Rows.Add(rowZonesRow);
                 return rowZonesRow;
@@ -5354,11 +5160,10 @@ namespace MelnoNix {
                 this.columnZone = base.Columns["Zone"];
             }
             private void InitClass() {
-                base.Columns.Add(new DataColumn("C0", typeof(string)) { DefaultValue = "" });
-                base.Columns.Add(new DataColumn("C1", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(new DataColumn("C2", typeof(int)) { DefaultValue = 0 });
                 base.Columns.Add(this.columnID = new DataColumn("ID", typeof(int)));
                 base.Columns.Add(this.columnZone = new DataColumn("Zone", typeof(string)) { DefaultValue = "" });
+                base.Columns.Add(new DataColumn("C1", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(new DataColumn("C2", typeof(int)) { DefaultValue = 0 });
                 this.Constraints.Add(new UniqueConstraint("Zones_Key", new DataColumn[] {this.columnID}, true));
                 this.columnID.AutoIncrement = true;
                 this.columnID.AutoIncrementSeed = 1;

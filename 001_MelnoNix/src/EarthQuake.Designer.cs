@@ -117,8 +117,8 @@ namespace MelnoNix {
         [global::System.Serializable()]
         public partial class ImpFactorDataTable : TypedTableBase<ImpFactorRow> {
             private DataColumn columnID;
-            private DataColumn columnIF;
             private DataColumn columnStructureIF;
+            private DataColumn columnIF;
             public ImpFactorDataTable() {
                 this.TableName = "ImpFactor";
                 this.BeginInit();
@@ -135,8 +135,8 @@ namespace MelnoNix {
             }
             protected ImpFactorDataTable(global::System.Runtime.Serialization.SerializationInfo info, global::System.Runtime.Serialization.StreamingContext context) : base(info, context) { this.InitVars(); }
             public DataColumn IDColumn { get { return this.columnID; } }
-            public DataColumn IFColumn { get { return this.columnIF; } }
             public DataColumn StructureIFColumn { get { return this.columnStructureIF; } }
+            public DataColumn IFColumn { get { return this.columnIF; } }
             [global::System.ComponentModel.Browsable(false)]
             public int Count { get { return this.Rows.Count; } }
             public ImpFactorRow this[int index] { get { return ((ImpFactorRow)(this.Rows[index])); } }
@@ -149,13 +149,13 @@ namespace MelnoNix {
             protected override DataTable CreateInstance() { return new ImpFactorDataTable(); }
             internal void InitVars() {
                 this.columnID = base.Columns["ID"];
-                this.columnIF = base.Columns["IF"];
                 this.columnStructureIF = base.Columns["StructureIF"];
+                this.columnIF = base.Columns["IF"];
             }
             private void InitClass() {
                 base.Columns.Add(this.columnID = new DataColumn("ID", typeof(int)));
+                base.Columns.Add(this.columnStructureIF = new DataColumn("StructureIF", typeof(string)) { DefaultValue = "" });
                 base.Columns.Add(this.columnIF = new DataColumn("IF", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(this.columnStructureIF = new DataColumn("StructureIF", typeof(double)) { DefaultValue = 0D });
                 this.Constraints.Add(new UniqueConstraint("ImpFactor_Key", new DataColumn[] {this.columnID}, true));
                 this.columnID.AutoIncrement = true;
                 this.columnID.AutoIncrementSeed = 1;
@@ -171,8 +171,8 @@ namespace MelnoNix {
             private ImpFactorDataTable tableImpFactor;
             internal ImpFactorRow(DataRowBuilder rb) : base(rb) { this.tableImpFactor = ((ImpFactorDataTable)(this.Table)); }
             public int ID { get { return ((int)(this[this.tableImpFactor.IDColumn])); } set { this[this.tableImpFactor.IDColumn] = value; } }
+            public string StructureIF { get { return ((string)(this[this.tableImpFactor.StructureIFColumn])); } set { this[this.tableImpFactor.StructureIFColumn] = value; } }
             public double IF { get { return ((double)(this[this.tableImpFactor.IFColumn])); } set { this[this.tableImpFactor.IFColumn] = value; } }
-            public double StructureIF { get { return ((double)(this[this.tableImpFactor.StructureIFColumn])); } set { this[this.tableImpFactor.StructureIFColumn] = value; } }
         }
     }
 }

@@ -116,6 +116,14 @@ namespace MelnoNix {
         }
         [global::System.Serializable()]
         public partial class ProManDataTable : TypedTableBase<ProManRow> {
+            private DataColumn columnID;
+            private DataColumn columnActivity;
+            private DataColumn columnDesc;
+            private DataColumn columnNos;
+            private DataColumn columnLength;
+            private DataColumn columnBreadth;
+            private DataColumn columnQuantity;
+            private DataColumn columnUnit;
             public ProManDataTable() {
                 this.TableName = "ProMan";
                 this.BeginInit();
@@ -131,13 +139,21 @@ namespace MelnoNix {
                 this.MinimumCapacity = table.MinimumCapacity;
             }
             protected ProManDataTable(global::System.Runtime.Serialization.SerializationInfo info, global::System.Runtime.Serialization.StreamingContext context) : base(info, context) { this.InitVars(); }
+            public DataColumn IDColumn { get { return this.columnID; } }
+            public DataColumn ActivityColumn { get { return this.columnActivity; } }
+            public DataColumn DescColumn { get { return this.columnDesc; } }
+            public DataColumn NosColumn { get { return this.columnNos; } }
+            public DataColumn LengthColumn { get { return this.columnLength; } }
+            public DataColumn BreadthColumn { get { return this.columnBreadth; } }
+            public DataColumn QuantityColumn { get { return this.columnQuantity; } }
+            public DataColumn UnitColumn { get { return this.columnUnit; } }
             [global::System.ComponentModel.Browsable(false)]
             public int Count { get { return this.Rows.Count; } }
             public ProManRow this[int index] { get { return ((ProManRow)(this.Rows[index])); } }
             public void AddProManRow(ProManRow row) { this.Rows.Add(row); }
-            public ProManRow AddProManRow(string C0, string C1, double C2, double C3, double C4, double C5, string C6) {
+            public ProManRow AddProManRow(string Activity, string Desc, double Nos, double Length, double Breadth, double Quantity, string Unit) {
                 ProManRow rowProManRow = ((ProManRow)(this.NewRow()));
-                object[] columnValuesArray = new object[] {C0, C1, C2, C3, C4, C5, C6};
+                object[] columnValuesArray = new object[] {null, Activity, Desc, Nos, Length, Breadth, Quantity, Unit};
                 rowProManRow.ItemArray = columnValuesArray;
                 this.Rows.Add(rowProManRow);
                 return rowProManRow;
@@ -149,15 +165,29 @@ namespace MelnoNix {
             }
             protected override DataTable CreateInstance() { return new ProManDataTable(); }
             internal void InitVars() {
+                this.columnID = base.Columns["ID"];
+                this.columnActivity = base.Columns["Activity"];
+                this.columnDesc = base.Columns["Desc"];
+                this.columnNos = base.Columns["Nos"];
+                this.columnLength = base.Columns["Length"];
+                this.columnBreadth = base.Columns["Breadth"];
+                this.columnQuantity = base.Columns["Quantity"];
+                this.columnUnit = base.Columns["Unit"];
             }
             private void InitClass() {
-                base.Columns.Add(new DataColumn("C0", typeof(string)) { DefaultValue = "" });
-                base.Columns.Add(new DataColumn("C1", typeof(string)) { DefaultValue = "" });
-                base.Columns.Add(new DataColumn("C2", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(new DataColumn("C3", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(new DataColumn("C4", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(new DataColumn("C5", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(new DataColumn("C6", typeof(string)) { DefaultValue = "" });
+                base.Columns.Add(this.columnID = new DataColumn("ID", typeof(int)));
+                base.Columns.Add(this.columnActivity = new DataColumn("Activity", typeof(string)) { DefaultValue = "" });
+                base.Columns.Add(this.columnDesc = new DataColumn("Desc", typeof(string)) { DefaultValue = "" });
+                base.Columns.Add(this.columnNos = new DataColumn("Nos", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(this.columnLength = new DataColumn("Length", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(this.columnBreadth = new DataColumn("Breadth", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(this.columnQuantity = new DataColumn("Quantity", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(this.columnUnit = new DataColumn("Unit", typeof(string)) { DefaultValue = "" });
+                this.Constraints.Add(new UniqueConstraint("ProMan_Key", new DataColumn[] {this.columnID}, true));
+                this.columnID.AutoIncrement = true;
+                this.columnID.AutoIncrementSeed = 1;
+                this.columnID.AllowDBNull = false;
+                this.columnID.Unique = true;
             }
             public ProManRow NewProManRow() { return ((ProManRow)(this.NewRow())); }
             protected override DataRow NewRowFromBuilder(DataRowBuilder builder) { return new ProManRow(builder); }
@@ -167,6 +197,14 @@ namespace MelnoNix {
         public partial class ProManRow : DataRow {
             private ProManDataTable tableProMan;
             internal ProManRow(DataRowBuilder rb) : base(rb) { this.tableProMan = ((ProManDataTable)(this.Table)); }
+            public int ID { get { return ((int)(this[this.tableProMan.IDColumn])); } set { this[this.tableProMan.IDColumn] = value; } }
+            public string Activity { get { return ((string)(this[this.tableProMan.ActivityColumn])); } set { this[this.tableProMan.ActivityColumn] = value; } }
+            public string Desc { get { return ((string)(this[this.tableProMan.DescColumn])); } set { this[this.tableProMan.DescColumn] = value; } }
+            public double Nos { get { return ((double)(this[this.tableProMan.NosColumn])); } set { this[this.tableProMan.NosColumn] = value; } }
+            public double Length { get { return ((double)(this[this.tableProMan.LengthColumn])); } set { this[this.tableProMan.LengthColumn] = value; } }
+            public double Breadth { get { return ((double)(this[this.tableProMan.BreadthColumn])); } set { this[this.tableProMan.BreadthColumn] = value; } }
+            public double Quantity { get { return ((double)(this[this.tableProMan.QuantityColumn])); } set { this[this.tableProMan.QuantityColumn] = value; } }
+            public string Unit { get { return ((string)(this[this.tableProMan.UnitColumn])); } set { this[this.tableProMan.UnitColumn] = value; } }
         }
     }
 }

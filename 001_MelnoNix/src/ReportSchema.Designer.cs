@@ -116,6 +116,12 @@ namespace ProESTPlus {
         }
         [global::System.Serializable()]
         public partial class BarMarkDataTable : TypedTableBase<BarMarkRow> {
+            private DataColumn columnID;
+            private DataColumn columnMark;
+            private DataColumn columnDia;
+            private DataColumn columnQty;
+            private DataColumn columnShape;
+            private DataColumn columnCN;
             public BarMarkDataTable() {
                 this.TableName = "BarMark";
                 this.BeginInit();
@@ -131,13 +137,19 @@ namespace ProESTPlus {
                 this.MinimumCapacity = table.MinimumCapacity;
             }
             protected BarMarkDataTable(global::System.Runtime.Serialization.SerializationInfo info, global::System.Runtime.Serialization.StreamingContext context) : base(info, context) { this.InitVars(); }
+            public DataColumn IDColumn { get { return this.columnID; } }
+            public DataColumn MarkColumn { get { return this.columnMark; } }
+            public DataColumn DiaColumn { get { return this.columnDia; } }
+            public DataColumn QtyColumn { get { return this.columnQty; } }
+            public DataColumn ShapeColumn { get { return this.columnShape; } }
+            public DataColumn CNColumn { get { return this.columnCN; } }
             [global::System.ComponentModel.Browsable(false)]
             public int Count { get { return this.Rows.Count; } }
             public BarMarkRow this[int index] { get { return ((BarMarkRow)(this.Rows[index])); } }
             public void AddBarMarkRow(BarMarkRow row) { this.Rows.Add(row); }
-            public BarMarkRow AddBarMarkRow(string C0, string C1, double C2, string C3, double C4) {
+            public BarMarkRow AddBarMarkRow(string Mark, string Dia, double Qty, string Shape, string CN) {
                 BarMarkRow rowBarMarkRow = ((BarMarkRow)(this.NewRow()));
-                object[] columnValuesArray = new object[] {C0, C1, C2, C3, C4};
+                object[] columnValuesArray = new object[] {null, Mark, Dia, Qty, Shape, CN};
                 rowBarMarkRow.ItemArray = columnValuesArray;
                 this.Rows.Add(rowBarMarkRow);
                 return rowBarMarkRow;
@@ -149,13 +161,25 @@ namespace ProESTPlus {
             }
             protected override DataTable CreateInstance() { return new BarMarkDataTable(); }
             internal void InitVars() {
+                this.columnID = base.Columns["ID"];
+                this.columnMark = base.Columns["Mark"];
+                this.columnDia = base.Columns["Dia"];
+                this.columnQty = base.Columns["Qty"];
+                this.columnShape = base.Columns["Shape"];
+                this.columnCN = base.Columns["CN"];
             }
             private void InitClass() {
-                base.Columns.Add(new DataColumn("C0", typeof(string)) { DefaultValue = "" });
-                base.Columns.Add(new DataColumn("C1", typeof(string)) { DefaultValue = "" });
-                base.Columns.Add(new DataColumn("C2", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(new DataColumn("C3", typeof(string)) { DefaultValue = "" });
-                base.Columns.Add(new DataColumn("C4", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(this.columnID = new DataColumn("ID", typeof(int)));
+                base.Columns.Add(this.columnMark = new DataColumn("Mark", typeof(string)) { DefaultValue = "" });
+                base.Columns.Add(this.columnDia = new DataColumn("Dia", typeof(string)) { DefaultValue = "" });
+                base.Columns.Add(this.columnQty = new DataColumn("Qty", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(this.columnShape = new DataColumn("Shape", typeof(string)) { DefaultValue = "" });
+                base.Columns.Add(this.columnCN = new DataColumn("CN", typeof(string)) { DefaultValue = "" });
+                this.Constraints.Add(new UniqueConstraint("BarMark_Key", new DataColumn[] {this.columnID}, true));
+                this.columnID.AutoIncrement = true;
+                this.columnID.AutoIncrementSeed = 1;
+                this.columnID.AllowDBNull = false;
+                this.columnID.Unique = true;
             }
             public BarMarkRow NewBarMarkRow() { return ((BarMarkRow)(this.NewRow())); }
             protected override DataRow NewRowFromBuilder(DataRowBuilder builder) { return new BarMarkRow(builder); }
@@ -165,6 +189,12 @@ namespace ProESTPlus {
         public partial class BarMarkRow : DataRow {
             private BarMarkDataTable tableBarMark;
             internal BarMarkRow(DataRowBuilder rb) : base(rb) { this.tableBarMark = ((BarMarkDataTable)(this.Table)); }
+            public int ID { get { return ((int)(this[this.tableBarMark.IDColumn])); } set { this[this.tableBarMark.IDColumn] = value; } }
+            public string Mark { get { return ((string)(this[this.tableBarMark.MarkColumn])); } set { this[this.tableBarMark.MarkColumn] = value; } }
+            public string Dia { get { return ((string)(this[this.tableBarMark.DiaColumn])); } set { this[this.tableBarMark.DiaColumn] = value; } }
+            public double Qty { get { return ((double)(this[this.tableBarMark.QtyColumn])); } set { this[this.tableBarMark.QtyColumn] = value; } }
+            public string Shape { get { return ((string)(this[this.tableBarMark.ShapeColumn])); } set { this[this.tableBarMark.ShapeColumn] = value; } }
+            public string CN { get { return ((string)(this[this.tableBarMark.CNColumn])); } set { this[this.tableBarMark.CNColumn] = value; } }
         }
     }
 }
