@@ -687,7 +687,7 @@ Public Class UnitSystems
             Case ForceUnits.tUKf ' ton-UK force
                 DefineForces.ufName = "ton-UK force"
                 DefineForces.ufCode = "tUkf"
-                DefineForces.ufMultiplier = 1 / (1000 * 32.17404958672283)
+                DefineForces.ufMultiplier = 1 / (2240 * 32.17404958672283)
             Case ForceUnits.Kipf ' kilo pound force
                 DefineForces.ufName = "kilo pound force"
                 DefineForces.ufCode = "kipf"
@@ -713,7 +713,7 @@ Public Class UnitSystems
             Case MassUnits.cg
                 DefineMasses.uMName = "centigram"
                 DefineMasses.uMCode = "cg"
-                DefineMasses.uMMultiplier = 100
+                DefineMasses.uMMultiplier = 100000
             Case MassUnits.qtl
                 DefineMasses.uMName = "quintol"
                 DefineMasses.uMCode = "qtl"

@@ -54,7 +54,8 @@ namespace UnitsSysLib
             // This replaces the loaded dataset, so after this call conversions use the freshly
             // queried tables rather than the file at SavePath.
             Dsmasters = new AECERPDataSet();
-            SqlDataAdapter oda = new SqlDataAdapter("SELECT * FROM T_D_UnitSys", "Data Source=192.168.1.28;User ID=sa;Password=<password>;Encrypt=no;Initial Catalog=AECERP;");
+            // The server is named by the "AECERP" connection string in the host's app.config.
+            SqlDataAdapter oda = new SqlDataAdapter("SELECT * FROM T_D_UnitSys", System.Configuration.ConfigurationManager.ConnectionStrings["AECERP"].ConnectionString);
             // This first Fill names the target table by string. The later Fill calls pass the
             // typed tables directly, and the adapter keeps its connection string while only the
             // command text changes.
@@ -452,14 +453,14 @@ namespace UnitsSysLib
                 drs = (Dsmasters.T_D_UnitSystem.Select("ID='" + SysIDUserSpecificLength + "'"));
                 if (drs.Length > 0)
                 {
-                    TotalforUserLengthRatio = System.Convert.ToDouble(drs[0]["LenghtSIEquivalent"]);
+                    TotalforUserLengthRatio = System.Convert.ToDouble(drs[0]["MassSIEquivalent"]);
                 }
 
                 // Fetch the Value from the Design Unit System
                 drs = (Dsmasters.T_D_UnitSystem.Select("ID='" + SysIDDForceSpecificDesignForce + "'"));
                 if (drs.Length > 0)
                 {
-                    TotalforDesignLengthRatio = System.Convert.ToDouble(drs[0]["LenghtSIEquivalent"]);
+                    TotalforDesignLengthRatio = System.Convert.ToDouble(drs[0]["MassSIEquivalent"]);
                 }
             }
             // Fetch for the Force Design Force Unit
@@ -477,14 +478,14 @@ namespace UnitsSysLib
             double conversion;
             if (SysIDUserSpecificLength == 2 && SysIDDForceSpecificDesignForce == 1)
             {
-                // The extra constant is applied only in the system 2 to system 1 direction. The
-                // reverse direction uses 1.
+                // A force is a mass times a length: the mass equivalents above give the mass part,
+                // and this constant the length part, in either direction.
                 conversion = 0.3048;//'feets to metre Convertion ...
                 forceconversion = 1 * TotalforUserLengthRatio * DesignLengthRatio * TotalforDesignLengthRatio / UserLengthRatio * (conversion);
             }
             else if (SysIDUserSpecificLength == 1 && SysIDDForceSpecificDesignForce == 2)
             {
-                conversion = 1;
+                conversion = 1 / 0.3048;//'metre to feets Convertion ...
                 forceconversion = 1 * TotalforUserLengthRatio / UserLengthRatio / TotalforDesignLengthRatio * DesignLengthRatio * conversion;
             }
             else
