@@ -4,16 +4,20 @@ using System.Windows.Forms;
 namespace MelnoNix
 {
     /// <summary>
-    /// The program's start: runs the main window.
+    /// The program's start: runs the main window. Other parts add their static fields to it.
     /// </summary>
-    static class Program
+    static partial class Program
     {
+        /// <summary>
+        /// A .3rb given on the command line is read by the main window itself
+        /// (Environment.GetCommandLineArgs in bgFormLoad_RunWorkerCompleted).
+        /// </summary>
         [STAThread]
-        static void Main()
+        static void Main(string[] args)
         {
             Application.EnableVisualStyles();
             Application.SetCompatibleTextRenderingDefault(false);
-            Application.Run(new Form { Text = "MelnoNix" });
+            Application.Run(new ProESTMDI());
         }
     }
 }
