@@ -236,7 +236,7 @@ namespace MelnoNix
              }
              catch
              {
-                 ProESTPlus.PEWizard.wMsgBox(Program.Version + " finds it difficult to extrude Columns." + Environment.NewLine + "1.Reasons may be either automation error in AutoCAD." + Environment.NewLine + "2.the extrusion angle is too acute." + Environment.NewLine + "3.The data input may be invalid or beyond limits of scale.");
+                 PEWizard.wMsgBox(Program.Version + " finds it difficult to extrude Columns." + Environment.NewLine + "1.Reasons may be either automation error in AutoCAD." + Environment.NewLine + "2.the extrusion angle is too acute." + Environment.NewLine + "3.The data input may be invalid or beyond limits of scale.");
              }
          }
 
@@ -617,7 +617,7 @@ namespace MelnoNix
              }
              catch
              {
-                 ProESTPlus.PEWizard.wMsgBox(Program.Version + " finds it difficult to extrude Slab." + Environment.NewLine + "1.Reasons may be either automation error in AutoCAD." + Environment.NewLine + "2.the extrusion angle is too acute." + Environment.NewLine + "3.The data input may be invalid or beyond limits of scale.");
+                 PEWizard.wMsgBox(Program.Version + " finds it difficult to extrude Slab." + Environment.NewLine + "1.Reasons may be either automation error in AutoCAD." + Environment.NewLine + "2.the extrusion angle is too acute." + Environment.NewLine + "3.The data input may be invalid or beyond limits of scale.");
              }
          }
 

@@ -3,7 +3,6 @@ using System.Windows.Forms;
 using System.Reflection;
 using System.IO;
 using System.Net;
-using DravaDexWizard;
 using MelnoNix.Properties;
 using MelnoNix.Security;
 
@@ -275,11 +274,11 @@ namespace MelnoNix
                         AutoCADUtil.Draw3DCaps(ref Program.objACAD, rwFD.ID);
                     }
                     BuildingDBase.FDRow temp = ME.dsbuildingDBase.FD.FindByID(Convert.ToInt32(Program.CurrentFloor));
-                    DravaDexWizard.PEWizard.iMsgBox(Program.Version + " extrudes all column capitals on AutoCAD drawing editor for all storey.");
+                    PEWizard.iMsgBox(Program.Version + " extrudes all column capitals on AutoCAD drawing editor for all storey.");
                 }
                 else
                 {
-                    DravaDexWizard.PEWizard.iMsgBox("No storeys found to extrudes column capitals on AutoCAD drawing editor.");                    
+                    PEWizard.iMsgBox("No storeys found to extrudes column capitals on AutoCAD drawing editor.");                    
                 }
             }
             catch (Exception ex)
@@ -300,7 +299,7 @@ namespace MelnoNix
                 // throws after the capitals have already been drawn, so the user sees no message
                 // and the error is only traced.
                 BuildingDBase.FDRow tem = ME.dsbuildingDBase.FD.FindByID(Convert.ToInt32(Program.CurrentFloor));
-                DravaDexWizard.PEWizard.iMsgBox(Program.Version + " extrudes all column capitals on AutoCAD drawing editor for " + tem.FN + " storey.");
+                PEWizard.iMsgBox(Program.Version + " extrudes all column capitals on AutoCAD drawing editor for " + tem.FN + " storey.");
             }
             catch (Exception ex)
             {
@@ -485,7 +484,7 @@ namespace MelnoNix
                 LoadAutoCAD();
                 AutoCADUtil.SetONScreenWindow(ref Program.objACAD, ref Program.isSetOnScreenWinPoints, ref Program.TopLeftPoint, ref Program.BottomRightPoint);
                 AutoCADUtil.Draw3DDiaphram(ref Program.objACAD);
-                DravaDexWizard.PEWizard.iMsgBox(Program.Version + " extrudes all Diaphragm walls on AutoCAD drawing editor.");                
+                PEWizard.iMsgBox(Program.Version + " extrudes all Diaphragm walls on AutoCAD drawing editor.");                
             }
             catch (Exception ex)
             {
@@ -514,7 +513,7 @@ namespace MelnoNix
                 AutoCADUtil.SetONScreenWindow(ref Program.objACAD, ref Program.isSetOnScreenWinPoints, ref Program.TopLeftPoint, ref Program.BottomRightPoint);
                 AutoCADUtil.Top_View(ref Program.objACAD);
                 AutoCADUtil.Draw3DPiles(ref Program.objACAD);
-                DravaDexWizard.PEWizard.iMsgBox(Program.Version + " extrudes all Piles  on AutoCAD drawing editor.");
+                PEWizard.iMsgBox(Program.Version + " extrudes all Piles  on AutoCAD drawing editor.");
             }
             catch (Exception ex)
             {
@@ -549,7 +548,7 @@ namespace MelnoNix
                             rwCB.Qty = AutoCADUtil.DrawRamp(ref Program.objACAD, rwCB.ARCRow, rwCB.RW, 50, rwCB.RT, rwCB.LF, rwCB.LT, 0, 0, Program.TopLeftPoint);
                     }
                 }
-                DravaDexWizard.PEWizard.iMsgBox(Program.Version + " extrudes ramp on AutoCAD drawing editor for " + rwFD.FN + " storey.");                
+                PEWizard.iMsgBox(Program.Version + " extrudes ramp on AutoCAD drawing editor for " + rwFD.FN + " storey.");                
             }
             catch (Exception ex)
             {
@@ -578,7 +577,7 @@ namespace MelnoNix
                             rwCB.Qty = AutoCADUtil.DrawRamp(ref Program.objACAD, rwCB.ARCRow, rwCB.RW, 50, rwCB.RT, rwCB.LF, rwCB.LT, 0, 0, Program.TopLeftPoint);
                     }
                 }
-                DravaDexWizard.PEWizard.iMsgBox(Program.Version + " extrudes all ramps on AutoCAD drawing editor for all storeys.");
+                PEWizard.iMsgBox(Program.Version + " extrudes all ramps on AutoCAD drawing editor for all storeys.");
             }
             catch (Exception ex)
             {

@@ -1,4 +1,4 @@
-using BuildingDBase;
+using static MelnoNix.BuildingDBase;
 using System.Data;
 
 namespace MelnoNix

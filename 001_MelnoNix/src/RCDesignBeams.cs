@@ -2,6 +2,7 @@ using System;
 using System.Collections.Generic;
 using System.Linq;
 using Microsoft.VisualBasic;
+using GardeniaBeam.ReBarV831;
 namespace MelnoNix
 {
     /// <summary>
@@ -113,120 +114,120 @@ namespace MelnoNix
                 HTMLUtil.WriteHTMLHeaderRow("BEAM GEOMETRY", "blue");
 
                 L.value = 5.7;
-                L.Unit = GARDENIA.UnitSystems.LengthUnits.Meter;
+                L.Unit = GARDENIA.UnitSystems.LengthUnits.m;
                 YB.value = 250;
-                YB.Unit = GARDENIA.UnitSystems.LengthUnits.Millimeter; // 'Width of beam
+                YB.Unit = GARDENIA.UnitSystems.LengthUnits.mm; // 'Width of beam
                 YD.value = 400;
-                YD.Unit = GARDENIA.UnitSystems.LengthUnits.Millimeter; // 'Total depth of beam
+                YD.Unit = GARDENIA.UnitSystems.LengthUnits.mm; // 'Total depth of beam
                 dc.value = stairSpec.DC;
-                dc.Unit = GARDENIA.UnitSystems.LengthUnits.Millimeter; //'clear cover of concrete
+                dc.Unit = GARDENIA.UnitSystems.LengthUnits.mm; //'clear cover of concrete
 
                 mainBarDia.value = 20;
-                mainBarDia.Unit = GARDENIA.UnitSystems.LengthUnits.Millimeter;   // 'main bar dia
-                mainBarDia = GARDENIA.UnitSystems.ConvertLength(mainBarDia.value, GARDENIA.UnitSystems.LengthUnits.Millimeter, GARDENIA.UnitSystems.LengthUnits.Millimeter, inSys, outSys);
+                mainBarDia.Unit = GARDENIA.UnitSystems.LengthUnits.mm;   // 'main bar dia
+                mainBarDia = GARDENIA.UnitSystems.ConvertLength(mainBarDia.value, GARDENIA.UnitSystems.LengthUnits.mm, GARDENIA.UnitSystems.LengthUnits.mm, inSys, outSys);
 
                 // '#### ################### Convert to defined Unit SystemS ############
 
-                L = GARDENIA.UnitSystems.ConvertLength(L.value, L.Unit, GARDENIA.UnitSystems.LengthUnits.Meter, inSys, outSys);
-                YB = GARDENIA.UnitSystems.ConvertLength(YB.value, YB.Unit, GARDENIA.UnitSystems.LengthUnits.Millimeter, inSys, outSys); // 'Width of beam
-                YD = GARDENIA.UnitSystems.ConvertLength(YD.value, YD.Unit, GARDENIA.UnitSystems.LengthUnits.Millimeter, inSys, outSys); // 'Total depth of beam
+                L = GARDENIA.UnitSystems.ConvertLength(L.value, L.Unit, GARDENIA.UnitSystems.LengthUnits.m, inSys, outSys);
+                YB = GARDENIA.UnitSystems.ConvertLength(YB.value, YB.Unit, GARDENIA.UnitSystems.LengthUnits.mm, inSys, outSys); // 'Width of beam
+                YD = GARDENIA.UnitSystems.ConvertLength(YD.value, YD.Unit, GARDENIA.UnitSystems.LengthUnits.mm, inSys, outSys); // 'Total depth of beam
                 dc.value = stairSpec.DC; // 'clear cover of concrete
-                dc = GARDENIA.UnitSystems.ConvertLength(dc.value, dc.Unit, GARDENIA.UnitSystems.LengthUnits.Millimeter, inSys, outSys); // 'clear cover of concrete
+                dc = GARDENIA.UnitSystems.ConvertLength(dc.value, dc.Unit, GARDENIA.UnitSystems.LengthUnits.mm, inSys, outSys); // 'clear cover of concrete
 
                 eDepth.Unit = YD.Unit;
                 // Effective depth is total depth less cover less half the main bar. For example,
                 // 400 - 25 - 20/2 = 365 mm with a 25 mm cover.
                 eDepth.value = YD.value - dc.value - mainBarDia.value / 2; // 'effective depth
-                eDepth = GARDENIA.UnitSystems.ConvertLength(eDepth.value, eDepth.Unit, GARDENIA.UnitSystems.LengthUnits.Millimeter, inSys, outSys);
+                eDepth = GARDENIA.UnitSystems.ConvertLength(eDepth.value, eDepth.Unit, GARDENIA.UnitSystems.LengthUnits.mm, inSys, outSys);
 
                 gs = generalRow.MSFS;
                 gc = generalRow.MSFC;
                 gl = 1.5;
 
                 YGrdConc.value = generalRow.GrdConc;
-                YGrdConc.UnitForce = GARDENIA.UnitSystems.ForceUnits.Kilogram;
-                YGrdConc.UnitLength = GARDENIA.UnitSystems.LengthUnits.Millimeter;
-                YGrdConc = GARDENIA.UnitSystems.ConvertStress(YGrdConc.value, GARDENIA.UnitSystems.ForceUnits.Kilogram,
-                    GARDENIA.UnitSystems.LengthUnits.Millimeter, GARDENIA.UnitSystems.ForceUnits.Kilogram,
-                    GARDENIA.UnitSystems.LengthUnits.Millimeter, inSys, outSys);
+                YGrdConc.UnitForce = GARDENIA.UnitSystems.ForceUnits.Kgf;
+                YGrdConc.UnitLength = GARDENIA.UnitSystems.LengthUnits.mm;
+                YGrdConc = GARDENIA.UnitSystems.ConvertStress(YGrdConc.value, GARDENIA.UnitSystems.ForceUnits.Kgf,
+                    GARDENIA.UnitSystems.LengthUnits.mm, GARDENIA.UnitSystems.ForceUnits.Kgf,
+                    GARDENIA.UnitSystems.LengthUnits.mm, inSys, outSys);
 
                 YGrdSteel.value = generalRow.GrdSteel;
-                YGrdSteel = GARDENIA.UnitSystems.ConvertStress(YGrdSteel.value, GARDENIA.UnitSystems.ForceUnits.Kilogram,
-                    GARDENIA.UnitSystems.LengthUnits.Millimeter, GARDENIA.UnitSystems.ForceUnits.Kilogram,
-                    GARDENIA.UnitSystems.LengthUnits.Millimeter, inSys, outSys);
+                YGrdSteel = GARDENIA.UnitSystems.ConvertStress(YGrdSteel.value, GARDENIA.UnitSystems.ForceUnits.Kgf,
+                    GARDENIA.UnitSystems.LengthUnits.mm, GARDENIA.UnitSystems.ForceUnits.Kgf,
+                    GARDENIA.UnitSystems.LengthUnits.mm, inSys, outSys);
 
                 // The concrete modulus is the factor from the options times the square root of the
                 // grade. For example, 5000 * sqrt(20) = 22,361.
                 EMcon.value = generalRow.YMConcrete * Math.Sqrt(YGrdConc.value);
-                EMcon = GARDENIA.UnitSystems.ConvertStress(EMcon.value, GARDENIA.UnitSystems.ForceUnits.Kilogram,
-                    GARDENIA.UnitSystems.LengthUnits.Millimeter, GARDENIA.UnitSystems.ForceUnits.Kilogram,
-                    GARDENIA.UnitSystems.LengthUnits.Millimeter, inSys, outSys);
+                EMcon = GARDENIA.UnitSystems.ConvertStress(EMcon.value, GARDENIA.UnitSystems.ForceUnits.Kgf,
+                    GARDENIA.UnitSystems.LengthUnits.mm, GARDENIA.UnitSystems.ForceUnits.Kgf,
+                    GARDENIA.UnitSystems.LengthUnits.mm, inSys, outSys);
 
                 // The steel modulus is stored in tonnes per mm² here, then converted to kg per mm²
                 // by the call below.
                 EMsteel.value = generalRow.YM / 1000;
-                EMsteel.UnitForce = GARDENIA.UnitSystems.ForceUnits.Tonne;
-                EMsteel.UnitLength = GARDENIA.UnitSystems.LengthUnits.Millimeter;
+                EMsteel.UnitForce = GARDENIA.UnitSystems.ForceUnits.Tf;
+                EMsteel.UnitLength = GARDENIA.UnitSystems.LengthUnits.mm;
                 EMsteel = GARDENIA.UnitSystems.ConvertStress(EMsteel.value, EMsteel.UnitForce, EMsteel.UnitLength,
-                    GARDENIA.UnitSystems.ForceUnits.Kilogram, GARDENIA.UnitSystems.LengthUnits.Millimeter,
+                    GARDENIA.UnitSystems.ForceUnits.Kgf, GARDENIA.UnitSystems.LengthUnits.mm,
                     inSys, outSys);
 
                 EGrConWtConc.value = 25;  // 'unit wt conc
-                EGrConWtConc = GARDENIA.UnitSystems.ConvertWeight(EGrConWtConc.value, GARDENIA.UnitSystems.ForceUnits.Tonne,
-                    GARDENIA.UnitSystems.LengthUnits.Meter, GARDENIA.UnitSystems.ForceUnits.Tonne, GARDENIA.UnitSystems.LengthUnits.Meter,
+                EGrConWtConc = GARDENIA.UnitSystems.ConvertWeight(EGrConWtConc.value, GARDENIA.UnitSystems.ForceUnits.Tf,
+                    GARDENIA.UnitSystems.LengthUnits.m, GARDENIA.UnitSystems.ForceUnits.Tf, GARDENIA.UnitSystems.LengthUnits.m,
                     inSys, outSys); // 'unit wt conc
 
                 ESteelWt.value = 785; // 'unit wt steel
-                ESteelWt = GARDENIA.UnitSystems.ConvertWeight(ESteelWt.value, GARDENIA.UnitSystems.ForceUnits.Tonne,
-                    GARDENIA.UnitSystems.LengthUnits.Meter, GARDENIA.UnitSystems.ForceUnits.Tonne, GARDENIA.UnitSystems.LengthUnits.Meter,
+                ESteelWt = GARDENIA.UnitSystems.ConvertWeight(ESteelWt.value, GARDENIA.UnitSystems.ForceUnits.Tf,
+                    GARDENIA.UnitSystems.LengthUnits.m, GARDENIA.UnitSystems.ForceUnits.Tf, GARDENIA.UnitSystems.LengthUnits.m,
                     inSys, outSys); // 'unit wt steel
 
                 ptt.value = 0.12; // 'min tension steel
-                ptt = GARDENIA.UnitSystems.ConvertPercentage(ptt.value, GARDENIA.UnitSystems.NumberUnits.Ratio, GARDENIA.UnitSystems.NumberUnits.Ratio); // 'min tension steel
+                ptt = GARDENIA.UnitSystems.ConvertPercentage(ptt.value, GARDENIA.UnitSystems.NumberUnits.uni, GARDENIA.UnitSystems.NumberUnits.uni); // 'min tension steel
 
                 ptc.value = 0.12; // 'min compression steel
-                ptc = GARDENIA.UnitSystems.ConvertPercentage(ptc.value, GARDENIA.UnitSystems.NumberUnits.Ratio, GARDENIA.UnitSystems.NumberUnits.Ratio); // 'min compression steel
+                ptc = GARDENIA.UnitSystems.ConvertPercentage(ptc.value, GARDENIA.UnitSystems.NumberUnits.uni, GARDENIA.UnitSystems.NumberUnits.uni); // 'min compression steel
 
                 // Minimum tension steel is 0.12 % of b * d. For example, 0.12 * 250 * 365 / 100 =
                 // 109.5 mm².
                 Astm.value = ptt.value * YB.value * eDepth.value / 100; // 'min tension steel area
-                Astm = GARDENIA.UnitSystems.ConvertArea(Astm.value, GARDENIA.UnitSystems.LengthUnits.Millimeter,
-                    GARDENIA.UnitSystems.LengthUnits.Millimeter, inSys, outSys); // 'min tension steel area
+                Astm = GARDENIA.UnitSystems.ConvertArea(Astm.value, GARDENIA.UnitSystems.LengthUnits.mm,
+                    GARDENIA.UnitSystems.LengthUnits.mm, inSys, outSys); // 'min tension steel area
 
                 Ascm.value = ptc.value * YB.value * eDepth.value / 100; // 'min compression steel area
-                Ascm = GARDENIA.UnitSystems.ConvertArea(Ascm.value, GARDENIA.UnitSystems.LengthUnits.Millimeter,
-                    GARDENIA.UnitSystems.LengthUnits.Millimeter, inSys, outSys); // 'min compression steel area
+                Ascm = GARDENIA.UnitSystems.ConvertArea(Ascm.value, GARDENIA.UnitSystems.LengthUnits.mm,
+                    GARDENIA.UnitSystems.LengthUnits.mm, inSys, outSys); // 'min compression steel area
 
                 YMstirrup.value = 250;
-                YMstirrup = GARDENIA.UnitSystems.ConvertStress(YMstirrup.value, GARDENIA.UnitSystems.ForceUnits.Kilogram,
-                    GARDENIA.UnitSystems.LengthUnits.Millimeter, GARDENIA.UnitSystems.ForceUnits.Kilogram,
-                    GARDENIA.UnitSystems.LengthUnits.Millimeter, inSys, outSys);
+                YMstirrup = GARDENIA.UnitSystems.ConvertStress(YMstirrup.value, GARDENIA.UnitSystems.ForceUnits.Kgf,
+                    GARDENIA.UnitSystems.LengthUnits.mm, GARDENIA.UnitSystems.ForceUnits.Kgf,
+                    GARDENIA.UnitSystems.LengthUnits.mm, inSys, outSys);
 
                 s_bar.value = 8;  // 'dia of stirrup
-                s_bar = GARDENIA.UnitSystems.ConvertLength(s_bar.value, GARDENIA.UnitSystems.LengthUnits.Millimeter,
-                    GARDENIA.UnitSystems.LengthUnits.Millimeter, inSys, outSys);
+                s_bar = GARDENIA.UnitSystems.ConvertLength(s_bar.value, GARDENIA.UnitSystems.LengthUnits.mm,
+                    GARDENIA.UnitSystems.LengthUnits.mm, inSys, outSys);
 
                 Sv.value = 450;  // 'stirrup spacing
-                Sv = GARDENIA.UnitSystems.ConvertLength(Sv.value, GARDENIA.UnitSystems.LengthUnits.Millimeter,
-                    GARDENIA.UnitSystems.LengthUnits.Millimeter, inSys, outSys);  // 'stirrup spacing
+                Sv = GARDENIA.UnitSystems.ConvertLength(Sv.value, GARDENIA.UnitSystems.LengthUnits.mm,
+                    GARDENIA.UnitSystems.LengthUnits.mm, inSys, outSys);  // 'stirrup spacing
                 MINSv.value = 50;
-                MINSv = GARDENIA.UnitSystems.ConvertLength(MINSv.value, GARDENIA.UnitSystems.LengthUnits.Millimeter,
-                    GARDENIA.UnitSystems.LengthUnits.Millimeter, inSys, outSys);
+                MINSv = GARDENIA.UnitSystems.ConvertLength(MINSv.value, GARDENIA.UnitSystems.LengthUnits.mm,
+                    GARDENIA.UnitSystems.LengthUnits.mm, inSys, outSys);
 
                 Legs = 2;
                 IsBentUp = false;
                 CCft = 1.6;
 
                 inLength.value = 10;
-                inLength.Unit = GARDENIA.UnitSystems.LengthUnits.Meter;
+                inLength.Unit = GARDENIA.UnitSystems.LengthUnits.m;
 
                 YLst = YB;
                 IsSlab = false;
                 IsTwoWay = false;
 
                 EWcrLst.value = 0.3;
-                EWcrLst = GARDENIA.UnitSystems.ConvertLength(EWcrLst.value, GARDENIA.UnitSystems.LengthUnits.Millimeter,
-                    GARDENIA.UnitSystems.LengthUnits.Millimeter, inSys, outSys);
+                EWcrLst = GARDENIA.UnitSystems.ConvertLength(EWcrLst.value, GARDENIA.UnitSystems.LengthUnits.mm,
+                    GARDENIA.UnitSystems.LengthUnits.mm, inSys, outSys);
 
                 // DesignFlexure reads this table by fixed row index (3 = fck, 10 = B, 11 = depth,
                 // 12 = cover, 19 = load factor, 20 = bar dia). The argument order here must match
@@ -253,8 +254,8 @@ namespace MelnoNix
                     BeamTy = BeamType.ContinuousOneEnd;
 
                 eLength.value = 0.1;
-                eLength = GARDENIA.UnitSystems.ConvertLength(eLength.value, GARDENIA.UnitSystems.LengthUnits.Meter,
-                    GARDENIA.UnitSystems.LengthUnits.Meter, inSys, outSys);
+                eLength = GARDENIA.UnitSystems.ConvertLength(eLength.value, GARDENIA.UnitSystems.LengthUnits.m,
+                    GARDENIA.UnitSystems.LengthUnits.m, inSys, outSys);
 
                 // The analysis fills the shear, moment and deflection lists as flat x, y pairs (x
                 // at even index, y at odd index). MaxOrdinate and MaxYwithXAbs rely on that
@@ -290,8 +291,8 @@ namespace MelnoNix
                 HTMLUtil.WriteHTMLHeaderRow("SLENDERNESS CHECKS", "blue");
                 // Span goes to mm so it shares units with the breadth and depth in the slenderness
                 // limits.
-                L = GARDENIA.UnitSystems.ConvertLength(L.value, GARDENIA.UnitSystems.LengthUnits.Meter,
-                    GARDENIA.UnitSystems.LengthUnits.Millimeter, inSys, outSys);
+                L = GARDENIA.UnitSystems.ConvertLength(L.value, GARDENIA.UnitSystems.LengthUnits.m,
+                    GARDENIA.UnitSystems.LengthUnits.mm, inSys, outSys);
                 SlendernessLimitChecks(L, YB, eDepth, BeamTy, IsBeam);
 
                 //'**************************************************************************
@@ -494,8 +495,8 @@ namespace MelnoNix
                 // Only the largest positive moment ordinate is designed for, converted from t·m to
                 // kg·mm. This service value is recorded before it is factored below.
                 Ms.value = MaxOrdinate(BMArray, false);
-                Ms = GARDENIA.UnitSystems.ConvertMoment(Ms.value, GARDENIA.UnitSystems.ForceUnits.Tonne,
-                    GARDENIA.UnitSystems.LengthUnits.Meter, GARDENIA.UnitSystems.ForceUnits.Kilogram, GARDENIA.UnitSystems.LengthUnits.Millimeter, inSys, outSys);
+                Ms = GARDENIA.UnitSystems.ConvertMoment(Ms.value, GARDENIA.UnitSystems.ForceUnits.Tf,
+                    GARDENIA.UnitSystems.LengthUnits.m, GARDENIA.UnitSystems.ForceUnits.Kgf, GARDENIA.UnitSystems.LengthUnits.mm, inSys, outSys);
                 AddDerivedParameter(ref DerivedParams, "Service UnitSystems.Moment", Ms.value, Ms.UnitString, Ms.LengthUnit, Ms.ForceUnit);
 
                 HTMLUtil.WriteHTMLHeaderBoldRow("UnitSystems.Stress BLOCK", "blue");
@@ -567,10 +568,10 @@ namespace MelnoNix
                     EMcon, Dg, true);
 
                 AsReq.UnitString = DesignParams[13, 3].ToString();
-                AsReq.Unit = GARDENIA.UnitSystems.LengthUnits.Millimeter;
+                AsReq.Unit = GARDENIA.UnitSystems.LengthUnits.mm;
                 frcUnit = default(GARDENIA.UnitSystems.ForceUnits);
 
-                AddDerivedParameter(ref DerivedParams, "AstReq", AsReq.value, AsReq.UnitString, GARDENIA.UnitSystems.LengthUnits.Millimeter,
+                AddDerivedParameter(ref DerivedParams, "AstReq", AsReq.value, AsReq.UnitString, GARDENIA.UnitSystems.LengthUnits.mm,
                     frcUnit);
 
                 PI = 4 * System.Math.Atan(1);
@@ -585,13 +586,13 @@ namespace MelnoNix
                 // Provided area is the whole number of bars. For example, 3 * 314.16 = 942.5 mm².
                 AsProv.value = NR * PI * System.Math.Pow(dia, 2) / 4;
 
-                AddDerivedParameter(ref DerivedParams, "AstProv", AsProv.value, AsProv.UnitString, GARDENIA.UnitSystems.LengthUnits.Millimeter,
+                AddDerivedParameter(ref DerivedParams, "AstProv", AsProv.value, AsProv.UnitString, GARDENIA.UnitSystems.LengthUnits.mm,
                     frcUnit);
 
                 // Provided percentage on b * d. For example, 100 * 942.5 / (250 * 365) = 1.033 %.
                 ptt.value = 100 * AsProv.value / EMcon / Dg;
 
-                AddDerivedParameter(ref DerivedParams, "ptProv", ptt.value, ptt.UnitString, GARDENIA.UnitSystems.LengthUnits.Millimeter,
+                AddDerivedParameter(ref DerivedParams, "ptProv", ptt.value, ptt.UnitString, GARDENIA.UnitSystems.LengthUnits.mm,
                     frcUnit);
 
             }
@@ -1033,7 +1034,7 @@ namespace MelnoNix
             GARDENIA.UnitSystems.ForceUnits fckFC = default(GARDENIA.UnitSystems.ForceUnits);
             GARDENIA.UnitSystems.LengthUnits fckFL = default(GARDENIA.UnitSystems.LengthUnits);
 
-            if ((fck.UnitForce == GARDENIA.UnitSystems.ForceUnits.Kilogram) & (fck.UnitLength == GARDENIA.UnitSystems.LengthUnits.Millimeter))
+            if ((fck.UnitForce == GARDENIA.UnitSystems.ForceUnits.Kgf) & (fck.UnitLength == GARDENIA.UnitSystems.LengthUnits.mm))
             {
                 // Bond stress is 0.28 sqrt(fck) in kg/mm² units, rounded to one place and capped
                 // at 1.9. For example, fck 20 gives 1.3.
@@ -1045,14 +1046,14 @@ namespace MelnoNix
                 fckFC = fck.UnitForce;
                 fckFL = fck.UnitLength;
 
-                fck = GARDENIA.UnitSystems.ConvertStress(fck.value, fckFC, fckFL, GARDENIA.UnitSystems.ForceUnits.Kilogram,
-                GARDENIA.UnitSystems.LengthUnits.Millimeter, inSys, outSys);
+                fck = GARDENIA.UnitSystems.ConvertStress(fck.value, fckFC, fckFL, GARDENIA.UnitSystems.ForceUnits.Kgf,
+                GARDENIA.UnitSystems.LengthUnits.mm, inSys, outSys);
 
                 TaBeeDee.value = System.Math.Round(0.28 * System.Math.Sqrt(fck.value), 1) > 1.9 ? 1.9 : System.Math.Round(0.28 * System.Math.Sqrt(fck.value), 1);
 
 
-                fck = GARDENIA.UnitSystems.ConvertStress(fck.value, GARDENIA.UnitSystems.ForceUnits.Kilogram,
-                GARDENIA.UnitSystems.LengthUnits.Millimeter, fckFC, fckFL, inSys, outSys);
+                fck = GARDENIA.UnitSystems.ConvertStress(fck.value, GARDENIA.UnitSystems.ForceUnits.Kgf,
+                GARDENIA.UnitSystems.LengthUnits.mm, fckFC, fckFL, inSys, outSys);
 
             }
 
@@ -1069,13 +1070,13 @@ namespace MelnoNix
                 TaBeeDee.value = TaBeeDee.value * 1.25;
             }
 
-            TaBeeDee.UnitForce = GARDENIA.UnitSystems.ForceUnits.Kilogram;
-            TaBeeDee.UnitLength = GARDENIA.UnitSystems.LengthUnits.Millimeter;
+            TaBeeDee.UnitForce = GARDENIA.UnitSystems.ForceUnits.Kgf;
+            TaBeeDee.UnitLength = GARDENIA.UnitSystems.LengthUnits.mm;
 
-            if ((fck.UnitForce == GARDENIA.UnitSystems.ForceUnits.Kilogram) & (fck.UnitLength == GARDENIA.UnitSystems.LengthUnits.Millimeter))
+            if ((fck.UnitForce == GARDENIA.UnitSystems.ForceUnits.Kgf) & (fck.UnitLength == GARDENIA.UnitSystems.LengthUnits.mm))
             {
-                TaBeeDee = GARDENIA.UnitSystems.ConvertStress(TaBeeDee.value, GARDENIA.UnitSystems.ForceUnits.Kilogram,
-                    GARDENIA.UnitSystems.LengthUnits.Millimeter, fckFC, fckFL, inSys, outSys);
+                TaBeeDee = GARDENIA.UnitSystems.ConvertStress(TaBeeDee.value, GARDENIA.UnitSystems.ForceUnits.Kgf,
+                    GARDENIA.UnitSystems.LengthUnits.mm, fckFC, fckFL, inSys, outSys);
             }
 
             return TaBeeDee;
@@ -1089,8 +1090,8 @@ namespace MelnoNix
 
             // Modulus of rupture is 0.7 sqrt(fck). For example, fck 20 gives 3.13.
             K1.value = 0.7 * Math.Sqrt(fck.value);
-            K1 = GARDENIA.UnitSystems.ConvertStress(K1.value, GARDENIA.UnitSystems.ForceUnits.Kilogram, GARDENIA.UnitSystems.LengthUnits.Millimeter,
-                        GARDENIA.UnitSystems.ForceUnits.Kilogram, GARDENIA.UnitSystems.LengthUnits.Millimeter, inSys, outSys);
+            K1 = GARDENIA.UnitSystems.ConvertStress(K1.value, GARDENIA.UnitSystems.ForceUnits.Kgf, GARDENIA.UnitSystems.LengthUnits.mm,
+                        GARDENIA.UnitSystems.ForceUnits.Kgf, GARDENIA.UnitSystems.LengthUnits.mm, inSys, outSys);
             if (WriteToFile == true)
             {
                 HTMLUtil.WriteHTMLRow("Modulus of rupture concrete", "= 0.7 * Sqrt(" + fck.value + ")", "fcr", System.Math.Round(K1.value, 3).ToString(), K1.UnitString, "0.7 * Sqrt(fck.Value)");
@@ -1114,8 +1115,8 @@ namespace MelnoNix
             {
                 // With the formula, the maximum shear stress is 0.63 sqrt(fck), capped at 4.
                 Y1.value = 0.63 * System.Math.Sqrt(fck.value) < 4 ? 0.63 * System.Math.Sqrt(fck.value) : 4;
-                Y1 = GARDENIA.UnitSystems.ConvertStress(Y1.value, GARDENIA.UnitSystems.ForceUnits.Kilogram, GARDENIA.UnitSystems.LengthUnits.Millimeter,
-                    GARDENIA.UnitSystems.ForceUnits.Kilogram, GARDENIA.UnitSystems.LengthUnits.Millimeter,
+                Y1 = GARDENIA.UnitSystems.ConvertStress(Y1.value, GARDENIA.UnitSystems.ForceUnits.Kgf, GARDENIA.UnitSystems.LengthUnits.mm,
+                    GARDENIA.UnitSystems.ForceUnits.Kgf, GARDENIA.UnitSystems.LengthUnits.mm,
                     inSys, outSys);
 
                 return Y1;
@@ -1181,8 +1182,8 @@ namespace MelnoNix
             // Continuing the example: 0.85 * 4 * (sqrt(12.24) - 1) / 13.49 = 0.63.
             Y1.value = 0.85 * System.Math.Sqrt(0.8 * fck.value) * (System.Math.Sqrt(1 + 5 * P1) - 1) / (6 * P1);
 
-            Y1 = GARDENIA.UnitSystems.ConvertStress(Y1.value, GARDENIA.UnitSystems.ForceUnits.Kilogram, GARDENIA.UnitSystems.LengthUnits.Millimeter,
-                GARDENIA.UnitSystems.ForceUnits.Kilogram, GARDENIA.UnitSystems.LengthUnits.Millimeter, inSys, outSys);
+            Y1 = GARDENIA.UnitSystems.ConvertStress(Y1.value, GARDENIA.UnitSystems.ForceUnits.Kgf, GARDENIA.UnitSystems.LengthUnits.mm,
+                GARDENIA.UnitSystems.ForceUnits.Kgf, GARDENIA.UnitSystems.LengthUnits.mm, inSys, outSys);
 
 
             if (IsWrite == true)
@@ -1269,13 +1270,13 @@ namespace MelnoNix
                 // Factored shear is the load factor times the largest positive shear ordinate,
                 // converted from tonnes to kg.
                 Vua.value = gl * MaxOrdinate(ShearCoords, false);  //' Max Shear Force
-                Vua = GARDENIA.UnitSystems.ConvertForce(Vua.value, GARDENIA.UnitSystems.ForceUnits.Tonne, GARDENIA.UnitSystems.ForceUnits.Kilogram);
+                Vua = GARDENIA.UnitSystems.ConvertForce(Vua.value, GARDENIA.UnitSystems.ForceUnits.Tf, GARDENIA.UnitSystems.ForceUnits.Kgf);
                 Vua.value = System.Math.Round(Vua.value, 0);
                 // Nominal shear stress tv = Vu / (b * d).
                 AU.value = System.Math.Round(Vua.value / (b.value * de.value), 3);
 
-                AU = GARDENIA.UnitSystems.ConvertStress(AU.value, GARDENIA.UnitSystems.ForceUnits.Kilogram, GARDENIA.UnitSystems.LengthUnits.Millimeter,
-                    GARDENIA.UnitSystems.ForceUnits.Kilogram, GARDENIA.UnitSystems.LengthUnits.Millimeter, inSys, outSys);
+                AU = GARDENIA.UnitSystems.ConvertStress(AU.value, GARDENIA.UnitSystems.ForceUnits.Kgf, GARDENIA.UnitSystems.LengthUnits.mm,
+                    GARDENIA.UnitSystems.ForceUnits.Kgf, GARDENIA.UnitSystems.LengthUnits.mm, inSys, outSys);
 
                 if (WriteToFile == true)
                 {
@@ -1643,7 +1644,7 @@ namespace MelnoNix
                 var IeffCalc = default(GARDENIA.UnitSystems.MomentOfInertia);
                 var DeflT2 = default(GARDENIA.UnitSystems.Length);
 
-                L = GARDENIA.UnitSystems.ConvertLength(L.value, GARDENIA.UnitSystems.LengthUnits.Millimeter, GARDENIA.UnitSystems.LengthUnits.Millimeter);
+                L = GARDENIA.UnitSystems.ConvertLength(L.value, GARDENIA.UnitSystems.LengthUnits.mm, GARDENIA.UnitSystems.LengthUnits.mm);
                 // Span over effective depth. For example, 5700 / 365 = 15.6.
                 ldR = (L.value) / (d.value);
 
@@ -2107,8 +2108,8 @@ namespace MelnoNix
 
             string txtCheck = null;
 
-            Igr = GARDENIA.UnitSystems.ConvertMomentOfInertia(Igr.value, GARDENIA.UnitSystems.LengthUnits.Millimeter, GARDENIA.UnitSystems.LengthUnits.Millimeter, inSys, outSys);
-            Ir = GARDENIA.UnitSystems.ConvertMomentOfInertia(Ir.value, GARDENIA.UnitSystems.LengthUnits.Millimeter, GARDENIA.UnitSystems.LengthUnits.Millimeter, inSys, outSys);
+            Igr = GARDENIA.UnitSystems.ConvertMomentOfInertia(Igr.value, GARDENIA.UnitSystems.LengthUnits.mm, GARDENIA.UnitSystems.LengthUnits.mm, inSys, outSys);
+            Ir = GARDENIA.UnitSystems.ConvertMomentOfInertia(Ir.value, GARDENIA.UnitSystems.LengthUnits.mm, GARDENIA.UnitSystems.LengthUnits.mm, inSys, outSys);
 
             pt = System.Math.Round(Ast.value / (b.value * d.value), 3);
             pc = System.Math.Round(Asc.value / (b.value * d.value), 3);
@@ -2151,11 +2152,11 @@ namespace MelnoNix
             // Gross inertia on depth d + dc.
             Igr.value = b.value * Math.Pow(d.value + dc.value, 3) / 12;
 
-            Igr = GARDENIA.UnitSystems.ConvertMomentOfInertia(Igr.value, GARDENIA.UnitSystems.LengthUnits.Millimeter, GARDENIA.UnitSystems.LengthUnits.Millimeter, inSys, outSys);
+            Igr = GARDENIA.UnitSystems.ConvertMomentOfInertia(Igr.value, GARDENIA.UnitSystems.LengthUnits.mm, GARDENIA.UnitSystems.LengthUnits.mm, inSys, outSys);
 
-            Itr = GARDENIA.UnitSystems.ConvertMomentOfInertia(Itr.value, GARDENIA.UnitSystems.LengthUnits.Millimeter, GARDENIA.UnitSystems.LengthUnits.Millimeter, inSys, outSys);
+            Itr = GARDENIA.UnitSystems.ConvertMomentOfInertia(Itr.value, GARDENIA.UnitSystems.LengthUnits.mm, GARDENIA.UnitSystems.LengthUnits.mm, inSys, outSys);
 
-            Ir = GARDENIA.UnitSystems.ConvertMomentOfInertia(Ir.value, GARDENIA.UnitSystems.LengthUnits.Millimeter, GARDENIA.UnitSystems.LengthUnits.Millimeter, inSys, outSys);
+            Ir = GARDENIA.UnitSystems.ConvertMomentOfInertia(Ir.value, GARDENIA.UnitSystems.LengthUnits.mm, GARDENIA.UnitSystems.LengthUnits.mm, inSys, outSys);
 
 
             pt = System.Math.Round(Ast.value / (b.value * d.value), 3);

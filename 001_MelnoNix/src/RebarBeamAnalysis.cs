@@ -3,15 +3,7 @@ using System.Collections;
 using System.Collections.Generic;
 using System.Data.SqlClient;
 using GARDENIA;
-using PEUtil;
-using BuildingProperty;
-using BuildingEngine;
-using CommonEngineering;
-using AEC.PropertiesAndRules;
-using AEC.PEDatumXML;
-using AECReportGeneration;
-using BuildingDefaults;
-using BuildingDBase;
+using static MelnoNix.BuildingDBase;
 
 namespace MelnoNix
 {

@@ -4,7 +4,6 @@ using System.Collections.Generic;
 using Microsoft.VisualBasic;
 using System.Linq;
 using System.Management;
-using PEService;
 using static GARDENIA.UnitSystems;
 
 namespace MelnoNix
@@ -225,13 +224,13 @@ namespace MelnoNix
                 {
                     if ((xTerrainCat[(i + 4)] != xTerrainCat[i]))
                     {
-                        fetchd[i].Unit = LengthUnits.Meter;
+                        fetchd[i].Unit = LengthUnits.m;
                         fetchd[i].value = 200.0;
                         HTMLUtil.WriteHTMLRow("Fetch", "Input", "", fetchd[i].value.ToString(), fetchd[i].Unit.ToString(), "1 for m");
 
                         // The 200 m fetch becomes 0.2 km here. That sits on the first table x, so
                         // the lookup returns the table's first height.
-                        fetchd[i] = GARDENIA.UnitSystems.ConvertLength(fetchd[i].value, fetchd[i].Unit, LengthUnits.Kilometer);
+                        fetchd[i] = GARDENIA.UnitSystems.ConvertLength(fetchd[i].value, fetchd[i].Unit, LengthUnits.km);
                         HTMLUtil.WriteHTMLRow("Fetch", "Input", "", fetchd[i].value.ToString(), fetchd[i].Unit.ToString(), "7 for Km");
 
                         spleveld[i] = (getDevlopedHeightFromFetch(fetchd[i], int.Parse(xMultiEnabled[0].ToString())));
@@ -454,7 +453,7 @@ namespace MelnoNix
             // before kd and ka apply. Example: Vz = 44 gives 1161.6 N/m², then 1.16 kN/m². With kd
             // 0.9 and ka 1, Pd = 1.044, rounded to 1.04.
             Pz.value = 0.6 * Math.Pow(Vz.value, 2);
-            Pz = GARDENIA.UnitSystems.ConvertStress(Pz.value, ForceUnits.Newton, LengthUnits.Meter, ForceUnits.Kilo_Newton, LengthUnits.Meter);
+            Pz = GARDENIA.UnitSystems.ConvertStress(Pz.value, ForceUnits.N, LengthUnits.m, ForceUnits.kN, LengthUnits.m);
             Pz.value = Math.Round(Pz.value, 2);
             HTMLUtil.WriteHTMLRow("Wind Pressure", "=0.6 *"+Vz.value+"^ 2", "Pz", Pz.value.ToString(), "kN/m^2", "0.6 * Vz^2 >> 5.4 IS 875(3)");
 
@@ -472,8 +471,8 @@ namespace MelnoNix
             // Vz is rounded to two places. Example: Vb 44 with k1 1, k2 1.02, k3 1 and k4 1 gives
             // 44.88.
             Vz.value = Math.Round(((Vb.value * k1 * k2 * k3 * k4)), 2);
-            Vz.LengthUnit = LengthUnits.Meter;
-            Vz.TimeUnit = TimeUnits.Second;
+            Vz.LengthUnit = LengthUnits.m;
+            Vz.TimeUnit = TimeUnits.eSecond;
 
             HTMLUtil.WriteHTMLRow("Design Wind Speed", "=" + Vb.value + "*" + k1 + "*" + k2 + "*" + k3 + "*" + k4, 
                 "Vz", Vz.value.ToString(), Vz.LengthUnit + "/" + Vz.TimeUnit, "Vb.value * k1 * k2 * k3 * k4 >> 5.3 IS 875(3)");

@@ -4,8 +4,7 @@ using System.Collections;
 using System.IO;
 using System.Windows.Forms;
 
-using UnitSystems;
-using BuildingDefaults;
+using static GARDENIA.UnitSystems;
 
 using AEC.DelaunayTriangulator;
 
