@@ -4,6 +4,7 @@ using System.Collections.Generic;
 using System.Data.SqlClient;
 using GARDENIA;
 using static MelnoNix.BuildingDBase;
+using GardeniaBeam.ReBarV831;
 
 namespace MelnoNix
 {

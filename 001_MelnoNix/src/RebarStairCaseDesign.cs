@@ -3,6 +3,7 @@ using System.Collections;
 using System.Collections.Generic;
 using System.Diagnostics;
 using System.Windows.Forms;
+using GardeniaBeam.ReBarV831;
 using Autodesk.AutoCAD.Interop;
 using Autodesk.AutoCAD.Interop.Common;
 
@@ -128,7 +129,7 @@ namespace MelnoNix
                 YM = drGeneral.YM;
                 // 5000·√fck, shown in the report as Ec. With fck 25 this gives 25000.
                 FiftyFiveRootFck = 5000 * Math.Sqrt(GradeConc);
-                bOb = drGeneral.GrdConc;
+                bOb = drGeneral.Density;
 
                 // Effective depth is thickness minus cover minus half the bar. Worked case: 0.15 −
                 // 0.020 − 0.010/2 = 0.125 m, which is 125 mm.
@@ -147,7 +148,7 @@ namespace MelnoNix
 
                 // Sum of Swt, StepsWt, FLoad and LLoad as stored above, rounded to three decimals.
                 qwTotal = Math.Round((WidthFlight / Math.Cos(SaRadians)) * bOb + NoofSteps * RiserSize * TreadSize / 2 * bOb / FlightHoriBeforeRise + FinishesLoad + LiveLoad, 3);
-                Wdef = MSFC * qwTotal * Math.Pow(EffSpanFinal, 0.25);
+                Wdef = MSFC * qwTotal * Math.Pow(EffSpanFinal, 2) / 8;
                 // HTMLUtil takes millimetres and N-mm here: the moment is scaled by 10^6, and
                 // depths, widths and bar sizes by 1000. The trailing false is the flag the report
                 // methods pass as true.
@@ -287,7 +288,7 @@ namespace MelnoNix
                 MSFC = drGeneral.MSFC;
                 YM = drGeneral.YM;
                 FiftyFiveRootFck = 5000 * Math.Sqrt(GradeConc);
-                bOb = drGeneral.GrdConc;
+                bOb = drGeneral.Density;
                 EffDPrvd = (WidthFlight - DampCoeff - MainBarDia / 2);
                 B = 1000;
 
@@ -390,7 +391,7 @@ namespace MelnoNix
                 // supporting beam.
                 RebarBeamAnalysis.BeamAnalysis(EffSpanFinal, B, WidthFlight * 1000, FiftyFiveRootFck, lstLoadsAndForces, (RebarBeamAnalysis.Support)FSupport, (RebarBeamAnalysis.Support)LSupport, ref MaxSF, ref Mu);
 
-                Wdef = MSFC * qwTotal * Math.Pow(EffSpanFinal, 0.25);
+                Wdef = MSFC * qwTotal * Math.Pow(EffSpanFinal, 2) / 8;
                 // The printed Mu is Wdef × 10^6 rounded to whole units. The formula text in the
                 // row is built separately from the value.
                 HTMLUtil.WriteHTMLRow("Factored Moment", "=" + MSFC + "*" + Convert.ToString(Math.Round(qwTotal, 3)) + "*" + EffSpanFinal + "^" + 2 + "/" + 8, "Mu", Convert.ToString(Math.Round(Wdef * Math.Pow(10, 6), 0)), " N-mm", "WL^2/8 * Conversion to N-mm from KN-m");
@@ -551,7 +552,7 @@ namespace MelnoNix
                 // The concrete modulus coefficient comes from settings here. A coefficient of 5000
                 // with fck 25 gives 25000.
                 FiftyFiveRootFck = drGeneral.YMConcrete * Math.Sqrt(GradeConc);
-                // Unit weight for self-weight comes from General.Density in this method.
+                // Unit weight for self-weight comes from General.Density.
                 bOb = drGeneral.Density;
                 EffDPrvd = (WidthFlight - DampCoeff - MainBarDia / 2);
                 B = 1000;
@@ -654,7 +655,7 @@ namespace MelnoNix
 
                 if (SCType == MelnoNix.AutoCADUtil.SCType.FinalSteel)
                 {
-                    Wdef = MSFC * qwTotal * Math.Pow(EffSpanFinal, 0.25);
+                    Wdef = MSFC * qwTotal * Math.Pow(EffSpanFinal, 2) / 8;
                     HTMLUtil.WriteHTMLRow("Factored Moment", "=" + MSFC + "*" + Convert.ToString(Math.Round(qwTotal, 3)) + "*" + EffSpanFinal + "^" + 2 + "/" + 8, "Mu", Convert.ToString(Math.Round(Wdef * Math.Pow(10, 6), 0)), " N-mm", "WL^2/8 * Conversion to N-mm from KN-m");
                     HTMLUtil.WriteHTMLHeaderBoldRow("STRESS BLOCK & MOMENT OF RESISTANCE", "blue");
                     amuk1 = HTMLUtil.Kay(GradeSteel, MSFS, FiftyFiveRootFck, YM, GradeConc, MSFC, B, EffDPrvd * 1000, true);
