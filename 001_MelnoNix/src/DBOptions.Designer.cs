@@ -3088,14 +3088,14 @@ namespace MelnoNix {
         }
         [global::System.Serializable()]
         public partial class SlabDefaultsDataTable : TypedTableBase<SlabDefaultsRow> {
-            private DataColumn columnMSL;
-            private DataColumn columnMCSL;
-            private DataColumn columnMAASL;
-            private DataColumn columnMSA;
-            private DataColumn columnCSL;
-            private DataColumn columnCAASL;
             private DataColumn columnCCSL;
             private DataColumn columnCSA;
+            private DataColumn columnCSL;
+            private DataColumn columnCAASL;
+            private DataColumn columnMSL;
+            private DataColumn columnMSA;
+            private DataColumn columnMAASL;
+            private DataColumn columnMCSL;
             public SlabDefaultsDataTable() {
                 this.TableName = "SlabDefaults";
                 this.BeginInit();
@@ -3111,21 +3111,21 @@ namespace MelnoNix {
                 this.MinimumCapacity = table.MinimumCapacity;
             }
             protected SlabDefaultsDataTable(global::System.Runtime.Serialization.SerializationInfo info, global::System.Runtime.Serialization.StreamingContext context) : base(info, context) { this.InitVars(); }
-            public DataColumn MSLColumn { get { return this.columnMSL; } }
-            public DataColumn MCSLColumn { get { return this.columnMCSL; } }
-            public DataColumn MAASLColumn { get { return this.columnMAASL; } }
-            public DataColumn MSAColumn { get { return this.columnMSA; } }
-            public DataColumn CSLColumn { get { return this.columnCSL; } }
-            public DataColumn CAASLColumn { get { return this.columnCAASL; } }
             public DataColumn CCSLColumn { get { return this.columnCCSL; } }
             public DataColumn CSAColumn { get { return this.columnCSA; } }
+            public DataColumn CSLColumn { get { return this.columnCSL; } }
+            public DataColumn CAASLColumn { get { return this.columnCAASL; } }
+            public DataColumn MSLColumn { get { return this.columnMSL; } }
+            public DataColumn MSAColumn { get { return this.columnMSA; } }
+            public DataColumn MAASLColumn { get { return this.columnMAASL; } }
+            public DataColumn MCSLColumn { get { return this.columnMCSL; } }
             [global::System.ComponentModel.Browsable(false)]
             public int Count { get { return this.Rows.Count; } }
             public SlabDefaultsRow this[int index] { get { return ((SlabDefaultsRow)(this.Rows[index])); } }
             public void AddSlabDefaultsRow(SlabDefaultsRow row) { this.Rows.Add(row); }
-            public SlabDefaultsRow AddSlabDefaultsRow(double MSL, double MCSL, double MAASL, double MSA, double C4, double CSL, double CAASL, double CCSL, double CSA, double C9, double C10, double C11, double C12, double C13) {
+            public SlabDefaultsRow AddSlabDefaultsRow(double C0, double C1, double C2, double CCSL, double C4, double C5, double C6, double CSA, double CSL, double CAASL, double MSL, double MSA, double MAASL, double MCSL) {
                 SlabDefaultsRow rowSlabDefaultsRow = ((SlabDefaultsRow)(this.NewRow()));
-                object[] columnValuesArray = new object[] {MSL, MCSL, MAASL, MSA, C4, CSL, CAASL, CCSL, CSA, C9, C10, C11, C12, C13};
+                object[] columnValuesArray = new object[] {C0, C1, C2, CCSL, C4, C5, C6, CSA, CSL, CAASL, MSL, MSA, MAASL, MCSL};
                 rowSlabDefaultsRow.ItemArray = columnValuesArray;
                 this.Rows.Add(rowSlabDefaultsRow);
                 return rowSlabDefaultsRow;
@@ -3137,30 +3137,30 @@ namespace MelnoNix {
             }
             protected override DataTable CreateInstance() { return new SlabDefaultsDataTable(); }
             internal void InitVars() {
-                this.columnMSL = base.Columns["MSL"];
-                this.columnMCSL = base.Columns["MCSL"];
-                this.columnMAASL = base.Columns["MAASL"];
-                this.columnMSA = base.Columns["MSA"];
-                this.columnCSL = base.Columns["CSL"];
-                this.columnCAASL = base.Columns["CAASL"];
                 this.columnCCSL = base.Columns["CCSL"];
                 this.columnCSA = base.Columns["CSA"];
+                this.columnCSL = base.Columns["CSL"];
+                this.columnCAASL = base.Columns["CAASL"];
+                this.columnMSL = base.Columns["MSL"];
+                this.columnMSA = base.Columns["MSA"];
+                this.columnMAASL = base.Columns["MAASL"];
+                this.columnMCSL = base.Columns["MCSL"];
             }
             private void InitClass() {
-                base.Columns.Add(this.columnMSL = new DataColumn("MSL", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(this.columnMCSL = new DataColumn("MCSL", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(this.columnMAASL = new DataColumn("MAASL", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(this.columnMSA = new DataColumn("MSA", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(new DataColumn("C0", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(new DataColumn("C1", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(new DataColumn("C2", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(this.columnCCSL = new DataColumn("CCSL", typeof(double)) { DefaultValue = 0D });
                 base.Columns.Add(new DataColumn("C4", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(new DataColumn("C5", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(new DataColumn("C6", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(this.columnCSA = new DataColumn("CSA", typeof(double)) { DefaultValue = 0D });
                 base.Columns.Add(this.columnCSL = new DataColumn("CSL", typeof(double)) { DefaultValue = 0D });
                 base.Columns.Add(this.columnCAASL = new DataColumn("CAASL", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(this.columnCCSL = new DataColumn("CCSL", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(this.columnCSA = new DataColumn("CSA", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(new DataColumn("C9", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(new DataColumn("C10", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(new DataColumn("C11", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(new DataColumn("C12", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(new DataColumn("C13", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(this.columnMSL = new DataColumn("MSL", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(this.columnMSA = new DataColumn("MSA", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(this.columnMAASL = new DataColumn("MAASL", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(this.columnMCSL = new DataColumn("MCSL", typeof(double)) { DefaultValue = 0D });
             }
             public SlabDefaultsRow NewSlabDefaultsRow() { return ((SlabDefaultsRow)(this.NewRow())); }
             protected override DataRow NewRowFromBuilder(DataRowBuilder builder) { return new SlabDefaultsRow(builder); }
@@ -3170,14 +3170,14 @@ namespace MelnoNix {
         public partial class SlabDefaultsRow : DataRow {
             private SlabDefaultsDataTable tableSlabDefaults;
             internal SlabDefaultsRow(DataRowBuilder rb) : base(rb) { this.tableSlabDefaults = ((SlabDefaultsDataTable)(this.Table)); }
-            public double MSL { get { return ((double)(this[this.tableSlabDefaults.MSLColumn])); } set { this[this.tableSlabDefaults.MSLColumn] = value; } }
-            public double MCSL { get { return ((double)(this[this.tableSlabDefaults.MCSLColumn])); } set { this[this.tableSlabDefaults.MCSLColumn] = value; } }
-            public double MAASL { get { return ((double)(this[this.tableSlabDefaults.MAASLColumn])); } set { this[this.tableSlabDefaults.MAASLColumn] = value; } }
-            public double MSA { get { return ((double)(this[this.tableSlabDefaults.MSAColumn])); } set { this[this.tableSlabDefaults.MSAColumn] = value; } }
-            public double CSL { get { return ((double)(this[this.tableSlabDefaults.CSLColumn])); } set { this[this.tableSlabDefaults.CSLColumn] = value; } }
-            public double CAASL { get { return ((double)(this[this.tableSlabDefaults.CAASLColumn])); } set { this[this.tableSlabDefaults.CAASLColumn] = value; } }
             public double CCSL { get { return ((double)(this[this.tableSlabDefaults.CCSLColumn])); } set { this[this.tableSlabDefaults.CCSLColumn] = value; } }
             public double CSA { get { return ((double)(this[this.tableSlabDefaults.CSAColumn])); } set { this[this.tableSlabDefaults.CSAColumn] = value; } }
+            public double CSL { get { return ((double)(this[this.tableSlabDefaults.CSLColumn])); } set { this[this.tableSlabDefaults.CSLColumn] = value; } }
+            public double CAASL { get { return ((double)(this[this.tableSlabDefaults.CAASLColumn])); } set { this[this.tableSlabDefaults.CAASLColumn] = value; } }
+            public double MSL { get { return ((double)(this[this.tableSlabDefaults.MSLColumn])); } set { this[this.tableSlabDefaults.MSLColumn] = value; } }
+            public double MSA { get { return ((double)(this[this.tableSlabDefaults.MSAColumn])); } set { this[this.tableSlabDefaults.MSAColumn] = value; } }
+            public double MAASL { get { return ((double)(this[this.tableSlabDefaults.MAASLColumn])); } set { this[this.tableSlabDefaults.MAASLColumn] = value; } }
+            public double MCSL { get { return ((double)(this[this.tableSlabDefaults.MCSLColumn])); } set { this[this.tableSlabDefaults.MCSLColumn] = value; } }
         }
         [global::System.Serializable()]
         public partial class SlabSpecDataTable : TypedTableBase<SlabSpecRow> {

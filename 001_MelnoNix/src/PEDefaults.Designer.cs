@@ -116,23 +116,23 @@ namespace ProESTPlus {
         }
         [global::System.Serializable()]
         public partial class OptionsDataTable : TypedTableBase<OptionsRow> {
-            private DataColumn columnBelowFloorPCCThickness;
-            private DataColumn columnDPC;
             private DataColumn columnDatam;
             private DataColumn columnDecimals;
+            private DataColumn columnTextSize;
             private DataColumn columnExcvStages;
+            private DataColumn columnSCD;
+            private DataColumn columnDPC;
             private DataColumn columnPCEarth;
             private DataColumn columnPCSand;
+            private DataColumn columnBelowFloorPCCThickness;
+            private DataColumn columnStdRaiserHt;
+            private DataColumn columnTreadWidth;
             private DataColumn columnRFBeams;
             private DataColumn columnRFColumns;
-            private DataColumn columnRFHBWall;
-            private DataColumn columnRFRoof;
             private DataColumn columnRFSlab;
-            private DataColumn columnSCD;
+            private DataColumn columnRFRoof;
+            private DataColumn columnRFHBWall;
             private DataColumn columnStairCase;
-            private DataColumn columnStdRaiserHt;
-            private DataColumn columnTextSize;
-            private DataColumn columnTreadWidth;
             public OptionsDataTable() {
                 this.TableName = "Options";
                 this.BeginInit();
@@ -148,23 +148,23 @@ namespace ProESTPlus {
                 this.MinimumCapacity = table.MinimumCapacity;
             }
             protected OptionsDataTable(global::System.Runtime.Serialization.SerializationInfo info, global::System.Runtime.Serialization.StreamingContext context) : base(info, context) { this.InitVars(); }
-            public DataColumn BelowFloorPCCThicknessColumn { get { return this.columnBelowFloorPCCThickness; } }
-            public DataColumn DPCColumn { get { return this.columnDPC; } }
             public DataColumn DatamColumn { get { return this.columnDatam; } }
             public DataColumn DecimalsColumn { get { return this.columnDecimals; } }
+            public DataColumn TextSizeColumn { get { return this.columnTextSize; } }
             public DataColumn ExcvStagesColumn { get { return this.columnExcvStages; } }
+            public DataColumn SCDColumn { get { return this.columnSCD; } }
+            public DataColumn DPCColumn { get { return this.columnDPC; } }
             public DataColumn PCEarthColumn { get { return this.columnPCEarth; } }
             public DataColumn PCSandColumn { get { return this.columnPCSand; } }
+            public DataColumn BelowFloorPCCThicknessColumn { get { return this.columnBelowFloorPCCThickness; } }
+            public DataColumn StdRaiserHtColumn { get { return this.columnStdRaiserHt; } }
+            public DataColumn TreadWidthColumn { get { return this.columnTreadWidth; } }
             public DataColumn RFBeamsColumn { get { return this.columnRFBeams; } }
             public DataColumn RFColumnsColumn { get { return this.columnRFColumns; } }
-            public DataColumn RFHBWallColumn { get { return this.columnRFHBWall; } }
-            public DataColumn RFRoofColumn { get { return this.columnRFRoof; } }
             public DataColumn RFSlabColumn { get { return this.columnRFSlab; } }
-            public DataColumn SCDColumn { get { return this.columnSCD; } }
+            public DataColumn RFRoofColumn { get { return this.columnRFRoof; } }
+            public DataColumn RFHBWallColumn { get { return this.columnRFHBWall; } }
             public DataColumn StairCaseColumn { get { return this.columnStairCase; } }
-            public DataColumn StdRaiserHtColumn { get { return this.columnStdRaiserHt; } }
-            public DataColumn TextSizeColumn { get { return this.columnTextSize; } }
-            public DataColumn TreadWidthColumn { get { return this.columnTreadWidth; } }
             [global::System.ComponentModel.Browsable(false)]
             public int Count { get { return this.Rows.Count; } }
             public OptionsRow this[int index] { get { return ((OptionsRow)(this.Rows[index])); } }
@@ -176,42 +176,42 @@ namespace ProESTPlus {
             }
             protected override DataTable CreateInstance() { return new OptionsDataTable(); }
             internal void InitVars() {
-                this.columnBelowFloorPCCThickness = base.Columns["BelowFloorPCCThickness"];
-                this.columnDPC = base.Columns["DPC"];
                 this.columnDatam = base.Columns["Datam"];
                 this.columnDecimals = base.Columns["Decimals"];
+                this.columnTextSize = base.Columns["TextSize"];
                 this.columnExcvStages = base.Columns["ExcvStages"];
+                this.columnSCD = base.Columns["SCD"];
+                this.columnDPC = base.Columns["DPC"];
                 this.columnPCEarth = base.Columns["PCEarth"];
                 this.columnPCSand = base.Columns["PCSand"];
+                this.columnBelowFloorPCCThickness = base.Columns["BelowFloorPCCThickness"];
+                this.columnStdRaiserHt = base.Columns["StdRaiserHt"];
+                this.columnTreadWidth = base.Columns["TreadWidth"];
                 this.columnRFBeams = base.Columns["RFBeams"];
                 this.columnRFColumns = base.Columns["RFColumns"];
-                this.columnRFHBWall = base.Columns["RFHBWall"];
-                this.columnRFRoof = base.Columns["RFRoof"];
                 this.columnRFSlab = base.Columns["RFSlab"];
-                this.columnSCD = base.Columns["SCD"];
+                this.columnRFRoof = base.Columns["RFRoof"];
+                this.columnRFHBWall = base.Columns["RFHBWall"];
                 this.columnStairCase = base.Columns["StairCase"];
-                this.columnStdRaiserHt = base.Columns["StdRaiserHt"];
-                this.columnTextSize = base.Columns["TextSize"];
-                this.columnTreadWidth = base.Columns["TreadWidth"];
             }
             private void InitClass() {
-                base.Columns.Add(this.columnBelowFloorPCCThickness = new DataColumn("BelowFloorPCCThickness", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(this.columnDPC = new DataColumn("DPC", typeof(double)) { DefaultValue = 0D });
                 base.Columns.Add(this.columnDatam = new DataColumn("Datam", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(this.columnDecimals = new DataColumn("Decimals", typeof(int)) { DefaultValue = 0 });
-                base.Columns.Add(this.columnExcvStages = new DataColumn("ExcvStages", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(this.columnPCEarth = new DataColumn("PCEarth", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(this.columnPCSand = new DataColumn("PCSand", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(this.columnRFBeams = new DataColumn("RFBeams", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(this.columnRFColumns = new DataColumn("RFColumns", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(this.columnRFHBWall = new DataColumn("RFHBWall", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(this.columnRFRoof = new DataColumn("RFRoof", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(this.columnRFSlab = new DataColumn("RFSlab", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(this.columnSCD = new DataColumn("SCD", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(this.columnStairCase = new DataColumn("StairCase", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(this.columnStdRaiserHt = new DataColumn("StdRaiserHt", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(this.columnTextSize = new DataColumn("TextSize", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(this.columnTreadWidth = new DataColumn("TreadWidth", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(this.columnDecimals = new DataColumn("Decimals", typeof(int)) { DefaultValue = 3 });
+                base.Columns.Add(this.columnTextSize = new DataColumn("TextSize", typeof(double)) { DefaultValue = 0.2 });
+                base.Columns.Add(this.columnExcvStages = new DataColumn("ExcvStages", typeof(double)) { DefaultValue = 1.5 });
+                base.Columns.Add(this.columnSCD = new DataColumn("SCD", typeof(double)) { DefaultValue = 0.15 });
+                base.Columns.Add(this.columnDPC = new DataColumn("DPC", typeof(double)) { DefaultValue = 0.04 });
+                base.Columns.Add(this.columnPCEarth = new DataColumn("PCEarth", typeof(double)) { DefaultValue = 0.3 });
+                base.Columns.Add(this.columnPCSand = new DataColumn("PCSand", typeof(double)) { DefaultValue = 0.1 });
+                base.Columns.Add(this.columnBelowFloorPCCThickness = new DataColumn("BelowFloorPCCThickness", typeof(double)) { DefaultValue = 0.1 });
+                base.Columns.Add(this.columnStdRaiserHt = new DataColumn("StdRaiserHt", typeof(double)) { DefaultValue = 0.15 });
+                base.Columns.Add(this.columnTreadWidth = new DataColumn("TreadWidth", typeof(double)) { DefaultValue = 0.3 });
+                base.Columns.Add(this.columnRFBeams = new DataColumn("RFBeams", typeof(double)) { DefaultValue = 120D });
+                base.Columns.Add(this.columnRFColumns = new DataColumn("RFColumns", typeof(double)) { DefaultValue = 160D });
+                base.Columns.Add(this.columnRFSlab = new DataColumn("RFSlab", typeof(double)) { DefaultValue = 80D });
+                base.Columns.Add(this.columnRFRoof = new DataColumn("RFRoof", typeof(double)) { DefaultValue = 80D });
+                base.Columns.Add(this.columnRFHBWall = new DataColumn("RFHBWall", typeof(double)) { DefaultValue = 60D });
+                base.Columns.Add(this.columnStairCase = new DataColumn("StairCase", typeof(double)) { DefaultValue = 100D });
             }
             public OptionsRow NewOptionsRow() { return ((OptionsRow)(this.NewRow())); }
             protected override DataRow NewRowFromBuilder(DataRowBuilder builder) { return new OptionsRow(builder); }
@@ -221,23 +221,23 @@ namespace ProESTPlus {
         public partial class OptionsRow : DataRow {
             private OptionsDataTable tableOptions;
             internal OptionsRow(DataRowBuilder rb) : base(rb) { this.tableOptions = ((OptionsDataTable)(this.Table)); }
-            public double BelowFloorPCCThickness { get { return ((double)(this[this.tableOptions.BelowFloorPCCThicknessColumn])); } set { this[this.tableOptions.BelowFloorPCCThicknessColumn] = value; } }
-            public double DPC { get { return ((double)(this[this.tableOptions.DPCColumn])); } set { this[this.tableOptions.DPCColumn] = value; } }
             public double Datam { get { return ((double)(this[this.tableOptions.DatamColumn])); } set { this[this.tableOptions.DatamColumn] = value; } }
             public int Decimals { get { return ((int)(this[this.tableOptions.DecimalsColumn])); } set { this[this.tableOptions.DecimalsColumn] = value; } }
+            public double TextSize { get { return ((double)(this[this.tableOptions.TextSizeColumn])); } set { this[this.tableOptions.TextSizeColumn] = value; } }
             public double ExcvStages { get { return ((double)(this[this.tableOptions.ExcvStagesColumn])); } set { this[this.tableOptions.ExcvStagesColumn] = value; } }
+            public double SCD { get { return ((double)(this[this.tableOptions.SCDColumn])); } set { this[this.tableOptions.SCDColumn] = value; } }
+            public double DPC { get { return ((double)(this[this.tableOptions.DPCColumn])); } set { this[this.tableOptions.DPCColumn] = value; } }
             public double PCEarth { get { return ((double)(this[this.tableOptions.PCEarthColumn])); } set { this[this.tableOptions.PCEarthColumn] = value; } }
             public double PCSand { get { return ((double)(this[this.tableOptions.PCSandColumn])); } set { this[this.tableOptions.PCSandColumn] = value; } }
+            public double BelowFloorPCCThickness { get { return ((double)(this[this.tableOptions.BelowFloorPCCThicknessColumn])); } set { this[this.tableOptions.BelowFloorPCCThicknessColumn] = value; } }
+            public double StdRaiserHt { get { return ((double)(this[this.tableOptions.StdRaiserHtColumn])); } set { this[this.tableOptions.StdRaiserHtColumn] = value; } }
+            public double TreadWidth { get { return ((double)(this[this.tableOptions.TreadWidthColumn])); } set { this[this.tableOptions.TreadWidthColumn] = value; } }
             public double RFBeams { get { return ((double)(this[this.tableOptions.RFBeamsColumn])); } set { this[this.tableOptions.RFBeamsColumn] = value; } }
             public double RFColumns { get { return ((double)(this[this.tableOptions.RFColumnsColumn])); } set { this[this.tableOptions.RFColumnsColumn] = value; } }
-            public double RFHBWall { get { return ((double)(this[this.tableOptions.RFHBWallColumn])); } set { this[this.tableOptions.RFHBWallColumn] = value; } }
-            public double RFRoof { get { return ((double)(this[this.tableOptions.RFRoofColumn])); } set { this[this.tableOptions.RFRoofColumn] = value; } }
             public double RFSlab { get { return ((double)(this[this.tableOptions.RFSlabColumn])); } set { this[this.tableOptions.RFSlabColumn] = value; } }
-            public double SCD { get { return ((double)(this[this.tableOptions.SCDColumn])); } set { this[this.tableOptions.SCDColumn] = value; } }
+            public double RFRoof { get { return ((double)(this[this.tableOptions.RFRoofColumn])); } set { this[this.tableOptions.RFRoofColumn] = value; } }
+            public double RFHBWall { get { return ((double)(this[this.tableOptions.RFHBWallColumn])); } set { this[this.tableOptions.RFHBWallColumn] = value; } }
             public double StairCase { get { return ((double)(this[this.tableOptions.StairCaseColumn])); } set { this[this.tableOptions.StairCaseColumn] = value; } }
-            public double StdRaiserHt { get { return ((double)(this[this.tableOptions.StdRaiserHtColumn])); } set { this[this.tableOptions.StdRaiserHtColumn] = value; } }
-            public double TextSize { get { return ((double)(this[this.tableOptions.TextSizeColumn])); } set { this[this.tableOptions.TextSizeColumn] = value; } }
-            public double TreadWidth { get { return ((double)(this[this.tableOptions.TreadWidthColumn])); } set { this[this.tableOptions.TreadWidthColumn] = value; } }
         }
     }
 }

@@ -14,6 +14,7 @@ namespace MelnoNix
 
         public ProESTMDI()
         {
+            LoadOptions();
             InitializeComponent();
             ME = this;
         }
