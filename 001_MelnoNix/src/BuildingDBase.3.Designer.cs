@@ -4830,71 +4830,59 @@ namespace MelnoNix {
         }
         [global::System.Serializable()]
         public partial class SlabPitsDataTable : TypedTableBase<SlabPitsRow> {
+            private DataColumn columnSPID;
             private DataColumn columnSID;
             private DataColumn columnFID;
             private DataColumn columnV1;
             private DataColumn columnV2;
             private DataColumn columnH1;
             private DataColumn columnH2;
-            private DataColumn columnBBM;
-            private DataColumn columnBDS;
-            private DataColumn columnBDSP;
-            private DataColumn columnBFD;
-            private DataColumn columnBM;
+            private DataColumn columnLx;
+            private DataColumn columnLy;
+            private DataColumn columnSBDia;
+            private DataColumn columnLBDia;
+            private DataColumn columnSPN;
+            private DataColumn columnLS;
+            private DataColumn columnRS;
             private DataColumn columnBS;
-            private DataColumn columnBackSlabPits;
-            private DataColumn columnBackSupportWidth;
+            private DataColumn columnFS;
             private DataColumn columnCLx;
             private DataColumn columnCLy;
-            private DataColumn columnFBM;
-            private DataColumn columnFDS;
-            private DataColumn columnFDSP;
-            private DataColumn columnFFD;
-            private DataColumn columnFM;
-            private DataColumn columnFS;
-            private DataColumn columnFinishes;
-            private DataColumn columnFrontSlabPits;
-            private DataColumn columnFrontSupportWidth;
-            private DataColumn columnIsBackContinuity;
-            private DataColumn columnIsFrontContinuity;
-            private DataColumn columnIsLeftContinuity;
-            private DataColumn columnIsRightContinuity;
-            private DataColumn columnLBDia;
             private DataColumn columnLBM;
-            private DataColumn columnLDS;
-            private DataColumn columnLDSP;
-            private DataColumn columnLF;
-            private DataColumn columnLFD;
-            private DataColumn columnLM;
-            private DataColumn columnLS;
-            private DataColumn columnLT;
-            private DataColumn columnLeftSlabPits;
-            private DataColumn columnLeftSupportWidth;
-            private DataColumn columnLiveLoad;
-            private DataColumn columnLx;
-            private DataColumn columnLxBM;
-            private DataColumn columnLxDS;
-            private DataColumn columnLxDSP;
-            private DataColumn columnLxFD;
-            private DataColumn columnLxM;
-            private DataColumn columnLy;
-            private DataColumn columnLyBM;
-            private DataColumn columnLyDS;
-            private DataColumn columnLyDSP;
-            private DataColumn columnLyFD;
-            private DataColumn columnLyM;
             private DataColumn columnRBM;
-            private DataColumn columnRDS;
-            private DataColumn columnRDSP;
-            private DataColumn columnRFD;
-            private DataColumn columnRM;
-            private DataColumn columnRS;
-            private DataColumn columnRightSlabPits;
-            private DataColumn columnRightSupportWidth;
-            private DataColumn columnSBDia;
-            private DataColumn columnSPID;
-            private DataColumn columnSPN;
+            private DataColumn columnBBM;
+            private DataColumn columnFBM;
+            private DataColumn columnLxBM;
+            private DataColumn columnLyBM;
+            private DataColumn columnFinishes;
+            private DataColumn columnLiveLoad;
             private DataColumn columnSW;
+            private DataColumn columnLM;
+            private DataColumn columnRM;
+            private DataColumn columnBM;
+            private DataColumn columnFM;
+            private DataColumn columnLxM;
+            private DataColumn columnLyM;
+            private DataColumn columnLDS;
+            private DataColumn columnRDS;
+            private DataColumn columnBDS;
+            private DataColumn columnFDS;
+            private DataColumn columnLxDS;
+            private DataColumn columnLyDS;
+            private DataColumn columnLT;
+            private DataColumn columnLF;
+            private DataColumn columnLDSP;
+            private DataColumn columnRDSP;
+            private DataColumn columnBDSP;
+            private DataColumn columnFDSP;
+            private DataColumn columnLxDSP;
+            private DataColumn columnLyDSP;
+            private DataColumn columnLFD;
+            private DataColumn columnRFD;
+            private DataColumn columnBFD;
+            private DataColumn columnFFD;
+            private DataColumn columnLxFD;
+            private DataColumn columnLyFD;
             public SlabPitsDataTable() {
                 this.TableName = "SlabPits";
                 this.BeginInit();
@@ -4910,84 +4898,72 @@ namespace MelnoNix {
                 this.MinimumCapacity = table.MinimumCapacity;
             }
             protected SlabPitsDataTable(global::System.Runtime.Serialization.SerializationInfo info, global::System.Runtime.Serialization.StreamingContext context) : base(info, context) { this.InitVars(); }
+            public DataColumn SPIDColumn { get { return this.columnSPID; } }
             public DataColumn SIDColumn { get { return this.columnSID; } }
             public DataColumn FIDColumn { get { return this.columnFID; } }
             public DataColumn V1Column { get { return this.columnV1; } }
             public DataColumn V2Column { get { return this.columnV2; } }
             public DataColumn H1Column { get { return this.columnH1; } }
             public DataColumn H2Column { get { return this.columnH2; } }
-            public DataColumn BBMColumn { get { return this.columnBBM; } }
-            public DataColumn BDSColumn { get { return this.columnBDS; } }
-            public DataColumn BDSPColumn { get { return this.columnBDSP; } }
-            public DataColumn BFDColumn { get { return this.columnBFD; } }
-            public DataColumn BMColumn { get { return this.columnBM; } }
+            public DataColumn LxColumn { get { return this.columnLx; } }
+            public DataColumn LyColumn { get { return this.columnLy; } }
+            public DataColumn SBDiaColumn { get { return this.columnSBDia; } }
+            public DataColumn LBDiaColumn { get { return this.columnLBDia; } }
+            public DataColumn SPNColumn { get { return this.columnSPN; } }
+            public DataColumn LSColumn { get { return this.columnLS; } }
+            public DataColumn RSColumn { get { return this.columnRS; } }
             public DataColumn BSColumn { get { return this.columnBS; } }
-            public DataColumn BackSlabPitsColumn { get { return this.columnBackSlabPits; } }
-            public DataColumn BackSupportWidthColumn { get { return this.columnBackSupportWidth; } }
+            public DataColumn FSColumn { get { return this.columnFS; } }
             public DataColumn CLxColumn { get { return this.columnCLx; } }
             public DataColumn CLyColumn { get { return this.columnCLy; } }
-            public DataColumn FBMColumn { get { return this.columnFBM; } }
-            public DataColumn FDSColumn { get { return this.columnFDS; } }
-            public DataColumn FDSPColumn { get { return this.columnFDSP; } }
-            public DataColumn FFDColumn { get { return this.columnFFD; } }
-            public DataColumn FMColumn { get { return this.columnFM; } }
-            public DataColumn FSColumn { get { return this.columnFS; } }
-            public DataColumn FinishesColumn { get { return this.columnFinishes; } }
-            public DataColumn FrontSlabPitsColumn { get { return this.columnFrontSlabPits; } }
-            public DataColumn FrontSupportWidthColumn { get { return this.columnFrontSupportWidth; } }
-            public DataColumn IsBackContinuityColumn { get { return this.columnIsBackContinuity; } }
-            public DataColumn IsFrontContinuityColumn { get { return this.columnIsFrontContinuity; } }
-            public DataColumn IsLeftContinuityColumn { get { return this.columnIsLeftContinuity; } }
-            public DataColumn IsRightContinuityColumn { get { return this.columnIsRightContinuity; } }
-            public DataColumn LBDiaColumn { get { return this.columnLBDia; } }
             public DataColumn LBMColumn { get { return this.columnLBM; } }
-            public DataColumn LDSColumn { get { return this.columnLDS; } }
-            public DataColumn LDSPColumn { get { return this.columnLDSP; } }
-            public DataColumn LFColumn { get { return this.columnLF; } }
-            public DataColumn LFDColumn { get { return this.columnLFD; } }
-            public DataColumn LMColumn { get { return this.columnLM; } }
-            public DataColumn LSColumn { get { return this.columnLS; } }
-            public DataColumn LTColumn { get { return this.columnLT; } }
-            public DataColumn LeftSlabPitsColumn { get { return this.columnLeftSlabPits; } }
-            public DataColumn LeftSupportWidthColumn { get { return this.columnLeftSupportWidth; } }
-            public DataColumn LiveLoadColumn { get { return this.columnLiveLoad; } }
-            public DataColumn LxColumn { get { return this.columnLx; } }
-            public DataColumn LxBMColumn { get { return this.columnLxBM; } }
-            public DataColumn LxDSColumn { get { return this.columnLxDS; } }
-            public DataColumn LxDSPColumn { get { return this.columnLxDSP; } }
-            public DataColumn LxFDColumn { get { return this.columnLxFD; } }
-            public DataColumn LxMColumn { get { return this.columnLxM; } }
-            public DataColumn LyColumn { get { return this.columnLy; } }
-            public DataColumn LyBMColumn { get { return this.columnLyBM; } }
-            public DataColumn LyDSColumn { get { return this.columnLyDS; } }
-            public DataColumn LyDSPColumn { get { return this.columnLyDSP; } }
-            public DataColumn LyFDColumn { get { return this.columnLyFD; } }
-            public DataColumn LyMColumn { get { return this.columnLyM; } }
             public DataColumn RBMColumn { get { return this.columnRBM; } }
-            public DataColumn RDSColumn { get { return this.columnRDS; } }
-            public DataColumn RDSPColumn { get { return this.columnRDSP; } }
-            public DataColumn RFDColumn { get { return this.columnRFD; } }
-            public DataColumn RMColumn { get { return this.columnRM; } }
-            public DataColumn RSColumn { get { return this.columnRS; } }
-            public DataColumn RightSlabPitsColumn { get { return this.columnRightSlabPits; } }
-            public DataColumn RightSupportWidthColumn { get { return this.columnRightSupportWidth; } }
-            public DataColumn SBDiaColumn { get { return this.columnSBDia; } }
-            public DataColumn SPIDColumn { get { return this.columnSPID; } }
-            public DataColumn SPNColumn { get { return this.columnSPN; } }
+            public DataColumn BBMColumn { get { return this.columnBBM; } }
+            public DataColumn FBMColumn { get { return this.columnFBM; } }
+            public DataColumn LxBMColumn { get { return this.columnLxBM; } }
+            public DataColumn LyBMColumn { get { return this.columnLyBM; } }
+            public DataColumn FinishesColumn { get { return this.columnFinishes; } }
+            public DataColumn LiveLoadColumn { get { return this.columnLiveLoad; } }
             public DataColumn SWColumn { get { return this.columnSW; } }
+            public DataColumn LMColumn { get { return this.columnLM; } }
+            public DataColumn RMColumn { get { return this.columnRM; } }
+            public DataColumn BMColumn { get { return this.columnBM; } }
+            public DataColumn FMColumn { get { return this.columnFM; } }
+            public DataColumn LxMColumn { get { return this.columnLxM; } }
+            public DataColumn LyMColumn { get { return this.columnLyM; } }
+            public DataColumn LDSColumn { get { return this.columnLDS; } }
+            public DataColumn RDSColumn { get { return this.columnRDS; } }
+            public DataColumn BDSColumn { get { return this.columnBDS; } }
+            public DataColumn FDSColumn { get { return this.columnFDS; } }
+            public DataColumn LxDSColumn { get { return this.columnLxDS; } }
+            public DataColumn LyDSColumn { get { return this.columnLyDS; } }
+            public DataColumn LTColumn { get { return this.columnLT; } }
+            public DataColumn LFColumn { get { return this.columnLF; } }
+            public DataColumn LDSPColumn { get { return this.columnLDSP; } }
+            public DataColumn RDSPColumn { get { return this.columnRDSP; } }
+            public DataColumn BDSPColumn { get { return this.columnBDSP; } }
+            public DataColumn FDSPColumn { get { return this.columnFDSP; } }
+            public DataColumn LxDSPColumn { get { return this.columnLxDSP; } }
+            public DataColumn LyDSPColumn { get { return this.columnLyDSP; } }
+            public DataColumn LFDColumn { get { return this.columnLFD; } }
+            public DataColumn RFDColumn { get { return this.columnRFD; } }
+            public DataColumn BFDColumn { get { return this.columnBFD; } }
+            public DataColumn FFDColumn { get { return this.columnFFD; } }
+            public DataColumn LxFDColumn { get { return this.columnLxFD; } }
+            public DataColumn LyFDColumn { get { return this.columnLyFD; } }
             [global::System.ComponentModel.Browsable(false)]
             public int Count { get { return this.Rows.Count; } }
             public SlabPitsRow this[int index] { get { return ((SlabPitsRow)(this.Rows[index])); } }
             public void AddSlabPitsRow(SlabPitsRow row) { this.Rows.Add(row); }
-            public SlabPitsRow AddSlabPitsRow(SLABRow parentSLABRowBySLAB_SlabPits, FDRow parentFDRowByFD_SlabPits, LINERow parentLINERowByLINE_SlabPits, LINERow parentLINERowByLINE_SlabPits1, LINERow parentLINERowByLINE_SlabPits2, LINERow parentLINERowByLINE_SlabPits3, double C6, double C7, double C8, double C9, double C10, double C11, double C12, double C13, double C14, double C15, double C16, double C17, double C18, double C19, double C20, double C21, double C22, double C23, double C24, double C25, double C26, double C27, double C28, double C29, double C30, double C31, double C32, double C33, double C34, double C35, double C36, double C37, double C38, double C39, double C40, double C41, double C42, double C43, double C44, double C45, double C46, double C47, double C48, double C49, double C50, double C51, double C52, double C53) {
+            public SlabPitsRow AddSlabPitsRow(SLABRow parentSLABRowBySLAB_SlabPits, FDRow parentFDRowByFD_SlabPits, LINERow parentLINERowByLINE_SlabPits, LINERow parentLINERowByLINE_SlabPits1, LINERow parentLINERowByLINE_SlabPits2, LINERow parentLINERowByLINE_SlabPits3, double Lx, double Ly, double SBDia, double LBDia, string SPN, double LS, double RS, double BS, double FS, double CLx, double CLy, double LBM, double RBM, double BBM, double FBM, double LxBM, double LyBM, double Finishes, double LiveLoad, double SW, double LM, double RM, double BM, double FM, double LxM, double LyM, double LDS, double RDS, double BDS, double FDS, double LxDS, double LyDS, double LT, double LF, double LDSP, double RDSP, double BDSP, double FDSP, double LxDSP, double LyDSP, double LFD, double RFD, double BFD, double FFD, double LxFD, double LyFD, double C52, double C53) {
                 SlabPitsRow rowSlabPitsRow = ((SlabPitsRow)(this.NewRow()));
-                object[] columnValuesArray = new object[] {null, null, null, null, null, null, C6, C7, C8, C9, C10, C11, C12, C13, C14, C15, C16, C17, C18, C19, C20, C21, C22, C23, C24, C25, C26, C27, C28, C29, C30, C31, C32, C33, C34, C35, C36, C37, C38, C39, C40, C41, C42, C43, C44, C45, C46, C47, C48, C49, C50, C51, C52, C53};
-                if ((parentSLABRowBySLAB_SlabPits != null)) { columnValuesArray[0] = parentSLABRowBySLAB_SlabPits["ID"]; }
-                if ((parentFDRowByFD_SlabPits != null)) { columnValuesArray[1] = parentFDRowByFD_SlabPits["ID"]; }
-                if ((parentLINERowByLINE_SlabPits != null)) { columnValuesArray[2] = parentLINERowByLINE_SlabPits["ID"]; }
-                if ((parentLINERowByLINE_SlabPits1 != null)) { columnValuesArray[3] = parentLINERowByLINE_SlabPits1["ID"]; }
-                if ((parentLINERowByLINE_SlabPits2 != null)) { columnValuesArray[4] = parentLINERowByLINE_SlabPits2["ID"]; }
-                if ((parentLINERowByLINE_SlabPits3 != null)) { columnValuesArray[5] = parentLINERowByLINE_SlabPits3["ID"]; }
+                object[] columnValuesArray = new object[] {null, null, null, null, null, null, null, Lx, Ly, SBDia, LBDia, SPN, LS, RS, BS, FS, CLx, CLy, LBM, RBM, BBM, FBM, LxBM, LyBM, Finishes, LiveLoad, SW, LM, RM, BM, FM, LxM, LyM, LDS, RDS, BDS, FDS, LxDS, LyDS, LT, LF, LDSP, RDSP, BDSP, FDSP, LxDSP, LyDSP, LFD, RFD, BFD, FFD, LxFD, LyFD, C52, C53};
+                if ((parentSLABRowBySLAB_SlabPits != null)) { columnValuesArray[1] = parentSLABRowBySLAB_SlabPits["ID"]; }
+                if ((parentFDRowByFD_SlabPits != null)) { columnValuesArray[2] = parentFDRowByFD_SlabPits["ID"]; }
+                if ((parentLINERowByLINE_SlabPits != null)) { columnValuesArray[3] = parentLINERowByLINE_SlabPits["ID"]; }
+                if ((parentLINERowByLINE_SlabPits1 != null)) { columnValuesArray[4] = parentLINERowByLINE_SlabPits1["ID"]; }
+                if ((parentLINERowByLINE_SlabPits2 != null)) { columnValuesArray[5] = parentLINERowByLINE_SlabPits2["ID"]; }
+                if ((parentLINERowByLINE_SlabPits3 != null)) { columnValuesArray[6] = parentLINERowByLINE_SlabPits3["ID"]; }
                 rowSlabPitsRow.ItemArray = columnValuesArray;
                 this.Rows.Add(rowSlabPitsRow);
                 return rowSlabPitsRow;
@@ -4999,186 +4975,121 @@ namespace MelnoNix {
             }
             protected override DataTable CreateInstance() { return new SlabPitsDataTable(); }
             internal void InitVars() {
+                this.columnSPID = base.Columns["SPID"];
                 this.columnSID = base.Columns["SID"];
                 this.columnFID = base.Columns["FID"];
                 this.columnV1 = base.Columns["V1"];
                 this.columnV2 = base.Columns["V2"];
                 this.columnH1 = base.Columns["H1"];
                 this.columnH2 = base.Columns["H2"];
-                this.columnBBM = base.Columns["BBM"];
-                this.columnBDS = base.Columns["BDS"];
-                this.columnBDSP = base.Columns["BDSP"];
-                this.columnBFD = base.Columns["BFD"];
-                this.columnBM = base.Columns["BM"];
+                this.columnLx = base.Columns["Lx"];
+                this.columnLy = base.Columns["Ly"];
+                this.columnSBDia = base.Columns["SBDia"];
+                this.columnLBDia = base.Columns["LBDia"];
+                this.columnSPN = base.Columns["SPN"];
+                this.columnLS = base.Columns["LS"];
+                this.columnRS = base.Columns["RS"];
                 this.columnBS = base.Columns["BS"];
-                this.columnBackSlabPits = base.Columns["BackSlabPits"];
-                this.columnBackSupportWidth = base.Columns["BackSupportWidth"];
+                this.columnFS = base.Columns["FS"];
                 this.columnCLx = base.Columns["CLx"];
                 this.columnCLy = base.Columns["CLy"];
-                this.columnFBM = base.Columns["FBM"];
-                this.columnFDS = base.Columns["FDS"];
-                this.columnFDSP = base.Columns["FDSP"];
-                this.columnFFD = base.Columns["FFD"];
-                this.columnFM = base.Columns["FM"];
-                this.columnFS = base.Columns["FS"];
-                this.columnFinishes = base.Columns["Finishes"];
-                this.columnFrontSlabPits = base.Columns["FrontSlabPits"];
-                this.columnFrontSupportWidth = base.Columns["FrontSupportWidth"];
-                this.columnIsBackContinuity = base.Columns["IsBackContinuity"];
-                this.columnIsFrontContinuity = base.Columns["IsFrontContinuity"];
-                this.columnIsLeftContinuity = base.Columns["IsLeftContinuity"];
-                this.columnIsRightContinuity = base.Columns["IsRightContinuity"];
-                this.columnLBDia = base.Columns["LBDia"];
                 this.columnLBM = base.Columns["LBM"];
-                this.columnLDS = base.Columns["LDS"];
-                this.columnLDSP = base.Columns["LDSP"];
-                this.columnLF = base.Columns["LF"];
-                this.columnLFD = base.Columns["LFD"];
-                this.columnLM = base.Columns["LM"];
-                this.columnLS = base.Columns["LS"];
-                this.columnLT = base.Columns["LT"];
-                this.columnLeftSlabPits = base.Columns["LeftSlabPits"];
-                this.columnLeftSupportWidth = base.Columns["LeftSupportWidth"];
-                this.columnLiveLoad = base.Columns["LiveLoad"];
-                this.columnLx = base.Columns["Lx"];
-                this.columnLxBM = base.Columns["LxBM"];
-                this.columnLxDS = base.Columns["LxDS"];
-                this.columnLxDSP = base.Columns["LxDSP"];
-                this.columnLxFD = base.Columns["LxFD"];
-                this.columnLxM = base.Columns["LxM"];
-                this.columnLy = base.Columns["Ly"];
-                this.columnLyBM = base.Columns["LyBM"];
-                this.columnLyDS = base.Columns["LyDS"];
-                this.columnLyDSP = base.Columns["LyDSP"];
-                this.columnLyFD = base.Columns["LyFD"];
-                this.columnLyM = base.Columns["LyM"];
                 this.columnRBM = base.Columns["RBM"];
-                this.columnRDS = base.Columns["RDS"];
-                this.columnRDSP = base.Columns["RDSP"];
-                this.columnRFD = base.Columns["RFD"];
-                this.columnRM = base.Columns["RM"];
-                this.columnRS = base.Columns["RS"];
-                this.columnRightSlabPits = base.Columns["RightSlabPits"];
-                this.columnRightSupportWidth = base.Columns["RightSupportWidth"];
-                this.columnSBDia = base.Columns["SBDia"];
-                this.columnSPID = base.Columns["SPID"];
-                this.columnSPN = base.Columns["SPN"];
+                this.columnBBM = base.Columns["BBM"];
+                this.columnFBM = base.Columns["FBM"];
+                this.columnLxBM = base.Columns["LxBM"];
+                this.columnLyBM = base.Columns["LyBM"];
+                this.columnFinishes = base.Columns["Finishes"];
+                this.columnLiveLoad = base.Columns["LiveLoad"];
                 this.columnSW = base.Columns["SW"];
+                this.columnLM = base.Columns["LM"];
+                this.columnRM = base.Columns["RM"];
+                this.columnBM = base.Columns["BM"];
+                this.columnFM = base.Columns["FM"];
+                this.columnLxM = base.Columns["LxM"];
+                this.columnLyM = base.Columns["LyM"];
+                this.columnLDS = base.Columns["LDS"];
+                this.columnRDS = base.Columns["RDS"];
+                this.columnBDS = base.Columns["BDS"];
+                this.columnFDS = base.Columns["FDS"];
+                this.columnLxDS = base.Columns["LxDS"];
+                this.columnLyDS = base.Columns["LyDS"];
+                this.columnLT = base.Columns["LT"];
+                this.columnLF = base.Columns["LF"];
+                this.columnLDSP = base.Columns["LDSP"];
+                this.columnRDSP = base.Columns["RDSP"];
+                this.columnBDSP = base.Columns["BDSP"];
+                this.columnFDSP = base.Columns["FDSP"];
+                this.columnLxDSP = base.Columns["LxDSP"];
+                this.columnLyDSP = base.Columns["LyDSP"];
+                this.columnLFD = base.Columns["LFD"];
+                this.columnRFD = base.Columns["RFD"];
+                this.columnBFD = base.Columns["BFD"];
+                this.columnFFD = base.Columns["FFD"];
+                this.columnLxFD = base.Columns["LxFD"];
+                this.columnLyFD = base.Columns["LyFD"];
             }
             private void InitClass() {
+                base.Columns.Add(this.columnSPID = new DataColumn("SPID", typeof(int)));
                 base.Columns.Add(this.columnSID = new DataColumn("SID", typeof(int)));
                 base.Columns.Add(this.columnFID = new DataColumn("FID", typeof(int)));
                 base.Columns.Add(this.columnV1 = new DataColumn("V1", typeof(int)));
                 base.Columns.Add(this.columnV2 = new DataColumn("V2", typeof(int)));
                 base.Columns.Add(this.columnH1 = new DataColumn("H1", typeof(int)));
                 base.Columns.Add(this.columnH2 = new DataColumn("H2", typeof(int)));
-                base.Columns.Add(new DataColumn("C6", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(new DataColumn("C7", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(new DataColumn("C8", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(new DataColumn("C9", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(new DataColumn("C10", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(new DataColumn("C11", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(new DataColumn("C12", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(new DataColumn("C13", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(new DataColumn("C14", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(new DataColumn("C15", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(new DataColumn("C16", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(new DataColumn("C17", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(new DataColumn("C18", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(new DataColumn("C19", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(new DataColumn("C20", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(new DataColumn("C21", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(new DataColumn("C22", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(new DataColumn("C23", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(new DataColumn("C24", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(new DataColumn("C25", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(new DataColumn("C26", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(new DataColumn("C27", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(new DataColumn("C28", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(new DataColumn("C29", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(new DataColumn("C30", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(new DataColumn("C31", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(new DataColumn("C32", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(new DataColumn("C33", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(new DataColumn("C34", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(new DataColumn("C35", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(new DataColumn("C36", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(new DataColumn("C37", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(new DataColumn("C38", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(new DataColumn("C39", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(new DataColumn("C40", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(new DataColumn("C41", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(new DataColumn("C42", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(new DataColumn("C43", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(new DataColumn("C44", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(new DataColumn("C45", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(new DataColumn("C46", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(new DataColumn("C47", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(new DataColumn("C48", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(new DataColumn("C49", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(new DataColumn("C50", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(new DataColumn("C51", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(new DataColumn("C52", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(new DataColumn("C53", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(this.columnBBM = new DataColumn("BBM", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(this.columnBDS = new DataColumn("BDS", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(this.columnBDSP = new DataColumn("BDSP", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(this.columnBFD = new DataColumn("BFD", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(this.columnBM = new DataColumn("BM", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(this.columnLx = new DataColumn("Lx", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(this.columnLy = new DataColumn("Ly", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(this.columnSBDia = new DataColumn("SBDia", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(this.columnLBDia = new DataColumn("LBDia", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(this.columnSPN = new DataColumn("SPN", typeof(string)) { DefaultValue = "" });
+                base.Columns.Add(this.columnLS = new DataColumn("LS", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(this.columnRS = new DataColumn("RS", typeof(double)) { DefaultValue = 0D });
                 base.Columns.Add(this.columnBS = new DataColumn("BS", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(this.columnBackSlabPits = new DataColumn("BackSlabPits", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(this.columnBackSupportWidth = new DataColumn("BackSupportWidth", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(this.columnFS = new DataColumn("FS", typeof(double)) { DefaultValue = 0D });
                 base.Columns.Add(this.columnCLx = new DataColumn("CLx", typeof(double)) { DefaultValue = 0D });
                 base.Columns.Add(this.columnCLy = new DataColumn("CLy", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(this.columnFBM = new DataColumn("FBM", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(this.columnFDS = new DataColumn("FDS", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(this.columnFDSP = new DataColumn("FDSP", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(this.columnFFD = new DataColumn("FFD", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(this.columnFM = new DataColumn("FM", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(this.columnFS = new DataColumn("FS", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(this.columnFinishes = new DataColumn("Finishes", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(this.columnFrontSlabPits = new DataColumn("FrontSlabPits", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(this.columnFrontSupportWidth = new DataColumn("FrontSupportWidth", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(this.columnIsBackContinuity = new DataColumn("IsBackContinuity", typeof(bool)) { DefaultValue = false });
-                base.Columns.Add(this.columnIsFrontContinuity = new DataColumn("IsFrontContinuity", typeof(bool)) { DefaultValue = false });
-                base.Columns.Add(this.columnIsLeftContinuity = new DataColumn("IsLeftContinuity", typeof(bool)) { DefaultValue = false });
-                base.Columns.Add(this.columnIsRightContinuity = new DataColumn("IsRightContinuity", typeof(bool)) { DefaultValue = false });
-                base.Columns.Add(this.columnLBDia = new DataColumn("LBDia", typeof(double)) { DefaultValue = 0D });
                 base.Columns.Add(this.columnLBM = new DataColumn("LBM", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(this.columnLDS = new DataColumn("LDS", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(this.columnLDSP = new DataColumn("LDSP", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(this.columnLF = new DataColumn("LF", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(this.columnLFD = new DataColumn("LFD", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(this.columnLM = new DataColumn("LM", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(this.columnLS = new DataColumn("LS", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(this.columnLT = new DataColumn("LT", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(this.columnLeftSlabPits = new DataColumn("LeftSlabPits", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(this.columnLeftSupportWidth = new DataColumn("LeftSupportWidth", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(this.columnLiveLoad = new DataColumn("LiveLoad", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(this.columnLx = new DataColumn("Lx", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(this.columnLxBM = new DataColumn("LxBM", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(this.columnLxDS = new DataColumn("LxDS", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(this.columnLxDSP = new DataColumn("LxDSP", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(this.columnLxFD = new DataColumn("LxFD", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(this.columnLxM = new DataColumn("LxM", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(this.columnLy = new DataColumn("Ly", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(this.columnLyBM = new DataColumn("LyBM", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(this.columnLyDS = new DataColumn("LyDS", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(this.columnLyDSP = new DataColumn("LyDSP", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(this.columnLyFD = new DataColumn("LyFD", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(this.columnLyM = new DataColumn("LyM", typeof(double)) { DefaultValue = 0D });
                 base.Columns.Add(this.columnRBM = new DataColumn("RBM", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(this.columnRDS = new DataColumn("RDS", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(this.columnRDSP = new DataColumn("RDSP", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(this.columnRFD = new DataColumn("RFD", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(this.columnRM = new DataColumn("RM", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(this.columnRS = new DataColumn("RS", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(this.columnRightSlabPits = new DataColumn("RightSlabPits", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(this.columnRightSupportWidth = new DataColumn("RightSupportWidth", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(this.columnSBDia = new DataColumn("SBDia", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(this.columnSPID = new DataColumn("SPID", typeof(int)) { DefaultValue = 0 });
-                base.Columns.Add(this.columnSPN = new DataColumn("SPN", typeof(string)) { DefaultValue = "" });
+                base.Columns.Add(this.columnBBM = new DataColumn("BBM", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(this.columnFBM = new DataColumn("FBM", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(this.columnLxBM = new DataColumn("LxBM", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(this.columnLyBM = new DataColumn("LyBM", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(this.columnFinishes = new DataColumn("Finishes", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(this.columnLiveLoad = new DataColumn("LiveLoad", typeof(double)) { DefaultValue = 0D });
                 base.Columns.Add(this.columnSW = new DataColumn("SW", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(this.columnLM = new DataColumn("LM", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(this.columnRM = new DataColumn("RM", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(this.columnBM = new DataColumn("BM", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(this.columnFM = new DataColumn("FM", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(this.columnLxM = new DataColumn("LxM", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(this.columnLyM = new DataColumn("LyM", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(this.columnLDS = new DataColumn("LDS", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(this.columnRDS = new DataColumn("RDS", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(this.columnBDS = new DataColumn("BDS", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(this.columnFDS = new DataColumn("FDS", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(this.columnLxDS = new DataColumn("LxDS", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(this.columnLyDS = new DataColumn("LyDS", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(this.columnLT = new DataColumn("LT", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(this.columnLF = new DataColumn("LF", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(this.columnLDSP = new DataColumn("LDSP", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(this.columnRDSP = new DataColumn("RDSP", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(this.columnBDSP = new DataColumn("BDSP", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(this.columnFDSP = new DataColumn("FDSP", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(this.columnLxDSP = new DataColumn("LxDSP", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(this.columnLyDSP = new DataColumn("LyDSP", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(this.columnLFD = new DataColumn("LFD", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(this.columnRFD = new DataColumn("RFD", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(this.columnBFD = new DataColumn("BFD", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(this.columnFFD = new DataColumn("FFD", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(this.columnLxFD = new DataColumn("LxFD", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(this.columnLyFD = new DataColumn("LyFD", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(new DataColumn("C52", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(new DataColumn("C53", typeof(double)) { DefaultValue = 0D });
+                this.Constraints.Add(new UniqueConstraint("SlabPits_Key", new DataColumn[] {this.columnSPID}, true));
+                this.columnSPID.AutoIncrement = true;
+                this.columnSPID.AutoIncrementSeed = 1;
+                this.columnSPID.AllowDBNull = false;
+                this.columnSPID.Unique = true;
             }
             public SlabPitsRow NewSlabPitsRow() { return ((SlabPitsRow)(this.NewRow())); }
             protected override DataRow NewRowFromBuilder(DataRowBuilder builder) { return new SlabPitsRow(builder); }
@@ -5188,6 +5099,7 @@ namespace MelnoNix {
         public partial class SlabPitsRow : DataRow {
             private SlabPitsDataTable tableSlabPits;
             internal SlabPitsRow(DataRowBuilder rb) : base(rb) { this.tableSlabPits = ((SlabPitsDataTable)(this.Table)); }
+            public int SPID { get { return ((int)(this[this.tableSlabPits.SPIDColumn])); } set { this[this.tableSlabPits.SPIDColumn] = value; } }
             public int SID {
                 get {
                     try { return ((int)(this[this.tableSlabPits.SIDColumn])); }
@@ -5230,65 +5142,52 @@ namespace MelnoNix {
                 }
                 set { this[this.tableSlabPits.H2Column] = value; }
             }
-            public double BBM { get { return ((double)(this[this.tableSlabPits.BBMColumn])); } set { this[this.tableSlabPits.BBMColumn] = value; } }
-            public double BDS { get { return ((double)(this[this.tableSlabPits.BDSColumn])); } set { this[this.tableSlabPits.BDSColumn] = value; } }
-            public double BDSP { get { return ((double)(this[this.tableSlabPits.BDSPColumn])); } set { this[this.tableSlabPits.BDSPColumn] = value; } }
-            public double BFD { get { return ((double)(this[this.tableSlabPits.BFDColumn])); } set { this[this.tableSlabPits.BFDColumn] = value; } }
-            public double BM { get { return ((double)(this[this.tableSlabPits.BMColumn])); } set { this[this.tableSlabPits.BMColumn] = value; } }
+            public double Lx { get { return ((double)(this[this.tableSlabPits.LxColumn])); } set { this[this.tableSlabPits.LxColumn] = value; } }
+            public double Ly { get { return ((double)(this[this.tableSlabPits.LyColumn])); } set { this[this.tableSlabPits.LyColumn] = value; } }
+            public double SBDia { get { return ((double)(this[this.tableSlabPits.SBDiaColumn])); } set { this[this.tableSlabPits.SBDiaColumn] = value; } }
+            public double LBDia { get { return ((double)(this[this.tableSlabPits.LBDiaColumn])); } set { this[this.tableSlabPits.LBDiaColumn] = value; } }
+            public string SPN { get { return ((string)(this[this.tableSlabPits.SPNColumn])); } set { this[this.tableSlabPits.SPNColumn] = value; } }
+            public double LS { get { return ((double)(this[this.tableSlabPits.LSColumn])); } set { this[this.tableSlabPits.LSColumn] = value; } }
+            public double RS { get { return ((double)(this[this.tableSlabPits.RSColumn])); } set { this[this.tableSlabPits.RSColumn] = value; } }
             public double BS { get { return ((double)(this[this.tableSlabPits.BSColumn])); } set { this[this.tableSlabPits.BSColumn] = value; } }
-            public double BackSlabPits { get { return ((double)(this[this.tableSlabPits.BackSlabPitsColumn])); } set { this[this.tableSlabPits.BackSlabPitsColumn] = value; } }
-            public double BackSupportWidth { get { return ((double)(this[this.tableSlabPits.BackSupportWidthColumn])); } set { this[this.tableSlabPits.BackSupportWidthColumn] = value; } }
+            public double FS { get { return ((double)(this[this.tableSlabPits.FSColumn])); } set { this[this.tableSlabPits.FSColumn] = value; } }
             public double CLx { get { return ((double)(this[this.tableSlabPits.CLxColumn])); } set { this[this.tableSlabPits.CLxColumn] = value; } }
             public double CLy { get { return ((double)(this[this.tableSlabPits.CLyColumn])); } set { this[this.tableSlabPits.CLyColumn] = value; } }
-            public double FBM { get { return ((double)(this[this.tableSlabPits.FBMColumn])); } set { this[this.tableSlabPits.FBMColumn] = value; } }
-            public double FDS { get { return ((double)(this[this.tableSlabPits.FDSColumn])); } set { this[this.tableSlabPits.FDSColumn] = value; } }
-            public double FDSP { get { return ((double)(this[this.tableSlabPits.FDSPColumn])); } set { this[this.tableSlabPits.FDSPColumn] = value; } }
-            public double FFD { get { return ((double)(this[this.tableSlabPits.FFDColumn])); } set { this[this.tableSlabPits.FFDColumn] = value; } }
-            public double FM { get { return ((double)(this[this.tableSlabPits.FMColumn])); } set { this[this.tableSlabPits.FMColumn] = value; } }
-            public double FS { get { return ((double)(this[this.tableSlabPits.FSColumn])); } set { this[this.tableSlabPits.FSColumn] = value; } }
-            public double Finishes { get { return ((double)(this[this.tableSlabPits.FinishesColumn])); } set { this[this.tableSlabPits.FinishesColumn] = value; } }
-            public double FrontSlabPits { get { return ((double)(this[this.tableSlabPits.FrontSlabPitsColumn])); } set { this[this.tableSlabPits.FrontSlabPitsColumn] = value; } }
-            public double FrontSupportWidth { get { return ((double)(this[this.tableSlabPits.FrontSupportWidthColumn])); } set { this[this.tableSlabPits.FrontSupportWidthColumn] = value; } }
-            public bool IsBackContinuity { get { return ((bool)(this[this.tableSlabPits.IsBackContinuityColumn])); } set { this[this.tableSlabPits.IsBackContinuityColumn] = value; } }
-            public bool IsFrontContinuity { get { return ((bool)(this[this.tableSlabPits.IsFrontContinuityColumn])); } set { this[this.tableSlabPits.IsFrontContinuityColumn] = value; } }
-            public bool IsLeftContinuity { get { return ((bool)(this[this.tableSlabPits.IsLeftContinuityColumn])); } set { this[this.tableSlabPits.IsLeftContinuityColumn] = value; } }
-            public bool IsRightContinuity { get { return ((bool)(this[this.tableSlabPits.IsRightContinuityColumn])); } set { this[this.tableSlabPits.IsRightContinuityColumn] = value; } }
-            public double LBDia { get { return ((double)(this[this.tableSlabPits.LBDiaColumn])); } set { this[this.tableSlabPits.LBDiaColumn] = value; } }
             public double LBM { get { return ((double)(this[this.tableSlabPits.LBMColumn])); } set { this[this.tableSlabPits.LBMColumn] = value; } }
-            public double LDS { get { return ((double)(this[this.tableSlabPits.LDSColumn])); } set { this[this.tableSlabPits.LDSColumn] = value; } }
-            public double LDSP { get { return ((double)(this[this.tableSlabPits.LDSPColumn])); } set { this[this.tableSlabPits.LDSPColumn] = value; } }
-            public double LF { get { return ((double)(this[this.tableSlabPits.LFColumn])); } set { this[this.tableSlabPits.LFColumn] = value; } }
-            public double LFD { get { return ((double)(this[this.tableSlabPits.LFDColumn])); } set { this[this.tableSlabPits.LFDColumn] = value; } }
-            public double LM { get { return ((double)(this[this.tableSlabPits.LMColumn])); } set { this[this.tableSlabPits.LMColumn] = value; } }
-            public double LS { get { return ((double)(this[this.tableSlabPits.LSColumn])); } set { this[this.tableSlabPits.LSColumn] = value; } }
-            public double LT { get { return ((double)(this[this.tableSlabPits.LTColumn])); } set { this[this.tableSlabPits.LTColumn] = value; } }
-            public double LeftSlabPits { get { return ((double)(this[this.tableSlabPits.LeftSlabPitsColumn])); } set { this[this.tableSlabPits.LeftSlabPitsColumn] = value; } }
-            public double LeftSupportWidth { get { return ((double)(this[this.tableSlabPits.LeftSupportWidthColumn])); } set { this[this.tableSlabPits.LeftSupportWidthColumn] = value; } }
-            public double LiveLoad { get { return ((double)(this[this.tableSlabPits.LiveLoadColumn])); } set { this[this.tableSlabPits.LiveLoadColumn] = value; } }
-            public double Lx { get { return ((double)(this[this.tableSlabPits.LxColumn])); } set { this[this.tableSlabPits.LxColumn] = value; } }
-            public double LxBM { get { return ((double)(this[this.tableSlabPits.LxBMColumn])); } set { this[this.tableSlabPits.LxBMColumn] = value; } }
-            public double LxDS { get { return ((double)(this[this.tableSlabPits.LxDSColumn])); } set { this[this.tableSlabPits.LxDSColumn] = value; } }
-            public double LxDSP { get { return ((double)(this[this.tableSlabPits.LxDSPColumn])); } set { this[this.tableSlabPits.LxDSPColumn] = value; } }
-            public double LxFD { get { return ((double)(this[this.tableSlabPits.LxFDColumn])); } set { this[this.tableSlabPits.LxFDColumn] = value; } }
-            public double LxM { get { return ((double)(this[this.tableSlabPits.LxMColumn])); } set { this[this.tableSlabPits.LxMColumn] = value; } }
-            public double Ly { get { return ((double)(this[this.tableSlabPits.LyColumn])); } set { this[this.tableSlabPits.LyColumn] = value; } }
-            public double LyBM { get { return ((double)(this[this.tableSlabPits.LyBMColumn])); } set { this[this.tableSlabPits.LyBMColumn] = value; } }
-            public double LyDS { get { return ((double)(this[this.tableSlabPits.LyDSColumn])); } set { this[this.tableSlabPits.LyDSColumn] = value; } }
-            public double LyDSP { get { return ((double)(this[this.tableSlabPits.LyDSPColumn])); } set { this[this.tableSlabPits.LyDSPColumn] = value; } }
-            public double LyFD { get { return ((double)(this[this.tableSlabPits.LyFDColumn])); } set { this[this.tableSlabPits.LyFDColumn] = value; } }
-            public double LyM { get { return ((double)(this[this.tableSlabPits.LyMColumn])); } set { this[this.tableSlabPits.LyMColumn] = value; } }
             public double RBM { get { return ((double)(this[this.tableSlabPits.RBMColumn])); } set { this[this.tableSlabPits.RBMColumn] = value; } }
-            public double RDS { get { return ((double)(this[this.tableSlabPits.RDSColumn])); } set { this[this.tableSlabPits.RDSColumn] = value; } }
-            public double RDSP { get { return ((double)(this[this.tableSlabPits.RDSPColumn])); } set { this[this.tableSlabPits.RDSPColumn] = value; } }
-            public double RFD { get { return ((double)(this[this.tableSlabPits.RFDColumn])); } set { this[this.tableSlabPits.RFDColumn] = value; } }
-            public double RM { get { return ((double)(this[this.tableSlabPits.RMColumn])); } set { this[this.tableSlabPits.RMColumn] = value; } }
-            public double RS { get { return ((double)(this[this.tableSlabPits.RSColumn])); } set { this[this.tableSlabPits.RSColumn] = value; } }
-            public double RightSlabPits { get { return ((double)(this[this.tableSlabPits.RightSlabPitsColumn])); } set { this[this.tableSlabPits.RightSlabPitsColumn] = value; } }
-            public double RightSupportWidth { get { return ((double)(this[this.tableSlabPits.RightSupportWidthColumn])); } set { this[this.tableSlabPits.RightSupportWidthColumn] = value; } }
-            public double SBDia { get { return ((double)(this[this.tableSlabPits.SBDiaColumn])); } set { this[this.tableSlabPits.SBDiaColumn] = value; } }
-            public int SPID { get { return ((int)(this[this.tableSlabPits.SPIDColumn])); } set { this[this.tableSlabPits.SPIDColumn] = value; } }
-            public string SPN { get { return ((string)(this[this.tableSlabPits.SPNColumn])); } set { this[this.tableSlabPits.SPNColumn] = value; } }
+            public double BBM { get { return ((double)(this[this.tableSlabPits.BBMColumn])); } set { this[this.tableSlabPits.BBMColumn] = value; } }
+            public double FBM { get { return ((double)(this[this.tableSlabPits.FBMColumn])); } set { this[this.tableSlabPits.FBMColumn] = value; } }
+            public double LxBM { get { return ((double)(this[this.tableSlabPits.LxBMColumn])); } set { this[this.tableSlabPits.LxBMColumn] = value; } }
+            public double LyBM { get { return ((double)(this[this.tableSlabPits.LyBMColumn])); } set { this[this.tableSlabPits.LyBMColumn] = value; } }
+            public double Finishes { get { return ((double)(this[this.tableSlabPits.FinishesColumn])); } set { this[this.tableSlabPits.FinishesColumn] = value; } }
+            public double LiveLoad { get { return ((double)(this[this.tableSlabPits.LiveLoadColumn])); } set { this[this.tableSlabPits.LiveLoadColumn] = value; } }
             public double SW { get { return ((double)(this[this.tableSlabPits.SWColumn])); } set { this[this.tableSlabPits.SWColumn] = value; } }
+            public double LM { get { return ((double)(this[this.tableSlabPits.LMColumn])); } set { this[this.tableSlabPits.LMColumn] = value; } }
+            public double RM { get { return ((double)(this[this.tableSlabPits.RMColumn])); } set { this[this.tableSlabPits.RMColumn] = value; } }
+            public double BM { get { return ((double)(this[this.tableSlabPits.BMColumn])); } set { this[this.tableSlabPits.BMColumn] = value; } }
+            public double FM { get { return ((double)(this[this.tableSlabPits.FMColumn])); } set { this[this.tableSlabPits.FMColumn] = value; } }
+            public double LxM { get { return ((double)(this[this.tableSlabPits.LxMColumn])); } set { this[this.tableSlabPits.LxMColumn] = value; } }
+            public double LyM { get { return ((double)(this[this.tableSlabPits.LyMColumn])); } set { this[this.tableSlabPits.LyMColumn] = value; } }
+            public double LDS { get { return ((double)(this[this.tableSlabPits.LDSColumn])); } set { this[this.tableSlabPits.LDSColumn] = value; } }
+            public double RDS { get { return ((double)(this[this.tableSlabPits.RDSColumn])); } set { this[this.tableSlabPits.RDSColumn] = value; } }
+            public double BDS { get { return ((double)(this[this.tableSlabPits.BDSColumn])); } set { this[this.tableSlabPits.BDSColumn] = value; } }
+            public double FDS { get { return ((double)(this[this.tableSlabPits.FDSColumn])); } set { this[this.tableSlabPits.FDSColumn] = value; } }
+            public double LxDS { get { return ((double)(this[this.tableSlabPits.LxDSColumn])); } set { this[this.tableSlabPits.LxDSColumn] = value; } }
+            public double LyDS { get { return ((double)(this[this.tableSlabPits.LyDSColumn])); } set { this[this.tableSlabPits.LyDSColumn] = value; } }
+            public double LT { get { return ((double)(this[this.tableSlabPits.LTColumn])); } set { this[this.tableSlabPits.LTColumn] = value; } }
+            public double LF { get { return ((double)(this[this.tableSlabPits.LFColumn])); } set { this[this.tableSlabPits.LFColumn] = value; } }
+            public double LDSP { get { return ((double)(this[this.tableSlabPits.LDSPColumn])); } set { this[this.tableSlabPits.LDSPColumn] = value; } }
+            public double RDSP { get { return ((double)(this[this.tableSlabPits.RDSPColumn])); } set { this[this.tableSlabPits.RDSPColumn] = value; } }
+            public double BDSP { get { return ((double)(this[this.tableSlabPits.BDSPColumn])); } set { this[this.tableSlabPits.BDSPColumn] = value; } }
+            public double FDSP { get { return ((double)(this[this.tableSlabPits.FDSPColumn])); } set { this[this.tableSlabPits.FDSPColumn] = value; } }
+            public double LxDSP { get { return ((double)(this[this.tableSlabPits.LxDSPColumn])); } set { this[this.tableSlabPits.LxDSPColumn] = value; } }
+            public double LyDSP { get { return ((double)(this[this.tableSlabPits.LyDSPColumn])); } set { this[this.tableSlabPits.LyDSPColumn] = value; } }
+            public double LFD { get { return ((double)(this[this.tableSlabPits.LFDColumn])); } set { this[this.tableSlabPits.LFDColumn] = value; } }
+            public double RFD { get { return ((double)(this[this.tableSlabPits.RFDColumn])); } set { this[this.tableSlabPits.RFDColumn] = value; } }
+            public double BFD { get { return ((double)(this[this.tableSlabPits.BFDColumn])); } set { this[this.tableSlabPits.BFDColumn] = value; } }
+            public double FFD { get { return ((double)(this[this.tableSlabPits.FFDColumn])); } set { this[this.tableSlabPits.FFDColumn] = value; } }
+            public double LxFD { get { return ((double)(this[this.tableSlabPits.LxFDColumn])); } set { this[this.tableSlabPits.LxFDColumn] = value; } }
+            public double LyFD { get { return ((double)(this[this.tableSlabPits.LyFDColumn])); } set { this[this.tableSlabPits.LyFDColumn] = value; } }
             public FDRow FDRow {
                 get { return ((FDRow)(this.GetParentRow(this.Table.ParentRelations["FD_SlabPits"]))); }
                 set { this.SetParentRow(value, this.Table.ParentRelations["FD_SlabPits"]); }

@@ -179,3 +179,88 @@ namespace MelnoNix {
         }
     }
 }
+
+namespace MelnoNix {
+    public partial class BuildingDBase {
+        // Crossing point of the two lines (taken as unbounded), x and y.
+        internal static double[] Intersect(LINERow a, LINERow b) {
+            double d1x = a.EX - a.SX, d1y = a.EY - a.SY, d2x = b.EX - b.SX, d2y = b.EY - b.SY;
+            double den = d1x * d2y - d1y * d2x;
+            if (den == 0) return new double[] { a.SX, a.SY };
+            double t = ((b.SX - a.SX) * d2y - (b.SY - a.SY) * d2x) / den;
+            return new double[] { a.SX + t * d1x, a.SY + t * d1y };
+        }
+
+        // A slab panel is bounded by the lines V1 (left), V2 (right), H1 (front) and H2 (back).
+        public partial class SlabPitsRow {
+            // Corners as a flat x,y array: back-right, back-left, front-left, front-right.
+            public double[] Coordinates {
+                get {
+                    LINERow v1 = this.LINERowByLINE_SlabPits, v2 = this.LINERowByLINE_SlabPits1;
+                    LINERow h1 = this.LINERowByLINE_SlabPits2, h2 = this.LINERowByLINE_SlabPits3;
+                    double[] c0 = Intersect(v2, h2), c1 = Intersect(v1, h2), c2 = Intersect(v1, h1), c3 = Intersect(v2, h1);
+                    return new double[] { c0[0], c0[1], c1[0], c1[1], c2[0], c2[1], c3[0], c3[1] };
+                }
+            }
+
+            // Panels of the same floor across each edge: they share the edge's line as their opposite edge.
+            public SlabPitsRow[] LeftSlabPits { get { return this.Across(this.tableSlabPits.V1Column, this.tableSlabPits.V2Column); } }
+            public SlabPitsRow[] RightSlabPits { get { return this.Across(this.tableSlabPits.V2Column, this.tableSlabPits.V1Column); } }
+            public SlabPitsRow[] FrontSlabPits { get { return this.Across(this.tableSlabPits.H1Column, this.tableSlabPits.H2Column); } }
+            public SlabPitsRow[] BackSlabPits { get { return this.Across(this.tableSlabPits.H2Column, this.tableSlabPits.H1Column); } }
+
+            public bool IsLeftContinuity { get { return this.LeftSlabPits.Length > 0; } }
+            public bool IsRightContinuity { get { return this.RightSlabPits.Length > 0; } }
+            public bool IsFrontContinuity { get { return this.FrontSlabPits.Length > 0; } }
+            public bool IsBackContinuity { get { return this.BackSlabPits.Length > 0; } }
+
+            // Width of the beam (or else the wall) drawn on the edge's line; 0 when there is none.
+            public double LeftSupportWidth { get { return this.SupportWidth(this.LINERowByLINE_SlabPits); } }
+            public double RightSupportWidth { get { return this.SupportWidth(this.LINERowByLINE_SlabPits1); } }
+            public double FrontSupportWidth { get { return this.SupportWidth(this.LINERowByLINE_SlabPits2); } }
+            public double BackSupportWidth { get { return this.SupportWidth(this.LINERowByLINE_SlabPits3); } }
+
+            // Of the panels across the edge, the longest across it: { its far support width, its length }.
+            public double[] MaxLengthOfLeft { get { return MaxAcross(this.LeftSlabPits, p => p.LeftSupportWidth, p => p.LINERowByLINE_SlabPits, p => p.LINERowByLINE_SlabPits1); } }
+            public double[] MaxLengthOfRight { get { return MaxAcross(this.RightSlabPits, p => p.RightSupportWidth, p => p.LINERowByLINE_SlabPits, p => p.LINERowByLINE_SlabPits1); } }
+            public double[] MaxLengthOfFront { get { return MaxAcross(this.FrontSlabPits, p => p.FrontSupportWidth, p => p.LINERowByLINE_SlabPits2, p => p.LINERowByLINE_SlabPits3); } }
+            public double[] MaxLengthOfBack { get { return MaxAcross(this.BackSlabPits, p => p.BackSupportWidth, p => p.LINERowByLINE_SlabPits2, p => p.LINERowByLINE_SlabPits3); } }
+
+            private SlabPitsRow[] Across(System.Data.DataColumn edge, System.Data.DataColumn opposite) {
+                if (this.IsNull(edge)) return new SlabPitsRow[0];
+                System.Collections.Generic.List<SlabPitsRow> found = new System.Collections.Generic.List<SlabPitsRow>();
+                foreach (SlabPitsRow p in this.tableSlabPits) {
+                    if (p != this && p.RowState != System.Data.DataRowState.Deleted && !p.IsNull(opposite)
+                        && Equals(p[opposite], this[edge]) && Equals(p[this.tableSlabPits.FIDColumn], this[this.tableSlabPits.FIDColumn])) {
+                        found.Add(p);
+                    }
+                }
+                return found.ToArray();
+            }
+
+            private double SupportWidth(LINERow line) {
+                if (line == null) return 0;
+                BuildingDBase ds = (BuildingDBase)this.Table.DataSet;
+                foreach (BEAMRow b in ds.BEAM) {
+                    if (b.RowState != System.Data.DataRowState.Deleted && b.Tbl == "Line" && b.RID == line.ID) return b.B;
+                }
+                foreach (WALLRow w in ds.WALL) {
+                    if (w.RowState != System.Data.DataRowState.Deleted && w.Tbl == "Line" && w.RID == line.ID) return w.B;
+                }
+                return 0;
+            }
+
+            private static double[] MaxAcross(SlabPitsRow[] pits, Func<SlabPitsRow, double> farWidth, Func<SlabPitsRow, LINERow> first, Func<SlabPitsRow, LINERow> second) {
+                double[] best = new double[] { 0, 0 };
+                foreach (SlabPitsRow p in pits) {
+                    LINERow a = first(p), b = second(p);
+                    if (a == null || b == null) continue;
+                    double[] mid = b.MidPoint;
+                    double length = DistanceToSegment(mid, a.StartPoint, a.EndPoint);
+                    if (length > best[1]) best = new double[] { farWidth(p), length };
+                }
+                return best;
+            }
+        }
+    }
+}
