@@ -90,6 +90,15 @@ namespace MelnoNix {
             }
         }
 
+        public partial class NodesRow {
+            public double[] Point { get { return new double[] { this.X, this.Y, this.Z }; } }
+        }
+
+        public partial class BeamMemberRow {
+            public double[] StartPoint { get { return this.NodesRowByBeamStartNode.Point; } }
+            public double[] EndPoint { get { return this.NodesRowByBeamEndNode.Point; } }
+        }
+
         public partial class WALLRow {
             public double[] StartPoint { get { return MemberEnd((BuildingDBase)this.Table.DataSet, this.Tbl, this.RID, true); } }
             public double[] EndPoint { get { return MemberEnd((BuildingDBase)this.Table.DataSet, this.Tbl, this.RID, false); } }
