@@ -6342,14 +6342,14 @@ namespace MelnoNix {
             private DataColumn columnCMID;
             private DataColumn columnSNID;
             private DataColumn columnENID;
-            private DataColumn columnCS1;
-            private DataColumn columnCS2;
+            private DataColumn columnYD;
+            private DataColumn columnZD;
             private DataColumn columnbeta;
             private DataColumn columnCID;
             private DataColumn columnMID;
             private DataColumn columnGOSMain;
-            private DataColumn columnYD;
-            private DataColumn columnZD;
+            private DataColumn columnCS1;
+            private DataColumn columnCS2;
             private DataColumn columnC;
             private DataColumn columnL;
             private DataColumn columnCN;
@@ -6373,14 +6373,14 @@ namespace MelnoNix {
             public DataColumn CMIDColumn { get { return this.columnCMID; } }
             public DataColumn SNIDColumn { get { return this.columnSNID; } }
             public DataColumn ENIDColumn { get { return this.columnENID; } }
-            public DataColumn CS1Column { get { return this.columnCS1; } }
-            public DataColumn CS2Column { get { return this.columnCS2; } }
+            public DataColumn YDColumn { get { return this.columnYD; } }
+            public DataColumn ZDColumn { get { return this.columnZD; } }
             public DataColumn betaColumn { get { return this.columnbeta; } }
             public DataColumn CIDColumn { get { return this.columnCID; } }
             public DataColumn MIDColumn { get { return this.columnMID; } }
             public DataColumn GOSMainColumn { get { return this.columnGOSMain; } }
-            public DataColumn YDColumn { get { return this.columnYD; } }
-            public DataColumn ZDColumn { get { return this.columnZD; } }
+            public DataColumn CS1Column { get { return this.columnCS1; } }
+            public DataColumn CS2Column { get { return this.columnCS2; } }
             public DataColumn CColumn { get { return this.columnC; } }
             public DataColumn LColumn { get { return this.columnL; } }
             public DataColumn CNColumn { get { return this.columnCN; } }
@@ -6390,9 +6390,9 @@ namespace MelnoNix {
             public int Count { get { return this.Rows.Count; } }
             public ColumnMemberRow this[int index] { get { return ((ColumnMemberRow)(this.Rows[index])); } }
             public void AddColumnMemberRow(ColumnMemberRow row) { this.Rows.Add(row); }
-            public ColumnMemberRow AddColumnMemberRow(NodesRow parentNodesRowByColStartNode, NodesRow parentNodesRowByColEndNode, double CS1, double CS2, double beta, COLRow parentCOLRowByCOL_ColumnMember, string MID, string GOSMain, string C8, double YD, double ZD, double C, double L, string CN, int FID) {
+            public ColumnMemberRow AddColumnMemberRow(NodesRow parentNodesRowByColStartNode, NodesRow parentNodesRowByColEndNode, double YD, double ZD, double beta, COLRow parentCOLRowByCOL_ColumnMember, string MID, string GOSMain, string C8, double CS1, double CS2, double C, double L, string CN, int FID) {
                 ColumnMemberRow rowColumnMemberRow = ((ColumnMemberRow)(this.NewRow()));
-                object[] columnValuesArray = new object[] {null, null, null, CS1, CS2, beta, null, MID, GOSMain, C8, YD, ZD, C, L, CN, FID};
+                object[] columnValuesArray = new object[] {null, null, null, YD, ZD, beta, null, MID, GOSMain, C8, CS1, CS2, C, L, CN, FID};
                 if ((parentNodesRowByColStartNode != null)) { columnValuesArray[1] = parentNodesRowByColStartNode["NID"]; }
                 if ((parentNodesRowByColEndNode != null)) { columnValuesArray[2] = parentNodesRowByColEndNode["NID"]; }
                 if ((parentCOLRowByCOL_ColumnMember != null)) { columnValuesArray[6] = parentCOLRowByCOL_ColumnMember["ID"]; }
@@ -6411,14 +6411,14 @@ namespace MelnoNix {
                 this.columnCMID = base.Columns["CMID"];
                 this.columnSNID = base.Columns["SNID"];
                 this.columnENID = base.Columns["ENID"];
-                this.columnCS1 = base.Columns["CS1"];
-                this.columnCS2 = base.Columns["CS2"];
+                this.columnYD = base.Columns["YD"];
+                this.columnZD = base.Columns["ZD"];
                 this.columnbeta = base.Columns["beta"];
                 this.columnCID = base.Columns["CID"];
                 this.columnMID = base.Columns["MID"];
                 this.columnGOSMain = base.Columns["GOSMain"];
-                this.columnYD = base.Columns["YD"];
-                this.columnZD = base.Columns["ZD"];
+                this.columnCS1 = base.Columns["CS1"];
+                this.columnCS2 = base.Columns["CS2"];
                 this.columnC = base.Columns["C"];
                 this.columnL = base.Columns["L"];
                 this.columnCN = base.Columns["CN"];
@@ -6429,15 +6429,15 @@ namespace MelnoNix {
                 base.Columns.Add(this.columnCMID = new DataColumn("CMID", typeof(int)));
                 base.Columns.Add(this.columnSNID = new DataColumn("SNID", typeof(int)));
                 base.Columns.Add(this.columnENID = new DataColumn("ENID", typeof(int)));
-                base.Columns.Add(this.columnCS1 = new DataColumn("CS1", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(this.columnCS2 = new DataColumn("CS2", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(this.columnYD = new DataColumn("YD", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(this.columnZD = new DataColumn("ZD", typeof(double)) { DefaultValue = 0D });
                 base.Columns.Add(this.columnbeta = new DataColumn("beta", typeof(double)) { DefaultValue = 0D });
                 base.Columns.Add(this.columnCID = new DataColumn("CID", typeof(int)));
                 base.Columns.Add(this.columnMID = new DataColumn("MID", typeof(string)) { DefaultValue = "" });
                 base.Columns.Add(this.columnGOSMain = new DataColumn("GOSMain", typeof(string)) { DefaultValue = "" });
                 base.Columns.Add(new DataColumn("C8", typeof(string)) { DefaultValue = "" });
-                base.Columns.Add(this.columnYD = new DataColumn("YD", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(this.columnZD = new DataColumn("ZD", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(this.columnCS1 = new DataColumn("CS1", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(this.columnCS2 = new DataColumn("CS2", typeof(double)) { DefaultValue = 0D });
                 base.Columns.Add(this.columnC = new DataColumn("C", typeof(double)) { DefaultValue = 0D });
                 base.Columns.Add(this.columnL = new DataColumn("L", typeof(double)) { DefaultValue = 0D });
                 base.Columns.Add(this.columnCN = new DataColumn("CN", typeof(string)) { DefaultValue = "" });
@@ -6472,8 +6472,8 @@ namespace MelnoNix {
                 }
                 set { this[this.tableColumnMember.ENIDColumn] = value; }
             }
-            public double CS1 { get { return ((double)(this[this.tableColumnMember.CS1Column])); } set { this[this.tableColumnMember.CS1Column] = value; } }
-            public double CS2 { get { return ((double)(this[this.tableColumnMember.CS2Column])); } set { this[this.tableColumnMember.CS2Column] = value; } }
+            public double YD { get { return ((double)(this[this.tableColumnMember.YDColumn])); } set { this[this.tableColumnMember.YDColumn] = value; } }
+            public double ZD { get { return ((double)(this[this.tableColumnMember.ZDColumn])); } set { this[this.tableColumnMember.ZDColumn] = value; } }
             public double beta { get { return ((double)(this[this.tableColumnMember.betaColumn])); } set { this[this.tableColumnMember.betaColumn] = value; } }
             public int CID {
                 get {
@@ -6484,8 +6484,8 @@ namespace MelnoNix {
             }
             public string MID { get { return ((string)(this[this.tableColumnMember.MIDColumn])); } set { this[this.tableColumnMember.MIDColumn] = value; } }
             public string GOSMain { get { return ((string)(this[this.tableColumnMember.GOSMainColumn])); } set { this[this.tableColumnMember.GOSMainColumn] = value; } }
-            public double YD { get { return ((double)(this[this.tableColumnMember.YDColumn])); } set { this[this.tableColumnMember.YDColumn] = value; } }
-            public double ZD { get { return ((double)(this[this.tableColumnMember.ZDColumn])); } set { this[this.tableColumnMember.ZDColumn] = value; } }
+            public double CS1 { get { return ((double)(this[this.tableColumnMember.CS1Column])); } set { this[this.tableColumnMember.CS1Column] = value; } }
+            public double CS2 { get { return ((double)(this[this.tableColumnMember.CS2Column])); } set { this[this.tableColumnMember.CS2Column] = value; } }
             public double C { get { return ((double)(this[this.tableColumnMember.CColumn])); } set { this[this.tableColumnMember.CColumn] = value; } }
             public double L { get { return ((double)(this[this.tableColumnMember.LColumn])); } set { this[this.tableColumnMember.LColumn] = value; } }
             public string CN { get { return ((string)(this[this.tableColumnMember.CNColumn])); } set { this[this.tableColumnMember.CNColumn] = value; } }
@@ -6525,8 +6525,8 @@ namespace MelnoNix {
             private DataColumn columnCMID;
             private DataColumn columnSNID;
             private DataColumn columnENID;
-            private DataColumn columnSize1;
-            private DataColumn columnSize2;
+            private DataColumn columnYD;
+            private DataColumn columnZD;
             private DataColumn columnbeta;
             private DataColumn columnSdX;
             private DataColumn columnSdY;
@@ -6535,15 +6535,15 @@ namespace MelnoNix {
             private DataColumn columnEdY;
             private DataColumn columnEdZ;
             private DataColumn columnBID;
-            private DataColumn columnYD;
-            private DataColumn columnZD;
+            private DataColumn columnMID;
+            private DataColumn columnGOSMain;
+            private DataColumn columnGOSSec;
+            private DataColumn columnSize1;
+            private DataColumn columnSize2;
             private DataColumn columnC;
             private DataColumn columnL;
             private DataColumn columnBN;
             private DataColumn columnFID;
-            private DataColumn columnGOSMain;
-            private DataColumn columnGOSSec;
-            private DataColumn columnMID;
             public BeamMemberDataTable() {
                 this.TableName = "BeamMember";
                 this.BeginInit();
@@ -6562,8 +6562,8 @@ namespace MelnoNix {
             public DataColumn CMIDColumn { get { return this.columnCMID; } }
             public DataColumn SNIDColumn { get { return this.columnSNID; } }
             public DataColumn ENIDColumn { get { return this.columnENID; } }
-            public DataColumn Size1Column { get { return this.columnSize1; } }
-            public DataColumn Size2Column { get { return this.columnSize2; } }
+            public DataColumn YDColumn { get { return this.columnYD; } }
+            public DataColumn ZDColumn { get { return this.columnZD; } }
             public DataColumn betaColumn { get { return this.columnbeta; } }
             public DataColumn SdXColumn { get { return this.columnSdX; } }
             public DataColumn SdYColumn { get { return this.columnSdY; } }
@@ -6572,22 +6572,22 @@ namespace MelnoNix {
             public DataColumn EdYColumn { get { return this.columnEdY; } }
             public DataColumn EdZColumn { get { return this.columnEdZ; } }
             public DataColumn BIDColumn { get { return this.columnBID; } }
-            public DataColumn YDColumn { get { return this.columnYD; } }
-            public DataColumn ZDColumn { get { return this.columnZD; } }
+            public DataColumn MIDColumn { get { return this.columnMID; } }
+            public DataColumn GOSMainColumn { get { return this.columnGOSMain; } }
+            public DataColumn GOSSecColumn { get { return this.columnGOSSec; } }
+            public DataColumn Size1Column { get { return this.columnSize1; } }
+            public DataColumn Size2Column { get { return this.columnSize2; } }
             public DataColumn CColumn { get { return this.columnC; } }
             public DataColumn LColumn { get { return this.columnL; } }
             public DataColumn BNColumn { get { return this.columnBN; } }
             public DataColumn FIDColumn { get { return this.columnFID; } }
-            public DataColumn GOSMainColumn { get { return this.columnGOSMain; } }
-            public DataColumn GOSSecColumn { get { return this.columnGOSSec; } }
-            public DataColumn MIDColumn { get { return this.columnMID; } }
             [global::System.ComponentModel.Browsable(false)]
             public int Count { get { return this.Rows.Count; } }
             public BeamMemberRow this[int index] { get { return ((BeamMemberRow)(this.Rows[index])); } }
             public void AddBeamMemberRow(BeamMemberRow row) { this.Rows.Add(row); }
-            public BeamMemberRow AddBeamMemberRow(NodesRow parentNodesRowByBeamStartNode, NodesRow parentNodesRowByBeamEndNode, double Size1, double Size2, double beta, double SdX, double SdY, double SdZ, double EdX, double EdY, double EdZ, BEAMRow parentBEAMRowByBEAM_BeamMember, string C12, string C13, string C14, double YD, double ZD, double C, double L, string BN, int FID) {
+            public BeamMemberRow AddBeamMemberRow(NodesRow parentNodesRowByBeamStartNode, NodesRow parentNodesRowByBeamEndNode, double YD, double ZD, double beta, double SdX, double SdY, double SdZ, double EdX, double EdY, double EdZ, BEAMRow parentBEAMRowByBEAM_BeamMember, string MID, string GOSMain, string GOSSec, double Size1, double Size2, double C, double L, string BN, int FID) {
                 BeamMemberRow rowBeamMemberRow = ((BeamMemberRow)(this.NewRow()));
-                object[] columnValuesArray = new object[] {null, null, null, Size1, Size2, beta, SdX, SdY, SdZ, EdX, EdY, EdZ, null, C12, C13, C14, YD, ZD, C, L, BN, FID};
+                object[] columnValuesArray = new object[] {null, null, null, YD, ZD, beta, SdX, SdY, SdZ, EdX, EdY, EdZ, null, MID, GOSMain, GOSSec, Size1, Size2, C, L, BN, FID};
                 if ((parentNodesRowByBeamStartNode != null)) { columnValuesArray[1] = parentNodesRowByBeamStartNode["NID"]; }
                 if ((parentNodesRowByBeamEndNode != null)) { columnValuesArray[2] = parentNodesRowByBeamEndNode["NID"]; }
                 if ((parentBEAMRowByBEAM_BeamMember != null)) { columnValuesArray[12] = parentBEAMRowByBEAM_BeamMember["ID"]; }
@@ -6605,8 +6605,8 @@ namespace MelnoNix {
                 this.columnCMID = base.Columns["CMID"];
                 this.columnSNID = base.Columns["SNID"];
                 this.columnENID = base.Columns["ENID"];
-                this.columnSize1 = base.Columns["Size1"];
-                this.columnSize2 = base.Columns["Size2"];
+                this.columnYD = base.Columns["YD"];
+                this.columnZD = base.Columns["ZD"];
                 this.columnbeta = base.Columns["beta"];
                 this.columnSdX = base.Columns["SdX"];
                 this.columnSdY = base.Columns["SdY"];
@@ -6615,22 +6615,22 @@ namespace MelnoNix {
                 this.columnEdY = base.Columns["EdY"];
                 this.columnEdZ = base.Columns["EdZ"];
                 this.columnBID = base.Columns["BID"];
-                this.columnYD = base.Columns["YD"];
-                this.columnZD = base.Columns["ZD"];
+                this.columnMID = base.Columns["MID"];
+                this.columnGOSMain = base.Columns["GOSMain"];
+                this.columnGOSSec = base.Columns["GOSSec"];
+                this.columnSize1 = base.Columns["Size1"];
+                this.columnSize2 = base.Columns["Size2"];
                 this.columnC = base.Columns["C"];
                 this.columnL = base.Columns["L"];
                 this.columnBN = base.Columns["BN"];
                 this.columnFID = base.Columns["FID"];
-                this.columnGOSMain = base.Columns["GOSMain"];
-                this.columnGOSSec = base.Columns["GOSSec"];
-                this.columnMID = base.Columns["MID"];
             }
             private void InitClass() {
                 base.Columns.Add(this.columnCMID = new DataColumn("CMID", typeof(int)));
                 base.Columns.Add(this.columnSNID = new DataColumn("SNID", typeof(int)));
                 base.Columns.Add(this.columnENID = new DataColumn("ENID", typeof(int)));
-                base.Columns.Add(this.columnSize1 = new DataColumn("Size1", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(this.columnSize2 = new DataColumn("Size2", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(this.columnYD = new DataColumn("YD", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(this.columnZD = new DataColumn("ZD", typeof(double)) { DefaultValue = 0D });
                 base.Columns.Add(this.columnbeta = new DataColumn("beta", typeof(double)) { DefaultValue = 0D });
                 base.Columns.Add(this.columnSdX = new DataColumn("SdX", typeof(double)) { DefaultValue = 0D });
                 base.Columns.Add(this.columnSdY = new DataColumn("SdY", typeof(double)) { DefaultValue = 0D });
@@ -6639,18 +6639,15 @@ namespace MelnoNix {
                 base.Columns.Add(this.columnEdY = new DataColumn("EdY", typeof(double)) { DefaultValue = 0D });
                 base.Columns.Add(this.columnEdZ = new DataColumn("EdZ", typeof(double)) { DefaultValue = 0D });
                 base.Columns.Add(this.columnBID = new DataColumn("BID", typeof(int)));
-                base.Columns.Add(new DataColumn("C12", typeof(string)) { DefaultValue = "" });
-                base.Columns.Add(new DataColumn("C13", typeof(string)) { DefaultValue = "" });
-                base.Columns.Add(new DataColumn("C14", typeof(string)) { DefaultValue = "" });
-                base.Columns.Add(this.columnYD = new DataColumn("YD", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(this.columnZD = new DataColumn("ZD", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(this.columnMID = new DataColumn("MID", typeof(string)) { DefaultValue = "" });
+                base.Columns.Add(this.columnGOSMain = new DataColumn("GOSMain", typeof(string)) { DefaultValue = "" });
+                base.Columns.Add(this.columnGOSSec = new DataColumn("GOSSec", typeof(string)) { DefaultValue = "" });
+                base.Columns.Add(this.columnSize1 = new DataColumn("Size1", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(this.columnSize2 = new DataColumn("Size2", typeof(double)) { DefaultValue = 0D });
                 base.Columns.Add(this.columnC = new DataColumn("C", typeof(double)) { DefaultValue = 0D });
                 base.Columns.Add(this.columnL = new DataColumn("L", typeof(double)) { DefaultValue = 0D });
                 base.Columns.Add(this.columnBN = new DataColumn("BN", typeof(string)) { DefaultValue = "" });
                 base.Columns.Add(this.columnFID = new DataColumn("FID", typeof(int)) { DefaultValue = 0 });
-                base.Columns.Add(this.columnGOSMain = new DataColumn("GOSMain", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(this.columnGOSSec = new DataColumn("GOSSec", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(this.columnMID = new DataColumn("MID", typeof(int)) { DefaultValue = 0 });
                 this.Constraints.Add(new UniqueConstraint("BeamMember_Key", new DataColumn[] {this.columnCMID}, true));
                 this.columnCMID.AutoIncrement = true;
                 this.columnCMID.AutoIncrementSeed = 1;
@@ -6680,8 +6677,8 @@ namespace MelnoNix {
                 }
                 set { this[this.tableBeamMember.ENIDColumn] = value; }
             }
-            public double Size1 { get { return ((double)(this[this.tableBeamMember.Size1Column])); } set { this[this.tableBeamMember.Size1Column] = value; } }
-            public double Size2 { get { return ((double)(this[this.tableBeamMember.Size2Column])); } set { this[this.tableBeamMember.Size2Column] = value; } }
+            public double YD { get { return ((double)(this[this.tableBeamMember.YDColumn])); } set { this[this.tableBeamMember.YDColumn] = value; } }
+            public double ZD { get { return ((double)(this[this.tableBeamMember.ZDColumn])); } set { this[this.tableBeamMember.ZDColumn] = value; } }
             public double beta { get { return ((double)(this[this.tableBeamMember.betaColumn])); } set { this[this.tableBeamMember.betaColumn] = value; } }
             public double SdX { get { return ((double)(this[this.tableBeamMember.SdXColumn])); } set { this[this.tableBeamMember.SdXColumn] = value; } }
             public double SdY { get { return ((double)(this[this.tableBeamMember.SdYColumn])); } set { this[this.tableBeamMember.SdYColumn] = value; } }
@@ -6696,15 +6693,15 @@ namespace MelnoNix {
                 }
                 set { this[this.tableBeamMember.BIDColumn] = value; }
             }
-            public double YD { get { return ((double)(this[this.tableBeamMember.YDColumn])); } set { this[this.tableBeamMember.YDColumn] = value; } }
-            public double ZD { get { return ((double)(this[this.tableBeamMember.ZDColumn])); } set { this[this.tableBeamMember.ZDColumn] = value; } }
+            public string MID { get { return ((string)(this[this.tableBeamMember.MIDColumn])); } set { this[this.tableBeamMember.MIDColumn] = value; } }
+            public string GOSMain { get { return ((string)(this[this.tableBeamMember.GOSMainColumn])); } set { this[this.tableBeamMember.GOSMainColumn] = value; } }
+            public string GOSSec { get { return ((string)(this[this.tableBeamMember.GOSSecColumn])); } set { this[this.tableBeamMember.GOSSecColumn] = value; } }
+            public double Size1 { get { return ((double)(this[this.tableBeamMember.Size1Column])); } set { this[this.tableBeamMember.Size1Column] = value; } }
+            public double Size2 { get { return ((double)(this[this.tableBeamMember.Size2Column])); } set { this[this.tableBeamMember.Size2Column] = value; } }
             public double C { get { return ((double)(this[this.tableBeamMember.CColumn])); } set { this[this.tableBeamMember.CColumn] = value; } }
             public double L { get { return ((double)(this[this.tableBeamMember.LColumn])); } set { this[this.tableBeamMember.LColumn] = value; } }
             public string BN { get { return ((string)(this[this.tableBeamMember.BNColumn])); } set { this[this.tableBeamMember.BNColumn] = value; } }
             public int FID { get { return ((int)(this[this.tableBeamMember.FIDColumn])); } set { this[this.tableBeamMember.FIDColumn] = value; } }
-            public double GOSMain { get { return ((double)(this[this.tableBeamMember.GOSMainColumn])); } set { this[this.tableBeamMember.GOSMainColumn] = value; } }
-            public double GOSSec { get { return ((double)(this[this.tableBeamMember.GOSSecColumn])); } set { this[this.tableBeamMember.GOSSecColumn] = value; } }
-            public int MID { get { return ((int)(this[this.tableBeamMember.MIDColumn])); } set { this[this.tableBeamMember.MIDColumn] = value; } }
             public NodesRow NodesRowByBeamStartNode {
                 get { return ((NodesRow)(this.GetParentRow(this.Table.ParentRelations["BeamStartNode"]))); }
                 set { this.SetParentRow(value, this.Table.ParentRelations["BeamStartNode"]); }
