@@ -2677,13 +2677,13 @@ namespace MelnoNix {
         }
         [global::System.Serializable()]
         public partial class CAPSDataTable : TypedTableBase<CAPSRow> {
-            private DataColumn columnACT;
-            private DataColumn columnCN;
-            private DataColumn columnFID;
             private DataColumn columnID;
+            private DataColumn columnFID;
+            private DataColumn columnCN;
             private DataColumn columnLF;
             private DataColumn columnLT;
             private DataColumn columnPID;
+            private DataColumn columnACT;
             public CAPSDataTable() {
                 this.TableName = "CAPS";
                 this.BeginInit();
@@ -2699,17 +2699,26 @@ namespace MelnoNix {
                 this.MinimumCapacity = table.MinimumCapacity;
             }
             protected CAPSDataTable(global::System.Runtime.Serialization.SerializationInfo info, global::System.Runtime.Serialization.StreamingContext context) : base(info, context) { this.InitVars(); }
-            public DataColumn ACTColumn { get { return this.columnACT; } }
-            public DataColumn CNColumn { get { return this.columnCN; } }
-            public DataColumn FIDColumn { get { return this.columnFID; } }
             public DataColumn IDColumn { get { return this.columnID; } }
+            public DataColumn FIDColumn { get { return this.columnFID; } }
+            public DataColumn CNColumn { get { return this.columnCN; } }
             public DataColumn LFColumn { get { return this.columnLF; } }
             public DataColumn LTColumn { get { return this.columnLT; } }
             public DataColumn PIDColumn { get { return this.columnPID; } }
+            public DataColumn ACTColumn { get { return this.columnACT; } }
             [global::System.ComponentModel.Browsable(false)]
             public int Count { get { return this.Rows.Count; } }
             public CAPSRow this[int index] { get { return ((CAPSRow)(this.Rows[index])); } }
             public void AddCAPSRow(CAPSRow row) { this.Rows.Add(row); }
+            public CAPSRow AddCAPSRow(FDRow parentFDRowByFK_FD_CAPS, string CN, double LF, double LT, double C4, string C5, PLINERow parentPLINERowByFK_PLINE_CAPS, string C7, double C8, double C9, double C10, string C11, string C12, string C13, string C14, string C15, double C16, double C17, double C18, double C19, double C20, bool C21, bool C22, bool ACT) {
+                CAPSRow rowCAPSRow = ((CAPSRow)(this.NewRow()));
+                object[] columnValuesArray = new object[] {null, null, CN, LF, LT, C4, C5, null, C7, C8, C9, C10, C11, C12, C13, C14, C15, C16, C17, C18, C19, C20, C21, C22, ACT};
+                if ((parentFDRowByFK_FD_CAPS != null)) { columnValuesArray[1] = parentFDRowByFK_FD_CAPS["ID"]; }
+                if ((parentPLINERowByFK_PLINE_CAPS != null)) { columnValuesArray[7] = parentPLINERowByFK_PLINE_CAPS["ID"]; }
+                rowCAPSRow.ItemArray = columnValuesArray;
+                this.Rows.Add(rowCAPSRow);
+                return rowCAPSRow;
+            }
             public CAPSRow FindByID(int ID) { return ((CAPSRow)(this.Rows.Find(new object[] {ID}))); }
             public override DataTable Clone() {
                 CAPSDataTable cln = ((CAPSDataTable)(base.Clone()));
@@ -2718,22 +2727,40 @@ namespace MelnoNix {
             }
             protected override DataTable CreateInstance() { return new CAPSDataTable(); }
             internal void InitVars() {
-                this.columnACT = base.Columns["ACT"];
-                this.columnCN = base.Columns["CN"];
-                this.columnFID = base.Columns["FID"];
                 this.columnID = base.Columns["ID"];
+                this.columnFID = base.Columns["FID"];
+                this.columnCN = base.Columns["CN"];
                 this.columnLF = base.Columns["LF"];
                 this.columnLT = base.Columns["LT"];
                 this.columnPID = base.Columns["PID"];
+                this.columnACT = base.Columns["ACT"];
             }
             private void InitClass() {
-                base.Columns.Add(this.columnACT = new DataColumn("ACT", typeof(bool)) { DefaultValue = false });
-                base.Columns.Add(this.columnCN = new DataColumn("CN", typeof(string)) { DefaultValue = "" });
-                base.Columns.Add(this.columnFID = new DataColumn("FID", typeof(int)));
                 base.Columns.Add(this.columnID = new DataColumn("ID", typeof(int)));
+                base.Columns.Add(this.columnFID = new DataColumn("FID", typeof(int)));
+                base.Columns.Add(this.columnCN = new DataColumn("CN", typeof(string)) { DefaultValue = "" });
                 base.Columns.Add(this.columnLF = new DataColumn("LF", typeof(double)) { DefaultValue = 0D });
                 base.Columns.Add(this.columnLT = new DataColumn("LT", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(new DataColumn("C4", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(new DataColumn("C5", typeof(string)) { DefaultValue = "" });
                 base.Columns.Add(this.columnPID = new DataColumn("PID", typeof(int)));
+                base.Columns.Add(new DataColumn("C7", typeof(string)) { DefaultValue = "" });
+                base.Columns.Add(new DataColumn("C8", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(new DataColumn("C9", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(new DataColumn("C10", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(new DataColumn("C11", typeof(string)) { DefaultValue = "" });
+                base.Columns.Add(new DataColumn("C12", typeof(string)) { DefaultValue = "" });
+                base.Columns.Add(new DataColumn("C13", typeof(string)) { DefaultValue = "" });
+                base.Columns.Add(new DataColumn("C14", typeof(string)) { DefaultValue = "" });
+                base.Columns.Add(new DataColumn("C15", typeof(string)) { DefaultValue = "" });
+                base.Columns.Add(new DataColumn("C16", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(new DataColumn("C17", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(new DataColumn("C18", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(new DataColumn("C19", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(new DataColumn("C20", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(new DataColumn("C21", typeof(bool)) { DefaultValue = false });
+                base.Columns.Add(new DataColumn("C22", typeof(bool)) { DefaultValue = false });
+                base.Columns.Add(this.columnACT = new DataColumn("ACT", typeof(bool)) { DefaultValue = false });
                 this.Constraints.Add(new UniqueConstraint("CAPS_Key", new DataColumn[] {this.columnID}, true));
                 this.columnID.AutoIncrement = true;
                 this.columnID.AutoIncrementSeed = 1;
@@ -2748,8 +2775,7 @@ namespace MelnoNix {
         public partial class CAPSRow : DataRow {
             private CAPSDataTable tableCAPS;
             internal CAPSRow(DataRowBuilder rb) : base(rb) { this.tableCAPS = ((CAPSDataTable)(this.Table)); }
-            public bool ACT { get { return ((bool)(this[this.tableCAPS.ACTColumn])); } set { this[this.tableCAPS.ACTColumn] = value; } }
-            public string CN { get { return ((string)(this[this.tableCAPS.CNColumn])); } set { this[this.tableCAPS.CNColumn] = value; } }
+            public int ID { get { return ((int)(this[this.tableCAPS.IDColumn])); } set { this[this.tableCAPS.IDColumn] = value; } }
             public int FID {
                 get {
                     try { return ((int)(this[this.tableCAPS.FIDColumn])); }
@@ -2757,7 +2783,7 @@ namespace MelnoNix {
                 }
                 set { this[this.tableCAPS.FIDColumn] = value; }
             }
-            public int ID { get { return ((int)(this[this.tableCAPS.IDColumn])); } set { this[this.tableCAPS.IDColumn] = value; } }
+            public string CN { get { return ((string)(this[this.tableCAPS.CNColumn])); } set { this[this.tableCAPS.CNColumn] = value; } }
             public double LF { get { return ((double)(this[this.tableCAPS.LFColumn])); } set { this[this.tableCAPS.LFColumn] = value; } }
             public double LT { get { return ((double)(this[this.tableCAPS.LTColumn])); } set { this[this.tableCAPS.LTColumn] = value; } }
             public int PID {
@@ -2767,6 +2793,7 @@ namespace MelnoNix {
                 }
                 set { this[this.tableCAPS.PIDColumn] = value; }
             }
+            public bool ACT { get { return ((bool)(this[this.tableCAPS.ACTColumn])); } set { this[this.tableCAPS.ACTColumn] = value; } }
             public FDRow FDRow {
                 get { return ((FDRow)(this.GetParentRow(this.Table.ParentRelations["FK_FD_CAPS"]))); }
                 set { this.SetParentRow(value, this.Table.ParentRelations["FK_FD_CAPS"]); }
@@ -3859,12 +3886,13 @@ namespace MelnoNix {
         }
         [global::System.Serializable()]
         public partial class PilesDataTable : TypedTableBase<PilesRow> {
-            private DataColumn columnACT;
+            private DataColumn columnID;
             private DataColumn columnCN;
             private DataColumn columnLF;
             private DataColumn columnLT;
-            private DataColumn columnPID;
             private DataColumn columnQty;
+            private DataColumn columnPID;
+            private DataColumn columnACT;
             public PilesDataTable() {
                 this.TableName = "Piles";
                 this.BeginInit();
@@ -3880,16 +3908,25 @@ namespace MelnoNix {
                 this.MinimumCapacity = table.MinimumCapacity;
             }
             protected PilesDataTable(global::System.Runtime.Serialization.SerializationInfo info, global::System.Runtime.Serialization.StreamingContext context) : base(info, context) { this.InitVars(); }
-            public DataColumn ACTColumn { get { return this.columnACT; } }
+            public DataColumn IDColumn { get { return this.columnID; } }
             public DataColumn CNColumn { get { return this.columnCN; } }
             public DataColumn LFColumn { get { return this.columnLF; } }
             public DataColumn LTColumn { get { return this.columnLT; } }
-            public DataColumn PIDColumn { get { return this.columnPID; } }
             public DataColumn QtyColumn { get { return this.columnQty; } }
+            public DataColumn PIDColumn { get { return this.columnPID; } }
+            public DataColumn ACTColumn { get { return this.columnACT; } }
             [global::System.ComponentModel.Browsable(false)]
             public int Count { get { return this.Rows.Count; } }
             public PilesRow this[int index] { get { return ((PilesRow)(this.Rows[index])); } }
             public void AddPilesRow(PilesRow row) { this.Rows.Add(row); }
+            public PilesRow AddPilesRow(string CN, double LF, double LT, double Qty, string C4, PLINERow parentPLINERowByFK_PLINE_Piles, double C6, double C7, string C8, string C9, bool ACT, double C11, double C12) {
+                PilesRow rowPilesRow = ((PilesRow)(this.NewRow()));
+                object[] columnValuesArray = new object[] {null, CN, LF, LT, Qty, C4, null, C6, C7, C8, C9, ACT, C11, C12};
+                if ((parentPLINERowByFK_PLINE_Piles != null)) { columnValuesArray[6] = parentPLINERowByFK_PLINE_Piles["ID"]; }
+                rowPilesRow.ItemArray = columnValuesArray;
+                this.Rows.Add(rowPilesRow);
+                return rowPilesRow;
+            }
             public override DataTable Clone() {
                 PilesDataTable cln = ((PilesDataTable)(base.Clone()));
                 cln.InitVars();
@@ -3897,20 +3934,34 @@ namespace MelnoNix {
             }
             protected override DataTable CreateInstance() { return new PilesDataTable(); }
             internal void InitVars() {
-                this.columnACT = base.Columns["ACT"];
+                this.columnID = base.Columns["ID"];
                 this.columnCN = base.Columns["CN"];
                 this.columnLF = base.Columns["LF"];
                 this.columnLT = base.Columns["LT"];
-                this.columnPID = base.Columns["PID"];
                 this.columnQty = base.Columns["Qty"];
+                this.columnPID = base.Columns["PID"];
+                this.columnACT = base.Columns["ACT"];
             }
             private void InitClass() {
-                base.Columns.Add(this.columnACT = new DataColumn("ACT", typeof(bool)) { DefaultValue = false });
+                base.Columns.Add(this.columnID = new DataColumn("ID", typeof(int)));
                 base.Columns.Add(this.columnCN = new DataColumn("CN", typeof(string)) { DefaultValue = "" });
                 base.Columns.Add(this.columnLF = new DataColumn("LF", typeof(double)) { DefaultValue = 0D });
                 base.Columns.Add(this.columnLT = new DataColumn("LT", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(this.columnPID = new DataColumn("PID", typeof(int)));
                 base.Columns.Add(this.columnQty = new DataColumn("Qty", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(new DataColumn("C4", typeof(string)) { DefaultValue = "" });
+                base.Columns.Add(this.columnPID = new DataColumn("PID", typeof(int)));
+                base.Columns.Add(new DataColumn("C6", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(new DataColumn("C7", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(new DataColumn("C8", typeof(string)) { DefaultValue = "" });
+                base.Columns.Add(new DataColumn("C9", typeof(string)) { DefaultValue = "" });
+                base.Columns.Add(this.columnACT = new DataColumn("ACT", typeof(bool)) { DefaultValue = false });
+                base.Columns.Add(new DataColumn("C11", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(new DataColumn("C12", typeof(double)) { DefaultValue = 0D });
+                this.Constraints.Add(new UniqueConstraint("Piles_Key", new DataColumn[] {this.columnID}, true));
+                this.columnID.AutoIncrement = true;
+                this.columnID.AutoIncrementSeed = 1;
+                this.columnID.AllowDBNull = false;
+                this.columnID.Unique = true;
             }
             public PilesRow NewPilesRow() { return ((PilesRow)(this.NewRow())); }
             protected override DataRow NewRowFromBuilder(DataRowBuilder builder) { return new PilesRow(builder); }
@@ -3920,10 +3971,11 @@ namespace MelnoNix {
         public partial class PilesRow : DataRow {
             private PilesDataTable tablePiles;
             internal PilesRow(DataRowBuilder rb) : base(rb) { this.tablePiles = ((PilesDataTable)(this.Table)); }
-            public bool ACT { get { return ((bool)(this[this.tablePiles.ACTColumn])); } set { this[this.tablePiles.ACTColumn] = value; } }
+            public int ID { get { return ((int)(this[this.tablePiles.IDColumn])); } set { this[this.tablePiles.IDColumn] = value; } }
             public string CN { get { return ((string)(this[this.tablePiles.CNColumn])); } set { this[this.tablePiles.CNColumn] = value; } }
             public double LF { get { return ((double)(this[this.tablePiles.LFColumn])); } set { this[this.tablePiles.LFColumn] = value; } }
             public double LT { get { return ((double)(this[this.tablePiles.LTColumn])); } set { this[this.tablePiles.LTColumn] = value; } }
+            public double Qty { get { return ((double)(this[this.tablePiles.QtyColumn])); } set { this[this.tablePiles.QtyColumn] = value; } }
             public int PID {
                 get {
                     try { return ((int)(this[this.tablePiles.PIDColumn])); }
@@ -3931,7 +3983,7 @@ namespace MelnoNix {
                 }
                 set { this[this.tablePiles.PIDColumn] = value; }
             }
-            public double Qty { get { return ((double)(this[this.tablePiles.QtyColumn])); } set { this[this.tablePiles.QtyColumn] = value; } }
+            public bool ACT { get { return ((bool)(this[this.tablePiles.ACTColumn])); } set { this[this.tablePiles.ACTColumn] = value; } }
             public PLINERow PLINERow {
                 get { return ((PLINERow)(this.GetParentRow(this.Table.ParentRelations["FK_PLINE_Piles"]))); }
                 set { this.SetParentRow(value, this.Table.ParentRelations["FK_PLINE_Piles"]); }
@@ -4009,20 +4061,21 @@ namespace MelnoNix {
         }
         [global::System.Serializable()]
         public partial class SpecialDataTable : TypedTableBase<SpecialRow> {
-            private DataColumn columnACT;
+            private DataColumn columnID;
+            private DataColumn columnName;
+            private DataColumn columnCat;
+            private DataColumn columnLF;
+            private DataColumn columnLT;
             private DataColumn columnArc;
+            private DataColumn columnPL;
+            private DataColumn columnFID;
+            private DataColumn columnACT;
+            private DataColumn columnSpl;
             private DataColumn columnB2X;
             private DataColumn columnB2Y;
             private DataColumn columnB2Z;
             private DataColumn columnCX;
             private DataColumn columnCY;
-            private DataColumn columnCat;
-            private DataColumn columnFID;
-            private DataColumn columnLF;
-            private DataColumn columnLT;
-            private DataColumn columnName;
-            private DataColumn columnPL;
-            private DataColumn columnSpl;
             private DataColumn columnVol;
             public SpecialDataTable() {
                 this.TableName = "Special";
@@ -4039,25 +4092,37 @@ namespace MelnoNix {
                 this.MinimumCapacity = table.MinimumCapacity;
             }
             protected SpecialDataTable(global::System.Runtime.Serialization.SerializationInfo info, global::System.Runtime.Serialization.StreamingContext context) : base(info, context) { this.InitVars(); }
-            public DataColumn ACTColumn { get { return this.columnACT; } }
+            public DataColumn IDColumn { get { return this.columnID; } }
+            public DataColumn NameColumn { get { return this.columnName; } }
+            public DataColumn CatColumn { get { return this.columnCat; } }
+            public DataColumn LFColumn { get { return this.columnLF; } }
+            public DataColumn LTColumn { get { return this.columnLT; } }
             public DataColumn ArcColumn { get { return this.columnArc; } }
+            public DataColumn PLColumn { get { return this.columnPL; } }
+            public DataColumn FIDColumn { get { return this.columnFID; } }
+            public DataColumn ACTColumn { get { return this.columnACT; } }
+            public DataColumn SplColumn { get { return this.columnSpl; } }
             public DataColumn B2XColumn { get { return this.columnB2X; } }
             public DataColumn B2YColumn { get { return this.columnB2Y; } }
             public DataColumn B2ZColumn { get { return this.columnB2Z; } }
             public DataColumn CXColumn { get { return this.columnCX; } }
             public DataColumn CYColumn { get { return this.columnCY; } }
-            public DataColumn CatColumn { get { return this.columnCat; } }
-            public DataColumn FIDColumn { get { return this.columnFID; } }
-            public DataColumn LFColumn { get { return this.columnLF; } }
-            public DataColumn LTColumn { get { return this.columnLT; } }
-            public DataColumn NameColumn { get { return this.columnName; } }
-            public DataColumn PLColumn { get { return this.columnPL; } }
-            public DataColumn SplColumn { get { return this.columnSpl; } }
             public DataColumn VolColumn { get { return this.columnVol; } }
             [global::System.ComponentModel.Browsable(false)]
             public int Count { get { return this.Rows.Count; } }
             public SpecialRow this[int index] { get { return ((SpecialRow)(this.Rows[index])); } }
             public void AddSpecialRow(SpecialRow row) { this.Rows.Add(row); }
+            public SpecialRow AddSpecialRow(string Name, string Cat, double LF, double LT, double C4, ARCRow parentARCRowByFK_ARC_Special, PLINERow parentPLINERowByFK_PLINE_Special, FDRow parentFDRowByFD_Special, bool ACT, double C9, double C10, double C11, double C12, double C13, double C14, double C15, double C16, double C17, double C18, double C19, double C20, double C21, SplStairCaseRow parentSplStairCaseRowByFK_SplStairCase_Special) {
+                SpecialRow rowSpecialRow = ((SpecialRow)(this.NewRow()));
+                object[] columnValuesArray = new object[] {null, Name, Cat, LF, LT, C4, null, null, null, ACT, C9, C10, C11, C12, C13, C14, C15, C16, C17, C18, C19, C20, C21, null};
+                if ((parentARCRowByFK_ARC_Special != null)) { columnValuesArray[6] = parentARCRowByFK_ARC_Special["ID"]; }
+                if ((parentPLINERowByFK_PLINE_Special != null)) { columnValuesArray[7] = parentPLINERowByFK_PLINE_Special["ID"]; }
+                if ((parentFDRowByFD_Special != null)) { columnValuesArray[8] = parentFDRowByFD_Special["ID"]; }
+                if ((parentSplStairCaseRowByFK_SplStairCase_Special != null)) { columnValuesArray[23] = parentSplStairCaseRowByFK_SplStairCase_Special["SID"]; }
+                rowSpecialRow.ItemArray = columnValuesArray;
+                this.Rows.Add(rowSpecialRow);
+                return rowSpecialRow;
+            }
             public override DataTable Clone() {
                 SpecialDataTable cln = ((SpecialDataTable)(base.Clone()));
                 cln.InitVars();
@@ -4065,38 +4130,59 @@ namespace MelnoNix {
             }
             protected override DataTable CreateInstance() { return new SpecialDataTable(); }
             internal void InitVars() {
-                this.columnACT = base.Columns["ACT"];
+                this.columnID = base.Columns["ID"];
+                this.columnName = base.Columns["Name"];
+                this.columnCat = base.Columns["Cat"];
+                this.columnLF = base.Columns["LF"];
+                this.columnLT = base.Columns["LT"];
                 this.columnArc = base.Columns["Arc"];
+                this.columnPL = base.Columns["PL"];
+                this.columnFID = base.Columns["FID"];
+                this.columnACT = base.Columns["ACT"];
+                this.columnSpl = base.Columns["Spl"];
                 this.columnB2X = base.Columns["B2X"];
                 this.columnB2Y = base.Columns["B2Y"];
                 this.columnB2Z = base.Columns["B2Z"];
                 this.columnCX = base.Columns["CX"];
                 this.columnCY = base.Columns["CY"];
-                this.columnCat = base.Columns["Cat"];
-                this.columnFID = base.Columns["FID"];
-                this.columnLF = base.Columns["LF"];
-                this.columnLT = base.Columns["LT"];
-                this.columnName = base.Columns["Name"];
-                this.columnPL = base.Columns["PL"];
-                this.columnSpl = base.Columns["Spl"];
                 this.columnVol = base.Columns["Vol"];
             }
             private void InitClass() {
-                base.Columns.Add(this.columnACT = new DataColumn("ACT", typeof(bool)) { DefaultValue = false });
+                base.Columns.Add(this.columnID = new DataColumn("ID", typeof(int)));
+                base.Columns.Add(this.columnName = new DataColumn("Name", typeof(string)) { DefaultValue = "" });
+                base.Columns.Add(this.columnCat = new DataColumn("Cat", typeof(string)) { DefaultValue = "" });
+                base.Columns.Add(this.columnLF = new DataColumn("LF", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(this.columnLT = new DataColumn("LT", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(new DataColumn("C4", typeof(double)) { DefaultValue = 0D });
                 base.Columns.Add(this.columnArc = new DataColumn("Arc", typeof(int)));
+                base.Columns.Add(this.columnPL = new DataColumn("PL", typeof(int)));
+                base.Columns.Add(this.columnFID = new DataColumn("FID", typeof(int)));
+                base.Columns.Add(this.columnACT = new DataColumn("ACT", typeof(bool)) { DefaultValue = false });
+                base.Columns.Add(new DataColumn("C9", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(new DataColumn("C10", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(new DataColumn("C11", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(new DataColumn("C12", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(new DataColumn("C13", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(new DataColumn("C14", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(new DataColumn("C15", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(new DataColumn("C16", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(new DataColumn("C17", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(new DataColumn("C18", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(new DataColumn("C19", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(new DataColumn("C20", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(new DataColumn("C21", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(this.columnSpl = new DataColumn("Spl", typeof(int)));
                 base.Columns.Add(this.columnB2X = new DataColumn("B2X", typeof(double)) { DefaultValue = 0D });
                 base.Columns.Add(this.columnB2Y = new DataColumn("B2Y", typeof(double)) { DefaultValue = 0D });
                 base.Columns.Add(this.columnB2Z = new DataColumn("B2Z", typeof(double)) { DefaultValue = 0D });
                 base.Columns.Add(this.columnCX = new DataColumn("CX", typeof(double)) { DefaultValue = 0D });
                 base.Columns.Add(this.columnCY = new DataColumn("CY", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(this.columnCat = new DataColumn("Cat", typeof(string)) { DefaultValue = "" });
-                base.Columns.Add(this.columnFID = new DataColumn("FID", typeof(int)));
-                base.Columns.Add(this.columnLF = new DataColumn("LF", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(this.columnLT = new DataColumn("LT", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(this.columnName = new DataColumn("Name", typeof(string)) { DefaultValue = "" });
-                base.Columns.Add(this.columnPL = new DataColumn("PL", typeof(int)));
-                base.Columns.Add(this.columnSpl = new DataColumn("Spl", typeof(int)));
                 base.Columns.Add(this.columnVol = new DataColumn("Vol", typeof(double)) { DefaultValue = 0D });
+                this.Constraints.Add(new UniqueConstraint("Special_Key", new DataColumn[] {this.columnID}, true));
+                this.columnID.AutoIncrement = true;
+                this.columnID.AutoIncrementSeed = 1;
+                this.columnID.AllowDBNull = false;
+                this.columnID.Unique = true;
             }
             public SpecialRow NewSpecialRow() { return ((SpecialRow)(this.NewRow())); }
             protected override DataRow NewRowFromBuilder(DataRowBuilder builder) { return new SpecialRow(builder); }
@@ -4106,7 +4192,11 @@ namespace MelnoNix {
         public partial class SpecialRow : DataRow {
             private SpecialDataTable tableSpecial;
             internal SpecialRow(DataRowBuilder rb) : base(rb) { this.tableSpecial = ((SpecialDataTable)(this.Table)); }
-            public bool ACT { get { return ((bool)(this[this.tableSpecial.ACTColumn])); } set { this[this.tableSpecial.ACTColumn] = value; } }
+            public int ID { get { return ((int)(this[this.tableSpecial.IDColumn])); } set { this[this.tableSpecial.IDColumn] = value; } }
+            public string Name { get { return ((string)(this[this.tableSpecial.NameColumn])); } set { this[this.tableSpecial.NameColumn] = value; } }
+            public string Cat { get { return ((string)(this[this.tableSpecial.CatColumn])); } set { this[this.tableSpecial.CatColumn] = value; } }
+            public double LF { get { return ((double)(this[this.tableSpecial.LFColumn])); } set { this[this.tableSpecial.LFColumn] = value; } }
+            public double LT { get { return ((double)(this[this.tableSpecial.LTColumn])); } set { this[this.tableSpecial.LTColumn] = value; } }
             public int Arc {
                 get {
                     try { return ((int)(this[this.tableSpecial.ArcColumn])); }
@@ -4114,22 +4204,6 @@ namespace MelnoNix {
                 }
                 set { this[this.tableSpecial.ArcColumn] = value; }
             }
-            public double B2X { get { return ((double)(this[this.tableSpecial.B2XColumn])); } set { this[this.tableSpecial.B2XColumn] = value; } }
-            public double B2Y { get { return ((double)(this[this.tableSpecial.B2YColumn])); } set { this[this.tableSpecial.B2YColumn] = value; } }
-            public double B2Z { get { return ((double)(this[this.tableSpecial.B2ZColumn])); } set { this[this.tableSpecial.B2ZColumn] = value; } }
-            public double CX { get { return ((double)(this[this.tableSpecial.CXColumn])); } set { this[this.tableSpecial.CXColumn] = value; } }
-            public double CY { get { return ((double)(this[this.tableSpecial.CYColumn])); } set { this[this.tableSpecial.CYColumn] = value; } }
-            public string Cat { get { return ((string)(this[this.tableSpecial.CatColumn])); } set { this[this.tableSpecial.CatColumn] = value; } }
-            public int FID {
-                get {
-                    try { return ((int)(this[this.tableSpecial.FIDColumn])); }
-                    catch (global::System.InvalidCastException e) { throw new StrongTypingException("The value for column \'FID\' in table \'Special\' is DBNull.", e); }
-                }
-                set { this[this.tableSpecial.FIDColumn] = value; }
-            }
-            public double LF { get { return ((double)(this[this.tableSpecial.LFColumn])); } set { this[this.tableSpecial.LFColumn] = value; } }
-            public double LT { get { return ((double)(this[this.tableSpecial.LTColumn])); } set { this[this.tableSpecial.LTColumn] = value; } }
-            public string Name { get { return ((string)(this[this.tableSpecial.NameColumn])); } set { this[this.tableSpecial.NameColumn] = value; } }
             public int PL {
                 get {
                     try { return ((int)(this[this.tableSpecial.PLColumn])); }
@@ -4137,6 +4211,14 @@ namespace MelnoNix {
                 }
                 set { this[this.tableSpecial.PLColumn] = value; }
             }
+            public int FID {
+                get {
+                    try { return ((int)(this[this.tableSpecial.FIDColumn])); }
+                    catch (global::System.InvalidCastException e) { throw new StrongTypingException("The value for column \'FID\' in table \'Special\' is DBNull.", e); }
+                }
+                set { this[this.tableSpecial.FIDColumn] = value; }
+            }
+            public bool ACT { get { return ((bool)(this[this.tableSpecial.ACTColumn])); } set { this[this.tableSpecial.ACTColumn] = value; } }
             public int Spl {
                 get {
                     try { return ((int)(this[this.tableSpecial.SplColumn])); }
@@ -4144,6 +4226,11 @@ namespace MelnoNix {
                 }
                 set { this[this.tableSpecial.SplColumn] = value; }
             }
+            public double B2X { get { return ((double)(this[this.tableSpecial.B2XColumn])); } set { this[this.tableSpecial.B2XColumn] = value; } }
+            public double B2Y { get { return ((double)(this[this.tableSpecial.B2YColumn])); } set { this[this.tableSpecial.B2YColumn] = value; } }
+            public double B2Z { get { return ((double)(this[this.tableSpecial.B2ZColumn])); } set { this[this.tableSpecial.B2ZColumn] = value; } }
+            public double CX { get { return ((double)(this[this.tableSpecial.CXColumn])); } set { this[this.tableSpecial.CXColumn] = value; } }
+            public double CY { get { return ((double)(this[this.tableSpecial.CYColumn])); } set { this[this.tableSpecial.CYColumn] = value; } }
             public double Vol { get { return ((double)(this[this.tableSpecial.VolColumn])); } set { this[this.tableSpecial.VolColumn] = value; } }
             public SplStairCaseRow SplStairCaseRow {
                 get { return ((SplStairCaseRow)(this.GetParentRow(this.Table.ParentRelations["FK_SplStairCase_Special"]))); }
@@ -8682,11 +8769,12 @@ namespace MelnoNix {
         }
         [global::System.Serializable()]
         public partial class BeamDeflectionDataTable : TypedTableBase<BeamDeflectionRow> {
-            private DataColumn columnDY;
-            private DataColumn columnLC;
-            private DataColumn columnLable;
-            private DataColumn columnLoc;
+            private DataColumn columnID;
             private DataColumn columnMID;
+            private DataColumn columnLable;
+            private DataColumn columnLC;
+            private DataColumn columnLoc;
+            private DataColumn columnDY;
             public BeamDeflectionDataTable() {
                 this.TableName = "BeamDeflection";
                 this.BeginInit();
@@ -8702,11 +8790,12 @@ namespace MelnoNix {
                 this.MinimumCapacity = table.MinimumCapacity;
             }
             protected BeamDeflectionDataTable(global::System.Runtime.Serialization.SerializationInfo info, global::System.Runtime.Serialization.StreamingContext context) : base(info, context) { this.InitVars(); }
-            public DataColumn DYColumn { get { return this.columnDY; } }
-            public DataColumn LCColumn { get { return this.columnLC; } }
-            public DataColumn LableColumn { get { return this.columnLable; } }
-            public DataColumn LocColumn { get { return this.columnLoc; } }
+            public DataColumn IDColumn { get { return this.columnID; } }
             public DataColumn MIDColumn { get { return this.columnMID; } }
+            public DataColumn LableColumn { get { return this.columnLable; } }
+            public DataColumn LCColumn { get { return this.columnLC; } }
+            public DataColumn LocColumn { get { return this.columnLoc; } }
+            public DataColumn DYColumn { get { return this.columnDY; } }
             [global::System.ComponentModel.Browsable(false)]
             public int Count { get { return this.Rows.Count; } }
             public BeamDeflectionRow this[int index] { get { return ((BeamDeflectionRow)(this.Rows[index])); } }
@@ -8718,18 +8807,25 @@ namespace MelnoNix {
             }
             protected override DataTable CreateInstance() { return new BeamDeflectionDataTable(); }
             internal void InitVars() {
-                this.columnDY = base.Columns["DY"];
-                this.columnLC = base.Columns["LC"];
-                this.columnLable = base.Columns["Lable"];
-                this.columnLoc = base.Columns["Loc"];
+                this.columnID = base.Columns["ID"];
                 this.columnMID = base.Columns["MID"];
+                this.columnLable = base.Columns["Lable"];
+                this.columnLC = base.Columns["LC"];
+                this.columnLoc = base.Columns["Loc"];
+                this.columnDY = base.Columns["DY"];
             }
             private void InitClass() {
-                base.Columns.Add(this.columnDY = new DataColumn("DY", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(this.columnLC = new DataColumn("LC", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(this.columnLable = new DataColumn("Lable", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(this.columnLoc = new DataColumn("Loc", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(this.columnID = new DataColumn("ID", typeof(int)));
                 base.Columns.Add(this.columnMID = new DataColumn("MID", typeof(int)));
+                base.Columns.Add(this.columnLable = new DataColumn("Lable", typeof(string)) { DefaultValue = "" });
+                base.Columns.Add(this.columnLC = new DataColumn("LC", typeof(string)) { DefaultValue = "" });
+                base.Columns.Add(this.columnLoc = new DataColumn("Loc", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(this.columnDY = new DataColumn("DY", typeof(double)) { DefaultValue = 0D });
+                this.Constraints.Add(new UniqueConstraint("BeamDeflection_Key", new DataColumn[] {this.columnID}, true));
+                this.columnID.AutoIncrement = true;
+                this.columnID.AutoIncrementSeed = 1;
+                this.columnID.AllowDBNull = false;
+                this.columnID.Unique = true;
             }
             public BeamDeflectionRow NewBeamDeflectionRow() { return ((BeamDeflectionRow)(this.NewRow())); }
             protected override DataRow NewRowFromBuilder(DataRowBuilder builder) { return new BeamDeflectionRow(builder); }
@@ -8739,10 +8835,7 @@ namespace MelnoNix {
         public partial class BeamDeflectionRow : DataRow {
             private BeamDeflectionDataTable tableBeamDeflection;
             internal BeamDeflectionRow(DataRowBuilder rb) : base(rb) { this.tableBeamDeflection = ((BeamDeflectionDataTable)(this.Table)); }
-            public double DY { get { return ((double)(this[this.tableBeamDeflection.DYColumn])); } set { this[this.tableBeamDeflection.DYColumn] = value; } }
-            public double LC { get { return ((double)(this[this.tableBeamDeflection.LCColumn])); } set { this[this.tableBeamDeflection.LCColumn] = value; } }
-            public double Lable { get { return ((double)(this[this.tableBeamDeflection.LableColumn])); } set { this[this.tableBeamDeflection.LableColumn] = value; } }
-            public double Loc { get { return ((double)(this[this.tableBeamDeflection.LocColumn])); } set { this[this.tableBeamDeflection.LocColumn] = value; } }
+            public int ID { get { return ((int)(this[this.tableBeamDeflection.IDColumn])); } set { this[this.tableBeamDeflection.IDColumn] = value; } }
             public int MID {
                 get {
                     try { return ((int)(this[this.tableBeamDeflection.MIDColumn])); }
@@ -8750,6 +8843,10 @@ namespace MelnoNix {
                 }
                 set { this[this.tableBeamDeflection.MIDColumn] = value; }
             }
+            public string Lable { get { return ((string)(this[this.tableBeamDeflection.LableColumn])); } set { this[this.tableBeamDeflection.LableColumn] = value; } }
+            public string LC { get { return ((string)(this[this.tableBeamDeflection.LCColumn])); } set { this[this.tableBeamDeflection.LCColumn] = value; } }
+            public double Loc { get { return ((double)(this[this.tableBeamDeflection.LocColumn])); } set { this[this.tableBeamDeflection.LocColumn] = value; } }
+            public double DY { get { return ((double)(this[this.tableBeamDeflection.DYColumn])); } set { this[this.tableBeamDeflection.DYColumn] = value; } }
             public BeamMemberRow BeamMemberRow {
                 get { return ((BeamMemberRow)(this.GetParentRow(this.Table.ParentRelations["BeamMember_BeamDeflection"]))); }
                 set { this.SetParentRow(value, this.Table.ParentRelations["BeamMember_BeamDeflection"]); }
