@@ -5854,9 +5854,9 @@ namespace MelnoNix {
                 this.columnSWRt = base.Columns["SWRt"];
             }
             private void InitClass() {
-                base.Columns.Add(this.columnBBTDia = new DataColumn("BBTDia", typeof(int)) { DefaultValue = 0 });
+                base.Columns.Add(this.columnBBTDia = new DataColumn("BBTDia", typeof(double)) { DefaultValue = 0D });
                 base.Columns.Add(this.columnBBTNrLt = new DataColumn("BBTNrLt", typeof(int)) { DefaultValue = 0 });
-                base.Columns.Add(this.columnBTTDia = new DataColumn("BTTDia", typeof(int)) { DefaultValue = 0 });
+                base.Columns.Add(this.columnBTTDia = new DataColumn("BTTDia", typeof(double)) { DefaultValue = 0D });
                 base.Columns.Add(this.columnBTTNr = new DataColumn("BTTNr", typeof(int)) { DefaultValue = 0 });
                 base.Columns.Add(this.columnBmID = new DataColumn("BmID", typeof(int)));
                 base.Columns.Add(this.columnLF = new DataColumn("LF", typeof(double)) { DefaultValue = 0D });
@@ -5876,9 +5876,9 @@ namespace MelnoNix {
         public partial class BeamBarsRow : DataRow {
             private BeamBarsDataTable tableBeamBars;
             internal BeamBarsRow(DataRowBuilder rb) : base(rb) { this.tableBeamBars = ((BeamBarsDataTable)(this.Table)); }
-            public int BBTDia { get { return ((int)(this[this.tableBeamBars.BBTDiaColumn])); } set { this[this.tableBeamBars.BBTDiaColumn] = value; } }
+            public double BBTDia { get { return ((double)(this[this.tableBeamBars.BBTDiaColumn])); } set { this[this.tableBeamBars.BBTDiaColumn] = value; } }
             public int BBTNrLt { get { return ((int)(this[this.tableBeamBars.BBTNrLtColumn])); } set { this[this.tableBeamBars.BBTNrLtColumn] = value; } }
-            public int BTTDia { get { return ((int)(this[this.tableBeamBars.BTTDiaColumn])); } set { this[this.tableBeamBars.BTTDiaColumn] = value; } }
+            public double BTTDia { get { return ((double)(this[this.tableBeamBars.BTTDiaColumn])); } set { this[this.tableBeamBars.BTTDiaColumn] = value; } }
             public int BTTNr { get { return ((int)(this[this.tableBeamBars.BTTNrColumn])); } set { this[this.tableBeamBars.BTTNrColumn] = value; } }
             public int BmID {
                 get {
@@ -6054,9 +6054,9 @@ namespace MelnoNix {
                 this.columnTy = base.Columns["Ty"];
             }
             private void InitClass() {
-                base.Columns.Add(this.columnDia = new DataColumn("Dia", typeof(int)) { DefaultValue = 0 });
+                base.Columns.Add(this.columnDia = new DataColumn("Dia", typeof(double)) { DefaultValue = 0D });
                 base.Columns.Add(this.columnFTID = new DataColumn("FTID", typeof(int)));
-                base.Columns.Add(this.columnLBLen = new DataColumn("LBLen", typeof(int)) { DefaultValue = 0 });
+                base.Columns.Add(this.columnLBLen = new DataColumn("LBLen", typeof(double)) { DefaultValue = 0D });
                 base.Columns.Add(this.columnLF = new DataColumn("LF", typeof(double)) { DefaultValue = 0D });
                 base.Columns.Add(this.columnLT = new DataColumn("LT", typeof(double)) { DefaultValue = 0D });
                 base.Columns.Add(this.columnNr = new DataColumn("Nr", typeof(int)) { DefaultValue = 0 });
@@ -6071,7 +6071,7 @@ namespace MelnoNix {
         public partial class FTBarsRow : DataRow {
             private FTBarsDataTable tableFTBars;
             internal FTBarsRow(DataRowBuilder rb) : base(rb) { this.tableFTBars = ((FTBarsDataTable)(this.Table)); }
-            public int Dia { get { return ((int)(this[this.tableFTBars.DiaColumn])); } set { this[this.tableFTBars.DiaColumn] = value; } }
+            public double Dia { get { return ((double)(this[this.tableFTBars.DiaColumn])); } set { this[this.tableFTBars.DiaColumn] = value; } }
             public int FTID {
                 get {
                     try { return ((int)(this[this.tableFTBars.FTIDColumn])); }
@@ -6079,7 +6079,7 @@ namespace MelnoNix {
                 }
                 set { this[this.tableFTBars.FTIDColumn] = value; }
             }
-            public int LBLen { get { return ((int)(this[this.tableFTBars.LBLenColumn])); } set { this[this.tableFTBars.LBLenColumn] = value; } }
+            public double LBLen { get { return ((double)(this[this.tableFTBars.LBLenColumn])); } set { this[this.tableFTBars.LBLenColumn] = value; } }
             public double LF { get { return ((double)(this[this.tableFTBars.LFColumn])); } set { this[this.tableFTBars.LFColumn] = value; } }
             public double LT { get { return ((double)(this[this.tableFTBars.LTColumn])); } set { this[this.tableFTBars.LTColumn] = value; } }
             public int Nr { get { return ((int)(this[this.tableFTBars.NrColumn])); } set { this[this.tableFTBars.NrColumn] = value; } }
@@ -7953,9 +7953,9 @@ namespace MelnoNix {
             }
             private void InitClass() {
                 base.Columns.Add(this.columnID = new DataColumn("ID", typeof(int)));
-                base.Columns.Add(this.columnLx = new DataColumn("Lx", typeof(int)) { DefaultValue = 0 });
+                base.Columns.Add(this.columnLx = new DataColumn("Lx", typeof(double)) { DefaultValue = 0D });
                 base.Columns.Add(this.columnLxR = new DataColumn("LxR", typeof(string)) { DefaultValue = "" });
-                base.Columns.Add(this.columnLy = new DataColumn("Ly", typeof(int)) { DefaultValue = 0 });
+                base.Columns.Add(this.columnLy = new DataColumn("Ly", typeof(double)) { DefaultValue = 0D });
                 base.Columns.Add(this.columnLyR = new DataColumn("LyR", typeof(string)) { DefaultValue = "" });
                 base.Columns.Add(this.columnMID = new DataColumn("MID", typeof(int)));
                 this.Constraints.Add(new UniqueConstraint("FootingDetailing_Key", new DataColumn[] {this.columnID}, true));
@@ -7973,9 +7973,9 @@ namespace MelnoNix {
             private FootingDetailingDataTable tableFootingDetailing;
             internal FootingDetailingRow(DataRowBuilder rb) : base(rb) { this.tableFootingDetailing = ((FootingDetailingDataTable)(this.Table)); }
             public int ID { get { return ((int)(this[this.tableFootingDetailing.IDColumn])); } set { this[this.tableFootingDetailing.IDColumn] = value; } }
-            public int Lx { get { return ((int)(this[this.tableFootingDetailing.LxColumn])); } set { this[this.tableFootingDetailing.LxColumn] = value; } }
+            public double Lx { get { return ((double)(this[this.tableFootingDetailing.LxColumn])); } set { this[this.tableFootingDetailing.LxColumn] = value; } }
             public string LxR { get { return ((string)(this[this.tableFootingDetailing.LxRColumn])); } set { this[this.tableFootingDetailing.LxRColumn] = value; } }
-            public int Ly { get { return ((int)(this[this.tableFootingDetailing.LyColumn])); } set { this[this.tableFootingDetailing.LyColumn] = value; } }
+            public double Ly { get { return ((double)(this[this.tableFootingDetailing.LyColumn])); } set { this[this.tableFootingDetailing.LyColumn] = value; } }
             public string LyR { get { return ((string)(this[this.tableFootingDetailing.LyRColumn])); } set { this[this.tableFootingDetailing.LyRColumn] = value; } }
             public int MID {
                 get {

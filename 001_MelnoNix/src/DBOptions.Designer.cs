@@ -773,7 +773,7 @@ namespace MelnoNix {
             public int Count { get { return this.Rows.Count; } }
             public BeamSpecRow this[int index] { get { return ((BeamSpecRow)(this.Rows[index])); } }
             public void AddBeamSpecRow(BeamSpecRow row) { this.Rows.Add(row); }
-            public BeamSpecRow AddBeamSpecRow(double MinRF, double MaxRF, double C2, double MinDiaBar, double C4, double SpVMin, double C6, double C7, double MinCover, int C9, double TTMSL, double C11, int SpHMax, double SpHMin, int C14, double C15, double MinStrirrupDia, double MaxSpacEffDepth, int C18, int MainBarClr, int StirrupsClr, int C21, int C22, int C23, bool Solid, int SolidClr, int PrfHook) {
+            public BeamSpecRow AddBeamSpecRow(double MinRF, double MaxRF, double C2, double MinDiaBar, double C4, double SpVMin, double C6, double C7, double MinCover, int C9, double TTMSL, double C11, double SpHMax, double SpHMin, int C14, double C15, double MinStrirrupDia, double MaxSpacEffDepth, int C18, int MainBarClr, int StirrupsClr, int C21, int C22, int C23, bool Solid, int SolidClr, int PrfHook) {
                 BeamSpecRow rowBeamSpecRow = ((BeamSpecRow)(this.NewRow()));
                 object[] columnValuesArray = new object[] {MinRF, MaxRF, C2, MinDiaBar, C4, SpVMin, C6, C7, MinCover, C9, TTMSL, C11, SpHMax, SpHMin, C14, C15, MinStrirrupDia, MaxSpacEffDepth, C18, MainBarClr, StirrupsClr, C21, C22, C23, Solid, SolidClr, PrfHook};
                 rowBeamSpecRow.ItemArray = columnValuesArray;
@@ -816,7 +816,7 @@ namespace MelnoNix {
                 base.Columns.Add(new DataColumn("C9", typeof(int)) { DefaultValue = 0 });
                 base.Columns.Add(this.columnTTMSL = new DataColumn("TTMSL", typeof(double)) { DefaultValue = 0D });
                 base.Columns.Add(new DataColumn("C11", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(this.columnSpHMax = new DataColumn("SpHMax", typeof(int)) { DefaultValue = 0 });
+                base.Columns.Add(this.columnSpHMax = new DataColumn("SpHMax", typeof(double)) { DefaultValue = 0D });
                 base.Columns.Add(this.columnSpHMin = new DataColumn("SpHMin", typeof(double)) { DefaultValue = 0D });
                 base.Columns.Add(new DataColumn("C14", typeof(int)) { DefaultValue = 0 });
                 base.Columns.Add(new DataColumn("C15", typeof(double)) { DefaultValue = 0D });
@@ -846,7 +846,7 @@ namespace MelnoNix {
             public double SpVMin { get { return ((double)(this[this.tableBeamSpec.SpVMinColumn])); } set { this[this.tableBeamSpec.SpVMinColumn] = value; } }
             public double MinCover { get { return ((double)(this[this.tableBeamSpec.MinCoverColumn])); } set { this[this.tableBeamSpec.MinCoverColumn] = value; } }
             public double TTMSL { get { return ((double)(this[this.tableBeamSpec.TTMSLColumn])); } set { this[this.tableBeamSpec.TTMSLColumn] = value; } }
-            public int SpHMax { get { return ((int)(this[this.tableBeamSpec.SpHMaxColumn])); } set { this[this.tableBeamSpec.SpHMaxColumn] = value; } }
+            public double SpHMax { get { return ((double)(this[this.tableBeamSpec.SpHMaxColumn])); } set { this[this.tableBeamSpec.SpHMaxColumn] = value; } }
             public double SpHMin { get { return ((double)(this[this.tableBeamSpec.SpHMinColumn])); } set { this[this.tableBeamSpec.SpHMinColumn] = value; } }
             public double MinStrirrupDia { get { return ((double)(this[this.tableBeamSpec.MinStrirrupDiaColumn])); } set { this[this.tableBeamSpec.MinStrirrupDiaColumn] = value; } }
             public double MaxSpacEffDepth { get { return ((double)(this[this.tableBeamSpec.MaxSpacEffDepthColumn])); } set { this[this.tableBeamSpec.MaxSpacEffDepthColumn] = value; } }
@@ -2040,7 +2040,7 @@ namespace MelnoNix {
             public int Count { get { return this.Rows.Count; } }
             public FootingSpecRow this[int index] { get { return ((FootingSpecRow)(this.Rows[index])); } }
             public void AddFootingSpecRow(FootingSpecRow row) { this.Rows.Add(row); }
-            public FootingSpecRow AddFootingSpecRow(double LeastCount, double MinCover, double C2, double C3, double C4, double C5, double C6, double C7, double C8, double C9, int MinDiaStBars, int XBarDia, int YBarDia, string C13, double C14, int NoofSteps, double StepHeight, double Stepoffset, string C18, double MinDimAboutLx, double MinDimAboutLy, double Thick, int C22, int C23, int C24, bool C25, int C26) {
+            public FootingSpecRow AddFootingSpecRow(double LeastCount, double MinCover, double C2, double C3, double C4, double C5, double C6, double C7, double C8, double C9, double MinDiaStBars, double XBarDia, double YBarDia, string C13, double C14, int NoofSteps, double StepHeight, double Stepoffset, string C18, double MinDimAboutLx, double MinDimAboutLy, double Thick, int C22, int C23, int C24, bool C25, int C26) {
                 FootingSpecRow rowFootingSpecRow = ((FootingSpecRow)(this.NewRow()));
                 object[] columnValuesArray = new object[] {LeastCount, MinCover, C2, C3, C4, C5, C6, C7, C8, C9, MinDiaStBars, XBarDia, YBarDia, C13, C14, NoofSteps, StepHeight, Stepoffset, C18, MinDimAboutLx, MinDimAboutLy, Thick, C22, C23, C24, C25, C26};
                 rowFootingSpecRow.ItemArray = columnValuesArray;
@@ -2077,9 +2077,9 @@ namespace MelnoNix {
                 base.Columns.Add(new DataColumn("C7", typeof(double)) { DefaultValue = 0D });
                 base.Columns.Add(new DataColumn("C8", typeof(double)) { DefaultValue = 0D });
                 base.Columns.Add(new DataColumn("C9", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(this.columnMinDiaStBars = new DataColumn("MinDiaStBars", typeof(int)) { DefaultValue = 0 });
-                base.Columns.Add(this.columnXBarDia = new DataColumn("XBarDia", typeof(int)) { DefaultValue = 0 });
-                base.Columns.Add(this.columnYBarDia = new DataColumn("YBarDia", typeof(int)) { DefaultValue = 0 });
+                base.Columns.Add(this.columnMinDiaStBars = new DataColumn("MinDiaStBars", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(this.columnXBarDia = new DataColumn("XBarDia", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(this.columnYBarDia = new DataColumn("YBarDia", typeof(double)) { DefaultValue = 0D });
                 base.Columns.Add(new DataColumn("C13", typeof(string)) { DefaultValue = "" });
                 base.Columns.Add(new DataColumn("C14", typeof(double)) { DefaultValue = 0D });
                 base.Columns.Add(this.columnNoofSteps = new DataColumn("NoofSteps", typeof(int)) { DefaultValue = 0 });
@@ -2105,9 +2105,9 @@ namespace MelnoNix {
             internal FootingSpecRow(DataRowBuilder rb) : base(rb) { this.tableFootingSpec = ((FootingSpecDataTable)(this.Table)); }
             public double LeastCount { get { return ((double)(this[this.tableFootingSpec.LeastCountColumn])); } set { this[this.tableFootingSpec.LeastCountColumn] = value; } }
             public double MinCover { get { return ((double)(this[this.tableFootingSpec.MinCoverColumn])); } set { this[this.tableFootingSpec.MinCoverColumn] = value; } }
-            public int MinDiaStBars { get { return ((int)(this[this.tableFootingSpec.MinDiaStBarsColumn])); } set { this[this.tableFootingSpec.MinDiaStBarsColumn] = value; } }
-            public int XBarDia { get { return ((int)(this[this.tableFootingSpec.XBarDiaColumn])); } set { this[this.tableFootingSpec.XBarDiaColumn] = value; } }
-            public int YBarDia { get { return ((int)(this[this.tableFootingSpec.YBarDiaColumn])); } set { this[this.tableFootingSpec.YBarDiaColumn] = value; } }
+            public double MinDiaStBars { get { return ((double)(this[this.tableFootingSpec.MinDiaStBarsColumn])); } set { this[this.tableFootingSpec.MinDiaStBarsColumn] = value; } }
+            public double XBarDia { get { return ((double)(this[this.tableFootingSpec.XBarDiaColumn])); } set { this[this.tableFootingSpec.XBarDiaColumn] = value; } }
+            public double YBarDia { get { return ((double)(this[this.tableFootingSpec.YBarDiaColumn])); } set { this[this.tableFootingSpec.YBarDiaColumn] = value; } }
             public int NoofSteps { get { return ((int)(this[this.tableFootingSpec.NoofStepsColumn])); } set { this[this.tableFootingSpec.NoofStepsColumn] = value; } }
             public double StepHeight { get { return ((double)(this[this.tableFootingSpec.StepHeightColumn])); } set { this[this.tableFootingSpec.StepHeightColumn] = value; } }
             public double Stepoffset { get { return ((double)(this[this.tableFootingSpec.StepoffsetColumn])); } set { this[this.tableFootingSpec.StepoffsetColumn] = value; } }
@@ -2180,7 +2180,7 @@ namespace MelnoNix {
             public int Count { get { return this.Rows.Count; } }
             public GeneralRow this[int index] { get { return ((GeneralRow)(this.Rows[index])); } }
             public void AddGeneralRow(GeneralRow row) { this.Rows.Add(row); }
-            public GeneralRow AddGeneralRow(int HT180Bnd, int HT135Bnd, int HT90Bnd, double CoCover, double C4, double C5, double C6, double C7, double GrdConc, double GrdSteel, double C10, double YMConcrete, double C12, double TorSteel_k, double C14, double TieDia, double MxAgg, double LdDia, double LdBarStr, double LdBondStr, double DeadLoad, double LiveLoad, double SegAngl, double MSFC, double Density, double MSFS, double YM, double C27, double C28, double C29, double C30, double C31, double C32, int C33, int FtgCover, double C35, double C36, double C37, bool DrawRefOn3D) {
+            public GeneralRow AddGeneralRow(int HT180Bnd, int HT135Bnd, int HT90Bnd, double CoCover, double C4, double C5, double C6, double C7, double GrdConc, double GrdSteel, double C10, double YMConcrete, double C12, double TorSteel_k, double C14, double TieDia, double MxAgg, double LdDia, double LdBarStr, double LdBondStr, double DeadLoad, double LiveLoad, double SegAngl, double MSFC, double Density, double MSFS, double YM, double C27, double C28, double C29, double C30, double C31, double C32, int C33, double FtgCover, double C35, double C36, double C37, bool DrawRefOn3D) {
                 GeneralRow rowGeneralRow = ((GeneralRow)(this.NewRow()));
                 object[] columnValuesArray = new object[] {HT180Bnd, HT135Bnd, HT90Bnd, CoCover, C4, C5, C6, C7, GrdConc, GrdSteel, C10, YMConcrete, C12, TorSteel_k, C14, TieDia, MxAgg, LdDia, LdBarStr, LdBondStr, DeadLoad, LiveLoad, SegAngl, MSFC, Density, MSFS, YM, C27, C28, C29, C30, C31, C32, C33, FtgCover, C35, C36, C37, DrawRefOn3D};
                 rowGeneralRow.ItemArray = columnValuesArray;
@@ -2252,7 +2252,7 @@ namespace MelnoNix {
                 base.Columns.Add(new DataColumn("C31", typeof(double)) { DefaultValue = 0D });
                 base.Columns.Add(new DataColumn("C32", typeof(double)) { DefaultValue = 0D });
                 base.Columns.Add(new DataColumn("C33", typeof(int)) { DefaultValue = 0 });
-                base.Columns.Add(this.columnFtgCover = new DataColumn("FtgCover", typeof(int)) { DefaultValue = 0 });
+                base.Columns.Add(this.columnFtgCover = new DataColumn("FtgCover", typeof(double)) { DefaultValue = 0D });
                 base.Columns.Add(new DataColumn("C35", typeof(double)) { DefaultValue = 0D });
                 base.Columns.Add(new DataColumn("C36", typeof(double)) { DefaultValue = 0D });
                 base.Columns.Add(new DataColumn("C37", typeof(double)) { DefaultValue = 0D });
@@ -2286,7 +2286,7 @@ namespace MelnoNix {
             public double Density { get { return ((double)(this[this.tableGeneral.DensityColumn])); } set { this[this.tableGeneral.DensityColumn] = value; } }
             public double MSFS { get { return ((double)(this[this.tableGeneral.MSFSColumn])); } set { this[this.tableGeneral.MSFSColumn] = value; } }
             public double YM { get { return ((double)(this[this.tableGeneral.YMColumn])); } set { this[this.tableGeneral.YMColumn] = value; } }
-            public int FtgCover { get { return ((int)(this[this.tableGeneral.FtgCoverColumn])); } set { this[this.tableGeneral.FtgCoverColumn] = value; } }
+            public double FtgCover { get { return ((double)(this[this.tableGeneral.FtgCoverColumn])); } set { this[this.tableGeneral.FtgCoverColumn] = value; } }
             public bool DrawRefOn3D { get { return ((bool)(this[this.tableGeneral.DrawRefOn3DColumn])); } set { this[this.tableGeneral.DrawRefOn3DColumn] = value; } }
         }
         [global::System.Serializable()]
@@ -3434,7 +3434,7 @@ namespace MelnoNix {
             public int Count { get { return this.Rows.Count; } }
             public StairCaseSpecRow this[int index] { get { return ((StairCaseSpecRow)(this.Rows[index])); } }
             public void AddStairCaseSpecRow(StairCaseSpecRow row) { this.Rows.Add(row); }
-            public StairCaseSpecRow AddStairCaseSpecRow(double C0, double C1, double FinishesLoad, double LiveLoad, double MaxRiser, double MinTread, double C6, double C7, double MainBarDia, double DistBarDia, int C10, double coverMain, double DC, int C13, int C14, int DistBarSpacing, int StartingSupportBeamWidth) {
+            public StairCaseSpecRow AddStairCaseSpecRow(double C0, double C1, double FinishesLoad, double LiveLoad, double MaxRiser, double MinTread, double C6, double C7, double MainBarDia, double DistBarDia, int C10, double coverMain, double DC, int C13, int C14, double DistBarSpacing, double StartingSupportBeamWidth) {
                 StairCaseSpecRow rowStairCaseSpecRow = ((StairCaseSpecRow)(this.NewRow()));
                 object[] columnValuesArray = new object[] {C0, C1, FinishesLoad, LiveLoad, MaxRiser, MinTread, C6, C7, MainBarDia, DistBarDia, C10, coverMain, DC, C13, C14, DistBarSpacing, StartingSupportBeamWidth};
                 rowStairCaseSpecRow.ItemArray = columnValuesArray;
@@ -3475,8 +3475,8 @@ namespace MelnoNix {
                 base.Columns.Add(this.columnDC = new DataColumn("DC", typeof(double)) { DefaultValue = 0D });
                 base.Columns.Add(new DataColumn("C13", typeof(int)) { DefaultValue = 0 });
                 base.Columns.Add(new DataColumn("C14", typeof(int)) { DefaultValue = 0 });
-                base.Columns.Add(this.columnDistBarSpacing = new DataColumn("DistBarSpacing", typeof(int)) { DefaultValue = 0 });
-                base.Columns.Add(this.columnStartingSupportBeamWidth = new DataColumn("StartingSupportBeamWidth", typeof(int)) { DefaultValue = 0 });
+                base.Columns.Add(this.columnDistBarSpacing = new DataColumn("DistBarSpacing", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(this.columnStartingSupportBeamWidth = new DataColumn("StartingSupportBeamWidth", typeof(double)) { DefaultValue = 0D });
             }
             public StairCaseSpecRow NewStairCaseSpecRow() { return ((StairCaseSpecRow)(this.NewRow())); }
             protected override DataRow NewRowFromBuilder(DataRowBuilder builder) { return new StairCaseSpecRow(builder); }
@@ -3494,8 +3494,8 @@ namespace MelnoNix {
             public double DistBarDia { get { return ((double)(this[this.tableStairCaseSpec.DistBarDiaColumn])); } set { this[this.tableStairCaseSpec.DistBarDiaColumn] = value; } }
             public double coverMain { get { return ((double)(this[this.tableStairCaseSpec.coverMainColumn])); } set { this[this.tableStairCaseSpec.coverMainColumn] = value; } }
             public double DC { get { return ((double)(this[this.tableStairCaseSpec.DCColumn])); } set { this[this.tableStairCaseSpec.DCColumn] = value; } }
-            public int DistBarSpacing { get { return ((int)(this[this.tableStairCaseSpec.DistBarSpacingColumn])); } set { this[this.tableStairCaseSpec.DistBarSpacingColumn] = value; } }
-            public int StartingSupportBeamWidth { get { return ((int)(this[this.tableStairCaseSpec.StartingSupportBeamWidthColumn])); } set { this[this.tableStairCaseSpec.StartingSupportBeamWidthColumn] = value; } }
+            public double DistBarSpacing { get { return ((double)(this[this.tableStairCaseSpec.DistBarSpacingColumn])); } set { this[this.tableStairCaseSpec.DistBarSpacingColumn] = value; } }
+            public double StartingSupportBeamWidth { get { return ((double)(this[this.tableStairCaseSpec.StartingSupportBeamWidthColumn])); } set { this[this.tableStairCaseSpec.StartingSupportBeamWidthColumn] = value; } }
         }
         [global::System.Serializable()]
         public partial class StructureClassDataTable : TypedTableBase<StructureClassRow> {
