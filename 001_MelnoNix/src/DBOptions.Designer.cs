@@ -2120,23 +2120,23 @@ namespace MelnoNix {
             private DataColumn columnHT180Bnd;
             private DataColumn columnHT135Bnd;
             private DataColumn columnHT90Bnd;
-            private DataColumn columnCoCover;
             private DataColumn columnGrdConc;
             private DataColumn columnGrdSteel;
             private DataColumn columnYMConcrete;
+            private DataColumn columnCoCover;
             private DataColumn columnTorSteel_k;
             private DataColumn columnTieDia;
             private DataColumn columnMxAgg;
             private DataColumn columnLdDia;
             private DataColumn columnLdBarStr;
             private DataColumn columnLdBondStr;
-            private DataColumn columnDeadLoad;
-            private DataColumn columnLiveLoad;
             private DataColumn columnSegAngl;
             private DataColumn columnMSFC;
             private DataColumn columnDensity;
             private DataColumn columnMSFS;
             private DataColumn columnYM;
+            private DataColumn columnDeadLoad;
+            private DataColumn columnLiveLoad;
             private DataColumn columnFtgCover;
             private DataColumn columnDrawRefOn3D;
             public GeneralDataTable() {
@@ -2157,32 +2157,32 @@ namespace MelnoNix {
             public DataColumn HT180BndColumn { get { return this.columnHT180Bnd; } }
             public DataColumn HT135BndColumn { get { return this.columnHT135Bnd; } }
             public DataColumn HT90BndColumn { get { return this.columnHT90Bnd; } }
-            public DataColumn CoCoverColumn { get { return this.columnCoCover; } }
             public DataColumn GrdConcColumn { get { return this.columnGrdConc; } }
             public DataColumn GrdSteelColumn { get { return this.columnGrdSteel; } }
             public DataColumn YMConcreteColumn { get { return this.columnYMConcrete; } }
+            public DataColumn CoCoverColumn { get { return this.columnCoCover; } }
             public DataColumn TorSteel_kColumn { get { return this.columnTorSteel_k; } }
             public DataColumn TieDiaColumn { get { return this.columnTieDia; } }
             public DataColumn MxAggColumn { get { return this.columnMxAgg; } }
             public DataColumn LdDiaColumn { get { return this.columnLdDia; } }
             public DataColumn LdBarStrColumn { get { return this.columnLdBarStr; } }
             public DataColumn LdBondStrColumn { get { return this.columnLdBondStr; } }
-            public DataColumn DeadLoadColumn { get { return this.columnDeadLoad; } }
-            public DataColumn LiveLoadColumn { get { return this.columnLiveLoad; } }
             public DataColumn SegAnglColumn { get { return this.columnSegAngl; } }
             public DataColumn MSFCColumn { get { return this.columnMSFC; } }
             public DataColumn DensityColumn { get { return this.columnDensity; } }
             public DataColumn MSFSColumn { get { return this.columnMSFS; } }
             public DataColumn YMColumn { get { return this.columnYM; } }
+            public DataColumn DeadLoadColumn { get { return this.columnDeadLoad; } }
+            public DataColumn LiveLoadColumn { get { return this.columnLiveLoad; } }
             public DataColumn FtgCoverColumn { get { return this.columnFtgCover; } }
             public DataColumn DrawRefOn3DColumn { get { return this.columnDrawRefOn3D; } }
             [global::System.ComponentModel.Browsable(false)]
             public int Count { get { return this.Rows.Count; } }
             public GeneralRow this[int index] { get { return ((GeneralRow)(this.Rows[index])); } }
             public void AddGeneralRow(GeneralRow row) { this.Rows.Add(row); }
-            public GeneralRow AddGeneralRow(int HT180Bnd, int HT135Bnd, int HT90Bnd, double CoCover, double C4, double C5, double C6, double C7, double GrdConc, double GrdSteel, double C10, double YMConcrete, double C12, double TorSteel_k, double C14, double TieDia, double MxAgg, double LdDia, double LdBarStr, double LdBondStr, double DeadLoad, double LiveLoad, double SegAngl, double MSFC, double Density, double MSFS, double YM, double C27, double C28, double C29, double C30, double C31, double C32, int C33, double FtgCover, double C35, double C36, double C37, bool DrawRefOn3D) {
+            public GeneralRow AddGeneralRow(int HT180Bnd, int HT135Bnd, int HT90Bnd, double C3, double C4, double C5, double C6, double C7, double GrdConc, double GrdSteel, double C10, double YMConcrete, double CoCover, double C13, double TorSteel_k, double TieDia, double MxAgg, double LdDia, double LdBarStr, double LdBondStr, double C20, double C21, double SegAngl, double MSFC, double Density, double MSFS, double YM, double C27, double C28, double C29, double DeadLoad, double LiveLoad, double C32, int C33, double FtgCover, double C35, double C36, double C37, bool DrawRefOn3D) {
                 GeneralRow rowGeneralRow = ((GeneralRow)(this.NewRow()));
-                object[] columnValuesArray = new object[] {HT180Bnd, HT135Bnd, HT90Bnd, CoCover, C4, C5, C6, C7, GrdConc, GrdSteel, C10, YMConcrete, C12, TorSteel_k, C14, TieDia, MxAgg, LdDia, LdBarStr, LdBondStr, DeadLoad, LiveLoad, SegAngl, MSFC, Density, MSFS, YM, C27, C28, C29, C30, C31, C32, C33, FtgCover, C35, C36, C37, DrawRefOn3D};
+                object[] columnValuesArray = new object[] {HT180Bnd, HT135Bnd, HT90Bnd, C3, C4, C5, C6, C7, GrdConc, GrdSteel, C10, YMConcrete, CoCover, C13, TorSteel_k, TieDia, MxAgg, LdDia, LdBarStr, LdBondStr, C20, C21, SegAngl, MSFC, Density, MSFS, YM, C27, C28, C29, DeadLoad, LiveLoad, C32, C33, FtgCover, C35, C36, C37, DrawRefOn3D};
                 rowGeneralRow.ItemArray = columnValuesArray;
                 this.Rows.Add(rowGeneralRow);
                 return rowGeneralRow;
@@ -2197,23 +2197,23 @@ namespace MelnoNix {
                 this.columnHT180Bnd = base.Columns["HT180Bnd"];
                 this.columnHT135Bnd = base.Columns["HT135Bnd"];
                 this.columnHT90Bnd = base.Columns["HT90Bnd"];
-                this.columnCoCover = base.Columns["CoCover"];
                 this.columnGrdConc = base.Columns["GrdConc"];
                 this.columnGrdSteel = base.Columns["GrdSteel"];
                 this.columnYMConcrete = base.Columns["YMConcrete"];
+                this.columnCoCover = base.Columns["CoCover"];
                 this.columnTorSteel_k = base.Columns["TorSteel_k"];
                 this.columnTieDia = base.Columns["TieDia"];
                 this.columnMxAgg = base.Columns["MxAgg"];
                 this.columnLdDia = base.Columns["LdDia"];
                 this.columnLdBarStr = base.Columns["LdBarStr"];
                 this.columnLdBondStr = base.Columns["LdBondStr"];
-                this.columnDeadLoad = base.Columns["DeadLoad"];
-                this.columnLiveLoad = base.Columns["LiveLoad"];
                 this.columnSegAngl = base.Columns["SegAngl"];
                 this.columnMSFC = base.Columns["MSFC"];
                 this.columnDensity = base.Columns["Density"];
                 this.columnMSFS = base.Columns["MSFS"];
                 this.columnYM = base.Columns["YM"];
+                this.columnDeadLoad = base.Columns["DeadLoad"];
+                this.columnLiveLoad = base.Columns["LiveLoad"];
                 this.columnFtgCover = base.Columns["FtgCover"];
                 this.columnDrawRefOn3D = base.Columns["DrawRefOn3D"];
             }
@@ -2221,7 +2221,7 @@ namespace MelnoNix {
                 base.Columns.Add(this.columnHT180Bnd = new DataColumn("HT180Bnd", typeof(int)) { DefaultValue = 0 });
                 base.Columns.Add(this.columnHT135Bnd = new DataColumn("HT135Bnd", typeof(int)) { DefaultValue = 0 });
                 base.Columns.Add(this.columnHT90Bnd = new DataColumn("HT90Bnd", typeof(int)) { DefaultValue = 0 });
-                base.Columns.Add(this.columnCoCover = new DataColumn("CoCover", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(new DataColumn("C3", typeof(double)) { DefaultValue = 0D });
                 base.Columns.Add(new DataColumn("C4", typeof(double)) { DefaultValue = 0D });
                 base.Columns.Add(new DataColumn("C5", typeof(double)) { DefaultValue = 0D });
                 base.Columns.Add(new DataColumn("C6", typeof(double)) { DefaultValue = 0D });
@@ -2230,16 +2230,16 @@ namespace MelnoNix {
                 base.Columns.Add(this.columnGrdSteel = new DataColumn("GrdSteel", typeof(double)) { DefaultValue = 0D });
                 base.Columns.Add(new DataColumn("C10", typeof(double)) { DefaultValue = 0D });
                 base.Columns.Add(this.columnYMConcrete = new DataColumn("YMConcrete", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(new DataColumn("C12", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(this.columnCoCover = new DataColumn("CoCover", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(new DataColumn("C13", typeof(double)) { DefaultValue = 0D });
                 base.Columns.Add(this.columnTorSteel_k = new DataColumn("TorSteel_k", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(new DataColumn("C14", typeof(double)) { DefaultValue = 0D });
                 base.Columns.Add(this.columnTieDia = new DataColumn("TieDia", typeof(double)) { DefaultValue = 0D });
                 base.Columns.Add(this.columnMxAgg = new DataColumn("MxAgg", typeof(double)) { DefaultValue = 0D });
                 base.Columns.Add(this.columnLdDia = new DataColumn("LdDia", typeof(double)) { DefaultValue = 0D });
                 base.Columns.Add(this.columnLdBarStr = new DataColumn("LdBarStr", typeof(double)) { DefaultValue = 0D });
                 base.Columns.Add(this.columnLdBondStr = new DataColumn("LdBondStr", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(this.columnDeadLoad = new DataColumn("DeadLoad", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(this.columnLiveLoad = new DataColumn("LiveLoad", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(new DataColumn("C20", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(new DataColumn("C21", typeof(double)) { DefaultValue = 0D });
                 base.Columns.Add(this.columnSegAngl = new DataColumn("SegAngl", typeof(double)) { DefaultValue = 0D });
                 base.Columns.Add(this.columnMSFC = new DataColumn("MSFC", typeof(double)) { DefaultValue = 0D });
                 base.Columns.Add(this.columnDensity = new DataColumn("Density", typeof(double)) { DefaultValue = 0D });
@@ -2248,8 +2248,8 @@ namespace MelnoNix {
                 base.Columns.Add(new DataColumn("C27", typeof(double)) { DefaultValue = 0D });
                 base.Columns.Add(new DataColumn("C28", typeof(double)) { DefaultValue = 0D });
                 base.Columns.Add(new DataColumn("C29", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(new DataColumn("C30", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(new DataColumn("C31", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(this.columnDeadLoad = new DataColumn("DeadLoad", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(this.columnLiveLoad = new DataColumn("LiveLoad", typeof(double)) { DefaultValue = 0D });
                 base.Columns.Add(new DataColumn("C32", typeof(double)) { DefaultValue = 0D });
                 base.Columns.Add(new DataColumn("C33", typeof(int)) { DefaultValue = 0 });
                 base.Columns.Add(this.columnFtgCover = new DataColumn("FtgCover", typeof(double)) { DefaultValue = 0D });
@@ -2269,23 +2269,23 @@ namespace MelnoNix {
             public int HT180Bnd { get { return ((int)(this[this.tableGeneral.HT180BndColumn])); } set { this[this.tableGeneral.HT180BndColumn] = value; } }
             public int HT135Bnd { get { return ((int)(this[this.tableGeneral.HT135BndColumn])); } set { this[this.tableGeneral.HT135BndColumn] = value; } }
             public int HT90Bnd { get { return ((int)(this[this.tableGeneral.HT90BndColumn])); } set { this[this.tableGeneral.HT90BndColumn] = value; } }
-            public double CoCover { get { return ((double)(this[this.tableGeneral.CoCoverColumn])); } set { this[this.tableGeneral.CoCoverColumn] = value; } }
             public double GrdConc { get { return ((double)(this[this.tableGeneral.GrdConcColumn])); } set { this[this.tableGeneral.GrdConcColumn] = value; } }
             public double GrdSteel { get { return ((double)(this[this.tableGeneral.GrdSteelColumn])); } set { this[this.tableGeneral.GrdSteelColumn] = value; } }
             public double YMConcrete { get { return ((double)(this[this.tableGeneral.YMConcreteColumn])); } set { this[this.tableGeneral.YMConcreteColumn] = value; } }
+            public double CoCover { get { return ((double)(this[this.tableGeneral.CoCoverColumn])); } set { this[this.tableGeneral.CoCoverColumn] = value; } }
             public double TorSteel_k { get { return ((double)(this[this.tableGeneral.TorSteel_kColumn])); } set { this[this.tableGeneral.TorSteel_kColumn] = value; } }
             public double TieDia { get { return ((double)(this[this.tableGeneral.TieDiaColumn])); } set { this[this.tableGeneral.TieDiaColumn] = value; } }
             public double MxAgg { get { return ((double)(this[this.tableGeneral.MxAggColumn])); } set { this[this.tableGeneral.MxAggColumn] = value; } }
             public double LdDia { get { return ((double)(this[this.tableGeneral.LdDiaColumn])); } set { this[this.tableGeneral.LdDiaColumn] = value; } }
             public double LdBarStr { get { return ((double)(this[this.tableGeneral.LdBarStrColumn])); } set { this[this.tableGeneral.LdBarStrColumn] = value; } }
             public double LdBondStr { get { return ((double)(this[this.tableGeneral.LdBondStrColumn])); } set { this[this.tableGeneral.LdBondStrColumn] = value; } }
-            public double DeadLoad { get { return ((double)(this[this.tableGeneral.DeadLoadColumn])); } set { this[this.tableGeneral.DeadLoadColumn] = value; } }
-            public double LiveLoad { get { return ((double)(this[this.tableGeneral.LiveLoadColumn])); } set { this[this.tableGeneral.LiveLoadColumn] = value; } }
             public double SegAngl { get { return ((double)(this[this.tableGeneral.SegAnglColumn])); } set { this[this.tableGeneral.SegAnglColumn] = value; } }
             public double MSFC { get { return ((double)(this[this.tableGeneral.MSFCColumn])); } set { this[this.tableGeneral.MSFCColumn] = value; } }
             public double Density { get { return ((double)(this[this.tableGeneral.DensityColumn])); } set { this[this.tableGeneral.DensityColumn] = value; } }
             public double MSFS { get { return ((double)(this[this.tableGeneral.MSFSColumn])); } set { this[this.tableGeneral.MSFSColumn] = value; } }
             public double YM { get { return ((double)(this[this.tableGeneral.YMColumn])); } set { this[this.tableGeneral.YMColumn] = value; } }
+            public double DeadLoad { get { return ((double)(this[this.tableGeneral.DeadLoadColumn])); } set { this[this.tableGeneral.DeadLoadColumn] = value; } }
+            public double LiveLoad { get { return ((double)(this[this.tableGeneral.LiveLoadColumn])); } set { this[this.tableGeneral.LiveLoadColumn] = value; } }
             public double FtgCover { get { return ((double)(this[this.tableGeneral.FtgCoverColumn])); } set { this[this.tableGeneral.FtgCoverColumn] = value; } }
             public bool DrawRefOn3D { get { return ((bool)(this[this.tableGeneral.DrawRefOn3DColumn])); } set { this[this.tableGeneral.DrawRefOn3DColumn] = value; } }
         }
