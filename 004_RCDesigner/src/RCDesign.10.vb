@@ -464,8 +464,8 @@ Partial Public Class RCDesign
         mainBarSp = BarSpacingFromPtWrite(RC, ptmin1, waistWidth.value * 1000, Primaryd, mainDia, WriteToFile)
 
         ' Millimetres are converted to millimetres, so the values are stored unscaled.
-        RC.mBarDia = ConvertLength(mainDia, LengthUnits.Millimeter, LengthUnits.Millimeter)
-        RC.mBarSpacing = ConvertLength(mainBarSp, LengthUnits.Millimeter, LengthUnits.Millimeter)
+        RC.mBarDia = ConvertLength(mainDia, LengthUnits.mm, LengthUnits.mm)
+        RC.mBarSpacing = ConvertLength(mainBarSp, LengthUnits.mm, LengthUnits.mm)
 
         If WriteToFile Then
 

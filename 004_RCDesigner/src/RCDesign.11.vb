@@ -556,14 +556,14 @@ Partial Public Class RCDesign
         Dim lu As LengthUnits
         ' The formula is evaluated in kgf/cm², rounded to one place and capped at 1.9; fck 25
         ' gives 0.28 * 5 = 1.4.
-        If fck.UnitForce = ForceUnits.KG_Force And fck.UnitLength = LengthUnits.Centimetre Then
+        If fck.UnitForce = ForceUnits.Kgf And fck.UnitLength = LengthUnits.cm Then
             tabd.Value = IIf(Math.Round(0.28 * Math.Sqrt(fck.Value), 1) > 1.9, 1.9, Math.Round(0.28 * Math.Sqrt(fck.Value), 1))
         Else
             fu = fck.UnitForce
             lu = fck.UnitLength
-            fck = ConvertStress(fck.Value, fu, lu, ForceUnits.KG_Force, LengthUnits.Centimetre, inSys, outSys)
+            fck = ConvertStress(fck.Value, fu, lu, ForceUnits.Kgf, LengthUnits.cm, inSys, outSys)
             tabd.Value = IIf(Math.Round(0.28 * Math.Sqrt(fck.Value), 1) > 1.9, 1.9, Math.Round(0.28 * Math.Sqrt(fck.Value), 1))
-            fck = ConvertStress(fck.Value, ForceUnits.KG_Force, LengthUnits.Centimetre, fu, lu, inSys, outSys)
+            fck = ConvertStress(fck.Value, ForceUnits.Kgf, LengthUnits.cm, fu, lu, inSys, outSys)
         End If
 
         ' The factors multiply, so deformed bars in compression get 1.6 * 1.25 = 2 times the base
@@ -572,8 +572,8 @@ Partial Public Class RCDesign
         If IsBarInCompression Then tabd.Value = tabd.Value * 1.25
 
         ' The result is always labelled kgf/cm², whatever outSys is.
-        tabd.UnitForce = ForceUnits.KG_Force
-        tabd.UnitLength = LengthUnits.Centimetre
+        tabd.UnitForce = ForceUnits.Kgf
+        tabd.UnitLength = LengthUnits.cm
 
         Return tabd
 
@@ -585,7 +585,7 @@ Partial Public Class RCDesign
         Dim fcr As New Stress
         ' fck.Value is used without checking its unit; fck 25 gives 3.5.
         fcr.Value = 0.7 * Math.Sqrt(fck.Value)
-        fcr = ConvertStress(fcr.Value, ForceUnits.KG_Force, LengthUnits.Centimetre, ForceUnits.KG_Force, LengthUnits.Centimetre, inSys, outSys)
+        fcr = ConvertStress(fcr.Value, ForceUnits.Kgf, LengthUnits.cm, ForceUnits.Kgf, LengthUnits.cm, inSys, outSys)
         If WriteToFile Then WriteHtmlRow("Modulus of rupture concrete", "= 0.7 * Sqrt(" & fck.Value & ")", "fcr", Math.Round(fcr.Value, 3), fcr.UnitString, "0.7 * Sqrt(fck.Value)")
         Return fcr
 
@@ -599,7 +599,7 @@ Partial Public Class RCDesign
         If UsingFormula Then
             '^^taCmax = maximum shear stress in concrete, see above 
             taCMax.Value = IIf((0.63 * Math.Sqrt(fck.Value)) < 4, (0.63 * Math.Sqrt(fck.Value)), 4)
-            taCMax = ConvertStress(taCMax.Value, ForceUnits.KG_Force, LengthUnits.Centimetre, ForceUnits.KG_Force, LengthUnits.Centimetre, inSys, outSys)
+            taCMax = ConvertStress(taCMax.Value, ForceUnits.Kgf, LengthUnits.cm, ForceUnits.Kgf, LengthUnits.cm, inSys, outSys)
         Else
 
             CC(0, 0) = 15
@@ -651,7 +651,7 @@ Partial Public Class RCDesign
         If beeta < 1.0 Then beeta = 1.0
         ' With beeta 4.644 and fck 20, this gives 0.85 * 4 * (4.921 - 1) / 27.864, about 0.478.
         taC.Value = 0.85 * Math.Sqrt(0.8 * fck.Value) * (Math.Sqrt(1 + 5 * beeta) - 1) / (6 * beeta)
-        taC = ConvertStress(taC.Value, ForceUnits.KG_Force, LengthUnits.Centimetre, ForceUnits.KG_Force, LengthUnits.Centimetre, inSys, outSys)
+        taC = ConvertStress(taC.Value, ForceUnits.Kgf, LengthUnits.cm, ForceUnits.Kgf, LengthUnits.cm, inSys, outSys)
         If WriteToFile Then
             WriteHtmlRow("Given % of steel", "", "&rho;", pt, "%", "Read &tau;c from Table 19 of IS 456")
             WriteHtmlRow("beeta Constant", "= 0.8 * " & fck.Value & "/ (6.89 * " & Math.Round(pt, 3) & ")", "beeta", beeta, "Constant", "8 * fck / (6.89 * pt) ")

@@ -418,13 +418,13 @@ Partial Public Class RCDesign
 
         ' fck is replaced by the object ConvertStress returns, so the unit fields set just before
         ' it do not survive.
-        fck.Value = 20 : fck.UnitForce = ForceUnits.newtons : fck.UnitLength = LengthUnits.millimeters : fck = ConvertStress(fck.Value, ForceUnits.newtons, LengthUnits.millimeters, ForceUnits.newtons, LengthUnits.millimeters, inSys, outSys) 'constant for this program
-        fy.Value = 415 : fy = ConvertStress(fy.Value, ForceUnits.newtons, LengthUnits.millimeters, ForceUnits.newtons, LengthUnits.millimeters, inSys, outSys) 'constant for this program
+        fck.Value = 20 : fck.UnitForce = ForceUnits.N : fck.UnitLength = LengthUnits.mm : fck = ConvertStress(fck.Value, ForceUnits.N, LengthUnits.mm, ForceUnits.N, LengthUnits.mm, inSys, outSys) 'constant for this program
+        fy.Value = 415 : fy = ConvertStress(fy.Value, ForceUnits.N, LengthUnits.mm, ForceUnits.N, LengthUnits.mm, inSys, outSys) 'constant for this program
         ' This must follow the fck line because it reads fck.Value. For 20 it gives 5000 *
         ' sqrt(20) = 22360.7.
-        Ec.Value = 5000 * Math.Sqrt(fck.Value) : Ec = ConvertStress(Ec.Value, ForceUnits.newtons, LengthUnits.millimeters, ForceUnits.newtons, LengthUnits.millimeters, inSys, outSys)
+        Ec.Value = 5000 * Math.Sqrt(fck.Value) : Ec = ConvertStress(Ec.Value, ForceUnits.N, LengthUnits.mm, ForceUnits.N, LengthUnits.mm, inSys, outSys)
         ' Es is declared in kN per mm², unlike the other stresses, which are given in N per mm².
-        Es.Value = 200 : Es.UnitForce = ForceUnits.kiloNewtons : Es.UnitLength = LengthUnits.millimeters : Es = ConvertStress(Es.Value, Es.UnitForce, Es.UnitLength, ForceUnits.newtons, LengthUnits.millimeters, inSys, outSys)
+        Es.Value = 200 : Es.UnitForce = ForceUnits.kN : Es.UnitLength = LengthUnits.mm : Es = ConvertStress(Es.Value, Es.UnitForce, Es.UnitLength, ForceUnits.N, LengthUnits.mm, inSys, outSys)
 
         gs = 1.15
         gc = 1.5
@@ -438,32 +438,32 @@ Partial Public Class RCDesign
         bDia.Value = 12
 
         'Concrete and steel volume weights
-        wc.Value = 25 : wc = ConvertWeight(wc.Value, ForceUnits.kiloNewtons, LengthUnits.meters, ForceUnits.kiloNewtons, LengthUnits.meters, inSys, outSys)
-        ws.Value = 785 : ws = ConvertWeight(ws.Value, ForceUnits.kiloNewtons, LengthUnits.meters, ForceUnits.kiloNewtons, LengthUnits.meters, inSys, outSys)
+        wc.Value = 25 : wc = ConvertWeight(wc.Value, ForceUnits.kN, LengthUnits.m, ForceUnits.kN, LengthUnits.m, inSys, outSys)
+        ws.Value = 785 : ws = ConvertWeight(ws.Value, ForceUnits.kN, LengthUnits.m, ForceUnits.kN, LengthUnits.m, inSys, outSys)
 
         ptMin.Value = 0.8
-        ptMin = ConvertPercentage(ptMin.Value, NumberUnits.actual, NumberUnits.actual)
+        ptMin = ConvertPercentage(ptMin.Value, NumberUnits.uni, NumberUnits.uni)
 
         ptMax.Value = 4
-        ptMax = ConvertPercentage(ptMax.Value, NumberUnits.actual, NumberUnits.actual)
+        ptMax = ConvertPercentage(ptMax.Value, NumberUnits.uni, NumberUnits.uni)
 
         ' Area is a percentage of the gross section, e.g. 0.8 * 300 * 450 / 100 = 1080; at 4% the
         ' same section gives 5400.
-        AsMin.Value = (ptMin.Value * Dx.Value * Dz.Value) / 100 : AsMin = ConvertArea(AsMin.Value, LengthUnits.millimeters, LengthUnits.millimeters, inSys, outSys)
+        AsMin.Value = (ptMin.Value * Dx.Value * Dz.Value) / 100 : AsMin = ConvertArea(AsMin.Value, LengthUnits.mm, LengthUnits.mm, inSys, outSys)
 
-        Ast.Value = (ptMax.Value * Dx.Value * Dz.Value) / 100 : Ast = ConvertArea(Ast.Value, LengthUnits.millimeters, LengthUnits.millimeters, inSys, outSys)
+        Ast.Value = (ptMax.Value * Dx.Value * Dz.Value) / 100 : Ast = ConvertArea(Ast.Value, LengthUnits.mm, LengthUnits.mm, inSys, outSys)
 
-        fys.Value = 250 : fys = ConvertStress(fys.Value, ForceUnits.newtons, LengthUnits.millimeters, ForceUnits.newtons, LengthUnits.millimeters, inSys, outSys)
-        s_bar.Value = 8 : s_bar = ConvertLength(s_bar.Value, LengthUnits.millimeters, LengthUnits.millimeters, inSys, outSys)
-        Sv.Value = 450 : Sv = ConvertLength(Sv.Value, LengthUnits.millimeters, LengthUnits.millimeters, inSys, outSys)
-        minSv.Value = 50 : minSv = ConvertLength(minSv.Value, LengthUnits.millimeters, LengthUnits.millimeters, inSys, outSys)
+        fys.Value = 250 : fys = ConvertStress(fys.Value, ForceUnits.N, LengthUnits.mm, ForceUnits.N, LengthUnits.mm, inSys, outSys)
+        s_bar.Value = 8 : s_bar = ConvertLength(s_bar.Value, LengthUnits.mm, LengthUnits.mm, inSys, outSys)
+        Sv.Value = 450 : Sv = ConvertLength(Sv.Value, LengthUnits.mm, LengthUnits.mm, inSys, outSys)
+        minSv.Value = 50 : minSv = ConvertLength(minSv.Value, LengthUnits.mm, LengthUnits.mm, inSys, outSys)
         CreepCoeft = 1.6
         ' LimitL is set in meters and is not passed through a unit conversion.
-        LimitL.Value = 10 : LimitL.Unit = LengthUnits.meters
+        LimitL.Value = 10 : LimitL.Unit = LengthUnits.m
         bf.Value = 0
 
         'max allowable crack width in mm: WcrLimit-->LimitCrackW
-        WcrLimit.Value = 0.3 : WcrLimit = ConvertLength(WcrLimit.Value, LengthUnits.millimeters, LengthUnits.millimeters, inSys, outSys)
+        WcrLimit.Value = 0.3 : WcrLimit = ConvertLength(WcrLimit.Value, LengthUnits.mm, LengthUnits.mm, inSys, outSys)
     End Sub
 
 #End Region

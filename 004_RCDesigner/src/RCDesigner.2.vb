@@ -120,7 +120,7 @@ Partial Public Class RCDesign
         DeflectionChecks(oRBeam, oRBeam.L, oRBeam.Dg, oRBeam.b, bf, oRBeam.dc, oRBeam.Dg, Xu, DesignedAs, ProvUserAs, ProvAutoAs, Ms, MConTmp, oRBeam.fck, fs, val, oRBeam.Es, Ecm, oRBeam.limitL, oRBeam.CreepCoeft, oRBeam.BeamTy, oRBeam.IsItSlab, oRBeam.IsIt2Way, oRBeam.inSys, oRBeam.outSys, WriteToFile)
     End Function
     Public Shared Sub AddDerivedParameter(ByRef DerivedParams(,) As Object, ByVal Name As String, ByVal val As Double, ByVal strUnit As String, _
-    Optional ByVal LenUnits As GARDENIA.UnitSystems.LengthUnits = GARDENIA.UnitSystems.LengthUnits.Millimeters, Optional ByVal FrcUnits As GARDENIA.UnitSystems.ForceUnits = GARDENIA.UnitSystems.ForceUnits.Newtons)
+    Optional ByVal LenUnits As GARDENIA.UnitSystems.LengthUnits = GARDENIA.UnitSystems.LengthUnits.mm, Optional ByVal FrcUnits As GARDENIA.UnitSystems.ForceUnits = GARDENIA.UnitSystems.ForceUnits.N)
         DerivedParams(0, UBound(DerivedParams, 2)) = Name
         DerivedParams(1, UBound(DerivedParams, 2)) = val
         DerivedParams(2, UBound(DerivedParams, 2)) = strUnit
@@ -237,7 +237,7 @@ Partial Public Class RCDesign
         Else
             DesignedAs.value = SteelAreaForGivenEmmuSinglyReinforcedWrite(UserPt.value, val.value, BarDia, gs, Es, Stservo, gc, b, Ds, WriteToFile)
             DesignedAs.UnitString = DesignParams(13, 3)
-            DesignedAs.Unit = 2  'AEC.UnitSystems.LengthUnits.Millimeters
+            DesignedAs.Unit = 2  'AEC.UnitSystems.LengthUnits.mm
             AddDerivedParameter(DerivedParams, "AstReq", DesignedAs.value, DesignedAs.UnitString)
             AddDerivedParameter(DerivedParams, "AscReq", 0, DesignedAs.UnitString)
         End If

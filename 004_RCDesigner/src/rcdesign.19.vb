@@ -173,12 +173,12 @@ Partial Public Class RCDesign
             ' category differs from the primary one.
             For i = 0 To 3
                 If TerrainCategory(i + 4) <> TerrainCategory(i) Then
-                    fetchIn(i).Unit = LengthUnits.Meter
+                    fetchIn(i).Unit = LengthUnits.m
                     fetchIn(i).value = 200
                     WriteHtmlRow("Fetch", "Input", "", fetchIn(i).value, fetchIn(i).Unit, "1 for m")
                     ' The development height tables are keyed by fetch in kilometres, so the fetch
                     ' is converted before the lookup.
-                    fetchIn(i) = ConvertLength(fetchIn(i).value, fetchIn(i).Unit, LengthUnits.Kilometer)
+                    fetchIn(i) = ConvertLength(fetchIn(i).value, fetchIn(i).Unit, LengthUnits.km)
                     WriteHtmlRow("Fetch", "Input", "", fetchIn(i).value, fetchIn(i).Unit, "7 for Km")
                     ' With a 200 m fetch (0.2 km) and category 3, the fetch is not above 0.2, so
                     ' the first table height of 35 m is returned without interpolation.
@@ -447,7 +447,7 @@ Partial Public Class RCDesign
         Pz.value = 0.6 * Vz.value ^ 2
         ' 0.6 * Vz^2 is in N/m^2 and is converted to kN/m^2. For example, Vz = 47 gives 1325.4
         ' N/m^2, which becomes 1.3254 kN/m^2 and is rounded to 1.33.
-        Pz = ConvertStress(Pz.value, ForceUnits.Newton, LengthUnits.Meter, ForceUnits.Kilonewton, LengthUnits.Meter)
+        Pz = ConvertStress(Pz.value, ForceUnits.N, LengthUnits.m, ForceUnits.kN, LengthUnits.m)
 
 
         Pz.value = Round(Pz.value, 2)
@@ -478,8 +478,8 @@ Partial Public Class RCDesign
         k2 = TerrainFactor(L, h, TerrainCategory)
         'calculate Vz
         Vz.value = Round(Vb.value * k1 * k2 * k3 * k4, 2)
-        Vz.LengthUnit = LengthUnits.Meter
-        Vz.TimeUnit = TimeUnits.Second
+        Vz.LengthUnit = LengthUnits.m
+        Vz.TimeUnit = TimeUnits.eSecond
         WriteHtmlRow("Design Wind Speed", "=" & Vb.value & "*" & k1 & "*" & k2 & "*" & k3 & "*" & k4, "Vz", Vz.value, Vz.LengthUnit & "/" & Vz.TimeUnit, "Vb.value * k1 * k2 * k3 * k4 >> 5.3 IS 875(3)")
         'RETURN THE VALUES
         Return Vz
@@ -490,8 +490,8 @@ Partial Public Class RCDesign
     ' ========================================================
     Public Shared Function BasicWindSpeed(ByVal windZone As Integer) As Velocity
         Dim Vb As Velocity
-        Vb.LengthUnit = LengthUnits.Meter
-        Vb.TimeUnit = TimeUnits.Second
+        Vb.LengthUnit = LengthUnits.m
+        Vb.TimeUnit = TimeUnits.eSecond
         ' A zone outside 1 to 6 matches no case, so Vb keeps its units but its value is never set.
         Select Case windZone
             Case Is = 1
