@@ -27,13 +27,13 @@ Partial Public Class RCDesign
         Dim k3 As Double
         ' A BeamType not listed here leaves k3 at 0, so the returned deflection is 0.
         Select Case BeamTy
-            Case RCDesign.BeamType.Fixed
-                k3 = 0.5
             Case RCDesign.BeamType.Cantilever
+                k3 = 0.5
+            Case RCDesign.BeamType.SimplySupported
                 k3 = 0.125
-            Case RCDesign.BeamType.Simple
+            Case RCDesign.BeamType.ContinuousOneEnd
                 k3 = 0.086
-            Case RCDesign.BeamType.Continuous
+            Case RCDesign.BeamType.ContinuousBothEnds
                 k3 = 0.063
         End Select
 

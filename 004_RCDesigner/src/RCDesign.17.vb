@@ -326,7 +326,7 @@ Partial Public Class RCDesign
         ' Max spacing of hoop at critical section within twice the effective depth from the face of support
         ' Design spacing  Maximum hoop spacing = min (d / (4phi), minlengthhoop)
         ' Min lenghth hoop = 8 * MainBar phi for beams
-        hsp.value = Max(Min(eDepth.value / 4, 8 * MinMainBarDia.value), 100)
+        hsp.value = Math.Max(Math.Min(eDepth.value / 4, 8 * MinMainBarDia.value), 100)
         Dim CodeRefNumber As String = Nothing
 
         If writeToFile Then
@@ -340,7 +340,7 @@ Partial Public Class RCDesign
     ''' </summary>
     Public Shared Sub sqBeamHoopSpacingNonCriticalSection(ByRef RC As RCDesignProperties, ByRef hsp As Length, ByVal DesignSpacing As Length, ByVal eDepth As Length, ByVal writeToFile As Boolean)
         ' Hoops should be placed at a spacing of not more than d/2
-        hsp.value = Min(DesignSpacing.value, eDepth.value / 2)
+        hsp.value = Math.Min(DesignSpacing.value, eDepth.value / 2)
         Dim CodeRefNumber As String = Nothing
         If writeToFile Then
             Dim name As String = "Non-Critical Hoop Spacing"

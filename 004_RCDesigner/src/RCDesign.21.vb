@@ -63,7 +63,7 @@ Partial Public Class RCDesign
         Call WriteLine("<TR><TD><b><SPAN style='font-weight:normal; color:" & color & ";'>" & Caption & "</SPAN></b></TD><TD></TD><TD></TD><TD></TD></TR>")
     End Sub
 
-    Shared Sub WriteHtmlRow(ByVal Caption As String, ByVal Calculation As String, ByVal Symbol As String, ByVal value As String, ByVal Unit As String, ByVal Reference As String)
+    Shared Sub WriteHtmlRow(ByVal Caption As String, ByVal Calculation As String, ByVal Symbol As String, ByVal value As String, Optional ByVal Unit As String = "", Optional ByVal Reference As String = "")
         Call WriteLine("<TR><TD>" & Caption & "</TD><TD>" & Calculation & "</TD><TD>" & Symbol & "</TD><TD>=</TD><TD>" & value & "</TD><TD>" & Unit & "</TD><TD>" & Reference & "</TD></TR>")
     End Sub
 

@@ -133,6 +133,8 @@ Partial Public Class RCDesign
         Wedge
         Torus
         Face
+        Polyline
+        StairCase
 
     End Enum
     ''' <summary>
@@ -151,6 +153,12 @@ Partial Public Class RCDesign
         Spline
         'Is a 3D polyline type
         TDPoly
+        SlabWithOpening
+        Footing
+        'the 3D faces of a solid
+        Faces = TDFace
+        'the bars, as 3D polylines
+        Bars = TDPoly
     End Enum
 
     ''' <summary>

@@ -8,7 +8,7 @@ Public Class Scheduling
         ' 3.
         Dim A(3) As Integer 'Number Of Tasks
         Dim t(3) As Integer
-        Dim R(2) As Integer
+        Dim R(3) As Integer
         Dim S() As Integer
         Dim N As Integer
         Dim i As Integer

@@ -2,6 +2,7 @@
 ''' Moment and shear at one chainage along a beam.
 ''' </summary>
 Public Class Shears
+    Implements IComparable(Of Shears)
     Public Property Moment() As Double
 
     Public Property Shear() As Double
@@ -38,7 +39,7 @@ Public Class Shears
     ''' <summary>
     ''' Orders by chainage ascending, ignoring the other values.
     ''' </summary>
-    Public Function CompareTo(ByVal other As Shears) As Integer
+    Public Function CompareTo(ByVal other As Shears) As Integer Implements IComparable(Of Shears).CompareTo
 
         Return Chinage.CompareTo(other.Chinage)
 
