@@ -377,9 +377,9 @@ Partial Public Class RCDesign
         staircaseLoad = New List(Of LoadorForce)
         ' The three loads sit end to end from the first support centre: each start is the previous
         ' start plus the previous length, so the order here sets where each load acts along L.
-        staircaseLoad.Add(New LoadorForce(unfactoredTotalLandings, (RC.StartSupportBeamWidth.value / 2), L3, LoadorForce.Nature.Load, LoadorForce.LoadingPattern.UniformLoad, 2, LoadorForce.Variation.None, 0))
-        staircaseLoad.Add(New LoadorForce(unfactoredTotalFlights, (RC.StartSupportBeamWidth.value / 2) + L3, effectiveSpan, LoadorForce.Nature.Load, LoadorForce.LoadingPattern.UniformLoad, 2, LoadorForce.Variation.None, 0))
-        staircaseLoad.Add(New LoadorForce(unfactoredTotalLandings, (RC.StartSupportBeamWidth.value / 2) + L3 + effectiveSpan, L1, LoadorForce.Nature.Load, LoadorForce.LoadingPattern.UniformLoad, 2, LoadorForce.Variation.None, 0))
+        staircaseLoad.Add(New LoadorForce(unfactoredTotalLandings, (RC.StartSupportBeamWidth.value / 2), L3, LoadorForce.Nature.Load, LoadorForce.LoadingPattern.UniformLoad, 2 * Atan(1), LoadorForce.Variation.None, 0))
+        staircaseLoad.Add(New LoadorForce(unfactoredTotalFlights, (RC.StartSupportBeamWidth.value / 2) + L3, effectiveSpan, LoadorForce.Nature.Load, LoadorForce.LoadingPattern.UniformLoad, 2 * Atan(1), LoadorForce.Variation.None, 0))
+        staircaseLoad.Add(New LoadorForce(unfactoredTotalLandings, (RC.StartSupportBeamWidth.value / 2) + L3 + effectiveSpan, L1, LoadorForce.Nature.Load, LoadorForce.LoadingPattern.UniformLoad, 2 * Atan(1), LoadorForce.Variation.None, 0))
 
         Dim supportNatureAtStart As RCDesign.Support = RCDesign.Support.Pinned 'Or fixed or free
         Dim supportNatureAtEnd As RCDesign.Support = RCDesign.Support.Pinned 'Or Fixed or free

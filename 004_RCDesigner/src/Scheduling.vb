@@ -247,13 +247,13 @@ REM Drawing Final Work
                     II = II + 1
                 Else
                     For II = 0 To UBound(TR, 1)
-                        If TR(II, 1) = TR(X, 1) Then
+                        If TR(II, 1) = TR(I, 1) Then
                             DEM = DEM + 1
                             ReDim Preserve RECB(II)
-                            RECB(II) = TR(X, 1)
+                            RECB(II) = TR(I, 1)
                         End If
                     Next
-FinalWork:          If TR(I, 1) = RECB(II) Then
+FinalWork:          If TR(I, 1) = RECB(I) Then
 
                         CF = (Math.Atan(1)) / DEM
 
@@ -327,7 +327,7 @@ REM Drawing Final Work
     '           A set of Groups of Tasks
     '---------------------------------------------------------------------------------------------------------------------------------------------------------
     Public Shared Function TaskGroups() As Object
-        Dim TG(0 To 2) As Object
+        Dim TG(0 To 3) As Object
         TG(0) = "Earth Works"
         TG(1) = "Roads Bases"
         TG(2) = "Concrete Works"

@@ -1,0 +1,270 @@
+Public Class JobTests
+
+    Private Shared Function NewDir() As String
+        Dim d As String = Path.Combine(Path.GetTempPath(), "rcd" & Guid.NewGuid().ToString("N")) & Path.DirectorySeparatorChar
+        Directory.CreateDirectory(d)
+        Return d
+    End Function
+
+    Private Shared Function mm(ByVal v As Double) As Length
+        Return ConvertLength(v, LengthUnits.mm, LengthUnits.mm)
+    End Function
+
+    Private Shared Function Nmm2(ByVal v As Double) As Stress
+        Return ConvertStress(v, ForceUnits.N, LengthUnits.mm, ForceUnits.N, LengthUnits.mm)
+    End Function
+
+    ' The inputs AutoCADUtil.BeamDesign (001) gives: a 300 x 500 beam, M25, Fe415.
+    Friend Shared Function BeamInputs(ByVal dir As String) As RCDesignProperties
+        Dim p As New RCDesignProperties
+        p.WriteToFile = True
+        p.HtmlFileName = "B1"
+        p.outputFilePath = dir
+        p.inSys = DefineSystemSI()
+        p.outSys = DefineSystemSI()
+        p.b = mm(300) : p.Dg = mm(500) : p.L = mm(5000) : p.bDia = mm(16) : p.dc = mm(25)
+        p.BeamTy = RCDesign.BeamType.SimplySupported
+        p.gs = 1.15 : p.gc = 1.5 : p.gl = 1.5
+        p.fck = Nmm2(25) : p.fy = Nmm2(415) : p.Ec = Nmm2(25000) : p.Es = Nmm2(200000) : p.fys = Nmm2(415)
+        p.minSp = mm(25) : p.maxSp = mm(300)
+        p.ptMax = ConvertPercentage(2.5, NumberUnits.uni, NumberUnits.uni)
+        p.ptMin = ConvertPercentage(0.85, NumberUnits.uni, NumberUnits.uni)
+        p.elong = ConvertPercentage(15, NumberUnits.uni, NumberUnits.uni)
+        p.ptt = ConvertPercentage(0.12, NumberUnits.uni, NumberUnits.uni)
+        p.ptc = ConvertPercentage(0.12, NumberUnits.uni, NumberUnits.uni)
+        p.wc = ConvertWeight(25, ForceUnits.kN, LengthUnits.m, ForceUnits.kN, LengthUnits.m, p.inSys, p.outSys)
+        p.ws = ConvertWeight(78.5, ForceUnits.kN, LengthUnits.m, ForceUnits.kN, LengthUnits.m, p.inSys, p.outSys)
+        p.s_bar = mm(8) : p.Sv = mm(300) : p.minSv = mm(75)
+        p.CreepCoeft = 1.6 : p.Df = mm(125) : p.limitL = ConvertLength(10, LengthUnits.m, LengthUnits.m)
+        p.WcrLimit = mm(0.3) : p.spanLEFT = mm(2500) : p.spanRIGHT = mm(3000) : p.IsTEEEffect = True
+        p.SevereBeamForces = New MyTables.BeamsDataTable
+        ' MID, LC, LC of MZ, Loc, FY (kN), MZ (kN m), IsMax, FX
+        p.SevereBeamForces.AddBeamsRow(1, "1", 1, 0, 120, 0, True, 2)
+        p.SevereBeamForces.AddBeamsRow(1, "1", 1, 2.5, 10, 150, True, 2)
+        p.SevereBeamForces.AddBeamsRow(1, "2", 2, 0, -120, -60, False, 2)
+        p.BeamDeflection = New MyTables.BeamDeflectionDataTable
+        p.BeamDeflection.AddBeamDeflectionRow(1, 1, 1, 0, 0)
+        p.BeamDeflection.AddBeamDeflectionRow(1, 2, 1, 2.5, -4.2)
+        p.CodeRefs = New MyTables.CodeRefsDataTable
+        p.CodeRefs.AddCodeRefsRow("fck", "Cl: 5.2 of IS 13920")
+        p.UsableBarDias = New MyTables.UsableBarDiasDataTable
+        For Each d As Double In New Double() {8, 10, 12, 16, 20, 25, 32}
+            p.UsableBarDias.AddUsableBarDiasRow(d)
+        Next
+        p.MemberID = 1 : p.FoYmin = 60 : p.Legs = 2 : p.NrOfFloors = 3
+        p.IsExtJoint = True : p.IsDeformedSteel = True : p.IsDuctileDesign = True
+        p.tblSteelMain = New MyTables.tblSteelMainDataTable
+        p.tSteelTies = New MyTables.tSteelTiesDataTable
+        Return p
+    End Function
+
+    <Fact>
+    Public Sub BeamDesignFillsSteelAndTiesAndWritesReport()
+        Dim dir As String = NewDir()
+        Dim p As RCDesignProperties = BeamInputs(dir)
+        Dim steel As MyTables.tblSteelMainDataTable = p.tblSteelMain
+        Dim ties As MyTables.tSteelTiesDataTable = p.tSteelTies
+        RCDesign.BeamDesign(p, steel, ties, True)
+
+        Assert.Equal(3, steel.Count)
+        Dim mid As MyTables.tblSteelMainRow = steel.FindByID(1)
+        Assert.Equal("Section Sagging at 2.5", mid.Sec)
+        ' 150 kN m on 300 x 467: IS 456 G-1.1 gives about 1011 mm2; 5 bars of 16 give 1005.
+        Assert.InRange(mid.AstR, 990, 1030)
+        Assert.Equal("5-16&Phi;", mid.AstStr)
+        Assert.True(mid.AstP >= mid.AstR)
+        ' 120 kN at the support: concrete takes tc b d, 2 legs of 8 carry the rest at 259 mm.
+        Assert.Equal(2, ties.Count)
+        Assert.Equal("0", ties(0).Sec)
+        Assert.Equal("Design", ties(0).Remarks)
+        Assert.Equal(259.0, ties(0).Spa)
+        Assert.Equal("Min", ties(1).Remarks)
+        Dim html As String = File.ReadAllText(dir & "BEAM B1 DESIGN IS 456.html")
+        Assert.Contains("2L8mm @259c/c", html)
+        Assert.EndsWith("</HTML>", html.TrimEnd())
+    End Sub
+
+    ' The inputs AutoCADUtil.ColumnDesign (001) gives: a 400 x 400 column 3 m high, M25, Fe415.
+    Friend Shared Function ColumnInputs(ByVal dir As String) As RCDesignProperties
+        Dim p As RCDesignProperties = BeamInputs(dir)
+        p.HtmlFileName = "C1"
+        p.BeamTy = RCDesign.BeamType.SimplySupported
+        p.Dx = mm(400) : p.Dz = mm(400) : p.L = mm(3000) : p.dc = mm(40) : p.bDia = mm(16)
+        p.bf = ConvertLength(0, LengthUnits.m, LengthUnits.m)
+        p.ptMax = ConvertPercentage(4, NumberUnits.pct, NumberUnits.pct)
+        p.ptMin = ConvertPercentage(0.8, NumberUnits.pct, NumberUnits.pct)
+        p.Sv = mm(400)
+        p.SevereColumnForces = New MyTables.ColumnsDataTable
+        ' MID, LoadCase, Load, JT, FX, FY, FZ, MX, MY, MZ (kN, kN m)
+        p.SevereColumnForces.AddColumnsRow(1, "1.5(DL+LL)", 1, 1, 10, 1200, 8, 40, 0, 60)
+        p.SevereColumnForces.AddColumnsRow(1, "1.2(DL+LL+EQ)", 2, 1, 12, 900, 9, 80, 0, 30)
+        p.SevereColumnForces.AddColumnsRow(1, "1.5(DL+EQ)", 3, 2, 15, 700, 6, 20, 0, 90)
+        p.tSteelTies = New MyTables.tSteelTiesDataTable
+        Return p
+    End Function
+
+    <Fact>
+    Public Sub ColumnDesignGivesBarsTiesHoopsAndReport()
+        Dim dir As String = NewDir()
+        Dim p As RCDesignProperties = ColumnInputs(dir)
+        Dim bars As Object = Nothing, coords As Object = Nothing, hoops As String = Nothing, stg As String = Nothing
+        Dim ties As MyTables.tSteelTiesDataTable = p.tSteelTies
+        RCDesign.ColumnDesign13920(p, bars, coords, stg, ties, hoops)
+
+        ' 1200 kN and 60 kN m on 400 x 400: 12 bars of 12 (1357 mm2, above 0.8 % = 1280 mm2).
+        Assert.Equal("12-12&Phi;", stg)
+        Assert.StartsWith("8&Phi;-2 leg@100mm c/c", hoops)
+        Assert.NotNull(bars)
+        Assert.NotNull(coords)
+        Dim html As String = File.ReadAllText(dir & "COLUMN C1 DESIGN IS 13920.html")
+        Assert.Contains("<TD>12-12&Phi;</TD>", html)
+    End Sub
+
+    ' The inputs AutoCADUtil.57 (001) gives: a flight of 10 steps rising 1.5 m over 3 m, 1.2 m wide.
+    Friend Shared Function StairInputs(ByVal dir As String) As RCDesignProperties
+        Dim p As RCDesignProperties = BeamInputs(dir)
+        Dim m As Func(Of Double, Length) = Function(v) ConvertLength(v, LengthUnits.m, LengthUnits.m)
+        p.HtmlFileName = "1S"
+        p.StartLandingLength = m(1.2) : p.EndLandingLength = m(1.2)
+        p.WaistWidth = m(1.2) : p.WaistThickness = m(0.2)
+        p.LF = m(3) : p.LT = m(4.5)
+        p.StartSupportBeamWidth = m(0.23) : p.EndSupportBeamWidth = m(0.23)
+        p.nrOfSteps = 10
+        p.LiveLoad = ConvertStress(3, ForceUnits.kN, LengthUnits.m, ForceUnits.kN, LengthUnits.m)
+        p.FinishLoad = ConvertStress(1, ForceUnits.kN, LengthUnits.m, ForceUnits.kN, LengthUnits.m)
+        p.isLandingAtStart = True
+        p.StartPoint(0) = 0 : p.StartPoint(1) = 0 : p.StartPoint(2) = 0
+        p.EndPoint(0) = 0 : p.EndPoint(1) = 3 : p.EndPoint(2) = 1.5
+        p.dc = mm(20) : p.bDia = mm(12)
+        p.dBarDia = mm(10) : p.dBarSpacing = mm(200) : p.mBarDia = mm(12) : p.mBarSpacing = mm(200)
+        p.FlightGeometry = New MyTables.FlightGeometryDataTable
+        p.StepsGeometry = New MyTables.StepsGeometryDataTable
+        p.SCaseMainBars = New MyTables.SCaseMainBarsDataTable
+        p.SCaseDistBars = New MyTables.SCaseDistBarsDataTable
+        p.Result = True
+        Return p
+    End Function
+
+    <Fact>
+    Public Sub StairCaseDesignFillsGeometryBarsAndReport()
+        Dim dir As String = NewDir()
+        Dim p As RCDesignProperties = StairInputs(dir)
+        Dim main As MyTables.SCaseMainBarsDataTable = p.SCaseMainBars
+        Dim dist As MyTables.SCaseDistBarsDataTable = p.SCaseDistBars
+        Dim dt As Length = mm(8), brv As Length = mm(8)
+        Dim mainSp As Double, distSp As Double, flag As Boolean
+        RCDesign.DesignStairCaseHTML(p, main, dist, dt, mainSp, brv, distSp, flag)
+
+        Assert.True(p.Result)
+        Assert.Equal(9, p.FlightGeometry.Count)
+        Assert.Equal(22, p.StepsGeometry.Count)
+        For Each name As String In New String() {"Bottom Main Crank", "End Landing Crank", "Start Landing Crank", "StartLandingBotm"}
+            Assert.NotEmpty(main.Select("Narration='" & name & "'"))
+        Next
+        Assert.True(dist.Count > 0)
+        ' The main bar starts 1.2 m back under the start landing, 20 + 10/2 mm below its soffit.
+        Assert.Equal(-1.175, main(0).Y, 6)
+        Assert.Equal(-0.025, main(0).Z, 6)
+        Assert.Equal(mainSp, p.mBarSpacing.value)
+        Assert.InRange(mainSp, 50, 300)
+        Assert.True(File.Exists(dir & "1S DESIGN.html"))
+    End Sub
+
+    <Fact>
+    Public Sub BeamAnalysisGivesReactionsShearMomentDeflection()
+        ' 10 kN/m over a 4 m pinned beam, 1 m x 0.15 m, E = 25e6 kN/m2.
+        Dim loads As New List(Of LoadorForce)
+        loads.Add(New LoadorForce(10, 0, 4, LoadorForce.Nature.Load, LoadorForce.LoadingPattern.UniformLoad, 2 * Math.Atan(1), LoadorForce.Variation.None, 0))
+        Dim r1, r2 As Double
+        Dim sf As New List(Of Double), bm As New List(Of Double), df As New List(Of Double)
+        RCDesign.BeamAnalysis(4, 1, 0.15, 25000000.0, loads, RCDesign.Support.Pinned, RCDesign.Support.Pinned, r1, r2, sf, bm, df, False)
+
+        Assert.Equal(-20, r1, 6)
+        Assert.Equal(-20, r2, 6)
+        Dim maxBM, maxDf As Double
+        For i As Integer = 1 To bm.Count - 1 Step 2
+            maxBM = Math.Max(maxBM, Math.Abs(bm(i)))
+        Next
+        For i As Integer = 1 To df.Count - 1 Step 2
+            maxDf = Math.Max(maxDf, Math.Abs(df(i)))
+        Next
+        Assert.Equal(0, sf(0))
+        Assert.Equal(-20, sf(1), 6)
+        ' wL2/8 = 20 at mid-span (the grid points nearest are 1.95 and 2.05).
+        Assert.InRange(maxBM, 19.9, 20.0001)
+        ' 5wL4/384EI = 4.74 mm.
+        Assert.InRange(maxDf, 0.00474 * 0.99, 0.00474 * 1.01)
+    End Sub
+
+    <Fact>
+    Public Sub DxfWritesBoxAndStairCase()
+        Dim dir As String = NewDir()
+        Dim p As New RCDesignProperties
+        p.outputFilePath = dir : p.DxfFileName = "box" : p.LayerName = "L1"
+        p.BlockName = New String() {"BOX"}
+        p.DrgObj = RCDesign.DrgObject.Box
+        p.BasePoint = New Double() {0, 0, 0}
+        p.Length = 2 : p.Width = 1 : p.Height = 3
+        Dim ins(2, 0) As Double
+        p.InsertionPoints = ins
+        RCDesign.DXFCommonAlgorithms(p)
+        Dim box As String = File.ReadAllText(dir & "box.dxf")
+        Assert.Equal(6, p.Faces.GetLength(0))
+        Assert.Equal(6, CountOf(box, "3DFACE"))
+        Assert.Equal(1, CountOf(box, "INSERT"))
+
+        Dim s As RCDesignProperties = StairInputs(dir)
+        s.WriteToFile = False
+        Dim dt As Length = mm(8), brv As Length = mm(8)
+        Dim mainSp, distSp As Double, flag As Boolean
+        RCDesign.DesignStairCaseHTML(s, s.SCaseMainBars, s.SCaseDistBars, dt, mainSp, brv, distSp, flag)
+        s.DxfFileName = "stair" : s.LayerName = "L1"
+        s.BlockName = New String() {"MainBars", "DistBars", "Solid"}
+        s.ObjectNames = New String() {"Bottom Main Crank", "End Landing Crank", "Start Landing Crank", "StartLandingBotm"}
+        s.DrgObj = RCDesign.DrgObject.StairCase
+        RCDesign.DXFCommonAlgorithms(s)
+        Dim stair As String = File.ReadAllText(dir & "stair.dxf")
+        ' One polyline per named main bar and per distribution bar row, faces for the solid.
+        Assert.Equal(4 + 1, CountOf(stair, "POLYLINE"))
+        Assert.Equal(s.Faces.GetLength(0), CountOf(stair, "3DFACE"))
+        ' Main bars at 1.2 / spacing, one insert per distribution bar row, one solid.
+        Assert.Equal(Int(1.2 / (s.mBarSpacing.value / 1000)) + s.SCaseDistBars.Count + 1, CountOf(stair, "INSERT"))
+        Assert.EndsWith("EOF", stair.TrimEnd())
+    End Sub
+
+    Private Shared Function CountOf(ByVal text As String, ByVal entity As String) As Integer
+        Return text.Split(New String() {vbLf}, StringSplitOptions.None).Count(Function(l) l.Trim() = entity)
+    End Function
+
+End Class
+
+' Wind and scheduling write their reports to D:\ (a folder "D:" in the working directory here).
+Public Class FixedPathJobTests
+
+    <Fact>
+    Public Sub WindLoadAndSchedulingWriteTheirReports()
+        Dim dir As String = Path.Combine(Path.GetTempPath(), "rcd" & Guid.NewGuid().ToString("N"))
+        Directory.CreateDirectory(Path.Combine(dir, "D:"))
+        Dim old As String = Environment.CurrentDirectory
+        Environment.CurrentDirectory = dir
+        Try
+            RCDesign.WindLoadCalculation()
+            Dim wind As String = File.ReadAllText(Path.Combine(dir, "D:", "Wind Pressure Calculations.html"))
+            Assert.Contains("<TD>Short side area</TD><TD>=12*51</TD><TD></TD><TD>=</TD><TD>612</TD>", wind)
+            Assert.Contains("<TD>All wall area</TD><TD>=2 * (18+12) * 51</TD><TD></TD><TD>=</TD><TD>3060</TD>", wind)
+
+            Scheduling.ShortestJobFirstScheduling()
+            Scheduling.QScheduling()
+            Scheduling.CriticalDuration()
+            Dim tasks As Object(,) = Scheduling.Tasks(Scheduling.TaskGroups(), Scheduling.Units())
+            Assert.Equal("Col", tasks(0, 3))
+            Assert.Equal("Concrete Works", tasks(1, 3))
+            Scheduling.GraphActivity()
+            Dim cpm As String = File.ReadAllText(Path.Combine(dir, "D:", "CPM.html"))
+            Assert.Contains("canvas", cpm)
+        Finally
+            Environment.CurrentDirectory = old
+        End Try
+    End Sub
+
+End Class
