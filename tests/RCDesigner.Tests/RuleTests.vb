@@ -1,0 +1,82 @@
+Public Class RuleTests
+
+    Private Shared Function mm(ByVal v As Double) As Length
+        Return ConvertLength(v, LengthUnits.mm, LengthUnits.mm)
+    End Function
+
+    ' IS 456 Annex C: shrinkage deflection k3 * Scs * L^2, k3 by support condition.
+    <Theory>
+    <InlineData(RCDesign.BeamType.Cantilever, 0.5)>
+    <InlineData(RCDesign.BeamType.SimplySupported, 0.125)>
+    <InlineData(RCDesign.BeamType.ContinuousOneEnd, 0.086)>
+    <InlineData(RCDesign.BeamType.ContinuousBothEnds, 0.063)>
+    Public Sub ShrinkageDeflectionUsesK3OfTheBeamType(ByVal ty As RCDesign.BeamType, ByVal k3 As Double)
+        Dim Ast, Asc As Area
+        Ast.value = 942
+        Dim acs As Length = RCDesign.DeflectionShrinkage(mm(6000), mm(230), mm(450), mm(50), Ast, Asc, ty, False)
+        Dim pt As Double = 100 * 942 / (230 * 450.0)
+        Dim Scs As Double = 0.72 * pt / Math.Sqrt(pt) * 0.0003 / 500
+        Assert.Equal(k3 * Scs * 6000 ^ 2, acs.value, 9)
+    End Sub
+
+    <Fact>
+    Public Sub ShearsSortByChainage()
+        Dim list As New List(Of Shears)
+        For Each c As Double In New Double() {3, 1, 2}
+            list.Add(New Shears With {.Chinage = c})
+        Next
+        list.Sort()
+        Assert.Equal(New Double() {1, 2, 3}, list.Select(Function(s) s.Chinage).ToArray())
+    End Sub
+
+    ' IS 13920 6.3.5: at joints min(d/4, 8 bar) but not below 100; elsewhere at most d/2.
+    <Fact>
+    Public Sub HoopSpacingLimits()
+        Dim p As New RCDesignProperties
+        Dim hsp As Length
+        RCDesign.sqBeamHoopSpacingCriticalSection(p, hsp, mm(450), mm(12), False)
+        Assert.Equal(100, hsp.value)
+        RCDesign.sqBeamHoopSpacingCriticalSection(p, hsp, mm(1000), mm(20), False)
+        Assert.Equal(160, hsp.value)
+        RCDesign.sqBeamHoopSpacingNonCriticalSection(p, hsp, mm(300), mm(450), False)
+        Assert.Equal(225, hsp.value)
+        RCDesign.sqBeamHoopSpacingNonCriticalSection(p, hsp, mm(200), mm(450), False)
+        Assert.Equal(200, hsp.value)
+    End Sub
+
+    ' The beam's parameter table keeps the rows of the column's, which DesignFlexure reads (13, 15).
+    <Fact>
+    Public Sub BeamDesignParametersKeepTheColumnRows()
+        Dim dir As String = Path.Combine(Path.GetTempPath(), "rcd" & Guid.NewGuid().ToString("N")) & Path.DirectorySeparatorChar
+        Directory.CreateDirectory(dir)
+        Dim p As RCDesignProperties = JobTests.BeamInputs(dir)
+        Dim Ast As Area = ConvertArea(300, LengthUnits.mm, LengthUnits.mm, p.inSys, p.outSys)
+        Dim beam As Object(,) = RCDesign.DesignParameters(p, p.outSys, p.fck, p.gc, p.Ec, p.fy, p.gs, p.Es, p.L, p.b, p.Dg, p.dc, Ast, Ast, p.ptt, p.ptc, p.wc, p.ws, p.gl, p.bDia, p.fys, p.s_bar, p.Sv, p.minSv, p.Df, p.limitL, p.CreepCoeft, p.BeamTy, p.WcrLimit, p.spanLEFT, p.spanRIGHT, False)
+        RCDesign.CreateHTML("P", dir)
+        RCDesign.OpenHTML("P", dir)
+        Dim col As Object(,) = RCDesign.DesignParametersColumn(p, p.outSys, p.fck, p.gc, p.Ec, p.fy, p.gs, p.Es, p.L, p.b, p.Dg, p.dc, Ast, Ast, p.ptt, p.ptc, p.wc, p.ws, p.gl, p.bDia, p.fys, p.s_bar, p.Sv, p.minSv, p.bf, p.limitL, p.CreepCoeft, p.BeamTy, p.WcrLimit, p.minSp, p.maxSp)
+        RCDesign.CloseHTMLFile()
+        Assert.Equal(UBound(col, 1), UBound(beam, 1))
+        For Each r As Integer In New Integer() {3, 8, 12, 13, 15, 19, 24, 28, 29}
+            Assert.Equal(col(r, 1), beam(r, 1))
+            Assert.Equal(col(r, 0), beam(r, 0))
+        Next
+        Assert.Equal(p.ptt.value, beam(15, 0))
+        Assert.Equal(Ast.UnitString, beam(13, 3))
+        Assert.Equal(p.Dg.value, beam(11, 0))
+    End Sub
+
+    ' Shear stress above tc,max without a report: the section is recorded as FAIL.
+    <Fact>
+    Public Sub ShearAboveTcMaxIsRecordedAsFail()
+        Dim p As RCDesignProperties = JobTests.BeamInputs(Path.GetTempPath())
+        Dim Sv As Length = mm(300)
+        Dim legs As Integer = 2
+        Dim pt As Percentage = ConvertPercentage(1, NumberUnits.uni, NumberUnits.uni)
+        ' 1000 kN on 300 x 467 gives 7.1 N/mm2, over 3.1 for M25.
+        RCDesign.ShearChecks(p, "S1", 1000000.0, p.tSteelTies, 1.5, p.fck, pt, p.b, mm(467), p.dc, p.fys, mm(16), mm(8), Sv, p.minSv, legs, False, p.inSys, p.outSys, False, False)
+        Assert.Equal("FAIL", p.tSteelTies(0).Remarks)
+        Assert.Equal("S1", p.tSteelTies(0).Sec)
+    End Sub
+
+End Class
