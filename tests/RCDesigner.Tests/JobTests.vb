@@ -1,3 +1,6 @@
+' The reports share one static writer (RCDesign.fileName), so the tests run one at a time.
+<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
+
 Public Class JobTests
 
     Private Shared Function NewDir() As String
@@ -118,6 +121,7 @@ Public Class JobTests
         Assert.NotNull(coords)
         Dim html As String = File.ReadAllText(dir & "COLUMN C1 DESIGN IS 13920.html")
         Assert.Contains("<TD>12-12&Phi;</TD>", html)
+        Assert.Contains("context.bezierCurveTo(", html)
     End Sub
 
     ' The inputs AutoCADUtil.57 (001) gives: a flight of 10 steps rising 1.5 m over 3 m, 1.2 m wide.
