@@ -107,7 +107,7 @@ Public Class JobTests
     End Function
 
     <Fact>
-    Public Sub ColumnDesignGivesBarsTiesHoopsAndReport()
+    Public Sub ColumnDesignGivesBarsHoopsAndReport()
         Dim dir As String = NewDir()
         Dim p As RCDesignProperties = ColumnInputs(dir)
         Dim bars As Object = Nothing, coords As Object = Nothing, hoops As String = Nothing, stg As String = Nothing
