@@ -6,7 +6,7 @@ namespace MelnoNix
     /// <summary>
     /// The program's start: runs the main window.
     /// </summary>
-    static class Program
+    static partial class Program
     {
         [STAThread]
         static void Main()
