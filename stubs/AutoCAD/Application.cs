@@ -21,7 +21,7 @@ namespace Autodesk.AutoCAD.Interop
         public AcadApplication Application => Live(this);
         public AcadDocument ActiveDocument
         {
-            get => Live(active ?? throw Geo.Fail("No document is open"));
+            get => Live(active) ?? throw Geo.Fail("No document is open");
             set => active = Documents.List.Contains(value) ? value : throw Geo.Invalid("document");
         }
         /// <summary>Dotted release number: major version before the first dot.</summary>

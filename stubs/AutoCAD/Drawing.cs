@@ -215,7 +215,7 @@ namespace Autodesk.AutoCAD.Interop.Common
             else if (ObjectList is Array a) foreach (object o in a) curves.Add(o as AcadEntity ?? throw Geo.Invalid("object list"));
             else throw Geo.Invalid("object list");
             var regions = new List<object>();
-            foreach (List<Seg> loop in AcadRegion.Loops(curves)) regions.Add(Add(new AcadRegion(loop)));
+            foreach (List<Seg> loop in AcadRegion.Loops(curves)) regions.Add(Add(new AcadRegion(loop, curves)));
             if (regions.Count == 0) throw Geo.Fail("No closed loop to make a region");
             return regions.ToArray();
         }

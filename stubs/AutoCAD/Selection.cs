@@ -82,7 +82,7 @@ namespace Autodesk.AutoCAD.Interop
             var vals = data is Array d ? d.Cast<object>().ToArray() : new object[0];
             if (codes.Length != vals.Length) throw Geo.Invalid("filter");
             foreach (AcadEntity e in doc.ModelSpace.Items.ToList())
-                if (!Items.Contains(e) && !doc.Layers.Find(e.layer).Freeze && where(e) && Selection.Filter(e, codes, vals)) Items.Add(e);
+                if (!Items.Contains(e) && doc.Layers.Find(e.layer)?.Freeze != true && where(e) && Selection.Filter(e, codes, vals)) Items.Add(e);
             doc.Previous = Items.ToList();
         }
     }

@@ -11,16 +11,25 @@ namespace Autodesk.AutoCAD.Interop.Common
 {
     public class AcadRegion : AcadEntity, IAcadRegion
     {
-        internal List<Seg> loop;
-        internal AcadRegion(List<Seg> l) { loop = l; }
+        internal List<Seg> loop; internal P3 normal;
+        /// <summary>The region's plane normal is its source curve's normal where that curve has
+        /// one (polylines, circles, arcs), else the loop's own normal turned to face +Z (+Y, +X).</summary>
+        internal AcadRegion(List<Seg> l, IEnumerable<AcadEntity> sources)
+        {
+            loop = l; P3 n = Geo.Newell(Geo.Sample(l, true)).Unit;
+            P3? given = sources.Select(e => e is AcadLWPolyline pl ? pl.normal : e is AcadCurveArc c ? c.g.N : (P3?)null)
+                .FirstOrDefault(x => x.HasValue && x.Value.Cross(n).Len < 1e-6);
+            double k = Math.Abs(n.Z) > 1e-9 ? n.Z : Math.Abs(n.Y) > 1e-9 ? n.Y : n.X;
+            normal = given ?? (k < 0 ? n * -1 : n);
+        }
         protected override void CopyParts() { loop = loop.ToList(); }
         public override string ObjectName => "AcDbRegion";
         internal override string DxfName => "REGION";
         internal override bool Enclosed => true;
         internal override List<Seg> Segs() => loop;
-        internal override void Transform(Mat m) { loop = loop.Select(x => x.Transformed(m)).ToList(); }
+        internal override void Transform(Mat m) { loop = loop.Select(x => x.Transformed(m)).ToList(); normal = m.Dir(normal).Unit; }
         internal List<P3> Points => Geo.Sample(loop, true);
-        internal P3 Plane => Geo.Newell(Points).Unit;
+        internal P3 Plane => normal;
         public double Area => Geo.LoopArea(loop, out _);
         public double Perimeter => loop.Sum(x => x.Length);
         public dynamic Normal => Plane.A3;
@@ -127,12 +136,55 @@ namespace Autodesk.AutoCAD.Interop.Common
         }
         public override IEnumerable<P3> Vertices => loop.Concat(loop.Select(p => p + v));
         public override Body Transformed(Mat m) => new Prism(loop.Select(m.Apply).ToList(), m.Dir(v), vol * Math.Abs(m.Det));
+
+        /// <summary>Common volume of two prisms standing upright on parallel planes, one outline convex: the
+        /// outlines' common area (one clipped by the other) times the common height; null otherwise.</summary>
+        internal static double? Common(Prism a, Prism b)
+        {
+            if (a.v.Cross(a.n).Len > 1e-9 * a.v.Len || b.v.Cross(b.n).Len > 1e-9 * b.v.Len || a.n.Cross(b.n).Len > 1e-9) return null;
+            Geo.Ocs(a.n, out P3 ux, out P3 uy);
+            Func<Prism, List<double[]>> flat = q => q.loop.Select(p => new[] { p.Dot(ux), p.Dot(uy) }).ToList();
+            Func<Prism, double[]> span = q => new[] { Math.Min(q.loop[0].Dot(a.n), (q.loop[0] + q.v).Dot(a.n)), Math.Max(q.loop[0].Dot(a.n), (q.loop[0] + q.v).Dot(a.n)) };
+            double[] sa = span(a), sb = span(b); double h = Math.Min(sa[1], sb[1]) - Math.Max(sa[0], sb[0]);
+            if (h <= 0) return 0;
+            List<double[]> pa = flat(a), pb = flat(b);
+            if (!Convex(pb)) { if (!Convex(pa)) return null; var t = pa; pa = pb; pb = t; }
+            if (Area2(pb) < 0) pb.Reverse();
+            for (int i = 0; i < pb.Count && pa.Count > 0; i++) pa = Clip(pa, pb[i], pb[(i + 1) % pb.Count]);
+            return Math.Abs(Area2(pa)) / 2 * h;
+        }
+        static double Cross(double[] o, double[] a, double[] b) => (a[0] - o[0]) * (b[1] - o[1]) - (a[1] - o[1]) * (b[0] - o[0]);
+        static double Area2(List<double[]> p) { double s = 0; for (int i = 0; i < p.Count; i++) s += p[i][0] * p[(i + 1) % p.Count][1] - p[(i + 1) % p.Count][0] * p[i][1]; return s; }
+        static bool Convex(List<double[]> p)
+        {
+            int sign = 0;
+            for (int i = 0; i < p.Count; i++)
+            {
+                double c = Cross(p[i], p[(i + 1) % p.Count], p[(i + 2) % p.Count]);
+                if (Math.Abs(c) < 1e-12) continue;
+                if (sign == 0) sign = Math.Sign(c); else if (Math.Sign(c) != sign) return false;
+            }
+            return true;
+        }
+        /// <summary>The part of polygon p on the left of the edge e0-e1.</summary>
+        static List<double[]> Clip(List<double[]> p, double[] e0, double[] e1)
+        {
+            var r = new List<double[]>();
+            for (int i = 0; i < p.Count; i++)
+            {
+                double[] s = p[i], t = p[(i + 1) % p.Count]; double cs = Cross(e0, e1, s), ct = Cross(e0, e1, t);
+                if (cs >= 0) r.Add(s);
+                if ((cs >= 0) != (ct >= 0)) { double k = cs / (cs - ct); r.Add(new[] { s[0] + (t[0] - s[0]) * k, s[1] + (t[1] - s[1]) * k }); }
+            }
+            return r;
+        }
     }
 
     internal sealed class Swept : Body
     {
         readonly List<Prism> parts; readonly double vol;
         public Swept(List<Prism> parts, double vol) { this.parts = parts; this.vol = vol; }
+        internal List<Prism> Parts => parts;
         public override double Volume => vol;
         public override bool Contains(P3 p) => parts.Any(x => x.Contains(p));
         public override IEnumerable<P3> Vertices => parts.SelectMany(x => x.Vertices);
@@ -210,28 +262,48 @@ namespace Autodesk.AutoCAD.Interop.Common
         public override double Volume => vol ?? (double)(vol = Compute());
         double Compute()
         {
-            double vx = x.Volume, vy = y.Volume, both = Overlap();
-            return op == AcBooleanType.acUnion ? vx + vy - both : op == AcBooleanType.acSubtraction ? vx - both : both;
+            double both = Common(x, y);
+            return op == AcBooleanType.acUnion ? x.Volume + y.Volume - both : op == AcBooleanType.acSubtraction ? x.Volume - both : both;
         }
-        /// <summary>Volume common to both: none when their boxes are apart, all of y when y's corners
-        /// all lie in x, else counted on a 40 x 40 x 40 grid over the common box.</summary>
-        double Overlap()
+
+        static bool Apart(Body a, Body b, out P3 lo, out P3 hi)
         {
-            x.Box(out P3 l1, out P3 h1); y.Box(out P3 l2, out P3 h2);
-            P3 lo = new P3(Math.Max(l1.X, l2.X), Math.Max(l1.Y, l2.Y), Math.Max(l1.Z, l2.Z)), hi = new P3(Math.Min(h1.X, h2.X), Math.Min(h1.Y, h2.Y), Math.Min(h1.Z, h2.Z));
-            if (hi.X - lo.X <= 1e-12 || hi.Y - lo.Y <= 1e-12 || hi.Z - lo.Z <= 1e-12) return 0;
-            if (y.Vertices.All(p => x.Contains(p) || Near(x, p))) return y.Volume;
-            const int n = 40; int hits = 0; P3 d = hi - lo;
+            a.Box(out P3 l1, out P3 h1); b.Box(out P3 l2, out P3 h2);
+            lo = new P3(Math.Max(l1.X, l2.X), Math.Max(l1.Y, l2.Y), Math.Max(l1.Z, l2.Z)); hi = new P3(Math.Min(h1.X, h2.X), Math.Min(h1.Y, h2.Y), Math.Min(h1.Z, h2.Z));
+            return hi.X - lo.X <= 1e-12 || hi.Y - lo.Y <= 1e-12 || hi.Z - lo.Z <= 1e-12;
+        }
+        /// <summary>Volume common to two solids: none when their boxes are apart; exact for upright
+        /// prisms along one direction when one outline is convex; all of one when its corners lie
+        /// in the other; combinations split by inclusion-exclusion; else counted on a grid.</summary>
+        static double Common(Body a, Body b)
+        {
+            if (Apart(a, b, out _, out _)) return 0;
+            Prism pa = a as Prism ?? (a is Swept sa && sa.Parts.Count == 1 ? sa.Parts[0] : null), pb = b as Prism ?? (b is Swept sb && sb.Parts.Count == 1 ? sb.Parts[0] : null);
+            if (pa != null && pb != null && Prism.Common(pa, pb) is double exact) return exact;
+            if (a is Csg ca && ca.op != AcBooleanType.acIntersection)
+                return (ca.op == AcBooleanType.acUnion ? Common(ca.x, b) + Common(ca.y, b) : Common(ca.x, b)) - Triple(ca.x, ca.y, b);
+            if (b is Csg) return Common(b, a);
+            if (b.Vertices.All(p => a.Contains(p) || Near(a, p))) return b.Volume;
+            if (a.Vertices.All(p => b.Contains(p) || Near(b, p))) return a.Volume;
+            return Sampled(new[] { a, b });
+        }
+        static double Triple(Body a, Body b, Body c) => Apart(a, b, out _, out _) || Apart(a, c, out _, out _) || Apart(b, c, out _, out _) ? 0 : Sampled(new[] { a, b, c });
+        static double Sampled(Body[] all)
+        {
+            P3 lo = new P3(double.MinValue, double.MinValue, double.MinValue), hi = lo * -1;
+            foreach (Body b in all) { b.Box(out P3 l, out P3 h); lo = new P3(Math.Max(lo.X, l.X), Math.Max(lo.Y, l.Y), Math.Max(lo.Z, l.Z)); hi = new P3(Math.Min(hi.X, h.X), Math.Min(hi.Y, h.Y), Math.Min(hi.Z, h.Z)); }
+            P3 d = hi - lo; if (d.X <= 0 || d.Y <= 0 || d.Z <= 0) return 0;
+            const int n = 40; int hits = 0;
             for (int i = 0; i < n; i++)
                 for (int j = 0; j < n; j++)
                     for (int k = 0; k < n; k++)
                     {
                         P3 p = new P3(lo.X + d.X * (i + 0.5) / n, lo.Y + d.Y * (j + 0.5) / n, lo.Z + d.Z * (k + 0.5) / n);
-                        if (x.Contains(p) && y.Contains(p)) hits++;
+                        if (all.All(b => b.Contains(p))) hits++;
                     }
             return d.X * d.Y * d.Z * hits / (n * n * n);
         }
-        /// <summary>Points on x's surface count as inside: probe a hair towards x's box centre.</summary>
+        /// <summary>Points on a solid's surface count as inside: probe a hair towards its box centre.</summary>
         static bool Near(Body b, P3 p)
         {
             b.Box(out P3 lo, out P3 hi); P3 c = (lo + hi) * 0.5;
