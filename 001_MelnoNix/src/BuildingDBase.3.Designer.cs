@@ -1199,9 +1199,9 @@ namespace MelnoNix {
             private DataColumn columnBX;
             private DataColumn columnBY;
             private DataColumn columnBZ;
+            private DataColumn columnB2;
             private DataColumn columnPN;
             private DataColumn columnACT;
-            private DataColumn columnB2;
             private DataColumn columnSide;
             public PLINEDataTable() {
                 this.TableName = "PLINE";
@@ -1232,17 +1232,17 @@ namespace MelnoNix {
             public DataColumn BXColumn { get { return this.columnBX; } }
             public DataColumn BYColumn { get { return this.columnBY; } }
             public DataColumn BZColumn { get { return this.columnBZ; } }
+            public DataColumn B2Column { get { return this.columnB2; } }
             public DataColumn PNColumn { get { return this.columnPN; } }
             public DataColumn ACTColumn { get { return this.columnACT; } }
-            public DataColumn B2Column { get { return this.columnB2; } }
             public DataColumn SideColumn { get { return this.columnSide; } }
             [global::System.ComponentModel.Browsable(false)]
             public int Count { get { return this.Rows.Count; } }
             public PLINERow this[int index] { get { return ((PLINERow)(this.Rows[index])); } }
             public void AddPLINERow(PLINERow row) { this.Rows.Add(row); }
-            public PLINERow AddPLINERow(string Cat, string Vtx, string Blg, string H, double A, double P, double L, double B, string Type, string C9, string C10, int Self, string C12, double BX, double BY, double BZ, double C16, double C17, bool C18, bool C19, string C20, string PN, bool ACT) {
+            public PLINERow AddPLINERow(string Cat, string Vtx, string Blg, string H, double A, double P, double L, double B, string Type, string C9, string C10, int Self, string C12, double BX, double BY, double BZ, double C16, double C17, bool C18, bool B2, string C20, string PN, bool ACT) {
                 PLINERow rowPLINERow = ((PLINERow)(this.NewRow()));
-                object[] columnValuesArray = new object[] {null, Cat, Vtx, Blg, H, A, P, L, B, Type, C9, C10, Self, C12, BX, BY, BZ, C16, C17, C18, C19, C20, PN, ACT};
+                object[] columnValuesArray = new object[] {null, Cat, Vtx, Blg, H, A, P, L, B, Type, C9, C10, Self, C12, BX, BY, BZ, C16, C17, C18, B2, C20, PN, ACT};
                 rowPLINERow.ItemArray = columnValuesArray;
                 this.Rows.Add(rowPLINERow);
                 return rowPLINERow;
@@ -1269,9 +1269,9 @@ namespace MelnoNix {
                 this.columnBX = base.Columns["BX"];
                 this.columnBY = base.Columns["BY"];
                 this.columnBZ = base.Columns["BZ"];
+                this.columnB2 = base.Columns["B2"];
                 this.columnPN = base.Columns["PN"];
                 this.columnACT = base.Columns["ACT"];
-                this.columnB2 = base.Columns["B2"];
                 this.columnSide = base.Columns["Side"];
             }
             private void InitClass() {
@@ -1295,11 +1295,10 @@ namespace MelnoNix {
                 base.Columns.Add(new DataColumn("C16", typeof(double)) { DefaultValue = 0D });
                 base.Columns.Add(new DataColumn("C17", typeof(double)) { DefaultValue = 0D });
                 base.Columns.Add(new DataColumn("C18", typeof(bool)) { DefaultValue = false });
-                base.Columns.Add(new DataColumn("C19", typeof(bool)) { DefaultValue = false });
+                base.Columns.Add(this.columnB2 = new DataColumn("B2", typeof(bool)) { DefaultValue = false });
                 base.Columns.Add(new DataColumn("C20", typeof(string)) { DefaultValue = "" });
                 base.Columns.Add(this.columnPN = new DataColumn("PN", typeof(string)) { DefaultValue = "" });
                 base.Columns.Add(this.columnACT = new DataColumn("ACT", typeof(bool)) { DefaultValue = false });
-                base.Columns.Add(this.columnB2 = new DataColumn("B2", typeof(double)) { DefaultValue = 0D });
                 base.Columns.Add(this.columnSide = new DataColumn("Side", typeof(string)) { DefaultValue = "" });
                 this.Constraints.Add(new UniqueConstraint("PLINE_Key", new DataColumn[] {this.columnID}, true));
                 this.columnID.AutoIncrement = true;
@@ -1329,9 +1328,9 @@ namespace MelnoNix {
             public double BX { get { return ((double)(this[this.tablePLINE.BXColumn])); } set { this[this.tablePLINE.BXColumn] = value; } }
             public double BY { get { return ((double)(this[this.tablePLINE.BYColumn])); } set { this[this.tablePLINE.BYColumn] = value; } }
             public double BZ { get { return ((double)(this[this.tablePLINE.BZColumn])); } set { this[this.tablePLINE.BZColumn] = value; } }
+            public bool B2 { get { return ((bool)(this[this.tablePLINE.B2Column])); } set { this[this.tablePLINE.B2Column] = value; } }
             public string PN { get { return ((string)(this[this.tablePLINE.PNColumn])); } set { this[this.tablePLINE.PNColumn] = value; } }
             public bool ACT { get { return ((bool)(this[this.tablePLINE.ACTColumn])); } set { this[this.tablePLINE.ACTColumn] = value; } }
-            public double B2 { get { return ((double)(this[this.tablePLINE.B2Column])); } set { this[this.tablePLINE.B2Column] = value; } }
             public string Side { get { return ((string)(this[this.tablePLINE.SideColumn])); } set { this[this.tablePLINE.SideColumn] = value; } }
             public COLRow[] GetCOLRows() {
                 if ((this.Table.ChildRelations["FK_PLINE_COL"] == null)) { return new COLRow[0]; }
@@ -2961,7 +2960,7 @@ namespace MelnoNix {
                 base.Columns.Add(this.columnFL = new DataColumn("FL", typeof(double)) { DefaultValue = 0D });
                 base.Columns.Add(this.columnFLoad = new DataColumn("FLoad", typeof(double)) { DefaultValue = 0D });
                 base.Columns.Add(this.columnFW = new DataColumn("FW", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(this.columnGP = new DataColumn("GP", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(this.columnGP = new DataColumn("GP", typeof(string)) { DefaultValue = "" });
                 base.Columns.Add(this.columnHight = new DataColumn("Hight", typeof(double)) { DefaultValue = 0D });
                 base.Columns.Add(this.columnID = new DataColumn("ID", typeof(int)));
                 base.Columns.Add(this.columnLF = new DataColumn("LF", typeof(double)) { DefaultValue = 0D });
@@ -2972,7 +2971,7 @@ namespace MelnoNix {
                 base.Columns.Add(this.columnMainSpac = new DataColumn("MainSpac", typeof(double)) { DefaultValue = 0D });
                 base.Columns.Add(this.columnMaxBM = new DataColumn("MaxBM", typeof(double)) { DefaultValue = 0D });
                 base.Columns.Add(this.columnMaxSF = new DataColumn("MaxSF", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(this.columnNoOfSteps = new DataColumn("NoOfSteps", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(this.columnNoOfSteps = new DataColumn("NoOfSteps", typeof(int)) { DefaultValue = 0 });
                 base.Columns.Add(this.columnPost = new DataColumn("Post", typeof(string)) { DefaultValue = "" });
                 base.Columns.Add(this.columnR = new DataColumn("R", typeof(double)) { DefaultValue = 0D });
                 base.Columns.Add(this.columnSCN = new DataColumn("SCN", typeof(string)) { DefaultValue = "" });
@@ -3026,7 +3025,7 @@ namespace MelnoNix {
             public double FL { get { return ((double)(this[this.tableStairCase.FLColumn])); } set { this[this.tableStairCase.FLColumn] = value; } }
             public double FLoad { get { return ((double)(this[this.tableStairCase.FLoadColumn])); } set { this[this.tableStairCase.FLoadColumn] = value; } }
             public double FW { get { return ((double)(this[this.tableStairCase.FWColumn])); } set { this[this.tableStairCase.FWColumn] = value; } }
-            public double GP { get { return ((double)(this[this.tableStairCase.GPColumn])); } set { this[this.tableStairCase.GPColumn] = value; } }
+            public string GP { get { return ((string)(this[this.tableStairCase.GPColumn])); } set { this[this.tableStairCase.GPColumn] = value; } }
             public double Hight { get { return ((double)(this[this.tableStairCase.HightColumn])); } set { this[this.tableStairCase.HightColumn] = value; } }
             public int ID { get { return ((int)(this[this.tableStairCase.IDColumn])); } set { this[this.tableStairCase.IDColumn] = value; } }
             public double LF { get { return ((double)(this[this.tableStairCase.LFColumn])); } set { this[this.tableStairCase.LFColumn] = value; } }
@@ -3043,7 +3042,7 @@ namespace MelnoNix {
             public double MainSpac { get { return ((double)(this[this.tableStairCase.MainSpacColumn])); } set { this[this.tableStairCase.MainSpacColumn] = value; } }
             public double MaxBM { get { return ((double)(this[this.tableStairCase.MaxBMColumn])); } set { this[this.tableStairCase.MaxBMColumn] = value; } }
             public double MaxSF { get { return ((double)(this[this.tableStairCase.MaxSFColumn])); } set { this[this.tableStairCase.MaxSFColumn] = value; } }
-            public double NoOfSteps { get { return ((double)(this[this.tableStairCase.NoOfStepsColumn])); } set { this[this.tableStairCase.NoOfStepsColumn] = value; } }
+            public int NoOfSteps { get { return ((int)(this[this.tableStairCase.NoOfStepsColumn])); } set { this[this.tableStairCase.NoOfStepsColumn] = value; } }
             public string Post { get { return ((string)(this[this.tableStairCase.PostColumn])); } set { this[this.tableStairCase.PostColumn] = value; } }
             public double R { get { return ((double)(this[this.tableStairCase.RColumn])); } set { this[this.tableStairCase.RColumn] = value; } }
             public string SCN { get { return ((string)(this[this.tableStairCase.SCNColumn])); } set { this[this.tableStairCase.SCNColumn] = value; } }
@@ -7643,10 +7642,10 @@ namespace MelnoNix {
                 base.Columns.Add(this.columnBID = new DataColumn("BID", typeof(int)) { DefaultValue = 0 });
                 base.Columns.Add(this.columnBMID = new DataColumn("BMID", typeof(int)));
                 base.Columns.Add(this.columnEResultAt = new DataColumn("EResultAt", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(this.columnESPrvd = new DataColumn("ESPrvd", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(this.columnESPrvd = new DataColumn("ESPrvd", typeof(string)) { DefaultValue = "" });
                 base.Columns.Add(this.columnFID = new DataColumn("FID", typeof(int)) { DefaultValue = 0 });
                 base.Columns.Add(this.columnSResultAt = new DataColumn("SResultAt", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(this.columnSSPrvd = new DataColumn("SSPrvd", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(this.columnSSPrvd = new DataColumn("SSPrvd", typeof(string)) { DefaultValue = "" });
             }
             public BeamShearDesignResultsRow NewBeamShearDesignResultsRow() { return ((BeamShearDesignResultsRow)(this.NewRow())); }
             protected override DataRow NewRowFromBuilder(DataRowBuilder builder) { return new BeamShearDesignResultsRow(builder); }
@@ -7665,10 +7664,10 @@ namespace MelnoNix {
                 set { this[this.tableBeamShearDesignResults.BMIDColumn] = value; }
             }
             public double EResultAt { get { return ((double)(this[this.tableBeamShearDesignResults.EResultAtColumn])); } set { this[this.tableBeamShearDesignResults.EResultAtColumn] = value; } }
-            public double ESPrvd { get { return ((double)(this[this.tableBeamShearDesignResults.ESPrvdColumn])); } set { this[this.tableBeamShearDesignResults.ESPrvdColumn] = value; } }
+            public string ESPrvd { get { return ((string)(this[this.tableBeamShearDesignResults.ESPrvdColumn])); } set { this[this.tableBeamShearDesignResults.ESPrvdColumn] = value; } }
             public int FID { get { return ((int)(this[this.tableBeamShearDesignResults.FIDColumn])); } set { this[this.tableBeamShearDesignResults.FIDColumn] = value; } }
             public double SResultAt { get { return ((double)(this[this.tableBeamShearDesignResults.SResultAtColumn])); } set { this[this.tableBeamShearDesignResults.SResultAtColumn] = value; } }
-            public double SSPrvd { get { return ((double)(this[this.tableBeamShearDesignResults.SSPrvdColumn])); } set { this[this.tableBeamShearDesignResults.SSPrvdColumn] = value; } }
+            public string SSPrvd { get { return ((string)(this[this.tableBeamShearDesignResults.SSPrvdColumn])); } set { this[this.tableBeamShearDesignResults.SSPrvdColumn] = value; } }
             public BeamMemberRow BeamMemberRow {
                 get { return ((BeamMemberRow)(this.GetParentRow(this.Table.ParentRelations["BeamMember_BeamShearDesignResults"]))); }
                 set { this.SetParentRow(value, this.Table.ParentRelations["BeamMember_BeamShearDesignResults"]); }
@@ -8817,8 +8816,8 @@ namespace MelnoNix {
             private void InitClass() {
                 base.Columns.Add(this.columnID = new DataColumn("ID", typeof(int)));
                 base.Columns.Add(this.columnMID = new DataColumn("MID", typeof(int)));
-                base.Columns.Add(this.columnLable = new DataColumn("Lable", typeof(string)) { DefaultValue = "" });
-                base.Columns.Add(this.columnLC = new DataColumn("LC", typeof(string)) { DefaultValue = "" });
+                base.Columns.Add(this.columnLable = new DataColumn("Lable", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(this.columnLC = new DataColumn("LC", typeof(double)) { DefaultValue = 0D });
                 base.Columns.Add(this.columnLoc = new DataColumn("Loc", typeof(double)) { DefaultValue = 0D });
                 base.Columns.Add(this.columnDY = new DataColumn("DY", typeof(double)) { DefaultValue = 0D });
                 this.Constraints.Add(new UniqueConstraint("BeamDeflection_Key", new DataColumn[] {this.columnID}, true));
@@ -8843,8 +8842,8 @@ namespace MelnoNix {
                 }
                 set { this[this.tableBeamDeflection.MIDColumn] = value; }
             }
-            public string Lable { get { return ((string)(this[this.tableBeamDeflection.LableColumn])); } set { this[this.tableBeamDeflection.LableColumn] = value; } }
-            public string LC { get { return ((string)(this[this.tableBeamDeflection.LCColumn])); } set { this[this.tableBeamDeflection.LCColumn] = value; } }
+            public double Lable { get { return ((double)(this[this.tableBeamDeflection.LableColumn])); } set { this[this.tableBeamDeflection.LableColumn] = value; } }
+            public double LC { get { return ((double)(this[this.tableBeamDeflection.LCColumn])); } set { this[this.tableBeamDeflection.LCColumn] = value; } }
             public double Loc { get { return ((double)(this[this.tableBeamDeflection.LocColumn])); } set { this[this.tableBeamDeflection.LocColumn] = value; } }
             public double DY { get { return ((double)(this[this.tableBeamDeflection.DYColumn])); } set { this[this.tableBeamDeflection.DYColumn] = value; } }
             public BeamMemberRow BeamMemberRow {

@@ -90,8 +90,19 @@ namespace MelnoNix {
             }
         }
 
+        // Orders points by x, then y, then z: along any straight line this is the order of the
+        // points on it, so a sorted list runs from one end of a member to the other.
+        internal static int ComparePoints(double[] a, double[] b) {
+            for (int i = 0; i < 3; i++) {
+                if (Math.Abs(a[i] - b[i]) > PointTolerance) return a[i].CompareTo(b[i]);
+            }
+            return 0;
+        }
+
         public partial class NodesRow {
             public double[] Point { get { return new double[] { this.X, this.Y, this.Z }; } }
+            // Nodes in their order along a member (see ComparePoints).
+            public static int LengthComparison(NodesRow a, NodesRow b) { return ComparePoints(a.Point, b.Point); }
         }
 
         public partial class BeamMemberRow {
@@ -107,6 +118,12 @@ namespace MelnoNix {
         public partial class BEAMRow {
             public double[] StartPoint { get { return MemberEnd((BuildingDBase)this.Table.DataSet, this.Tbl, this.RID, true); } }
             public double[] EndPoint { get { return MemberEnd((BuildingDBase)this.Table.DataSet, this.Tbl, this.RID, false); } }
+
+            // Beams in the order of their start points (see ComparePoints).
+            public static int SortByStartPoint(BEAMRow a, BEAMRow b) {
+                double[] pa = a.StartPoint ?? new double[3], pb = b.StartPoint ?? new double[3];
+                return ComparePoints(pa, pb);
+            }
 
             // Beams of the same floor, this one left out.
             private BEAMRow[] FloorBeams() {

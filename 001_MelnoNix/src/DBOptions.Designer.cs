@@ -959,7 +959,7 @@ namespace MelnoNix {
             }
             private void InitClass() {
                 base.Columns.Add(this.columnID = new DataColumn("ID", typeof(int)));
-                base.Columns.Add(this.columnColor = new DataColumn("Color", typeof(int)) { DefaultValue = 0 });
+                base.Columns.Add(this.columnColor = new DataColumn("Color", typeof(string)) { DefaultValue = "" });
                 this.Constraints.Add(new UniqueConstraint("Colors_Key", new DataColumn[] {this.columnID}, true));
                 this.columnID.AutoIncrement = true;
                 this.columnID.AutoIncrementSeed = 1;
@@ -975,7 +975,7 @@ namespace MelnoNix {
             private ColorsDataTable tableColors;
             internal ColorsRow(DataRowBuilder rb) : base(rb) { this.tableColors = ((ColorsDataTable)(this.Table)); }
             public int ID { get { return ((int)(this[this.tableColors.IDColumn])); } set { this[this.tableColors.IDColumn] = value; } }
-            public int Color { get { return ((int)(this[this.tableColors.ColorColumn])); } set { this[this.tableColors.ColorColumn] = value; } }
+            public string Color { get { return ((string)(this[this.tableColors.ColorColumn])); } set { this[this.tableColors.ColorColumn] = value; } }
         }
         [global::System.Serializable()]
         public partial class ColumnSpecDataTable : TypedTableBase<ColumnSpecRow> {
@@ -4795,12 +4795,12 @@ namespace MelnoNix {
             private DataColumn columnHup;
             private DataColumn columnHdown;
             private DataColumn columnUpSlope;
-            private DataColumn columnFeatureType;
+            private DataColumn columnDownSlope;
             private DataColumn columnLup;
             private DataColumn columnLdown;
             private DataColumn columnXup;
             private DataColumn columnXdown;
-            private DataColumn columnDownSlope;
+            private DataColumn columnFeatureType;
             private DataColumn columnC_up;
             private DataColumn columnC_down;
             private DataColumn columns_up;
@@ -4825,12 +4825,12 @@ namespace MelnoNix {
             public DataColumn HupColumn { get { return this.columnHup; } }
             public DataColumn HdownColumn { get { return this.columnHdown; } }
             public DataColumn UpSlopeColumn { get { return this.columnUpSlope; } }
-            public DataColumn FeatureTypeColumn { get { return this.columnFeatureType; } }
+            public DataColumn DownSlopeColumn { get { return this.columnDownSlope; } }
             public DataColumn LupColumn { get { return this.columnLup; } }
             public DataColumn LdownColumn { get { return this.columnLdown; } }
             public DataColumn XupColumn { get { return this.columnXup; } }
             public DataColumn XdownColumn { get { return this.columnXdown; } }
-            public DataColumn DownSlopeColumn { get { return this.columnDownSlope; } }
+            public DataColumn FeatureTypeColumn { get { return this.columnFeatureType; } }
             public DataColumn C_upColumn { get { return this.columnC_up; } }
             public DataColumn C_downColumn { get { return this.columnC_down; } }
             public DataColumn s_upColumn { get { return this.columns_up; } }
@@ -4840,9 +4840,9 @@ namespace MelnoNix {
             public int Count { get { return this.Rows.Count; } }
             public WindK3Row this[int index] { get { return ((WindK3Row)(this.Rows[index])); } }
             public void AddWindK3Row(WindK3Row row) { this.Rows.Add(row); }
-            public WindK3Row AddWindK3Row(double Z, double Hup, double Hdown, double UpSlope, double FeatureType, double Lup, double Ldown, double Xup, double Xdown, int DownSlope, double C10, double C11, double C_up, double C_down, double s_up, double s_down, double C16, double C17, bool IsTopoEffect, double C19) {
+            public WindK3Row AddWindK3Row(double Z, double Hup, double Hdown, double UpSlope, double DownSlope, double Lup, double Ldown, double Xup, double Xdown, int FeatureType, double C10, double C11, double C_up, double C_down, double s_up, double s_down, double C16, double C17, bool IsTopoEffect, double C19) {
                 WindK3Row rowWindK3Row = ((WindK3Row)(this.NewRow()));
-                object[] columnValuesArray = new object[] {Z, Hup, Hdown, UpSlope, FeatureType, Lup, Ldown, Xup, Xdown, DownSlope, C10, C11, C_up, C_down, s_up, s_down, C16, C17, IsTopoEffect, C19};
+                object[] columnValuesArray = new object[] {Z, Hup, Hdown, UpSlope, DownSlope, Lup, Ldown, Xup, Xdown, FeatureType, C10, C11, C_up, C_down, s_up, s_down, C16, C17, IsTopoEffect, C19};
                 rowWindK3Row.ItemArray = columnValuesArray;
                 this.Rows.Add(rowWindK3Row);
                 return rowWindK3Row;
@@ -4858,12 +4858,12 @@ namespace MelnoNix {
                 this.columnHup = base.Columns["Hup"];
                 this.columnHdown = base.Columns["Hdown"];
                 this.columnUpSlope = base.Columns["UpSlope"];
-                this.columnFeatureType = base.Columns["FeatureType"];
+                this.columnDownSlope = base.Columns["DownSlope"];
                 this.columnLup = base.Columns["Lup"];
                 this.columnLdown = base.Columns["Ldown"];
                 this.columnXup = base.Columns["Xup"];
                 this.columnXdown = base.Columns["Xdown"];
-                this.columnDownSlope = base.Columns["DownSlope"];
+                this.columnFeatureType = base.Columns["FeatureType"];
                 this.columnC_up = base.Columns["C_up"];
                 this.columnC_down = base.Columns["C_down"];
                 this.columns_up = base.Columns["s_up"];
@@ -4875,12 +4875,12 @@ namespace MelnoNix {
                 base.Columns.Add(this.columnHup = new DataColumn("Hup", typeof(double)) { DefaultValue = 0D });
                 base.Columns.Add(this.columnHdown = new DataColumn("Hdown", typeof(double)) { DefaultValue = 0D });
                 base.Columns.Add(this.columnUpSlope = new DataColumn("UpSlope", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(this.columnFeatureType = new DataColumn("FeatureType", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(this.columnDownSlope = new DataColumn("DownSlope", typeof(double)) { DefaultValue = 0D });
                 base.Columns.Add(this.columnLup = new DataColumn("Lup", typeof(double)) { DefaultValue = 0D });
                 base.Columns.Add(this.columnLdown = new DataColumn("Ldown", typeof(double)) { DefaultValue = 0D });
                 base.Columns.Add(this.columnXup = new DataColumn("Xup", typeof(double)) { DefaultValue = 0D });
                 base.Columns.Add(this.columnXdown = new DataColumn("Xdown", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(this.columnDownSlope = new DataColumn("DownSlope", typeof(int)) { DefaultValue = 0 });
+                base.Columns.Add(this.columnFeatureType = new DataColumn("FeatureType", typeof(int)) { DefaultValue = 0 });
                 base.Columns.Add(new DataColumn("C10", typeof(double)) { DefaultValue = 0D });
                 base.Columns.Add(new DataColumn("C11", typeof(double)) { DefaultValue = 0D });
                 base.Columns.Add(this.columnC_up = new DataColumn("C_up", typeof(double)) { DefaultValue = 0D });
@@ -4904,12 +4904,12 @@ namespace MelnoNix {
             public double Hup { get { return ((double)(this[this.tableWindK3.HupColumn])); } set { this[this.tableWindK3.HupColumn] = value; } }
             public double Hdown { get { return ((double)(this[this.tableWindK3.HdownColumn])); } set { this[this.tableWindK3.HdownColumn] = value; } }
             public double UpSlope { get { return ((double)(this[this.tableWindK3.UpSlopeColumn])); } set { this[this.tableWindK3.UpSlopeColumn] = value; } }
-            public double FeatureType { get { return ((double)(this[this.tableWindK3.FeatureTypeColumn])); } set { this[this.tableWindK3.FeatureTypeColumn] = value; } }
+            public double DownSlope { get { return ((double)(this[this.tableWindK3.DownSlopeColumn])); } set { this[this.tableWindK3.DownSlopeColumn] = value; } }
             public double Lup { get { return ((double)(this[this.tableWindK3.LupColumn])); } set { this[this.tableWindK3.LupColumn] = value; } }
             public double Ldown { get { return ((double)(this[this.tableWindK3.LdownColumn])); } set { this[this.tableWindK3.LdownColumn] = value; } }
             public double Xup { get { return ((double)(this[this.tableWindK3.XupColumn])); } set { this[this.tableWindK3.XupColumn] = value; } }
             public double Xdown { get { return ((double)(this[this.tableWindK3.XdownColumn])); } set { this[this.tableWindK3.XdownColumn] = value; } }
-            public int DownSlope { get { return ((int)(this[this.tableWindK3.DownSlopeColumn])); } set { this[this.tableWindK3.DownSlopeColumn] = value; } }
+            public int FeatureType { get { return ((int)(this[this.tableWindK3.FeatureTypeColumn])); } set { this[this.tableWindK3.FeatureTypeColumn] = value; } }
             public double C_up { get { return ((double)(this[this.tableWindK3.C_upColumn])); } set { this[this.tableWindK3.C_upColumn] = value; } }
             public double C_down { get { return ((double)(this[this.tableWindK3.C_downColumn])); } set { this[this.tableWindK3.C_downColumn] = value; } }
             public double s_up { get { return ((double)(this[this.tableWindK3.s_upColumn])); } set { this[this.tableWindK3.s_upColumn] = value; } }
