@@ -1,10 +1,12 @@
+using System;
 using System.Drawing;
 using System.Windows.Forms;
 
 namespace MelnoNix
 {
     /// <summary>
-    /// A prompt with one text field and OK/Cancel; Show returns the text and the button.
+    /// A prompt with one text field and OK/Cancel; Show returns the text and the button. Show
+    /// goes through <see cref="Ask"/>, which a test may replace to answer it.
     /// </summary>
     public class InputBox : Form
     {
@@ -40,7 +42,10 @@ namespace MelnoNix
             CancelButton = btnCancel;
         }
 
-        public static InputBoxResult Show(string prompt, string title, string defaultResponse)
+        /// <summary>
+        /// Asks (prompt, title, default) and returns what was entered; a test may replace it to answer.
+        /// </summary>
+        public static Func<string, string, string, InputBoxResult> Ask = (prompt, title, defaultResponse) =>
         {
             using (InputBox box = new InputBox(prompt, title, defaultResponse))
             {
@@ -49,6 +54,11 @@ namespace MelnoNix
                 result.Text = box.txtInput.Text;
                 return result;
             }
+        };
+
+        public static InputBoxResult Show(string prompt, string title, string defaultResponse)
+        {
+            return Ask(prompt, title, defaultResponse);
         }
     }
 }
