@@ -2,9 +2,7 @@ using System;
 using System.Collections.Generic;
 using System.Windows.Forms;
 using PEWizard;
-using PEWizard.WebServiceReference;
 using Microsoft.Reporting.WinForms;
-using PEWizard.Platform;
 
 
 namespace MelnoNix
@@ -31,7 +29,7 @@ namespace MelnoNix
             lstrp.Add(rp);
             ReportParameter rp1 = new ReportParameter("imagepath2", "file:///C:/Windows/Web/Wallpaper/Windows/img1.jpg", false);
             lstrp.Add(rp1);
-            ReportParameter rp2 = new ReportParameter("imagepath3", "file:///C:/Windows/Web/Wallpaper/Windows/img1.jpg", false);
+            ReportParameter rp2 = new ReportParameter("imagepath3", "file:///C:/Windows/Web/Wallpaper/Windows/img11.jpg", false);
             lstrp.Add(rp2);
             ReportParameter rp3 = new ReportParameter("imagepath4", "file:///C:/Windows/Web/Wallpaper/Windows/img2.jpg", false);
             lstrp.Add(rp3);

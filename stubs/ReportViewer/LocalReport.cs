@@ -7,6 +7,7 @@ using System.Collections.ObjectModel;
 using System.IO;
 using System.Linq;
 using System.Reflection;
+using System.Runtime.CompilerServices;
 using System.Xml.Linq;
 
 namespace Microsoft.Reporting.WinForms
@@ -30,6 +31,7 @@ namespace Microsoft.Reporting.WinForms
         public string ReportEmbeddedResource
         {
             get { return reportEmbeddedResource; }
+            [MethodImpl(MethodImplOptions.NoInlining)]
             set
             {
                 reportEmbeddedResource = value;
