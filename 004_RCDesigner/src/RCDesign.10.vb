@@ -377,9 +377,9 @@ Partial Public Class RCDesign
         staircaseLoad = New List(Of LoadorForce)
         ' The three loads sit end to end from the first support centre: each start is the previous
         ' start plus the previous length, so the order here sets where each load acts along L.
-        staircaseLoad.Add(New LoadorForce(unfactoredTotalLandings, (RC.StartSupportBeamWidth.value / 2), L3, LoadorForce.Nature.Load, LoadorForce.LoadingPattern.UniformLoad, 2, LoadorForce.Variation.None, 0))
-        staircaseLoad.Add(New LoadorForce(unfactoredTotalFlights, (RC.StartSupportBeamWidth.value / 2) + L3, effectiveSpan, LoadorForce.Nature.Load, LoadorForce.LoadingPattern.UniformLoad, 2, LoadorForce.Variation.None, 0))
-        staircaseLoad.Add(New LoadorForce(unfactoredTotalLandings, (RC.StartSupportBeamWidth.value / 2) + L3 + effectiveSpan, L1, LoadorForce.Nature.Load, LoadorForce.LoadingPattern.UniformLoad, 2, LoadorForce.Variation.None, 0))
+        staircaseLoad.Add(New LoadorForce(unfactoredTotalLandings, (RC.StartSupportBeamWidth.value / 2), L3, LoadorForce.Nature.Load, LoadorForce.LoadingPattern.UniformLoad, 2 * Atan(1), LoadorForce.Variation.None, 0))
+        staircaseLoad.Add(New LoadorForce(unfactoredTotalFlights, (RC.StartSupportBeamWidth.value / 2) + L3, effectiveSpan, LoadorForce.Nature.Load, LoadorForce.LoadingPattern.UniformLoad, 2 * Atan(1), LoadorForce.Variation.None, 0))
+        staircaseLoad.Add(New LoadorForce(unfactoredTotalLandings, (RC.StartSupportBeamWidth.value / 2) + L3 + effectiveSpan, L1, LoadorForce.Nature.Load, LoadorForce.LoadingPattern.UniformLoad, 2 * Atan(1), LoadorForce.Variation.None, 0))
 
         Dim supportNatureAtStart As RCDesign.Support = RCDesign.Support.Pinned 'Or fixed or free
         Dim supportNatureAtEnd As RCDesign.Support = RCDesign.Support.Pinned 'Or Fixed or free
@@ -464,8 +464,8 @@ Partial Public Class RCDesign
         mainBarSp = BarSpacingFromPtWrite(RC, ptmin1, waistWidth.value * 1000, Primaryd, mainDia, WriteToFile)
 
         ' Millimetres are converted to millimetres, so the values are stored unscaled.
-        RC.mBarDia = ConvertLength(mainDia, LengthUnits.Millimeter, LengthUnits.Millimeter)
-        RC.mBarSpacing = ConvertLength(mainBarSp, LengthUnits.Millimeter, LengthUnits.Millimeter)
+        RC.mBarDia = ConvertLength(mainDia, LengthUnits.mm, LengthUnits.mm)
+        RC.mBarSpacing = ConvertLength(mainBarSp, LengthUnits.mm, LengthUnits.mm)
 
         If WriteToFile Then
 
