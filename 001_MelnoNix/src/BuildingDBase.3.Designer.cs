@@ -1199,9 +1199,9 @@ namespace MelnoNix {
             private DataColumn columnBX;
             private DataColumn columnBY;
             private DataColumn columnBZ;
+            private DataColumn columnB2;
             private DataColumn columnPN;
             private DataColumn columnACT;
-            private DataColumn columnB2;
             private DataColumn columnSide;
             public PLINEDataTable() {
                 this.TableName = "PLINE";
@@ -1232,17 +1232,17 @@ namespace MelnoNix {
             public DataColumn BXColumn { get { return this.columnBX; } }
             public DataColumn BYColumn { get { return this.columnBY; } }
             public DataColumn BZColumn { get { return this.columnBZ; } }
+            public DataColumn B2Column { get { return this.columnB2; } }
             public DataColumn PNColumn { get { return this.columnPN; } }
             public DataColumn ACTColumn { get { return this.columnACT; } }
-            public DataColumn B2Column { get { return this.columnB2; } }
             public DataColumn SideColumn { get { return this.columnSide; } }
             [global::System.ComponentModel.Browsable(false)]
             public int Count { get { return this.Rows.Count; } }
             public PLINERow this[int index] { get { return ((PLINERow)(this.Rows[index])); } }
             public void AddPLINERow(PLINERow row) { this.Rows.Add(row); }
-            public PLINERow AddPLINERow(string Cat, string Vtx, string Blg, string H, double A, double P, double L, double B, string Type, string C9, string C10, int Self, string C12, double BX, double BY, double BZ, double C16, double C17, bool C18, bool C19, string C20, string PN, bool ACT) {
+            public PLINERow AddPLINERow(string Cat, string Vtx, string Blg, string H, double A, double P, double L, double B, string Type, string C9, string C10, int Self, string C12, double BX, double BY, double BZ, double C16, double C17, bool C18, bool B2, string C20, string PN, bool ACT) {
                 PLINERow rowPLINERow = ((PLINERow)(this.NewRow()));
-                object[] columnValuesArray = new object[] {null, Cat, Vtx, Blg, H, A, P, L, B, Type, C9, C10, Self, C12, BX, BY, BZ, C16, C17, C18, C19, C20, PN, ACT};
+                object[] columnValuesArray = new object[] {null, Cat, Vtx, Blg, H, A, P, L, B, Type, C9, C10, Self, C12, BX, BY, BZ, C16, C17, C18, B2, C20, PN, ACT};
                 rowPLINERow.ItemArray = columnValuesArray;
                 this.Rows.Add(rowPLINERow);
                 return rowPLINERow;
@@ -1269,9 +1269,9 @@ namespace MelnoNix {
                 this.columnBX = base.Columns["BX"];
                 this.columnBY = base.Columns["BY"];
                 this.columnBZ = base.Columns["BZ"];
+                this.columnB2 = base.Columns["B2"];
                 this.columnPN = base.Columns["PN"];
                 this.columnACT = base.Columns["ACT"];
-                this.columnB2 = base.Columns["B2"];
                 this.columnSide = base.Columns["Side"];
             }
             private void InitClass() {
@@ -1295,11 +1295,10 @@ namespace MelnoNix {
                 base.Columns.Add(new DataColumn("C16", typeof(double)) { DefaultValue = 0D });
                 base.Columns.Add(new DataColumn("C17", typeof(double)) { DefaultValue = 0D });
                 base.Columns.Add(new DataColumn("C18", typeof(bool)) { DefaultValue = false });
-                base.Columns.Add(new DataColumn("C19", typeof(bool)) { DefaultValue = false });
+                base.Columns.Add(this.columnB2 = new DataColumn("B2", typeof(bool)) { DefaultValue = false });
                 base.Columns.Add(new DataColumn("C20", typeof(string)) { DefaultValue = "" });
                 base.Columns.Add(this.columnPN = new DataColumn("PN", typeof(string)) { DefaultValue = "" });
                 base.Columns.Add(this.columnACT = new DataColumn("ACT", typeof(bool)) { DefaultValue = false });
-                base.Columns.Add(this.columnB2 = new DataColumn("B2", typeof(double)) { DefaultValue = 0D });
                 base.Columns.Add(this.columnSide = new DataColumn("Side", typeof(string)) { DefaultValue = "" });
                 this.Constraints.Add(new UniqueConstraint("PLINE_Key", new DataColumn[] {this.columnID}, true));
                 this.columnID.AutoIncrement = true;
@@ -1329,9 +1328,9 @@ namespace MelnoNix {
             public double BX { get { return ((double)(this[this.tablePLINE.BXColumn])); } set { this[this.tablePLINE.BXColumn] = value; } }
             public double BY { get { return ((double)(this[this.tablePLINE.BYColumn])); } set { this[this.tablePLINE.BYColumn] = value; } }
             public double BZ { get { return ((double)(this[this.tablePLINE.BZColumn])); } set { this[this.tablePLINE.BZColumn] = value; } }
+            public bool B2 { get { return ((bool)(this[this.tablePLINE.B2Column])); } set { this[this.tablePLINE.B2Column] = value; } }
             public string PN { get { return ((string)(this[this.tablePLINE.PNColumn])); } set { this[this.tablePLINE.PNColumn] = value; } }
             public bool ACT { get { return ((bool)(this[this.tablePLINE.ACTColumn])); } set { this[this.tablePLINE.ACTColumn] = value; } }
-            public double B2 { get { return ((double)(this[this.tablePLINE.B2Column])); } set { this[this.tablePLINE.B2Column] = value; } }
             public string Side { get { return ((string)(this[this.tablePLINE.SideColumn])); } set { this[this.tablePLINE.SideColumn] = value; } }
             public COLRow[] GetCOLRows() {
                 if ((this.Table.ChildRelations["FK_PLINE_COL"] == null)) { return new COLRow[0]; }
@@ -2677,13 +2676,13 @@ namespace MelnoNix {
         }
         [global::System.Serializable()]
         public partial class CAPSDataTable : TypedTableBase<CAPSRow> {
-            private DataColumn columnACT;
-            private DataColumn columnCN;
-            private DataColumn columnFID;
             private DataColumn columnID;
+            private DataColumn columnFID;
+            private DataColumn columnCN;
             private DataColumn columnLF;
             private DataColumn columnLT;
             private DataColumn columnPID;
+            private DataColumn columnACT;
             public CAPSDataTable() {
                 this.TableName = "CAPS";
                 this.BeginInit();
@@ -2699,17 +2698,26 @@ namespace MelnoNix {
                 this.MinimumCapacity = table.MinimumCapacity;
             }
             protected CAPSDataTable(global::System.Runtime.Serialization.SerializationInfo info, global::System.Runtime.Serialization.StreamingContext context) : base(info, context) { this.InitVars(); }
-            public DataColumn ACTColumn { get { return this.columnACT; } }
-            public DataColumn CNColumn { get { return this.columnCN; } }
-            public DataColumn FIDColumn { get { return this.columnFID; } }
             public DataColumn IDColumn { get { return this.columnID; } }
+            public DataColumn FIDColumn { get { return this.columnFID; } }
+            public DataColumn CNColumn { get { return this.columnCN; } }
             public DataColumn LFColumn { get { return this.columnLF; } }
             public DataColumn LTColumn { get { return this.columnLT; } }
             public DataColumn PIDColumn { get { return this.columnPID; } }
+            public DataColumn ACTColumn { get { return this.columnACT; } }
             [global::System.ComponentModel.Browsable(false)]
             public int Count { get { return this.Rows.Count; } }
             public CAPSRow this[int index] { get { return ((CAPSRow)(this.Rows[index])); } }
             public void AddCAPSRow(CAPSRow row) { this.Rows.Add(row); }
+            public CAPSRow AddCAPSRow(FDRow parentFDRowByFK_FD_CAPS, string CN, double LF, double LT, double C4, string C5, PLINERow parentPLINERowByFK_PLINE_CAPS, string C7, double C8, double C9, double C10, string C11, string C12, string C13, string C14, string C15, double C16, double C17, double C18, double C19, double C20, bool C21, bool C22, bool ACT) {
+                CAPSRow rowCAPSRow = ((CAPSRow)(this.NewRow()));
+                object[] columnValuesArray = new object[] {null, null, CN, LF, LT, C4, C5, null, C7, C8, C9, C10, C11, C12, C13, C14, C15, C16, C17, C18, C19, C20, C21, C22, ACT};
+                if ((parentFDRowByFK_FD_CAPS != null)) { columnValuesArray[1] = parentFDRowByFK_FD_CAPS["ID"]; }
+                if ((parentPLINERowByFK_PLINE_CAPS != null)) { columnValuesArray[7] = parentPLINERowByFK_PLINE_CAPS["ID"]; }
+                rowCAPSRow.ItemArray = columnValuesArray;
+                this.Rows.Add(rowCAPSRow);
+                return rowCAPSRow;
+            }
             public CAPSRow FindByID(int ID) { return ((CAPSRow)(this.Rows.Find(new object[] {ID}))); }
             public override DataTable Clone() {
                 CAPSDataTable cln = ((CAPSDataTable)(base.Clone()));
@@ -2718,22 +2726,40 @@ namespace MelnoNix {
             }
             protected override DataTable CreateInstance() { return new CAPSDataTable(); }
             internal void InitVars() {
-                this.columnACT = base.Columns["ACT"];
-                this.columnCN = base.Columns["CN"];
-                this.columnFID = base.Columns["FID"];
                 this.columnID = base.Columns["ID"];
+                this.columnFID = base.Columns["FID"];
+                this.columnCN = base.Columns["CN"];
                 this.columnLF = base.Columns["LF"];
                 this.columnLT = base.Columns["LT"];
                 this.columnPID = base.Columns["PID"];
+                this.columnACT = base.Columns["ACT"];
             }
             private void InitClass() {
-                base.Columns.Add(this.columnACT = new DataColumn("ACT", typeof(bool)) { DefaultValue = false });
-                base.Columns.Add(this.columnCN = new DataColumn("CN", typeof(string)) { DefaultValue = "" });
-                base.Columns.Add(this.columnFID = new DataColumn("FID", typeof(int)));
                 base.Columns.Add(this.columnID = new DataColumn("ID", typeof(int)));
+                base.Columns.Add(this.columnFID = new DataColumn("FID", typeof(int)));
+                base.Columns.Add(this.columnCN = new DataColumn("CN", typeof(string)) { DefaultValue = "" });
                 base.Columns.Add(this.columnLF = new DataColumn("LF", typeof(double)) { DefaultValue = 0D });
                 base.Columns.Add(this.columnLT = new DataColumn("LT", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(new DataColumn("C4", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(new DataColumn("C5", typeof(string)) { DefaultValue = "" });
                 base.Columns.Add(this.columnPID = new DataColumn("PID", typeof(int)));
+                base.Columns.Add(new DataColumn("C7", typeof(string)) { DefaultValue = "" });
+                base.Columns.Add(new DataColumn("C8", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(new DataColumn("C9", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(new DataColumn("C10", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(new DataColumn("C11", typeof(string)) { DefaultValue = "" });
+                base.Columns.Add(new DataColumn("C12", typeof(string)) { DefaultValue = "" });
+                base.Columns.Add(new DataColumn("C13", typeof(string)) { DefaultValue = "" });
+                base.Columns.Add(new DataColumn("C14", typeof(string)) { DefaultValue = "" });
+                base.Columns.Add(new DataColumn("C15", typeof(string)) { DefaultValue = "" });
+                base.Columns.Add(new DataColumn("C16", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(new DataColumn("C17", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(new DataColumn("C18", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(new DataColumn("C19", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(new DataColumn("C20", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(new DataColumn("C21", typeof(bool)) { DefaultValue = false });
+                base.Columns.Add(new DataColumn("C22", typeof(bool)) { DefaultValue = false });
+                base.Columns.Add(this.columnACT = new DataColumn("ACT", typeof(bool)) { DefaultValue = false });
                 this.Constraints.Add(new UniqueConstraint("CAPS_Key", new DataColumn[] {this.columnID}, true));
                 this.columnID.AutoIncrement = true;
                 this.columnID.AutoIncrementSeed = 1;
@@ -2748,8 +2774,7 @@ namespace MelnoNix {
         public partial class CAPSRow : DataRow {
             private CAPSDataTable tableCAPS;
             internal CAPSRow(DataRowBuilder rb) : base(rb) { this.tableCAPS = ((CAPSDataTable)(this.Table)); }
-            public bool ACT { get { return ((bool)(this[this.tableCAPS.ACTColumn])); } set { this[this.tableCAPS.ACTColumn] = value; } }
-            public string CN { get { return ((string)(this[this.tableCAPS.CNColumn])); } set { this[this.tableCAPS.CNColumn] = value; } }
+            public int ID { get { return ((int)(this[this.tableCAPS.IDColumn])); } set { this[this.tableCAPS.IDColumn] = value; } }
             public int FID {
                 get {
                     try { return ((int)(this[this.tableCAPS.FIDColumn])); }
@@ -2757,7 +2782,7 @@ namespace MelnoNix {
                 }
                 set { this[this.tableCAPS.FIDColumn] = value; }
             }
-            public int ID { get { return ((int)(this[this.tableCAPS.IDColumn])); } set { this[this.tableCAPS.IDColumn] = value; } }
+            public string CN { get { return ((string)(this[this.tableCAPS.CNColumn])); } set { this[this.tableCAPS.CNColumn] = value; } }
             public double LF { get { return ((double)(this[this.tableCAPS.LFColumn])); } set { this[this.tableCAPS.LFColumn] = value; } }
             public double LT { get { return ((double)(this[this.tableCAPS.LTColumn])); } set { this[this.tableCAPS.LTColumn] = value; } }
             public int PID {
@@ -2767,6 +2792,7 @@ namespace MelnoNix {
                 }
                 set { this[this.tableCAPS.PIDColumn] = value; }
             }
+            public bool ACT { get { return ((bool)(this[this.tableCAPS.ACTColumn])); } set { this[this.tableCAPS.ACTColumn] = value; } }
             public FDRow FDRow {
                 get { return ((FDRow)(this.GetParentRow(this.Table.ParentRelations["FK_FD_CAPS"]))); }
                 set { this.SetParentRow(value, this.Table.ParentRelations["FK_FD_CAPS"]); }
@@ -2934,7 +2960,7 @@ namespace MelnoNix {
                 base.Columns.Add(this.columnFL = new DataColumn("FL", typeof(double)) { DefaultValue = 0D });
                 base.Columns.Add(this.columnFLoad = new DataColumn("FLoad", typeof(double)) { DefaultValue = 0D });
                 base.Columns.Add(this.columnFW = new DataColumn("FW", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(this.columnGP = new DataColumn("GP", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(this.columnGP = new DataColumn("GP", typeof(string)) { DefaultValue = "" });
                 base.Columns.Add(this.columnHight = new DataColumn("Hight", typeof(double)) { DefaultValue = 0D });
                 base.Columns.Add(this.columnID = new DataColumn("ID", typeof(int)));
                 base.Columns.Add(this.columnLF = new DataColumn("LF", typeof(double)) { DefaultValue = 0D });
@@ -2945,7 +2971,7 @@ namespace MelnoNix {
                 base.Columns.Add(this.columnMainSpac = new DataColumn("MainSpac", typeof(double)) { DefaultValue = 0D });
                 base.Columns.Add(this.columnMaxBM = new DataColumn("MaxBM", typeof(double)) { DefaultValue = 0D });
                 base.Columns.Add(this.columnMaxSF = new DataColumn("MaxSF", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(this.columnNoOfSteps = new DataColumn("NoOfSteps", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(this.columnNoOfSteps = new DataColumn("NoOfSteps", typeof(int)) { DefaultValue = 0 });
                 base.Columns.Add(this.columnPost = new DataColumn("Post", typeof(string)) { DefaultValue = "" });
                 base.Columns.Add(this.columnR = new DataColumn("R", typeof(double)) { DefaultValue = 0D });
                 base.Columns.Add(this.columnSCN = new DataColumn("SCN", typeof(string)) { DefaultValue = "" });
@@ -2999,7 +3025,7 @@ namespace MelnoNix {
             public double FL { get { return ((double)(this[this.tableStairCase.FLColumn])); } set { this[this.tableStairCase.FLColumn] = value; } }
             public double FLoad { get { return ((double)(this[this.tableStairCase.FLoadColumn])); } set { this[this.tableStairCase.FLoadColumn] = value; } }
             public double FW { get { return ((double)(this[this.tableStairCase.FWColumn])); } set { this[this.tableStairCase.FWColumn] = value; } }
-            public double GP { get { return ((double)(this[this.tableStairCase.GPColumn])); } set { this[this.tableStairCase.GPColumn] = value; } }
+            public string GP { get { return ((string)(this[this.tableStairCase.GPColumn])); } set { this[this.tableStairCase.GPColumn] = value; } }
             public double Hight { get { return ((double)(this[this.tableStairCase.HightColumn])); } set { this[this.tableStairCase.HightColumn] = value; } }
             public int ID { get { return ((int)(this[this.tableStairCase.IDColumn])); } set { this[this.tableStairCase.IDColumn] = value; } }
             public double LF { get { return ((double)(this[this.tableStairCase.LFColumn])); } set { this[this.tableStairCase.LFColumn] = value; } }
@@ -3016,7 +3042,7 @@ namespace MelnoNix {
             public double MainSpac { get { return ((double)(this[this.tableStairCase.MainSpacColumn])); } set { this[this.tableStairCase.MainSpacColumn] = value; } }
             public double MaxBM { get { return ((double)(this[this.tableStairCase.MaxBMColumn])); } set { this[this.tableStairCase.MaxBMColumn] = value; } }
             public double MaxSF { get { return ((double)(this[this.tableStairCase.MaxSFColumn])); } set { this[this.tableStairCase.MaxSFColumn] = value; } }
-            public double NoOfSteps { get { return ((double)(this[this.tableStairCase.NoOfStepsColumn])); } set { this[this.tableStairCase.NoOfStepsColumn] = value; } }
+            public int NoOfSteps { get { return ((int)(this[this.tableStairCase.NoOfStepsColumn])); } set { this[this.tableStairCase.NoOfStepsColumn] = value; } }
             public string Post { get { return ((string)(this[this.tableStairCase.PostColumn])); } set { this[this.tableStairCase.PostColumn] = value; } }
             public double R { get { return ((double)(this[this.tableStairCase.RColumn])); } set { this[this.tableStairCase.RColumn] = value; } }
             public string SCN { get { return ((string)(this[this.tableStairCase.SCNColumn])); } set { this[this.tableStairCase.SCNColumn] = value; } }
@@ -3859,12 +3885,13 @@ namespace MelnoNix {
         }
         [global::System.Serializable()]
         public partial class PilesDataTable : TypedTableBase<PilesRow> {
-            private DataColumn columnACT;
+            private DataColumn columnID;
             private DataColumn columnCN;
             private DataColumn columnLF;
             private DataColumn columnLT;
-            private DataColumn columnPID;
             private DataColumn columnQty;
+            private DataColumn columnPID;
+            private DataColumn columnACT;
             public PilesDataTable() {
                 this.TableName = "Piles";
                 this.BeginInit();
@@ -3880,16 +3907,25 @@ namespace MelnoNix {
                 this.MinimumCapacity = table.MinimumCapacity;
             }
             protected PilesDataTable(global::System.Runtime.Serialization.SerializationInfo info, global::System.Runtime.Serialization.StreamingContext context) : base(info, context) { this.InitVars(); }
-            public DataColumn ACTColumn { get { return this.columnACT; } }
+            public DataColumn IDColumn { get { return this.columnID; } }
             public DataColumn CNColumn { get { return this.columnCN; } }
             public DataColumn LFColumn { get { return this.columnLF; } }
             public DataColumn LTColumn { get { return this.columnLT; } }
-            public DataColumn PIDColumn { get { return this.columnPID; } }
             public DataColumn QtyColumn { get { return this.columnQty; } }
+            public DataColumn PIDColumn { get { return this.columnPID; } }
+            public DataColumn ACTColumn { get { return this.columnACT; } }
             [global::System.ComponentModel.Browsable(false)]
             public int Count { get { return this.Rows.Count; } }
             public PilesRow this[int index] { get { return ((PilesRow)(this.Rows[index])); } }
             public void AddPilesRow(PilesRow row) { this.Rows.Add(row); }
+            public PilesRow AddPilesRow(string CN, double LF, double LT, double Qty, string C4, PLINERow parentPLINERowByFK_PLINE_Piles, double C6, double C7, string C8, string C9, bool ACT, double C11, double C12) {
+                PilesRow rowPilesRow = ((PilesRow)(this.NewRow()));
+                object[] columnValuesArray = new object[] {null, CN, LF, LT, Qty, C4, null, C6, C7, C8, C9, ACT, C11, C12};
+                if ((parentPLINERowByFK_PLINE_Piles != null)) { columnValuesArray[6] = parentPLINERowByFK_PLINE_Piles["ID"]; }
+                rowPilesRow.ItemArray = columnValuesArray;
+                this.Rows.Add(rowPilesRow);
+                return rowPilesRow;
+            }
             public override DataTable Clone() {
                 PilesDataTable cln = ((PilesDataTable)(base.Clone()));
                 cln.InitVars();
@@ -3897,20 +3933,34 @@ namespace MelnoNix {
             }
             protected override DataTable CreateInstance() { return new PilesDataTable(); }
             internal void InitVars() {
-                this.columnACT = base.Columns["ACT"];
+                this.columnID = base.Columns["ID"];
                 this.columnCN = base.Columns["CN"];
                 this.columnLF = base.Columns["LF"];
                 this.columnLT = base.Columns["LT"];
-                this.columnPID = base.Columns["PID"];
                 this.columnQty = base.Columns["Qty"];
+                this.columnPID = base.Columns["PID"];
+                this.columnACT = base.Columns["ACT"];
             }
             private void InitClass() {
-                base.Columns.Add(this.columnACT = new DataColumn("ACT", typeof(bool)) { DefaultValue = false });
+                base.Columns.Add(this.columnID = new DataColumn("ID", typeof(int)));
                 base.Columns.Add(this.columnCN = new DataColumn("CN", typeof(string)) { DefaultValue = "" });
                 base.Columns.Add(this.columnLF = new DataColumn("LF", typeof(double)) { DefaultValue = 0D });
                 base.Columns.Add(this.columnLT = new DataColumn("LT", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(this.columnPID = new DataColumn("PID", typeof(int)));
                 base.Columns.Add(this.columnQty = new DataColumn("Qty", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(new DataColumn("C4", typeof(string)) { DefaultValue = "" });
+                base.Columns.Add(this.columnPID = new DataColumn("PID", typeof(int)));
+                base.Columns.Add(new DataColumn("C6", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(new DataColumn("C7", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(new DataColumn("C8", typeof(string)) { DefaultValue = "" });
+                base.Columns.Add(new DataColumn("C9", typeof(string)) { DefaultValue = "" });
+                base.Columns.Add(this.columnACT = new DataColumn("ACT", typeof(bool)) { DefaultValue = false });
+                base.Columns.Add(new DataColumn("C11", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(new DataColumn("C12", typeof(double)) { DefaultValue = 0D });
+                this.Constraints.Add(new UniqueConstraint("Piles_Key", new DataColumn[] {this.columnID}, true));
+                this.columnID.AutoIncrement = true;
+                this.columnID.AutoIncrementSeed = 1;
+                this.columnID.AllowDBNull = false;
+                this.columnID.Unique = true;
             }
             public PilesRow NewPilesRow() { return ((PilesRow)(this.NewRow())); }
             protected override DataRow NewRowFromBuilder(DataRowBuilder builder) { return new PilesRow(builder); }
@@ -3920,10 +3970,11 @@ namespace MelnoNix {
         public partial class PilesRow : DataRow {
             private PilesDataTable tablePiles;
             internal PilesRow(DataRowBuilder rb) : base(rb) { this.tablePiles = ((PilesDataTable)(this.Table)); }
-            public bool ACT { get { return ((bool)(this[this.tablePiles.ACTColumn])); } set { this[this.tablePiles.ACTColumn] = value; } }
+            public int ID { get { return ((int)(this[this.tablePiles.IDColumn])); } set { this[this.tablePiles.IDColumn] = value; } }
             public string CN { get { return ((string)(this[this.tablePiles.CNColumn])); } set { this[this.tablePiles.CNColumn] = value; } }
             public double LF { get { return ((double)(this[this.tablePiles.LFColumn])); } set { this[this.tablePiles.LFColumn] = value; } }
             public double LT { get { return ((double)(this[this.tablePiles.LTColumn])); } set { this[this.tablePiles.LTColumn] = value; } }
+            public double Qty { get { return ((double)(this[this.tablePiles.QtyColumn])); } set { this[this.tablePiles.QtyColumn] = value; } }
             public int PID {
                 get {
                     try { return ((int)(this[this.tablePiles.PIDColumn])); }
@@ -3931,7 +3982,7 @@ namespace MelnoNix {
                 }
                 set { this[this.tablePiles.PIDColumn] = value; }
             }
-            public double Qty { get { return ((double)(this[this.tablePiles.QtyColumn])); } set { this[this.tablePiles.QtyColumn] = value; } }
+            public bool ACT { get { return ((bool)(this[this.tablePiles.ACTColumn])); } set { this[this.tablePiles.ACTColumn] = value; } }
             public PLINERow PLINERow {
                 get { return ((PLINERow)(this.GetParentRow(this.Table.ParentRelations["FK_PLINE_Piles"]))); }
                 set { this.SetParentRow(value, this.Table.ParentRelations["FK_PLINE_Piles"]); }
@@ -4009,20 +4060,21 @@ namespace MelnoNix {
         }
         [global::System.Serializable()]
         public partial class SpecialDataTable : TypedTableBase<SpecialRow> {
-            private DataColumn columnACT;
+            private DataColumn columnID;
+            private DataColumn columnName;
+            private DataColumn columnCat;
+            private DataColumn columnLF;
+            private DataColumn columnLT;
             private DataColumn columnArc;
+            private DataColumn columnPL;
+            private DataColumn columnFID;
+            private DataColumn columnACT;
+            private DataColumn columnSpl;
             private DataColumn columnB2X;
             private DataColumn columnB2Y;
             private DataColumn columnB2Z;
             private DataColumn columnCX;
             private DataColumn columnCY;
-            private DataColumn columnCat;
-            private DataColumn columnFID;
-            private DataColumn columnLF;
-            private DataColumn columnLT;
-            private DataColumn columnName;
-            private DataColumn columnPL;
-            private DataColumn columnSpl;
             private DataColumn columnVol;
             public SpecialDataTable() {
                 this.TableName = "Special";
@@ -4039,25 +4091,37 @@ namespace MelnoNix {
                 this.MinimumCapacity = table.MinimumCapacity;
             }
             protected SpecialDataTable(global::System.Runtime.Serialization.SerializationInfo info, global::System.Runtime.Serialization.StreamingContext context) : base(info, context) { this.InitVars(); }
-            public DataColumn ACTColumn { get { return this.columnACT; } }
+            public DataColumn IDColumn { get { return this.columnID; } }
+            public DataColumn NameColumn { get { return this.columnName; } }
+            public DataColumn CatColumn { get { return this.columnCat; } }
+            public DataColumn LFColumn { get { return this.columnLF; } }
+            public DataColumn LTColumn { get { return this.columnLT; } }
             public DataColumn ArcColumn { get { return this.columnArc; } }
+            public DataColumn PLColumn { get { return this.columnPL; } }
+            public DataColumn FIDColumn { get { return this.columnFID; } }
+            public DataColumn ACTColumn { get { return this.columnACT; } }
+            public DataColumn SplColumn { get { return this.columnSpl; } }
             public DataColumn B2XColumn { get { return this.columnB2X; } }
             public DataColumn B2YColumn { get { return this.columnB2Y; } }
             public DataColumn B2ZColumn { get { return this.columnB2Z; } }
             public DataColumn CXColumn { get { return this.columnCX; } }
             public DataColumn CYColumn { get { return this.columnCY; } }
-            public DataColumn CatColumn { get { return this.columnCat; } }
-            public DataColumn FIDColumn { get { return this.columnFID; } }
-            public DataColumn LFColumn { get { return this.columnLF; } }
-            public DataColumn LTColumn { get { return this.columnLT; } }
-            public DataColumn NameColumn { get { return this.columnName; } }
-            public DataColumn PLColumn { get { return this.columnPL; } }
-            public DataColumn SplColumn { get { return this.columnSpl; } }
             public DataColumn VolColumn { get { return this.columnVol; } }
             [global::System.ComponentModel.Browsable(false)]
             public int Count { get { return this.Rows.Count; } }
             public SpecialRow this[int index] { get { return ((SpecialRow)(this.Rows[index])); } }
             public void AddSpecialRow(SpecialRow row) { this.Rows.Add(row); }
+            public SpecialRow AddSpecialRow(string Name, string Cat, double LF, double LT, double C4, ARCRow parentARCRowByFK_ARC_Special, PLINERow parentPLINERowByFK_PLINE_Special, FDRow parentFDRowByFD_Special, bool ACT, double C9, double C10, double C11, double C12, double C13, double C14, double C15, double C16, double C17, double C18, double C19, double C20, double C21, SplStairCaseRow parentSplStairCaseRowByFK_SplStairCase_Special) {
+                SpecialRow rowSpecialRow = ((SpecialRow)(this.NewRow()));
+                object[] columnValuesArray = new object[] {null, Name, Cat, LF, LT, C4, null, null, null, ACT, C9, C10, C11, C12, C13, C14, C15, C16, C17, C18, C19, C20, C21, null};
+                if ((parentARCRowByFK_ARC_Special != null)) { columnValuesArray[6] = parentARCRowByFK_ARC_Special["ID"]; }
+                if ((parentPLINERowByFK_PLINE_Special != null)) { columnValuesArray[7] = parentPLINERowByFK_PLINE_Special["ID"]; }
+                if ((parentFDRowByFD_Special != null)) { columnValuesArray[8] = parentFDRowByFD_Special["ID"]; }
+                if ((parentSplStairCaseRowByFK_SplStairCase_Special != null)) { columnValuesArray[23] = parentSplStairCaseRowByFK_SplStairCase_Special["SID"]; }
+                rowSpecialRow.ItemArray = columnValuesArray;
+                this.Rows.Add(rowSpecialRow);
+                return rowSpecialRow;
+            }
             public override DataTable Clone() {
                 SpecialDataTable cln = ((SpecialDataTable)(base.Clone()));
                 cln.InitVars();
@@ -4065,38 +4129,59 @@ namespace MelnoNix {
             }
             protected override DataTable CreateInstance() { return new SpecialDataTable(); }
             internal void InitVars() {
-                this.columnACT = base.Columns["ACT"];
+                this.columnID = base.Columns["ID"];
+                this.columnName = base.Columns["Name"];
+                this.columnCat = base.Columns["Cat"];
+                this.columnLF = base.Columns["LF"];
+                this.columnLT = base.Columns["LT"];
                 this.columnArc = base.Columns["Arc"];
+                this.columnPL = base.Columns["PL"];
+                this.columnFID = base.Columns["FID"];
+                this.columnACT = base.Columns["ACT"];
+                this.columnSpl = base.Columns["Spl"];
                 this.columnB2X = base.Columns["B2X"];
                 this.columnB2Y = base.Columns["B2Y"];
                 this.columnB2Z = base.Columns["B2Z"];
                 this.columnCX = base.Columns["CX"];
                 this.columnCY = base.Columns["CY"];
-                this.columnCat = base.Columns["Cat"];
-                this.columnFID = base.Columns["FID"];
-                this.columnLF = base.Columns["LF"];
-                this.columnLT = base.Columns["LT"];
-                this.columnName = base.Columns["Name"];
-                this.columnPL = base.Columns["PL"];
-                this.columnSpl = base.Columns["Spl"];
                 this.columnVol = base.Columns["Vol"];
             }
             private void InitClass() {
-                base.Columns.Add(this.columnACT = new DataColumn("ACT", typeof(bool)) { DefaultValue = false });
+                base.Columns.Add(this.columnID = new DataColumn("ID", typeof(int)));
+                base.Columns.Add(this.columnName = new DataColumn("Name", typeof(string)) { DefaultValue = "" });
+                base.Columns.Add(this.columnCat = new DataColumn("Cat", typeof(string)) { DefaultValue = "" });
+                base.Columns.Add(this.columnLF = new DataColumn("LF", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(this.columnLT = new DataColumn("LT", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(new DataColumn("C4", typeof(double)) { DefaultValue = 0D });
                 base.Columns.Add(this.columnArc = new DataColumn("Arc", typeof(int)));
+                base.Columns.Add(this.columnPL = new DataColumn("PL", typeof(int)));
+                base.Columns.Add(this.columnFID = new DataColumn("FID", typeof(int)));
+                base.Columns.Add(this.columnACT = new DataColumn("ACT", typeof(bool)) { DefaultValue = false });
+                base.Columns.Add(new DataColumn("C9", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(new DataColumn("C10", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(new DataColumn("C11", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(new DataColumn("C12", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(new DataColumn("C13", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(new DataColumn("C14", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(new DataColumn("C15", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(new DataColumn("C16", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(new DataColumn("C17", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(new DataColumn("C18", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(new DataColumn("C19", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(new DataColumn("C20", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(new DataColumn("C21", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(this.columnSpl = new DataColumn("Spl", typeof(int)));
                 base.Columns.Add(this.columnB2X = new DataColumn("B2X", typeof(double)) { DefaultValue = 0D });
                 base.Columns.Add(this.columnB2Y = new DataColumn("B2Y", typeof(double)) { DefaultValue = 0D });
                 base.Columns.Add(this.columnB2Z = new DataColumn("B2Z", typeof(double)) { DefaultValue = 0D });
                 base.Columns.Add(this.columnCX = new DataColumn("CX", typeof(double)) { DefaultValue = 0D });
                 base.Columns.Add(this.columnCY = new DataColumn("CY", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(this.columnCat = new DataColumn("Cat", typeof(string)) { DefaultValue = "" });
-                base.Columns.Add(this.columnFID = new DataColumn("FID", typeof(int)));
-                base.Columns.Add(this.columnLF = new DataColumn("LF", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(this.columnLT = new DataColumn("LT", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(this.columnName = new DataColumn("Name", typeof(string)) { DefaultValue = "" });
-                base.Columns.Add(this.columnPL = new DataColumn("PL", typeof(int)));
-                base.Columns.Add(this.columnSpl = new DataColumn("Spl", typeof(int)));
                 base.Columns.Add(this.columnVol = new DataColumn("Vol", typeof(double)) { DefaultValue = 0D });
+                this.Constraints.Add(new UniqueConstraint("Special_Key", new DataColumn[] {this.columnID}, true));
+                this.columnID.AutoIncrement = true;
+                this.columnID.AutoIncrementSeed = 1;
+                this.columnID.AllowDBNull = false;
+                this.columnID.Unique = true;
             }
             public SpecialRow NewSpecialRow() { return ((SpecialRow)(this.NewRow())); }
             protected override DataRow NewRowFromBuilder(DataRowBuilder builder) { return new SpecialRow(builder); }
@@ -4106,7 +4191,11 @@ namespace MelnoNix {
         public partial class SpecialRow : DataRow {
             private SpecialDataTable tableSpecial;
             internal SpecialRow(DataRowBuilder rb) : base(rb) { this.tableSpecial = ((SpecialDataTable)(this.Table)); }
-            public bool ACT { get { return ((bool)(this[this.tableSpecial.ACTColumn])); } set { this[this.tableSpecial.ACTColumn] = value; } }
+            public int ID { get { return ((int)(this[this.tableSpecial.IDColumn])); } set { this[this.tableSpecial.IDColumn] = value; } }
+            public string Name { get { return ((string)(this[this.tableSpecial.NameColumn])); } set { this[this.tableSpecial.NameColumn] = value; } }
+            public string Cat { get { return ((string)(this[this.tableSpecial.CatColumn])); } set { this[this.tableSpecial.CatColumn] = value; } }
+            public double LF { get { return ((double)(this[this.tableSpecial.LFColumn])); } set { this[this.tableSpecial.LFColumn] = value; } }
+            public double LT { get { return ((double)(this[this.tableSpecial.LTColumn])); } set { this[this.tableSpecial.LTColumn] = value; } }
             public int Arc {
                 get {
                     try { return ((int)(this[this.tableSpecial.ArcColumn])); }
@@ -4114,22 +4203,6 @@ namespace MelnoNix {
                 }
                 set { this[this.tableSpecial.ArcColumn] = value; }
             }
-            public double B2X { get { return ((double)(this[this.tableSpecial.B2XColumn])); } set { this[this.tableSpecial.B2XColumn] = value; } }
-            public double B2Y { get { return ((double)(this[this.tableSpecial.B2YColumn])); } set { this[this.tableSpecial.B2YColumn] = value; } }
-            public double B2Z { get { return ((double)(this[this.tableSpecial.B2ZColumn])); } set { this[this.tableSpecial.B2ZColumn] = value; } }
-            public double CX { get { return ((double)(this[this.tableSpecial.CXColumn])); } set { this[this.tableSpecial.CXColumn] = value; } }
-            public double CY { get { return ((double)(this[this.tableSpecial.CYColumn])); } set { this[this.tableSpecial.CYColumn] = value; } }
-            public string Cat { get { return ((string)(this[this.tableSpecial.CatColumn])); } set { this[this.tableSpecial.CatColumn] = value; } }
-            public int FID {
-                get {
-                    try { return ((int)(this[this.tableSpecial.FIDColumn])); }
-                    catch (global::System.InvalidCastException e) { throw new StrongTypingException("The value for column \'FID\' in table \'Special\' is DBNull.", e); }
-                }
-                set { this[this.tableSpecial.FIDColumn] = value; }
-            }
-            public double LF { get { return ((double)(this[this.tableSpecial.LFColumn])); } set { this[this.tableSpecial.LFColumn] = value; } }
-            public double LT { get { return ((double)(this[this.tableSpecial.LTColumn])); } set { this[this.tableSpecial.LTColumn] = value; } }
-            public string Name { get { return ((string)(this[this.tableSpecial.NameColumn])); } set { this[this.tableSpecial.NameColumn] = value; } }
             public int PL {
                 get {
                     try { return ((int)(this[this.tableSpecial.PLColumn])); }
@@ -4137,6 +4210,14 @@ namespace MelnoNix {
                 }
                 set { this[this.tableSpecial.PLColumn] = value; }
             }
+            public int FID {
+                get {
+                    try { return ((int)(this[this.tableSpecial.FIDColumn])); }
+                    catch (global::System.InvalidCastException e) { throw new StrongTypingException("The value for column \'FID\' in table \'Special\' is DBNull.", e); }
+                }
+                set { this[this.tableSpecial.FIDColumn] = value; }
+            }
+            public bool ACT { get { return ((bool)(this[this.tableSpecial.ACTColumn])); } set { this[this.tableSpecial.ACTColumn] = value; } }
             public int Spl {
                 get {
                     try { return ((int)(this[this.tableSpecial.SplColumn])); }
@@ -4144,6 +4225,11 @@ namespace MelnoNix {
                 }
                 set { this[this.tableSpecial.SplColumn] = value; }
             }
+            public double B2X { get { return ((double)(this[this.tableSpecial.B2XColumn])); } set { this[this.tableSpecial.B2XColumn] = value; } }
+            public double B2Y { get { return ((double)(this[this.tableSpecial.B2YColumn])); } set { this[this.tableSpecial.B2YColumn] = value; } }
+            public double B2Z { get { return ((double)(this[this.tableSpecial.B2ZColumn])); } set { this[this.tableSpecial.B2ZColumn] = value; } }
+            public double CX { get { return ((double)(this[this.tableSpecial.CXColumn])); } set { this[this.tableSpecial.CXColumn] = value; } }
+            public double CY { get { return ((double)(this[this.tableSpecial.CYColumn])); } set { this[this.tableSpecial.CYColumn] = value; } }
             public double Vol { get { return ((double)(this[this.tableSpecial.VolColumn])); } set { this[this.tableSpecial.VolColumn] = value; } }
             public SplStairCaseRow SplStairCaseRow {
                 get { return ((SplStairCaseRow)(this.GetParentRow(this.Table.ParentRelations["FK_SplStairCase_Special"]))); }
@@ -4830,71 +4916,59 @@ namespace MelnoNix {
         }
         [global::System.Serializable()]
         public partial class SlabPitsDataTable : TypedTableBase<SlabPitsRow> {
+            private DataColumn columnSPID;
             private DataColumn columnSID;
             private DataColumn columnFID;
             private DataColumn columnV1;
             private DataColumn columnV2;
             private DataColumn columnH1;
             private DataColumn columnH2;
-            private DataColumn columnBBM;
-            private DataColumn columnBDS;
-            private DataColumn columnBDSP;
-            private DataColumn columnBFD;
-            private DataColumn columnBM;
+            private DataColumn columnLx;
+            private DataColumn columnLy;
+            private DataColumn columnSBDia;
+            private DataColumn columnLBDia;
+            private DataColumn columnSPN;
+            private DataColumn columnLS;
+            private DataColumn columnRS;
             private DataColumn columnBS;
-            private DataColumn columnBackSlabPits;
-            private DataColumn columnBackSupportWidth;
+            private DataColumn columnFS;
             private DataColumn columnCLx;
             private DataColumn columnCLy;
-            private DataColumn columnFBM;
-            private DataColumn columnFDS;
-            private DataColumn columnFDSP;
-            private DataColumn columnFFD;
-            private DataColumn columnFM;
-            private DataColumn columnFS;
-            private DataColumn columnFinishes;
-            private DataColumn columnFrontSlabPits;
-            private DataColumn columnFrontSupportWidth;
-            private DataColumn columnIsBackContinuity;
-            private DataColumn columnIsFrontContinuity;
-            private DataColumn columnIsLeftContinuity;
-            private DataColumn columnIsRightContinuity;
-            private DataColumn columnLBDia;
             private DataColumn columnLBM;
-            private DataColumn columnLDS;
-            private DataColumn columnLDSP;
-            private DataColumn columnLF;
-            private DataColumn columnLFD;
-            private DataColumn columnLM;
-            private DataColumn columnLS;
-            private DataColumn columnLT;
-            private DataColumn columnLeftSlabPits;
-            private DataColumn columnLeftSupportWidth;
-            private DataColumn columnLiveLoad;
-            private DataColumn columnLx;
-            private DataColumn columnLxBM;
-            private DataColumn columnLxDS;
-            private DataColumn columnLxDSP;
-            private DataColumn columnLxFD;
-            private DataColumn columnLxM;
-            private DataColumn columnLy;
-            private DataColumn columnLyBM;
-            private DataColumn columnLyDS;
-            private DataColumn columnLyDSP;
-            private DataColumn columnLyFD;
-            private DataColumn columnLyM;
             private DataColumn columnRBM;
-            private DataColumn columnRDS;
-            private DataColumn columnRDSP;
-            private DataColumn columnRFD;
-            private DataColumn columnRM;
-            private DataColumn columnRS;
-            private DataColumn columnRightSlabPits;
-            private DataColumn columnRightSupportWidth;
-            private DataColumn columnSBDia;
-            private DataColumn columnSPID;
-            private DataColumn columnSPN;
+            private DataColumn columnBBM;
+            private DataColumn columnFBM;
+            private DataColumn columnLxBM;
+            private DataColumn columnLyBM;
+            private DataColumn columnFinishes;
+            private DataColumn columnLiveLoad;
             private DataColumn columnSW;
+            private DataColumn columnLM;
+            private DataColumn columnRM;
+            private DataColumn columnBM;
+            private DataColumn columnFM;
+            private DataColumn columnLxM;
+            private DataColumn columnLyM;
+            private DataColumn columnLDS;
+            private DataColumn columnRDS;
+            private DataColumn columnBDS;
+            private DataColumn columnFDS;
+            private DataColumn columnLxDS;
+            private DataColumn columnLyDS;
+            private DataColumn columnLT;
+            private DataColumn columnLF;
+            private DataColumn columnLDSP;
+            private DataColumn columnRDSP;
+            private DataColumn columnBDSP;
+            private DataColumn columnFDSP;
+            private DataColumn columnLxDSP;
+            private DataColumn columnLyDSP;
+            private DataColumn columnLFD;
+            private DataColumn columnRFD;
+            private DataColumn columnBFD;
+            private DataColumn columnFFD;
+            private DataColumn columnLxFD;
+            private DataColumn columnLyFD;
             public SlabPitsDataTable() {
                 this.TableName = "SlabPits";
                 this.BeginInit();
@@ -4910,84 +4984,72 @@ namespace MelnoNix {
                 this.MinimumCapacity = table.MinimumCapacity;
             }
             protected SlabPitsDataTable(global::System.Runtime.Serialization.SerializationInfo info, global::System.Runtime.Serialization.StreamingContext context) : base(info, context) { this.InitVars(); }
+            public DataColumn SPIDColumn { get { return this.columnSPID; } }
             public DataColumn SIDColumn { get { return this.columnSID; } }
             public DataColumn FIDColumn { get { return this.columnFID; } }
             public DataColumn V1Column { get { return this.columnV1; } }
             public DataColumn V2Column { get { return this.columnV2; } }
             public DataColumn H1Column { get { return this.columnH1; } }
             public DataColumn H2Column { get { return this.columnH2; } }
-            public DataColumn BBMColumn { get { return this.columnBBM; } }
-            public DataColumn BDSColumn { get { return this.columnBDS; } }
-            public DataColumn BDSPColumn { get { return this.columnBDSP; } }
-            public DataColumn BFDColumn { get { return this.columnBFD; } }
-            public DataColumn BMColumn { get { return this.columnBM; } }
+            public DataColumn LxColumn { get { return this.columnLx; } }
+            public DataColumn LyColumn { get { return this.columnLy; } }
+            public DataColumn SBDiaColumn { get { return this.columnSBDia; } }
+            public DataColumn LBDiaColumn { get { return this.columnLBDia; } }
+            public DataColumn SPNColumn { get { return this.columnSPN; } }
+            public DataColumn LSColumn { get { return this.columnLS; } }
+            public DataColumn RSColumn { get { return this.columnRS; } }
             public DataColumn BSColumn { get { return this.columnBS; } }
-            public DataColumn BackSlabPitsColumn { get { return this.columnBackSlabPits; } }
-            public DataColumn BackSupportWidthColumn { get { return this.columnBackSupportWidth; } }
+            public DataColumn FSColumn { get { return this.columnFS; } }
             public DataColumn CLxColumn { get { return this.columnCLx; } }
             public DataColumn CLyColumn { get { return this.columnCLy; } }
-            public DataColumn FBMColumn { get { return this.columnFBM; } }
-            public DataColumn FDSColumn { get { return this.columnFDS; } }
-            public DataColumn FDSPColumn { get { return this.columnFDSP; } }
-            public DataColumn FFDColumn { get { return this.columnFFD; } }
-            public DataColumn FMColumn { get { return this.columnFM; } }
-            public DataColumn FSColumn { get { return this.columnFS; } }
-            public DataColumn FinishesColumn { get { return this.columnFinishes; } }
-            public DataColumn FrontSlabPitsColumn { get { return this.columnFrontSlabPits; } }
-            public DataColumn FrontSupportWidthColumn { get { return this.columnFrontSupportWidth; } }
-            public DataColumn IsBackContinuityColumn { get { return this.columnIsBackContinuity; } }
-            public DataColumn IsFrontContinuityColumn { get { return this.columnIsFrontContinuity; } }
-            public DataColumn IsLeftContinuityColumn { get { return this.columnIsLeftContinuity; } }
-            public DataColumn IsRightContinuityColumn { get { return this.columnIsRightContinuity; } }
-            public DataColumn LBDiaColumn { get { return this.columnLBDia; } }
             public DataColumn LBMColumn { get { return this.columnLBM; } }
-            public DataColumn LDSColumn { get { return this.columnLDS; } }
-            public DataColumn LDSPColumn { get { return this.columnLDSP; } }
-            public DataColumn LFColumn { get { return this.columnLF; } }
-            public DataColumn LFDColumn { get { return this.columnLFD; } }
-            public DataColumn LMColumn { get { return this.columnLM; } }
-            public DataColumn LSColumn { get { return this.columnLS; } }
-            public DataColumn LTColumn { get { return this.columnLT; } }
-            public DataColumn LeftSlabPitsColumn { get { return this.columnLeftSlabPits; } }
-            public DataColumn LeftSupportWidthColumn { get { return this.columnLeftSupportWidth; } }
-            public DataColumn LiveLoadColumn { get { return this.columnLiveLoad; } }
-            public DataColumn LxColumn { get { return this.columnLx; } }
-            public DataColumn LxBMColumn { get { return this.columnLxBM; } }
-            public DataColumn LxDSColumn { get { return this.columnLxDS; } }
-            public DataColumn LxDSPColumn { get { return this.columnLxDSP; } }
-            public DataColumn LxFDColumn { get { return this.columnLxFD; } }
-            public DataColumn LxMColumn { get { return this.columnLxM; } }
-            public DataColumn LyColumn { get { return this.columnLy; } }
-            public DataColumn LyBMColumn { get { return this.columnLyBM; } }
-            public DataColumn LyDSColumn { get { return this.columnLyDS; } }
-            public DataColumn LyDSPColumn { get { return this.columnLyDSP; } }
-            public DataColumn LyFDColumn { get { return this.columnLyFD; } }
-            public DataColumn LyMColumn { get { return this.columnLyM; } }
             public DataColumn RBMColumn { get { return this.columnRBM; } }
-            public DataColumn RDSColumn { get { return this.columnRDS; } }
-            public DataColumn RDSPColumn { get { return this.columnRDSP; } }
-            public DataColumn RFDColumn { get { return this.columnRFD; } }
-            public DataColumn RMColumn { get { return this.columnRM; } }
-            public DataColumn RSColumn { get { return this.columnRS; } }
-            public DataColumn RightSlabPitsColumn { get { return this.columnRightSlabPits; } }
-            public DataColumn RightSupportWidthColumn { get { return this.columnRightSupportWidth; } }
-            public DataColumn SBDiaColumn { get { return this.columnSBDia; } }
-            public DataColumn SPIDColumn { get { return this.columnSPID; } }
-            public DataColumn SPNColumn { get { return this.columnSPN; } }
+            public DataColumn BBMColumn { get { return this.columnBBM; } }
+            public DataColumn FBMColumn { get { return this.columnFBM; } }
+            public DataColumn LxBMColumn { get { return this.columnLxBM; } }
+            public DataColumn LyBMColumn { get { return this.columnLyBM; } }
+            public DataColumn FinishesColumn { get { return this.columnFinishes; } }
+            public DataColumn LiveLoadColumn { get { return this.columnLiveLoad; } }
             public DataColumn SWColumn { get { return this.columnSW; } }
+            public DataColumn LMColumn { get { return this.columnLM; } }
+            public DataColumn RMColumn { get { return this.columnRM; } }
+            public DataColumn BMColumn { get { return this.columnBM; } }
+            public DataColumn FMColumn { get { return this.columnFM; } }
+            public DataColumn LxMColumn { get { return this.columnLxM; } }
+            public DataColumn LyMColumn { get { return this.columnLyM; } }
+            public DataColumn LDSColumn { get { return this.columnLDS; } }
+            public DataColumn RDSColumn { get { return this.columnRDS; } }
+            public DataColumn BDSColumn { get { return this.columnBDS; } }
+            public DataColumn FDSColumn { get { return this.columnFDS; } }
+            public DataColumn LxDSColumn { get { return this.columnLxDS; } }
+            public DataColumn LyDSColumn { get { return this.columnLyDS; } }
+            public DataColumn LTColumn { get { return this.columnLT; } }
+            public DataColumn LFColumn { get { return this.columnLF; } }
+            public DataColumn LDSPColumn { get { return this.columnLDSP; } }
+            public DataColumn RDSPColumn { get { return this.columnRDSP; } }
+            public DataColumn BDSPColumn { get { return this.columnBDSP; } }
+            public DataColumn FDSPColumn { get { return this.columnFDSP; } }
+            public DataColumn LxDSPColumn { get { return this.columnLxDSP; } }
+            public DataColumn LyDSPColumn { get { return this.columnLyDSP; } }
+            public DataColumn LFDColumn { get { return this.columnLFD; } }
+            public DataColumn RFDColumn { get { return this.columnRFD; } }
+            public DataColumn BFDColumn { get { return this.columnBFD; } }
+            public DataColumn FFDColumn { get { return this.columnFFD; } }
+            public DataColumn LxFDColumn { get { return this.columnLxFD; } }
+            public DataColumn LyFDColumn { get { return this.columnLyFD; } }
             [global::System.ComponentModel.Browsable(false)]
             public int Count { get { return this.Rows.Count; } }
             public SlabPitsRow this[int index] { get { return ((SlabPitsRow)(this.Rows[index])); } }
             public void AddSlabPitsRow(SlabPitsRow row) { this.Rows.Add(row); }
-            public SlabPitsRow AddSlabPitsRow(SLABRow parentSLABRowBySLAB_SlabPits, FDRow parentFDRowByFD_SlabPits, LINERow parentLINERowByLINE_SlabPits, LINERow parentLINERowByLINE_SlabPits1, LINERow parentLINERowByLINE_SlabPits2, LINERow parentLINERowByLINE_SlabPits3, double C6, double C7, double C8, double C9, double C10, double C11, double C12, double C13, double C14, double C15, double C16, double C17, double C18, double C19, double C20, double C21, double C22, double C23, double C24, double C25, double C26, double C27, double C28, double C29, double C30, double C31, double C32, double C33, double C34, double C35, double C36, double C37, double C38, double C39, double C40, double C41, double C42, double C43, double C44, double C45, double C46, double C47, double C48, double C49, double C50, double C51, double C52, double C53) {
+            public SlabPitsRow AddSlabPitsRow(SLABRow parentSLABRowBySLAB_SlabPits, FDRow parentFDRowByFD_SlabPits, LINERow parentLINERowByLINE_SlabPits, LINERow parentLINERowByLINE_SlabPits1, LINERow parentLINERowByLINE_SlabPits2, LINERow parentLINERowByLINE_SlabPits3, double Lx, double Ly, double SBDia, double LBDia, string SPN, double LS, double RS, double BS, double FS, double CLx, double CLy, double LBM, double RBM, double BBM, double FBM, double LxBM, double LyBM, double Finishes, double LiveLoad, double SW, double LM, double RM, double BM, double FM, double LxM, double LyM, double LDS, double RDS, double BDS, double FDS, double LxDS, double LyDS, double LT, double LF, double LDSP, double RDSP, double BDSP, double FDSP, double LxDSP, double LyDSP, double LFD, double RFD, double BFD, double FFD, double LxFD, double LyFD, double C52, double C53) {
                 SlabPitsRow rowSlabPitsRow = ((SlabPitsRow)(this.NewRow()));
-                object[] columnValuesArray = new object[] {null, null, null, null, null, null, C6, C7, C8, C9, C10, C11, C12, C13, C14, C15, C16, C17, C18, C19, C20, C21, C22, C23, C24, C25, C26, C27, C28, C29, C30, C31, C32, C33, C34, C35, C36, C37, C38, C39, C40, C41, C42, C43, C44, C45, C46, C47, C48, C49, C50, C51, C52, C53};
-                if ((parentSLABRowBySLAB_SlabPits != null)) { columnValuesArray[0] = parentSLABRowBySLAB_SlabPits["ID"]; }
-                if ((parentFDRowByFD_SlabPits != null)) { columnValuesArray[1] = parentFDRowByFD_SlabPits["ID"]; }
-                if ((parentLINERowByLINE_SlabPits != null)) { columnValuesArray[2] = parentLINERowByLINE_SlabPits["ID"]; }
-                if ((parentLINERowByLINE_SlabPits1 != null)) { columnValuesArray[3] = parentLINERowByLINE_SlabPits1["ID"]; }
-                if ((parentLINERowByLINE_SlabPits2 != null)) { columnValuesArray[4] = parentLINERowByLINE_SlabPits2["ID"]; }
-                if ((parentLINERowByLINE_SlabPits3 != null)) { columnValuesArray[5] = parentLINERowByLINE_SlabPits3["ID"]; }
+                object[] columnValuesArray = new object[] {null, null, null, null, null, null, null, Lx, Ly, SBDia, LBDia, SPN, LS, RS, BS, FS, CLx, CLy, LBM, RBM, BBM, FBM, LxBM, LyBM, Finishes, LiveLoad, SW, LM, RM, BM, FM, LxM, LyM, LDS, RDS, BDS, FDS, LxDS, LyDS, LT, LF, LDSP, RDSP, BDSP, FDSP, LxDSP, LyDSP, LFD, RFD, BFD, FFD, LxFD, LyFD, C52, C53};
+                if ((parentSLABRowBySLAB_SlabPits != null)) { columnValuesArray[1] = parentSLABRowBySLAB_SlabPits["ID"]; }
+                if ((parentFDRowByFD_SlabPits != null)) { columnValuesArray[2] = parentFDRowByFD_SlabPits["ID"]; }
+                if ((parentLINERowByLINE_SlabPits != null)) { columnValuesArray[3] = parentLINERowByLINE_SlabPits["ID"]; }
+                if ((parentLINERowByLINE_SlabPits1 != null)) { columnValuesArray[4] = parentLINERowByLINE_SlabPits1["ID"]; }
+                if ((parentLINERowByLINE_SlabPits2 != null)) { columnValuesArray[5] = parentLINERowByLINE_SlabPits2["ID"]; }
+                if ((parentLINERowByLINE_SlabPits3 != null)) { columnValuesArray[6] = parentLINERowByLINE_SlabPits3["ID"]; }
                 rowSlabPitsRow.ItemArray = columnValuesArray;
                 this.Rows.Add(rowSlabPitsRow);
                 return rowSlabPitsRow;
@@ -4999,186 +5061,121 @@ namespace MelnoNix {
             }
             protected override DataTable CreateInstance() { return new SlabPitsDataTable(); }
             internal void InitVars() {
+                this.columnSPID = base.Columns["SPID"];
                 this.columnSID = base.Columns["SID"];
                 this.columnFID = base.Columns["FID"];
                 this.columnV1 = base.Columns["V1"];
                 this.columnV2 = base.Columns["V2"];
                 this.columnH1 = base.Columns["H1"];
                 this.columnH2 = base.Columns["H2"];
-                this.columnBBM = base.Columns["BBM"];
-                this.columnBDS = base.Columns["BDS"];
-                this.columnBDSP = base.Columns["BDSP"];
-                this.columnBFD = base.Columns["BFD"];
-                this.columnBM = base.Columns["BM"];
+                this.columnLx = base.Columns["Lx"];
+                this.columnLy = base.Columns["Ly"];
+                this.columnSBDia = base.Columns["SBDia"];
+                this.columnLBDia = base.Columns["LBDia"];
+                this.columnSPN = base.Columns["SPN"];
+                this.columnLS = base.Columns["LS"];
+                this.columnRS = base.Columns["RS"];
                 this.columnBS = base.Columns["BS"];
-                this.columnBackSlabPits = base.Columns["BackSlabPits"];
-                this.columnBackSupportWidth = base.Columns["BackSupportWidth"];
+                this.columnFS = base.Columns["FS"];
                 this.columnCLx = base.Columns["CLx"];
                 this.columnCLy = base.Columns["CLy"];
-                this.columnFBM = base.Columns["FBM"];
-                this.columnFDS = base.Columns["FDS"];
-                this.columnFDSP = base.Columns["FDSP"];
-                this.columnFFD = base.Columns["FFD"];
-                this.columnFM = base.Columns["FM"];
-                this.columnFS = base.Columns["FS"];
-                this.columnFinishes = base.Columns["Finishes"];
-                this.columnFrontSlabPits = base.Columns["FrontSlabPits"];
-                this.columnFrontSupportWidth = base.Columns["FrontSupportWidth"];
-                this.columnIsBackContinuity = base.Columns["IsBackContinuity"];
-                this.columnIsFrontContinuity = base.Columns["IsFrontContinuity"];
-                this.columnIsLeftContinuity = base.Columns["IsLeftContinuity"];
-                this.columnIsRightContinuity = base.Columns["IsRightContinuity"];
-                this.columnLBDia = base.Columns["LBDia"];
                 this.columnLBM = base.Columns["LBM"];
-                this.columnLDS = base.Columns["LDS"];
-                this.columnLDSP = base.Columns["LDSP"];
-                this.columnLF = base.Columns["LF"];
-                this.columnLFD = base.Columns["LFD"];
-                this.columnLM = base.Columns["LM"];
-                this.columnLS = base.Columns["LS"];
-                this.columnLT = base.Columns["LT"];
-                this.columnLeftSlabPits = base.Columns["LeftSlabPits"];
-                this.columnLeftSupportWidth = base.Columns["LeftSupportWidth"];
-                this.columnLiveLoad = base.Columns["LiveLoad"];
-                this.columnLx = base.Columns["Lx"];
-                this.columnLxBM = base.Columns["LxBM"];
-                this.columnLxDS = base.Columns["LxDS"];
-                this.columnLxDSP = base.Columns["LxDSP"];
-                this.columnLxFD = base.Columns["LxFD"];
-                this.columnLxM = base.Columns["LxM"];
-                this.columnLy = base.Columns["Ly"];
-                this.columnLyBM = base.Columns["LyBM"];
-                this.columnLyDS = base.Columns["LyDS"];
-                this.columnLyDSP = base.Columns["LyDSP"];
-                this.columnLyFD = base.Columns["LyFD"];
-                this.columnLyM = base.Columns["LyM"];
                 this.columnRBM = base.Columns["RBM"];
-                this.columnRDS = base.Columns["RDS"];
-                this.columnRDSP = base.Columns["RDSP"];
-                this.columnRFD = base.Columns["RFD"];
-                this.columnRM = base.Columns["RM"];
-                this.columnRS = base.Columns["RS"];
-                this.columnRightSlabPits = base.Columns["RightSlabPits"];
-                this.columnRightSupportWidth = base.Columns["RightSupportWidth"];
-                this.columnSBDia = base.Columns["SBDia"];
-                this.columnSPID = base.Columns["SPID"];
-                this.columnSPN = base.Columns["SPN"];
+                this.columnBBM = base.Columns["BBM"];
+                this.columnFBM = base.Columns["FBM"];
+                this.columnLxBM = base.Columns["LxBM"];
+                this.columnLyBM = base.Columns["LyBM"];
+                this.columnFinishes = base.Columns["Finishes"];
+                this.columnLiveLoad = base.Columns["LiveLoad"];
                 this.columnSW = base.Columns["SW"];
+                this.columnLM = base.Columns["LM"];
+                this.columnRM = base.Columns["RM"];
+                this.columnBM = base.Columns["BM"];
+                this.columnFM = base.Columns["FM"];
+                this.columnLxM = base.Columns["LxM"];
+                this.columnLyM = base.Columns["LyM"];
+                this.columnLDS = base.Columns["LDS"];
+                this.columnRDS = base.Columns["RDS"];
+                this.columnBDS = base.Columns["BDS"];
+                this.columnFDS = base.Columns["FDS"];
+                this.columnLxDS = base.Columns["LxDS"];
+                this.columnLyDS = base.Columns["LyDS"];
+                this.columnLT = base.Columns["LT"];
+                this.columnLF = base.Columns["LF"];
+                this.columnLDSP = base.Columns["LDSP"];
+                this.columnRDSP = base.Columns["RDSP"];
+                this.columnBDSP = base.Columns["BDSP"];
+                this.columnFDSP = base.Columns["FDSP"];
+                this.columnLxDSP = base.Columns["LxDSP"];
+                this.columnLyDSP = base.Columns["LyDSP"];
+                this.columnLFD = base.Columns["LFD"];
+                this.columnRFD = base.Columns["RFD"];
+                this.columnBFD = base.Columns["BFD"];
+                this.columnFFD = base.Columns["FFD"];
+                this.columnLxFD = base.Columns["LxFD"];
+                this.columnLyFD = base.Columns["LyFD"];
             }
             private void InitClass() {
+                base.Columns.Add(this.columnSPID = new DataColumn("SPID", typeof(int)));
                 base.Columns.Add(this.columnSID = new DataColumn("SID", typeof(int)));
                 base.Columns.Add(this.columnFID = new DataColumn("FID", typeof(int)));
                 base.Columns.Add(this.columnV1 = new DataColumn("V1", typeof(int)));
                 base.Columns.Add(this.columnV2 = new DataColumn("V2", typeof(int)));
                 base.Columns.Add(this.columnH1 = new DataColumn("H1", typeof(int)));
                 base.Columns.Add(this.columnH2 = new DataColumn("H2", typeof(int)));
-                base.Columns.Add(new DataColumn("C6", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(new DataColumn("C7", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(new DataColumn("C8", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(new DataColumn("C9", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(new DataColumn("C10", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(new DataColumn("C11", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(new DataColumn("C12", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(new DataColumn("C13", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(new DataColumn("C14", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(new DataColumn("C15", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(new DataColumn("C16", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(new DataColumn("C17", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(new DataColumn("C18", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(new DataColumn("C19", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(new DataColumn("C20", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(new DataColumn("C21", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(new DataColumn("C22", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(new DataColumn("C23", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(new DataColumn("C24", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(new DataColumn("C25", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(new DataColumn("C26", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(new DataColumn("C27", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(new DataColumn("C28", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(new DataColumn("C29", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(new DataColumn("C30", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(new DataColumn("C31", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(new DataColumn("C32", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(new DataColumn("C33", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(new DataColumn("C34", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(new DataColumn("C35", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(new DataColumn("C36", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(new DataColumn("C37", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(new DataColumn("C38", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(new DataColumn("C39", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(new DataColumn("C40", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(new DataColumn("C41", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(new DataColumn("C42", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(new DataColumn("C43", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(new DataColumn("C44", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(new DataColumn("C45", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(new DataColumn("C46", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(new DataColumn("C47", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(new DataColumn("C48", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(new DataColumn("C49", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(new DataColumn("C50", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(new DataColumn("C51", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(new DataColumn("C52", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(new DataColumn("C53", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(this.columnBBM = new DataColumn("BBM", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(this.columnBDS = new DataColumn("BDS", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(this.columnBDSP = new DataColumn("BDSP", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(this.columnBFD = new DataColumn("BFD", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(this.columnBM = new DataColumn("BM", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(this.columnLx = new DataColumn("Lx", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(this.columnLy = new DataColumn("Ly", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(this.columnSBDia = new DataColumn("SBDia", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(this.columnLBDia = new DataColumn("LBDia", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(this.columnSPN = new DataColumn("SPN", typeof(string)) { DefaultValue = "" });
+                base.Columns.Add(this.columnLS = new DataColumn("LS", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(this.columnRS = new DataColumn("RS", typeof(double)) { DefaultValue = 0D });
                 base.Columns.Add(this.columnBS = new DataColumn("BS", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(this.columnBackSlabPits = new DataColumn("BackSlabPits", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(this.columnBackSupportWidth = new DataColumn("BackSupportWidth", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(this.columnFS = new DataColumn("FS", typeof(double)) { DefaultValue = 0D });
                 base.Columns.Add(this.columnCLx = new DataColumn("CLx", typeof(double)) { DefaultValue = 0D });
                 base.Columns.Add(this.columnCLy = new DataColumn("CLy", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(this.columnFBM = new DataColumn("FBM", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(this.columnFDS = new DataColumn("FDS", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(this.columnFDSP = new DataColumn("FDSP", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(this.columnFFD = new DataColumn("FFD", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(this.columnFM = new DataColumn("FM", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(this.columnFS = new DataColumn("FS", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(this.columnFinishes = new DataColumn("Finishes", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(this.columnFrontSlabPits = new DataColumn("FrontSlabPits", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(this.columnFrontSupportWidth = new DataColumn("FrontSupportWidth", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(this.columnIsBackContinuity = new DataColumn("IsBackContinuity", typeof(bool)) { DefaultValue = false });
-                base.Columns.Add(this.columnIsFrontContinuity = new DataColumn("IsFrontContinuity", typeof(bool)) { DefaultValue = false });
-                base.Columns.Add(this.columnIsLeftContinuity = new DataColumn("IsLeftContinuity", typeof(bool)) { DefaultValue = false });
-                base.Columns.Add(this.columnIsRightContinuity = new DataColumn("IsRightContinuity", typeof(bool)) { DefaultValue = false });
-                base.Columns.Add(this.columnLBDia = new DataColumn("LBDia", typeof(double)) { DefaultValue = 0D });
                 base.Columns.Add(this.columnLBM = new DataColumn("LBM", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(this.columnLDS = new DataColumn("LDS", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(this.columnLDSP = new DataColumn("LDSP", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(this.columnLF = new DataColumn("LF", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(this.columnLFD = new DataColumn("LFD", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(this.columnLM = new DataColumn("LM", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(this.columnLS = new DataColumn("LS", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(this.columnLT = new DataColumn("LT", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(this.columnLeftSlabPits = new DataColumn("LeftSlabPits", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(this.columnLeftSupportWidth = new DataColumn("LeftSupportWidth", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(this.columnLiveLoad = new DataColumn("LiveLoad", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(this.columnLx = new DataColumn("Lx", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(this.columnLxBM = new DataColumn("LxBM", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(this.columnLxDS = new DataColumn("LxDS", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(this.columnLxDSP = new DataColumn("LxDSP", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(this.columnLxFD = new DataColumn("LxFD", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(this.columnLxM = new DataColumn("LxM", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(this.columnLy = new DataColumn("Ly", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(this.columnLyBM = new DataColumn("LyBM", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(this.columnLyDS = new DataColumn("LyDS", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(this.columnLyDSP = new DataColumn("LyDSP", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(this.columnLyFD = new DataColumn("LyFD", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(this.columnLyM = new DataColumn("LyM", typeof(double)) { DefaultValue = 0D });
                 base.Columns.Add(this.columnRBM = new DataColumn("RBM", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(this.columnRDS = new DataColumn("RDS", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(this.columnRDSP = new DataColumn("RDSP", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(this.columnRFD = new DataColumn("RFD", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(this.columnRM = new DataColumn("RM", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(this.columnRS = new DataColumn("RS", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(this.columnRightSlabPits = new DataColumn("RightSlabPits", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(this.columnRightSupportWidth = new DataColumn("RightSupportWidth", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(this.columnSBDia = new DataColumn("SBDia", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(this.columnSPID = new DataColumn("SPID", typeof(int)) { DefaultValue = 0 });
-                base.Columns.Add(this.columnSPN = new DataColumn("SPN", typeof(string)) { DefaultValue = "" });
+                base.Columns.Add(this.columnBBM = new DataColumn("BBM", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(this.columnFBM = new DataColumn("FBM", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(this.columnLxBM = new DataColumn("LxBM", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(this.columnLyBM = new DataColumn("LyBM", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(this.columnFinishes = new DataColumn("Finishes", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(this.columnLiveLoad = new DataColumn("LiveLoad", typeof(double)) { DefaultValue = 0D });
                 base.Columns.Add(this.columnSW = new DataColumn("SW", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(this.columnLM = new DataColumn("LM", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(this.columnRM = new DataColumn("RM", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(this.columnBM = new DataColumn("BM", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(this.columnFM = new DataColumn("FM", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(this.columnLxM = new DataColumn("LxM", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(this.columnLyM = new DataColumn("LyM", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(this.columnLDS = new DataColumn("LDS", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(this.columnRDS = new DataColumn("RDS", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(this.columnBDS = new DataColumn("BDS", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(this.columnFDS = new DataColumn("FDS", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(this.columnLxDS = new DataColumn("LxDS", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(this.columnLyDS = new DataColumn("LyDS", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(this.columnLT = new DataColumn("LT", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(this.columnLF = new DataColumn("LF", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(this.columnLDSP = new DataColumn("LDSP", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(this.columnRDSP = new DataColumn("RDSP", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(this.columnBDSP = new DataColumn("BDSP", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(this.columnFDSP = new DataColumn("FDSP", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(this.columnLxDSP = new DataColumn("LxDSP", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(this.columnLyDSP = new DataColumn("LyDSP", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(this.columnLFD = new DataColumn("LFD", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(this.columnRFD = new DataColumn("RFD", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(this.columnBFD = new DataColumn("BFD", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(this.columnFFD = new DataColumn("FFD", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(this.columnLxFD = new DataColumn("LxFD", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(this.columnLyFD = new DataColumn("LyFD", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(new DataColumn("C52", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(new DataColumn("C53", typeof(double)) { DefaultValue = 0D });
+                this.Constraints.Add(new UniqueConstraint("SlabPits_Key", new DataColumn[] {this.columnSPID}, true));
+                this.columnSPID.AutoIncrement = true;
+                this.columnSPID.AutoIncrementSeed = 1;
+                this.columnSPID.AllowDBNull = false;
+                this.columnSPID.Unique = true;
             }
             public SlabPitsRow NewSlabPitsRow() { return ((SlabPitsRow)(this.NewRow())); }
             protected override DataRow NewRowFromBuilder(DataRowBuilder builder) { return new SlabPitsRow(builder); }
@@ -5188,6 +5185,7 @@ namespace MelnoNix {
         public partial class SlabPitsRow : DataRow {
             private SlabPitsDataTable tableSlabPits;
             internal SlabPitsRow(DataRowBuilder rb) : base(rb) { this.tableSlabPits = ((SlabPitsDataTable)(this.Table)); }
+            public int SPID { get { return ((int)(this[this.tableSlabPits.SPIDColumn])); } set { this[this.tableSlabPits.SPIDColumn] = value; } }
             public int SID {
                 get {
                     try { return ((int)(this[this.tableSlabPits.SIDColumn])); }
@@ -5230,65 +5228,52 @@ namespace MelnoNix {
                 }
                 set { this[this.tableSlabPits.H2Column] = value; }
             }
-            public double BBM { get { return ((double)(this[this.tableSlabPits.BBMColumn])); } set { this[this.tableSlabPits.BBMColumn] = value; } }
-            public double BDS { get { return ((double)(this[this.tableSlabPits.BDSColumn])); } set { this[this.tableSlabPits.BDSColumn] = value; } }
-            public double BDSP { get { return ((double)(this[this.tableSlabPits.BDSPColumn])); } set { this[this.tableSlabPits.BDSPColumn] = value; } }
-            public double BFD { get { return ((double)(this[this.tableSlabPits.BFDColumn])); } set { this[this.tableSlabPits.BFDColumn] = value; } }
-            public double BM { get { return ((double)(this[this.tableSlabPits.BMColumn])); } set { this[this.tableSlabPits.BMColumn] = value; } }
+            public double Lx { get { return ((double)(this[this.tableSlabPits.LxColumn])); } set { this[this.tableSlabPits.LxColumn] = value; } }
+            public double Ly { get { return ((double)(this[this.tableSlabPits.LyColumn])); } set { this[this.tableSlabPits.LyColumn] = value; } }
+            public double SBDia { get { return ((double)(this[this.tableSlabPits.SBDiaColumn])); } set { this[this.tableSlabPits.SBDiaColumn] = value; } }
+            public double LBDia { get { return ((double)(this[this.tableSlabPits.LBDiaColumn])); } set { this[this.tableSlabPits.LBDiaColumn] = value; } }
+            public string SPN { get { return ((string)(this[this.tableSlabPits.SPNColumn])); } set { this[this.tableSlabPits.SPNColumn] = value; } }
+            public double LS { get { return ((double)(this[this.tableSlabPits.LSColumn])); } set { this[this.tableSlabPits.LSColumn] = value; } }
+            public double RS { get { return ((double)(this[this.tableSlabPits.RSColumn])); } set { this[this.tableSlabPits.RSColumn] = value; } }
             public double BS { get { return ((double)(this[this.tableSlabPits.BSColumn])); } set { this[this.tableSlabPits.BSColumn] = value; } }
-            public double BackSlabPits { get { return ((double)(this[this.tableSlabPits.BackSlabPitsColumn])); } set { this[this.tableSlabPits.BackSlabPitsColumn] = value; } }
-            public double BackSupportWidth { get { return ((double)(this[this.tableSlabPits.BackSupportWidthColumn])); } set { this[this.tableSlabPits.BackSupportWidthColumn] = value; } }
+            public double FS { get { return ((double)(this[this.tableSlabPits.FSColumn])); } set { this[this.tableSlabPits.FSColumn] = value; } }
             public double CLx { get { return ((double)(this[this.tableSlabPits.CLxColumn])); } set { this[this.tableSlabPits.CLxColumn] = value; } }
             public double CLy { get { return ((double)(this[this.tableSlabPits.CLyColumn])); } set { this[this.tableSlabPits.CLyColumn] = value; } }
-            public double FBM { get { return ((double)(this[this.tableSlabPits.FBMColumn])); } set { this[this.tableSlabPits.FBMColumn] = value; } }
-            public double FDS { get { return ((double)(this[this.tableSlabPits.FDSColumn])); } set { this[this.tableSlabPits.FDSColumn] = value; } }
-            public double FDSP { get { return ((double)(this[this.tableSlabPits.FDSPColumn])); } set { this[this.tableSlabPits.FDSPColumn] = value; } }
-            public double FFD { get { return ((double)(this[this.tableSlabPits.FFDColumn])); } set { this[this.tableSlabPits.FFDColumn] = value; } }
-            public double FM { get { return ((double)(this[this.tableSlabPits.FMColumn])); } set { this[this.tableSlabPits.FMColumn] = value; } }
-            public double FS { get { return ((double)(this[this.tableSlabPits.FSColumn])); } set { this[this.tableSlabPits.FSColumn] = value; } }
-            public double Finishes { get { return ((double)(this[this.tableSlabPits.FinishesColumn])); } set { this[this.tableSlabPits.FinishesColumn] = value; } }
-            public double FrontSlabPits { get { return ((double)(this[this.tableSlabPits.FrontSlabPitsColumn])); } set { this[this.tableSlabPits.FrontSlabPitsColumn] = value; } }
-            public double FrontSupportWidth { get { return ((double)(this[this.tableSlabPits.FrontSupportWidthColumn])); } set { this[this.tableSlabPits.FrontSupportWidthColumn] = value; } }
-            public bool IsBackContinuity { get { return ((bool)(this[this.tableSlabPits.IsBackContinuityColumn])); } set { this[this.tableSlabPits.IsBackContinuityColumn] = value; } }
-            public bool IsFrontContinuity { get { return ((bool)(this[this.tableSlabPits.IsFrontContinuityColumn])); } set { this[this.tableSlabPits.IsFrontContinuityColumn] = value; } }
-            public bool IsLeftContinuity { get { return ((bool)(this[this.tableSlabPits.IsLeftContinuityColumn])); } set { this[this.tableSlabPits.IsLeftContinuityColumn] = value; } }
-            public bool IsRightContinuity { get { return ((bool)(this[this.tableSlabPits.IsRightContinuityColumn])); } set { this[this.tableSlabPits.IsRightContinuityColumn] = value; } }
-            public double LBDia { get { return ((double)(this[this.tableSlabPits.LBDiaColumn])); } set { this[this.tableSlabPits.LBDiaColumn] = value; } }
             public double LBM { get { return ((double)(this[this.tableSlabPits.LBMColumn])); } set { this[this.tableSlabPits.LBMColumn] = value; } }
-            public double LDS { get { return ((double)(this[this.tableSlabPits.LDSColumn])); } set { this[this.tableSlabPits.LDSColumn] = value; } }
-            public double LDSP { get { return ((double)(this[this.tableSlabPits.LDSPColumn])); } set { this[this.tableSlabPits.LDSPColumn] = value; } }
-            public double LF { get { return ((double)(this[this.tableSlabPits.LFColumn])); } set { this[this.tableSlabPits.LFColumn] = value; } }
-            public double LFD { get { return ((double)(this[this.tableSlabPits.LFDColumn])); } set { this[this.tableSlabPits.LFDColumn] = value; } }
-            public double LM { get { return ((double)(this[this.tableSlabPits.LMColumn])); } set { this[this.tableSlabPits.LMColumn] = value; } }
-            public double LS { get { return ((double)(this[this.tableSlabPits.LSColumn])); } set { this[this.tableSlabPits.LSColumn] = value; } }
-            public double LT { get { return ((double)(this[this.tableSlabPits.LTColumn])); } set { this[this.tableSlabPits.LTColumn] = value; } }
-            public double LeftSlabPits { get { return ((double)(this[this.tableSlabPits.LeftSlabPitsColumn])); } set { this[this.tableSlabPits.LeftSlabPitsColumn] = value; } }
-            public double LeftSupportWidth { get { return ((double)(this[this.tableSlabPits.LeftSupportWidthColumn])); } set { this[this.tableSlabPits.LeftSupportWidthColumn] = value; } }
-            public double LiveLoad { get { return ((double)(this[this.tableSlabPits.LiveLoadColumn])); } set { this[this.tableSlabPits.LiveLoadColumn] = value; } }
-            public double Lx { get { return ((double)(this[this.tableSlabPits.LxColumn])); } set { this[this.tableSlabPits.LxColumn] = value; } }
-            public double LxBM { get { return ((double)(this[this.tableSlabPits.LxBMColumn])); } set { this[this.tableSlabPits.LxBMColumn] = value; } }
-            public double LxDS { get { return ((double)(this[this.tableSlabPits.LxDSColumn])); } set { this[this.tableSlabPits.LxDSColumn] = value; } }
-            public double LxDSP { get { return ((double)(this[this.tableSlabPits.LxDSPColumn])); } set { this[this.tableSlabPits.LxDSPColumn] = value; } }
-            public double LxFD { get { return ((double)(this[this.tableSlabPits.LxFDColumn])); } set { this[this.tableSlabPits.LxFDColumn] = value; } }
-            public double LxM { get { return ((double)(this[this.tableSlabPits.LxMColumn])); } set { this[this.tableSlabPits.LxMColumn] = value; } }
-            public double Ly { get { return ((double)(this[this.tableSlabPits.LyColumn])); } set { this[this.tableSlabPits.LyColumn] = value; } }
-            public double LyBM { get { return ((double)(this[this.tableSlabPits.LyBMColumn])); } set { this[this.tableSlabPits.LyBMColumn] = value; } }
-            public double LyDS { get { return ((double)(this[this.tableSlabPits.LyDSColumn])); } set { this[this.tableSlabPits.LyDSColumn] = value; } }
-            public double LyDSP { get { return ((double)(this[this.tableSlabPits.LyDSPColumn])); } set { this[this.tableSlabPits.LyDSPColumn] = value; } }
-            public double LyFD { get { return ((double)(this[this.tableSlabPits.LyFDColumn])); } set { this[this.tableSlabPits.LyFDColumn] = value; } }
-            public double LyM { get { return ((double)(this[this.tableSlabPits.LyMColumn])); } set { this[this.tableSlabPits.LyMColumn] = value; } }
             public double RBM { get { return ((double)(this[this.tableSlabPits.RBMColumn])); } set { this[this.tableSlabPits.RBMColumn] = value; } }
-            public double RDS { get { return ((double)(this[this.tableSlabPits.RDSColumn])); } set { this[this.tableSlabPits.RDSColumn] = value; } }
-            public double RDSP { get { return ((double)(this[this.tableSlabPits.RDSPColumn])); } set { this[this.tableSlabPits.RDSPColumn] = value; } }
-            public double RFD { get { return ((double)(this[this.tableSlabPits.RFDColumn])); } set { this[this.tableSlabPits.RFDColumn] = value; } }
-            public double RM { get { return ((double)(this[this.tableSlabPits.RMColumn])); } set { this[this.tableSlabPits.RMColumn] = value; } }
-            public double RS { get { return ((double)(this[this.tableSlabPits.RSColumn])); } set { this[this.tableSlabPits.RSColumn] = value; } }
-            public double RightSlabPits { get { return ((double)(this[this.tableSlabPits.RightSlabPitsColumn])); } set { this[this.tableSlabPits.RightSlabPitsColumn] = value; } }
-            public double RightSupportWidth { get { return ((double)(this[this.tableSlabPits.RightSupportWidthColumn])); } set { this[this.tableSlabPits.RightSupportWidthColumn] = value; } }
-            public double SBDia { get { return ((double)(this[this.tableSlabPits.SBDiaColumn])); } set { this[this.tableSlabPits.SBDiaColumn] = value; } }
-            public int SPID { get { return ((int)(this[this.tableSlabPits.SPIDColumn])); } set { this[this.tableSlabPits.SPIDColumn] = value; } }
-            public string SPN { get { return ((string)(this[this.tableSlabPits.SPNColumn])); } set { this[this.tableSlabPits.SPNColumn] = value; } }
+            public double BBM { get { return ((double)(this[this.tableSlabPits.BBMColumn])); } set { this[this.tableSlabPits.BBMColumn] = value; } }
+            public double FBM { get { return ((double)(this[this.tableSlabPits.FBMColumn])); } set { this[this.tableSlabPits.FBMColumn] = value; } }
+            public double LxBM { get { return ((double)(this[this.tableSlabPits.LxBMColumn])); } set { this[this.tableSlabPits.LxBMColumn] = value; } }
+            public double LyBM { get { return ((double)(this[this.tableSlabPits.LyBMColumn])); } set { this[this.tableSlabPits.LyBMColumn] = value; } }
+            public double Finishes { get { return ((double)(this[this.tableSlabPits.FinishesColumn])); } set { this[this.tableSlabPits.FinishesColumn] = value; } }
+            public double LiveLoad { get { return ((double)(this[this.tableSlabPits.LiveLoadColumn])); } set { this[this.tableSlabPits.LiveLoadColumn] = value; } }
             public double SW { get { return ((double)(this[this.tableSlabPits.SWColumn])); } set { this[this.tableSlabPits.SWColumn] = value; } }
+            public double LM { get { return ((double)(this[this.tableSlabPits.LMColumn])); } set { this[this.tableSlabPits.LMColumn] = value; } }
+            public double RM { get { return ((double)(this[this.tableSlabPits.RMColumn])); } set { this[this.tableSlabPits.RMColumn] = value; } }
+            public double BM { get { return ((double)(this[this.tableSlabPits.BMColumn])); } set { this[this.tableSlabPits.BMColumn] = value; } }
+            public double FM { get { return ((double)(this[this.tableSlabPits.FMColumn])); } set { this[this.tableSlabPits.FMColumn] = value; } }
+            public double LxM { get { return ((double)(this[this.tableSlabPits.LxMColumn])); } set { this[this.tableSlabPits.LxMColumn] = value; } }
+            public double LyM { get { return ((double)(this[this.tableSlabPits.LyMColumn])); } set { this[this.tableSlabPits.LyMColumn] = value; } }
+            public double LDS { get { return ((double)(this[this.tableSlabPits.LDSColumn])); } set { this[this.tableSlabPits.LDSColumn] = value; } }
+            public double RDS { get { return ((double)(this[this.tableSlabPits.RDSColumn])); } set { this[this.tableSlabPits.RDSColumn] = value; } }
+            public double BDS { get { return ((double)(this[this.tableSlabPits.BDSColumn])); } set { this[this.tableSlabPits.BDSColumn] = value; } }
+            public double FDS { get { return ((double)(this[this.tableSlabPits.FDSColumn])); } set { this[this.tableSlabPits.FDSColumn] = value; } }
+            public double LxDS { get { return ((double)(this[this.tableSlabPits.LxDSColumn])); } set { this[this.tableSlabPits.LxDSColumn] = value; } }
+            public double LyDS { get { return ((double)(this[this.tableSlabPits.LyDSColumn])); } set { this[this.tableSlabPits.LyDSColumn] = value; } }
+            public double LT { get { return ((double)(this[this.tableSlabPits.LTColumn])); } set { this[this.tableSlabPits.LTColumn] = value; } }
+            public double LF { get { return ((double)(this[this.tableSlabPits.LFColumn])); } set { this[this.tableSlabPits.LFColumn] = value; } }
+            public double LDSP { get { return ((double)(this[this.tableSlabPits.LDSPColumn])); } set { this[this.tableSlabPits.LDSPColumn] = value; } }
+            public double RDSP { get { return ((double)(this[this.tableSlabPits.RDSPColumn])); } set { this[this.tableSlabPits.RDSPColumn] = value; } }
+            public double BDSP { get { return ((double)(this[this.tableSlabPits.BDSPColumn])); } set { this[this.tableSlabPits.BDSPColumn] = value; } }
+            public double FDSP { get { return ((double)(this[this.tableSlabPits.FDSPColumn])); } set { this[this.tableSlabPits.FDSPColumn] = value; } }
+            public double LxDSP { get { return ((double)(this[this.tableSlabPits.LxDSPColumn])); } set { this[this.tableSlabPits.LxDSPColumn] = value; } }
+            public double LyDSP { get { return ((double)(this[this.tableSlabPits.LyDSPColumn])); } set { this[this.tableSlabPits.LyDSPColumn] = value; } }
+            public double LFD { get { return ((double)(this[this.tableSlabPits.LFDColumn])); } set { this[this.tableSlabPits.LFDColumn] = value; } }
+            public double RFD { get { return ((double)(this[this.tableSlabPits.RFDColumn])); } set { this[this.tableSlabPits.RFDColumn] = value; } }
+            public double BFD { get { return ((double)(this[this.tableSlabPits.BFDColumn])); } set { this[this.tableSlabPits.BFDColumn] = value; } }
+            public double FFD { get { return ((double)(this[this.tableSlabPits.FFDColumn])); } set { this[this.tableSlabPits.FFDColumn] = value; } }
+            public double LxFD { get { return ((double)(this[this.tableSlabPits.LxFDColumn])); } set { this[this.tableSlabPits.LxFDColumn] = value; } }
+            public double LyFD { get { return ((double)(this[this.tableSlabPits.LyFDColumn])); } set { this[this.tableSlabPits.LyFDColumn] = value; } }
             public FDRow FDRow {
                 get { return ((FDRow)(this.GetParentRow(this.Table.ParentRelations["FD_SlabPits"]))); }
                 set { this.SetParentRow(value, this.Table.ParentRelations["FD_SlabPits"]); }
@@ -5868,9 +5853,9 @@ namespace MelnoNix {
                 this.columnSWRt = base.Columns["SWRt"];
             }
             private void InitClass() {
-                base.Columns.Add(this.columnBBTDia = new DataColumn("BBTDia", typeof(int)) { DefaultValue = 0 });
+                base.Columns.Add(this.columnBBTDia = new DataColumn("BBTDia", typeof(double)) { DefaultValue = 0D });
                 base.Columns.Add(this.columnBBTNrLt = new DataColumn("BBTNrLt", typeof(int)) { DefaultValue = 0 });
-                base.Columns.Add(this.columnBTTDia = new DataColumn("BTTDia", typeof(int)) { DefaultValue = 0 });
+                base.Columns.Add(this.columnBTTDia = new DataColumn("BTTDia", typeof(double)) { DefaultValue = 0D });
                 base.Columns.Add(this.columnBTTNr = new DataColumn("BTTNr", typeof(int)) { DefaultValue = 0 });
                 base.Columns.Add(this.columnBmID = new DataColumn("BmID", typeof(int)));
                 base.Columns.Add(this.columnLF = new DataColumn("LF", typeof(double)) { DefaultValue = 0D });
@@ -5890,9 +5875,9 @@ namespace MelnoNix {
         public partial class BeamBarsRow : DataRow {
             private BeamBarsDataTable tableBeamBars;
             internal BeamBarsRow(DataRowBuilder rb) : base(rb) { this.tableBeamBars = ((BeamBarsDataTable)(this.Table)); }
-            public int BBTDia { get { return ((int)(this[this.tableBeamBars.BBTDiaColumn])); } set { this[this.tableBeamBars.BBTDiaColumn] = value; } }
+            public double BBTDia { get { return ((double)(this[this.tableBeamBars.BBTDiaColumn])); } set { this[this.tableBeamBars.BBTDiaColumn] = value; } }
             public int BBTNrLt { get { return ((int)(this[this.tableBeamBars.BBTNrLtColumn])); } set { this[this.tableBeamBars.BBTNrLtColumn] = value; } }
-            public int BTTDia { get { return ((int)(this[this.tableBeamBars.BTTDiaColumn])); } set { this[this.tableBeamBars.BTTDiaColumn] = value; } }
+            public double BTTDia { get { return ((double)(this[this.tableBeamBars.BTTDiaColumn])); } set { this[this.tableBeamBars.BTTDiaColumn] = value; } }
             public int BTTNr { get { return ((int)(this[this.tableBeamBars.BTTNrColumn])); } set { this[this.tableBeamBars.BTTNrColumn] = value; } }
             public int BmID {
                 get {
@@ -6068,9 +6053,9 @@ namespace MelnoNix {
                 this.columnTy = base.Columns["Ty"];
             }
             private void InitClass() {
-                base.Columns.Add(this.columnDia = new DataColumn("Dia", typeof(int)) { DefaultValue = 0 });
+                base.Columns.Add(this.columnDia = new DataColumn("Dia", typeof(double)) { DefaultValue = 0D });
                 base.Columns.Add(this.columnFTID = new DataColumn("FTID", typeof(int)));
-                base.Columns.Add(this.columnLBLen = new DataColumn("LBLen", typeof(int)) { DefaultValue = 0 });
+                base.Columns.Add(this.columnLBLen = new DataColumn("LBLen", typeof(double)) { DefaultValue = 0D });
                 base.Columns.Add(this.columnLF = new DataColumn("LF", typeof(double)) { DefaultValue = 0D });
                 base.Columns.Add(this.columnLT = new DataColumn("LT", typeof(double)) { DefaultValue = 0D });
                 base.Columns.Add(this.columnNr = new DataColumn("Nr", typeof(int)) { DefaultValue = 0 });
@@ -6085,7 +6070,7 @@ namespace MelnoNix {
         public partial class FTBarsRow : DataRow {
             private FTBarsDataTable tableFTBars;
             internal FTBarsRow(DataRowBuilder rb) : base(rb) { this.tableFTBars = ((FTBarsDataTable)(this.Table)); }
-            public int Dia { get { return ((int)(this[this.tableFTBars.DiaColumn])); } set { this[this.tableFTBars.DiaColumn] = value; } }
+            public double Dia { get { return ((double)(this[this.tableFTBars.DiaColumn])); } set { this[this.tableFTBars.DiaColumn] = value; } }
             public int FTID {
                 get {
                     try { return ((int)(this[this.tableFTBars.FTIDColumn])); }
@@ -6093,7 +6078,7 @@ namespace MelnoNix {
                 }
                 set { this[this.tableFTBars.FTIDColumn] = value; }
             }
-            public int LBLen { get { return ((int)(this[this.tableFTBars.LBLenColumn])); } set { this[this.tableFTBars.LBLenColumn] = value; } }
+            public double LBLen { get { return ((double)(this[this.tableFTBars.LBLenColumn])); } set { this[this.tableFTBars.LBLenColumn] = value; } }
             public double LF { get { return ((double)(this[this.tableFTBars.LFColumn])); } set { this[this.tableFTBars.LFColumn] = value; } }
             public double LT { get { return ((double)(this[this.tableFTBars.LTColumn])); } set { this[this.tableFTBars.LTColumn] = value; } }
             public int Nr { get { return ((int)(this[this.tableFTBars.NrColumn])); } set { this[this.tableFTBars.NrColumn] = value; } }
@@ -6443,14 +6428,14 @@ namespace MelnoNix {
             private DataColumn columnCMID;
             private DataColumn columnSNID;
             private DataColumn columnENID;
-            private DataColumn columnCS1;
-            private DataColumn columnCS2;
+            private DataColumn columnYD;
+            private DataColumn columnZD;
             private DataColumn columnbeta;
             private DataColumn columnCID;
             private DataColumn columnMID;
             private DataColumn columnGOSMain;
-            private DataColumn columnYD;
-            private DataColumn columnZD;
+            private DataColumn columnCS1;
+            private DataColumn columnCS2;
             private DataColumn columnC;
             private DataColumn columnL;
             private DataColumn columnCN;
@@ -6474,14 +6459,14 @@ namespace MelnoNix {
             public DataColumn CMIDColumn { get { return this.columnCMID; } }
             public DataColumn SNIDColumn { get { return this.columnSNID; } }
             public DataColumn ENIDColumn { get { return this.columnENID; } }
-            public DataColumn CS1Column { get { return this.columnCS1; } }
-            public DataColumn CS2Column { get { return this.columnCS2; } }
+            public DataColumn YDColumn { get { return this.columnYD; } }
+            public DataColumn ZDColumn { get { return this.columnZD; } }
             public DataColumn betaColumn { get { return this.columnbeta; } }
             public DataColumn CIDColumn { get { return this.columnCID; } }
             public DataColumn MIDColumn { get { return this.columnMID; } }
             public DataColumn GOSMainColumn { get { return this.columnGOSMain; } }
-            public DataColumn YDColumn { get { return this.columnYD; } }
-            public DataColumn ZDColumn { get { return this.columnZD; } }
+            public DataColumn CS1Column { get { return this.columnCS1; } }
+            public DataColumn CS2Column { get { return this.columnCS2; } }
             public DataColumn CColumn { get { return this.columnC; } }
             public DataColumn LColumn { get { return this.columnL; } }
             public DataColumn CNColumn { get { return this.columnCN; } }
@@ -6491,9 +6476,9 @@ namespace MelnoNix {
             public int Count { get { return this.Rows.Count; } }
             public ColumnMemberRow this[int index] { get { return ((ColumnMemberRow)(this.Rows[index])); } }
             public void AddColumnMemberRow(ColumnMemberRow row) { this.Rows.Add(row); }
-            public ColumnMemberRow AddColumnMemberRow(NodesRow parentNodesRowByColStartNode, NodesRow parentNodesRowByColEndNode, double CS1, double CS2, double beta, COLRow parentCOLRowByCOL_ColumnMember, string MID, string GOSMain, string C8, double YD, double ZD, double C, double L, string CN, int FID) {
+            public ColumnMemberRow AddColumnMemberRow(NodesRow parentNodesRowByColStartNode, NodesRow parentNodesRowByColEndNode, double YD, double ZD, double beta, COLRow parentCOLRowByCOL_ColumnMember, string MID, string GOSMain, string C8, double CS1, double CS2, double C, double L, string CN, int FID) {
                 ColumnMemberRow rowColumnMemberRow = ((ColumnMemberRow)(this.NewRow()));
-                object[] columnValuesArray = new object[] {null, null, null, CS1, CS2, beta, null, MID, GOSMain, C8, YD, ZD, C, L, CN, FID};
+                object[] columnValuesArray = new object[] {null, null, null, YD, ZD, beta, null, MID, GOSMain, C8, CS1, CS2, C, L, CN, FID};
                 if ((parentNodesRowByColStartNode != null)) { columnValuesArray[1] = parentNodesRowByColStartNode["NID"]; }
                 if ((parentNodesRowByColEndNode != null)) { columnValuesArray[2] = parentNodesRowByColEndNode["NID"]; }
                 if ((parentCOLRowByCOL_ColumnMember != null)) { columnValuesArray[6] = parentCOLRowByCOL_ColumnMember["ID"]; }
@@ -6512,14 +6497,14 @@ namespace MelnoNix {
                 this.columnCMID = base.Columns["CMID"];
                 this.columnSNID = base.Columns["SNID"];
                 this.columnENID = base.Columns["ENID"];
-                this.columnCS1 = base.Columns["CS1"];
-                this.columnCS2 = base.Columns["CS2"];
+                this.columnYD = base.Columns["YD"];
+                this.columnZD = base.Columns["ZD"];
                 this.columnbeta = base.Columns["beta"];
                 this.columnCID = base.Columns["CID"];
                 this.columnMID = base.Columns["MID"];
                 this.columnGOSMain = base.Columns["GOSMain"];
-                this.columnYD = base.Columns["YD"];
-                this.columnZD = base.Columns["ZD"];
+                this.columnCS1 = base.Columns["CS1"];
+                this.columnCS2 = base.Columns["CS2"];
                 this.columnC = base.Columns["C"];
                 this.columnL = base.Columns["L"];
                 this.columnCN = base.Columns["CN"];
@@ -6530,15 +6515,15 @@ namespace MelnoNix {
                 base.Columns.Add(this.columnCMID = new DataColumn("CMID", typeof(int)));
                 base.Columns.Add(this.columnSNID = new DataColumn("SNID", typeof(int)));
                 base.Columns.Add(this.columnENID = new DataColumn("ENID", typeof(int)));
-                base.Columns.Add(this.columnCS1 = new DataColumn("CS1", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(this.columnCS2 = new DataColumn("CS2", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(this.columnYD = new DataColumn("YD", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(this.columnZD = new DataColumn("ZD", typeof(double)) { DefaultValue = 0D });
                 base.Columns.Add(this.columnbeta = new DataColumn("beta", typeof(double)) { DefaultValue = 0D });
                 base.Columns.Add(this.columnCID = new DataColumn("CID", typeof(int)));
                 base.Columns.Add(this.columnMID = new DataColumn("MID", typeof(string)) { DefaultValue = "" });
                 base.Columns.Add(this.columnGOSMain = new DataColumn("GOSMain", typeof(string)) { DefaultValue = "" });
                 base.Columns.Add(new DataColumn("C8", typeof(string)) { DefaultValue = "" });
-                base.Columns.Add(this.columnYD = new DataColumn("YD", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(this.columnZD = new DataColumn("ZD", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(this.columnCS1 = new DataColumn("CS1", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(this.columnCS2 = new DataColumn("CS2", typeof(double)) { DefaultValue = 0D });
                 base.Columns.Add(this.columnC = new DataColumn("C", typeof(double)) { DefaultValue = 0D });
                 base.Columns.Add(this.columnL = new DataColumn("L", typeof(double)) { DefaultValue = 0D });
                 base.Columns.Add(this.columnCN = new DataColumn("CN", typeof(string)) { DefaultValue = "" });
@@ -6573,8 +6558,8 @@ namespace MelnoNix {
                 }
                 set { this[this.tableColumnMember.ENIDColumn] = value; }
             }
-            public double CS1 { get { return ((double)(this[this.tableColumnMember.CS1Column])); } set { this[this.tableColumnMember.CS1Column] = value; } }
-            public double CS2 { get { return ((double)(this[this.tableColumnMember.CS2Column])); } set { this[this.tableColumnMember.CS2Column] = value; } }
+            public double YD { get { return ((double)(this[this.tableColumnMember.YDColumn])); } set { this[this.tableColumnMember.YDColumn] = value; } }
+            public double ZD { get { return ((double)(this[this.tableColumnMember.ZDColumn])); } set { this[this.tableColumnMember.ZDColumn] = value; } }
             public double beta { get { return ((double)(this[this.tableColumnMember.betaColumn])); } set { this[this.tableColumnMember.betaColumn] = value; } }
             public int CID {
                 get {
@@ -6585,8 +6570,8 @@ namespace MelnoNix {
             }
             public string MID { get { return ((string)(this[this.tableColumnMember.MIDColumn])); } set { this[this.tableColumnMember.MIDColumn] = value; } }
             public string GOSMain { get { return ((string)(this[this.tableColumnMember.GOSMainColumn])); } set { this[this.tableColumnMember.GOSMainColumn] = value; } }
-            public double YD { get { return ((double)(this[this.tableColumnMember.YDColumn])); } set { this[this.tableColumnMember.YDColumn] = value; } }
-            public double ZD { get { return ((double)(this[this.tableColumnMember.ZDColumn])); } set { this[this.tableColumnMember.ZDColumn] = value; } }
+            public double CS1 { get { return ((double)(this[this.tableColumnMember.CS1Column])); } set { this[this.tableColumnMember.CS1Column] = value; } }
+            public double CS2 { get { return ((double)(this[this.tableColumnMember.CS2Column])); } set { this[this.tableColumnMember.CS2Column] = value; } }
             public double C { get { return ((double)(this[this.tableColumnMember.CColumn])); } set { this[this.tableColumnMember.CColumn] = value; } }
             public double L { get { return ((double)(this[this.tableColumnMember.LColumn])); } set { this[this.tableColumnMember.LColumn] = value; } }
             public string CN { get { return ((string)(this[this.tableColumnMember.CNColumn])); } set { this[this.tableColumnMember.CNColumn] = value; } }
@@ -6626,8 +6611,8 @@ namespace MelnoNix {
             private DataColumn columnCMID;
             private DataColumn columnSNID;
             private DataColumn columnENID;
-            private DataColumn columnSize1;
-            private DataColumn columnSize2;
+            private DataColumn columnYD;
+            private DataColumn columnZD;
             private DataColumn columnbeta;
             private DataColumn columnSdX;
             private DataColumn columnSdY;
@@ -6636,15 +6621,15 @@ namespace MelnoNix {
             private DataColumn columnEdY;
             private DataColumn columnEdZ;
             private DataColumn columnBID;
-            private DataColumn columnYD;
-            private DataColumn columnZD;
+            private DataColumn columnMID;
+            private DataColumn columnGOSMain;
+            private DataColumn columnGOSSec;
+            private DataColumn columnSize1;
+            private DataColumn columnSize2;
             private DataColumn columnC;
             private DataColumn columnL;
             private DataColumn columnBN;
             private DataColumn columnFID;
-            private DataColumn columnGOSMain;
-            private DataColumn columnGOSSec;
-            private DataColumn columnMID;
             public BeamMemberDataTable() {
                 this.TableName = "BeamMember";
                 this.BeginInit();
@@ -6663,8 +6648,8 @@ namespace MelnoNix {
             public DataColumn CMIDColumn { get { return this.columnCMID; } }
             public DataColumn SNIDColumn { get { return this.columnSNID; } }
             public DataColumn ENIDColumn { get { return this.columnENID; } }
-            public DataColumn Size1Column { get { return this.columnSize1; } }
-            public DataColumn Size2Column { get { return this.columnSize2; } }
+            public DataColumn YDColumn { get { return this.columnYD; } }
+            public DataColumn ZDColumn { get { return this.columnZD; } }
             public DataColumn betaColumn { get { return this.columnbeta; } }
             public DataColumn SdXColumn { get { return this.columnSdX; } }
             public DataColumn SdYColumn { get { return this.columnSdY; } }
@@ -6673,22 +6658,22 @@ namespace MelnoNix {
             public DataColumn EdYColumn { get { return this.columnEdY; } }
             public DataColumn EdZColumn { get { return this.columnEdZ; } }
             public DataColumn BIDColumn { get { return this.columnBID; } }
-            public DataColumn YDColumn { get { return this.columnYD; } }
-            public DataColumn ZDColumn { get { return this.columnZD; } }
+            public DataColumn MIDColumn { get { return this.columnMID; } }
+            public DataColumn GOSMainColumn { get { return this.columnGOSMain; } }
+            public DataColumn GOSSecColumn { get { return this.columnGOSSec; } }
+            public DataColumn Size1Column { get { return this.columnSize1; } }
+            public DataColumn Size2Column { get { return this.columnSize2; } }
             public DataColumn CColumn { get { return this.columnC; } }
             public DataColumn LColumn { get { return this.columnL; } }
             public DataColumn BNColumn { get { return this.columnBN; } }
             public DataColumn FIDColumn { get { return this.columnFID; } }
-            public DataColumn GOSMainColumn { get { return this.columnGOSMain; } }
-            public DataColumn GOSSecColumn { get { return this.columnGOSSec; } }
-            public DataColumn MIDColumn { get { return this.columnMID; } }
             [global::System.ComponentModel.Browsable(false)]
             public int Count { get { return this.Rows.Count; } }
             public BeamMemberRow this[int index] { get { return ((BeamMemberRow)(this.Rows[index])); } }
             public void AddBeamMemberRow(BeamMemberRow row) { this.Rows.Add(row); }
-            public BeamMemberRow AddBeamMemberRow(NodesRow parentNodesRowByBeamStartNode, NodesRow parentNodesRowByBeamEndNode, double Size1, double Size2, double beta, double SdX, double SdY, double SdZ, double EdX, double EdY, double EdZ, BEAMRow parentBEAMRowByBEAM_BeamMember, string C12, string C13, string C14, double YD, double ZD, double C, double L, string BN, int FID) {
+            public BeamMemberRow AddBeamMemberRow(NodesRow parentNodesRowByBeamStartNode, NodesRow parentNodesRowByBeamEndNode, double YD, double ZD, double beta, double SdX, double SdY, double SdZ, double EdX, double EdY, double EdZ, BEAMRow parentBEAMRowByBEAM_BeamMember, string MID, string GOSMain, string GOSSec, double Size1, double Size2, double C, double L, string BN, int FID) {
                 BeamMemberRow rowBeamMemberRow = ((BeamMemberRow)(this.NewRow()));
-                object[] columnValuesArray = new object[] {null, null, null, Size1, Size2, beta, SdX, SdY, SdZ, EdX, EdY, EdZ, null, C12, C13, C14, YD, ZD, C, L, BN, FID};
+                object[] columnValuesArray = new object[] {null, null, null, YD, ZD, beta, SdX, SdY, SdZ, EdX, EdY, EdZ, null, MID, GOSMain, GOSSec, Size1, Size2, C, L, BN, FID};
                 if ((parentNodesRowByBeamStartNode != null)) { columnValuesArray[1] = parentNodesRowByBeamStartNode["NID"]; }
                 if ((parentNodesRowByBeamEndNode != null)) { columnValuesArray[2] = parentNodesRowByBeamEndNode["NID"]; }
                 if ((parentBEAMRowByBEAM_BeamMember != null)) { columnValuesArray[12] = parentBEAMRowByBEAM_BeamMember["ID"]; }
@@ -6706,8 +6691,8 @@ namespace MelnoNix {
                 this.columnCMID = base.Columns["CMID"];
                 this.columnSNID = base.Columns["SNID"];
                 this.columnENID = base.Columns["ENID"];
-                this.columnSize1 = base.Columns["Size1"];
-                this.columnSize2 = base.Columns["Size2"];
+                this.columnYD = base.Columns["YD"];
+                this.columnZD = base.Columns["ZD"];
                 this.columnbeta = base.Columns["beta"];
                 this.columnSdX = base.Columns["SdX"];
                 this.columnSdY = base.Columns["SdY"];
@@ -6716,22 +6701,22 @@ namespace MelnoNix {
                 this.columnEdY = base.Columns["EdY"];
                 this.columnEdZ = base.Columns["EdZ"];
                 this.columnBID = base.Columns["BID"];
-                this.columnYD = base.Columns["YD"];
-                this.columnZD = base.Columns["ZD"];
+                this.columnMID = base.Columns["MID"];
+                this.columnGOSMain = base.Columns["GOSMain"];
+                this.columnGOSSec = base.Columns["GOSSec"];
+                this.columnSize1 = base.Columns["Size1"];
+                this.columnSize2 = base.Columns["Size2"];
                 this.columnC = base.Columns["C"];
                 this.columnL = base.Columns["L"];
                 this.columnBN = base.Columns["BN"];
                 this.columnFID = base.Columns["FID"];
-                this.columnGOSMain = base.Columns["GOSMain"];
-                this.columnGOSSec = base.Columns["GOSSec"];
-                this.columnMID = base.Columns["MID"];
             }
             private void InitClass() {
                 base.Columns.Add(this.columnCMID = new DataColumn("CMID", typeof(int)));
                 base.Columns.Add(this.columnSNID = new DataColumn("SNID", typeof(int)));
                 base.Columns.Add(this.columnENID = new DataColumn("ENID", typeof(int)));
-                base.Columns.Add(this.columnSize1 = new DataColumn("Size1", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(this.columnSize2 = new DataColumn("Size2", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(this.columnYD = new DataColumn("YD", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(this.columnZD = new DataColumn("ZD", typeof(double)) { DefaultValue = 0D });
                 base.Columns.Add(this.columnbeta = new DataColumn("beta", typeof(double)) { DefaultValue = 0D });
                 base.Columns.Add(this.columnSdX = new DataColumn("SdX", typeof(double)) { DefaultValue = 0D });
                 base.Columns.Add(this.columnSdY = new DataColumn("SdY", typeof(double)) { DefaultValue = 0D });
@@ -6740,18 +6725,15 @@ namespace MelnoNix {
                 base.Columns.Add(this.columnEdY = new DataColumn("EdY", typeof(double)) { DefaultValue = 0D });
                 base.Columns.Add(this.columnEdZ = new DataColumn("EdZ", typeof(double)) { DefaultValue = 0D });
                 base.Columns.Add(this.columnBID = new DataColumn("BID", typeof(int)));
-                base.Columns.Add(new DataColumn("C12", typeof(string)) { DefaultValue = "" });
-                base.Columns.Add(new DataColumn("C13", typeof(string)) { DefaultValue = "" });
-                base.Columns.Add(new DataColumn("C14", typeof(string)) { DefaultValue = "" });
-                base.Columns.Add(this.columnYD = new DataColumn("YD", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(this.columnZD = new DataColumn("ZD", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(this.columnMID = new DataColumn("MID", typeof(string)) { DefaultValue = "" });
+                base.Columns.Add(this.columnGOSMain = new DataColumn("GOSMain", typeof(string)) { DefaultValue = "" });
+                base.Columns.Add(this.columnGOSSec = new DataColumn("GOSSec", typeof(string)) { DefaultValue = "" });
+                base.Columns.Add(this.columnSize1 = new DataColumn("Size1", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(this.columnSize2 = new DataColumn("Size2", typeof(double)) { DefaultValue = 0D });
                 base.Columns.Add(this.columnC = new DataColumn("C", typeof(double)) { DefaultValue = 0D });
                 base.Columns.Add(this.columnL = new DataColumn("L", typeof(double)) { DefaultValue = 0D });
                 base.Columns.Add(this.columnBN = new DataColumn("BN", typeof(string)) { DefaultValue = "" });
                 base.Columns.Add(this.columnFID = new DataColumn("FID", typeof(int)) { DefaultValue = 0 });
-                base.Columns.Add(this.columnGOSMain = new DataColumn("GOSMain", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(this.columnGOSSec = new DataColumn("GOSSec", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(this.columnMID = new DataColumn("MID", typeof(int)) { DefaultValue = 0 });
                 this.Constraints.Add(new UniqueConstraint("BeamMember_Key", new DataColumn[] {this.columnCMID}, true));
                 this.columnCMID.AutoIncrement = true;
                 this.columnCMID.AutoIncrementSeed = 1;
@@ -6781,8 +6763,8 @@ namespace MelnoNix {
                 }
                 set { this[this.tableBeamMember.ENIDColumn] = value; }
             }
-            public double Size1 { get { return ((double)(this[this.tableBeamMember.Size1Column])); } set { this[this.tableBeamMember.Size1Column] = value; } }
-            public double Size2 { get { return ((double)(this[this.tableBeamMember.Size2Column])); } set { this[this.tableBeamMember.Size2Column] = value; } }
+            public double YD { get { return ((double)(this[this.tableBeamMember.YDColumn])); } set { this[this.tableBeamMember.YDColumn] = value; } }
+            public double ZD { get { return ((double)(this[this.tableBeamMember.ZDColumn])); } set { this[this.tableBeamMember.ZDColumn] = value; } }
             public double beta { get { return ((double)(this[this.tableBeamMember.betaColumn])); } set { this[this.tableBeamMember.betaColumn] = value; } }
             public double SdX { get { return ((double)(this[this.tableBeamMember.SdXColumn])); } set { this[this.tableBeamMember.SdXColumn] = value; } }
             public double SdY { get { return ((double)(this[this.tableBeamMember.SdYColumn])); } set { this[this.tableBeamMember.SdYColumn] = value; } }
@@ -6797,15 +6779,15 @@ namespace MelnoNix {
                 }
                 set { this[this.tableBeamMember.BIDColumn] = value; }
             }
-            public double YD { get { return ((double)(this[this.tableBeamMember.YDColumn])); } set { this[this.tableBeamMember.YDColumn] = value; } }
-            public double ZD { get { return ((double)(this[this.tableBeamMember.ZDColumn])); } set { this[this.tableBeamMember.ZDColumn] = value; } }
+            public string MID { get { return ((string)(this[this.tableBeamMember.MIDColumn])); } set { this[this.tableBeamMember.MIDColumn] = value; } }
+            public string GOSMain { get { return ((string)(this[this.tableBeamMember.GOSMainColumn])); } set { this[this.tableBeamMember.GOSMainColumn] = value; } }
+            public string GOSSec { get { return ((string)(this[this.tableBeamMember.GOSSecColumn])); } set { this[this.tableBeamMember.GOSSecColumn] = value; } }
+            public double Size1 { get { return ((double)(this[this.tableBeamMember.Size1Column])); } set { this[this.tableBeamMember.Size1Column] = value; } }
+            public double Size2 { get { return ((double)(this[this.tableBeamMember.Size2Column])); } set { this[this.tableBeamMember.Size2Column] = value; } }
             public double C { get { return ((double)(this[this.tableBeamMember.CColumn])); } set { this[this.tableBeamMember.CColumn] = value; } }
             public double L { get { return ((double)(this[this.tableBeamMember.LColumn])); } set { this[this.tableBeamMember.LColumn] = value; } }
             public string BN { get { return ((string)(this[this.tableBeamMember.BNColumn])); } set { this[this.tableBeamMember.BNColumn] = value; } }
             public int FID { get { return ((int)(this[this.tableBeamMember.FIDColumn])); } set { this[this.tableBeamMember.FIDColumn] = value; } }
-            public double GOSMain { get { return ((double)(this[this.tableBeamMember.GOSMainColumn])); } set { this[this.tableBeamMember.GOSMainColumn] = value; } }
-            public double GOSSec { get { return ((double)(this[this.tableBeamMember.GOSSecColumn])); } set { this[this.tableBeamMember.GOSSecColumn] = value; } }
-            public int MID { get { return ((int)(this[this.tableBeamMember.MIDColumn])); } set { this[this.tableBeamMember.MIDColumn] = value; } }
             public NodesRow NodesRowByBeamStartNode {
                 get { return ((NodesRow)(this.GetParentRow(this.Table.ParentRelations["BeamStartNode"]))); }
                 set { this.SetParentRow(value, this.Table.ParentRelations["BeamStartNode"]); }
@@ -7660,10 +7642,10 @@ namespace MelnoNix {
                 base.Columns.Add(this.columnBID = new DataColumn("BID", typeof(int)) { DefaultValue = 0 });
                 base.Columns.Add(this.columnBMID = new DataColumn("BMID", typeof(int)));
                 base.Columns.Add(this.columnEResultAt = new DataColumn("EResultAt", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(this.columnESPrvd = new DataColumn("ESPrvd", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(this.columnESPrvd = new DataColumn("ESPrvd", typeof(string)) { DefaultValue = "" });
                 base.Columns.Add(this.columnFID = new DataColumn("FID", typeof(int)) { DefaultValue = 0 });
                 base.Columns.Add(this.columnSResultAt = new DataColumn("SResultAt", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(this.columnSSPrvd = new DataColumn("SSPrvd", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(this.columnSSPrvd = new DataColumn("SSPrvd", typeof(string)) { DefaultValue = "" });
             }
             public BeamShearDesignResultsRow NewBeamShearDesignResultsRow() { return ((BeamShearDesignResultsRow)(this.NewRow())); }
             protected override DataRow NewRowFromBuilder(DataRowBuilder builder) { return new BeamShearDesignResultsRow(builder); }
@@ -7682,10 +7664,10 @@ namespace MelnoNix {
                 set { this[this.tableBeamShearDesignResults.BMIDColumn] = value; }
             }
             public double EResultAt { get { return ((double)(this[this.tableBeamShearDesignResults.EResultAtColumn])); } set { this[this.tableBeamShearDesignResults.EResultAtColumn] = value; } }
-            public double ESPrvd { get { return ((double)(this[this.tableBeamShearDesignResults.ESPrvdColumn])); } set { this[this.tableBeamShearDesignResults.ESPrvdColumn] = value; } }
+            public string ESPrvd { get { return ((string)(this[this.tableBeamShearDesignResults.ESPrvdColumn])); } set { this[this.tableBeamShearDesignResults.ESPrvdColumn] = value; } }
             public int FID { get { return ((int)(this[this.tableBeamShearDesignResults.FIDColumn])); } set { this[this.tableBeamShearDesignResults.FIDColumn] = value; } }
             public double SResultAt { get { return ((double)(this[this.tableBeamShearDesignResults.SResultAtColumn])); } set { this[this.tableBeamShearDesignResults.SResultAtColumn] = value; } }
-            public double SSPrvd { get { return ((double)(this[this.tableBeamShearDesignResults.SSPrvdColumn])); } set { this[this.tableBeamShearDesignResults.SSPrvdColumn] = value; } }
+            public string SSPrvd { get { return ((string)(this[this.tableBeamShearDesignResults.SSPrvdColumn])); } set { this[this.tableBeamShearDesignResults.SSPrvdColumn] = value; } }
             public BeamMemberRow BeamMemberRow {
                 get { return ((BeamMemberRow)(this.GetParentRow(this.Table.ParentRelations["BeamMember_BeamShearDesignResults"]))); }
                 set { this.SetParentRow(value, this.Table.ParentRelations["BeamMember_BeamShearDesignResults"]); }
@@ -7970,9 +7952,9 @@ namespace MelnoNix {
             }
             private void InitClass() {
                 base.Columns.Add(this.columnID = new DataColumn("ID", typeof(int)));
-                base.Columns.Add(this.columnLx = new DataColumn("Lx", typeof(int)) { DefaultValue = 0 });
+                base.Columns.Add(this.columnLx = new DataColumn("Lx", typeof(double)) { DefaultValue = 0D });
                 base.Columns.Add(this.columnLxR = new DataColumn("LxR", typeof(string)) { DefaultValue = "" });
-                base.Columns.Add(this.columnLy = new DataColumn("Ly", typeof(int)) { DefaultValue = 0 });
+                base.Columns.Add(this.columnLy = new DataColumn("Ly", typeof(double)) { DefaultValue = 0D });
                 base.Columns.Add(this.columnLyR = new DataColumn("LyR", typeof(string)) { DefaultValue = "" });
                 base.Columns.Add(this.columnMID = new DataColumn("MID", typeof(int)));
                 this.Constraints.Add(new UniqueConstraint("FootingDetailing_Key", new DataColumn[] {this.columnID}, true));
@@ -7990,9 +7972,9 @@ namespace MelnoNix {
             private FootingDetailingDataTable tableFootingDetailing;
             internal FootingDetailingRow(DataRowBuilder rb) : base(rb) { this.tableFootingDetailing = ((FootingDetailingDataTable)(this.Table)); }
             public int ID { get { return ((int)(this[this.tableFootingDetailing.IDColumn])); } set { this[this.tableFootingDetailing.IDColumn] = value; } }
-            public int Lx { get { return ((int)(this[this.tableFootingDetailing.LxColumn])); } set { this[this.tableFootingDetailing.LxColumn] = value; } }
+            public double Lx { get { return ((double)(this[this.tableFootingDetailing.LxColumn])); } set { this[this.tableFootingDetailing.LxColumn] = value; } }
             public string LxR { get { return ((string)(this[this.tableFootingDetailing.LxRColumn])); } set { this[this.tableFootingDetailing.LxRColumn] = value; } }
-            public int Ly { get { return ((int)(this[this.tableFootingDetailing.LyColumn])); } set { this[this.tableFootingDetailing.LyColumn] = value; } }
+            public double Ly { get { return ((double)(this[this.tableFootingDetailing.LyColumn])); } set { this[this.tableFootingDetailing.LyColumn] = value; } }
             public string LyR { get { return ((string)(this[this.tableFootingDetailing.LyRColumn])); } set { this[this.tableFootingDetailing.LyRColumn] = value; } }
             public int MID {
                 get {
@@ -8786,11 +8768,12 @@ namespace MelnoNix {
         }
         [global::System.Serializable()]
         public partial class BeamDeflectionDataTable : TypedTableBase<BeamDeflectionRow> {
-            private DataColumn columnDY;
-            private DataColumn columnLC;
-            private DataColumn columnLable;
-            private DataColumn columnLoc;
+            private DataColumn columnID;
             private DataColumn columnMID;
+            private DataColumn columnLable;
+            private DataColumn columnLC;
+            private DataColumn columnLoc;
+            private DataColumn columnDY;
             public BeamDeflectionDataTable() {
                 this.TableName = "BeamDeflection";
                 this.BeginInit();
@@ -8806,11 +8789,12 @@ namespace MelnoNix {
                 this.MinimumCapacity = table.MinimumCapacity;
             }
             protected BeamDeflectionDataTable(global::System.Runtime.Serialization.SerializationInfo info, global::System.Runtime.Serialization.StreamingContext context) : base(info, context) { this.InitVars(); }
-            public DataColumn DYColumn { get { return this.columnDY; } }
-            public DataColumn LCColumn { get { return this.columnLC; } }
-            public DataColumn LableColumn { get { return this.columnLable; } }
-            public DataColumn LocColumn { get { return this.columnLoc; } }
+            public DataColumn IDColumn { get { return this.columnID; } }
             public DataColumn MIDColumn { get { return this.columnMID; } }
+            public DataColumn LableColumn { get { return this.columnLable; } }
+            public DataColumn LCColumn { get { return this.columnLC; } }
+            public DataColumn LocColumn { get { return this.columnLoc; } }
+            public DataColumn DYColumn { get { return this.columnDY; } }
             [global::System.ComponentModel.Browsable(false)]
             public int Count { get { return this.Rows.Count; } }
             public BeamDeflectionRow this[int index] { get { return ((BeamDeflectionRow)(this.Rows[index])); } }
@@ -8822,18 +8806,25 @@ namespace MelnoNix {
             }
             protected override DataTable CreateInstance() { return new BeamDeflectionDataTable(); }
             internal void InitVars() {
-                this.columnDY = base.Columns["DY"];
-                this.columnLC = base.Columns["LC"];
-                this.columnLable = base.Columns["Lable"];
-                this.columnLoc = base.Columns["Loc"];
+                this.columnID = base.Columns["ID"];
                 this.columnMID = base.Columns["MID"];
+                this.columnLable = base.Columns["Lable"];
+                this.columnLC = base.Columns["LC"];
+                this.columnLoc = base.Columns["Loc"];
+                this.columnDY = base.Columns["DY"];
             }
             private void InitClass() {
-                base.Columns.Add(this.columnDY = new DataColumn("DY", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(this.columnLC = new DataColumn("LC", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(this.columnLable = new DataColumn("Lable", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(this.columnLoc = new DataColumn("Loc", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(this.columnID = new DataColumn("ID", typeof(int)));
                 base.Columns.Add(this.columnMID = new DataColumn("MID", typeof(int)));
+                base.Columns.Add(this.columnLable = new DataColumn("Lable", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(this.columnLC = new DataColumn("LC", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(this.columnLoc = new DataColumn("Loc", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(this.columnDY = new DataColumn("DY", typeof(double)) { DefaultValue = 0D });
+                this.Constraints.Add(new UniqueConstraint("BeamDeflection_Key", new DataColumn[] {this.columnID}, true));
+                this.columnID.AutoIncrement = true;
+                this.columnID.AutoIncrementSeed = 1;
+                this.columnID.AllowDBNull = false;
+                this.columnID.Unique = true;
             }
             public BeamDeflectionRow NewBeamDeflectionRow() { return ((BeamDeflectionRow)(this.NewRow())); }
             protected override DataRow NewRowFromBuilder(DataRowBuilder builder) { return new BeamDeflectionRow(builder); }
@@ -8843,10 +8834,7 @@ namespace MelnoNix {
         public partial class BeamDeflectionRow : DataRow {
             private BeamDeflectionDataTable tableBeamDeflection;
             internal BeamDeflectionRow(DataRowBuilder rb) : base(rb) { this.tableBeamDeflection = ((BeamDeflectionDataTable)(this.Table)); }
-            public double DY { get { return ((double)(this[this.tableBeamDeflection.DYColumn])); } set { this[this.tableBeamDeflection.DYColumn] = value; } }
-            public double LC { get { return ((double)(this[this.tableBeamDeflection.LCColumn])); } set { this[this.tableBeamDeflection.LCColumn] = value; } }
-            public double Lable { get { return ((double)(this[this.tableBeamDeflection.LableColumn])); } set { this[this.tableBeamDeflection.LableColumn] = value; } }
-            public double Loc { get { return ((double)(this[this.tableBeamDeflection.LocColumn])); } set { this[this.tableBeamDeflection.LocColumn] = value; } }
+            public int ID { get { return ((int)(this[this.tableBeamDeflection.IDColumn])); } set { this[this.tableBeamDeflection.IDColumn] = value; } }
             public int MID {
                 get {
                     try { return ((int)(this[this.tableBeamDeflection.MIDColumn])); }
@@ -8854,6 +8842,10 @@ namespace MelnoNix {
                 }
                 set { this[this.tableBeamDeflection.MIDColumn] = value; }
             }
+            public double Lable { get { return ((double)(this[this.tableBeamDeflection.LableColumn])); } set { this[this.tableBeamDeflection.LableColumn] = value; } }
+            public double LC { get { return ((double)(this[this.tableBeamDeflection.LCColumn])); } set { this[this.tableBeamDeflection.LCColumn] = value; } }
+            public double Loc { get { return ((double)(this[this.tableBeamDeflection.LocColumn])); } set { this[this.tableBeamDeflection.LocColumn] = value; } }
+            public double DY { get { return ((double)(this[this.tableBeamDeflection.DYColumn])); } set { this[this.tableBeamDeflection.DYColumn] = value; } }
             public BeamMemberRow BeamMemberRow {
                 get { return ((BeamMemberRow)(this.GetParentRow(this.Table.ParentRelations["BeamMember_BeamDeflection"]))); }
                 set { this.SetParentRow(value, this.Table.ParentRelations["BeamMember_BeamDeflection"]); }
