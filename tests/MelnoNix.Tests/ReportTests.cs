@@ -1,0 +1,63 @@
+using System.Linq;
+using Xunit;
+
+namespace MelnoNix.Tests
+{
+    public class ReportTests
+    {
+        // One footing on its PCC in a 2 m deep pit, and a 4 x 5 m slab 0.15 thick on floor GF.
+        static ProESTMDI SmallBuilding()
+        {
+            var form = new ProESTMDI();
+            var db = form.dsbuildingDBase;
+            db.Temp.AddTempRow("0;0;0;", "", 0, 0, "", true, false);
+            var pit = db.PLINE.AddPLINERow("Excavation", "0;0;2.6;0;2.6;2.6;0;2.6;", "0;0;0;0;", "", 6.76, 10.4, 2.6, 2.6, "", "", "", 0, "", 0, 0, 0, 0, 0, false, false, "", "E1", true);
+            var ft = db.PLINE.AddPLINERow("Footing", "0.3;0.3;2.3;0.3;2.3;2.3;0.3;2.3;", "0;0;0;0;", "", 4, 8, 2, 2, "", "", "", 0, "", 0, 0, 0, 0, 0, false, false, "", "F1", true);
+            var ex = db.Excavation.NewExcavationRow(); ex.CN = "E1"; ex.A = 6.76; ex.LF = -2; ex.LT = 0; ex.ACT = true; ex.PID = pit.ID; db.Excavation.AddExcavationRow(ex);
+            var pcc = db.PCC.NewPCCRow(); pcc.CN = "P1"; pcc.A = 4.84; pcc.LF = -2; pcc.LT = -1.9; pcc.ACT = true; pcc.PID = pit.ID; db.PCC.AddPCCRow(pcc);
+            var f = db.Footings.NewFootingsRow(); f.CN = "F1"; f.A = 4; f.LF = -1.9; f.LT = -1.4; f.ACT = true; f.PID = ft.ID; db.Footings.AddFootingsRow(f);
+            var fd = db.FD.NewFDRow(); fd.FN = "GF"; fd.SLF = 3; fd.SLT = 3.15; db.FD.AddFDRow(fd);
+            var sl = db.PLINE.AddPLINERow("Slab", "0;0;4;0;4;5;0;5;", "0;0;0;0;", "", 20, 18, 0, 0, "Slab1", "", "", 0, "", 0, 0, 0, 0, 0, false, false, "G1", "Slab1", true);
+            db.SLAB.AddSLABRow(fd, "Slab1", 3, 3.15, 18, 20, true, 3, "SLAB", "", sl, "Total Area", 80);
+            return form;
+        }
+
+        static double Sum(PubWeb.ProManDataTable t, string activity)
+        {
+            return t.Where(r => r.Activity == activity).Sum(r => r.Quantity);
+        }
+
+        [Fact]
+        public void WebReportTakesOffFootingPitPccAndSlabConcrete()
+        {
+            using (SmallBuilding())
+            {
+                var rpt = (PubWeb)new Report().WebReport();
+                // 6.76 m2 pit dug in a 1.5 m stage and a 0.5 m remainder.
+                Assert.Equal(new[] { 10.14, 3.38 }, rpt.ProMan.Where(r => r.Activity == "Excavation in Foundation").Select(r => System.Math.Round(r.Quantity, 6)));
+                Assert.Equal(4.84 * 0.1, Sum(rpt.ProMan, "Foundation Leveling Course"), 6);
+                Assert.Equal(4 * 0.5, Sum(rpt.ProMan, "Foundation Footing Concrete"), 6);
+                Assert.Equal(4 * 2 * 0.5, Sum(rpt.ProMan, "Foundation Footing Shuttering"), 6);
+                // Backfill: the pit less the PCC and footing placed in it.
+                Assert.Equal(13.52 - 0.484 - 2.0, Sum(rpt.ProMan, "Foundation Backfilling"), 6);
+                Assert.Equal(20 * 0.15, Sum(rpt.ProMan, "GFSlab"), 6);
+            }
+        }
+
+        [Fact]
+        public void QuantityReportsFilterAndSumTheTakeOff()
+        {
+            using (SmallBuilding())
+            {
+                var volume = Reports.ReportData("MelnoNix.VolumeSummary.rdlc");
+                Assert.Equal(13.52, Sum(volume, "Excavation in Foundation"), 6);
+                Assert.Equal(1, volume.Count(r => r.Activity == "Excavation in Foundation"));
+                Assert.True(volume.All(r => r.Unit == "Cum"));
+                var steel = Reports.ReportData("MelnoNix.SteelBasedItems.rdlc");
+                Assert.Equal(3.0 * 80, Sum(steel, "GFSlab"), 6);
+                Assert.DoesNotContain(steel, r => r.Activity.StartsWith("Foundation"));
+                Assert.True(Reports.ReportData("MelnoNix.Shuttering.rdlc").All(r => r.Activity.Contains("Shuttering")));
+            }
+        }
+    }
+}
