@@ -1,4 +1,5 @@
 using System.IO;
+using System.Linq;
 using System.Windows.Forms;
 using Xunit;
 
@@ -22,6 +23,19 @@ namespace MelnoNix.Tests
             Assert.Contains("Name: Site engineer", text);
             Assert.Contains("Slab panels are hard to find.", text);
             File.Delete(Feedback.FeedbackPath);
+        }
+
+        [Fact]
+        public void RailingImagesShowTwelveDistinctImagesOfTheReport()
+        {
+            using (var form = new ImageRailing())
+            {
+                // Load sets the parameters; the report definition rejects any name it does not declare.
+                form.Show();
+                Assert.Equal(12, ImageRailing.eslrp.Select(p => p.Values[0]).Distinct().Count());
+                Control viewer = form.Controls.Find("reportViewer1", true)[0];
+                Assert.Equal(12, viewer.Controls[0].Controls.OfType<PictureBox>().Count(p => p.Image != null));
+            }
         }
     }
 }
