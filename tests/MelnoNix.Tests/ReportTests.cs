@@ -5,7 +5,7 @@ namespace MelnoNix.Tests
 {
     public class ReportTests
     {
-        // One footing on its PCC in a 2 m deep pit, and a 4 x 5 m slab 0.15 thick on floor GF.
+        // One footing on its PCC in a 2 m deep pit (the excavation row holds its depth), and a 4 x 5 m slab 0.15 thick on floor GF.
         static ProESTMDI SmallBuilding()
         {
             var form = new ProESTMDI();
@@ -13,7 +13,7 @@ namespace MelnoNix.Tests
             db.Temp.AddTempRow("0;0;0;", "", 0, 0, "", true, false);
             var pit = db.PLINE.AddPLINERow("Excavation", "0;0;2.6;0;2.6;2.6;0;2.6;", "0;0;0;0;", "", 6.76, 10.4, 2.6, 2.6, "", "", "", 0, "", 0, 0, 0, 0, 0, false, false, "", "E1", true);
             var ft = db.PLINE.AddPLINERow("Footing", "0.3;0.3;2.3;0.3;2.3;2.3;0.3;2.3;", "0;0;0;0;", "", 4, 8, 2, 2, "", "", "", 0, "", 0, 0, 0, 0, 0, false, false, "", "F1", true);
-            var ex = db.Excavation.NewExcavationRow(); ex.CN = "E1"; ex.A = 6.76; ex.LF = -2; ex.LT = 0; ex.ACT = true; ex.PID = pit.ID; db.Excavation.AddExcavationRow(ex);
+            var ex = db.Excavation.NewExcavationRow(); ex.CN = "E1"; ex.A = 6.76; ex.LF = 2; ex.LT = 0; ex.ACT = true; ex.PID = pit.ID; db.Excavation.AddExcavationRow(ex);
             var pcc = db.PCC.NewPCCRow(); pcc.CN = "P1"; pcc.A = 4.84; pcc.LF = -2; pcc.LT = -1.9; pcc.ACT = true; pcc.PID = pit.ID; db.PCC.AddPCCRow(pcc);
             var f = db.Footings.NewFootingsRow(); f.CN = "F1"; f.A = 4; f.LF = -1.9; f.LT = -1.4; f.ACT = true; f.PID = ft.ID; db.Footings.AddFootingsRow(f);
             var fd = db.FD.NewFDRow(); fd.FN = "GF"; fd.SLF = 3; fd.SLT = 3.15; db.FD.AddFDRow(fd);
