@@ -47,9 +47,15 @@ namespace MelnoNix.Tests
         [Fact]
         public void QuantityReportsFilterAndSumTheTakeOff()
         {
-            using (SmallBuilding())
+            using (var main = SmallBuilding())
             {
-                var volume = Reports.ReportData("MelnoNix.VolumeSummary.rdlc");
+                main.Show();
+                ProESTMDI.CurrentReport = "MelnoNix.VolumeSummary.rdlc";
+                var window = new Reports(true);
+                window.Show();
+                var viewer = window.Controls.OfType<Microsoft.Reporting.WinForms.ReportViewer>().Single();
+                var volume = (PubWeb.ProManDataTable)viewer.LocalReport.DataSources.Single(d => d.Name == "ProMan").Value;
+                window.Close();
                 Assert.Equal(13.52, Sum(volume, "Excavation in Foundation"), 6);
                 Assert.Equal(1, volume.Count(r => r.Activity == "Excavation in Foundation"));
                 Assert.True(volume.All(r => r.Unit == "Cum"));
