@@ -5,7 +5,6 @@ using System.Data.SqlClient;
 using Autodesk.AutoCAD.Interop;
 using System.Xml.Serialization;
 using System.Net.Sockets;
-using AECLogicAcad;
 using ColorIndex;
 using TerrainLib;
 

@@ -7,7 +7,7 @@ using System.Data;
 using System.Reflection;
 using System.Linq;
 using System.Windows.Forms;
-using UnitSystems;
+using static GARDENIA.UnitSystems;
 using RCDesigner;
 using Autodesk.AutoCAD.Interop;
 using Autodesk.AutoCAD.Interop.Common;

@@ -8,12 +8,9 @@ using System.Security.Principal;
 using System.Management;
 using System.Reflection;
 using MelnoNix;
-using MelnoNix.Run.classes;
 using TerrainLib;
 using ProESTPlus;
 using Microsoft.Reporting.WinForms;
-using PEService;
-using MelnoNix.StandardDWGFile;
 using Autodesk.AutoCAD.Interop.Common;
 using Autodesk.AutoCAD.Interop;
 namespace MelnoNix

@@ -8,11 +8,7 @@ using System.Collections;
 using System.Reflection;
 
 using TerrainLib;
-using NetWorkComputers;
-using PEFeedback;
-using PEService;
 
-using ValraRenAcad;
 namespace MelnoNix
 {
 	public partial class ProESTMDI : System.Windows.Forms.Form

@@ -15,30 +15,23 @@ using System.Data;
 
 using System.Management;
 using System.Net.NetworkInformation;
-using NetWorkComputers;
 
 
-using AutoCADUtility;
 
 using System.Collections.Generic;
 
 using GARDENIA;
 
 using RCDesigner;
-using BuildingDefaults;
 
 
 using Microsoft.Reporting.WinForms;
 
-using HelperClass;
 
 
 
 using MelnoNix;
-using RebarLib;
 
-using BuildingElement;
-using FormUtil;
 
 
 namespace MelnoNix
@@ -167,7 +160,7 @@ namespace MelnoNix
 
             try
             {
-                AutoCADUtility.AutoCADUtil.SetONScreenWindow(ref Program.objACAD, ref Program.isSetOnScreenWinPoints, ref Program.TopLeftPoint, ref Program.BottomRightPoint);
+                AutoCADUtil.SetONScreenWindow(ref Program.objACAD, ref Program.isSetOnScreenWinPoints, ref Program.TopLeftPoint, ref Program.BottomRightPoint);
                 BuildingDBase.FDRow FD = ProESTMDI.ME.dsbuildingDBase.FD.FindByID(Convert.ToInt32(Program.CurrentFloor));
                 AutoCADUtil.DrawGeneralColumns(ref Program.objACAD, FD, 0, "General", "General Columns");
             }
@@ -199,7 +192,7 @@ namespace MelnoNix
             #region Beam
             try
             {
-                AutoCADUtility.AutoCADUtil.SetONScreenWindow(ref Program.objACAD, ref Program.isSetOnScreenWinPoints, ref Program.TopLeftPoint, ref Program.BottomRightPoint);
+                AutoCADUtil.SetONScreenWindow(ref Program.objACAD, ref Program.isSetOnScreenWinPoints, ref Program.TopLeftPoint, ref Program.BottomRightPoint);
                 AutoCADUtil.DrawExtraBeams(ref Program.objACAD, Program.CurrentFloor, Program.TopLeftPoint, Program.BottomRightPoint, true);
             }
             catch (Exception err)
@@ -217,7 +210,7 @@ namespace MelnoNix
 
             try
             {
-                AutoCADUtility.AutoCADUtil.SetONScreenWindow(ref Program.objACAD, ref Program.isSetOnScreenWinPoints, ref Program.TopLeftPoint, ref Program.BottomRightPoint);
+                AutoCADUtil.SetONScreenWindow(ref Program.objACAD, ref Program.isSetOnScreenWinPoints, ref Program.TopLeftPoint, ref Program.BottomRightPoint);
                 AutoCADUtil.DrawExtraWalls(ref Program.objACAD, Program.CurrentFloor, Program.TopLeftPoint, Program.BottomRightPoint, true);
             }
             catch (Exception err)
@@ -236,7 +229,7 @@ namespace MelnoNix
             #region Slab
             try
             {
-                AutoCADUtility.AutoCADUtil.SetONScreenWindow(ref Program.objACAD, ref Program.isSetOnScreenWinPoints, ref Program.TopLeftPoint, ref Program.BottomRightPoint);
+                AutoCADUtil.SetONScreenWindow(ref Program.objACAD, ref Program.isSetOnScreenWinPoints, ref Program.TopLeftPoint, ref Program.BottomRightPoint);
                 BuildingDBase.FDRow FD = ProESTMDI.ME.dsbuildingDBase.FD.FindByID(Convert.ToInt32(Program.CurrentFloor));
 
                 AutoCADUtil.AddSlab(ref Program.objACAD, Program.TopLeftPoint, Program.BottomRightPoint, FD);
