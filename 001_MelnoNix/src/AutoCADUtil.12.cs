@@ -1,8 +1,7 @@
 using System;
 using System.Collections.Generic;
 using System.Collections;
-using UnitSystems;
-using PEService;
+using static GARDENIA.UnitSystems;
 using System.Windows.Forms;
 
 using Autodesk.AutoCAD;

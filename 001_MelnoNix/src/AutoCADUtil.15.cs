@@ -5,7 +5,6 @@ using System.Data;
 using Autodesk.AutoCAD.Interop;
 using Autodesk.AutoCAD.Interop.Common;
 using System.Reflection;
-using ClsLib;
 using TerrainLib;
 using RCDesigner;
 using System.Windows.Forms;

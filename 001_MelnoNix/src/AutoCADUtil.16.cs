@@ -4,18 +4,11 @@ using System.Windows.Forms;
 using System.Drawing;
 using Autodesk.AutoCAD.Interop;
 using Autodesk.AutoCAD.Interop.Common;
-using AEC.DelaunayTriangulator;
 using TerrainLib;
-using ProESTPlus.PEDefaults;
-using AecDim = BuildingDefaults.AecDim;
-using Ats = TerrainLib.AutoTS;
-using AtsTS = TerrainLib.AutoTS.AutoTS;
-using BuildingDBase;
-using ProESTMDI;
-using RCDesigner.Tools;
+using static ProESTPlus.PEDefaults;
+using static MelnoNix.BuildingDBase;
 using System.Security;
 using System.Security.Cryptography;
-using UnitSys;
 
 namespace MelnoNix
 {

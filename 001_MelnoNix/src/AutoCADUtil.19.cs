@@ -3,10 +3,8 @@ using System.Windows.Forms;
 using Microsoft.VisualBasic;
 using Microsoft.Win32;
 using System.Management;
-using PEFeedBack;
 using System.DirectoryServices;
 using Autodesk.AutoCAD.Interop;
-using Wext = ValraRenAcad.LogicCad_APPLogic;
 
 namespace MelnoNix 
 {

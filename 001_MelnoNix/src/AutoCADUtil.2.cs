@@ -5,10 +5,7 @@ using System.Data;
 using System.Management;
 using Autodesk.AutoCAD.Interop;
 using Autodesk.AutoCAD.Interop.Common;
-using AutoCADReports.Design;
-using BuildingDefaults;
-using BelsaToPlus;
-using BuildingDBase;
+using static MelnoNix.BuildingDBase;
 using TerrainLib;
 using System.Security.AccessControl;
 

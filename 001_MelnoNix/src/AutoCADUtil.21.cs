@@ -8,9 +8,8 @@ using Autodesk.AutoCAD.Interop.Common;
 
 namespace MelnoNix
 {
-    public class AutoCADUtil
+    public partial class AutoCADUtil
     {
-        const double PI = 3.141592653589793;
         /// <summary>
         /// Explodes every block insert inside the window, repeating until none remain. Any failure
         /// is swallowed.

@@ -3,28 +3,17 @@ using System.Windows.Forms;
 using System.Drawing;
 using Microsoft.Win32;
 using System.IO;
-using PEWizard.WebServiceReference;
 using System.Data;
-using PEWizard;
-using PELogin;
 using System.Net;
-using PEService;
-using PEFeedback;
 using Microsoft.VisualBasic;
 using TerrainLib;
-using AEC.DelaunayTriangulator;
-using BuildingDBase;
-using ProESTMDI;
-using PEData;
+using static MelnoNix.BuildingDBase;
 using RCDesigner;
-using BuildingDefaults;
 using System.Linq;
-using AecLogicAcad;
 namespace MelnoNix
 {
     public partial class AutoCADUtil
     {
-        private const double PI = 3.141592653589793;
 
         #region Opening Window
 

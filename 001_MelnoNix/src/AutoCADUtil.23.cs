@@ -5,20 +5,16 @@ using Autodesk.AutoCAD.Interop.Common;
 using Common = Autodesk.AutoCAD.Interop.Common;
 using Microsoft.VisualBasic;
 using System.Reflection;
-using AEC.Delaunay;
 using TerrainLib;
 using TerrainLib.GridPaths;
 using System.Windows.Forms;
 using System.Linq;
-using AECTable.SolidCalculation;
-using PEFeedback;
 
 namespace MelnoNix
 {
-    public class AutoCADUtil
+    public partial class AutoCADUtil
     {
 
-        private static int Nr;
 
         /// <summary>
         /// Builds a closed box from six 3D faces: the P1-P4 quad at Elevation, the same quad at

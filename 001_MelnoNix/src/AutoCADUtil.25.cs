@@ -3,20 +3,15 @@ using System.Collections.Generic;
 
 using Autodesk.AutoCAD.Interop;
 using Autodesk.AutoCAD.Interop.Common;
-using BuildingDBase;
-using BuildingDefaults;
+using static MelnoNix.BuildingDBase;
 using RCDesigner;
 using TerrainLib;
-using PESystem.Component;
 using ProESTPlus.ReportSchema;
-using PEFeedback;
 
 namespace MelnoNix
 {
-    public class AutoCADUtil
+    public partial class AutoCADUtil
     {
-        const double PI = Math.PI;
-        private static int Nr = 0;
 
         #region T-code-Ver2
         /// <summary>

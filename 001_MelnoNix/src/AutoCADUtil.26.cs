@@ -9,12 +9,10 @@ using System.Data.OleDb;
 using Autodesk.AutoCAD.Interop;
 using Autodesk.AutoCAD.Interop.Common;
 #endregion
-using PEService;
 namespace MelnoNix
 {
     public partial class AutoCADUtil
     {
-        const double PI = 3.141592653589793;
 
         #region Draw Ties
         public static void DrawTiesToCircularColumns(AcadCircle CirCol, double MainBarDia, double StirrupBarDia, double stCh, double EdCh, double Pitch, int TypeOfRing, double ItemTies,double AnchorL,double HookAngle)

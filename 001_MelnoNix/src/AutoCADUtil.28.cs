@@ -1,20 +1,12 @@
 using System;
 using System.Collections.Generic;
 using System.Linq;
-using ProESTController;
-using BuildingDefaults;
 using Autodesk.AutoCAD.Interop;
 using System.Windows.Forms;
-using Microsoft.Office.Interop.Excel;
 using System.Collections;
-using UnitSystems = AEC.UnitSystems;
-using UI.ObjectSelection;
-using ProESTDrawInAcad;
+using UnitSystems = GARDENIA.UnitSystems;
 using System.Reflection;
-using StructuralDrawingsDesign;
 using TerrainLib;
-using DataViewManager;
-using RCEngineering;
 
 namespace MelnoNix
 {

@@ -6,13 +6,12 @@ using System.Data;
 using Autodesk.AutoCAD.Interop;
 using Autodesk.AutoCAD.Interop.Common;
 
-using ProESTPlus.PEDefaults;
+using static ProESTPlus.PEDefaults;
 
 namespace MelnoNix
 {
-    public class AutoCADUtil
+    public partial class AutoCADUtil
     {
-        public static Hashtable htRefLine = new Hashtable();
         public static void IdentifyColumnIntersectionPts_AndDrawGap3Dpolies_Beams(ref IAcadApplication objACAD, AcadLine refLine, ref AcadSelectionSet SelSetColumns, Hashtable htRefLine)
         {
             try

@@ -8,8 +8,6 @@ using System.Reflection;
 using Autodesk.AutoCAD;
 using Autodesk.AutoCAD.Interop;
 using Autodesk.AutoCAD.Interop.Common;
-using AEC.DelaunayTriangulator;
-using NetWorkComputers;
 using ProESTPlus;
 using RCDesigner;
 

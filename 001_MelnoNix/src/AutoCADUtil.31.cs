@@ -5,14 +5,12 @@ using Autodesk.AutoCAD.Interop;
 using Autodesk.AutoCAD.Interop.Common;
 using System.Windows.Forms;
 using System.Collections.Generic;
-using BuildingDefaults;
 
 namespace MelnoNix
 {
     public partial class AutoCADUtil
     {
 
-        private const double PI = 3.141592653589793;
 
         public static void DrawStirrupsToPolygonalBeams(AcadLWPolyline StirrupPLEntity, double MainBarDia, double StirrupBarDia, int AnchorL, double HookAngle, ref List<AcadEntity> retStirrups, int ItemTies, BuildingDBase.BeamTiesRow drTies, double k, double SegmentAngle)
         {

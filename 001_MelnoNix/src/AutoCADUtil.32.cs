@@ -1,9 +1,8 @@
 using System;
 using System.Collections.Generic;
-using BuildingDBase;
+using static MelnoNix.BuildingDBase;
 using Autodesk.AutoCAD.Interop;
 using Autodesk.AutoCAD.Interop.Common;
-using GARDENIALogicAcad; //Added 12/17/10
 
 namespace MelnoNix
 {

@@ -1,7 +1,6 @@
 using System;
 using System.Collections.Generic;
 using TerrainLib;
-using PEService;
 
 namespace MelnoNix
 {

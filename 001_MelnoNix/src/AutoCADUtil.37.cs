@@ -6,10 +6,7 @@ using Microsoft.Win32;
 
 using Autodesk.AutoCAD.Interop;
 using Autodesk.AutoCAD.Interop.Common;
-using TriangulationLib;
 
-using DBOptions = RCBuilder.DataSetOptions;
-using RCBuilder;
 
 namespace MelnoNix
 {

@@ -1,16 +1,14 @@
 using System;
 using System.Windows.Forms;
 
-using BuildingDBase;
+using static MelnoNix.BuildingDBase;
 using TerrainLib;
 
 using Autodesk.AutoCAD.Interop;
 using Autodesk.AutoCAD.Interop.Common;
 
-using GenMisc;
-using UnitSystems;
+using static GARDENIA.UnitSystems;
 
-using AECLogicAcad;
 using RCDesigner;
 
 namespace MelnoNix

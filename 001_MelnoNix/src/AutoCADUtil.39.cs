@@ -2,10 +2,7 @@ using System;
 using Autodesk.AutoCAD.Interop;
 using Autodesk.AutoCAD.Interop.Common;
 using AcadApplication = Autodesk.AutoCAD.Interop.AcadApplication;
-using UnitSystems.SICompositeUnits;
-using UnitSystems.SIDerivedUnits;
-using UnitSystems.SIBaseUnits;
-using UnitSystems;
+using static GARDENIA.UnitSystems;
 
 namespace MelnoNix
 {

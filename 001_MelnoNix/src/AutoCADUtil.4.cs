@@ -2,7 +2,6 @@ using System;
 using System.Collections.Generic;
 using System.Windows.Forms;
 using System.Data;
-using AEC.DelaunayTriangulator;
 using ProESTPlus;
 using TerrainLib;
 using AutoCAD = Autodesk.AutoCAD.Interop;
@@ -11,7 +10,6 @@ namespace MelnoNix
 {
     public partial class AutoCADUtil
     {
-         public static List<AEC_AcadSlabSolid> DeductPlinthSlab;
 
 
          /// <summary>

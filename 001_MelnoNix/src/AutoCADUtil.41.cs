@@ -7,7 +7,7 @@ using Autodesk.AutoCAD.Interop.Common;
 using Microsoft.VisualBasic;
 
 using MelnoNix;
-using AEC.UnitSystems;
+using static GARDENIA.UnitSystems;
 
 namespace MelnoNix
 {

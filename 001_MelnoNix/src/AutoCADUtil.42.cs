@@ -1,7 +1,5 @@
 using Autodesk.AutoCAD.Interop.Common;
 using Microsoft.VisualBasic;
-using PEDrawingLib;
-using PEService;
 using System;
 using System.Collections.Generic;
 using System.Linq;

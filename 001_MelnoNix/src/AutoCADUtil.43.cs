@@ -4,9 +4,6 @@ using System.Windows.Forms;
 using Autodesk.AutoCAD.Interop;
 using Autodesk.AutoCAD.Interop.Common;
 
-using BelsaToReBarUtils;
-using BelsaToSlabUtil;
-using BelsaToCutNBend;
 
 namespace MelnoNix
 {

@@ -1,7 +1,6 @@
 using System;
 using System.Collections.Generic;
 using System.Drawing;
-using ColorIndex;
 using AutoCADApp = Autodesk.AutoCAD.Interop.AcadApplication;
 using Autodesk.AutoCAD.Interop;
 using Autodesk.AutoCAD.Interop.Common;
@@ -9,10 +8,6 @@ using TerrainLib;
 using MelnoNix;
 
 // Project Specific References Starts
-using BuildingDefaults;
-using PEFeedback;
-using BuildingDefaults.BuildingDefaultsTableAdapters;
-using BldgDef = BuildingDefaults.BuildingDefaults;
 
 using System.Windows.Forms;
 

@@ -2,13 +2,7 @@ using System;
 using System.Reflection;
 using Autodesk.AutoCAD.Interop;
 using Autodesk.AutoCAD.Interop.Common;
-using GardeniaBase.OrganizeTypes;
-using UnitSystems;
-using AadBase;
-using ISTConsts;
-using WPFLib;
-using PEService;
-using ArrayDefs;
+using static GARDENIA.UnitSystems;
 using System.Windows;
 
 

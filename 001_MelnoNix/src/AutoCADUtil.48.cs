@@ -148,7 +148,6 @@ namespace MelnoNix
 
         }
 
-        private static int Nr;
 
         /// <summary>
         /// Swaps each pair of entries, so for example {1,2,3,4} becomes {2,1,4,3}. NewCoords must

@@ -1,7 +1,6 @@
 using System;
 using System.Collections;
 using Microsoft.VisualBasic;
-using BuildingDefaults;
 using TerrainLib;
 using Autodesk.AutoCAD.Interop;
 using Autodesk.AutoCAD.Interop.Common;

@@ -4,15 +4,11 @@ using System.Windows.Forms;
 using System.Reflection;
 using Autodesk.AutoCAD.Interop;
 using Autodesk.AutoCAD.Interop.Common;
-using DBOptions;
+using static MelnoNix.DBOptions;
 using ProESTPlus.ReportSchema;
-using BuildingDefaults;
 using TerrainLib;
-using UnitsConversions;
-using UnitSystems;
-using BuildingDBase;
-using NewEditorOutputs;
-using AECDrawing;
+using static GARDENIA.UnitSystems;
+using static MelnoNix.BuildingDBase;
 
 namespace MelnoNix
 {

@@ -5,20 +5,12 @@ using System.Windows.Forms;
 using VBRuntime = Microsoft.VisualBasic;
 using Microsoft.VisualBasic.CompilerServices;
 
-using PES2KStanDs;
-using ProESTLib;
-using ProESTUnitSystem;
-using ProESTMConstants;
 
 using MelnoNix;
-using LevelSet;
 
 using Autodesk.AutoCAD;
 using Autodesk.AutoCAD.Interop;
 
-using BuildingDefaults; 
-using ObjMgr;
-using ProESTLink;
 
 namespace MelnoNix
 { 

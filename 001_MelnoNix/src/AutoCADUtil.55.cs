@@ -1,8 +1,8 @@
 using System;
 using System.Windows.Forms;
-using LengthUnits = AEC.UnitSystems.LengthUnits;
-using ForceUnits = AEC.UnitSystems.ForceUnits;
-using NumberUnits = AEC.UnitSystems.NumberUnits;
+using LengthUnits = GARDENIA.UnitSystems.LengthUnits;
+using ForceUnits = GARDENIA.UnitSystems.ForceUnits;
+using NumberUnits = GARDENIA.UnitSystems.NumberUnits;
 using System.Diagnostics;
 
 namespace MelnoNix

@@ -5,10 +5,10 @@ using System.Windows.Forms;
 using GARDENIA;
 using Microsoft.VisualBasic;
 using RCDesigner;
-using RCDesigner.MyTables;
-using LengthUnits = AEC.UnitSystems.LengthUnits;
-using ForceUnits = AEC.UnitSystems.ForceUnits;
-using NumberUnits = AEC.UnitSystems.NumberUnits;
+using static RCDesigner.MyTables;
+using LengthUnits = GARDENIA.UnitSystems.LengthUnits;
+using ForceUnits = GARDENIA.UnitSystems.ForceUnits;
+using NumberUnits = GARDENIA.UnitSystems.NumberUnits;
 
 namespace MelnoNix
 {

@@ -4,24 +4,16 @@ using Autodesk.AutoCAD.Interop.Common;
 using Autodesk.AutoCAD.Interop;
 using Autodesk.AutoCAD.Interop.Utility;
 using System.IO;
-using AutoCADInterface;
 using GARDENIA;
-using BuildingDefaults;
-using AEC.DelaunayTriangulator;
-using ReadBLD;
 using TerrainLib;
 using MelnoNix;
-using BuildingDBaseTableAdapters;
-using DBOptionsTableAdapters;
 using RCDesigner;
-using ReBarForm;
 using System.Data;
 using System.Drawing.Imaging;
-using ColorIndex;
 using System.Reflection.Emit;
-using LengthUnits = AEC.UnitSystems.LengthUnits;
-using ForceUnits = AEC.UnitSystems.ForceUnits;
-using NumberUnits = AEC.UnitSystems.NumberUnits;
+using LengthUnits = GARDENIA.UnitSystems.LengthUnits;
+using ForceUnits = GARDENIA.UnitSystems.ForceUnits;
+using NumberUnits = GARDENIA.UnitSystems.NumberUnits;
 
 namespace MelnoNix
 {

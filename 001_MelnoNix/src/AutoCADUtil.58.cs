@@ -10,15 +10,8 @@ using Microsoft.Win32;
 using System.Windows.Forms;
 using System.Drawing.Drawing2D;
 
-using RCBeamLibrary;
-using RCSlabLibrary;
-using RCColumnLibrary;
-using PileFoundationLib;
-using BuildingDefaults;
 
-using AECBuildingModel;
 using RCDesigner;
-using RCDesigner.SupportingClasses;
 
 using ProESTPlus;
 

@@ -4,8 +4,6 @@ using Autodesk.AutoCAD.Interop;
 using Autodesk.AutoCAD.Interop.Common;
 
 using ACCM = Autodesk.AutoCAD.Interop.Common;
-using PEService;
-using AECLogicAcad;
 
 namespace MelnoNix
 {

@@ -4,8 +4,7 @@ using System.Windows.Forms;
 using Autodesk.AutoCAD.Interop;
 using Autodesk.AutoCAD.Interop.Common;
 using ProESTPlus;
-using BuildingDBase;
-using InputBoxGeneric;
+using static MelnoNix.BuildingDBase;
 
 namespace MelnoNix
 {

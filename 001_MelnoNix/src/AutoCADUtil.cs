@@ -1,6 +1,5 @@
 using System;
 using System.Collections.Generic;
-using AECLogicAcad;
 using System.Windows.Forms;
 using System.Collections;
 using Autodesk.AutoCAD.Interop;
@@ -12,7 +11,7 @@ namespace MelnoNix
     /// Static helpers shared across the tool: table sorting, load values, surface colours and
     /// drawing of extra beams.
     /// </summary>
-    public class AutoCADUtil
+    public partial class AutoCADUtil
     {
         private const double PI = 3.141592653589793238;
 

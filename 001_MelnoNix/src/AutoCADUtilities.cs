@@ -6,9 +6,6 @@ using System.Collections;
 using System.Drawing.Printing;
 using System.IO.Ports;
 using RCDesigner;
-using BuildingDefaults;
-using PEServiceLib;
-using PEFeedback;
 
 namespace MelnoNix
 {

@@ -1,10 +1,8 @@
 using System;
 using System.Windows.Forms;
-using BuildingDefaults;
 using Autodesk.AutoCAD.Interop;
 using Autodesk.AutoCAD.Interop.Common;
 using Microsoft.Win32;
-using PEService;
 namespace MelnoNix
 {
     public partial class AutoCADUtil
