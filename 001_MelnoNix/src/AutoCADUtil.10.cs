@@ -118,7 +118,7 @@ namespace MelnoNix
                                     if (PLineOffset.Area < PLines.Area)
                                     {
                                         PLineOffset.Delete();
-                                        PolyLineToCounterClockWise(ref objACAD, ref PLine);
+                                        GetPLtoCounterClockwise(ref PLine);
                                     }
                                     else
                                     {
@@ -245,11 +245,11 @@ namespace MelnoNix
                                         else
                                         {
                                             PLineOffset.Delete();
-                                            PolyLineToCounterClockWise(ref objACAD, ref PLine);
+                                            GetPLtoCounterClockwise(ref PLine);
                                         }
 
                                         // Explode is called on the selected polyline, which may
-                                        // have just been rewound by PolyLineToCounterClockWise
+                                        // have just been rewound by GetPLtoCounterClockwise
                                         // through PLine.
                                         PLineSegments = (object[])PLines.Explode();
                                         for (int Count = 0; Count < PLineSegments.Length; Count++)

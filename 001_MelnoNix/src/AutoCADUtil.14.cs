@@ -295,10 +295,10 @@ namespace MelnoNix
                 // Other DrawOrder values leave the order unchanged.
                 switch (Position)
                 {
-                    case DrawOrder.ToTop:
+                    case DrawOrder.BringFront:
                         table.MoveToTop(objArray);
                         break;
-                    case DrawOrder.ToBottom:
+                    case DrawOrder.SendBack:
                         table.MoveToBottom(objArray);
                         break;
                 }

@@ -87,7 +87,7 @@ namespace MelnoNix
                 if (tp.Area < CurrentFooting.Area)
                 {
                     tp.Delete();
-                    PolyLineToCounterClockWise(ref objACAD, ref CurrentFooting);
+                    GetPLtoCounterClockwise(ref CurrentFooting);
                 }
                 else { tp.Delete(); }
                 tp_Data = null;
@@ -279,7 +279,7 @@ namespace MelnoNix
             if (tp.Area < CurrentFooting.Area)
             {
                 tp.Delete();
-                PolyLineToCounterClockWise(ref objACAD, ref CurrentFooting);
+                GetPLtoCounterClockwise(ref CurrentFooting);
             }
             else { tp.Delete(); }
             tp_Data = null;

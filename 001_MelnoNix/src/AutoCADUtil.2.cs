@@ -95,7 +95,7 @@ namespace MelnoNix
                 GetAcadStatus(ref objACAD);
                 // alRefLInes fixes the numbering order, so the R/C numbers depend on the sort done
                 // here.
-                SortRefLineObjects(ref objACAD, ref acadselset, out alRefLInes);
+                SortColumnObjects(ref objACAD, ref acadselset, out alRefLInes);
                 acadSelSet = null;
                 // The handle-to-name map and both counters restart on every call, so numbering
                 // always begins at 01 for the picked area.

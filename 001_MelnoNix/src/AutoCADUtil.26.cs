@@ -423,7 +423,7 @@ namespace MelnoNix
                 {
                     try
                     {
-                        CreateBlockForColumnTies(StirrupBarDia, pt, TieBlkName, Cords3D, ref Tieblck, GetColorByRGB(ColSpec.TieClr));
+                        CreateBlockForMainRebar(ref Tieblck, pt, TieBlkName, Cords3D, StirrupBarDia, GetColorByRGB(ColSpec.TieClr));
                     }
                     catch
                     {

@@ -473,7 +473,7 @@ namespace MelnoNix
             double[] minPoint1;
             DataRow dr = null;
 
-            foreach (AcadLWPolyline objLWPoly in SsetR2)
+            foreach (AcadEntity objLWPoly in SsetR2)
             {
                 GetAcadStatus(ref objACAD);
                 objLWPoly.GetBoundingBox(out minPoint, out maxPoint);

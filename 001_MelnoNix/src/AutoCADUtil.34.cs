@@ -253,7 +253,7 @@ namespace MelnoNix
                     // the clear slab area between supports. Corner order is 0 back-left, 1
                     // back-right, 2 front-right, 3 front-left. The solid spans from base0 to the
                     // top of the slab.
-                    AutoCADUtil.ExtrudeSlab(ref  objBlockRef, ref Program.objACAD
+                    AutoCADUtil.ExtrudeBeam(ref  objBlockRef, ref Program.objACAD
                         , new double[] {
                                     UCP[0]+drSlabPitRow.LeftSupportWidth,
                                     UCP[1]+drSlabPitRow.BackSupportWidth,

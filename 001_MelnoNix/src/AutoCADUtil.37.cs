@@ -258,8 +258,8 @@ namespace MelnoNix
             {
                  // Row 0 of each options table is read as the single settings record. An empty
                  // table throws, and the outer catch then ends the whole call silently.
-                 DBOptions.BeamSpecRow drectBs = (DBOptions.BeamSpecRow)RCBuilder.ProESTMDI.ME.dsReBarOptions.BeamSpec.Rows[0];
-                DBOptions.GeneralRow drectSetting = (DBOptions.GeneralRow)RCBuilder.ProESTMDI.ME.dsReBarOptions.General.Rows[0];
+                 DBOptions.BeamSpecRow drectBs = (DBOptions.BeamSpecRow)ProESTMDI.ME.dsReBarOptions.BeamSpec.Rows[0];
+                DBOptions.GeneralRow drectSetting = (DBOptions.GeneralRow)ProESTMDI.ME.dsReBarOptions.General.Rows[0];
                 AcadEntity[] MainBars = null;      // dummy object
                 AcadEntity[] MainBarsCS = null;    // dummy object
 

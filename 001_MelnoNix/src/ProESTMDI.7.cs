@@ -595,9 +595,9 @@ namespace MelnoNix
                // The order matters: open the HTML file, write the rows, end the table and body,
                // then close. The same file name is used by every schedule handler.
                HTMLUtil.HTMLFileOpenToWrite(scfileName, HTMLUtil.FCBSType.Columns);
-               // In STCHTM mode the column is written to the open HTML schedule instead of
+               // In BBS mode the column is written to the open HTML schedule instead of
                // AutoCAD, so a zero origin is passed.
-               AutoCADUtil.DrawRebarColumn2DPolygon(AutoCADUtil.ReportMode.STCHTM, colCurrent, new double[] { 0, 0, 0 });
+               AutoCADUtil.DrawRebarColumn2DPolygon(AutoCADUtil.ReportMode.BBS, colCurrent, new double[] { 0, 0, 0 });
                HTMLUtil.HTMLEndTitleWithTableAndBody();
                HTMLUtil.HTMLFileClose();
 
@@ -619,7 +619,7 @@ namespace MelnoNix
             // go into the same file.
             foreach (BuildingDBase.COLRow colRow in colRows)
             {
-                AutoCADUtil.DrawRebarColumn2DPolygon(AutoCADUtil.ReportMode.STCHTM, colRow, new double[] { 0, 0, 0 });
+                AutoCADUtil.DrawRebarColumn2DPolygon(AutoCADUtil.ReportMode.BBS, colRow, new double[] { 0, 0, 0 });
             }
             HTMLUtil.HTMLEndTitleWithTableAndBody();
             HTMLUtil.HTMLFileClose();
@@ -641,7 +641,7 @@ namespace MelnoNix
                 BuildingDBase.COLRow[] colRows = row.GetCOLRows();
                 foreach (BuildingDBase.COLRow colRow in colRows)
                 {
-                    AutoCADUtil.DrawRebarColumn2DPolygon(AutoCADUtil.ReportMode.STCHTM, colRow, new double[] { 0, 0, 0 });
+                    AutoCADUtil.DrawRebarColumn2DPolygon(AutoCADUtil.ReportMode.BBS, colRow, new double[] { 0, 0, 0 });
                 }
             }
             HTMLUtil.HTMLEndTitleWithTableAndBody();
