@@ -4,6 +4,7 @@ using System.Windows.Forms;
 using System.Drawing;
 using Autodesk.AutoCAD.Interop;
 using Autodesk.AutoCAD.Interop.Common;
+using AEC.DelaunayTriangulator;
 using TerrainLib;
 using static ProESTPlus.PEDefaults;
 using static MelnoNix.BuildingDBase;

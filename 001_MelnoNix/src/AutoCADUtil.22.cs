@@ -7,6 +7,7 @@ using System.Data;
 using System.Net;
 using Microsoft.VisualBasic;
 using TerrainLib;
+using AEC.DelaunayTriangulator;
 using static MelnoNix.BuildingDBase;
 using RCDesigner;
 using System.Linq;

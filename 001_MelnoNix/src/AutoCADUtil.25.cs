@@ -6,7 +6,7 @@ using Autodesk.AutoCAD.Interop.Common;
 using static MelnoNix.BuildingDBase;
 using RCDesigner;
 using TerrainLib;
-using ProESTPlus.ReportSchema;
+using static ProESTPlus.ReportSchema;
 
 namespace MelnoNix
 {

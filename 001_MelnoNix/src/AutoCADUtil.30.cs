@@ -8,6 +8,7 @@ using System.Reflection;
 using Autodesk.AutoCAD;
 using Autodesk.AutoCAD.Interop;
 using Autodesk.AutoCAD.Interop.Common;
+using AEC.DelaunayTriangulator;
 using ProESTPlus;
 using RCDesigner;
 

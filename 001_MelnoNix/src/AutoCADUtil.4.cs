@@ -2,6 +2,7 @@ using System;
 using System.Collections.Generic;
 using System.Windows.Forms;
 using System.Data;
+using AEC.DelaunayTriangulator;
 using ProESTPlus;
 using TerrainLib;
 using AutoCAD = Autodesk.AutoCAD.Interop;

@@ -1,6 +1,7 @@
 using System;
 using System.Collections.Generic;
 using System.Drawing;
+using ColorIndex;
 using AutoCADApp = Autodesk.AutoCAD.Interop.AcadApplication;
 using Autodesk.AutoCAD.Interop;
 using Autodesk.AutoCAD.Interop.Common;

@@ -5,7 +5,7 @@ using System.Reflection;
 using Autodesk.AutoCAD.Interop;
 using Autodesk.AutoCAD.Interop.Common;
 using static MelnoNix.DBOptions;
-using ProESTPlus.ReportSchema;
+using static ProESTPlus.ReportSchema;
 using TerrainLib;
 using static GARDENIA.UnitSystems;
 using static MelnoNix.BuildingDBase;
