@@ -10,6 +10,7 @@ using static ProESTPlus.PEDefaults;
 using static MelnoNix.BuildingDBase;
 using System.Security;
 using System.Security.Cryptography;
+using static MelnoNix.ProESTMDI;
 
 namespace MelnoNix
 {

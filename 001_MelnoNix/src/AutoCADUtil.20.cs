@@ -2,7 +2,7 @@ namespace MelnoNix
 {
     using Autodesk.AutoCAD.Interop;
     using Autodesk.AutoCAD.Interop.Common;
-    using BuildingDBase;
+    using static MelnoNix.BuildingDBase;
     using System;
     using System.Collections;
     using System.Data;

@@ -6,7 +6,6 @@ using Common = Autodesk.AutoCAD.Interop.Common;
 using Microsoft.VisualBasic;
 using System.Reflection;
 using TerrainLib;
-using TerrainLib.GridPaths;
 using System.Windows.Forms;
 using System.Linq;
 

@@ -262,7 +262,7 @@ namespace MelnoNix
             rebarCoords = Bar3DCoords(lxPosBar, dir * PLxLine.Length, lxPosBar + posLy, shape);
 
             param11 = rebarCoords.ToArray();
-            BarMarkRow barMarkRow = null;
+            ProESTPlus.ReportSchema.BarMarkRow barMarkRow = null;
             try
             {
                 // Failures while adding a bar mark or building the block are swallowed. In that
@@ -569,7 +569,7 @@ namespace MelnoNix
 
                 // Column cover is converted from its configured unit to metres, to match the
                 // drawing.
-                double M_tength = GARDENIA.UnitSystems.ConvertLength(drColSpec.LsMnCover, (GARDENIA.UnitSystems.LengthUnits)drColulmSpecUni.L_MinCover, GARDENIA.UnitSystems.LengthUnits.Meters).value;
+                double M_tength = GARDENIA.UnitSystems.ConvertLength(drColSpec.LsMnCover, (GARDENIA.UnitSystems.LengthUnits)drColulmSpecUni.L_MinCover, GARDENIA.UnitSystems.LengthUnits.m).value;
 
                 //Lay gia tri dai thep doc
                 double dd = 0;

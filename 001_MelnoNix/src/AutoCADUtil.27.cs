@@ -292,9 +292,9 @@ namespace MelnoNix
             try
             {
 
-                coverMain = GARDENIA.UnitSystems.ConvertLength((double)drColSpec.LsMnCover, (GARDENIA.UnitSystems.LengthUnits)drUSYSColSpec.L_MinCover, GARDENIA.UnitSystems.LengthUnits.Meter).value;
+                coverMain = GARDENIA.UnitSystems.ConvertLength((double)drColSpec.LsMnCover, (GARDENIA.UnitSystems.LengthUnits)drUSYSColSpec.L_MinCover, GARDENIA.UnitSystems.LengthUnits.m).value;
 
-                durMaxAgg = GARDENIA.UnitSystems.ConvertLength((double)drGenDefaults.MxAgg, (GARDENIA.UnitSystems.LengthUnits)drUSYSGen.MaxSizeAgg, GARDENIA.UnitSystems.LengthUnits.Meter).value;
+                durMaxAgg = GARDENIA.UnitSystems.ConvertLength((double)drGenDefaults.MxAgg, (GARDENIA.UnitSystems.LengthUnits)drUSYSGen.MaxSizeAgg, GARDENIA.UnitSystems.LengthUnits.m).value;
 
                 Diai = drBar.Dia;
                 Nr = drBar.Nr;

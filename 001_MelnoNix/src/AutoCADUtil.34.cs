@@ -35,7 +35,7 @@ namespace MelnoNix
             DBOptions.UnitSystemSlabsRow drS = ProESTMDI.ME.dsReBarOptions.UnitSystemSlabs[0];
             // MinCover is stored in its own unit and converted to metres, since all geometry here
             // is in metres.
-            Cover = Convert.ToDouble(UnitSystems.ConvertLength(dr1.MinCover, (UnitSystems.LengthUnits)drS.L_MinCover, UnitSystems.LengthUnits.LengthUnit_m).value);
+            Cover = Convert.ToDouble(UnitSystems.ConvertLength(dr1.MinCover, (UnitSystems.LengthUnits)drS.L_MinCover, UnitSystems.LengthUnits.m).value);
             // height of the slab
             Thickness = Math.Round((drSlabPitRow.LT - drSlabPitRow.LF), 3);//meters 
                 base0 = Math.Round(drSlabPitRow.LF, 3);//Meter
@@ -294,7 +294,7 @@ namespace MelnoNix
                 DBOptions.SlabDefaultsRow SlabDefaults = ProESTMDI.ME.dsReBarOptions.SlabDefaults[1];
                 DBOptions.SlabSpecRow dr1 = ProESTMDI.ME.dsReBarOptions.SlabSpec[0];
                 DBOptions.UnitSystemSlabsRow drS = ProESTMDI.ME.dsReBarOptions.UnitSystemSlabs[0];
-                double Cover = Convert.ToDouble(UnitSystems.ConvertLength(dr1.MinCover, (UnitSystems.LengthUnits)drS.L_MinCover, UnitSystems.LengthUnits.LengthUnit_m).value);
+                double Cover = Convert.ToDouble(UnitSystems.ConvertLength(dr1.MinCover, (UnitSystems.LengthUnits)drS.L_MinCover, UnitSystems.LengthUnits.m).value);
 
                 BuildingDBase.FinalDetailingLRow FDL = null;
                 BuildingDBase.FinalDetailingRRow FDR = null;

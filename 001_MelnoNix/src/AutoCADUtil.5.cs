@@ -5,7 +5,6 @@ namespace MelnoNix
     using Autodesk.AutoCAD.Interop;
     using Autodesk.AutoCAD.Interop.Common;
     using ProESTPlus;
-    using ProESTMDI;
     using System.Drawing;
     using ColorIndex;
 

@@ -191,7 +191,7 @@ namespace MelnoNix
                         strHandle = "FootingShortSpanBar" + DateTime.Now.Minute + DateTime.Now.Second + DateTime.Now.Millisecond;
                     }
 
-                    BarMarkRow drBarMarkRow; 
+                    ProESTPlus.ReportSchema.BarMarkRow drBarMarkRow; 
 
                     // Shape code 23 is used for every footing bar in every mode.
                     DBOptions.RebarShapesRow drRebarShape = ProESTMDI.ME.dsReBarOptions.RebarShapes.FindByCode(23);

@@ -320,9 +320,9 @@ namespace MelnoNix
 
                 inputs.minSp = GARDENIA.UnitSystems.ConvertLength(drBeamSpec.SpHMin, (GARDENIA.UnitSystems.LengthUnits)drUnitBm.L_MinSpacingH, LengthUnits.mm);
                 inputs.maxSp = GARDENIA.UnitSystems.ConvertLength(drBeamSpec.SpHMax, (GARDENIA.UnitSystems.LengthUnits)drUnitBm.L_MaxSpacingH, LengthUnits.mm);
-                inputs.ptMax = GARDENIA.UnitSystems.ConvertPercentage(drBeamSpec.MaxRF, NumberUnits.Number, NumberUnits.Number); //Convert to percentage 
-                inputs.ptMin = GARDENIA.UnitSystems.ConvertPercentage(drBeamSpec.MinRF, NumberUnits.Number, NumberUnits.Number); //Convert to percentage
-                inputs.elong = GARDENIA.UnitSystems.ConvertPercentage(15, NumberUnits.Number, NumberUnits.Number); //Convert to percentage
+                inputs.ptMax = GARDENIA.UnitSystems.ConvertPercentage(drBeamSpec.MaxRF, NumberUnits.uni, NumberUnits.uni); //Convert to percentage 
+                inputs.ptMin = GARDENIA.UnitSystems.ConvertPercentage(drBeamSpec.MinRF, NumberUnits.uni, NumberUnits.uni); //Convert to percentage
+                inputs.elong = GARDENIA.UnitSystems.ConvertPercentage(15, NumberUnits.uni, NumberUnits.uni); //Convert to percentage
                 inputs.wc = GARDENIA.UnitSystems.ConvertWeight(drGen.Density, ForceUnits.kN, LengthUnits.m, 
                     ForceUnits.kN, LengthUnits.m, inputs.inSys, inputs.outSys); //Convert to kN/m3
                 inputs.ws = GARDENIA.UnitSystems.ConvertWeight(785, ForceUnits.kN, LengthUnits.m, 
@@ -348,8 +348,8 @@ namespace MelnoNix
                     LengthUnits.m);
                 inputs.WcrLimit = GARDENIA.UnitSystems.ConvertLength(drGenSpecs.SC_normal, (GARDENIA.UnitSystems.LengthUnits)drUnitGen.Normal, 
                     LengthUnits.mm, inputs.inSys, inputs.outSys);
-                inputs.ptt = GARDENIA.UnitSystems.ConvertPercentage(0.12, NumberUnits.Number, NumberUnits.Number);
-                inputs.ptc = GARDENIA.UnitSystems.ConvertPercentage(0.12, NumberUnits.Number, NumberUnits.Number);
+                inputs.ptt = GARDENIA.UnitSystems.ConvertPercentage(0.12, NumberUnits.uni, NumberUnits.uni);
+                inputs.ptc = GARDENIA.UnitSystems.ConvertPercentage(0.12, NumberUnits.uni, NumberUnits.uni);
                 inputs.spanLEFT = GARDENIA.UnitSystems.ConvertLength(2.5, LengthUnits.m, LengthUnits.mm);
                 inputs.spanRIGHT = GARDENIA.UnitSystems.ConvertLength(3.0, LengthUnits.m, LengthUnits.mm);
                 inputs.IsTEEEffect = true;

@@ -52,18 +52,18 @@ namespace MelnoNix
             {
                 // These conversions are from mm to mm, so the parsed value passes through
                 // unchanged.
-                MaxR = UnitSystems.ConvertLength(double.Parse(arr1[1]), (LengthUnits)(LengthUnits.MilliMeters), (LengthUnits)(LengthUnits.MilliMeters)).value;
+                MaxR = UnitSystems.ConvertLength(double.Parse(arr1[1]), (LengthUnits)(LengthUnits.mm), (LengthUnits)(LengthUnits.mm)).value;
                 Main = int.Parse(arr1[0]);
                 // The '#' is stripped so that a leading marker on the tie diameter still parses as
                 // a number.
-                spacing = UnitSystems.ConvertLength(double.Parse(arr2[0].Replace("#", "")), (LengthUnits)(LengthUnits.MilliMeters), (LengthUnits)(LengthUnits.MilliMeters)).value;
-                center = UnitSystems.ConvertLength(double.Parse(arr2[1]), (LengthUnits)(LengthUnits.MilliMeters), (LengthUnits)(LengthUnits.MilliMeters)).value;
+                spacing = UnitSystems.ConvertLength(double.Parse(arr2[0].Replace("#", "")), (LengthUnits)(LengthUnits.mm), (LengthUnits)(LengthUnits.mm)).value;
+                center = UnitSystems.ConvertLength(double.Parse(arr2[1]), (LengthUnits)(LengthUnits.mm), (LengthUnits)(LengthUnits.mm)).value;
             }
             else
             {
-                MaxR = UnitSystems.ConvertLength(drColSpec.LsMnDia, (LengthUnits)drUnitCol.L_MinDia, (LengthUnits)(LengthUnits.MilliMeters)).value;
+                MaxR = UnitSystems.ConvertLength(drColSpec.LsMnDia, (LengthUnits)drUnitCol.L_MinDia, (LengthUnits)(LengthUnits.mm)).value;
                 Main = drColSpec.LsMnBarsPl;
-                spacing = UnitSystems.ConvertLength(drColSpec.LtMnDia, (LengthUnits)drUnitCol.L_MinDiaMaxof, (LengthUnits)(LengthUnits.MilliMeters)).value;
+                spacing = UnitSystems.ConvertLength(drColSpec.LtMnDia, (LengthUnits)drUnitCol.L_MinDiaMaxof, (LengthUnits)(LengthUnits.mm)).value;
                 // The tie centre spacing is a multiple of the main bar diameter. For example, 16
                 // mm × 16 gives 256 mm.
                 center = MaxR * drColSpec.MpSmMbartied;
@@ -86,43 +86,43 @@ namespace MelnoNix
                 colProps.inSys = UnitSystems.DefineSystemSI();
                 colProps.outSys = UnitSystems.DefineSystemSI();
                 // Retrieve Materials Information
-                colProps.fck = UnitSystems.ConvertStress(Convert.ToDouble(drColMem.MID.ToString().Replace("M", "")), (ForceUnits)(ForceUnits.Newtons), (LengthUnits)(LengthUnits.MilliMeters), (ForceUnits)(ForceUnits.Newtons), (LengthUnits)(LengthUnits.MilliMeters));
+                colProps.fck = UnitSystems.ConvertStress(Convert.ToDouble(drColMem.MID.ToString().Replace("M", "")), (ForceUnits)(ForceUnits.N), (LengthUnits)(LengthUnits.mm), (ForceUnits)(ForceUnits.N), (LengthUnits)(LengthUnits.mm));
                 // "Fe415" becomes 415 N/mm². The same pattern is used for the secondary steel
                 // grade below.
-                colProps.fy = UnitSystems.ConvertStress(Convert.ToDouble(drColMem.GOSMain.ToString().Replace("Fe", "")), (ForceUnits)(ForceUnits.Newtons), (LengthUnits)(LengthUnits.MilliMeters), (ForceUnits)(ForceUnits.Newtons), (LengthUnits)(LengthUnits.MilliMeters));
+                colProps.fy = UnitSystems.ConvertStress(Convert.ToDouble(drColMem.GOSMain.ToString().Replace("Fe", "")), (ForceUnits)(ForceUnits.N), (LengthUnits)(LengthUnits.mm), (ForceUnits)(ForceUnits.N), (LengthUnits)(LengthUnits.mm));
                 // The concrete modulus is the stored factor times the square root of fck. For
                 // example, 5000 × √25 = 25000 N/mm².
-                colProps.Ec = UnitSystems.ConvertStress(Convert.ToDouble(drGen.YMConcrete) * Math.Sqrt(colProps.fck.value), (ForceUnits)(ForceUnits.Newtons), (LengthUnits)(LengthUnits.MilliMeters), (ForceUnits)(ForceUnits.Newtons), (LengthUnits)(LengthUnits.MilliMeters));
-                colProps.Es = UnitSystems.ConvertStress(Convert.ToDouble(drGen.YM), (ForceUnits)(ForceUnits.Newtons), (LengthUnits)(LengthUnits.MilliMeters), (ForceUnits)(ForceUnits.Newtons), (LengthUnits)(LengthUnits.MilliMeters));
+                colProps.Ec = UnitSystems.ConvertStress(Convert.ToDouble(drGen.YMConcrete) * Math.Sqrt(colProps.fck.value), (ForceUnits)(ForceUnits.N), (LengthUnits)(LengthUnits.mm), (ForceUnits)(ForceUnits.N), (LengthUnits)(LengthUnits.mm));
+                colProps.Es = UnitSystems.ConvertStress(Convert.ToDouble(drGen.YM), (ForceUnits)(ForceUnits.N), (LengthUnits)(LengthUnits.mm), (ForceUnits)(ForceUnits.N), (LengthUnits)(LengthUnits.mm));
                 colProps.BeamTy = RCDesign.BeamType.Beam;
                 colProps.gs = drGen.MSFS;
                 colProps.gc = drGen.MSFC;
                 colProps.gl = drGen.DeadLoad;
-                colProps.dc = UnitSystems.ConvertLength(drColMem.C, (LengthUnits)(LengthUnits.MilliMeters), (LengthUnits)(LengthUnits.MilliMeters));
-                colProps.minSp = UnitSystems.ConvertLength(drGen.MxAgg, (LengthUnits)drUnitGen.MaxSizeAgg, (LengthUnits)(LengthUnits.MilliMeters));
-                colProps.maxSp = UnitSystems.ConvertLength(drColSpec.LsMxSpcing, (LengthUnits)drUnitCol.L_MaxSpacing, (LengthUnits)(LengthUnits.MilliMeters));
-                colProps.bDia = UnitSystems.ConvertLength(MaxR, (LengthUnits)(LengthUnits.MilliMeters), (LengthUnits)(LengthUnits.MilliMeters));
+                colProps.dc = UnitSystems.ConvertLength(drColMem.C, (LengthUnits)(LengthUnits.mm), (LengthUnits)(LengthUnits.mm));
+                colProps.minSp = UnitSystems.ConvertLength(drGen.MxAgg, (LengthUnits)drUnitGen.MaxSizeAgg, (LengthUnits)(LengthUnits.mm));
+                colProps.maxSp = UnitSystems.ConvertLength(drColSpec.LsMxSpcing, (LengthUnits)drUnitCol.L_MaxSpacing, (LengthUnits)(LengthUnits.mm));
+                colProps.bDia = UnitSystems.ConvertLength(MaxR, (LengthUnits)(LengthUnits.mm), (LengthUnits)(LengthUnits.mm));
                 // The minimum steel elongation is fixed at 15 percent for every member.
-                colProps.elong = UnitSystems.ConvertPercentage(15.00, (NumberUnits)(NumberUnits.PERCENT), (NumberUnits)(NumberUnits.PERCENT));
-                colProps.ptMax = UnitSystems.ConvertPercentage(drColSpec.LsMxSteel, (NumberUnits)(NumberUnits.PERCENT), (NumberUnits)(NumberUnits.PERCENT));
-                colProps.ptMin = UnitSystems.ConvertPercentage(drColSpec.LsMnSteel, (NumberUnits)(NumberUnits.PERCENT), (NumberUnits)(NumberUnits.PERCENT));
-                colProps.wc = UnitSystems.ConvertWeight(drGen.Density, (ForceUnits)(ForceUnits.KiloNewtons), (LengthUnits)(LengthUnits.Meters), (ForceUnits)(ForceUnits.KiloNewtons), (LengthUnits)(LengthUnits.Meters), colProps.inSys, colProps.outSys);
+                colProps.elong = UnitSystems.ConvertPercentage(15.00, (NumberUnits)(NumberUnits.pct), (NumberUnits)(NumberUnits.pct));
+                colProps.ptMax = UnitSystems.ConvertPercentage(drColSpec.LsMxSteel, (NumberUnits)(NumberUnits.pct), (NumberUnits)(NumberUnits.pct));
+                colProps.ptMin = UnitSystems.ConvertPercentage(drColSpec.LsMnSteel, (NumberUnits)(NumberUnits.pct), (NumberUnits)(NumberUnits.pct));
+                colProps.wc = UnitSystems.ConvertWeight(drGen.Density, (ForceUnits)(ForceUnits.kN), (LengthUnits)(LengthUnits.m), (ForceUnits)(ForceUnits.kN), (LengthUnits)(LengthUnits.m), colProps.inSys, colProps.outSys);
                 // The steel unit weight is fixed rather than read from the general options.
-                colProps.ws = UnitSystems.ConvertWeight(785, (ForceUnits)(ForceUnits.KiloNewtons), (LengthUnits)(LengthUnits.Meters), (ForceUnits)(ForceUnits.KiloNewtons), (LengthUnits)(LengthUnits.Meters), colProps.inSys, colProps.outSys);
-                colProps.fys = UnitSystems.ConvertStress(Convert.ToDouble(drColMem.GOSSec.ToString().Replace("Fe", "")), (ForceUnits)(ForceUnits.Newtons), (LengthUnits)(LengthUnits.MilliMeters), (ForceUnits)(ForceUnits.Newtons), (LengthUnits)(LengthUnits.MilliMeters), colProps.inSys, colProps.outSys);
-                colProps.s_bar = UnitSystems.ConvertLength(drColSpec.LtMnDia, (LengthUnits)drUnitCol.L_MinDia, (LengthUnits)(LengthUnits.MilliMeters), colProps.inSys, colProps.outSys);
+                colProps.ws = UnitSystems.ConvertWeight(785, (ForceUnits)(ForceUnits.kN), (LengthUnits)(LengthUnits.m), (ForceUnits)(ForceUnits.kN), (LengthUnits)(LengthUnits.m), colProps.inSys, colProps.outSys);
+                colProps.fys = UnitSystems.ConvertStress(Convert.ToDouble(drColMem.GOSSec.ToString().Replace("Fe", "")), (ForceUnits)(ForceUnits.N), (LengthUnits)(LengthUnits.mm), (ForceUnits)(ForceUnits.N), (LengthUnits)(LengthUnits.mm), colProps.inSys, colProps.outSys);
+                colProps.s_bar = UnitSystems.ConvertLength(drColSpec.LtMnDia, (LengthUnits)drUnitCol.L_MinDia, (LengthUnits)(LengthUnits.mm), colProps.inSys, colProps.outSys);
                 // The spacing is converted with explicit SI input and output systems, matching the
                 // rest of the design inputs.
-                colProps.Sv = UnitSystems.ConvertLength(maxofMm, (LengthUnits)(LengthUnits.MilliMeters), (LengthUnits)(LengthUnits.MilliMeters), colProps.inSys, colProps.outSys);
+                colProps.Sv = UnitSystems.ConvertLength(maxofMm, (LengthUnits)(LengthUnits.mm), (LengthUnits)(LengthUnits.mm), colProps.inSys, colProps.outSys);
                 // 75 mm is passed as the least hoop spacing the design may use.
-                colProps.minSv = UnitSystems.ConvertLength(75, (LengthUnits)(LengthUnits.MilliMeters), (LengthUnits)(LengthUnits.MilliMeters), colProps.inSys, colProps.outSys);
+                colProps.minSv = UnitSystems.ConvertLength(75, (LengthUnits)(LengthUnits.mm), (LengthUnits)(LengthUnits.mm), colProps.inSys, colProps.outSys);
                 colProps.CreepCoeft = drGenSpecs.SC_CreepCoeff;
-                colProps.limitL = UnitSystems.ConvertLength(drGenSpecs.DC_SpanLmt, (LengthUnits)drUnitGen.SpanLimit, (LengthUnits)(LengthUnits.Meters));
-                colProps.bf = UnitSystems.ConvertLength(0, (LengthUnits)(LengthUnits.Meters), (LengthUnits)(LengthUnits.Meters));
-                colProps.WcrLimit = UnitSystems.ConvertLength(drGenSpecs.SC_normal, (LengthUnits)drUnitGen.Normal, (LengthUnits)(LengthUnits.MilliMeters), colProps.inSys, colProps.outSys);
-                colProps.Dx = UnitSystems.ConvertLength(drColMem.CS1, (LengthUnits)(LengthUnits.MilliMeters), (LengthUnits)(LengthUnits.MilliMeters));
-                colProps.Dz = UnitSystems.ConvertLength(drColMem.CS2, (LengthUnits)(LengthUnits.MilliMeters), (LengthUnits)(LengthUnits.MilliMeters));
-                colProps.L = UnitSystems.ConvertLength(drColMem.L, (LengthUnits)(LengthUnits.MilliMeters), (LengthUnits)(LengthUnits.MilliMeters));
+                colProps.limitL = UnitSystems.ConvertLength(drGenSpecs.DC_SpanLmt, (LengthUnits)drUnitGen.SpanLimit, (LengthUnits)(LengthUnits.m));
+                colProps.bf = UnitSystems.ConvertLength(0, (LengthUnits)(LengthUnits.m), (LengthUnits)(LengthUnits.m));
+                colProps.WcrLimit = UnitSystems.ConvertLength(drGenSpecs.SC_normal, (LengthUnits)drUnitGen.Normal, (LengthUnits)(LengthUnits.mm), colProps.inSys, colProps.outSys);
+                colProps.Dx = UnitSystems.ConvertLength(drColMem.CS1, (LengthUnits)(LengthUnits.mm), (LengthUnits)(LengthUnits.mm));
+                colProps.Dz = UnitSystems.ConvertLength(drColMem.CS2, (LengthUnits)(LengthUnits.mm), (LengthUnits)(LengthUnits.mm));
+                colProps.L = UnitSystems.ConvertLength(drColMem.L, (LengthUnits)(LengthUnits.mm), (LengthUnits)(LengthUnits.mm));
                 ColumnsDataTable SevereColumnForces = new ColumnsDataTable();
                 // Every force row must carry non-null MID, LoadCase, Load, JT and six force and
                 // moment columns. Convert fails on DBNull.

@@ -2,7 +2,6 @@ using System;
 using System.Collections.Generic;
 using Autodesk.AutoCAD.Interop.Common;
 using Autodesk.AutoCAD.Interop;
-using Autodesk.AutoCAD.Interop.Utility;
 using System.IO;
 using GARDENIA;
 using AEC.DelaunayTriangulator;
@@ -73,29 +72,29 @@ namespace MelnoNix
 
                     // Converting metres to metres leaves the value unchanged. It only wraps the
                     // number in the Length type that the design properties expect.
-                    op_StairCase.StartLandingLength = UnitSystems.ConvertLength(drStairCase.FW, LengthUnits.meter, LengthUnits.meter);
-                    op_StairCase.EndLandingLength = UnitSystems.ConvertLength(drStairCase.LW, LengthUnits.meter, LengthUnits.meter);
-                    op_StairCase.WaistWidth = UnitSystems.ConvertLength(drStairCase.WSW, LengthUnits.meter, LengthUnits.meter);
-                    op_StairCase.WaistThickness = UnitSystems.ConvertLength(drStairCase.WST, LengthUnits.meter, LengthUnits.meter);
-                    op_StairCase.LF = UnitSystems.ConvertLength(drStairCase.LF, LengthUnits.meter, LengthUnits.meter);
-                    op_StairCase.LT = UnitSystems.ConvertLength(drStairCase.LT, LengthUnits.meter, LengthUnits.meter);
+                    op_StairCase.StartLandingLength = UnitSystems.ConvertLength(drStairCase.FW, LengthUnits.m, LengthUnits.m);
+                    op_StairCase.EndLandingLength = UnitSystems.ConvertLength(drStairCase.LW, LengthUnits.m, LengthUnits.m);
+                    op_StairCase.WaistWidth = UnitSystems.ConvertLength(drStairCase.WSW, LengthUnits.m, LengthUnits.m);
+                    op_StairCase.WaistThickness = UnitSystems.ConvertLength(drStairCase.WST, LengthUnits.m, LengthUnits.m);
+                    op_StairCase.LF = UnitSystems.ConvertLength(drStairCase.LF, LengthUnits.m, LengthUnits.m);
+                    op_StairCase.LT = UnitSystems.ConvertLength(drStairCase.LT, LengthUnits.m, LengthUnits.m);
                     // Both support beam widths are fixed at 0.23 m, whatever the row holds.
-                    op_StairCase.StartSupportBeamWidth = UnitSystems.ConvertLength(0.23, LengthUnits.meter, LengthUnits.meter);
-                    op_StairCase.EndSupportBeamWidth = UnitSystems.ConvertLength(0.23, LengthUnits.meter, LengthUnits.meter);
+                    op_StairCase.StartSupportBeamWidth = UnitSystems.ConvertLength(0.23, LengthUnits.m, LengthUnits.m);
+                    op_StairCase.EndSupportBeamWidth = UnitSystems.ConvertLength(0.23, LengthUnits.m, LengthUnits.m);
                     // A landing no longer than its support beam is lengthened by the beam width.
                     // For example, a 0.20 m landing becomes 0.20 + 0.23 = 0.43 m, and a landing of
                     // exactly 0.23 m becomes 0.46 m.
                     if (op_StairCase.StartLandingLength.value <= op_StairCase.StartSupportBeamWidth.value)
                     {
-                        op_StairCase.StartLandingLength = UnitSystems.ConvertLength(op_StairCase.StartLandingLength.value + op_StairCase.StartSupportBeamWidth.value, LengthUnits.meter, LengthUnits.meter);
+                        op_StairCase.StartLandingLength = UnitSystems.ConvertLength(op_StairCase.StartLandingLength.value + op_StairCase.StartSupportBeamWidth.value, LengthUnits.m, LengthUnits.m);
                     }
                     if (op_StairCase.EndLandingLength.value <= op_StairCase.EndSupportBeamWidth.value)
                     {
-                        op_StairCase.EndLandingLength = UnitSystems.ConvertLength(op_StairCase.EndLandingLength.value + op_StairCase.EndSupportBeamWidth.value, LengthUnits.meter, LengthUnits.meter);
+                        op_StairCase.EndLandingLength = UnitSystems.ConvertLength(op_StairCase.EndLandingLength.value + op_StairCase.EndSupportBeamWidth.value, LengthUnits.m, LengthUnits.m);
                     }
                     op_StairCase.nrOfSteps = drStairCase.NoOfSteps;
-                    op_StairCase.LiveLoad = UnitSystems.ConvertStress(drStairCase.LLoad, ForceUnits.kN, LengthUnits.meter, ForceUnits.kN, LengthUnits.meter);
-                    op_StairCase.FinishLoad = UnitSystems.ConvertStress(drStairCase.FLoad, ForceUnits.kN, LengthUnits.meter, ForceUnits.kN, LengthUnits.meter);
+                    op_StairCase.LiveLoad = UnitSystems.ConvertStress(drStairCase.LLoad, ForceUnits.kN, LengthUnits.m, ForceUnits.kN, LengthUnits.m);
+                    op_StairCase.FinishLoad = UnitSystems.ConvertStress(drStairCase.FLoad, ForceUnits.kN, LengthUnits.m, ForceUnits.kN, LengthUnits.m);
                     op_StairCase.isLandingAtStart = true;
                     double[] startptLineRow = new double[2] { drStairCase.LINERow.StartPoint[0], drStairCase.LINERow.StartPoint[1] };                  
                     double[] endptLineRow = new double[2] { drStairCase.LINERow.EndPoint[0], drStairCase.LINERow.EndPoint[1] };
@@ -119,11 +118,11 @@ namespace MelnoNix
                     // The design works in a local frame. The flight starts at the origin, runs
                     // along Y for the line length L, and rises by LT - LF. For example, LF = 3.0
                     // and LT = 4.5 give a rise of 1.5 m.
-                    op_StairCase.StartPoint[0] = UnitSystems.ConvertLength(0, LengthUnits.meter, LengthUnits.meter).value;
-                    op_StairCase.StartPoint[1] = UnitSystems.ConvertLength(0, LengthUnits.meter, LengthUnits.meter).value;
+                    op_StairCase.StartPoint[0] = UnitSystems.ConvertLength(0, LengthUnits.m, LengthUnits.m).value;
+                    op_StairCase.StartPoint[1] = UnitSystems.ConvertLength(0, LengthUnits.m, LengthUnits.m).value;
                     op_StairCase.StartPoint[2] = 0;
-                    op_StairCase.EndPoint[0] = UnitSystems.ConvertLength(0, LengthUnits.meter, LengthUnits.meter).value;
-                    op_StairCase.EndPoint[1] = UnitSystems.ConvertLength(drStairCase.LINERow.L, LengthUnits.meter, LengthUnits.meter).value;
+                    op_StairCase.EndPoint[0] = UnitSystems.ConvertLength(0, LengthUnits.m, LengthUnits.m).value;
+                    op_StairCase.EndPoint[1] = UnitSystems.ConvertLength(drStairCase.LINERow.L, LengthUnits.m, LengthUnits.m).value;
                     op_StairCase.EndPoint[2] = op_StairCase.LT.value - op_StairCase.LF.value;
                     // The report file name is the GP value followed by "S", so two flights with
                     // the same GP write to the same report name in Path.
@@ -134,45 +133,45 @@ namespace MelnoNix
                     // The bar diameter and the cover are converted from the units stored in the
                     // options into millimetres. Later lines divide dc by 1000 to place bars in
                     // metres.
-                    op_StairCase.bDia = UnitSystems.ConvertLength(oS.MainBarDia, (LengthUnits)oUS.L_MinDiaBar, LengthUnits.millimeter);
-                    op_StairCase.dc = UnitSystems.ConvertLength(oS.coverMain, (LengthUnits)oUS.L_CoverMain, LengthUnits.millimeter);
+                    op_StairCase.bDia = UnitSystems.ConvertLength(oS.MainBarDia, (LengthUnits)oUS.L_MinDiaBar, LengthUnits.mm);
+                    op_StairCase.dc = UnitSystems.ConvertLength(oS.coverMain, (LengthUnits)oUS.L_CoverMain, LengthUnits.mm);
                     op_StairCase.BeamTy = RCDesigner.RCDesign.BeamType.SIMPLY_SUPPORTED;
                     op_StairCase.gs = oGeneral.MSFS;
                     op_StairCase.gc = oGeneral.MSFC;
                     op_StairCase.gl = oGeneral.DeadLoad;
                     // The tension and compression steel percentages are fixed at 0.12 and do not
                     // come from the options.
-                    op_StairCase.ptt = UnitSystems.ConvertPercentage(0.12, NumberUnits.DecimalFraction, NumberUnits.DecimalFraction);
-                    op_StairCase.ptc = UnitSystems.ConvertPercentage(0.12, NumberUnits.DecimalFraction, NumberUnits.DecimalFraction);
-                    op_StairCase.ptMax = UnitSystems.ConvertPercentage(oC.LsMxSteel, NumberUnits.DecimalFraction, NumberUnits.DecimalFraction);
-                    op_StairCase.ptMin = UnitSystems.ConvertPercentage(oC.LsMnSteel, NumberUnits.DecimalFraction, NumberUnits.DecimalFraction);
+                    op_StairCase.ptt = UnitSystems.ConvertPercentage(0.12, NumberUnits.uni, NumberUnits.uni);
+                    op_StairCase.ptc = UnitSystems.ConvertPercentage(0.12, NumberUnits.uni, NumberUnits.uni);
+                    op_StairCase.ptMax = UnitSystems.ConvertPercentage(oC.LsMxSteel, NumberUnits.uni, NumberUnits.uni);
+                    op_StairCase.ptMin = UnitSystems.ConvertPercentage(oC.LsMnSteel, NumberUnits.uni, NumberUnits.uni);
                     op_StairCase.Legs = 2;
                     op_StairCase.IsItSlab = false;
                     op_StairCase.IsIt2Way = false;
                     op_StairCase.IsBarBentUp = false;
-                    op_StairCase.fck = UnitSystems.ConvertStress(Convert.ToDouble(oGeneral.GrdConc), ForceUnits.N, LengthUnits.millimeter, ForceUnits.N, LengthUnits.millimeter);
-                    op_StairCase.fy = UnitSystems.ConvertStress(Convert.ToDouble(oGeneral.GrdSteel), ForceUnits.N, LengthUnits.millimeter, ForceUnits.N, LengthUnits.millimeter);
+                    op_StairCase.fck = UnitSystems.ConvertStress(Convert.ToDouble(oGeneral.GrdConc), ForceUnits.N, LengthUnits.mm, ForceUnits.N, LengthUnits.mm);
+                    op_StairCase.fy = UnitSystems.ConvertStress(Convert.ToDouble(oGeneral.GrdSteel), ForceUnits.N, LengthUnits.mm, ForceUnits.N, LengthUnits.mm);
                     // Ec is YMConcrete times the square root of fck. For example, 5000 with fck =
                     // 25 gives 5000 * 5 = 25000.
-                    op_StairCase.Ec = UnitSystems.ConvertStress(Convert.ToDouble(oGeneral.YMConcrete) * Math.Sqrt(op_StairCase.fck.value), ForceUnits.N, LengthUnits.millimeter, ForceUnits.N, LengthUnits.millimeter);
-                    op_StairCase.Es = UnitSystems.ConvertStress(Convert.ToDouble(oGeneral.YM), ForceUnits.N, LengthUnits.millimeter, ForceUnits.N, LengthUnits.millimeter);
-                    op_StairCase.minSp = UnitSystems.ConvertLength(oGeneral.MxAgg, (LengthUnits)oGnrUSSpec.MaxSizeAgg, LengthUnits.millimeter);
-                    op_StairCase.maxSp = UnitSystems.ConvertLength(oC.LsMxSpcing, (LengthUnits)oUC.L_MaxSpacing, LengthUnits.millimeter);
-                    op_StairCase.elong = UnitSystems.ConvertPercentage(15, NumberUnits.DecimalFraction, NumberUnits.DecimalFraction);
-                    op_StairCase.wc = UnitSystems.ConvertWeight(oGeneral.Density, ForceUnits.kN, LengthUnits.meter, ForceUnits.kN, LengthUnits.meter, op_StairCase.inSys, op_StairCase.outSys);
-                    op_StairCase.ws = UnitSystems.ConvertWeight(785, ForceUnits.kN, LengthUnits.meter, ForceUnits.kN, LengthUnits.meter, op_StairCase.inSys, op_StairCase.outSys);
-                    op_StairCase.fys = UnitSystems.ConvertStress(Convert.ToDouble(oGeneral.GrdSteel), ForceUnits.N, LengthUnits.millimeter, ForceUnits.N, LengthUnits.millimeter, op_StairCase.inSys, op_StairCase.outSys);
-                    op_StairCase.dBarDia = UnitSystems.ConvertLength(10, LengthUnits.millimeter, LengthUnits.millimeter, op_StairCase.inSys, op_StairCase.outSys);
+                    op_StairCase.Ec = UnitSystems.ConvertStress(Convert.ToDouble(oGeneral.YMConcrete) * Math.Sqrt(op_StairCase.fck.value), ForceUnits.N, LengthUnits.mm, ForceUnits.N, LengthUnits.mm);
+                    op_StairCase.Es = UnitSystems.ConvertStress(Convert.ToDouble(oGeneral.YM), ForceUnits.N, LengthUnits.mm, ForceUnits.N, LengthUnits.mm);
+                    op_StairCase.minSp = UnitSystems.ConvertLength(oGeneral.MxAgg, (LengthUnits)oGnrUSSpec.MaxSizeAgg, LengthUnits.mm);
+                    op_StairCase.maxSp = UnitSystems.ConvertLength(oC.LsMxSpcing, (LengthUnits)oUC.L_MaxSpacing, LengthUnits.mm);
+                    op_StairCase.elong = UnitSystems.ConvertPercentage(15, NumberUnits.uni, NumberUnits.uni);
+                    op_StairCase.wc = UnitSystems.ConvertWeight(oGeneral.Density, ForceUnits.kN, LengthUnits.m, ForceUnits.kN, LengthUnits.m, op_StairCase.inSys, op_StairCase.outSys);
+                    op_StairCase.ws = UnitSystems.ConvertWeight(785, ForceUnits.kN, LengthUnits.m, ForceUnits.kN, LengthUnits.m, op_StairCase.inSys, op_StairCase.outSys);
+                    op_StairCase.fys = UnitSystems.ConvertStress(Convert.ToDouble(oGeneral.GrdSteel), ForceUnits.N, LengthUnits.mm, ForceUnits.N, LengthUnits.mm, op_StairCase.inSys, op_StairCase.outSys);
+                    op_StairCase.dBarDia = UnitSystems.ConvertLength(10, LengthUnits.mm, LengthUnits.mm, op_StairCase.inSys, op_StairCase.outSys);
                     // Both bar spacings start at the maximum spacing. The design call takes
                     // op_StairCase by ref, so the spacing used for placing bars is whatever value
                     // remains after that call.
                     op_StairCase.dBarSpacing = op_StairCase.maxSp;
-                    op_StairCase.mBarDia = UnitSystems.ConvertLength(12, LengthUnits.millimeter, LengthUnits.millimeter, op_StairCase.inSys, op_StairCase.outSys);
+                    op_StairCase.mBarDia = UnitSystems.ConvertLength(12, LengthUnits.mm, LengthUnits.mm, op_StairCase.inSys, op_StairCase.outSys);
                     op_StairCase.mBarSpacing = op_StairCase.maxSp;
                     op_StairCase.CreepCoeft = oGnrSpec.SC_CreepCoeff;
-                    op_StairCase.limitL = UnitSystems.ConvertLength(oGnrSpec.DC_SpanLmt, (LengthUnits)oGnrUSSpec.SpanLimit, LengthUnits.meter);
-                    op_StairCase.bf = UnitSystems.ConvertLength(0, LengthUnits.meter, LengthUnits.meter);
-                    op_StairCase.WcrLimit = UnitSystems.ConvertLength(oGnrSpec.SC_normal, (LengthUnits)oGnrUSSpec.Normal, LengthUnits.millimeter, op_StairCase.inSys, op_StairCase.outSys);
+                    op_StairCase.limitL = UnitSystems.ConvertLength(oGnrSpec.DC_SpanLmt, (LengthUnits)oGnrUSSpec.SpanLimit, LengthUnits.m);
+                    op_StairCase.bf = UnitSystems.ConvertLength(0, LengthUnits.m, LengthUnits.m);
+                    op_StairCase.WcrLimit = UnitSystems.ConvertLength(oGnrSpec.SC_normal, (LengthUnits)oGnrUSSpec.Normal, LengthUnits.mm, op_StairCase.inSys, op_StairCase.outSys);
 
                     //DataTables HERE
                     m_UsableBarDias.AddUsableBarDiasRow(6);
@@ -220,8 +219,8 @@ namespace MelnoNix
                     double AXL = 0;
                     // DT and BRV start at 8 mm and are passed by ref to the design. The values
                     // they hold afterwards set the size of the bar profile.
-                    UnitSystems.Length DT = UnitSystems.ConvertLength(8, LengthUnits.millimeter, LengthUnits.millimeter, op_StairCase.inSys, op_StairCase.outSys);
-                    UnitSystems.Length BRV = UnitSystems.ConvertLength(8, LengthUnits.millimeter, LengthUnits.millimeter, op_StairCase.inSys, op_StairCase.outSys);
+                    UnitSystems.Length DT = UnitSystems.ConvertLength(8, LengthUnits.mm, LengthUnits.mm, op_StairCase.inSys, op_StairCase.outSys);
+                    UnitSystems.Length BRV = UnitSystems.ConvertLength(8, LengthUnits.mm, LengthUnits.mm, op_StairCase.inSys, op_StairCase.outSys);
                     bool Flag = false;
 
                     // The design fills SCaseMainBars with the bar vertices. Later drawing steps

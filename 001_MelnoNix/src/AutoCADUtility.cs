@@ -3,6 +3,7 @@ using System.Windows.Forms;
 using Autodesk.AutoCAD.Interop;
 using Autodesk.AutoCAD.Interop.Common;
 using Microsoft.Win32;
+using Type = MelnoNix.Railings.Type;
 namespace MelnoNix
 {
     public partial class AutoCADUtil
