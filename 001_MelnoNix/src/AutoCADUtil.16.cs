@@ -564,7 +564,7 @@ public partial class AutoCADUtil
                 // The ramp or waist slab volume is added to the steps so Vol holds the whole
                 // stair's concrete.
                 sum = sum + DrawRamp(ref objACAD, drARC, drSpecal.CY, 50, drSpecal.CX,
-                    drSpecal.B2X, drSpecal.LF,drSpecal.LT, Program.TopLeftPoint); ;
+                    drSpecal.LF, drSpecal.LT, drSpecal.B2X, 0, Program.TopLeftPoint); ;
 
                 // Vol covers all steps plus the ramp, in drawing units cubed.
                 drSpecal.Vol = sum;

@@ -371,5 +371,84 @@ namespace MelnoNix
             }
         }
         #endregion
+
+        #region Add StairCase
+        /// <summary>
+        /// Adds one staircase to the floor from flight lines the user picks (Esc ends the
+        /// picking). Each flight keeps or gets its LINE row ("StairCase", on AEC_StairCaseLines)
+        /// and a StairCase row of the floor in the next group: from the floor's column bottom to
+        /// its top, in risers of at most the standard riser height, with the standard tread, a
+        /// 1.0 wide flight and a 0.15 thick waist slab, a railing on the right side. The rows are
+        /// then edited in the level manager.
+        /// </summary>
+        public static void AddStairCase(ref IAcadApplication objACAD, BuildingDBase.FDRow drFloor)
+        {
+            ProESTPlus.PEDefaults.OptionsRow drOptions = ProESTMDI.ME.dsDefaults.Options[0];
+            BuildingDBase dsBuilding = ProESTMDI.ME.dsbuildingDBase;
+            GetAcadStatus(ref objACAD);
+            ManagerLayer(ref objACAD, "StairCaseLines", AcColor.acYellow, Program.TopLeftPoint, Program.BottomRightPoint);
+            Top_View(ref objACAD);
+
+            double Group = 0;
+            foreach (BuildingDBase.StairCaseRow Row in dsBuilding.StairCase.Rows)
+                if (!Row.IsNull("GP") && Row.GP > Group)
+                    Group = Row.GP;
+            Group++;
+
+            double Height = drFloor.CLT - drFloor.CLF;
+            double Steps = Math.Max(1, Math.Ceiling(Math.Round(Height / drOptions.StdRaiserHt, 6)));
+            int Flight = 0;
+            while (true)
+            {
+                object Picked, PickedPt;
+                try
+                {
+                    objACAD.ActiveDocument.Utility.GetEntity(out Picked, out PickedPt, "Select staircase flight line (Esc when done)");
+                }
+                catch
+                {
+                    break;
+                }
+                AcadEntity Ent = Picked as AcadEntity;
+                if (Ent == null || Ent.ObjectName != "AcDbLine")
+                    continue;
+                AcadLine Line = (AcadLine)Ent;
+                Line.Layer = "AEC_StairCaseLines";
+                BuildingDBase.LINERow[] Found = (BuildingDBase.LINERow[])dsBuilding.LINE.Select("H='" + Line.Handle + "'");
+                BuildingDBase.LINERow drLine;
+                Flight++;
+                if (Found.Length > 0)
+                {
+                    drLine = Found[0];
+                }
+                else
+                {
+                    double[] Sp, Ep;
+                    getEndPtsLine(Line, out Sp, out Ep);
+                    drLine = dsBuilding.LINE.AddLINERow("StairCase", Sp[0], Sp[1], Sp[2], Ep[0], Ep[1], Ep[2], "", "Flight" + Flight + " Of StairCase " + Group, Line.Handle, Line.Length, 0, 0, 0, "", "", "", "", "", Line.Angle, 0, 0, 0, 0, false, false, true);
+                }
+                BuildingDBase.StairCaseRow drStair = dsBuilding.StairCase.NewStairCaseRow();
+                drStair.FDRow = drFloor;
+                drStair.LINERow = drLine;
+                drStair.SCN = "StairCase " + Group + " Flight " + Flight;
+                drStair.GP = Group;
+                drStair.LF = drFloor.CLF;
+                drStair.LT = drFloor.CLT;
+                drStair.NoOfSteps = Steps;
+                drStair.R = Math.Round(Height / Steps, 4);
+                drStair.T = drOptions.TreadWidth;
+                drStair.FL = drLine.L;
+                drStair.LW = 1.0;
+                drStair.FW = 1.0;
+                drStair.WSW = 1.0;
+                drStair.WST = 0.15;
+                drStair.Space = 0.05;
+                drStair.Side = "Right Side";
+                drStair.Post = "Continuous";
+                drStair.WReq = true;
+                dsBuilding.StairCase.AddStairCaseRow(drStair);
+            }
+        }
+        #endregion
     }
 }
