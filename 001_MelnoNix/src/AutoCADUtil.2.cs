@@ -103,7 +103,7 @@ namespace MelnoNix
                 ckunter = 0;
                 ukunter = 0;
 
-                ProESTPlus.PEDefaults.OptionsRow op = (PEDefaults.OptionsRow)((DataTable)ProESTMDI.ME.dsDefaults.Options).Rows[0];
+                ProESTPlus.PEDefaults.OptionsRow op = (ProESTPlus.PEDefaults.OptionsRow)((DataTable)ProESTMDI.ME.dsDefaults.Options).Rows[0];
 
 
                 Int16[] xtype = new Int16[4];
