@@ -294,7 +294,7 @@ namespace MelnoNix
                 inputs.bDia = GARDENIA.UnitSystems.ConvertLength(drBeamSpec.MinDiaBar, LengthUnits.mm, LengthUnits.mm);
                 inputs.dc = GARDENIA.UnitSystems.ConvertLength(drBmMem.C, LengthUnits.mm, LengthUnits.mm);
 
-                inputs.BeamTy = RCDesigner.RCDesign.BeamType.cantilever;
+                inputs.BeamTy = RCDesigner.RCDesign.BeamType.Cantilever;
 
                 inputs.gs = drGen.MSFS;
                 inputs.gc = drGen.MSFC;

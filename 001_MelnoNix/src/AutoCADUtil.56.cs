@@ -94,7 +94,7 @@ namespace MelnoNix
                 // example, 5000 × √25 = 25000 N/mm².
                 colProps.Ec = UnitSystems.ConvertStress(Convert.ToDouble(drGen.YMConcrete) * Math.Sqrt(colProps.fck.value), (ForceUnits)(ForceUnits.N), (LengthUnits)(LengthUnits.mm), (ForceUnits)(ForceUnits.N), (LengthUnits)(LengthUnits.mm));
                 colProps.Es = UnitSystems.ConvertStress(Convert.ToDouble(drGen.YM), (ForceUnits)(ForceUnits.N), (LengthUnits)(LengthUnits.mm), (ForceUnits)(ForceUnits.N), (LengthUnits)(LengthUnits.mm));
-                colProps.BeamTy = RCDesign.BeamType.Beam;
+                colProps.BeamTy = RCDesign.BeamType.SimplySupported;
                 colProps.gs = drGen.MSFS;
                 colProps.gc = drGen.MSFC;
                 colProps.gl = drGen.DeadLoad;

@@ -92,7 +92,7 @@ namespace MelnoNix
                     {
                         op_StairCase.EndLandingLength = UnitSystems.ConvertLength(op_StairCase.EndLandingLength.value + op_StairCase.EndSupportBeamWidth.value, LengthUnits.m, LengthUnits.m);
                     }
-                    op_StairCase.nrOfSteps = drStairCase.NoOfSteps;
+                    op_StairCase.nrOfSteps = Convert.ToInt32(drStairCase.NoOfSteps);
                     op_StairCase.LiveLoad = UnitSystems.ConvertStress(drStairCase.LLoad, ForceUnits.kN, LengthUnits.m, ForceUnits.kN, LengthUnits.m);
                     op_StairCase.FinishLoad = UnitSystems.ConvertStress(drStairCase.FLoad, ForceUnits.kN, LengthUnits.m, ForceUnits.kN, LengthUnits.m);
                     op_StairCase.isLandingAtStart = true;
@@ -135,7 +135,7 @@ namespace MelnoNix
                     // metres.
                     op_StairCase.bDia = UnitSystems.ConvertLength(oS.MainBarDia, (LengthUnits)oUS.L_MinDiaBar, LengthUnits.mm);
                     op_StairCase.dc = UnitSystems.ConvertLength(oS.coverMain, (LengthUnits)oUS.L_CoverMain, LengthUnits.mm);
-                    op_StairCase.BeamTy = RCDesigner.RCDesign.BeamType.SIMPLY_SUPPORTED;
+                    op_StairCase.BeamTy = RCDesigner.RCDesign.BeamType.SimplySupported;
                     op_StairCase.gs = oGeneral.MSFS;
                     op_StairCase.gc = oGeneral.MSFC;
                     op_StairCase.gl = oGeneral.DeadLoad;

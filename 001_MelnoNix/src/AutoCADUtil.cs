@@ -275,6 +275,7 @@ namespace MelnoNix
                             oTemp = pPlines.Explode();
 
                             aObjsTemp = (object[])oTemp;
+                            aALTemp.Clear();
 
                             foreach (object pLineObj in aObjsTemp)
                             {
@@ -309,6 +310,13 @@ namespace MelnoNix
                                 ProESTMDI.ME.dsbuildingDBase.BEAM.AddBEAMRow(pFloorRow, "Line", pLineRow.ID, pLineRow.LN, pFloorRow.BLF, pFloorRow.BLT, pLineRow.L, pFloorRow.BT,
                                 "", 0, 0, 0, 0, 0, "", "", "", "", "", 0, pOR.RFBeams, 0, 0, 0, false, false, true, false, false, pFloorRow.BLT - pFloorRow.BLF);
                             }
+                            // The exploded segments and the source polyline are deleted once the
+                            // rows are made, so the drawing keeps only the text for that beam.
+                            foreach (AcadLine pRowObj in aObjsTemp)
+                            {
+                                pRowObj.Delete();
+                            }
+                            pPlines.Delete();
                         }
                         else if (applineObj.ObjectName == "AcDbLine")
                         {
@@ -376,13 +384,6 @@ namespace MelnoNix
 
                     } // For All AcadLines in the Selection Set
 
-                    // The exploded segments and the source polyline are deleted after labelling,
-                    // so the drawing keeps only the text for that beam.
-                    foreach (AcadLine pRowObj in aObjsTemp)
-                    {
-                        pRowObj.Delete();
-                    }
-                    pPlines.Delete();
                 }
             }
             catch
