@@ -254,8 +254,8 @@ namespace MelnoNix
 
                 AcadText acText = null;
                 double[] TxtInsPt2 = new double[3];
-                // The cover option is stored in metres, and this converts it to centimetres.
-                double CoverMain = ConvertLength(drGen.CoCover, LengthUnits.m, LengthUnits.cm).value; //minimum cover with no temp recol
+                // The cover option is stored in millimetres; the section is drawn in metres times SF.
+                double CoverMain = ConvertLength(drGen.CoCover, LengthUnits.mm, LengthUnits.m).value * sf; //minimum cover with no temp recol
                 // Takes the first TieHookType row whose CTID matches the configured hook. An
                 // exception is thrown, and then swallowed, if no row matches.
                 BuildingDBase.TieHookTypeRow drTieHook = (BuildingDBase.TieHookTypeRow)ProESTMDI.ME.dsbuildingDBase.TieHookType.Select("CTID='" + drColSpec.MpPhook + "'")[0];
