@@ -773,7 +773,7 @@ namespace MelnoNix {
             public int Count { get { return this.Rows.Count; } }
             public BeamSpecRow this[int index] { get { return ((BeamSpecRow)(this.Rows[index])); } }
             public void AddBeamSpecRow(BeamSpecRow row) { this.Rows.Add(row); }
-            public BeamSpecRow AddBeamSpecRow(double MinRF, double MaxRF, double C2, double MinDiaBar, double C4, double SpVMin, double C6, double C7, double MinCover, int C9, double TTMSL, double C11, int SpHMax, double SpHMin, int C14, double C15, double MinStrirrupDia, double MaxSpacEffDepth, int C18, int MainBarClr, int StirrupsClr, int C21, int C22, int C23, bool Solid, int SolidClr, int PrfHook) {
+            public BeamSpecRow AddBeamSpecRow(double MinRF, double MaxRF, double C2, double MinDiaBar, double C4, double SpVMin, double C6, double C7, double MinCover, int C9, double TTMSL, double C11, double SpHMax, double SpHMin, int C14, double C15, double MinStrirrupDia, double MaxSpacEffDepth, int C18, int MainBarClr, int StirrupsClr, int C21, int C22, int C23, bool Solid, int SolidClr, int PrfHook) {
                 BeamSpecRow rowBeamSpecRow = ((BeamSpecRow)(this.NewRow()));
                 object[] columnValuesArray = new object[] {MinRF, MaxRF, C2, MinDiaBar, C4, SpVMin, C6, C7, MinCover, C9, TTMSL, C11, SpHMax, SpHMin, C14, C15, MinStrirrupDia, MaxSpacEffDepth, C18, MainBarClr, StirrupsClr, C21, C22, C23, Solid, SolidClr, PrfHook};
                 rowBeamSpecRow.ItemArray = columnValuesArray;
@@ -816,7 +816,7 @@ namespace MelnoNix {
                 base.Columns.Add(new DataColumn("C9", typeof(int)) { DefaultValue = 0 });
                 base.Columns.Add(this.columnTTMSL = new DataColumn("TTMSL", typeof(double)) { DefaultValue = 0D });
                 base.Columns.Add(new DataColumn("C11", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(this.columnSpHMax = new DataColumn("SpHMax", typeof(int)) { DefaultValue = 0 });
+                base.Columns.Add(this.columnSpHMax = new DataColumn("SpHMax", typeof(double)) { DefaultValue = 0D });
                 base.Columns.Add(this.columnSpHMin = new DataColumn("SpHMin", typeof(double)) { DefaultValue = 0D });
                 base.Columns.Add(new DataColumn("C14", typeof(int)) { DefaultValue = 0 });
                 base.Columns.Add(new DataColumn("C15", typeof(double)) { DefaultValue = 0D });
@@ -846,7 +846,7 @@ namespace MelnoNix {
             public double SpVMin { get { return ((double)(this[this.tableBeamSpec.SpVMinColumn])); } set { this[this.tableBeamSpec.SpVMinColumn] = value; } }
             public double MinCover { get { return ((double)(this[this.tableBeamSpec.MinCoverColumn])); } set { this[this.tableBeamSpec.MinCoverColumn] = value; } }
             public double TTMSL { get { return ((double)(this[this.tableBeamSpec.TTMSLColumn])); } set { this[this.tableBeamSpec.TTMSLColumn] = value; } }
-            public int SpHMax { get { return ((int)(this[this.tableBeamSpec.SpHMaxColumn])); } set { this[this.tableBeamSpec.SpHMaxColumn] = value; } }
+            public double SpHMax { get { return ((double)(this[this.tableBeamSpec.SpHMaxColumn])); } set { this[this.tableBeamSpec.SpHMaxColumn] = value; } }
             public double SpHMin { get { return ((double)(this[this.tableBeamSpec.SpHMinColumn])); } set { this[this.tableBeamSpec.SpHMinColumn] = value; } }
             public double MinStrirrupDia { get { return ((double)(this[this.tableBeamSpec.MinStrirrupDiaColumn])); } set { this[this.tableBeamSpec.MinStrirrupDiaColumn] = value; } }
             public double MaxSpacEffDepth { get { return ((double)(this[this.tableBeamSpec.MaxSpacEffDepthColumn])); } set { this[this.tableBeamSpec.MaxSpacEffDepthColumn] = value; } }
@@ -959,7 +959,7 @@ namespace MelnoNix {
             }
             private void InitClass() {
                 base.Columns.Add(this.columnID = new DataColumn("ID", typeof(int)));
-                base.Columns.Add(this.columnColor = new DataColumn("Color", typeof(int)) { DefaultValue = 0 });
+                base.Columns.Add(this.columnColor = new DataColumn("Color", typeof(string)) { DefaultValue = "" });
                 this.Constraints.Add(new UniqueConstraint("Colors_Key", new DataColumn[] {this.columnID}, true));
                 this.columnID.AutoIncrement = true;
                 this.columnID.AutoIncrementSeed = 1;
@@ -975,7 +975,7 @@ namespace MelnoNix {
             private ColorsDataTable tableColors;
             internal ColorsRow(DataRowBuilder rb) : base(rb) { this.tableColors = ((ColorsDataTable)(this.Table)); }
             public int ID { get { return ((int)(this[this.tableColors.IDColumn])); } set { this[this.tableColors.IDColumn] = value; } }
-            public int Color { get { return ((int)(this[this.tableColors.ColorColumn])); } set { this[this.tableColors.ColorColumn] = value; } }
+            public string Color { get { return ((string)(this[this.tableColors.ColorColumn])); } set { this[this.tableColors.ColorColumn] = value; } }
         }
         [global::System.Serializable()]
         public partial class ColumnSpecDataTable : TypedTableBase<ColumnSpecRow> {
@@ -2040,7 +2040,7 @@ namespace MelnoNix {
             public int Count { get { return this.Rows.Count; } }
             public FootingSpecRow this[int index] { get { return ((FootingSpecRow)(this.Rows[index])); } }
             public void AddFootingSpecRow(FootingSpecRow row) { this.Rows.Add(row); }
-            public FootingSpecRow AddFootingSpecRow(double LeastCount, double MinCover, double C2, double C3, double C4, double C5, double C6, double C7, double C8, double C9, int MinDiaStBars, int XBarDia, int YBarDia, string C13, double C14, int NoofSteps, double StepHeight, double Stepoffset, string C18, double MinDimAboutLx, double MinDimAboutLy, double Thick, int C22, int C23, int C24, bool C25, int C26) {
+            public FootingSpecRow AddFootingSpecRow(double LeastCount, double MinCover, double C2, double C3, double C4, double C5, double C6, double C7, double C8, double C9, double MinDiaStBars, double XBarDia, double YBarDia, string C13, double C14, int NoofSteps, double StepHeight, double Stepoffset, string C18, double MinDimAboutLx, double MinDimAboutLy, double Thick, int C22, int C23, int C24, bool C25, int C26) {
                 FootingSpecRow rowFootingSpecRow = ((FootingSpecRow)(this.NewRow()));
                 object[] columnValuesArray = new object[] {LeastCount, MinCover, C2, C3, C4, C5, C6, C7, C8, C9, MinDiaStBars, XBarDia, YBarDia, C13, C14, NoofSteps, StepHeight, Stepoffset, C18, MinDimAboutLx, MinDimAboutLy, Thick, C22, C23, C24, C25, C26};
                 rowFootingSpecRow.ItemArray = columnValuesArray;
@@ -2077,9 +2077,9 @@ namespace MelnoNix {
                 base.Columns.Add(new DataColumn("C7", typeof(double)) { DefaultValue = 0D });
                 base.Columns.Add(new DataColumn("C8", typeof(double)) { DefaultValue = 0D });
                 base.Columns.Add(new DataColumn("C9", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(this.columnMinDiaStBars = new DataColumn("MinDiaStBars", typeof(int)) { DefaultValue = 0 });
-                base.Columns.Add(this.columnXBarDia = new DataColumn("XBarDia", typeof(int)) { DefaultValue = 0 });
-                base.Columns.Add(this.columnYBarDia = new DataColumn("YBarDia", typeof(int)) { DefaultValue = 0 });
+                base.Columns.Add(this.columnMinDiaStBars = new DataColumn("MinDiaStBars", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(this.columnXBarDia = new DataColumn("XBarDia", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(this.columnYBarDia = new DataColumn("YBarDia", typeof(double)) { DefaultValue = 0D });
                 base.Columns.Add(new DataColumn("C13", typeof(string)) { DefaultValue = "" });
                 base.Columns.Add(new DataColumn("C14", typeof(double)) { DefaultValue = 0D });
                 base.Columns.Add(this.columnNoofSteps = new DataColumn("NoofSteps", typeof(int)) { DefaultValue = 0 });
@@ -2105,9 +2105,9 @@ namespace MelnoNix {
             internal FootingSpecRow(DataRowBuilder rb) : base(rb) { this.tableFootingSpec = ((FootingSpecDataTable)(this.Table)); }
             public double LeastCount { get { return ((double)(this[this.tableFootingSpec.LeastCountColumn])); } set { this[this.tableFootingSpec.LeastCountColumn] = value; } }
             public double MinCover { get { return ((double)(this[this.tableFootingSpec.MinCoverColumn])); } set { this[this.tableFootingSpec.MinCoverColumn] = value; } }
-            public int MinDiaStBars { get { return ((int)(this[this.tableFootingSpec.MinDiaStBarsColumn])); } set { this[this.tableFootingSpec.MinDiaStBarsColumn] = value; } }
-            public int XBarDia { get { return ((int)(this[this.tableFootingSpec.XBarDiaColumn])); } set { this[this.tableFootingSpec.XBarDiaColumn] = value; } }
-            public int YBarDia { get { return ((int)(this[this.tableFootingSpec.YBarDiaColumn])); } set { this[this.tableFootingSpec.YBarDiaColumn] = value; } }
+            public double MinDiaStBars { get { return ((double)(this[this.tableFootingSpec.MinDiaStBarsColumn])); } set { this[this.tableFootingSpec.MinDiaStBarsColumn] = value; } }
+            public double XBarDia { get { return ((double)(this[this.tableFootingSpec.XBarDiaColumn])); } set { this[this.tableFootingSpec.XBarDiaColumn] = value; } }
+            public double YBarDia { get { return ((double)(this[this.tableFootingSpec.YBarDiaColumn])); } set { this[this.tableFootingSpec.YBarDiaColumn] = value; } }
             public int NoofSteps { get { return ((int)(this[this.tableFootingSpec.NoofStepsColumn])); } set { this[this.tableFootingSpec.NoofStepsColumn] = value; } }
             public double StepHeight { get { return ((double)(this[this.tableFootingSpec.StepHeightColumn])); } set { this[this.tableFootingSpec.StepHeightColumn] = value; } }
             public double Stepoffset { get { return ((double)(this[this.tableFootingSpec.StepoffsetColumn])); } set { this[this.tableFootingSpec.StepoffsetColumn] = value; } }
@@ -2120,23 +2120,23 @@ namespace MelnoNix {
             private DataColumn columnHT180Bnd;
             private DataColumn columnHT135Bnd;
             private DataColumn columnHT90Bnd;
-            private DataColumn columnCoCover;
             private DataColumn columnGrdConc;
             private DataColumn columnGrdSteel;
             private DataColumn columnYMConcrete;
+            private DataColumn columnCoCover;
             private DataColumn columnTorSteel_k;
             private DataColumn columnTieDia;
             private DataColumn columnMxAgg;
             private DataColumn columnLdDia;
             private DataColumn columnLdBarStr;
             private DataColumn columnLdBondStr;
-            private DataColumn columnDeadLoad;
-            private DataColumn columnLiveLoad;
             private DataColumn columnSegAngl;
             private DataColumn columnMSFC;
             private DataColumn columnDensity;
             private DataColumn columnMSFS;
             private DataColumn columnYM;
+            private DataColumn columnDeadLoad;
+            private DataColumn columnLiveLoad;
             private DataColumn columnFtgCover;
             private DataColumn columnDrawRefOn3D;
             public GeneralDataTable() {
@@ -2157,32 +2157,32 @@ namespace MelnoNix {
             public DataColumn HT180BndColumn { get { return this.columnHT180Bnd; } }
             public DataColumn HT135BndColumn { get { return this.columnHT135Bnd; } }
             public DataColumn HT90BndColumn { get { return this.columnHT90Bnd; } }
-            public DataColumn CoCoverColumn { get { return this.columnCoCover; } }
             public DataColumn GrdConcColumn { get { return this.columnGrdConc; } }
             public DataColumn GrdSteelColumn { get { return this.columnGrdSteel; } }
             public DataColumn YMConcreteColumn { get { return this.columnYMConcrete; } }
+            public DataColumn CoCoverColumn { get { return this.columnCoCover; } }
             public DataColumn TorSteel_kColumn { get { return this.columnTorSteel_k; } }
             public DataColumn TieDiaColumn { get { return this.columnTieDia; } }
             public DataColumn MxAggColumn { get { return this.columnMxAgg; } }
             public DataColumn LdDiaColumn { get { return this.columnLdDia; } }
             public DataColumn LdBarStrColumn { get { return this.columnLdBarStr; } }
             public DataColumn LdBondStrColumn { get { return this.columnLdBondStr; } }
-            public DataColumn DeadLoadColumn { get { return this.columnDeadLoad; } }
-            public DataColumn LiveLoadColumn { get { return this.columnLiveLoad; } }
             public DataColumn SegAnglColumn { get { return this.columnSegAngl; } }
             public DataColumn MSFCColumn { get { return this.columnMSFC; } }
             public DataColumn DensityColumn { get { return this.columnDensity; } }
             public DataColumn MSFSColumn { get { return this.columnMSFS; } }
             public DataColumn YMColumn { get { return this.columnYM; } }
+            public DataColumn DeadLoadColumn { get { return this.columnDeadLoad; } }
+            public DataColumn LiveLoadColumn { get { return this.columnLiveLoad; } }
             public DataColumn FtgCoverColumn { get { return this.columnFtgCover; } }
             public DataColumn DrawRefOn3DColumn { get { return this.columnDrawRefOn3D; } }
             [global::System.ComponentModel.Browsable(false)]
             public int Count { get { return this.Rows.Count; } }
             public GeneralRow this[int index] { get { return ((GeneralRow)(this.Rows[index])); } }
             public void AddGeneralRow(GeneralRow row) { this.Rows.Add(row); }
-            public GeneralRow AddGeneralRow(int HT180Bnd, int HT135Bnd, int HT90Bnd, double CoCover, double C4, double C5, double C6, double C7, double GrdConc, double GrdSteel, double C10, double YMConcrete, double C12, double TorSteel_k, double C14, double TieDia, double MxAgg, double LdDia, double LdBarStr, double LdBondStr, double DeadLoad, double LiveLoad, double SegAngl, double MSFC, double Density, double MSFS, double YM, double C27, double C28, double C29, double C30, double C31, double C32, int C33, int FtgCover, double C35, double C36, double C37, bool DrawRefOn3D) {
+            public GeneralRow AddGeneralRow(int HT180Bnd, int HT135Bnd, int HT90Bnd, double C3, double C4, double C5, double C6, double C7, double GrdConc, double GrdSteel, double C10, double YMConcrete, double CoCover, double C13, double TorSteel_k, double TieDia, double MxAgg, double LdDia, double LdBarStr, double LdBondStr, double C20, double C21, double SegAngl, double MSFC, double Density, double MSFS, double YM, double C27, double C28, double C29, double DeadLoad, double LiveLoad, double C32, int C33, double FtgCover, double C35, double C36, double C37, bool DrawRefOn3D) {
                 GeneralRow rowGeneralRow = ((GeneralRow)(this.NewRow()));
-                object[] columnValuesArray = new object[] {HT180Bnd, HT135Bnd, HT90Bnd, CoCover, C4, C5, C6, C7, GrdConc, GrdSteel, C10, YMConcrete, C12, TorSteel_k, C14, TieDia, MxAgg, LdDia, LdBarStr, LdBondStr, DeadLoad, LiveLoad, SegAngl, MSFC, Density, MSFS, YM, C27, C28, C29, C30, C31, C32, C33, FtgCover, C35, C36, C37, DrawRefOn3D};
+                object[] columnValuesArray = new object[] {HT180Bnd, HT135Bnd, HT90Bnd, C3, C4, C5, C6, C7, GrdConc, GrdSteel, C10, YMConcrete, CoCover, C13, TorSteel_k, TieDia, MxAgg, LdDia, LdBarStr, LdBondStr, C20, C21, SegAngl, MSFC, Density, MSFS, YM, C27, C28, C29, DeadLoad, LiveLoad, C32, C33, FtgCover, C35, C36, C37, DrawRefOn3D};
                 rowGeneralRow.ItemArray = columnValuesArray;
                 this.Rows.Add(rowGeneralRow);
                 return rowGeneralRow;
@@ -2197,23 +2197,23 @@ namespace MelnoNix {
                 this.columnHT180Bnd = base.Columns["HT180Bnd"];
                 this.columnHT135Bnd = base.Columns["HT135Bnd"];
                 this.columnHT90Bnd = base.Columns["HT90Bnd"];
-                this.columnCoCover = base.Columns["CoCover"];
                 this.columnGrdConc = base.Columns["GrdConc"];
                 this.columnGrdSteel = base.Columns["GrdSteel"];
                 this.columnYMConcrete = base.Columns["YMConcrete"];
+                this.columnCoCover = base.Columns["CoCover"];
                 this.columnTorSteel_k = base.Columns["TorSteel_k"];
                 this.columnTieDia = base.Columns["TieDia"];
                 this.columnMxAgg = base.Columns["MxAgg"];
                 this.columnLdDia = base.Columns["LdDia"];
                 this.columnLdBarStr = base.Columns["LdBarStr"];
                 this.columnLdBondStr = base.Columns["LdBondStr"];
-                this.columnDeadLoad = base.Columns["DeadLoad"];
-                this.columnLiveLoad = base.Columns["LiveLoad"];
                 this.columnSegAngl = base.Columns["SegAngl"];
                 this.columnMSFC = base.Columns["MSFC"];
                 this.columnDensity = base.Columns["Density"];
                 this.columnMSFS = base.Columns["MSFS"];
                 this.columnYM = base.Columns["YM"];
+                this.columnDeadLoad = base.Columns["DeadLoad"];
+                this.columnLiveLoad = base.Columns["LiveLoad"];
                 this.columnFtgCover = base.Columns["FtgCover"];
                 this.columnDrawRefOn3D = base.Columns["DrawRefOn3D"];
             }
@@ -2221,7 +2221,7 @@ namespace MelnoNix {
                 base.Columns.Add(this.columnHT180Bnd = new DataColumn("HT180Bnd", typeof(int)) { DefaultValue = 0 });
                 base.Columns.Add(this.columnHT135Bnd = new DataColumn("HT135Bnd", typeof(int)) { DefaultValue = 0 });
                 base.Columns.Add(this.columnHT90Bnd = new DataColumn("HT90Bnd", typeof(int)) { DefaultValue = 0 });
-                base.Columns.Add(this.columnCoCover = new DataColumn("CoCover", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(new DataColumn("C3", typeof(double)) { DefaultValue = 0D });
                 base.Columns.Add(new DataColumn("C4", typeof(double)) { DefaultValue = 0D });
                 base.Columns.Add(new DataColumn("C5", typeof(double)) { DefaultValue = 0D });
                 base.Columns.Add(new DataColumn("C6", typeof(double)) { DefaultValue = 0D });
@@ -2230,16 +2230,16 @@ namespace MelnoNix {
                 base.Columns.Add(this.columnGrdSteel = new DataColumn("GrdSteel", typeof(double)) { DefaultValue = 0D });
                 base.Columns.Add(new DataColumn("C10", typeof(double)) { DefaultValue = 0D });
                 base.Columns.Add(this.columnYMConcrete = new DataColumn("YMConcrete", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(new DataColumn("C12", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(this.columnCoCover = new DataColumn("CoCover", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(new DataColumn("C13", typeof(double)) { DefaultValue = 0D });
                 base.Columns.Add(this.columnTorSteel_k = new DataColumn("TorSteel_k", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(new DataColumn("C14", typeof(double)) { DefaultValue = 0D });
                 base.Columns.Add(this.columnTieDia = new DataColumn("TieDia", typeof(double)) { DefaultValue = 0D });
                 base.Columns.Add(this.columnMxAgg = new DataColumn("MxAgg", typeof(double)) { DefaultValue = 0D });
                 base.Columns.Add(this.columnLdDia = new DataColumn("LdDia", typeof(double)) { DefaultValue = 0D });
                 base.Columns.Add(this.columnLdBarStr = new DataColumn("LdBarStr", typeof(double)) { DefaultValue = 0D });
                 base.Columns.Add(this.columnLdBondStr = new DataColumn("LdBondStr", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(this.columnDeadLoad = new DataColumn("DeadLoad", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(this.columnLiveLoad = new DataColumn("LiveLoad", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(new DataColumn("C20", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(new DataColumn("C21", typeof(double)) { DefaultValue = 0D });
                 base.Columns.Add(this.columnSegAngl = new DataColumn("SegAngl", typeof(double)) { DefaultValue = 0D });
                 base.Columns.Add(this.columnMSFC = new DataColumn("MSFC", typeof(double)) { DefaultValue = 0D });
                 base.Columns.Add(this.columnDensity = new DataColumn("Density", typeof(double)) { DefaultValue = 0D });
@@ -2248,11 +2248,11 @@ namespace MelnoNix {
                 base.Columns.Add(new DataColumn("C27", typeof(double)) { DefaultValue = 0D });
                 base.Columns.Add(new DataColumn("C28", typeof(double)) { DefaultValue = 0D });
                 base.Columns.Add(new DataColumn("C29", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(new DataColumn("C30", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(new DataColumn("C31", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(this.columnDeadLoad = new DataColumn("DeadLoad", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(this.columnLiveLoad = new DataColumn("LiveLoad", typeof(double)) { DefaultValue = 0D });
                 base.Columns.Add(new DataColumn("C32", typeof(double)) { DefaultValue = 0D });
                 base.Columns.Add(new DataColumn("C33", typeof(int)) { DefaultValue = 0 });
-                base.Columns.Add(this.columnFtgCover = new DataColumn("FtgCover", typeof(int)) { DefaultValue = 0 });
+                base.Columns.Add(this.columnFtgCover = new DataColumn("FtgCover", typeof(double)) { DefaultValue = 0D });
                 base.Columns.Add(new DataColumn("C35", typeof(double)) { DefaultValue = 0D });
                 base.Columns.Add(new DataColumn("C36", typeof(double)) { DefaultValue = 0D });
                 base.Columns.Add(new DataColumn("C37", typeof(double)) { DefaultValue = 0D });
@@ -2269,24 +2269,24 @@ namespace MelnoNix {
             public int HT180Bnd { get { return ((int)(this[this.tableGeneral.HT180BndColumn])); } set { this[this.tableGeneral.HT180BndColumn] = value; } }
             public int HT135Bnd { get { return ((int)(this[this.tableGeneral.HT135BndColumn])); } set { this[this.tableGeneral.HT135BndColumn] = value; } }
             public int HT90Bnd { get { return ((int)(this[this.tableGeneral.HT90BndColumn])); } set { this[this.tableGeneral.HT90BndColumn] = value; } }
-            public double CoCover { get { return ((double)(this[this.tableGeneral.CoCoverColumn])); } set { this[this.tableGeneral.CoCoverColumn] = value; } }
             public double GrdConc { get { return ((double)(this[this.tableGeneral.GrdConcColumn])); } set { this[this.tableGeneral.GrdConcColumn] = value; } }
             public double GrdSteel { get { return ((double)(this[this.tableGeneral.GrdSteelColumn])); } set { this[this.tableGeneral.GrdSteelColumn] = value; } }
             public double YMConcrete { get { return ((double)(this[this.tableGeneral.YMConcreteColumn])); } set { this[this.tableGeneral.YMConcreteColumn] = value; } }
+            public double CoCover { get { return ((double)(this[this.tableGeneral.CoCoverColumn])); } set { this[this.tableGeneral.CoCoverColumn] = value; } }
             public double TorSteel_k { get { return ((double)(this[this.tableGeneral.TorSteel_kColumn])); } set { this[this.tableGeneral.TorSteel_kColumn] = value; } }
             public double TieDia { get { return ((double)(this[this.tableGeneral.TieDiaColumn])); } set { this[this.tableGeneral.TieDiaColumn] = value; } }
             public double MxAgg { get { return ((double)(this[this.tableGeneral.MxAggColumn])); } set { this[this.tableGeneral.MxAggColumn] = value; } }
             public double LdDia { get { return ((double)(this[this.tableGeneral.LdDiaColumn])); } set { this[this.tableGeneral.LdDiaColumn] = value; } }
             public double LdBarStr { get { return ((double)(this[this.tableGeneral.LdBarStrColumn])); } set { this[this.tableGeneral.LdBarStrColumn] = value; } }
             public double LdBondStr { get { return ((double)(this[this.tableGeneral.LdBondStrColumn])); } set { this[this.tableGeneral.LdBondStrColumn] = value; } }
-            public double DeadLoad { get { return ((double)(this[this.tableGeneral.DeadLoadColumn])); } set { this[this.tableGeneral.DeadLoadColumn] = value; } }
-            public double LiveLoad { get { return ((double)(this[this.tableGeneral.LiveLoadColumn])); } set { this[this.tableGeneral.LiveLoadColumn] = value; } }
             public double SegAngl { get { return ((double)(this[this.tableGeneral.SegAnglColumn])); } set { this[this.tableGeneral.SegAnglColumn] = value; } }
             public double MSFC { get { return ((double)(this[this.tableGeneral.MSFCColumn])); } set { this[this.tableGeneral.MSFCColumn] = value; } }
             public double Density { get { return ((double)(this[this.tableGeneral.DensityColumn])); } set { this[this.tableGeneral.DensityColumn] = value; } }
             public double MSFS { get { return ((double)(this[this.tableGeneral.MSFSColumn])); } set { this[this.tableGeneral.MSFSColumn] = value; } }
             public double YM { get { return ((double)(this[this.tableGeneral.YMColumn])); } set { this[this.tableGeneral.YMColumn] = value; } }
-            public int FtgCover { get { return ((int)(this[this.tableGeneral.FtgCoverColumn])); } set { this[this.tableGeneral.FtgCoverColumn] = value; } }
+            public double DeadLoad { get { return ((double)(this[this.tableGeneral.DeadLoadColumn])); } set { this[this.tableGeneral.DeadLoadColumn] = value; } }
+            public double LiveLoad { get { return ((double)(this[this.tableGeneral.LiveLoadColumn])); } set { this[this.tableGeneral.LiveLoadColumn] = value; } }
+            public double FtgCover { get { return ((double)(this[this.tableGeneral.FtgCoverColumn])); } set { this[this.tableGeneral.FtgCoverColumn] = value; } }
             public bool DrawRefOn3D { get { return ((bool)(this[this.tableGeneral.DrawRefOn3DColumn])); } set { this[this.tableGeneral.DrawRefOn3DColumn] = value; } }
         }
         [global::System.Serializable()]
@@ -3434,7 +3434,7 @@ namespace MelnoNix {
             public int Count { get { return this.Rows.Count; } }
             public StairCaseSpecRow this[int index] { get { return ((StairCaseSpecRow)(this.Rows[index])); } }
             public void AddStairCaseSpecRow(StairCaseSpecRow row) { this.Rows.Add(row); }
-            public StairCaseSpecRow AddStairCaseSpecRow(double C0, double C1, double FinishesLoad, double LiveLoad, double MaxRiser, double MinTread, double C6, double C7, double MainBarDia, double DistBarDia, int C10, double coverMain, double DC, int C13, int C14, int DistBarSpacing, int StartingSupportBeamWidth) {
+            public StairCaseSpecRow AddStairCaseSpecRow(double C0, double C1, double FinishesLoad, double LiveLoad, double MaxRiser, double MinTread, double C6, double C7, double MainBarDia, double DistBarDia, int C10, double coverMain, double DC, int C13, int C14, double DistBarSpacing, double StartingSupportBeamWidth) {
                 StairCaseSpecRow rowStairCaseSpecRow = ((StairCaseSpecRow)(this.NewRow()));
                 object[] columnValuesArray = new object[] {C0, C1, FinishesLoad, LiveLoad, MaxRiser, MinTread, C6, C7, MainBarDia, DistBarDia, C10, coverMain, DC, C13, C14, DistBarSpacing, StartingSupportBeamWidth};
                 rowStairCaseSpecRow.ItemArray = columnValuesArray;
@@ -3475,8 +3475,8 @@ namespace MelnoNix {
                 base.Columns.Add(this.columnDC = new DataColumn("DC", typeof(double)) { DefaultValue = 0D });
                 base.Columns.Add(new DataColumn("C13", typeof(int)) { DefaultValue = 0 });
                 base.Columns.Add(new DataColumn("C14", typeof(int)) { DefaultValue = 0 });
-                base.Columns.Add(this.columnDistBarSpacing = new DataColumn("DistBarSpacing", typeof(int)) { DefaultValue = 0 });
-                base.Columns.Add(this.columnStartingSupportBeamWidth = new DataColumn("StartingSupportBeamWidth", typeof(int)) { DefaultValue = 0 });
+                base.Columns.Add(this.columnDistBarSpacing = new DataColumn("DistBarSpacing", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(this.columnStartingSupportBeamWidth = new DataColumn("StartingSupportBeamWidth", typeof(double)) { DefaultValue = 0D });
             }
             public StairCaseSpecRow NewStairCaseSpecRow() { return ((StairCaseSpecRow)(this.NewRow())); }
             protected override DataRow NewRowFromBuilder(DataRowBuilder builder) { return new StairCaseSpecRow(builder); }
@@ -3494,8 +3494,8 @@ namespace MelnoNix {
             public double DistBarDia { get { return ((double)(this[this.tableStairCaseSpec.DistBarDiaColumn])); } set { this[this.tableStairCaseSpec.DistBarDiaColumn] = value; } }
             public double coverMain { get { return ((double)(this[this.tableStairCaseSpec.coverMainColumn])); } set { this[this.tableStairCaseSpec.coverMainColumn] = value; } }
             public double DC { get { return ((double)(this[this.tableStairCaseSpec.DCColumn])); } set { this[this.tableStairCaseSpec.DCColumn] = value; } }
-            public int DistBarSpacing { get { return ((int)(this[this.tableStairCaseSpec.DistBarSpacingColumn])); } set { this[this.tableStairCaseSpec.DistBarSpacingColumn] = value; } }
-            public int StartingSupportBeamWidth { get { return ((int)(this[this.tableStairCaseSpec.StartingSupportBeamWidthColumn])); } set { this[this.tableStairCaseSpec.StartingSupportBeamWidthColumn] = value; } }
+            public double DistBarSpacing { get { return ((double)(this[this.tableStairCaseSpec.DistBarSpacingColumn])); } set { this[this.tableStairCaseSpec.DistBarSpacingColumn] = value; } }
+            public double StartingSupportBeamWidth { get { return ((double)(this[this.tableStairCaseSpec.StartingSupportBeamWidthColumn])); } set { this[this.tableStairCaseSpec.StartingSupportBeamWidthColumn] = value; } }
         }
         [global::System.Serializable()]
         public partial class StructureClassDataTable : TypedTableBase<StructureClassRow> {
@@ -4795,12 +4795,12 @@ namespace MelnoNix {
             private DataColumn columnHup;
             private DataColumn columnHdown;
             private DataColumn columnUpSlope;
-            private DataColumn columnFeatureType;
+            private DataColumn columnDownSlope;
             private DataColumn columnLup;
             private DataColumn columnLdown;
             private DataColumn columnXup;
             private DataColumn columnXdown;
-            private DataColumn columnDownSlope;
+            private DataColumn columnFeatureType;
             private DataColumn columnC_up;
             private DataColumn columnC_down;
             private DataColumn columns_up;
@@ -4825,12 +4825,12 @@ namespace MelnoNix {
             public DataColumn HupColumn { get { return this.columnHup; } }
             public DataColumn HdownColumn { get { return this.columnHdown; } }
             public DataColumn UpSlopeColumn { get { return this.columnUpSlope; } }
-            public DataColumn FeatureTypeColumn { get { return this.columnFeatureType; } }
+            public DataColumn DownSlopeColumn { get { return this.columnDownSlope; } }
             public DataColumn LupColumn { get { return this.columnLup; } }
             public DataColumn LdownColumn { get { return this.columnLdown; } }
             public DataColumn XupColumn { get { return this.columnXup; } }
             public DataColumn XdownColumn { get { return this.columnXdown; } }
-            public DataColumn DownSlopeColumn { get { return this.columnDownSlope; } }
+            public DataColumn FeatureTypeColumn { get { return this.columnFeatureType; } }
             public DataColumn C_upColumn { get { return this.columnC_up; } }
             public DataColumn C_downColumn { get { return this.columnC_down; } }
             public DataColumn s_upColumn { get { return this.columns_up; } }
@@ -4840,9 +4840,9 @@ namespace MelnoNix {
             public int Count { get { return this.Rows.Count; } }
             public WindK3Row this[int index] { get { return ((WindK3Row)(this.Rows[index])); } }
             public void AddWindK3Row(WindK3Row row) { this.Rows.Add(row); }
-            public WindK3Row AddWindK3Row(double Z, double Hup, double Hdown, double UpSlope, double FeatureType, double Lup, double Ldown, double Xup, double Xdown, int DownSlope, double C10, double C11, double C_up, double C_down, double s_up, double s_down, double C16, double C17, bool IsTopoEffect, double C19) {
+            public WindK3Row AddWindK3Row(double Z, double Hup, double Hdown, double UpSlope, double DownSlope, double Lup, double Ldown, double Xup, double Xdown, int FeatureType, double C10, double C11, double C_up, double C_down, double s_up, double s_down, double C16, double C17, bool IsTopoEffect, double C19) {
                 WindK3Row rowWindK3Row = ((WindK3Row)(this.NewRow()));
-                object[] columnValuesArray = new object[] {Z, Hup, Hdown, UpSlope, FeatureType, Lup, Ldown, Xup, Xdown, DownSlope, C10, C11, C_up, C_down, s_up, s_down, C16, C17, IsTopoEffect, C19};
+                object[] columnValuesArray = new object[] {Z, Hup, Hdown, UpSlope, DownSlope, Lup, Ldown, Xup, Xdown, FeatureType, C10, C11, C_up, C_down, s_up, s_down, C16, C17, IsTopoEffect, C19};
                 rowWindK3Row.ItemArray = columnValuesArray;
                 this.Rows.Add(rowWindK3Row);
                 return rowWindK3Row;
@@ -4858,12 +4858,12 @@ namespace MelnoNix {
                 this.columnHup = base.Columns["Hup"];
                 this.columnHdown = base.Columns["Hdown"];
                 this.columnUpSlope = base.Columns["UpSlope"];
-                this.columnFeatureType = base.Columns["FeatureType"];
+                this.columnDownSlope = base.Columns["DownSlope"];
                 this.columnLup = base.Columns["Lup"];
                 this.columnLdown = base.Columns["Ldown"];
                 this.columnXup = base.Columns["Xup"];
                 this.columnXdown = base.Columns["Xdown"];
-                this.columnDownSlope = base.Columns["DownSlope"];
+                this.columnFeatureType = base.Columns["FeatureType"];
                 this.columnC_up = base.Columns["C_up"];
                 this.columnC_down = base.Columns["C_down"];
                 this.columns_up = base.Columns["s_up"];
@@ -4875,12 +4875,12 @@ namespace MelnoNix {
                 base.Columns.Add(this.columnHup = new DataColumn("Hup", typeof(double)) { DefaultValue = 0D });
                 base.Columns.Add(this.columnHdown = new DataColumn("Hdown", typeof(double)) { DefaultValue = 0D });
                 base.Columns.Add(this.columnUpSlope = new DataColumn("UpSlope", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(this.columnFeatureType = new DataColumn("FeatureType", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(this.columnDownSlope = new DataColumn("DownSlope", typeof(double)) { DefaultValue = 0D });
                 base.Columns.Add(this.columnLup = new DataColumn("Lup", typeof(double)) { DefaultValue = 0D });
                 base.Columns.Add(this.columnLdown = new DataColumn("Ldown", typeof(double)) { DefaultValue = 0D });
                 base.Columns.Add(this.columnXup = new DataColumn("Xup", typeof(double)) { DefaultValue = 0D });
                 base.Columns.Add(this.columnXdown = new DataColumn("Xdown", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(this.columnDownSlope = new DataColumn("DownSlope", typeof(int)) { DefaultValue = 0 });
+                base.Columns.Add(this.columnFeatureType = new DataColumn("FeatureType", typeof(int)) { DefaultValue = 0 });
                 base.Columns.Add(new DataColumn("C10", typeof(double)) { DefaultValue = 0D });
                 base.Columns.Add(new DataColumn("C11", typeof(double)) { DefaultValue = 0D });
                 base.Columns.Add(this.columnC_up = new DataColumn("C_up", typeof(double)) { DefaultValue = 0D });
@@ -4904,12 +4904,12 @@ namespace MelnoNix {
             public double Hup { get { return ((double)(this[this.tableWindK3.HupColumn])); } set { this[this.tableWindK3.HupColumn] = value; } }
             public double Hdown { get { return ((double)(this[this.tableWindK3.HdownColumn])); } set { this[this.tableWindK3.HdownColumn] = value; } }
             public double UpSlope { get { return ((double)(this[this.tableWindK3.UpSlopeColumn])); } set { this[this.tableWindK3.UpSlopeColumn] = value; } }
-            public double FeatureType { get { return ((double)(this[this.tableWindK3.FeatureTypeColumn])); } set { this[this.tableWindK3.FeatureTypeColumn] = value; } }
+            public double DownSlope { get { return ((double)(this[this.tableWindK3.DownSlopeColumn])); } set { this[this.tableWindK3.DownSlopeColumn] = value; } }
             public double Lup { get { return ((double)(this[this.tableWindK3.LupColumn])); } set { this[this.tableWindK3.LupColumn] = value; } }
             public double Ldown { get { return ((double)(this[this.tableWindK3.LdownColumn])); } set { this[this.tableWindK3.LdownColumn] = value; } }
             public double Xup { get { return ((double)(this[this.tableWindK3.XupColumn])); } set { this[this.tableWindK3.XupColumn] = value; } }
             public double Xdown { get { return ((double)(this[this.tableWindK3.XdownColumn])); } set { this[this.tableWindK3.XdownColumn] = value; } }
-            public int DownSlope { get { return ((int)(this[this.tableWindK3.DownSlopeColumn])); } set { this[this.tableWindK3.DownSlopeColumn] = value; } }
+            public int FeatureType { get { return ((int)(this[this.tableWindK3.FeatureTypeColumn])); } set { this[this.tableWindK3.FeatureTypeColumn] = value; } }
             public double C_up { get { return ((double)(this[this.tableWindK3.C_upColumn])); } set { this[this.tableWindK3.C_upColumn] = value; } }
             public double C_down { get { return ((double)(this[this.tableWindK3.C_downColumn])); } set { this[this.tableWindK3.C_downColumn] = value; } }
             public double s_up { get { return ((double)(this[this.tableWindK3.s_upColumn])); } set { this[this.tableWindK3.s_upColumn] = value; } }
