@@ -120,7 +120,7 @@ namespace MelnoNix
                     AECDXFWriter.WriteDXF_2DCircle(AECDXFWriter.StreamWriterInit(AECDXFWriter.Section.Entitys), AECDXFWriter.LayerName, InsertPoint, d);
                     // The DXF text uses the same offsets as the CAD path, applied to a new array
                     // so InsertPoint stays at the centre.
-                    AECDXFWriter.WriteDXF_2DText(AECDXFWriter.LayerName, new double[] { InsertPoint[0] - 0.35, InsertPoint[1] - 0.10, InsertPoint[2] }, 0.2, Bname0, null, null, AECDXFWriter.TextAlignment.HA_LEFT, null, AECDXFWriter.TextGeneration.TG_NORMAL, null, "Tahoma");
+                    AECDXFWriter.WriteDXF_2DText(AECDXFWriter.LayerName, new double[] { InsertPoint[0] - 0.35, InsertPoint[1] - 0.10, InsertPoint[2] }, 0.2, Bname0, null, null, AECDXFWriter.TextAlignment.Left, null, AECDXFWriter.TextGeneration.None, null, "Tahoma");
 
                 }
             }

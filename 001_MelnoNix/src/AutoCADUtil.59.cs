@@ -13,8 +13,10 @@ namespace MelnoNix
     public partial class AutoCADUtil
     {
         /// <summary>
-        /// Waits until AutoCAD is there and idle (no command running), polling for up to a
-        /// minute. True when it is ready; false when it never became ready.
+        /// Waits until AutoCAD is there (the loader may still be starting it) and idle, polling
+        /// for up to a minute: a busy AutoCAD rejects calls ("call was rejected by callee",
+        /// "retry later") until it is done. True when it answers; false when it never did, or at
+        /// once when it has gone (the server is unavailable).
         /// </summary>
         public static bool GetAcadStatus(ref IAcadApplication objACAD)
         {
@@ -22,11 +24,14 @@ namespace MelnoNix
             {
                 try
                 {
-                    // A busy AutoCAD rejects the call; that counts as not yet idle.
-                    if (objACAD != null && objACAD.GetAcadState().IsQuiescent)
+                    if (objACAD != null && objACAD.ActiveDocument != null)
                         return true;
                 }
-                catch { }
+                catch (System.Runtime.InteropServices.COMException exp)
+                {
+                    if (exp.ErrorCode != unchecked((int)0x80010001) && exp.ErrorCode != unchecked((int)0x8001010A))
+                        return false;
+                }
                 System.Threading.Thread.Sleep(100);
             }
             return false;
@@ -389,10 +394,14 @@ namespace MelnoNix
             ManagerLayer(ref objACAD, "StairCaseLines", AcColor.acYellow, Program.TopLeftPoint, Program.BottomRightPoint);
             Top_View(ref objACAD);
 
-            double Group = 0;
+            // Groups are numbered; the new staircase takes the next number.
+            int Group = 0;
             foreach (BuildingDBase.StairCaseRow Row in dsBuilding.StairCase.Rows)
-                if (!Row.IsNull("GP") && Row.GP > Group)
-                    Group = Row.GP;
+            {
+                int Nr;
+                if (!Row.IsNull("GP") && int.TryParse(Row.GP.Trim(), out Nr) && Nr > Group)
+                    Group = Nr;
+            }
             Group++;
 
             double Height = drFloor.CLT - drFloor.CLF;
@@ -431,10 +440,10 @@ namespace MelnoNix
                 drStair.FDRow = drFloor;
                 drStair.LINERow = drLine;
                 drStair.SCN = "StairCase " + Group + " Flight " + Flight;
-                drStair.GP = Group;
+                drStair.GP = Group.ToString();
                 drStair.LF = drFloor.CLF;
                 drStair.LT = drFloor.CLT;
-                drStair.NoOfSteps = Steps;
+                drStair.NoOfSteps = (int)Steps;
                 drStair.R = Math.Round(Height / Steps, 4);
                 drStair.T = drOptions.TreadWidth;
                 drStair.FL = drLine.L;
