@@ -509,13 +509,12 @@ namespace MelnoNix
                 double[] OrginalPolyLineCoordinates = (double[])InputPL.Coordinates;
                 double[] CloseStatusPolyLineCoordinates = new double[OrginalPolyLineCoordinates.Length];
 
-                // A repeated closing vertex is dropped. Note this slices off three values, not
-                // two, so the last kept y is lost.
+                // A repeated closing vertex (its x and y) is dropped.
                 if (OrginalPolyLineCoordinates[0] == OrginalPolyLineCoordinates[OrginalPolyLineCoordinates.Length - 2]
                     && OrginalPolyLineCoordinates[1] == OrginalPolyLineCoordinates[OrginalPolyLineCoordinates.Length - 1])
                 {
-                    CloseStatusPolyLineCoordinates = new double[OrginalPolyLineCoordinates.Length - 1 - 2];
-                    for (i = 0; i < OrginalPolyLineCoordinates.Length - 1 - 2; i++)
+                    CloseStatusPolyLineCoordinates = new double[OrginalPolyLineCoordinates.Length - 2];
+                    for (i = 0; i < OrginalPolyLineCoordinates.Length - 2; i++)
                     {
                         CloseStatusPolyLineCoordinates[i] = OrginalPolyLineCoordinates[i];
                     }
