@@ -1,10 +1,9 @@
 using System;
 using System.Windows.Forms;
-using BuildingDefaults;
 using Autodesk.AutoCAD.Interop;
 using Autodesk.AutoCAD.Interop.Common;
 using Microsoft.Win32;
-using PEService;
+using Type = MelnoNix.Railings.Type;
 namespace MelnoNix
 {
     public partial class AutoCADUtil

@@ -592,9 +592,9 @@ namespace MelnoNix
                // The order matters: open the HTML file, write the rows, end the table and body,
                // then close. The same file name is used by every schedule handler.
                HTMLUtil.HTMLFileOpenToWrite(scfileName, HTMLUtil.FCBSType.Columns);
-               // In STCHTM mode the column is written to the open HTML schedule instead of
+               // In BBS mode the column is written to the open HTML schedule instead of
                // AutoCAD, so a zero origin is passed.
-               AutoCADUtil.DrawRebarColumn2DPolygon(AutoCADUtil.ReportMode.STCHTM, colCurrent, new double[] { 0, 0, 0 });
+               AutoCADUtil.DrawRebarColumn2DPolygon(AutoCADUtil.ReportMode.BBS, colCurrent, new double[] { 0, 0, 0 });
                HTMLUtil.HTMLEndTitleWithTableAndBody();
                HTMLUtil.HTMLFileClose();
 
@@ -616,7 +616,7 @@ namespace MelnoNix
             // go into the same file.
             foreach (BuildingDBase.COLRow colRow in colRows)
             {
-                AutoCADUtil.DrawRebarColumn2DPolygon(AutoCADUtil.ReportMode.STCHTM, colRow, new double[] { 0, 0, 0 });
+                AutoCADUtil.DrawRebarColumn2DPolygon(AutoCADUtil.ReportMode.BBS, colRow, new double[] { 0, 0, 0 });
             }
             HTMLUtil.HTMLEndTitleWithTableAndBody();
             HTMLUtil.HTMLFileClose();
@@ -638,7 +638,7 @@ namespace MelnoNix
                 BuildingDBase.COLRow[] colRows = row.GetCOLRows();
                 foreach (BuildingDBase.COLRow colRow in colRows)
                 {
-                    AutoCADUtil.DrawRebarColumn2DPolygon(AutoCADUtil.ReportMode.STCHTM, colRow, new double[] { 0, 0, 0 });
+                    AutoCADUtil.DrawRebarColumn2DPolygon(AutoCADUtil.ReportMode.BBS, colRow, new double[] { 0, 0, 0 });
                 }
             }
             HTMLUtil.HTMLEndTitleWithTableAndBody();
