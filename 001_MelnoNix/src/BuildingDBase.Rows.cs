@@ -131,7 +131,7 @@ namespace MelnoNix {
                 return floor == null ? new BEAMRow[0] : floor.GetBEAMRows();
             }
 
-            // The beam of the same floor that starts where this one ends.
+            // The beam of the same floor that starts where this one ends, running on in its direction.
             public BEAMRow NextBeam {
                 get {
                     double[] end = this.EndPoint;
@@ -139,13 +139,13 @@ namespace MelnoNix {
                     foreach (BEAMRow b in this.FloorBeams()) {
                         if (b == this) continue;
                         double[] s = b.StartPoint;
-                        if (s != null && SamePoint(s, end)) return b;
+                        if (s != null && SamePoint(s, end) && this.RunsOnWith(b)) return b;
                     }
                     return null;
                 }
             }
 
-            // The beam of the same floor that ends where this one starts.
+            // The beam of the same floor that ends where this one starts, running on in its direction.
             public BEAMRow PreviousBeam {
                 get {
                     double[] start = this.StartPoint;
@@ -153,10 +153,17 @@ namespace MelnoNix {
                     foreach (BEAMRow b in this.FloorBeams()) {
                         if (b == this) continue;
                         double[] e = b.EndPoint;
-                        if (e != null && SamePoint(e, start)) return b;
+                        if (e != null && SamePoint(e, start) && this.RunsOnWith(b)) return b;
                     }
                     return null;
                 }
+            }
+
+            // Both beams point the same way (a beam meeting this one at an angle starts no chain with it).
+            private bool RunsOnWith(BEAMRow b) {
+                double[] s1 = this.StartPoint, e1 = this.EndPoint, s2 = b.StartPoint, e2 = b.EndPoint;
+                double ax = e1[0] - s1[0], ay = e1[1] - s1[1], bx = e2[0] - s2[0], by = e2[1] - s2[1];
+                return Math.Abs(ax * by - ay * bx) <= 1e-6 * Math.Sqrt((ax * ax + ay * ay) * (bx * bx + by * by)) && ax * bx + ay * by > 0;
             }
 
             // First and last beam of the chain this beam belongs to (a closed ring stops where it began).

@@ -293,6 +293,8 @@ namespace MelnoNix
                     // The slab is found by the current floor and the selected slab ID, and at
                     // least one must match.
                     BuildingDBase.SLABRow slb = (BuildingDBase.SLABRow)ME.dsbuildingDBase.SLAB.Select("FID=" + Program.CurrentFloor + "AND ID=" + LevelManager.CurSlabID)[0];
+                    if (slb.GetSlabPitsRows().Length == 0)
+                        GetSlabPits(slb.FDRow, slb);
 
                     if (slb.GetSlabPitsRows().Length > 0)
                     {
@@ -310,8 +312,8 @@ namespace MelnoNix
                             // Each panel is designed for all slab types and written into the file
                             // opened above.
                             AutoCADUtil.DesignSlabIsolated(SlabPitRow, AutoCADUtil.SlabType.All);
-                            HTMLUtil.HTMLFileClose();
                         }
+                        HTMLUtil.HTMLFileClose();
 
                         if (PEWizard.cMsgBox("Done! Do you want to Open?") == DialogResult.Yes)
                         {
@@ -342,6 +344,9 @@ namespace MelnoNix
                 if (LevelManager.dgvCurrent.SelectedCells.Count > 0)
                 {
                     BuildingDBase.FDRow fd = ME.dsbuildingDBase.FD.FindByID(Convert.ToInt32(Program.CurrentFloor));
+                    if (fd.GetSlabPitsRows().Length == 0)
+                        foreach (BuildingDBase.SLABRow slb in fd.GetSLABRows())
+                            GetSlabPits(fd, slb);
 
                     if (fd.GetSlabPitsRows().Length > 0)
                     {
@@ -354,8 +359,8 @@ namespace MelnoNix
                         {
                             BuildingDBase.SlabPitsRow SlbPit = fd.GetSlabPitsRows()[spi];
                             AutoCADUtil.DesignSlabIsolated(SlbPit, AutoCADUtil.SlabType.All);
-                            HTMLUtil.HTMLFileClose();
                         }
+                        HTMLUtil.HTMLFileClose();
                         if (PEWizard.cMsgBox("Done! Do you want to Open?") == DialogResult.Yes)
                         {
                             System.Diagnostics.Process.Start(HTMLUtil.BBSFilesFolderPath + Title + ".html");
@@ -378,7 +383,48 @@ namespace MelnoNix
         }
 
         private void tsmDesignSlabAllFloors_Click(object sender, EventArgs e)
-        { }
+        {
+            try
+            {
+                // As the floor design, for every floor into one file; a floor without panels
+                // gets them from its slabs first.
+                string Title = "Slab Design (All Floors)";
+                bool opened = false;
+                foreach (BuildingDBase.FDRow fd in ME.dsbuildingDBase.FD)
+                {
+                    if (fd.GetSlabPitsRows().Length == 0)
+                    {
+                        foreach (BuildingDBase.SLABRow slb in fd.GetSLABRows())
+                            GetSlabPits(fd, slb);
+                    }
+                    foreach (BuildingDBase.SlabPitsRow SlbPit in fd.GetSlabPitsRows())
+                    {
+                        if (!opened)
+                        {
+                            HTMLUtil.HTMLFileOpenToWriteForDesigns(Title, HTMLUtil.FCBSType.Slabs);
+                            opened = true;
+                        }
+                        AutoCADUtil.DesignSlabIsolated(SlbPit, AutoCADUtil.SlabType.All);
+                    }
+                }
+                if (opened)
+                {
+                    HTMLUtil.HTMLFileClose();
+                    if (PEWizard.cMsgBox("Done! Do you want to Open?") == DialogResult.Yes)
+                    {
+                        System.Diagnostics.Process.Start(HTMLUtil.BBSFilesFolderPath + Title + ".html");
+                    }
+                }
+                else
+                {
+                    PEWizard.wMsgBox("Panels are not Generated.");
+                }
+            }
+            catch (Exception ex)
+            {
+                ErrorSystem.TraceService("Error Message : " + ex.Message + ", Method Name : " + System.Reflection.MethodBase.GetCurrentMethod().Name.ToString() + ", Time : " + DateTime.Now);
+            }
+        }
 
         #endregion
 
