@@ -257,15 +257,13 @@ namespace MelnoNix
                 drGenSpec.SC_harmful = Convert.ToDouble(txtCrackWidth_harmful.Text);
                 drGenSpec.SC_Agg = Convert.ToDouble(txtCrackWidth_Agg.Text);
 
-                // The five stresses are saved from the Stress fields, not from their textboxes.
-                // Those fields are only assigned outside this file, so if they are never set this
-                // throws NullReferenceException, which is logged and leaves the dialog open with
-                // the rows partly updated.
-                drGenSpec.BasicStress = Convert.ToDouble(this.BasicStress.value.ToString());
-                drGenSpec.BasicStressLmt = Convert.ToDouble(this.StressBSlmt.value.ToString());
-                drGenSpec.Tensile = Convert.ToDouble(this.StressTensile.value.ToString());
-                drGenSpec.ShearStressMax = Convert.ToDouble(this.ShearStress.value.ToString());
-                drGenSpec.ShearStressLmt = Convert.ToDouble(this.ShearStressLmt.value.ToString());
+                // The five stresses are saved from their textboxes, which hold the loaded value or,
+                // after a unit change, the converted one.
+                drGenSpec.BasicStress = Convert.ToDouble(this.txt_BasicStress.Text);
+                drGenSpec.BasicStressLmt = Convert.ToDouble(this.txt_BSlmt.Text);
+                drGenSpec.Tensile = Convert.ToDouble(this.txt_Tensile.Text);
+                drGenSpec.ShearStressMax = Convert.ToDouble(this.txt_ShearStress.Text);
+                drGenSpec.ShearStressLmt = Convert.ToDouble(this.txt_ShearStressLmt.Text);
                 drGeneral.DrawRefOn3D = chkDraw3D.Checked == true ? true : false;
 
                 // This keeps the application path up to and including its last backslash, so the
