@@ -631,19 +631,37 @@ namespace MelnoNix
         }
         protected internal static void ShowReBarSpecs(Component component)
         {
+            ShowReBarSpecs();
         }
         protected internal static void ShowReBarDefaults(Component component)
         {
+            ShowReBarDefaults();
         }
+        /// <summary>
+        /// Rebar specifications: the general specifications dialog, as Specifications > General.
+        /// </summary>
         protected internal static void ShowReBarSpecs()
         {
+            RebarGeneralSpecs RGP = new RebarGeneralSpecs();
+            RGP.ShowDialog();
         }
+        /// <summary>
+        /// Rebar defaults: the Defaults, FootingDefaults and SlabDefaults tables that the
+        /// detailing starts from, saved to PERDefaults.dat as the specification dialogs do.
+        /// </summary>
         protected internal static void ShowReBarDefaults()
         {
+            RebarSpecsDialog RDD = new RebarSpecsDialog();
+            RDD.Text = "Rebar Defaults";
+            RDD.AddTable(ME.dsReBarOptions.Defaults, "Defaults", false);
+            RDD.AddTable(ME.dsReBarOptions.FootingDefaults, "Footing Defaults", false);
+            RDD.AddTable(ME.dsReBarOptions.SlabDefaults, "Slab Defaults", false);
+            RDD.ShowDialog();
         }
 
         private void tsmSpecificationsDefaults_Click(object sender, EventArgs e)
         {
+            ShowReBarDefaults();
         }
     }
 }

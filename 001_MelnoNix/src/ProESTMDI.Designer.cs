@@ -844,7 +844,8 @@ namespace MelnoNix
 
         private void dDToolStripMenuItem_Click(object sender, EventArgs e)
         {
-
+            DuctileDetailing DD = new DuctileDetailing();
+            DD.ShowDialog();
         }
 
 
