@@ -17,7 +17,7 @@ namespace MelnoNix
             DBOptions ds = ProESTMDI.ME.dsReBarOptions;
             BindingSource bndShapes = new BindingSource(this.components);
             bndShapes.DataSource = ds.RebarShapes;
-            AddGrid(bndShapes, "Shapes", true);
+            AddGrid(bndShapes, "Shapes");
             // The lugs follow the selected shape through the RebarShapes-Lugs relation.
             BindingSource bndLugs = new BindingSource(this.components);
             if (ds.RebarShapes.ChildRelations.Count > 0)
@@ -29,7 +29,7 @@ namespace MelnoNix
             {
                 bndLugs.DataSource = ds.Lugs;
             }
-            AddGrid(bndLugs, "Lugs", true);
+            AddGrid(bndLugs, "Lugs");
         }
     }
 }

@@ -1,5 +1,6 @@
 using System;
 using System.Data;
+using System.IO;
 using System.Windows.Forms;
 
 namespace MelnoNix
@@ -22,7 +23,7 @@ namespace MelnoNix
 
         protected void ShowTable(string fileName, string tableName, string title)
         {
-            dsLoads.ReadXml(Application.StartupPath + @"\source\" + fileName);
+            dsLoads.ReadXml(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "source", fileName));
             dgvLoads.DataSource = dsLoads.Tables[tableName];
             this.Text = title;
         }

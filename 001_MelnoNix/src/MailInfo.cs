@@ -11,7 +11,7 @@ namespace MelnoNix
             this.Name = "MailInfo";
             this.Text = "Mail Info";
             DBOptions ds = ProESTMDI.ME.dsReBarOptions;
-            AddTable(ds.MailInfo, "Mail", false);
+            AddTable(ds.MailInfo, "Mail");
         }
     }
 }

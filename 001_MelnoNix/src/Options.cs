@@ -13,8 +13,8 @@ namespace MelnoNix
         {
             this.Name = "Options";
             this.Text = "Options";
-            AddTable(ProESTMDI.ME.dsDefaults.Options, "Project", false);
-            AddTable(ProESTMDI.ME.dsReBarOptions.Options, "Drawing and 3D", false);
+            AddTable(ProESTMDI.ME.dsDefaults.Options, "Project");
+            AddTable(ProESTMDI.ME.dsReBarOptions.Options, "Drawing and 3D");
         }
 
         protected override void CancelData()

@@ -653,9 +653,9 @@ namespace MelnoNix
         {
             RebarSpecsDialog RDD = new RebarSpecsDialog();
             RDD.Text = "Rebar Defaults";
-            RDD.AddTable(ME.dsReBarOptions.Defaults, "Defaults", false);
-            RDD.AddTable(ME.dsReBarOptions.FootingDefaults, "Footing Defaults", false);
-            RDD.AddTable(ME.dsReBarOptions.SlabDefaults, "Slab Defaults", false);
+            RDD.AddTable(ME.dsReBarOptions.Defaults, "Defaults");
+            RDD.AddTable(ME.dsReBarOptions.FootingDefaults, "Footing Defaults");
+            RDD.AddTable(ME.dsReBarOptions.SlabDefaults, "Slab Defaults");
             RDD.ShowDialog();
         }
 

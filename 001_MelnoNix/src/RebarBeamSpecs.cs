@@ -11,8 +11,8 @@ namespace MelnoNix
             this.Name = "RebarBeamSpecs";
             this.Text = "Beam Specifications";
             DBOptions ds = ProESTMDI.ME.dsReBarOptions;
-            AddTable(ds.BeamSpec, "Beams", false);
-            AddTable(ds.Beam2DScaling, "2D Scaling", false);
+            AddTable(ds.BeamSpec, "Beams");
+            AddTable(ds.Beam2DScaling, "2D Scaling");
         }
     }
 }

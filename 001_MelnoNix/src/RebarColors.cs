@@ -11,9 +11,9 @@ namespace MelnoNix
             this.Name = "RebarColors";
             this.Text = "Colors and Solids";
             DBOptions ds = ProESTMDI.ME.dsReBarOptions;
-            AddTable(ds.BeamSpec, "Beams", false, "MainBarClr", "StirrupsClr", "Solid", "SolidClr");
-            AddTable(ds.ColumnSpec, "Columns", false, "MainBarsClr", "TieClr", "Solid", "SolidClr");
-            AddTable(ds.SlabSpec, "Slabs", false, "LxClr", "LyClr", "Solid", "SolidClr");
+            AddTable(ds.BeamSpec, "Beams", "MainBarClr", "StirrupsClr", "Solid", "SolidClr");
+            AddTable(ds.ColumnSpec, "Columns", "MainBarsClr", "TieClr", "Solid", "SolidClr");
+            AddTable(ds.SlabSpec, "Slabs", "LxClr", "LyClr", "Solid", "SolidClr");
         }
     }
 }

@@ -11,8 +11,8 @@ namespace MelnoNix
             this.Name = "RebarColumnSpecs";
             this.Text = "Column Specifications";
             DBOptions ds = ProESTMDI.ME.dsReBarOptions;
-            AddTable(ds.ColumnSpec, "Columns", false);
-            AddTable(ds.Col2DScaling, "2D Scaling", false);
+            AddTable(ds.ColumnSpec, "Columns");
+            AddTable(ds.Col2DScaling, "2D Scaling");
         }
     }
 }

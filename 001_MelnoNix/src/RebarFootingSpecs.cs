@@ -11,8 +11,8 @@ namespace MelnoNix
             this.Name = "RebarFootingSpecs";
             this.Text = "Footing Specifications";
             DBOptions ds = ProESTMDI.ME.dsReBarOptions;
-            AddTable(ds.FootingSpec, "Footings", false);
-            AddTable(ds.FootingDefaults, "Footing Defaults", false);
+            AddTable(ds.FootingSpec, "Footings");
+            AddTable(ds.FootingDefaults, "Footing Defaults");
         }
     }
 }

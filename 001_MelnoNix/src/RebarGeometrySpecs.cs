@@ -11,7 +11,7 @@ namespace MelnoNix
             this.Name = "RebarGeometrySpecs";
             this.Text = "Geometry Limitations";
             DBOptions ds = ProESTMDI.ME.dsReBarOptions;
-            AddTable(ds.GeometrySpec, "Geometry", false);
+            AddTable(ds.GeometrySpec, "Geometry");
         }
     }
 }

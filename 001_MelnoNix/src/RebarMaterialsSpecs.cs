@@ -11,8 +11,8 @@ namespace MelnoNix
             this.Name = "RebarMaterialsSpecs";
             this.Text = "Materials Specifications";
             DBOptions ds = ProESTMDI.ME.dsReBarOptions;
-            AddTable(ds.General, "Concrete and Steel", false, "GrdConc", "GrdSteel", "Density", "YM", "YMConcrete", "MSFC", "MSFS");
-            AddTable(ds.RebarProps, "Bar Properties", true);
+            AddTable(ds.General, "Concrete and Steel", "GrdConc", "GrdSteel", "Density", "YM", "YMConcrete", "MSFC", "MSFS");
+            AddTable(ds.RebarProps, "Bar Properties");
         }
     }
 }

@@ -11,9 +11,9 @@ namespace MelnoNix
             this.Name = "RebarSlabSpecs";
             this.Text = "Slab Specifications";
             DBOptions ds = ProESTMDI.ME.dsReBarOptions;
-            AddTable(ds.SlabSpec, "Slabs", false);
-            AddTable(ds.SlabDefaults, "Slab Defaults", false);
-            AddTable(ds.Slab2DScaling, "2D Scaling", false);
+            AddTable(ds.SlabSpec, "Slabs");
+            AddTable(ds.SlabDefaults, "Slab Defaults");
+            AddTable(ds.Slab2DScaling, "2D Scaling");
         }
     }
 }

@@ -26,24 +26,24 @@ namespace MelnoNix
 
         /// <summary>
         /// Adds a tab holding a grid over the table. When columns are named, only those of them
-        /// that the table holds are shown. Rows can be added only where canAddRows is set, since
-        /// most of these tables are read by row index (Rows[0]).
+        /// that the table holds are shown. Rows are edited, not added or deleted: the code reads
+        /// these tables by row index (Rows[0]) and by key.
         /// </summary>
-        public DataGridView AddTable(DataTable table, string title, bool canAddRows, params string[] columns)
+        public DataGridView AddTable(DataTable table, string title, params string[] columns)
         {
             BindingSource bs = new BindingSource(this.components);
             bs.DataSource = table;
-            return AddGrid(bs, title, canAddRows, columns);
+            return AddGrid(bs, title, columns);
         }
 
-        protected DataGridView AddGrid(BindingSource bs, string title, bool canAddRows, params string[] columns)
+        protected DataGridView AddGrid(BindingSource bs, string title, params string[] columns)
         {
             TabPage page = new TabPage(title);
             page.UseVisualStyleBackColor = true;
             DataGridView dgv = new DataGridView();
             dgv.Dock = DockStyle.Fill;
-            dgv.AllowUserToAddRows = canAddRows;
-            dgv.AllowUserToDeleteRows = canAddRows;
+            dgv.AllowUserToAddRows = false;
+            dgv.AllowUserToDeleteRows = false;
             dgv.ColumnHeadersHeightSizeMode = DataGridViewColumnHeadersHeightSizeMode.AutoSize;
             dgv.AutoSizeColumnsMode = DataGridViewAutoSizeColumnsMode.AllCells;
             dgv.Name = "dgv" + title.Replace(" ", "");

@@ -11,7 +11,7 @@ namespace MelnoNix
             this.Name = "RebarStairCaseSpecs";
             this.Text = "Staircase Specifications";
             DBOptions ds = ProESTMDI.ME.dsReBarOptions;
-            AddTable(ds.StairCaseSpec, "Staircases", false);
+            AddTable(ds.StairCaseSpec, "Staircases");
         }
     }
 }
