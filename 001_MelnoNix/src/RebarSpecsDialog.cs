@@ -69,6 +69,10 @@ namespace MelnoNix
         protected virtual void SaveData()
         {
             this.Validate();
+            // A cell still in edit (Save pressed by its key) is committed first.
+            foreach (TabPage page in tabTables.TabPages)
+                foreach (Control c in page.Controls)
+                    if (c is DataGridView) ((DataGridView)c).EndEdit();
             foreach (object c in this.components.Components)
             {
                 BindingSource bs = c as BindingSource;
