@@ -583,8 +583,8 @@ namespace MelnoNix
             // 
             // grpLd
             // 
-            this.grpLd.Location = new System.Drawing.Point(580, 10);
-            this.grpLd.Size = new System.Drawing.Size(250, 250);
+            this.grpLd.Location = new System.Drawing.Point(565, 10);
+            this.grpLd.Size = new System.Drawing.Size(270, 250);
             this.grpLd.TabIndex = 51;
             this.grpLd.TabStop = false;
             this.grpLd.Text = "Development length (Cl. 26.2.1 of IS 456)";
@@ -612,7 +612,7 @@ namespace MelnoNix
             // txtLdBarStress
             // 
             this.txtLdBarStress.DataBindings.Add(new System.Windows.Forms.Binding("Text", this.bndGenralSpecs, "LdBarStr", true, System.Windows.Forms.DataSourceUpdateMode.Never));
-            this.txtLdBarStress.Location = new System.Drawing.Point(160, 25);
+            this.txtLdBarStress.Location = new System.Drawing.Point(180, 25);
             this.txtLdBarStress.Size = new System.Drawing.Size(75, 20);
             this.txtLdBarStress.TabIndex = 53;
             this.txtLdBarStress.TextAlign = System.Windows.Forms.HorizontalAlignment.Right;
@@ -629,7 +629,7 @@ namespace MelnoNix
             // txtLdBondStress
             // 
             this.txtLdBondStress.DataBindings.Add(new System.Windows.Forms.Binding("Text", this.bndGenralSpecs, "LdBondStr", true, System.Windows.Forms.DataSourceUpdateMode.Never));
-            this.txtLdBondStress.Location = new System.Drawing.Point(160, 53);
+            this.txtLdBondStress.Location = new System.Drawing.Point(180, 53);
             this.txtLdBondStress.Size = new System.Drawing.Size(75, 20);
             this.txtLdBondStress.TabIndex = 55;
             this.txtLdBondStress.TextAlign = System.Windows.Forms.HorizontalAlignment.Right;
@@ -637,7 +637,7 @@ namespace MelnoNix
             // 
             // btnCalLD
             // 
-            this.btnCalLD.Location = new System.Drawing.Point(160, 82);
+            this.btnCalLD.Location = new System.Drawing.Point(180, 82);
             this.btnCalLD.Size = new System.Drawing.Size(75, 23);
             this.btnCalLD.TabIndex = 56;
             this.btnCalLD.Text = "&Calculate";
@@ -656,7 +656,7 @@ namespace MelnoNix
             // lblLd1
             // 
             this.lblLd1.AutoSize = true;
-            this.lblLd1.Location = new System.Drawing.Point(140, 120);
+            this.lblLd1.Location = new System.Drawing.Point(190, 120);
             this.lblLd1.TabIndex = 58;
             this.lblLd1.Text = "";
             this.lblLd1.Name = "lblLd1";
@@ -666,13 +666,13 @@ namespace MelnoNix
             this.lblLdTension.AutoSize = true;
             this.lblLdTension.Location = new System.Drawing.Point(10, 148);
             this.lblLdTension.TabIndex = 59;
-            this.lblLdTension.Text = "Ld, deformed bars in tension";
+            this.lblLdTension.Text = "Ld, deformed, tension";
             this.lblLdTension.Name = "lblLdTension";
             // 
             // lblLdTorTension
             // 
             this.lblLdTorTension.AutoSize = true;
-            this.lblLdTorTension.Location = new System.Drawing.Point(170, 148);
+            this.lblLdTorTension.Location = new System.Drawing.Point(190, 148);
             this.lblLdTorTension.TabIndex = 60;
             this.lblLdTorTension.Text = "";
             this.lblLdTorTension.Name = "lblLdTorTension";
@@ -682,7 +682,7 @@ namespace MelnoNix
             this.lblLdCompression.AutoSize = true;
             this.lblLdCompression.Location = new System.Drawing.Point(10, 176);
             this.lblLdCompression.TabIndex = 61;
-            this.lblLdCompression.Text = "Ld, deformed bars in compression";
+            this.lblLdCompression.Text = "Ld, deformed, compression";
             this.lblLdCompression.Name = "lblLdCompression";
             // 
             // lblLdTorCompression

@@ -125,5 +125,19 @@ namespace MelnoNix.Tests
                 Assert.Contains(((DataTable)Find<DataGridView>(f, "dgvLoads").DataSource).Rows.Cast<DataRow>(),
                     r => (string)r["Description"] == "Reinforced cement concrete" && (double)r["Load"] == 25.0);
         }
+
+        [Fact]
+        public void EveryDialogOpensOnTheStartedProgram()
+        {
+            Form[] dialogs = { new RebarGeneralSpecs(), new RebarBeamSpecs(), new RebarSlabSpecs(), new RebarColumnSpecs(),
+                new RebarFootingSpecs(), new RebarMaterialsSpecs(), new RebarStairCaseSpecs(), new RebarGeometrySpecs(),
+                new RebarColors(), new BarShapes(), new Options(), new MailInfo(), new DuctileDetailing() };
+            foreach (Form f in dialogs)
+            {
+                f.Show();
+                Assert.True(f.Controls.Find("btnSave", true).Single().Visible, f.Name);
+                f.Dispose();
+            }
+        }
     }
 }
