@@ -884,9 +884,9 @@ namespace MelnoNix
                 {
                     if (drFirstSC.WReq)
                     {
-                        if (!aId.Contains(drFirstSC.GP.ToString().Trim()))
+                        if (!aId.Contains(drFirstSC.GP.Trim()))
                         {
-                            aId.Add(drFirstSC.GP.ToString().Trim());
+                            aId.Add(drFirstSC.GP.Trim());
                         }
                     }
                 }

@@ -697,7 +697,7 @@ namespace MelnoNix
             double s_down = drk3.s_down;
             double Phi = 0, PhiDown = 0, fX = 0, fZ = 0;
 
-            DBOptions.FeatureTypeRow ftype = ProESTMDI.ME.dsReBarOptions.FeatureType.FindByID((int)drk3.FeatureType);
+            DBOptions.FeatureTypeRow ftype = ProESTMDI.ME.dsReBarOptions.FeatureType.FindByID(drk3.FeatureType);
             bool isHill;
             if (ftype.Type.ToLower().Contains("hill"))
                 isHill = true;
