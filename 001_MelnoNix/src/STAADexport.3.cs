@@ -4,11 +4,8 @@ using Autodesk.AutoCAD.Interop;
 using Microsoft.SqlServer.Server;
 using Autodesk.AutoCAD.Interop.Common;
 using System.Reflection;
-using AEC.UnitSystems;
-using ProESTUtils;
-using ErrorHandling;
-using ProductProperties;
-using ProESTMDI;
+using static GARDENIA.UnitSystems;
+using static MelnoNix.ProESTMDI;
 
 namespace MelnoNix
 {

@@ -5,7 +5,7 @@ using System.Windows.Forms;
 using System.IO;
 using System.Data.SqlClient;
 using Microsoft.VisualBasic;
-using AEC.UnitSystems;
+using static GARDENIA.UnitSystems;
 using System.Reflection;
 
 namespace MelnoNix

@@ -8,7 +8,7 @@ using MelnoNix;
 
 namespace MelnoNix
   {
-    public class UnitSystemClass
+    public class UnitSystemClass : GARDENIA.UnitSystems
       {
         /// <summary>
         /// Any exception while binding is written to the trace log and not rethrown, so the combo
