@@ -1,19 +1,15 @@
 using System;
 using System.Collections.Generic;
-using TestA;
 using Autodesk.AutoCAD.Interop;
 using Autodesk.AutoCAD.Interop.Common;
 using TerrainLib;
-using PEService;
-using AECLogicAcad;
-using UnitSystems;
+using static GARDENIA.UnitSystems;
 using System.IO;
 using System.Collections;
 using System.Data;
 using System.Security.Principal;
 using System.Windows.Forms;
 using System.DirectoryServices;
-using AEC.Civil;
 
 
 namespace MelnoNix
@@ -256,10 +252,10 @@ namespace MelnoNix
 				sw.WriteLine("DEFINE MATERIAL START");
 				sw.WriteLine("ISOTROPIC " + ISOTROPIC);
 				E = GARDENIA.UnitSystems.ConvertStress(Convert.ToDouble(E), E_FormForceUnit, E_FormLengthUnit,
-					GARDENIA.UnitSystems.ForceUnits.Kilo_Newton, GARDENIA.UnitSystems.LengthUnits.Meter,
+					GARDENIA.UnitSystems.ForceUnits.kN, GARDENIA.UnitSystems.LengthUnits.m,
 					E_sysID, GARDENIA.UnitSystems.DefineSystemSI()).value.ToString();
-				Density = GARDENIA.UnitSystems.ConvertStress(Convert.ToDouble(Density), D_FormForceUnit, D_FormLengthUnit,
-					GARDENIA.UnitSystems.ForceUnits.Kilo_Newton, GARDENIA.UnitSystems.LengthUnits.Meter,
+				Density = GARDENIA.UnitSystems.ConvertWeight(Convert.ToDouble(Density), D_FormForceUnit, D_FormLengthUnit,
+					GARDENIA.UnitSystems.ForceUnits.kN, GARDENIA.UnitSystems.LengthUnits.m,
 					D_sysID, GARDENIA.UnitSystems.DefineSystemSI()).value.ToString();
 				sw.WriteLine("E " + E);
 				sw.WriteLine("Poisson " + Poisson);
@@ -863,13 +859,13 @@ namespace MelnoNix
 					sw.WriteLine("CODE INDIAN");
 
 				fck = GARDENIA.UnitSystems.ConvertStress(Convert.ToDouble(fck), fck_FormForceUnit, fck_FormLengthUnit,
-					GARDENIA.UnitSystems.ForceUnits.Kilo_Newton, GARDENIA.UnitSystems.LengthUnits.Meter,
+					GARDENIA.UnitSystems.ForceUnits.kN, GARDENIA.UnitSystems.LengthUnits.m,
 					fck_sysID, GARDENIA.UnitSystems.DefineSystemSI()).value.ToString();
 				fyMain = GARDENIA.UnitSystems.ConvertStress(Convert.ToDouble(fyMain), fy_FormForceUnit, fy_FormLengthUnit,
-					GARDENIA.UnitSystems.ForceUnits.Kilo_Newton, GARDENIA.UnitSystems.LengthUnits.Meter,
+					GARDENIA.UnitSystems.ForceUnits.kN, GARDENIA.UnitSystems.LengthUnits.m,
 					fy_sysID, GARDENIA.UnitSystems.DefineSystemSI()).value.ToString();
 				fySec = GARDENIA.UnitSystems.ConvertStress(Convert.ToDouble(fySec), fy2_FormForceUnit, fy2_FormLengthUnit,
-					GARDENIA.UnitSystems.ForceUnits.Kilo_Newton, GARDENIA.UnitSystems.LengthUnits.Meter,
+					GARDENIA.UnitSystems.ForceUnits.kN, GARDENIA.UnitSystems.LengthUnits.m,
 					fy2_sysID, GARDENIA.UnitSystems.DefineSystemSI()).value.ToString();
 
 				sw.WriteLine("FYMAIN " + fyMain + " ALL");
