@@ -14,10 +14,12 @@ namespace MelnoNix
         /// Makes the column an auto-increment column whose next value is Seed, counting by Step.
         /// A DataColumn keeps its counter after its table is cleared and a new seed moves the
         /// counter only in the counting direction, so the seed is set while counting down (first
-        /// one above it, then it) and the real step is put back afterwards.
+        /// one above it, then it) and the real step is put back afterwards. A counted column takes
+        /// no default value.
         /// </summary>
         public void InitializeIdentityColumn(DataColumn Column, long Seed, long Step)
         {
+            Column.DefaultValue = DBNull.Value;
             Column.AutoIncrement = true;
             Column.AutoIncrementStep = -1;
             Column.AutoIncrementSeed = Seed + 1;
