@@ -12,14 +12,14 @@ namespace MelnoNix.Tests
     public class StaadTests : IDisposable
     {
         private readonly string dir = Path.Combine(Path.GetTempPath(), "staad" + Guid.NewGuid().ToString("N"));
+        private readonly string savedPath = ProESTMDI.strApplicationPath;
         private readonly ProESTMDI form;
 
         public StaadTests()
         {
             Directory.CreateDirectory(dir);
-            ProESTMDI.strApplicationPath = Path.Combine(dir, "MelnoNix.exe");
+            ProESTMDI.strApplicationPath = dir + Path.DirectorySeparatorChar;
             form = new ProESTMDI();
-            form.dsReBarOptions = form.WriteReBarDefaultsFile();
             form.dsReBarOptions.Windk1[0].Visiable = false;
             form.dsReBarOptions.EarthQuakeDetails[0].Visiable = false;
             form.dsbuildingDBase = Frame();
@@ -28,6 +28,7 @@ namespace MelnoNix.Tests
         public void Dispose()
         {
             form.Dispose();
+            ProESTMDI.strApplicationPath = savedPath;
             Directory.Delete(dir, true);
         }
 
