@@ -7,15 +7,10 @@ using Autodesk.AutoCAD.Interop.Common;
 using AEC.DelaunayTriangulator;
 using TerrainLib;
 using static ProESTPlus.PEDefaults;
-using AecDim = BuildingDefaults.AecDim;
-using Ats = TerrainLib.AutoTS;
-using AtsTS = TerrainLib.AutoTS.AutoTS;
 using static MelnoNix.BuildingDBase;
-using ProESTMDI;
-using RCDesigner.Tools;
 using System.Security;
 using System.Security.Cryptography;
-using UnitSys;
+using static MelnoNix.ProESTMDI;
 
 namespace MelnoNix
 {
@@ -569,7 +564,7 @@ public partial class AutoCADUtil
                 // The ramp or waist slab volume is added to the steps so Vol holds the whole
                 // stair's concrete.
                 sum = sum + DrawRamp(ref objACAD, drARC, drSpecal.CY, 50, drSpecal.CX,
-                    drSpecal.B2X, drSpecal.LF,drSpecal.LT, Program.TopLeftPoint); ;
+                    drSpecal.LF, drSpecal.LT, drSpecal.B2X, 0, Program.TopLeftPoint); ;
 
                 // Vol covers all steps plus the ramp, in drawing units cubed.
                 drSpecal.Vol = sum;

@@ -1,7 +1,6 @@
 using System;
 using System.Collections;
 using System.Windows.Forms;
-using DebWinApp;
 
 
 using Autodesk.AutoCAD.Interop;
@@ -88,7 +87,7 @@ namespace MelnoNix
                 if (tp.Area < CurrentFooting.Area)
                 {
                     tp.Delete();
-                    PolyLineToCounterClockWise(ref objACAD, ref CurrentFooting);
+                    GetPLtoCounterClockwise(ref CurrentFooting);
                 }
                 else { tp.Delete(); }
                 tp_Data = null;
@@ -280,7 +279,7 @@ namespace MelnoNix
             if (tp.Area < CurrentFooting.Area)
             {
                 tp.Delete();
-                PolyLineToCounterClockWise(ref objACAD, ref CurrentFooting);
+                GetPLtoCounterClockwise(ref CurrentFooting);
             }
             else { tp.Delete(); }
             tp_Data = null;

@@ -9,10 +9,6 @@ using TerrainLib;
 using MelnoNix;
 
 // Project Specific References Starts
-using BuildingDefaults;
-using PEFeedback;
-using BuildingDefaults.BuildingDefaultsTableAdapters;
-using BldgDef = BuildingDefaults.BuildingDefaults;
 
 using System.Windows.Forms;
 

@@ -6,13 +6,9 @@ using Autodesk.AutoCAD.Interop;
 using Autodesk.AutoCAD.Interop.Common;
 using static MelnoNix.DBOptions;
 using static ProESTPlus.ReportSchema;
-using BuildingDefaults;
 using TerrainLib;
-using UnitsConversions;
-using UnitSystems;
+using static GARDENIA.UnitSystems;
 using static MelnoNix.BuildingDBase;
-using NewEditorOutputs;
-using AECDrawing;
 
 namespace MelnoNix
 {
@@ -195,7 +191,7 @@ namespace MelnoNix
                         strHandle = "FootingShortSpanBar" + DateTime.Now.Minute + DateTime.Now.Second + DateTime.Now.Millisecond;
                     }
 
-                    BarMarkRow drBarMarkRow; 
+                    ProESTPlus.ReportSchema.BarMarkRow drBarMarkRow; 
 
                     // Shape code 23 is used for every footing bar in every mode.
                     DBOptions.RebarShapesRow drRebarShape = ProESTMDI.ME.dsReBarOptions.RebarShapes.FindByCode(23);
