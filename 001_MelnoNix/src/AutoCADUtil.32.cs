@@ -3,7 +3,6 @@ using System.Collections.Generic;
 using static MelnoNix.BuildingDBase;
 using Autodesk.AutoCAD.Interop;
 using Autodesk.AutoCAD.Interop.Common;
-using GARDENIALogicAcad; //Added 12/17/10
 
 namespace MelnoNix
 {

@@ -7,10 +7,8 @@ using TerrainLib;
 using Autodesk.AutoCAD.Interop;
 using Autodesk.AutoCAD.Interop.Common;
 
-using GenMisc;
-using UnitSystems;
+using static GARDENIA.UnitSystems;
 
-using AECLogicAcad;
 using RCDesigner;
 
 namespace MelnoNix
