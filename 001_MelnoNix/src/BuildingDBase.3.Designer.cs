@@ -8484,9 +8484,9 @@ namespace MelnoNix {
             public int Count { get { return this.Rows.Count; } }
             public DLRow this[int index] { get { return ((DLRow)(this.Rows[index])); } }
             public void AddDLRow(DLRow row) { this.Rows.Add(row); }
-            public DLRow AddDLRow(string ID) {
+            public DLRow AddDLRow(string Load) {
                 DLRow rowDLRow = ((DLRow)(this.NewRow()));
-                object[] columnValuesArray = new object[] {ID};
+                object[] columnValuesArray = new object[] {null, Load};
                 rowDLRow.ItemArray = columnValuesArray;
                 this.Rows.Add(rowDLRow);
                 return rowDLRow;
@@ -8501,7 +8501,9 @@ namespace MelnoNix {
                 this.columnID = base.Columns["ID"];
             }
             private void InitClass() {
-                base.Columns.Add(this.columnID = new DataColumn("ID", typeof(string)) { DefaultValue = "" });
+                base.Columns.Add(this.columnID = new DataColumn("ID", typeof(int)) { AutoIncrement = true, AutoIncrementSeed = 1 });
+                // The load case number the STAAD import gives; the load case rows are matched on it.
+                base.Columns.Add(new DataColumn("Load", typeof(string)) { DefaultValue = "" });
             }
             public DLRow NewDLRow() { return ((DLRow)(this.NewRow())); }
             protected override DataRow NewRowFromBuilder(DataRowBuilder builder) { return new DLRow(builder); }
@@ -8511,7 +8513,7 @@ namespace MelnoNix {
         public partial class DLRow : DataRow {
             private DLDataTable tableDL;
             internal DLRow(DataRowBuilder rb) : base(rb) { this.tableDL = ((DLDataTable)(this.Table)); }
-            public string ID { get { return ((string)(this[this.tableDL.IDColumn])); } set { this[this.tableDL.IDColumn] = value; } }
+            public int ID { get { return ((int)(this[this.tableDL.IDColumn])); } set { this[this.tableDL.IDColumn] = value; } }
         }
         [global::System.Serializable()]
         public partial class LLDataTable : TypedTableBase<LLRow> {
@@ -8536,9 +8538,9 @@ namespace MelnoNix {
             public int Count { get { return this.Rows.Count; } }
             public LLRow this[int index] { get { return ((LLRow)(this.Rows[index])); } }
             public void AddLLRow(LLRow row) { this.Rows.Add(row); }
-            public LLRow AddLLRow(string ID) {
+            public LLRow AddLLRow(string Load) {
                 LLRow rowLLRow = ((LLRow)(this.NewRow()));
-                object[] columnValuesArray = new object[] {ID};
+                object[] columnValuesArray = new object[] {null, Load};
                 rowLLRow.ItemArray = columnValuesArray;
                 this.Rows.Add(rowLLRow);
                 return rowLLRow;
@@ -8553,7 +8555,9 @@ namespace MelnoNix {
                 this.columnID = base.Columns["ID"];
             }
             private void InitClass() {
-                base.Columns.Add(this.columnID = new DataColumn("ID", typeof(string)) { DefaultValue = "" });
+                base.Columns.Add(this.columnID = new DataColumn("ID", typeof(int)) { AutoIncrement = true, AutoIncrementSeed = 1 });
+                // The load case number the STAAD import gives; the load case rows are matched on it.
+                base.Columns.Add(new DataColumn("Load", typeof(string)) { DefaultValue = "" });
             }
             public LLRow NewLLRow() { return ((LLRow)(this.NewRow())); }
             protected override DataRow NewRowFromBuilder(DataRowBuilder builder) { return new LLRow(builder); }
@@ -8563,7 +8567,7 @@ namespace MelnoNix {
         public partial class LLRow : DataRow {
             private LLDataTable tableLL;
             internal LLRow(DataRowBuilder rb) : base(rb) { this.tableLL = ((LLDataTable)(this.Table)); }
-            public string ID { get { return ((string)(this[this.tableLL.IDColumn])); } set { this[this.tableLL.IDColumn] = value; } }
+            public int ID { get { return ((int)(this[this.tableLL.IDColumn])); } set { this[this.tableLL.IDColumn] = value; } }
         }
         [global::System.Serializable()]
         public partial class WLDataTable : TypedTableBase<WLRow> {
@@ -8588,9 +8592,9 @@ namespace MelnoNix {
             public int Count { get { return this.Rows.Count; } }
             public WLRow this[int index] { get { return ((WLRow)(this.Rows[index])); } }
             public void AddWLRow(WLRow row) { this.Rows.Add(row); }
-            public WLRow AddWLRow(string ID, bool C1) {
+            public WLRow AddWLRow(string Load, bool C1) {
                 WLRow rowWLRow = ((WLRow)(this.NewRow()));
-                object[] columnValuesArray = new object[] {ID, C1};
+                object[] columnValuesArray = new object[] {null, Load, C1};
                 rowWLRow.ItemArray = columnValuesArray;
                 this.Rows.Add(rowWLRow);
                 return rowWLRow;
@@ -8605,7 +8609,9 @@ namespace MelnoNix {
                 this.columnID = base.Columns["ID"];
             }
             private void InitClass() {
-                base.Columns.Add(this.columnID = new DataColumn("ID", typeof(string)) { DefaultValue = "" });
+                base.Columns.Add(this.columnID = new DataColumn("ID", typeof(int)) { AutoIncrement = true, AutoIncrementSeed = 1 });
+                // The load case number the STAAD import gives; the load case rows are matched on it.
+                base.Columns.Add(new DataColumn("Load", typeof(string)) { DefaultValue = "" });
                 base.Columns.Add(new DataColumn("C1", typeof(bool)) { DefaultValue = false });
             }
             public WLRow NewWLRow() { return ((WLRow)(this.NewRow())); }
@@ -8616,7 +8622,7 @@ namespace MelnoNix {
         public partial class WLRow : DataRow {
             private WLDataTable tableWL;
             internal WLRow(DataRowBuilder rb) : base(rb) { this.tableWL = ((WLDataTable)(this.Table)); }
-            public string ID { get { return ((string)(this[this.tableWL.IDColumn])); } set { this[this.tableWL.IDColumn] = value; } }
+            public int ID { get { return ((int)(this[this.tableWL.IDColumn])); } set { this[this.tableWL.IDColumn] = value; } }
         }
         [global::System.Serializable()]
         public partial class EQDataTable : TypedTableBase<EQRow> {
@@ -8641,9 +8647,9 @@ namespace MelnoNix {
             public int Count { get { return this.Rows.Count; } }
             public EQRow this[int index] { get { return ((EQRow)(this.Rows[index])); } }
             public void AddEQRow(EQRow row) { this.Rows.Add(row); }
-            public EQRow AddEQRow(string ID, bool C1) {
+            public EQRow AddEQRow(string Load, bool C1) {
                 EQRow rowEQRow = ((EQRow)(this.NewRow()));
-                object[] columnValuesArray = new object[] {ID, C1};
+                object[] columnValuesArray = new object[] {null, Load, C1};
                 rowEQRow.ItemArray = columnValuesArray;
                 this.Rows.Add(rowEQRow);
                 return rowEQRow;
@@ -8658,7 +8664,9 @@ namespace MelnoNix {
                 this.columnID = base.Columns["ID"];
             }
             private void InitClass() {
-                base.Columns.Add(this.columnID = new DataColumn("ID", typeof(string)) { DefaultValue = "" });
+                base.Columns.Add(this.columnID = new DataColumn("ID", typeof(int)) { AutoIncrement = true, AutoIncrementSeed = 1 });
+                // The load case number the STAAD import gives; the load case rows are matched on it.
+                base.Columns.Add(new DataColumn("Load", typeof(string)) { DefaultValue = "" });
                 base.Columns.Add(new DataColumn("C1", typeof(bool)) { DefaultValue = false });
             }
             public EQRow NewEQRow() { return ((EQRow)(this.NewRow())); }
@@ -8669,7 +8677,7 @@ namespace MelnoNix {
         public partial class EQRow : DataRow {
             private EQDataTable tableEQ;
             internal EQRow(DataRowBuilder rb) : base(rb) { this.tableEQ = ((EQDataTable)(this.Table)); }
-            public string ID { get { return ((string)(this[this.tableEQ.IDColumn])); } set { this[this.tableEQ.IDColumn] = value; } }
+            public int ID { get { return ((int)(this[this.tableEQ.IDColumn])); } set { this[this.tableEQ.IDColumn] = value; } }
         }
         [global::System.Serializable()]
         public partial class ClmAECDesignDataTable : TypedTableBase<ClmAECDesignRow> {

@@ -1,7 +1,6 @@
 using System;
 using System.ComponentModel;
 using System.Windows.Forms;
-using PEFeedback;
 using System.Data;
 using System.Drawing;
 using RCDesigner;
