@@ -1,0 +1,108 @@
+using System;
+using System.Collections.Generic;
+using System.IO;
+using System.Text.RegularExpressions;
+using GardeniaBeam.ReBarV831;
+using Xunit;
+using static GARDENIA.UnitSystems;
+
+namespace MelnoNix.Tests
+{
+    public class EngineeringTests
+    {
+        private const double Down = 3 * Math.PI / 2;
+
+        /// <summary>Runs the report writer into a file and gives back what it wrote.</summary>
+        private static string Report(Action write)
+        {
+            string path = Path.GetTempFileName();
+            HTMLUtil.swBBS = new StreamWriter(path);
+            try { write(); }
+            finally { HTMLUtil.swBBS.Close(); }
+            return File.ReadAllText(path);
+        }
+
+        private static double Row(string html, string caption)
+        {
+            Match m = Regex.Match(html, "<td[^>]*>" + Regex.Escape(caption) + "</td>(?:<td[^>]*>[^<]*</td>){3}<td[^>]*>([-0-9.E]+)</td>");
+            Assert.True(m.Success, caption + " not in the report");
+            return double.Parse(m.Groups[1].Value, System.Globalization.CultureInfo.InvariantCulture);
+        }
+
+        [Fact]
+        public void SimplySupportedBeamWithUniformAndPointLoadMatchesStatics()
+        {
+            // 6 m span, 10 kN/m over the whole span and 20 kN at 2 m from the left support.
+            var loads = new List<LoadorForce>
+            {
+                new LoadorForce(10, 0, 6, LoadorForce.Nature.Load, LoadorForce.LoadingPattern.UniformLoad, Down, LoadorForce.Variation.None, .5),
+                new LoadorForce(20, 2, 0, LoadorForce.Nature.Load, LoadorForce.LoadingPattern.PointLoad, Down, LoadorForce.Variation.None, .5)
+            };
+            double r1 = 0, r2 = 0;
+            string html = Report(() => RebarBeamAnalysis.BeamAnalysis(6, 230, 450, 25000, loads,
+                RebarBeamAnalysis.Support.Pinned, RebarBeamAnalysis.Support.Pinned, ref r1, ref r2));
+
+            Assert.Equal(30 + 20 * 4 / 6.0, r1, 2);
+            Assert.Equal(30 + 20 * 2 / 6.0, r2, 2);
+            // Shear is zero at x = 43.33/10 = 4.33 > 2: M = R1 x - w x^2/2 - 20 (x - 2) = 71.39 kNm.
+            double x = (r1 - 20) / 10;
+            Assert.Equal(r1 * x - 10 * x * x / 2 - 20 * (x - 2), Row(html, "Max Sagging Moment"), 0);
+        }
+
+        [Fact]
+        public void WindPressureTakesTheTerrainFactorForHeightAndCategory()
+        {
+            using (new ProESTMDI())
+            using (var wind = new WindLoad())
+            {
+                Length l = new Length(), b = new Length(), h = new Length();
+                l.value = 20; b.value = 10; h.value = 75;
+                Velocity vb = new Velocity(); vb.value = 44;
+                Stress pd = default(Stress);
+                string html = Report(() => pd = wind.DesignWindPressure(l, b, h, vb, 3, 1, 1, 1, 0.9, 1));
+
+                // Category 3 at 75 m lies halfway between 1.12 (50 m) and 1.20 (100 m).
+                Assert.Equal(1.16, Row(html, "Terrain Factor"), 9);
+                Assert.Equal(51.04, Row(html, "Design Wind Speed"), 9);
+                // 0.6 x 51.04^2 = 1563 N/m2 -> 1.56 kN/m2, times kd 0.9.
+                Assert.Equal(1.4, pd.value, 9);
+                // Beyond the table the last factor holds; category 1 at 600 m gives 1.40.
+                Assert.Equal(1.40, wind.TerrainFactor(l, new Length { value = 600 }, 1), 9);
+            }
+        }
+            /// <summary>HTMLUtil's file writer is reached from within the program or a derived class.</summary>
+        private class Html : HTMLUtil
+        {
+            public static void Write(string name)
+            {
+                HTMLFileOpenToWriteForDesigns(name, FCBSType.WindLoad);
+                WriteHTMLRow("Basic Wind Speed", "", "Vb", "44", "m/s", "Fig 1");
+                HTMLFileClose();
+            }
+        }
+
+        [Fact]
+        public void DesignReportIsWrittenBesideTheProjectWithoutMessages()
+        {
+            var asked = new List<string>();
+            var answer = PEWizard.Show;
+            PEWizard.Show = (text, caption, buttons, icon) => { asked.Add(text); return System.Windows.Forms.DialogResult.OK; };
+            string dir = Path.Combine(Path.GetTempPath(), "melnonix_project");
+            try
+            {
+                using (new ProESTMDI())
+                {
+                    ProESTMDI.ME.SavePath = dir + "\\House.3rb";
+                    Html.Write("Wind");
+                }
+            }
+            finally { PEWizard.Show = answer; }
+
+            Assert.Empty(asked);
+            string html = File.ReadAllText(Path.Combine(dir, "BBS Files", "Wind.html"));
+            Assert.StartsWith("<!DOCTYPE html", html);
+            Assert.Contains("Wind Pressure Calculations", html);
+            Assert.Contains(">Basic Wind Speed</td>", html);
+        }
+    }
+}
