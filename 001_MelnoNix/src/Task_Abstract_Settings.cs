@@ -6,8 +6,8 @@ namespace MelnoNix
 {
     /// <summary>
     /// Reports > Publish > Task Abstract Settings: the abstract of the building's tasks, that is
-    /// the billing rows (Report.WebReport: task, member, L, B, D, quantity, unit) summed per task
-    /// and unit, as the Billing and CPWD exports publish them.
+    /// the billing rows (Report.WebReport's ProMan: activity, member, sizes, quantity, unit)
+    /// summed per activity and unit, as the Billing and CPWD exports publish them.
     /// </summary>
     public partial class Task_Abstract_Settings : Form
     {
@@ -16,27 +16,24 @@ namespace MelnoNix
             InitializeComponent();
         }
 
-        /// <summary>One row per task and unit, with the quantities of its billing rows added up, in the order the tasks first come.</summary>
-        public static DataTable TaskAbstract(DataTable billingRows)
+        /// <summary>One row per activity and unit, with the quantities of its billing rows added up, in the order the tasks first come.</summary>
+        public static DataTable TaskAbstract(PubWeb.ProManDataTable billingRows)
         {
             DataTable abs = new DataTable("TaskAbstract");
-            abs.Columns.Add("Task", typeof(string));
+            abs.Columns.Add("Activity", typeof(string));
             abs.Columns.Add("Quantity", typeof(double));
             abs.Columns.Add("Unit", typeof(string));
-            abs.PrimaryKey = new DataColumn[] { abs.Columns["Task"], abs.Columns["Unit"] };
-            foreach (DataRow row in billingRows.Rows)
+            abs.PrimaryKey = new DataColumn[] { abs.Columns["Activity"], abs.Columns["Unit"] };
+            foreach (PubWeb.ProManRow row in billingRows.Rows)
             {
-                string task = Convert.ToString(row[0]);
-                string unit = Convert.ToString(row[6]);
-                double qty = row.IsNull(5) ? 0 : Convert.ToDouble(row[5]);
-                DataRow found = abs.Rows.Find(new object[] { task, unit });
+                DataRow found = abs.Rows.Find(new object[] { row.Activity, row.Unit });
                 if (found == null)
                 {
-                    abs.Rows.Add(task, qty, unit);
+                    abs.Rows.Add(row.Activity, row.Quantity, row.Unit);
                 }
                 else
                 {
-                    found["Quantity"] = (double)found["Quantity"] + qty;
+                    found["Quantity"] = (double)found["Quantity"] + row.Quantity;
                 }
             }
             return abs;
@@ -44,10 +41,10 @@ namespace MelnoNix
 
         private void Task_Abstract_Settings_Load(object sender, EventArgs e)
         {
-            DataSet ds = new Report().WebReport();
-            if (ds != null && ds.Tables.Count > 0)
+            PubWeb ds = (PubWeb)new Report().WebReport();
+            if (ds != null)
             {
-                dgvAbstract.DataSource = TaskAbstract(ds.Tables[0]);
+                dgvAbstract.DataSource = TaskAbstract(ds.ProMan);
             }
         }
 

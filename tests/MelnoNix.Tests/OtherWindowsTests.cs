@@ -1,3 +1,4 @@
+using System;
 using System.IO;
 using System.Linq;
 using System.Windows.Forms;
@@ -35,6 +36,27 @@ namespace MelnoNix.Tests
                 Assert.Equal(12, ImageRailing.eslrp.Select(p => p.Values[0]).Distinct().Count());
                 Control viewer = form.Controls.Find("reportViewer1", true)[0];
                 Assert.Equal(12, viewer.Controls[0].Controls.OfType<PictureBox>().Count(p => p.Image != null));
+            }
+        }
+
+        [Fact]
+        public void TaskAbstractAddsUpTheBillingRowsOfEachActivityAndUnit()
+        {
+            var proMan = new PubWeb().ProMan;
+            proMan.AddProManRow("PCC", "F1", 1, 1.2, 1.2, 0.144, "Cum");
+            proMan.AddProManRow("Shuttering", "C1", 1, 3, 0.3, 3.6, "Sqm");
+            proMan.AddProManRow("PCC", "F2", 1, 1.5, 1.5, 0.225, "Cum");
+            var abs = Task_Abstract_Settings.TaskAbstract(proMan);
+            Assert.Equal(new object[] { "PCC", 0.369, "Cum" }, abs.Rows[0].ItemArray.Select(v => v is double d ? (object)Math.Round(d, 6) : v).ToArray());
+            Assert.Equal(new object[] { "Shuttering", 3.6, "Sqm" }, abs.Rows[1].ItemArray);
+
+            using (var main = new ProESTMDI())
+            using (var form = new Task_Abstract_Settings())
+            {
+                // A new building (its Temp row, no members) has no billing rows: the window opens on an empty abstract.
+                main.dsbuildingDBase.Temp.Rows.Add(main.dsbuildingDBase.Temp.NewTempRow());
+                form.Show();
+                Assert.Equal(0, ((DataGridView)form.Controls.Find("dgvAbstract", true)[0]).Rows.Count);
             }
         }
     }
