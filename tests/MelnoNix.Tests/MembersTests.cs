@@ -1,0 +1,134 @@
+using System;
+using System.IO;
+using System.Linq;
+using System.Reflection;
+using System.Windows.Forms;
+using Autodesk.AutoCAD.Interop;
+using Autodesk.AutoCAD.Interop.Common;
+using Xunit;
+
+namespace MelnoNix.Tests
+{
+    // The member forms (level manager, ramp) on the main window's data and the AutoCAD stand-in,
+    // with the message boxes answered by the test.
+    public class MembersTests : IDisposable
+    {
+        private readonly ProESTMDI form;
+        private readonly string savedPath = ProESTMDI.strApplicationPath;
+        private readonly Func<string, string, MessageBoxButtons, MessageBoxIcon, DialogResult> savedShow = PEWizard.Show;
+        private readonly BuildingDBase ds;
+        private readonly BuildingDBase.FDRow ground, first;
+        private string said = "";
+
+        public MembersTests()
+        {
+            ProESTMDI.strApplicationPath = Path.Combine(Path.GetTempPath(), "melnonix-" + Guid.NewGuid().ToString("N")) + Path.DirectorySeparatorChar;
+            Directory.CreateDirectory(ProESTMDI.strApplicationPath);
+            form = new ProESTMDI();
+            ds = form.dsbuildingDBase;
+            Program.objACAD = new AcadApplication();
+            AcadPicks.Clear();
+            PEWizard.Show = (text, caption, buttons, icon) => { said += text + "\n"; return buttons == MessageBoxButtons.OK ? DialogResult.OK : DialogResult.Yes; };
+            // Added upper storey first: the level manager orders storeys by their floor level.
+            first = AddFloor("First", 3.0);
+            ground = AddFloor("Ground", 0.0);
+            Program.CurrentFloor = null;
+        }
+
+        public void Dispose()
+        {
+            PEWizard.Show = savedShow;
+            AcadPicks.Clear();
+            form.Dispose();
+            ProESTMDI.strApplicationPath = savedPath;
+        }
+
+        private BuildingDBase.FDRow AddFloor(string name, double level)
+        {
+            BuildingDBase.FDRow fd = ds.FD.NewFDRow();
+            fd.FN = name; fd.CLF = level; fd.CLT = level + 3.0; fd.BLF = level + 2.55; fd.BLT = level + 3.0; fd.BT = 0.23;
+            ds.FD.AddFDRow(fd);
+            return fd;
+        }
+
+        private BuildingDBase.COLRow AddColumn(BuildingDBase.FDRow fd, string name, double x)
+        {
+            string vtx = (x - 0.15) + ";-0.2;" + (x + 0.15) + ";-0.2;" + (x + 0.15) + ";0.2;" + (x - 0.15) + ";0.2;";
+            BuildingDBase.PLINERow pl = ds.PLINE.AddPLINERow("Column", vtx, "0;0;0;0;", "", 0.12, 1.4, 0.3, 0.4, "", name, "", 0, "", 0, 0, 0, 0, 0, false, true, "G1", name, true);
+            return ds.COL.AddCOLRow(fd, name, fd.CLF, fd.CLT, pl.A, vtx, pl, x, 0, 0, 0, "", "", "General", "", "", 0.3, 0.4, 0, 1, 0, false, false, true, fd.CLT - fd.CLF);
+        }
+
+        private static void Click(Control parent, string name)
+        {
+            Control b = parent.Controls.Find(name, true).Single();
+            typeof(Button).GetMethod("OnClick", BindingFlags.NonPublic | BindingFlags.Instance).Invoke(b, new object[] { EventArgs.Empty });
+        }
+
+        [Fact]
+        public void LevelManagerShowsTheStoreysColumnsAndCopiesThemUpWithTheirLevels()
+        {
+            AddColumn(ground, "C1", 0);
+            BuildingDBase.COLRow c2 = AddColumn(ground, "C2", 6);
+            using (var lm = new LevelManager())
+            {
+                lm.Show();
+                // The lowest storey is chosen first and is the current floor.
+                Assert.Equal(ground.ID.ToString(), Program.CurrentFloor);
+                Click(lm, "btnColumns");
+                DataGridView g = LevelManager.dgvCurrent;
+                Assert.Equal("dgvColumns", g.Name);
+                Assert.Equal(2, g.Rows.Count);
+                g.CurrentCell = g.Rows[1].Cells[0];
+                Assert.Equal(c2.ID, LevelManager.CurColID);
+
+                Assert.Equal(0, lm.ControlDownCopy("DOWN"));
+                Assert.Contains("no storey below Ground", said);
+                Assert.Equal(2, lm.ControlDownCopy("UP"));
+                BuildingDBase.COLRow[] copied = first.GetCOLRows();
+                Assert.Equal(new[] { "C1", "C2" }, copied.Select(c => c.CN).OrderBy(n => n).ToArray());
+                Assert.All(copied, c => { Assert.Equal(3.0, c.LF, 6); Assert.Equal(6.0, c.LT, 6); });
+                Assert.Same(c2.PLINERow, copied.Single(c => c.CN == "C2").PLINERow);
+                Assert.Equal(2, ground.GetCOLRows().Length);
+            }
+        }
+
+        [Fact]
+        public void ColumnsWithoutRebarGetTheSpecificationsLeastBarsAndTies()
+        {
+            BuildingDBase.COLRow c = AddColumn(ground, "C1", 0);
+            form.dsReBarOptions.ColumnSpec[0].LsMnDia = 20;
+            LevelManager.LoadColumnBarsTies();
+            LevelManager.LoadColumnBarsTies();
+            BuildingDBase.BarsRow bar = c.GetBarsRows().Single();
+            Assert.Equal(0.020, bar.Dia, 6);
+            Assert.Equal(form.dsReBarOptions.ColumnSpec[0].LsMnBarsPl, bar.Nr);
+            Assert.Equal(c.LT, bar.LT);
+            BuildingDBase.TiesRow tie = c.GetTiesRows().Single();
+            // A quarter of 20 mm, and the least of 16 x 20 mm, 300 mm and the 300 mm side.
+            Assert.Equal(0.006, tie.Dia, 6);
+            Assert.Equal(0.3, tie.Sp, 6);
+        }
+
+        [Fact]
+        public void RampFormTurnsThePickedLineIntoARampOfTheStorey()
+        {
+            Program.CurrentFloor = first.ID.ToString();
+            AcadLine path = (AcadLine)Program.objACAD.ActiveDocument.ModelSpace.AddLine(new double[] { 0, 0, 0 }, new double[] { 8, 0, 0 });
+            AcadPicks.AddEntity(path);
+            using (var r = new Ramp())
+            {
+                Assert.Equal("3", r.Controls["txtLF"].Text);
+                r.Controls["txtRW"].Text = "1.2";
+                Click(r, "btnPick");
+                Assert.Equal(DialogResult.OK, r.DialogResult);
+            }
+            BuildingDBase.RampRow ramp = first.GetRampRows().Single();
+            Assert.Equal("Ramp1", ramp.Name);
+            Assert.Equal(1.2, ramp.RW);
+            Assert.Equal(8.0, ramp.LINERow.L, 6);
+            Assert.Equal(path.Handle, ramp.LINERow.H);
+            Assert.True(ramp.Required);
+            Assert.Null(ramp.ARCRow);
+        }
+    }
+}
