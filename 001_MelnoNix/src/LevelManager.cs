@@ -31,7 +31,7 @@ namespace MelnoNix
         public Button btnStairCase;
         private ComboBox cmbFloors;
         private Panel pnlGrids;
-        private DataGridView dgvFootings, dgvColumns, dgvCaps, dgvBeams, dgvWalls, dgvOpenings, dgvSlab, dgvSlabPits, dgvStairCase;
+        private DataGridView dgvFootings, dgvColumns, dgvCaps, dgvBeams, dgvOuterWalls, dgvWalls, dgvOpenings, dgvSlab, dgvSlabPits, dgvStairCase;
         private readonly List<DataGridView> grids = new List<DataGridView>();
 
         public LevelManager()
@@ -149,6 +149,7 @@ namespace MelnoNix
         public void sdColumns() { ShowGrids(dgvColumns); }
         public void sdColumnCpitals() { MarkButton(null); ShowGrids(dgvCaps); }
         public void sdBeams() { ShowGrids(dgvBeams); }
+        public void sdOuterWalls() { ShowGrids(dgvOuterWalls); }
         public void sdInnerWalls() { ShowGrids(dgvWalls); }
         public void sdOpenigs() { ShowGrids(dgvOpenings); }
         public void sdSlab() { ShowGrids(dgvSlab, dgvSlabPits); }
@@ -329,6 +330,7 @@ namespace MelnoNix
                 dgvColumns = NewGrid("dgvColumns", DB.COL);
                 dgvCaps = NewGrid("dgvCaps", DB.CAPS);
                 dgvBeams = NewGrid("dgvBeams", DB.BEAM);
+                dgvOuterWalls = NewGrid("dgvOuterWalls", DB.ExtWall);
                 dgvWalls = NewGrid("dgvWalls", DB.WALL);
                 dgvOpenings = NewGrid("dgvOpenings", DB.Opens);
                 dgvSlab = NewGrid("dgvSlab", DB.SLAB);

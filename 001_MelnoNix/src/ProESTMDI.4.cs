@@ -30,6 +30,16 @@ namespace MelnoNix
 
         private void tsmMembersOuterWalls_Click(object sender, EventArgs e)
         {
+            try
+            {
+                LevelManager LEV = (LevelManager)(this.ActiveMdiChild);
+                ChangeButtonColors(LEV.btnWalls);
+                LEV.sdOuterWalls();
+            }
+            catch (Exception ex)
+            {
+                ErrorSystem.TraceService("Error Message : " + ex.Message + ", Method Name : " + System.Reflection.MethodInfo.GetCurrentMethod().Name.ToString() + ", Time : " + System.DateTime.Now);
+            }
         }
 
         private void tsmMembersWalls_Click(object sender, EventArgs e)

@@ -554,9 +554,30 @@ namespace MelnoNix
         {
             try
             {
+                // Load AutoCAD Instance
+                LoadAutoCAD();
+
+                BuildingDBase.FDRow FDR = ME.dsbuildingDBase.FD.FindByID(Convert.ToInt32(Program.CurrentFloor));
+                AutoCADUtil.Top_View(ref Program.objACAD);
+
+                // The three column kinds above together, each by the name filter its own item uses.
+                foreach (BuildingDBase.COLRow CLR in FDR.GetCOLRows())
+                {
+                    int index = 0;
+                    if (CLR.ACT)
+                    {
+                        if (CLR.CN.Contains("Architectural Columns"))
+                            AutoCADUtil.ThreeDArchColumns(ref Program.objACAD, FDR, CLR, index);
+                        else if (CLR.CN.Contains("General Columns"))
+                            AutoCADUtil.ThreeDTaperColumns(ref Program.objACAD, FDR, CLR, index);
+                        else if (CLR.CN.Contains("Slanted Columns"))
+                            AutoCADUtil.ThreeDSlantedColumns(ref Program.objACAD, FDR, CLR, index);
+                    }
+                }
             }
-            catch
+            catch (Exception ex)
             {
+                ErrorSystem.TraceService("Error Message : " + ex.Message + ", Method Name : " + MethodInfo.GetCurrentMethod().Name.ToString() + ", Time : " + DateTime.Now);
             }
         }
 
