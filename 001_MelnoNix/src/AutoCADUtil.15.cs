@@ -545,7 +545,7 @@ namespace MelnoNix
             if ((BlockX > 0 && BlockY > 0) && (BlockZ > 0))
             {
                 GetAcadStatus(ref objACAD);
-                IAcadBlockReference objItem = objACAD.ActiveDocument.ModelSpace.InsertBlock(InterSectionPoint, BlockName, BlockX, BlockY, BlockZ, RotateAngle, Missing.Value);
+                AcadBlockReference objItem = objACAD.ActiveDocument.ModelSpace.InsertBlock(InterSectionPoint, BlockName, BlockX, BlockY, BlockZ, RotateAngle, Missing.Value);
             }
         }
     }

@@ -42,7 +42,6 @@ namespace MelnoNix
         /// Set when the project was saved on closing.
         /// </summary>
         public bool FlgClose;
-        public static string CurrentReport = "";
         public BuildingDBase.ClmWrostLoadCasesDataTable dtLoadCase;
 
         private ToolStripItem tsItm;
