@@ -257,12 +257,38 @@ namespace MelnoNix
 
         private void tsm3DDetailingFootingsCurrentFooting_Click(object sender, EventArgs e)
         {
-
+            try
+            {
+                // The current footing is the row chosen in the level manager's footing grid.
+                BuildingDBase.FootingsRow row = CurrentFooting();
+                if (row == null)
+                    return;
+                LoadAutoCAD();
+                AutoCADUtil.Top_View(ref Program.objACAD);
+                Program.objACAD.Application.ZoomExtents();
+                AutoCADUtil.RebarFootings3D(null, row);
+                Program.objACAD.Application.ZoomExtents();
+                BL.iMsgBox("Extruded Rebar Footing on AutoCAD drawing editor");
+            }
+            catch { }
         }
 
         private void tsm3DDetailingFootingsAllFootings_Click(object sender, EventArgs e)
         {
+            tsm3DDetailingFootings_Click(sender, e);
+        }
 
+        /// <summary>
+        /// The footing row under the level manager's footing grid's current row, or null when
+        /// that grid is not the current one.
+        /// </summary>
+        private static BuildingDBase.FootingsRow CurrentFooting()
+        {
+            DataGridView dgView = LevelManager.dgvCurrent;
+            if (dgView == null || dgView.Name != "dgvFootings" || dgView.CurrentRow == null)
+                return null;
+            DataRowView drv = dgView.CurrentRow.DataBoundItem as DataRowView;
+            return drv == null ? null : drv.Row as BuildingDBase.FootingsRow;
         }
         #endregion
 
@@ -270,12 +296,28 @@ namespace MelnoNix
 		#region Footings
 		private void tsmBBSFootingsCurrentFooting_Click(object sender, EventArgs e)
 		{
-
+            BuildingDBase.FootingsRow row = CurrentFooting();
+            if (row == null)
+                return;
+            // The schedule of one footing: its cross-section bars, as FootingsGeometry writes
+            // them for all footings, into the same file.
+            string scfileName = "FootingGeometry";
+            HTMLUtil.HTMLFileOpenToWrite(scfileName, HTMLUtil.FCBSType.Footings);
+            foreach (BuildingDBase.FootingDetailingRow drFD in row.GetFootingDetailingRows())
+            {
+                AutoCADUtil.RebarFootings2D(drFD, AutoCADUtil.ReportMode.BBS, new double[] { 0, 0, 0 }, AutoCADUtil.FootingView.CrossSection);
+            }
+            HTMLUtil.HTMLEndTitleWithTableAndBody();
+            HTMLUtil.HTMLFileClose();
+            if (PEWizard.cMsgBox("File Created !" + Environment.NewLine + " Do you want to open?") == DialogResult.Yes)
+            {
+                System.Diagnostics.Process.Start(HTMLUtil.BBSFilesFolderPath + scfileName + ".html");
+            }
 		}
 
         private void tsmBBSFootingsAllFootings_Click(object sender, EventArgs e)
 		{
-
+            AutoCADUtil.FootingsGeometry(AutoCADUtil.ReportMode.BBS, AutoCADUtil.FootingView.CrossSection);
 		}
 		#endregion
 		#endregion

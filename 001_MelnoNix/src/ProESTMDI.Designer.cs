@@ -141,10 +141,37 @@ namespace MelnoNix
 
         private void tsm3DDetailingStairCaseCurrentFloor_Click(object sender, EventArgs e)
         {
+            Stairs3D(true);
         }
 
         private void tsm3DDetailingStairCaseAllFloors_Click(object sender, EventArgs e)
         {
+            Stairs3D(false);
+        }
+
+        /// <summary>
+        /// Extrudes the active helical staircases (of the current floor only, or of all floors)
+        /// with the riser height and tread width of the options, as the 3D model's helical item does.
+        /// </summary>
+        private void Stairs3D(bool CurrentFloorOnly)
+        {
+            try
+            {
+                LoadAutoCAD();
+                ProESTPlus.PEDefaults.OptionsRow OptionsRow = ME.dsDefaults.Options[0];
+                AutoCADUtil.SetONScreenWindow(ref Program.objACAD, ref Program.isSetOnScreenWinPoints, ref Program.TopLeftPoint, ref Program.BottomRightPoint);
+                AutoCADUtil.Top_View(ref Program.objACAD);
+                foreach (BuildingDBase.SpecialRow SR in ME.dsbuildingDBase.Special.Rows)
+                {
+                    if (SR.ACT && SR.Cat == "Helical" && (!CurrentFloorOnly || SR.FID.ToString() == Program.CurrentFloor))
+                        AutoCADUtil.DrawStair3D(ref Program.objACAD, SR, Program.TopLeftPoint, OptionsRow.StdRaiserHt, OptionsRow.TreadWidth);
+                }
+                Program.objACAD.Application.ZoomExtents();
+            }
+            catch (Exception ex)
+            {
+                ErrorSystem.TraceService("Error Message : " + ex.Message + ", Method Name : " + MethodInfo.GetCurrentMethod().Name.ToString() + ", Time : " + DateTime.Now);
+            }
         }
         #endregion BBS
 
