@@ -11,7 +11,7 @@ namespace MelnoNix
     {
         public static string LogPath
         {
-            get { return Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "ErrorLog.txt"); }
+            get { return ProESTMDI.strApplicationPath + "ErrorLog.txt"; }
         }
 
         /// <summary>
