@@ -156,7 +156,7 @@ namespace MelnoNix
                 drStair.pt = HTMLUtil.ptMin(GradeSteel, B, (EffDPrvd * 1000));
                 drStair.Ast = HTMLUtil.SteelAreaForGivenEmmuSinglyReinforced(amuk1, Wdef * Math.Pow(10, 6), GradeSteel, MSFS, YM, GradeConc, MSFC, 1000, (EffDPrvd * 1000), false);
                 // Divided by 1000 so the row holds metres, like DistSpac.
-                drStair.MainSpac = HTMLUtil.BarSpacingFromPt(drStair.pt, B, (EffDPrvd * 1000), (MainBarDia * 1000), false) / 1000;
+                drStair.MainSpac = HTMLUtil.BarSpacingFromPt(drStair.Ast * 100 / (B * EffDPrvd * 1000), B, (EffDPrvd * 1000), (MainBarDia * 1000), false) / 1000;
                 drStair.DistSpac = DistBarSpacing;
 
                 // The landing load has no slope factor and no steps.
@@ -418,7 +418,7 @@ namespace MelnoNix
                 pt = HTMLUtil.ptMin(GradeSteel, B, (EffDPrvd * 1000));
                 Ast = HTMLUtil.SteelAreaForGivenEmmuSinglyReinforced(pt, Wdef * Math.Pow(10, 6), GradeSteel, MSFS, YM, GradeConc, MSFC, B, (EffDPrvd * 1000), true);
 
-                MainSpac = HTMLUtil.BarSpacingFromPt(pt, B, (EffDPrvd * 1000), (MainBarDia * 1000), true);
+                MainSpac = HTMLUtil.BarSpacingFromPt(Ast * 100 / (B * EffDPrvd * 1000), B, (EffDPrvd * 1000), (MainBarDia * 1000), true);
 
                 // Clears the slab loads so that the beam design below sees only the three loads
                 // added after this point.
@@ -677,7 +677,7 @@ namespace MelnoNix
                     }
                     pt = HTMLUtil.ptMin(GradeSteel, B, (EffDPrvd * 1000));
                     Ast = HTMLUtil.SteelAreaForGivenEmmuSinglyReinforced(pt, Wdef * Math.Pow(10, 6), GradeSteel, MSFS, YM, GradeConc, MSFC, B, EffDPrvd * 1000, true);
-                    MainSpac = HTMLUtil.BarSpacingFromPt(pt, B, (EffDPrvd * 1000), MainBarDia * 1000, true);
+                    MainSpac = HTMLUtil.BarSpacingFromPt(Ast * 100 / (B * EffDPrvd * 1000), B, (EffDPrvd * 1000), MainBarDia * 1000, true);
                 }
                 if (SCType == MelnoNix.AutoCADUtil.SCType.All)
                 {

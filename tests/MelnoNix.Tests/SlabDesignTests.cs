@@ -1,6 +1,4 @@
 using System;
-using System.Collections;
-using System.Collections.Generic;
 using System.Linq;
 using Xunit;
 
@@ -14,47 +12,46 @@ namespace MelnoNix.Tests
             using (var form = new ProESTMDI())
             {
                 var db = form.dsbuildingDBase;
-                var fd = db.FD.NewFDRow(); fd.FN = "GF"; fd.SLF = 3; fd.SLT = 3.15; db.FD.AddFDRow(fd);
-                var pl = db.PLINE.AddPLINERow("Slab", "0;0;18;0;18;18;0;18;", "0;0;0;0;", "", 324, 72, 0, 0, "Slab1", "", "", 0, "", 0, 0, 0, 0, 0, false, false, "G1", "Slab1", true);
-                var slab = db.SLAB.AddSLABRow(fd, "Slab1", 3, 3.15, 72, 324, true, 48.6, "SLAB", "", pl, "Total Area", 80);
-                // A 3 x 3 grid of 6 m panels, 150 thick, between beam lines at 0, 6, 12 and 18 m.
-                BuildingDBase.LINERow[,] v = new BuildingDBase.LINERow[4, 3], h = new BuildingDBase.LINERow[4, 3];
+                var fd = db.FD.NewFDRow(); fd.FN = "GF"; fd.SLF = 3; fd.SLT = 3.25; db.FD.AddFDRow(fd);
+                var pl = db.PLINE.AddPLINERow("Slab", "-1;-1;23.5;-1;23.5;23.5;-1;23.5;", "0;0;0;0;", "", 600.25, 98, 0, 0, "Slab1", "", "", 0, "", 0, 0, 0, 0, 0, false, false, "G1", "Slab1", true);
+                var slab = db.SLAB.AddSLABRow(fd, "Slab1", 3, 3.25, 98, 600.25, true, 150, "SLAB", "", pl, "Total Area", 80);
+                // A 3 x 3 grid of 7.5 m panels between 230 wide beams, one beam a span, on lines at 0, 7.5, 15 and 22.5 m.
                 for (int i = 0; i < 4; i++)
                     for (int j = 0; j < 3; j++)
-                    {
-                        v[i, j] = db.LINE.AddLINERow("Beam", 6 * i, 6 * j, 0, 6 * i, 6 * j + 6, 0, "", "V", "", 6, 0, 0, 0, "", "", "", "", "", Math.PI / 2, 0, 0, 0, 0, false, false, true);
-                        h[i, j] = db.LINE.AddLINERow("Beam", 6 * j, 6 * i, 0, 6 * j + 6, 6 * i, 0, "", "H", "", 6, 0, 0, 0, "", "", "", "", "", 0, 0, 0, 0, 0, false, false, true);
-                    }
-                var spec = form.dsReBarOptions.SlabSpec[0];
-                var seen = new Hashtable(); var beams = new ArrayList();
-                for (int i = 0; i < 3; i++)
-                    for (int j = 0; j < 3; j++)
-                        ProESTMDI.AddRightBlockPit(fd, 1, ref seen, new List<BuildingDBase.LINERow> { v[i + 1, j], h[j, i], v[i, j], h[j + 1, i] }, spec, 150, 0, slab, 0, ref beams);
-                ProESTMDI.AddRightBlockPit(fd, 1, ref seen, new List<BuildingDBase.LINERow> { v[0, 0], h[0, 0], v[1, 0], h[1, 0] }, spec, 150, 0, slab, 0, ref beams);
-                Assert.Equal(9, fd.GetSlabPitsRows().Length);
-                foreach (var p in fd.GetSlabPitsRows())
-                {
-                    ProESTMDI.GetCoeficients(p, false); ProESTMDI.GetLoads(p); ProESTMDI.GetMoments(p, false);
-                    ProESTMDI.GetDesignSteel(p, false); ProESTMDI.GetDesignSpacing(p, false); ProESTMDI.GetFinalDetailing(p, false);
-                }
-                // IS 456 Table 26, interior panel, ly/lx = 1: 0.024 at mid span, 0.032 over the edges.
-                // wu = 1.5 x (2 finishes + 0.15 x 25 + 4 live) = 14.625 kN/m2; d = 150 - 15 - 8/2 = 131.
-                var mid = fd.GetSlabPitsRows().Single(p => p.Coordinates[2] == 6 && p.Coordinates[5] == 6);
+                        foreach (var l in new[] {
+                            db.LINE.AddLINERow("Beam", 7.5 * i, 7.5 * j, 0, 7.5 * i, 7.5 * j + 7.5, 0, "", "V", "", 7.5, 0, 0, 0, "", "", "", "", "", Math.PI / 2, 0, 0, 0, 0, false, false, true),
+                            db.LINE.AddLINERow("Beam", 7.5 * j, 7.5 * i, 0, 7.5 * j + 7.5, 7.5 * i, 0, "", "H", "", 7.5, 0, 0, 0, "", "", "", "", "", 0, 0, 0, 0, 0, false, false, true) })
+                        {
+                            var b = db.BEAM.AddBEAMRow(fd, "Line", l.ID, "B" + l.ID, 2.75, 3.25, 7.5, 0.23, "", 0, 0, 0, 0, 0, "", "", "", "", "", 0, 0, 120, 0, 0, false, false, true, false, false, 0.5);
+                            b.StaringSupprotWidth = 0.115; b.EndingSupprotWidth = 0.115;
+                        }
+
+                ProESTMDI.GetSlabPits(fd, slab);
+
+                var pits = fd.GetSlabPitsRows();
+                Assert.Equal(Enumerable.Range(1, 9).Select(n => n.ToString("00")), pits.Select(p => p.SPN).OrderBy(n => n));
+                var mid = pits.Single(p => p.Coordinates[2] == 7.5 && p.Coordinates[5] == 7.5);
+                var left = pits.Single(p => p.Coordinates[2] == 0 && p.Coordinates[5] == 7.5);
+                // Depth: 7500 / 32 up to 50 mm, 250. IS 456 Table 26, interior panel, ly/lx = 1:
+                // 0.024 at mid span, 0.032 over the edges; wu = 1.5 x (2 + 0.25 x 25 + 4) = 18.375 kN/m2.
+                Assert.Equal(250, (double)mid["C52"]);
                 Assert.Equal(new[] { 0.024, 0.024, 0.032, 0.032, 0.032, 0.032 }, new[] { mid.LxBM, mid.LyBM, mid.LBM, mid.RBM, mid.BBM, mid.FBM });
-                Assert.Equal(0.032 * 14.625 * 36, mid.LM, 6);
-                Assert.Equal(0.024 * 14.625 * 36, mid.LxM, 6);
-                // Ast = 0.5 fck/fy (1 - sqrt(1 - 4.6 Mu / (fck b d2))) b d; long span bars 8 higher.
-                Assert.Equal(374.1, mid.LDS, 1);
-                Assert.Equal(277.0, mid.LxDS, 1);
-                Assert.Equal(296.5, mid.LyDS, 1);
-                Assert.Equal(130, mid.LDSP);
-                // The left neighbour (an edge panel, 0.039) needs #8@110 over the shared edge.
-                Assert.Equal(110, mid.LFD);
-                Assert.Equal("#8@110", db.BarMark.FindByID(db.FinalDetailingL.Single(r => r.SPID == mid.SPID).BMID).Display);
-                // A corner panel's outer edges carry no moment: the minimum 0.15 % of 1000 x 150.
-                var corner = fd.GetSlabPitsRows().Single(p => p.Coordinates[2] == 0 && p.Coordinates[5] == 0);
+                Assert.Equal(0.032 * 18.375 * 7.5 * 7.5, mid.LM, 6);
+                Assert.Equal(0.024 * 18.375 * 7.5 * 7.5, mid.LxM, 6);
+                // Ast = 0.5 fck/fy (1 - sqrt(1 - 4.6 Mu / (fck b d2))) b d, d = 250 - 15 - 8 / 2, but
+                // not under 0.15 % of 1000 x 250 = 375; 8 mm bars then at 1000 / (Ast / 50.3) to 10 mm.
+                Assert.Equal(408.8, mid.LDS, 1);
+                Assert.Equal(375, mid.LxDS);
+                Assert.Equal(120, mid.LDSP);
+                Assert.Equal(130, mid.LxDSP);
+                // One bar set over the shared edge: the closer spacing of the two panels.
+                Assert.Equal(Math.Min(mid.LDSP, left.RDSP), mid.LFD);
+                Assert.Equal(mid.LFD, left.RFD);
+                Assert.Equal("#8@" + mid.LFD, db.BarMark.FindByID(db.FinalDetailingL.Single(r => r.SPID == mid.SPID).BMID).Display);
+                // A corner panel's outer edges carry no moment, so only the minimum steel.
+                var corner = pits.Single(p => p.Coordinates[2] == 0 && p.Coordinates[5] == 0);
                 Assert.Equal(0, corner.LBM);
-                Assert.Equal(225, corner.LDS);
+                Assert.Equal(375, corner.LDS);
             }
         }
     }

@@ -1,0 +1,53 @@
+using System;
+using System.IO;
+using System.Reflection;
+using System.Windows.Forms;
+using Xunit;
+
+namespace MelnoNix.Tests
+{
+    public class StairCaseDesignTests
+    {
+        [Fact]
+        public void FlightReportHoldsEffectiveDepthAndTheSteelItNeeds()
+        {
+            string dir = Path.Combine(Path.GetTempPath(), "stair" + Guid.NewGuid().ToString("N")) + Path.DirectorySeparatorChar;
+            Directory.CreateDirectory(dir);
+            var ask = PEWizard.Show;
+            PEWizard.Show = (m, c, b, i) => DialogResult.No;
+            try
+            {
+                using (var main = new ProESTMDI())
+                {
+                    main.SavePath = dir.Replace("/", "\\") + "p.3rb";
+                    var db = main.dsbuildingDBase;
+                    var fd = db.FD.NewFDRow(); fd.FN = "GF"; db.FD.AddFDRow(fd);
+                    // Two flights rising 1.5 m over 3 m, 1 and 1.2 m landings, 200 waist.
+                    for (int k = 0; k < 2; k++)
+                    {
+                        var line = db.LINE.NewLINERow();
+                        line.SX = 0; line.SY = 3 * k; line.EX = 3; line.EY = 3 * k;
+                        db.LINE.Rows.Add(line);
+                        var flight = db.StairCase.NewStairCaseRow();
+                        flight.LINERow = line; flight.FDRow = fd;
+                        flight.LF = 0; flight.LT = 1.5; flight.LW = 1; flight.FW = 1.2;
+                        flight.NoOfSteps = 10; flight.R = 0.15; flight.T = 0.3; flight.WSW = 1.2; flight.WST = 0.2;
+                        db.StairCase.Rows.Add(flight);
+                    }
+                    typeof(ProESTMDI).GetMethod("tsmDesignStairCase_Click", BindingFlags.NonPublic | BindingFlags.Instance).Invoke(main, new object[] { null, EventArgs.Empty });
+                }
+                string html = File.ReadAllText(dir + "BBS Files/Stair Case Supporting Beams1.html");
+                // d = 200 - 20 cover - 12 / 2.
+                Assert.Contains("=200-20-12/2</td><td style='vertical-align: top;'>D</td><td colspan='2' style='vertical-align: top;'>=</td><td style='vertical-align: top;'>174</td>", html);
+                // About 1087 mm2 per m (0.625 % of 1000 x 174): 12 mm bars at 1000 / (1087 / 113) = 104, to 100.
+                Assert.Contains("Ast = (pt * B * D) / 100", html);
+                Assert.Contains("Spacing Required: #12@100c/c", html);
+            }
+            finally
+            {
+                PEWizard.Show = ask;
+                Directory.Delete(dir, true);
+            }
+        }
+    }
+}
