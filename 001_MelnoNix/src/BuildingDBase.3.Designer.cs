@@ -8300,6 +8300,7 @@ namespace MelnoNix {
                 this.Rows.Add(rowClmWrostLoadCasesRow);
                 return rowClmWrostLoadCasesRow;
             }
+            public ClmWrostLoadCasesRow FindByID(int ID) { return ((ClmWrostLoadCasesRow)(this.Rows.Find(new object[] {ID}))); }
             public override DataTable Clone() {
                 ClmWrostLoadCasesDataTable cln = ((ClmWrostLoadCasesDataTable)(base.Clone()));
                 cln.InitVars();

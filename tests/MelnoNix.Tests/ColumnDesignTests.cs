@@ -24,7 +24,8 @@ namespace MelnoNix.Tests
                     var db = main.dsbuildingDBase;
                     var fd = db.FD.NewFDRow(); fd.FN = "GF"; db.FD.AddFDRow(fd);
                     // A 400 x 400 column 3 m high, M25 / Fe415, 40 cover.
-                    var cm = db.ColumnMember.AddColumnMemberRow(null, null, 0, 0, 0, null, "M25", "Fe415", "", 400, 400, 40, 3000, "C1", fd.ID);
+                    var col = db.COL.AddCOLRow(fd, "C1", 0, 3, 0.16, "", null, 0, 0, 0, 0, "", "Rectangle", "General", "In", "", 0.4, 0.4, 0, 160, 0, false, false, true, 3);
+                    var cm = db.ColumnMember.AddColumnMemberRow(null, null, 0, 0, 0, col, "M25", "Fe415", "", 400, 400, 40, 3000, "C1", fd.ID);
                     cm.GOSSec = 415;
                     var f = db.COLDesignForces.NewCOLDesignForcesRow(); f.CMID = cm.CMID; f.CN = "C1"; f.FID = fd.ID; f.MainRf = ""; f.TieRf = ""; db.COLDesignForces.AddCOLDesignForcesRow(f);
                     db.DL.AddDLRow("1");
@@ -39,6 +40,11 @@ namespace MelnoNix.Tests
                         for (int load = 3; load <= 6; load++)
                             db.ClmWrostLoadCases.AddClmWrostLoadCasesRow(cm, fd.ID, "C1", "L" + load, load, jt, 1, 10, 1, 0, 0, 2, false);
                     }
+                    Program.CurrentFloor = fd.ID.ToString();
+                    typeof(ProESTMDI).GetMethod("tsmDesignColumns_Click", System.Reflection.BindingFlags.NonPublic | System.Reflection.BindingFlags.Instance).Invoke(main, new object[] { null, EventArgs.Empty });
+                    // The floor's design (Design > Columns) keeps the bars of each column.
+                    Assert.Equal("12#12", db.ClmAECDesign.Single(r => r.CMID == cm.CMID)["C1"]);
+                    // The column's own window designs the combinations it marks and writes the report.
                     using (var w = new ColumnFactoredLoadCombinations(cm.CMID, fd.ID, "C1", 0, 0))
                     {
                         w.Show();
