@@ -30,13 +30,13 @@ namespace MelnoNix
                 AutoGenerateColumns = false,
                 DataSource = new DataView(table)
             };
-            foreach (string c in new string[] { "CN", "LF", "LT", "ACT" })
+            foreach (string c in new string[] { "CN", "LF", "LT", "Cut", "ACT" })
             {
                 if (!table.Columns.Contains(c)) continue;
                 DataGridViewColumn col = table.Columns[c].DataType == typeof(bool) ? (DataGridViewColumn)new DataGridViewCheckBoxColumn() : new DataGridViewTextBoxColumn();
                 col.Name = c;
                 col.DataPropertyName = c;
-                col.HeaderText = c == "CN" ? "Name" : c == "LF" ? "Level From" : c == "LT" ? "Level To" : "Active";
+                col.HeaderText = c == "CN" ? "Name" : c == "LF" ? "Level From" : c == "LT" ? "Level To" : c == "Cut" ? "Side Slope" : "Active";
                 col.ReadOnly = c == "CN";
                 g.Columns.Add(col);
             }

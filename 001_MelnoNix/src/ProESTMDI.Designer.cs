@@ -186,10 +186,16 @@ namespace MelnoNix
         private void tsmMembersAddFooting_Click(object sender, System.EventArgs e)
         {
             #region Footing
-
-
-
-
+            try
+            {
+                AutoCADUtility.AutoCADUtil.SetONScreenWindow(ref Program.objACAD, ref Program.isSetOnScreenWinPoints, ref Program.TopLeftPoint, ref Program.BottomRightPoint);
+                AutoCADUtil.AddFootings(ref Program.objACAD, Program.TopLeftPoint, Program.BottomRightPoint);
+            }
+            catch (Exception err)
+            {
+                System.Reflection.MethodBase Mb = System.Reflection.MethodInfo.GetCurrentMethod();
+                ErrorSystem.TraceService("Error Message : " + err.Message + ", Method Name : " + Mb.Name.ToString() + ", Time : " + DateTime.Now);
+            }
             #endregion
         }
 

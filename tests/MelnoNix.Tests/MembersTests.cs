@@ -11,7 +11,7 @@ namespace MelnoNix.Tests
 {
     // The member forms (level manager, ramp) on the main window's data and the AutoCAD stand-in,
     // with the message boxes answered by the test.
-    public class MembersTests : IDisposable
+    public partial class MembersTests : IDisposable
     {
         private readonly ProESTMDI form;
         private readonly string savedPath = ProESTMDI.strApplicationPath;
@@ -29,9 +29,8 @@ namespace MelnoNix.Tests
             Program.objACAD = new AcadApplication();
             AcadPicks.Clear();
             PEWizard.Show = (text, caption, buttons, icon) => { said += text + "\n"; return buttons == MessageBoxButtons.OK ? DialogResult.OK : DialogResult.Yes; };
-            // Added upper storey first: the level manager orders storeys by their floor level.
-            first = AddFloor("First", 3.0);
             ground = AddFloor("Ground", 0.0);
+            first = AddFloor("First", 3.0);
             Program.CurrentFloor = null;
         }
 
@@ -46,7 +45,7 @@ namespace MelnoNix.Tests
         private BuildingDBase.FDRow AddFloor(string name, double level)
         {
             BuildingDBase.FDRow fd = ds.FD.NewFDRow();
-            fd.FN = name; fd.CLF = level; fd.CLT = level + 3.0; fd.BLF = level + 2.55; fd.BLT = level + 3.0; fd.BT = 0.23;
+            fd.FN = name; fd.CLF = level; fd.CLT = level + 3.0; fd.SLF = level + 3.0; fd.SLT = level + 2.85; fd.BLF = level + 2.55; fd.BLT = level + 3.0; fd.BT = 0.23;
             ds.FD.AddFDRow(fd);
             return fd;
         }
