@@ -5,9 +5,6 @@ using System.Data;
 using System.Management;
 using Autodesk.AutoCAD.Interop;
 using Autodesk.AutoCAD.Interop.Common;
-using AutoCADReports.Design;
-using BuildingDefaults;
-using BelsaToPlus;
 using static MelnoNix.BuildingDBase;
 using TerrainLib;
 using System.Security.AccessControl;
@@ -98,7 +95,7 @@ namespace MelnoNix
                 GetAcadStatus(ref objACAD);
                 // alRefLInes fixes the numbering order, so the R/C numbers depend on the sort done
                 // here.
-                SortRefLineObjects(ref objACAD, ref acadselset, out alRefLInes);
+                SortColumnObjects(ref objACAD, ref acadselset, out alRefLInes);
                 acadSelSet = null;
                 // The handle-to-name map and both counters restart on every call, so numbering
                 // always begins at 01 for the picked area.
@@ -106,7 +103,7 @@ namespace MelnoNix
                 ckunter = 0;
                 ukunter = 0;
 
-                ProESTPlus.PEDefaults.OptionsRow op = (PEDefaults.OptionsRow)((DataTable)ProESTMDI.ME.dsDefaults.Options).Rows[0];
+                ProESTPlus.PEDefaults.OptionsRow op = (ProESTPlus.PEDefaults.OptionsRow)((DataTable)ProESTMDI.ME.dsDefaults.Options).Rows[0];
 
 
                 Int16[] xtype = new Int16[4];

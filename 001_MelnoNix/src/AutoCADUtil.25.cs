@@ -4,19 +4,14 @@ using System.Collections.Generic;
 using Autodesk.AutoCAD.Interop;
 using Autodesk.AutoCAD.Interop.Common;
 using static MelnoNix.BuildingDBase;
-using BuildingDefaults;
 using RCDesigner;
 using TerrainLib;
-using PESystem.Component;
 using static ProESTPlus.ReportSchema;
-using PEFeedback;
 
 namespace MelnoNix
 {
-    public class AutoCADUtil
+    public partial class AutoCADUtil
     {
-        const double PI = Math.PI;
-        private static int Nr = 0;
 
         #region T-code-Ver2
         /// <summary>
@@ -267,7 +262,7 @@ namespace MelnoNix
             rebarCoords = Bar3DCoords(lxPosBar, dir * PLxLine.Length, lxPosBar + posLy, shape);
 
             param11 = rebarCoords.ToArray();
-            BarMarkRow barMarkRow = null;
+            ProESTPlus.ReportSchema.BarMarkRow barMarkRow = null;
             try
             {
                 // Failures while adding a bar mark or building the block are swallowed. In that
@@ -574,7 +569,7 @@ namespace MelnoNix
 
                 // Column cover is converted from its configured unit to metres, to match the
                 // drawing.
-                double M_tength = GARDENIA.UnitSystems.ConvertLength(drColSpec.LsMnCover, (GARDENIA.UnitSystems.LengthUnits)drColulmSpecUni.L_MinCover, GARDENIA.UnitSystems.LengthUnits.Meters).value;
+                double M_tength = GARDENIA.UnitSystems.ConvertLength(drColSpec.LsMnCover, (GARDENIA.UnitSystems.LengthUnits)drColulmSpecUni.L_MinCover, GARDENIA.UnitSystems.LengthUnits.m).value;
 
                 //Lay gia tri dai thep doc
                 double dd = 0;

@@ -9,7 +9,6 @@ using Autodesk.AutoCAD;
 using Autodesk.AutoCAD.Interop;
 using Autodesk.AutoCAD.Interop.Common;
 using AEC.DelaunayTriangulator;
-using NetWorkComputers;
 using ProESTPlus;
 using RCDesigner;
 

@@ -35,7 +35,7 @@ namespace MelnoNix
             DBOptions.UnitSystemSlabsRow drS = ProESTMDI.ME.dsReBarOptions.UnitSystemSlabs[0];
             // MinCover is stored in its own unit and converted to metres, since all geometry here
             // is in metres.
-            Cover = Convert.ToDouble(UnitSystems.ConvertLength(dr1.MinCover, (UnitSystems.LengthUnits)drS.L_MinCover, UnitSystems.LengthUnits.LengthUnit_m).value);
+            Cover = Convert.ToDouble(UnitSystems.ConvertLength(dr1.MinCover, (UnitSystems.LengthUnits)drS.L_MinCover, UnitSystems.LengthUnits.m).value);
             // height of the slab
             Thickness = Math.Round((drSlabPitRow.LT - drSlabPitRow.LF), 3);//meters 
                 base0 = Math.Round(drSlabPitRow.LF, 3);//Meter
@@ -120,7 +120,7 @@ namespace MelnoNix
                     AECDXFWriter.WriteDXF_2DCircle(AECDXFWriter.StreamWriterInit(AECDXFWriter.Section.Entitys), AECDXFWriter.LayerName, InsertPoint, d);
                     // The DXF text uses the same offsets as the CAD path, applied to a new array
                     // so InsertPoint stays at the centre.
-                    AECDXFWriter.WriteDXF_2DText(AECDXFWriter.LayerName, new double[] { InsertPoint[0] - 0.35, InsertPoint[1] - 0.10, InsertPoint[2] }, 0.2, Bname0, null, null, AECDXFWriter.TextAlignment.HA_LEFT, null, AECDXFWriter.TextGeneration.TG_NORMAL, null, "Tahoma");
+                    AECDXFWriter.WriteDXF_2DText(AECDXFWriter.LayerName, new double[] { InsertPoint[0] - 0.35, InsertPoint[1] - 0.10, InsertPoint[2] }, 0.2, Bname0, null, null, AECDXFWriter.TextAlignment.Left, null, AECDXFWriter.TextGeneration.None, null, "Tahoma");
 
                 }
             }
@@ -254,7 +254,7 @@ namespace MelnoNix
                     // the clear slab area between supports. Corner order is 0 back-left, 1
                     // back-right, 2 front-right, 3 front-left. The solid spans from base0 to the
                     // top of the slab.
-                    AutoCADUtil.ExtrudeSlab(ref  objBlockRef, ref Program.objACAD
+                    AutoCADUtil.ExtrudeBeam(ref  objBlockRef, ref Program.objACAD
                         , new double[] {
                                     UCP[0]+drSlabPitRow.LeftSupportWidth,
                                     UCP[1]+drSlabPitRow.BackSupportWidth,
@@ -294,7 +294,7 @@ namespace MelnoNix
                 DBOptions.SlabDefaultsRow SlabDefaults = ProESTMDI.ME.dsReBarOptions.SlabDefaults[1];
                 DBOptions.SlabSpecRow dr1 = ProESTMDI.ME.dsReBarOptions.SlabSpec[0];
                 DBOptions.UnitSystemSlabsRow drS = ProESTMDI.ME.dsReBarOptions.UnitSystemSlabs[0];
-                double Cover = Convert.ToDouble(UnitSystems.ConvertLength(dr1.MinCover, (UnitSystems.LengthUnits)drS.L_MinCover, UnitSystems.LengthUnits.LengthUnit_m).value);
+                double Cover = Convert.ToDouble(UnitSystems.ConvertLength(dr1.MinCover, (UnitSystems.LengthUnits)drS.L_MinCover, UnitSystems.LengthUnits.m).value);
 
                 BuildingDBase.FinalDetailingLRow FDL = null;
                 BuildingDBase.FinalDetailingRRow FDR = null;
