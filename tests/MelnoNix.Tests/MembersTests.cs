@@ -1,4 +1,6 @@
 using System;
+using System.ComponentModel;
+using System.Threading;
 using System.IO;
 using System.Linq;
 using System.Reflection;
@@ -128,6 +130,66 @@ namespace MelnoNix.Tests
             Assert.Equal(path.Handle, ramp.LINERow.H);
             Assert.True(ramp.Required);
             Assert.Null(ramp.ARCRow);
+        }
+
+        [Fact]
+        public void FootingPickedAroundAColumnGetsItsRowsDetailingAndExcavation()
+        {
+            AddColumn(ground, "C1", 0);
+            var savedAsk = InputBox.Ask;
+            InputBox.Ask = (prompt, title, answer) => new InputBoxResult { ReturnCode = DialogResult.OK, Text = answer };
+            PEWizard.Show = (text, caption, buttons, icon) => buttons == MessageBoxButtons.YesNo ? DialogResult.No : DialogResult.OK;
+            AcadLWPolyline outline = Program.objACAD.ActiveDocument.ModelSpace.AddLightWeightPolyline(new double[] { -1, -1, 1, -1, 1, 1, -1, 1 });
+            outline.Closed = true;
+            AcadPicks.AddEntity(outline);
+            try
+            {
+                AutoCADUtil.AddFootings(ref Program.objACAD, Program.TopLeftPoint, Program.BottomRightPoint);
+            }
+            finally
+            {
+                InputBox.Ask = savedAsk;
+            }
+            // Named after the column inside it; one 0.3 step under the ground storey, 0.1 PCC below.
+            BuildingDBase.FootingsRow footing = ds.Footings.Single();
+            Assert.Equal("C1", footing.CN);
+            Assert.Equal(-0.3, footing.LF, 6);
+            Assert.Equal(0.0, footing.LT, 6);
+            Assert.Equal(4.0, footing.A, 6);
+            Assert.Equal(-0.4, ds.PCC.Single().LF, 6);
+            BuildingDBase.ExcavationRow excavation = ds.Excavation.Single();
+            Assert.Same(footing.PLINERow, excavation.PLINERow);
+
+            // The 3D footing rebar's defaults: plan sizes in mm, the specification's bars.
+            LevelManager.LoadRebarFootingsDefaults();
+            BuildingDBase.FootingDetailingRow detailing = footing.GetFootingDetailingRows().Single();
+            Assert.Equal(2000.0, detailing.Lx);
+            Assert.Equal("#" + form.dsReBarOptions.FootingSpec[0].XBarDia + "@200", detailing.LxR);
+            Assert.Equal("C1", detailing.FootingMemberRow.COLRow.CN);
+
+            // 3D Model > Footing Excavation: the excavation rows become the terrain library's
+            // boundaries and are dug from level 0 (no terrain) down to the PCC's bottom.
+            TerrainLib.BL.objACAD = Program.objACAD;
+            TerrainLib.BL.TriangleList.Clear();
+            TerrainLib.BL.dsTerrainData.FoundationBoundary.Rows.Clear();
+            foreach (BuildingDBase.ExcavationRow dr in ds.Excavation.Rows)
+            {
+                AcadLWPolyline pl = (AcadLWPolyline)Program.objACAD.ActiveDocument.HandleToObject(dr.PLINERow.H);
+                TerrainLib.BL.dsTerrainData.FoundationBoundary.AddFoundationBoundaryRow(dr.CN, pl.Handle, 0, 0, dr.LF, dr.Cut, 0.0, pl.Area);
+            }
+            // The forms made before leave their synchronization context on this thread, which
+            // nothing pumps here: the worker reports to the thread pool instead.
+            var context = SynchronizationContext.Current;
+            SynchronizationContext.SetSynchronizationContext(null);
+            var worker = new BackgroundWorker();
+            var done = new ManualResetEvent(false);
+            worker.RunWorkerCompleted += (sender, e) => { Assert.Null(e.Error); done.Set(); };
+            TerrainLib.BL.FootingExcavation(worker);
+            Assert.True(done.WaitOne(10000));
+            SynchronizationContext.SetSynchronizationContext(context);
+            TerrainLib.TerrainData.FoundationBoundaryRow pit = TerrainLib.BL.dsTerrainData.FoundationBoundary[0];
+            Assert.Equal(0.4, pit.Depth, 6);
+            Assert.Equal(4 * 0.4, pit.Volume, 6);
         }
     }
 }
