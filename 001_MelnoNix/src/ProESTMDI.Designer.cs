@@ -15,30 +15,23 @@ using System.Data;
 
 using System.Management;
 using System.Net.NetworkInformation;
-using NetWorkComputers;
 
 
-using AutoCADUtility;
 
 using System.Collections.Generic;
 
 using GARDENIA;
 
 using RCDesigner;
-using BuildingDefaults;
 
 
 using Microsoft.Reporting.WinForms;
 
-using HelperClass;
 
 
 
 using MelnoNix;
-using RebarLib;
 
-using BuildingElement;
-using FormUtil;
 
 
 namespace MelnoNix
@@ -148,10 +141,37 @@ namespace MelnoNix
 
         private void tsm3DDetailingStairCaseCurrentFloor_Click(object sender, EventArgs e)
         {
+            Stairs3D(true);
         }
 
         private void tsm3DDetailingStairCaseAllFloors_Click(object sender, EventArgs e)
         {
+            Stairs3D(false);
+        }
+
+        /// <summary>
+        /// Extrudes the active helical staircases (of the current floor only, or of all floors)
+        /// with the riser height and tread width of the options, as the 3D model's helical item does.
+        /// </summary>
+        private void Stairs3D(bool CurrentFloorOnly)
+        {
+            try
+            {
+                LoadAutoCAD();
+                ProESTPlus.PEDefaults.OptionsRow OptionsRow = ME.dsDefaults.Options[0];
+                AutoCADUtil.SetONScreenWindow(ref Program.objACAD, ref Program.isSetOnScreenWinPoints, ref Program.TopLeftPoint, ref Program.BottomRightPoint);
+                AutoCADUtil.Top_View(ref Program.objACAD);
+                foreach (BuildingDBase.SpecialRow SR in ME.dsbuildingDBase.Special.Rows)
+                {
+                    if (SR.ACT && SR.Cat == "Helical" && (!CurrentFloorOnly || SR.FID.ToString() == Program.CurrentFloor))
+                        AutoCADUtil.DrawStair3D(ref Program.objACAD, SR, Program.TopLeftPoint, OptionsRow.StdRaiserHt, OptionsRow.TreadWidth);
+                }
+                Program.objACAD.Application.ZoomExtents();
+            }
+            catch (Exception ex)
+            {
+                ErrorSystem.TraceService("Error Message : " + ex.Message + ", Method Name : " + MethodInfo.GetCurrentMethod().Name.ToString() + ", Time : " + DateTime.Now);
+            }
         }
         #endregion BBS
 
@@ -167,7 +187,7 @@ namespace MelnoNix
 
             try
             {
-                AutoCADUtility.AutoCADUtil.SetONScreenWindow(ref Program.objACAD, ref Program.isSetOnScreenWinPoints, ref Program.TopLeftPoint, ref Program.BottomRightPoint);
+                AutoCADUtil.SetONScreenWindow(ref Program.objACAD, ref Program.isSetOnScreenWinPoints, ref Program.TopLeftPoint, ref Program.BottomRightPoint);
                 BuildingDBase.FDRow FD = ProESTMDI.ME.dsbuildingDBase.FD.FindByID(Convert.ToInt32(Program.CurrentFloor));
                 AutoCADUtil.DrawGeneralColumns(ref Program.objACAD, FD, 0, "General", "General Columns");
             }
@@ -205,7 +225,7 @@ namespace MelnoNix
             #region Beam
             try
             {
-                AutoCADUtility.AutoCADUtil.SetONScreenWindow(ref Program.objACAD, ref Program.isSetOnScreenWinPoints, ref Program.TopLeftPoint, ref Program.BottomRightPoint);
+                AutoCADUtil.SetONScreenWindow(ref Program.objACAD, ref Program.isSetOnScreenWinPoints, ref Program.TopLeftPoint, ref Program.BottomRightPoint);
                 AutoCADUtil.DrawExtraBeams(ref Program.objACAD, Program.CurrentFloor, Program.TopLeftPoint, Program.BottomRightPoint, true);
             }
             catch (Exception err)
@@ -223,7 +243,7 @@ namespace MelnoNix
 
             try
             {
-                AutoCADUtility.AutoCADUtil.SetONScreenWindow(ref Program.objACAD, ref Program.isSetOnScreenWinPoints, ref Program.TopLeftPoint, ref Program.BottomRightPoint);
+                AutoCADUtil.SetONScreenWindow(ref Program.objACAD, ref Program.isSetOnScreenWinPoints, ref Program.TopLeftPoint, ref Program.BottomRightPoint);
                 AutoCADUtil.DrawExtraWalls(ref Program.objACAD, Program.CurrentFloor, Program.TopLeftPoint, Program.BottomRightPoint, true);
             }
             catch (Exception err)
@@ -242,7 +262,7 @@ namespace MelnoNix
             #region Slab
             try
             {
-                AutoCADUtility.AutoCADUtil.SetONScreenWindow(ref Program.objACAD, ref Program.isSetOnScreenWinPoints, ref Program.TopLeftPoint, ref Program.BottomRightPoint);
+                AutoCADUtil.SetONScreenWindow(ref Program.objACAD, ref Program.isSetOnScreenWinPoints, ref Program.TopLeftPoint, ref Program.BottomRightPoint);
                 BuildingDBase.FDRow FD = ProESTMDI.ME.dsbuildingDBase.FD.FindByID(Convert.ToInt32(Program.CurrentFloor));
 
                 AutoCADUtil.AddSlab(ref Program.objACAD, Program.TopLeftPoint, Program.BottomRightPoint, FD);
