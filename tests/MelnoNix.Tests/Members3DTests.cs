@@ -1,5 +1,6 @@
 using System;
 using System.Linq;
+using System.Reflection;
 using System.Windows.Forms;
 using Autodesk.AutoCAD.Interop;
 using Autodesk.AutoCAD.Interop.Common;
@@ -16,6 +17,12 @@ namespace MelnoNix.Tests
         private Acad3DSolid[] Solids(string layer)
         {
             return Acad.ActiveDocument.ModelSpace.Cast<AcadEntity>().OfType<Acad3DSolid>().Where(s => s.Layer == layer).ToArray();
+        }
+
+        // A menu item's handler of the main window, as its click runs it.
+        private void Menu(string handler)
+        {
+            typeof(ProESTMDI).GetMethod(handler, BindingFlags.NonPublic | BindingFlags.Instance).Invoke(form, new object[] { null, EventArgs.Empty });
         }
 
         // The handlers' first step: the drawing window's corners picked on screen.
@@ -41,7 +48,7 @@ namespace MelnoNix.Tests
                 AcadLWPolyline outline = Acad.ActiveDocument.ModelSpace.AddLightWeightPolyline(new double[] { 0, 0, 6, 0, 6, 4, 0, 4 });
                 outline.Closed = true;
                 AcadPicks.AddEntity(outline);
-                AutoCADUtil.AddSlab(ref Program.objACAD, Program.TopLeftPoint, Program.BottomRightPoint, ground);
+                Menu("addSlabToolStripMenuItem_Click");
             }
             finally
             {
@@ -55,7 +62,8 @@ namespace MelnoNix.Tests
             // A plinth beam 0.23 wide from 2.55 to 3.0 runs along the slab at y = 2.
             BuildingDBase.LINERow l = ds.LINE.AddLINERow("Beam", 0, 2, 0, 6, 2, 0, "", "B1", "", 6, 0, 0, 0, "", "", "", "", "", 0, 0, 0, 0, 0, false, false, true);
             ds.BEAM.AddBEAMRow(ground, "Line", l.ID, l.LN, ground.BLF, ground.BLT, l.L, ground.BT, "", 0, 0, 0, 0, 0, "", "", "", "", "", 0, 1, 0, 0, 0, false, false, true, true, true, ground.BLT - ground.BLF);
-            AutoCADUtil.Draw3DSlab(ref Program.objACAD, ground.ID, "slab");
+            // 3D Model > Slabs > Active Storey.
+            Menu("activeToolStripMenuItem1_Click");
             Acad3DSolid solid = Solids("AEC_Plinth_SLAB").Single();
             Assert.Equal(24 * 0.15 - 6 * 0.23 * 0.15, solid.Volume, 6);
         }
@@ -73,15 +81,13 @@ namespace MelnoNix.Tests
                 AcadLWPolyline outline = Acad.ActiveDocument.ModelSpace.AddLightWeightPolyline(new double[] { -1, -1, 1, -1, 1, 1, -1, 1 });
                 outline.Closed = true;
                 AcadPicks.AddEntity(outline);
-                AutoCADUtil.AddFootings(ref Program.objACAD, Program.TopLeftPoint, Program.BottomRightPoint);
+                Menu("tsmMembersAddFooting_Click");
             }
             finally
             {
                 InputBox.Ask = savedAsk;
             }
-            // 3D Model > Foundation.
-            AutoCADUtil.Draw3DPCC(ref Program.objACAD);
-            AutoCADUtil.Draw3DFootings(ref Program.objACAD);
+            Menu("foundationToolStripMenuItem_Click");
             // The extrusion adds the specification's thickness (mm) to the footing's 0.3 depth.
             Assert.Equal(4 * (0.3 + form.dsReBarOptions.FootingSpec[0].Thick / 1000), ds.Footings.Single().Vol, 6);
             Assert.Equal(4 * 0.1, Solids("AEC_3DPCC").Single().Volume, 6);
@@ -94,10 +100,7 @@ namespace MelnoNix.Tests
             SetOnScreenWindow();
             AcadLine path = (AcadLine)Acad.ActiveDocument.ModelSpace.AddLine(new double[] { 0, 0, 0 }, new double[] { 8, 0, 0 });
             Ramp.AddRamp(first, path, "R1", 1.5, 0.2, 3.0, 4.5);
-            // 3D Model > Ramps > Active Storey.
-            foreach (BuildingDBase.RampRow rwCB in first.GetRampRows())
-                if (rwCB.Required && rwCB.LINERow != null)
-                    rwCB.Qty = AutoCADUtil.DrawRamp(ref Program.objACAD, rwCB.LINERow, rwCB.RW, rwCB.RT, rwCB.LF, rwCB.LT, Program.TopLeftPoint);
+            Menu("activeStoreyToolStripMenuItem4_Click");
             BuildingDBase.RampRow ramp = first.GetRampRows().Single();
             Assert.Equal(1.5 * 0.2 * Math.Sqrt(8 * 8 + 1.5 * 1.5), ramp.Qty, 6);
         }

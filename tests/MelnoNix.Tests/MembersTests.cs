@@ -70,8 +70,10 @@ namespace MelnoNix.Tests
         {
             AddColumn(ground, "C1", 0);
             BuildingDBase.COLRow c2 = AddColumn(ground, "C2", 6);
+            form.Show();
             using (var lm = new LevelManager())
             {
+                lm.MdiParent = form;
                 lm.Show();
                 // The lowest storey is chosen first and is the current floor.
                 Assert.Equal(ground.ID.ToString(), Program.CurrentFloor);
@@ -82,9 +84,10 @@ namespace MelnoNix.Tests
                 g.CurrentCell = g.Rows[1].Cells[0];
                 Assert.Equal(c2.ID, LevelManager.CurColID);
 
-                Assert.Equal(0, lm.ControlDownCopy("DOWN"));
+                // Members > Copy Storey Data > Copy Down, then Copy Up.
+                Menu("controlToolStripMenuItem_Click");
                 Assert.Contains("no storey below Ground", said);
-                Assert.Equal(2, lm.ControlDownCopy("UP"));
+                Menu("controlUpToolStripMenuItem_Click");
                 BuildingDBase.COLRow[] copied = first.GetCOLRows();
                 Assert.Equal(new[] { "C1", "C2" }, copied.Select(c => c.CN).OrderBy(n => n).ToArray());
                 Assert.All(copied, c => { Assert.Equal(3.0, c.LF, 6); Assert.Equal(6.0, c.LT, 6); });
@@ -139,12 +142,13 @@ namespace MelnoNix.Tests
             var savedAsk = InputBox.Ask;
             InputBox.Ask = (prompt, title, answer) => new InputBoxResult { ReturnCode = DialogResult.OK, Text = answer };
             PEWizard.Show = (text, caption, buttons, icon) => buttons == MessageBoxButtons.YesNo ? DialogResult.No : DialogResult.OK;
+            SetOnScreenWindow();
             AcadLWPolyline outline = Program.objACAD.ActiveDocument.ModelSpace.AddLightWeightPolyline(new double[] { -1, -1, 1, -1, 1, 1, -1, 1 });
             outline.Closed = true;
             AcadPicks.AddEntity(outline);
             try
             {
-                AutoCADUtil.AddFootings(ref Program.objACAD, Program.TopLeftPoint, Program.BottomRightPoint);
+                Menu("tsmMembersAddFooting_Click");
             }
             finally
             {
@@ -168,23 +172,16 @@ namespace MelnoNix.Tests
             Assert.Equal("C1", detailing.FootingMemberRow.COLRow.CN);
 
             // 3D Model > Footing Excavation: the excavation rows become the terrain library's
-            // boundaries and are dug from level 0 (no terrain) down to the PCC's bottom.
-            TerrainLib.BL.objACAD = Program.objACAD;
+            // boundaries, dug on the main window's worker from level 0 (no terrain) down to the
+            // PCC's bottom. The forms made before leave their synchronization context on this
+            // thread, which nothing pumps here: the worker reports to the thread pool instead.
             TerrainLib.BL.TriangleList.Clear();
-            TerrainLib.BL.dsTerrainData.FoundationBoundary.Rows.Clear();
-            foreach (BuildingDBase.ExcavationRow dr in ds.Excavation.Rows)
-            {
-                AcadLWPolyline pl = (AcadLWPolyline)Program.objACAD.ActiveDocument.HandleToObject(dr.PLINERow.H);
-                TerrainLib.BL.dsTerrainData.FoundationBoundary.AddFoundationBoundaryRow(dr.CN, pl.Handle, 0, 0, dr.LF, dr.Cut, 0.0, pl.Area);
-            }
-            // The forms made before leave their synchronization context on this thread, which
-            // nothing pumps here: the worker reports to the thread pool instead.
             var context = SynchronizationContext.Current;
             SynchronizationContext.SetSynchronizationContext(null);
-            var worker = new BackgroundWorker();
+            var worker = (BackgroundWorker)typeof(ProESTMDI).GetField("bgFootings", BindingFlags.NonPublic | BindingFlags.Instance).GetValue(form);
             var done = new ManualResetEvent(false);
             worker.RunWorkerCompleted += (sender, e) => { Assert.Null(e.Error); done.Set(); };
-            TerrainLib.BL.FootingExcavation(worker);
+            Menu("footingExcavationToolStripMenuItem_Click");
             Assert.True(done.WaitOne(10000));
             SynchronizationContext.SetSynchronizationContext(context);
             TerrainLib.TerrainData.FoundationBoundaryRow pit = TerrainLib.BL.dsTerrainData.FoundationBoundary[0];
