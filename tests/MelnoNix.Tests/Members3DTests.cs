@@ -69,40 +69,59 @@ namespace MelnoNix.Tests
         }
 
         [Fact]
-        public void FoundationOfPickedFootingsIsExtrudedWithItsPcc()
+        public void PileDrawnAcrossAReferenceLineIsNamedAfterTheLinesReferenceName()
         {
-            AddColumn(ground, "C1", 0);
-            var savedAsk = InputBox.Ask;
-            InputBox.Ask = (prompt, title, answer) => new InputBoxResult { ReturnCode = DialogResult.OK, Text = answer };
-            PEWizard.Show = (text, caption, buttons, icon) => buttons == MessageBoxButtons.YesNo ? DialogResult.No : DialogResult.OK;
-            try
+            // Tools > Reference Names: the row reference line R01 is called "A".
+            ReferenceNames.htRefLines.Clear();
+            ds.RfLines.AddRfLinesRow("R01", "R01", 1, "", -5, 0, 5, 0);
+            using (var names = new ReferenceNames())
             {
-                SetOnScreenWindow();
-                AcadLWPolyline outline = Acad.ActiveDocument.ModelSpace.AddLightWeightPolyline(new double[] { -1, -1, 1, -1, 1, 1, -1, 1 });
-                outline.Closed = true;
-                AcadPicks.AddEntity(outline);
-                Menu("tsmMembersAddFooting_Click");
+                DataGridView grid = (DataGridView)names.Controls["dgvRefNames"];
+                Assert.Equal("R1", grid.Rows[0].Cells[0].Value);
+                grid.Rows[0].Cells[1].Value = "A";
+                Click(names, "btnOK");
             }
-            finally
+            Assert.Equal("A", ReferenceNames.htRefLines["R1"]);
+            Assert.Equal("A", ds.RfLines[0]["C1"]);
+
+            Acad.ActiveDocument.Layers.Add("AEC_RefLines");
+            AcadLine refLine = Acad.ActiveDocument.ModelSpace.AddLine(new double[] { -5, 0, 0 }, new double[] { 5, 0, 0 });
+            refLine.Layer = "AEC_RefLines";
+            refLine.SetXData(new short[] { 1001, 1070, 1000, 1000 }, new object[] { "Ref", (short)1, "R01", "Row" });
+            SetOnScreenWindow();
+            // The user draws a pile on the scratch pad while the "Current Step" box is up.
+            PEWizard.Show = (text, caption, buttons, icon) =>
             {
-                InputBox.Ask = savedAsk;
-            }
-            Menu("foundationToolStripMenuItem_Click");
-            // The extrusion adds the specification's thickness (mm) to the footing's 0.3 depth.
-            Assert.Equal(4 * (0.3 + form.dsReBarOptions.FootingSpec[0].Thick / 1000), ds.Footings.Single().Vol, 6);
-            Assert.Equal(4 * 0.1, Solids("AEC_3DPCC").Single().Volume, 6);
+                if (text.Contains("Current Step: Piles"))
+                    Acad.ActiveDocument.ModelSpace.AddCircle(new double[] { 0, 0, 0 }, 0.3).Layer = "AEC_ScratchPad";
+                return buttons == MessageBoxButtons.YesNo ? DialogResult.No : DialogResult.OK;
+            };
+            Menu("addPilesToolStripMenuItem_Click");
+            BuildingDBase.PilesRow pile = ds.Piles.Single();
+            Assert.Equal("A", pile.CN);
+            Assert.Equal(Math.PI * 0.09, pile.PLINERow.A, 2);
         }
 
         [Fact]
-        public void RampsOfTheStoreyAreExtrudedAndTheirQuantityWrittenBack()
+        public void ActiveStoreyExtrudesItsColumnsBeamsSlabAndRamps()
         {
-            Program.CurrentFloor = first.ID.ToString();
+            Program.CurrentFloor = ground.ID.ToString();
+            AddColumn(ground, "C1", 0);
+            BuildingDBase.LINERow l = ds.LINE.AddLINERow("Beam", 0, 0, 0, 6, 0, 0, "", "B1", "", 6, 0, 0, 0, "", "", "", "", "", 0, 0, 0, 0, 0, false, false, true);
+            ds.BEAM.AddBEAMRow(ground, "Line", l.ID, l.LN, ground.BLF, ground.BLT, l.L, ground.BT, "", 0, 0, 0, 0, 0, "", "", "", "", "", 0, 1, 0, 0, 0, false, false, true, true, true, ground.BLT - ground.BLF);
+            BuildingDBase.PLINERow pl = ds.PLINE.AddPLINERow("Slab", "0;0;6;0;6;4;0;4;", "0;0;0;0;", "", 24, 20, 0, 0, "S1", "", "", 0, "", 0, 0, 0, 0, 0, false, true, "G1", "S1", true);
+            ds.SLAB.AddSLABRow(ground, "S1", ground.SLF, ground.SLT, pl.P, pl.A, true, 3.6, "SLAB", "", pl, "Total Area", form.dsDefaults.Options[0].RFSlab);
+            AcadLine path = (AcadLine)Acad.ActiveDocument.ModelSpace.AddLine(new double[] { 0, 6, 0 }, new double[] { 8, 6, 0 });
+            Ramp.AddRamp(ground, path, "R1", 1.5, 0.2, 0.0, 1.5);
             SetOnScreenWindow();
-            AcadLine path = (AcadLine)Acad.ActiveDocument.ModelSpace.AddLine(new double[] { 0, 0, 0 }, new double[] { 8, 0, 0 });
-            Ramp.AddRamp(first, path, "R1", 1.5, 0.2, 3.0, 4.5);
-            Menu("activeStoreyToolStripMenuItem4_Click");
-            BuildingDBase.RampRow ramp = first.GetRampRows().Single();
-            Assert.Equal(1.5 * 0.2 * Math.Sqrt(8 * 8 + 1.5 * 1.5), ramp.Qty, 6);
+
+            // 3D Model > Active Storey.
+            Menu("activeToolStripMenuItem_Click");
+            Acad3DSolid[] solids = Acad.ActiveDocument.ModelSpace.Cast<AcadEntity>().OfType<Acad3DSolid>().ToArray();
+            Assert.Equal(0.3 * 0.4 * 3, solids.Single(x => x.Layer.StartsWith("AEC_Ground") && x.Layer.Contains("Col")).Volume, 6);
+            Assert.Equal(0.23 * 0.45 * 6, Solids("AEC_Ground_Beams").Single().Volume, 6);
+            Assert.Equal(24 * 0.15, Solids("AEC_Ground_SLAB").Single().Volume, 6);
+            Assert.Equal(1.5 * 0.2 * Math.Sqrt(8 * 8 + 1.5 * 1.5), ground.GetRampRows().Single().Qty, 6);
         }
     }
 }

@@ -136,7 +136,7 @@ namespace MelnoNix.Tests
         }
 
         [Fact]
-        public void FootingPickedAroundAColumnGetsItsRowsDetailingAndExcavation()
+        public void FootingPickedAroundAColumnIsExtrudedDetailedAndDugOut()
         {
             AddColumn(ground, "C1", 0);
             var savedAsk = InputBox.Ask;
@@ -163,6 +163,12 @@ namespace MelnoNix.Tests
             Assert.Equal(-0.4, ds.PCC.Single().LF, 6);
             BuildingDBase.ExcavationRow excavation = ds.Excavation.Single();
             Assert.Same(footing.PLINERow, excavation.PLINERow);
+
+            // 3D Model > Foundation: the extrusion adds the specification's thickness (mm) to the
+            // footing's depth.
+            Menu("foundationToolStripMenuItem_Click");
+            Assert.Equal(4 * (0.3 + form.dsReBarOptions.FootingSpec[0].Thick / 1000), footing.Vol, 6);
+            Assert.Equal(4 * 0.1, Solids("AEC_3DPCC").Single().Volume, 6);
 
             // The 3D footing rebar's defaults: plan sizes in mm, the specification's bars.
             LevelManager.LoadRebarFootingsDefaults();
