@@ -103,7 +103,7 @@ namespace MelnoNix.Tests
         }
 
         [Fact]
-        public void ActiveStoreyExtrudesItsColumnsBeamsSlabAndRamps()
+        public void ActiveStoreyExtrudesItsColumnsBeamsSlabAndRampsOnLayersThatTurnOff()
         {
             Program.CurrentFloor = ground.ID.ToString();
             AddColumn(ground, "C1", 0);
@@ -122,6 +122,15 @@ namespace MelnoNix.Tests
             Assert.Equal(0.23 * 0.45 * 6, Solids("AEC_Ground_Beams").Single().Volume, 6);
             Assert.Equal(24 * 0.15, Solids("AEC_Ground_SLAB").Single().Volume, 6);
             Assert.Equal(1.5 * 0.2 * Math.Sqrt(8 * 8 + 1.5 * 1.5), ground.GetRampRows().Single().Qty, 6);
+
+            // 3D Model > 3D Enable, cleared then checked: the storey's 3D layers off, then on.
+            var enable = (ToolStripMenuItem)typeof(ProESTMDI).GetField("dEnableToolStripMenuItem", BindingFlags.NonPublic | BindingFlags.Instance).GetValue(form);
+            enable.Checked = false;
+            Menu("dEnableToolStripMenuItem_Click");
+            Assert.False(Acad.ActiveDocument.Layers.Item("AEC_Ground_SLAB").LayerOn);
+            enable.Checked = true;
+            Menu("dEnableToolStripMenuItem_Click");
+            Assert.True(Acad.ActiveDocument.Layers.Item("AEC_Ground_SLAB").LayerOn);
         }
     }
 }
