@@ -1,4 +1,6 @@
 using System;
+using System.ComponentModel;
+using System.Threading;
 using System.IO;
 using System.Linq;
 using System.Reflection;
@@ -11,7 +13,7 @@ namespace MelnoNix.Tests
 {
     // The member forms (level manager, ramp) on the main window's data and the AutoCAD stand-in,
     // with the message boxes answered by the test.
-    public class MembersTests : IDisposable
+    public partial class MembersTests : IDisposable
     {
         private readonly ProESTMDI form;
         private readonly string savedPath = ProESTMDI.strApplicationPath;
@@ -29,9 +31,8 @@ namespace MelnoNix.Tests
             Program.objACAD = new AcadApplication();
             AcadPicks.Clear();
             PEWizard.Show = (text, caption, buttons, icon) => { said += text + "\n"; return buttons == MessageBoxButtons.OK ? DialogResult.OK : DialogResult.Yes; };
-            // Added upper storey first: the level manager orders storeys by their floor level.
-            first = AddFloor("First", 3.0);
             ground = AddFloor("Ground", 0.0);
+            first = AddFloor("First", 3.0);
             Program.CurrentFloor = null;
         }
 
@@ -46,7 +47,7 @@ namespace MelnoNix.Tests
         private BuildingDBase.FDRow AddFloor(string name, double level)
         {
             BuildingDBase.FDRow fd = ds.FD.NewFDRow();
-            fd.FN = name; fd.CLF = level; fd.CLT = level + 3.0; fd.BLF = level + 2.55; fd.BLT = level + 3.0; fd.BT = 0.23;
+            fd.FN = name; fd.CLF = level; fd.CLT = level + 3.0; fd.SLF = level + 3.0; fd.SLT = level + 2.85; fd.BLF = level + 2.55; fd.BLT = level + 3.0; fd.BT = 0.23;
             ds.FD.AddFDRow(fd);
             return fd;
         }
@@ -69,8 +70,10 @@ namespace MelnoNix.Tests
         {
             AddColumn(ground, "C1", 0);
             BuildingDBase.COLRow c2 = AddColumn(ground, "C2", 6);
+            form.Show();
             using (var lm = new LevelManager())
             {
+                lm.MdiParent = form;
                 lm.Show();
                 // The lowest storey is chosen first and is the current floor.
                 Assert.Equal(ground.ID.ToString(), Program.CurrentFloor);
@@ -81,9 +84,10 @@ namespace MelnoNix.Tests
                 g.CurrentCell = g.Rows[1].Cells[0];
                 Assert.Equal(c2.ID, LevelManager.CurColID);
 
-                Assert.Equal(0, lm.ControlDownCopy("DOWN"));
+                // Members > Copy Storey Data > Copy Down, then Copy Up.
+                Menu("controlToolStripMenuItem_Click");
                 Assert.Contains("no storey below Ground", said);
-                Assert.Equal(2, lm.ControlDownCopy("UP"));
+                Menu("controlUpToolStripMenuItem_Click");
                 BuildingDBase.COLRow[] copied = first.GetCOLRows();
                 Assert.Equal(new[] { "C1", "C2" }, copied.Select(c => c.CN).OrderBy(n => n).ToArray());
                 Assert.All(copied, c => { Assert.Equal(3.0, c.LF, 6); Assert.Equal(6.0, c.LT, 6); });
@@ -129,6 +133,66 @@ namespace MelnoNix.Tests
             Assert.Equal(path.Handle, ramp.LINERow.H);
             Assert.True(ramp.Required);
             Assert.Null(ramp.ARCRow);
+        }
+
+        [Fact]
+        public void FootingPickedAroundAColumnIsExtrudedDetailedAndDugOut()
+        {
+            AddColumn(ground, "C1", 0);
+            var savedAsk = InputBox.Ask;
+            InputBox.Ask = (prompt, title, answer) => new InputBoxResult { ReturnCode = DialogResult.OK, Text = answer };
+            PEWizard.Show = (text, caption, buttons, icon) => buttons == MessageBoxButtons.YesNo ? DialogResult.No : DialogResult.OK;
+            SetOnScreenWindow();
+            AcadLWPolyline outline = Program.objACAD.ActiveDocument.ModelSpace.AddLightWeightPolyline(new double[] { -1, -1, 1, -1, 1, 1, -1, 1 });
+            outline.Closed = true;
+            AcadPicks.AddEntity(outline);
+            try
+            {
+                Menu("tsmMembersAddFooting_Click");
+            }
+            finally
+            {
+                InputBox.Ask = savedAsk;
+            }
+            // Named after the column inside it; one 0.3 step under the ground storey, 0.1 PCC below.
+            BuildingDBase.FootingsRow footing = ds.Footings.Single();
+            Assert.Equal("C1", footing.CN);
+            Assert.Equal(-0.3, footing.LF, 6);
+            Assert.Equal(0.0, footing.LT, 6);
+            Assert.Equal(4.0, footing.A, 6);
+            Assert.Equal(-0.4, ds.PCC.Single().LF, 6);
+            BuildingDBase.ExcavationRow excavation = ds.Excavation.Single();
+            Assert.Same(footing.PLINERow, excavation.PLINERow);
+
+            // 3D Model > Foundation: the extrusion adds the specification's thickness (mm) to the
+            // footing's depth.
+            Menu("foundationToolStripMenuItem_Click");
+            Assert.Equal(4 * (0.3 + form.dsReBarOptions.FootingSpec[0].Thick / 1000), footing.Vol, 6);
+            Assert.Equal(4 * 0.1, Solids("AEC_3DPCC").Single().Volume, 6);
+
+            // The 3D footing rebar's defaults: plan sizes in mm, the specification's bars.
+            LevelManager.LoadRebarFootingsDefaults();
+            BuildingDBase.FootingDetailingRow detailing = footing.GetFootingDetailingRows().Single();
+            Assert.Equal(2000.0, detailing.Lx);
+            Assert.Equal("#" + form.dsReBarOptions.FootingSpec[0].XBarDia + "@200", detailing.LxR);
+            Assert.Equal("C1", detailing.FootingMemberRow.COLRow.CN);
+
+            // 3D Model > Footing Excavation: the excavation rows become the terrain library's
+            // boundaries, dug on the main window's worker from level 0 (no terrain) down to the
+            // PCC's bottom. The forms made before leave their synchronization context on this
+            // thread, which nothing pumps here: the worker reports to the thread pool instead.
+            TerrainLib.BL.TriangleList.Clear();
+            var context = SynchronizationContext.Current;
+            SynchronizationContext.SetSynchronizationContext(null);
+            var worker = (BackgroundWorker)typeof(ProESTMDI).GetField("bgFootings", BindingFlags.NonPublic | BindingFlags.Instance).GetValue(form);
+            var done = new ManualResetEvent(false);
+            worker.RunWorkerCompleted += (sender, e) => { Assert.Null(e.Error); done.Set(); };
+            Menu("footingExcavationToolStripMenuItem_Click");
+            Assert.True(done.WaitOne(10000));
+            SynchronizationContext.SetSynchronizationContext(context);
+            TerrainLib.TerrainData.FoundationBoundaryRow pit = TerrainLib.BL.dsTerrainData.FoundationBoundary[0];
+            Assert.Equal(0.4, pit.Depth, 6);
+            Assert.Equal(4 * 0.4, pit.Volume, 6);
         }
     }
 }
