@@ -45,6 +45,23 @@ namespace MelnoNix.Tests
         }
 
         [Fact]
+        public void CpwdExportWritesTheTakeOffBesideTheProject()
+        {
+            string dir = System.IO.Path.Combine(System.IO.Path.GetTempPath(), "cpwd" + System.Guid.NewGuid().ToString("N")) + "/";
+            System.IO.Directory.CreateDirectory(dir);
+            using (var main = SmallBuilding())
+            {
+                main.SavePath = dir.Replace("/", "\\") + "B1.xml";
+                // Reports > CPWD... after a billing export has set the project's path.
+                typeof(ProESTMDI).GetMethod("cPWDToolStripMenuItem_Click", System.Reflection.BindingFlags.NonPublic | System.Reflection.BindingFlags.Instance).Invoke(main, new object[] { null, System.EventArgs.Empty });
+            }
+            var xml = new PubWeb();
+            xml.ReadXml(dir + "Proman.xml");
+            Assert.Equal(20 * 0.15, Sum(xml.ProMan, "GFSlab"), 6);
+            System.IO.Directory.Delete(dir, true);
+        }
+
+        [Fact]
         public void QuantityReportsFilterAndSumTheTakeOff()
         {
             using (var main = SmallBuilding())
