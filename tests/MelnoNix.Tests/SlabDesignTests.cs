@@ -6,26 +6,34 @@ namespace MelnoNix.Tests
 {
     public class SlabDesignTests
     {
+        // An n x n grid of 7.5 m panels between 230 wide beams, one beam a span, in one slab.
+        static BuildingDBase.SLABRow Grid(ProESTMDI form, int n)
+        {
+            var db = form.dsbuildingDBase;
+            var fd = db.FD.NewFDRow(); fd.FN = "GF"; fd.SLF = 3; fd.SLT = 3.25; db.FD.AddFDRow(fd);
+            double e = 7.5 * n + 1;
+            var pl = db.PLINE.AddPLINERow("Slab", "-1;-1;" + e + ";-1;" + e + ";" + e + ";-1;" + e + ";", "0;0;0;0;", "", (e + 1) * (e + 1), 4 * (e + 1), 0, 0, "Slab1", "", "", 0, "", 0, 0, 0, 0, 0, false, false, "G1", "Slab1", true);
+            var slab = db.SLAB.AddSLABRow(fd, "Slab1", 3, 3.25, pl.P, pl.A, true, 0.25 * pl.A, "SLAB", "", pl, "Total Area", 80);
+            for (int i = 0; i <= n; i++)
+                for (int j = 0; j < n; j++)
+                    foreach (var l in new[] {
+                        db.LINE.AddLINERow("Beam", 7.5 * i, 7.5 * j, 0, 7.5 * i, 7.5 * j + 7.5, 0, "", "V", "", 7.5, 0, 0, 0, "", "", "", "", "", Math.PI / 2, 0, 0, 0, 0, false, false, true),
+                        db.LINE.AddLINERow("Beam", 7.5 * j, 7.5 * i, 0, 7.5 * j + 7.5, 7.5 * i, 0, "", "H", "", 7.5, 0, 0, 0, "", "", "", "", "", 0, 0, 0, 0, 0, false, false, true) })
+                    {
+                        var b = db.BEAM.AddBEAMRow(fd, "Line", l.ID, "B" + l.ID, 2.75, 3.25, 7.5, 0.23, "", 0, 0, 0, 0, 0, "", "", "", "", "", 0, 0, 120, 0, 0, false, false, true, false, false, 0.5);
+                        b.StaringSupprotWidth = 0.115; b.EndingSupprotWidth = 0.115;
+                    }
+            return slab;
+        }
+
         [Fact]
         public void InteriorPanelTakesTheCodesCoefficientsMomentsAndSteel()
         {
             using (var form = new ProESTMDI())
             {
                 var db = form.dsbuildingDBase;
-                var fd = db.FD.NewFDRow(); fd.FN = "GF"; fd.SLF = 3; fd.SLT = 3.25; db.FD.AddFDRow(fd);
-                var pl = db.PLINE.AddPLINERow("Slab", "-1;-1;23.5;-1;23.5;23.5;-1;23.5;", "0;0;0;0;", "", 600.25, 98, 0, 0, "Slab1", "", "", 0, "", 0, 0, 0, 0, 0, false, false, "G1", "Slab1", true);
-                var slab = db.SLAB.AddSLABRow(fd, "Slab1", 3, 3.25, 98, 600.25, true, 150, "SLAB", "", pl, "Total Area", 80);
-                // A 3 x 3 grid of 7.5 m panels between 230 wide beams, one beam a span, on lines at 0, 7.5, 15 and 22.5 m.
-                for (int i = 0; i < 4; i++)
-                    for (int j = 0; j < 3; j++)
-                        foreach (var l in new[] {
-                            db.LINE.AddLINERow("Beam", 7.5 * i, 7.5 * j, 0, 7.5 * i, 7.5 * j + 7.5, 0, "", "V", "", 7.5, 0, 0, 0, "", "", "", "", "", Math.PI / 2, 0, 0, 0, 0, false, false, true),
-                            db.LINE.AddLINERow("Beam", 7.5 * j, 7.5 * i, 0, 7.5 * j + 7.5, 7.5 * i, 0, "", "H", "", 7.5, 0, 0, 0, "", "", "", "", "", 0, 0, 0, 0, 0, false, false, true) })
-                        {
-                            var b = db.BEAM.AddBEAMRow(fd, "Line", l.ID, "B" + l.ID, 2.75, 3.25, 7.5, 0.23, "", 0, 0, 0, 0, 0, "", "", "", "", "", 0, 0, 120, 0, 0, false, false, true, false, false, 0.5);
-                            b.StaringSupprotWidth = 0.115; b.EndingSupprotWidth = 0.115;
-                        }
-
+                var slab = Grid(form, 3);
+                var fd = slab.FDRow;
                 ProESTMDI.GetSlabPits(fd, slab);
 
                 var pits = fd.GetSlabPitsRows();
@@ -52,6 +60,33 @@ namespace MelnoNix.Tests
                 var corner = pits.Single(p => p.Coordinates[2] == 0 && p.Coordinates[5] == 0);
                 Assert.Equal(0, corner.LBM);
                 Assert.Equal(375, corner.LDS);
+            }
+        }
+
+        [Fact]
+        public void AllFloorsDesignGeneratesThePanelsAndReportsEach()
+        {
+            string dir = System.IO.Path.Combine(System.IO.Path.GetTempPath(), "slabs" + Guid.NewGuid().ToString("N")) + "/";
+            var ask = PEWizard.Show;
+            PEWizard.Show = (m, c, b, i) => System.Windows.Forms.DialogResult.No;
+            try
+            {
+                using (var form = new ProESTMDI())
+                {
+                    form.SavePath = dir.Replace("/", "\\") + "p.3rb";
+                    var slab = Grid(form, 2);
+                    typeof(ProESTMDI).GetMethod("tsmDesignSlabAllFloors_Click", System.Reflection.BindingFlags.NonPublic | System.Reflection.BindingFlags.Instance).Invoke(form, new object[] { null, EventArgs.Empty });
+                    Assert.Equal(4, slab.GetSlabPitsRows().Length);
+                }
+                string html = System.IO.File.ReadAllText(dir + "BBS Files/Slab Design (All Floors).html");
+                // Every panel goes into the one file, with the loads its row holds.
+                Assert.Equal(4, System.Text.RegularExpressions.Regex.Matches(html, @"DESIGN OF SLAB \(Panel Reference: 0[1-4]\)").Count);
+                Assert.Contains("=250/1000*25", html);
+            }
+            finally
+            {
+                PEWizard.Show = ask;
+                if (System.IO.Directory.Exists(dir)) System.IO.Directory.Delete(dir, true);
             }
         }
     }
