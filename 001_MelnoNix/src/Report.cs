@@ -464,8 +464,7 @@ namespace MelnoNix
                         }
                     }
 
-                    // Beams on this floor. The plinth test reads drWebCol, which still holds the
-                    // last column visited on any floor.
+                    // Beams on this floor. The plinth test is this floor's.
                     drwebruby = ProESTMDI.ME.dsbuildingDBase.BEAM.Select("FID='" + dr.ID + "'");
                     foreach (DataRow drbeam in drwebruby)
                     {
@@ -473,7 +472,7 @@ namespace MelnoNix
                         if (drWebBeam.ACT)
                         {
 
-                            if (drWebCol.FDRow.FN != "Plinth")
+                            if (dr.FN != "Plinth")
                             {
                                 // The beam soffit L × B is taken off the slab shuttering, because
                                 // the beam's own shuttering covers it.
@@ -513,7 +512,7 @@ namespace MelnoNix
                         {
                             // Wall volume is gross here. Openings are deducted below.
                             objWebRpt.ProMan.AddProManRow(dr.FN + "InnerWall", drWebWall.WN, drWebWall.L, drWebWall.B, Math.Abs(drWebWall.LT - drWebWall.LF), drWebWall.L * drWebWall.B * Math.Abs(drWebWall.LT - drWebWall.LF), "Cum");
-                            if (drWebCol.FDRow.FN != "Plinth")
+                            if (dr.FN != "Plinth")
                             {
                                 // The wall footprint is deducted from floor and ceiling areas that
                                 // the slab rows add in full.
@@ -544,7 +543,7 @@ namespace MelnoNix
                                     // with height LH. For example, W = 1.0, LO = RO = 0.15, LH =
                                     // 0.15 and B = 0.23 remove 1.3 × 0.15 × 0.23 = 0.0449.
                                     objWebRpt.ProMan.AddProManRow(dr.FN + "InnerWall", drWebWall.WN, drWebOpens.W + drWebOpens.LO + drWebOpens.RO, drWebWall.B, drWebOpens.LH, -((drWebOpens.W + drWebOpens.LO + drWebOpens.RO) * drWebOpens.LH * drWebWall.B), "Cum");
-                                    if (drWebCol.FDRow.FN != "Plinth")
+                                    if (dr.FN != "Plinth")
                                     {
                                         // The opening face is deducted from both wall sides. The
                                         // two jambs, B × H each, are added back.
@@ -558,7 +557,7 @@ namespace MelnoNix
                                         // two reveal faces instead.
                                         if (drWebOpens.Y == 0)
                                         {
-                                            if (drWebCol.FDRow.FN != "Plinth")
+                                            if (dr.FN != "Plinth")
                                             {
                                                 objWebRpt.ProMan.AddProManRow(dr.FN + "Floor Area", drWebWall.WN, drWebOpens.W, drWebWall.B, 1, (drWebOpens.W * drWebWall.B), "Sqm");
                                                 objWebRpt.ProMan.AddProManRow(dr.FN + "Internal Plastering", drWebWall.WN, drWebOpens.W, drWebWall.B, 1, (drWebWall.B * drWebOpens.W), "Sqm");
@@ -566,7 +565,7 @@ namespace MelnoNix
                                         }
                                         else
                                         {
-                                            if (drWebCol.FDRow.FN != "Plinth")
+                                            if (dr.FN != "Plinth")
                                             {
                                                 objWebRpt.ProMan.AddProManRow(dr.FN + "Internal Plastering", drWebWall.WN, drWebOpens.W, drWebWall.B, 1, (drWebWall.B * drWebOpens.W), "Sqm");
                                                 objWebRpt.ProMan.AddProManRow(dr.FN + "Internal Plastering", drWebWall.WN, drWebOpens.W, drWebWall.B, 1, (drWebWall.B * drWebOpens.W), "Sqm");
@@ -590,7 +589,7 @@ namespace MelnoNix
                             foreach (DataRow drBeam in ProESTMDI.ME.dsbuildingDBase.BEAM.Select("BN='" + drWebWall.WN.Replace("'", "''") + "' and FID='" + dr.ID + "'"))
                             {
                                 drWebBeam = (BuildingDBase.BEAMRow)drBeam;
-                                if ((drWebCol.FDRow.FN != "Plinth") && drWebBeam.ACT)
+                                if ((dr.FN != "Plinth") && drWebBeam.ACT)
                                 {
 
                                     objWebRpt.ProMan.AddProManRow(dr.FN + "Internal Plastering", drWebBeam.BN, drWebBeam.L, 1, Math.Abs(drWebBeam.LT - drWebBeam.LF), drWebBeam.L * Math.Abs(drWebBeam.LT - drWebBeam.LF), "Sqm");
@@ -607,7 +606,7 @@ namespace MelnoNix
                         drWebextwall = (BuildingDBase.ExtWallRow)dr1;
                         if (drWebextwall.ACT)
                         {
-                            if (drWebCol.FDRow.FN != "Plinth")
+                            if (dr.FN != "Plinth")
                             {
                                 objWebRpt.ProMan.AddProManRow(dr.FN + "Floor Area", drWebextwall.WN, drWebextwall.L, drWebextwall.B, 1, (-1 * (drWebextwall.L * drWebextwall.B)), "Sqm");
                                 objWebRpt.ProMan.AddProManRow(dr.FN + "Ceiling Area", drWebextwall.WN, drWebextwall.L, drWebextwall.B, 1, (-1 * (drWebextwall.L * drWebextwall.B)), "Sqm");
@@ -620,7 +619,7 @@ namespace MelnoNix
                             // deductions.
                             objWebRpt.ProMan.AddProManRow(dr.FN + "External Plastering", drWebextwall.WN, drWebextwall.L, 1, Math.Abs(drWebextwall.LT - drWebextwall.LF), drWebextwall.L * Math.Abs(drWebextwall.LT - drWebextwall.LF), "Sqm");
 
-                            if (drWebCol.FDRow.FN != "Plinth")
+                            if (dr.FN != "Plinth")
                             {
                                 objWebRpt.ProMan.AddProManRow(dr.FN + "Internal Plastering", drWebextwall.WN, 1, drWebextwall.B, Math.Abs(drWebextwall.LT - drWebextwall.LF), -(drWebextwall.B * Math.Abs(drWebextwall.LT - drWebextwall.LF)), "Sqm");
                                 objWebRpt.ProMan.AddProManRow(dr.FN + "Internal Plastering", drWebextwall.WN, 1, drWebextwall.B, Math.Abs(drWebextwall.LT - drWebextwall.LF), -(drWebextwall.B * Math.Abs(drWebextwall.LT - drWebextwall.LF)), "Sqm");
@@ -655,13 +654,13 @@ namespace MelnoNix
                                     objWebRpt.ProMan.AddProManRow(dr.FN + "External Plastering", drWebextwall.WN, drWebOpens.LO + drWebOpens.RO + drWebOpens.W, drWebOpens.SET, 1, (drWebOpens.LO + drWebOpens.RO + drWebOpens.W) * drWebOpens.SET, "Sqm");
                                     objWebRpt.ProMan.AddProManRow(dr.FN + "External Plastering", drWebextwall.WN, drWebOpens.LO + drWebOpens.RO + drWebOpens.W, drWebOpens.SST, 1, -(drWebOpens.LO + drWebOpens.RO + drWebOpens.W) * drWebOpens.SST, "Sqm");
 
-                                    if (drWebCol.FDRow.FN != "Plinth")
+                                    if (dr.FN != "Plinth")
                                     {
                                         objWebRpt.ProMan.AddProManRow(dr.FN + "Internal Plastering", drWebextwall.WN, drWebOpens.W, 1, drWebOpens.H, -(drWebOpens.W * drWebOpens.H), "Sqm");
                                         objWebRpt.ProMan.AddProManRow(dr.FN + "Internal Plastering", drWebextwall.WN, 1, drWebextwall.B, drWebOpens.H, drWebextwall.B * drWebOpens.H, "Sqm");
                                         objWebRpt.ProMan.AddProManRow(dr.FN + "Internal Plastering", drWebextwall.WN, 1, drWebextwall.B, drWebOpens.H, drWebextwall.B * drWebOpens.H, "Sqm");
                                     }
-                                    if (drWebCol.FDRow.FN != "Plinth")
+                                    if (dr.FN != "Plinth")
                                     {
                                         if (drWebOpens.Y == 0)
                                         {
@@ -695,7 +694,7 @@ namespace MelnoNix
                                 {
                                     objWebRpt.ProMan.AddProManRow(dr.FN + "External Plastering", drEWBeam.BN, drEWBeam.L, 1, Math.Abs(drEWBeam.LT - drEWBeam.LF), drEWBeam.L * Math.Abs(drEWBeam.LT - drEWBeam.LF), "Sqm");
 
-                                    if (drWebCol.FDRow.FN != "Plinth")
+                                    if (dr.FN != "Plinth")
                                     {
                                         objWebRpt.ProMan.AddProManRow(dr.FN + "External Plastering", drEWBeam.BN, drEWBeam.L, 1, Math.Abs(dr.SLT - dr.SLF), drEWBeam.L * Math.Abs(dr.SLT - dr.SLF), "Sqm");
                                         objWebRpt.ProMan.AddProManRow(dr.FN + "Internal Plastering", drEWBeam.BN, drEWBeam.L, 1, Math.Abs(drEWBeam.LT - drEWBeam.LF), drEWBeam.L * Math.Abs(drEWBeam.LT - drEWBeam.LF), "Sqm");

@@ -19,6 +19,8 @@ namespace MelnoNix.Tests
             var fd = db.FD.NewFDRow(); fd.FN = "GF"; fd.SLF = 3; fd.SLT = 3.15; db.FD.AddFDRow(fd);
             var sl = db.PLINE.AddPLINERow("Slab", "0;0;4;0;4;5;0;5;", "0;0;0;0;", "", 20, 18, 0, 0, "Slab1", "", "", 0, "", 0, 0, 0, 0, 0, false, false, "G1", "Slab1", true);
             db.SLAB.AddSLABRow(fd, "Slab1", 3, 3.15, 18, 20, true, 3, "SLAB", "", sl, "Total Area", 80);
+            // A 4 m beam, 230 x 400, on a floor without columns.
+            db.BEAM.AddBEAMRow(fd, "", 0, "B1", 2.75, 3.15, 4, 0.23, "", 0, 0, 0, 0, 0, "", "", "", "", "", 0, 0, 120, 0, 0, false, false, true, false, false, 0.4);
             return form;
         }
 
@@ -41,6 +43,7 @@ namespace MelnoNix.Tests
                 // Backfill: the pit less the PCC and footing placed in it.
                 Assert.Equal(13.52 - 0.484 - 2.0, Sum(rpt.ProMan, "Foundation Backfilling"), 6);
                 Assert.Equal(20 * 0.15, Sum(rpt.ProMan, "GFSlab"), 6);
+                Assert.Equal(4 * 0.23 * 0.4, Sum(rpt.ProMan, "GFBeams"), 6);
             }
         }
 
