@@ -92,9 +92,41 @@ namespace MelnoNix
             };
             g.Enter += delegate { dgvCurrent = g; ReadCurrentIDs(g); };
             g.SelectionChanged += delegate { if (g == dgvCurrent) ReadCurrentIDs(g); };
+            g.CellDoubleClick += delegate { OpenCurrent(g); };
             grids.Add(g);
             pnlGrids.Controls.Add(g);
             return g;
+        }
+
+        /// <summary>
+        /// A double click on a slab makes its panels when it has none yet; on a column it opens
+        /// the factored load combinations of its analysed member with the members above and below.
+        /// </summary>
+        private static void OpenCurrent(DataGridView g)
+        {
+            ReadCurrentIDs(g);
+            if (g.Name == "dgvSlab")
+            {
+                BuildingDBase.SLABRow slb = DB.SLAB.FindByID(CurSlabID);
+                if (slb != null && slb.GetSlabPitsRows().Length == 0)
+                    ProESTMDI.GetSlabPits(slb.FDRow, slb);
+            }
+            else if (g.Name == "dgvColumns")
+            {
+                BuildingDBase.COLRow col = DB.COL.FindByID(CurColID);
+                if (col == null) return;
+                Func<int, BuildingDBase.ColumnMemberRow> member = fid =>
+                {
+                    foreach (BuildingDBase.ColumnMemberRow m in DB.ColumnMember)
+                        if (m.RowState != DataRowState.Deleted && m.CN == col.CN && m.FID == fid) return m;
+                    return null;
+                };
+                BuildingDBase.ColumnMemberRow cm = member(col.FID), top = member(col.FID + 1), bottom = member(col.FID - 1);
+                if (cm == null)
+                    PEWizard.wMsgBox("Recently Exported STAAD data is not Imported!");
+                else
+                    new ColumnFactoredLoadCombinations(cm.CMID, cm.FID, cm.CN, top == null ? 0 : top.CMID, bottom == null ? 0 : bottom.CMID).Show();
+            }
         }
 
         /// <summary>The IDs of the member in the grid's selected row.</summary>
