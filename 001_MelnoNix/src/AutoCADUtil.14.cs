@@ -10,7 +10,7 @@ namespace MelnoNix
 
         #region "X-Lines on Columns"
 
-        /// <summary>Coloca en el Layer "0" las X-Lines creadas por el interceptado de los POLYLINES de GARDENIA_Column y LWPOLYLINE con la Regiones creadas por estos propietyo a su vez atravesado todas las X-Lines pertinentes por cada columna.</summary>
+        /// <summary>Coloca en el Layer "0" las X-Lines creadas por el interceptado de los POLYLINES de AEC_Column y LWPOLYLINE con la Regiones creadas por estos propietyo a su vez atravesado todas las X-Lines pertinentes por cada columna.</summary>
         /// <param name="objACAD">Referencia a AutoCAD</param>
         /// <param name="FilterType">Tipos de filtro a aplicar</param>
         /// <param name="FilterData">Tipos de entidades a filtrar</param>
@@ -195,7 +195,7 @@ namespace MelnoNix
             FilterType = new short[2];
             FilterData = new object[2];
             FilterType[0] = 8;
-            FilterData[0] = "GARDENIA_Column";
+            FilterData[0] = "AEC_Column";
             FilterType[1] = 0;
             FilterData[1] = "LWPolyline";
             SelectEntitiesOnScreen_MultipleFilter(ref objACAD, ref objAcadSelSet2, "LWPolylineSet", FilterType, FilterData, TopLeftPoint, BottomRightPoint, AcSelect.acSelectionSetCrossing);
@@ -221,7 +221,7 @@ namespace MelnoNix
                     GetAcadStatus(ref objACAD);
                     objLine = objACAD.ActiveDocument.ModelSpace.AddLine(dStart, dEnd);
                     objLine.color = ACAD_COLOR.acRed;
-                    objLine.Layer = "GARDENIA_RefLines";
+                    objLine.Layer = "AEC_RefLines";
                 }
             }
             else
@@ -232,11 +232,11 @@ namespace MelnoNix
             // Erase clears the selection set rather than deleting the X-Lines themselves.
             objAcadSelSet.Erase();
             // The two-slot filter arrays from the column selection are reused to pick lines on
-            // GARDENIA_RefLines for the overlap clean-up.
+            // AEC_RefLines for the overlap clean-up.
             FilterType[0] = 0;
             FilterData[0] = "Line";
             FilterType[1] = 8;
-            FilterData[1] = "GARDENIA_RefLines";
+            FilterData[1] = "AEC_RefLines";
             DeleteOverLappingLines(ref objACAD, TopLeftPoint, BottomRightPoint, FilterType, FilterData);
             SW_View(ref objACAD);
         }

@@ -227,6 +227,7 @@ namespace MelnoNix
                 object y1 = xHandles1;
                 foreach (AcadLWPolyline acadColObj in acadselset1)
                 {
+                    xDataValue = new object[2];
                     xdataType[0] = 8; xDataValue[0] = "AEC_RefLines";
                     xdataType[1] = 0; xDataValue[1] = "LINE";
                     xtype[1] = 1070;
@@ -321,6 +322,8 @@ namespace MelnoNix
                     xdataType[0] = 8;
                     xdataType[1] = 0;
 
+                    // The Ref XData read above took the place of the filter values.
+                    xDataValue = new object[2];
                     xDataValue[0] = "AEC_Column";
                     xDataValue[1] = "LWPolyline";
 

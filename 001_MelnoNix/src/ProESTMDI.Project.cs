@@ -282,7 +282,7 @@ namespace MelnoNix
         /// Writes a project file: the building (ProESTData) and the defaults (ProESTDefaults) as
         /// their plain XML, without schemas, under one root.
         /// </summary>
-        internal static void WriteProject(string FilePath, ProESTData data, ProESTDefaults defaults)
+        public static void WriteProject(string FilePath, ProESTData data, ProESTDefaults defaults)
         {
             XmlWriterSettings settings = new XmlWriterSettings();
             settings.Indent = true;
@@ -302,7 +302,7 @@ namespace MelnoNix
         /// <summary>
         /// Reads a project file written by WriteProject into the typed data sets of the wrappers.
         /// </summary>
-        internal static void ReadProject(string FilePath, ProESTData data, ProESTDefaults defaults)
+        public static void ReadProject(string FilePath, ProESTData data, ProESTDefaults defaults)
         {
             XmlDocument doc = new XmlDocument();
             doc.Load(FilePath);

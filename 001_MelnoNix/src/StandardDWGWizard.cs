@@ -110,7 +110,7 @@ namespace MelnoNix
         /// <summary>
         /// Runs one capture step on the drawing in AutoCAD, inside the floor's window.
         /// </summary>
-        internal void RunStep(int index)
+        public void RunStep(int index)
         {
             switch (index)
             {

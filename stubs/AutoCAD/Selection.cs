@@ -160,6 +160,7 @@ namespace Autodesk.AutoCAD.Interop
             {
                 case 0: return Wild(e.DxfName, val);
                 case 8: return Wild(e.layer, val);
+                case 1: return e is AcadText t && Wild(t.TextString, val);
                 case 2: return e is AcadBlockReference r && Wild(r.Name, val);
                 case 62: return (int)e.color == Convert.ToInt32(val);
                 case 1001: return e.HasXData(Convert.ToString(val));
