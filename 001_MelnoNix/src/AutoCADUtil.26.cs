@@ -9,12 +9,10 @@ using System.Data.OleDb;
 using Autodesk.AutoCAD.Interop;
 using Autodesk.AutoCAD.Interop.Common;
 #endregion
-using PEService;
 namespace MelnoNix
 {
     public partial class AutoCADUtil
     {
-        const double PI = 3.141592653589793;
 
         #region Draw Ties
         public static void DrawTiesToCircularColumns(AcadCircle CirCol, double MainBarDia, double StirrupBarDia, double stCh, double EdCh, double Pitch, int TypeOfRing, double ItemTies,double AnchorL,double HookAngle)
@@ -425,7 +423,7 @@ namespace MelnoNix
                 {
                     try
                     {
-                        CreateBlockForColumnTies(StirrupBarDia, pt, TieBlkName, Cords3D, ref Tieblck, GetColorByRGB(ColSpec.TieClr));
+                        CreateBlockForMainRebar(ref Tieblck, pt, TieBlkName, Cords3D, StirrupBarDia, GetColorByRGB(ColSpec.TieClr));
                     }
                     catch
                     {
@@ -511,13 +509,12 @@ namespace MelnoNix
                 double[] OrginalPolyLineCoordinates = (double[])InputPL.Coordinates;
                 double[] CloseStatusPolyLineCoordinates = new double[OrginalPolyLineCoordinates.Length];
 
-                // A repeated closing vertex is dropped. Note this slices off three values, not
-                // two, so the last kept y is lost.
+                // A repeated closing vertex (its x and y) is dropped.
                 if (OrginalPolyLineCoordinates[0] == OrginalPolyLineCoordinates[OrginalPolyLineCoordinates.Length - 2]
                     && OrginalPolyLineCoordinates[1] == OrginalPolyLineCoordinates[OrginalPolyLineCoordinates.Length - 1])
                 {
-                    CloseStatusPolyLineCoordinates = new double[OrginalPolyLineCoordinates.Length - 1 - 2];
-                    for (i = 0; i < OrginalPolyLineCoordinates.Length - 1 - 2; i++)
+                    CloseStatusPolyLineCoordinates = new double[OrginalPolyLineCoordinates.Length - 2];
+                    for (i = 0; i < OrginalPolyLineCoordinates.Length - 2; i++)
                     {
                         CloseStatusPolyLineCoordinates[i] = OrginalPolyLineCoordinates[i];
                     }

@@ -10,9 +10,8 @@ using static ProESTPlus.PEDefaults;
 
 namespace MelnoNix
 {
-    public class AutoCADUtil
+    public partial class AutoCADUtil
     {
-        public static Hashtable htRefLine = new Hashtable();
         public static void IdentifyColumnIntersectionPts_AndDrawGap3Dpolies_Beams(ref IAcadApplication objACAD, AcadLine refLine, ref AcadSelectionSet SelSetColumns, Hashtable htRefLine)
         {
             try
@@ -474,7 +473,7 @@ namespace MelnoNix
             double[] minPoint1;
             DataRow dr = null;
 
-            foreach (AcadLWPolyline objLWPoly in SsetR2)
+            foreach (AcadEntity objLWPoly in SsetR2)
             {
                 GetAcadStatus(ref objACAD);
                 objLWPoly.GetBoundingBox(out minPoint, out maxPoint);

@@ -11,7 +11,6 @@ namespace MelnoNix
 {
     public partial class AutoCADUtil
     {
-         public static List<AEC_AcadSlabSolid> DeductPlinthSlab;
 
 
          /// <summary>

@@ -5,7 +5,6 @@ using Autodesk.AutoCAD.Interop;
 using Autodesk.AutoCAD.Interop.Common;
 using ProESTPlus;
 using static MelnoNix.BuildingDBase;
-using InputBoxGeneric;
 
 namespace MelnoNix
 {

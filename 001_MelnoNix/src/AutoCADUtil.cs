@@ -1,6 +1,5 @@
 using System;
 using System.Collections.Generic;
-using AECLogicAcad;
 using System.Windows.Forms;
 using System.Collections;
 using Autodesk.AutoCAD.Interop;
@@ -12,7 +11,7 @@ namespace MelnoNix
     /// Static helpers shared across the tool: table sorting, load values, surface colours and
     /// drawing of extra beams.
     /// </summary>
-    public class AutoCADUtil
+    public partial class AutoCADUtil
     {
         private const double PI = 3.141592653589793238;
 
@@ -276,6 +275,7 @@ namespace MelnoNix
                             oTemp = pPlines.Explode();
 
                             aObjsTemp = (object[])oTemp;
+                            aALTemp.Clear();
 
                             foreach (object pLineObj in aObjsTemp)
                             {
@@ -310,6 +310,13 @@ namespace MelnoNix
                                 ProESTMDI.ME.dsbuildingDBase.BEAM.AddBEAMRow(pFloorRow, "Line", pLineRow.ID, pLineRow.LN, pFloorRow.BLF, pFloorRow.BLT, pLineRow.L, pFloorRow.BT,
                                 "", 0, 0, 0, 0, 0, "", "", "", "", "", 0, pOR.RFBeams, 0, 0, 0, false, false, true, false, false, pFloorRow.BLT - pFloorRow.BLF);
                             }
+                            // The exploded segments and the source polyline are deleted once the
+                            // rows are made, so the drawing keeps only the text for that beam.
+                            foreach (AcadLine pRowObj in aObjsTemp)
+                            {
+                                pRowObj.Delete();
+                            }
+                            pPlines.Delete();
                         }
                         else if (applineObj.ObjectName == "AcDbLine")
                         {
@@ -377,13 +384,6 @@ namespace MelnoNix
 
                     } // For All AcadLines in the Selection Set
 
-                    // The exploded segments and the source polyline are deleted after labelling,
-                    // so the drawing keeps only the text for that beam.
-                    foreach (AcadLine pRowObj in aObjsTemp)
-                    {
-                        pRowObj.Delete();
-                    }
-                    pPlines.Delete();
                 }
             }
             catch

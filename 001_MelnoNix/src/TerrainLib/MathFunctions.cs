@@ -14,10 +14,10 @@ namespace TerrainLib
         private const double Tolerance = 1e-9;
 
         #region Points and lines
-        /// <summary>Plan distance: X and Y only.</summary>
+        /// <summary>Plan distance: X and Y only (RCDesign's).</summary>
         public static double GetDistTwoPts2D(double[] p1, double[] p2)
         {
-            return Math.Sqrt(Math.Pow(p1[0] - p2[0], 2) + Math.Pow(p1[1] - p2[1], 2));
+            return RCDesigner.RCDesign.GetDistTwoPs2D(p1, p2);
         }
 
         /// <summary>Midpoint in plan; Z is the mean of the two Zs where both points have one, else 0.</summary>
@@ -27,10 +27,10 @@ namespace TerrainLib
             return new double[] { (p1[0] + p2[0]) / 2, (p1[1] + p2[1]) / 2, z };
         }
 
-        /// <summary>The point at Fraction of the way from p1 to p2 (0 gives p1, 1 gives p2).</summary>
+        /// <summary>The point at Fraction of the way from p1 to p2 (RCDesign's).</summary>
         public static double[] GetPointDividing_TwoPoints_in_MN_Ratio3D(double[] p1, double[] p2, double Fraction)
         {
-            return new double[] { p1[0] + Fraction * (p2[0] - p1[0]), p1[1] + Fraction * (p2[1] - p1[1]), p1[2] + Fraction * (p2[2] - p1[2]) };
+            return RCDesigner.RCDesign.GetPointDividing_TwoPoints_in_MN_Ratio3D(p1, p2, Fraction);
         }
 
         /// <summary>Direction of the line p1 to p2 in plan, 0 to 2π.</summary>
