@@ -42,7 +42,6 @@ namespace MelnoNix
         /// Set when the project was saved on closing.
         /// </summary>
         public bool FlgClose;
-        public static string CurrentReport = "";
         public BuildingDBase.ClmWrostLoadCasesDataTable dtLoadCase;
 
         private ToolStripItem tsItm;
@@ -53,6 +52,15 @@ namespace MelnoNix
         private Form frmBuilding;
         private StandardDWGWizard frmStdBuilding;
         private StartUp objStartUp;
+
+        /// <summary>
+        /// The window is up: bgFormLoad opens a project given on the command line or shows the
+        /// start page (bgFormLoad_RunWorkerCompleted).
+        /// </summary>
+        private void ProESTMDI_Load(object sender, EventArgs e)
+        {
+            bgFormLoad.RunWorkerAsync();
+        }
 
         /// <summary>
         /// Makes sure AutoCAD is there before a drawing command. When none runs (or it was quit),
