@@ -12,11 +12,18 @@ namespace MelnoNix
         /// </summary>
         public static ProESTMDI ME;
 
+        /// <summary>
+        /// The start: the options and an empty building, the lookup rows, the recent projects;
+        /// the program's start then opens a project given on the command line or shows the start
+        /// page (LoadAtStart).
+        /// </summary>
         public ProESTMDI()
         {
+            ME = this;
             LoadOptions();
             InitializeComponent();
-            ME = this;
+            LoadReBarTypesData();
+            BindRecentProjects();
         }
 
         /// <summary>
@@ -358,16 +365,19 @@ namespace MelnoNix
             // tsmProjectNewPreparedDWG
             // 
             this.tsmProjectNewPreparedDWG.Name = "tsmProjectNewPreparedDWG";
+            this.tsmProjectNewPreparedDWG.Click += new System.EventHandler(this.tsmProjectNewPreparedDWG_Click);
             this.tsmProjectNewPreparedDWG.Text = "From Prepared &DWG...";
             // 
             // tsmProjectNewImportFromDXF
             // 
             this.tsmProjectNewImportFromDXF.Name = "tsmProjectNewImportFromDXF";
+            this.tsmProjectNewImportFromDXF.Click += new System.EventHandler(this.tsmProjectNewImportFromDXF_Click);
             this.tsmProjectNewImportFromDXF.Text = "Import from D&XF...";
             // 
             // tsmImportFiles
             // 
             this.tsmImportFiles.Name = "tsmImportFiles";
+            this.tsmImportFiles.Click += new System.EventHandler(this.tsmImportFiles_Click);
             this.tsmImportFiles.Text = "&Import Files...";
             // 
             // toolStripSeparator1
@@ -382,11 +392,13 @@ namespace MelnoNix
             // tsmProjectOpenContainingFolder
             // 
             this.tsmProjectOpenContainingFolder.Name = "tsmProjectOpenContainingFolder";
+            this.tsmProjectOpenContainingFolder.Click += new System.EventHandler(this.tsmProjectOpenContainingFolder_Click);
             this.tsmProjectOpenContainingFolder.Text = "Open Containing &Folder";
             // 
             // tsmProjectClose
             // 
             this.tsmProjectClose.Name = "tsmProjectClose";
+            this.tsmProjectClose.Click += new System.EventHandler(this.tsmProjectClose_Click);
             this.tsmProjectClose.Text = "&Close";
             // 
             // toolStripSeparator2
@@ -398,11 +410,13 @@ namespace MelnoNix
             this.dXFToolStripMenuItem.DropDownItems.AddRange(new System.Windows.Forms.ToolStripItem[] {
             this.allToolStripMenuItem1});
             this.dXFToolStripMenuItem.Name = "dXFToolStripMenuItem";
+            this.dXFToolStripMenuItem.Click += new System.EventHandler(this.dXFToolStripMenuItem_Click);
             this.dXFToolStripMenuItem.Text = "DXF";
             // 
             // allToolStripMenuItem1
             // 
             this.allToolStripMenuItem1.Name = "allToolStripMenuItem1";
+            this.allToolStripMenuItem1.Click += new System.EventHandler(this.allToolStripMenuItem1_Click);
             this.allToolStripMenuItem1.Text = "All";
             // 
             // toolStripSeparator3
@@ -412,11 +426,13 @@ namespace MelnoNix
             // tsmProjectOptions
             // 
             this.tsmProjectOptions.Name = "tsmProjectOptions";
+            this.tsmProjectOptions.Click += new System.EventHandler(this.tsmProjectOptions_Click);
             this.tsmProjectOptions.Text = "&Options...";
             // 
             // tsmProjectMailInfo
             // 
             this.tsmProjectMailInfo.Name = "tsmProjectMailInfo";
+            this.tsmProjectMailInfo.Click += new System.EventHandler(this.tsmProjectMailInfo_Click);
             this.tsmProjectMailInfo.Text = "&Mail Info...";
             // 
             // tsmMembers
@@ -458,46 +474,55 @@ namespace MelnoNix
             // tsmMembersFootings
             // 
             this.tsmMembersFootings.Name = "tsmMembersFootings";
+            this.tsmMembersFootings.Click += new System.EventHandler(this.tsmMembersFootings_Click);
             this.tsmMembersFootings.Text = "&Footings";
             // 
             // tsmMembersColumns
             // 
             this.tsmMembersColumns.Name = "tsmMembersColumns";
+            this.tsmMembersColumns.Click += new System.EventHandler(this.tsmMembersColumns_Click);
             this.tsmMembersColumns.Text = "&Columns";
             // 
             // tsmMembersColumnCapitals
             // 
             this.tsmMembersColumnCapitals.Name = "tsmMembersColumnCapitals";
+            this.tsmMembersColumnCapitals.Click += new System.EventHandler(this.tsmMembersColumnCapitals_Click);
             this.tsmMembersColumnCapitals.Text = "Column Ca&pitals";
             // 
             // tsmMembersBeams
             // 
             this.tsmMembersBeams.Name = "tsmMembersBeams";
+            this.tsmMembersBeams.Click += new System.EventHandler(this.tsmMembersBeams_Click);
             this.tsmMembersBeams.Text = "&Beams";
             // 
             // tsmMembersOuterWalls
             // 
             this.tsmMembersOuterWalls.Name = "tsmMembersOuterWalls";
+            this.tsmMembersOuterWalls.Click += new System.EventHandler(this.tsmMembersOuterWalls_Click);
             this.tsmMembersOuterWalls.Text = "&Outer Walls";
             // 
             // tsmMembersWalls
             // 
             this.tsmMembersWalls.Name = "tsmMembersWalls";
+            this.tsmMembersWalls.Click += new System.EventHandler(this.tsmMembersWalls_Click);
             this.tsmMembersWalls.Text = "&Walls";
             // 
             // tsmMembersOpenings
             // 
             this.tsmMembersOpenings.Name = "tsmMembersOpenings";
+            this.tsmMembersOpenings.Click += new System.EventHandler(this.tsmMembersOpenings_Click);
             this.tsmMembersOpenings.Text = "O&penings";
             // 
             // tsmMembersSlab
             // 
             this.tsmMembersSlab.Name = "tsmMembersSlab";
+            this.tsmMembersSlab.Click += new System.EventHandler(this.tsmMembersSlab_Click);
             this.tsmMembersSlab.Text = "&Slab";
             // 
             // tsmMembersStairCase
             // 
             this.tsmMembersStairCase.Name = "tsmMembersStairCase";
+            this.tsmMembersStairCase.Click += new System.EventHandler(this.tsmMembersStairCase_Click);
             this.tsmMembersStairCase.Text = "S&taircase";
             // 
             // toolStripSeparator4
@@ -519,31 +544,37 @@ namespace MelnoNix
             // tsmMembersAddColumn
             // 
             this.tsmMembersAddColumn.Name = "tsmMembersAddColumn";
+            this.tsmMembersAddColumn.Click += new System.EventHandler(this.tsmMembersAddColumn_Click);
             this.tsmMembersAddColumn.Text = "Column";
             // 
             // tsmMembersAddFooting
             // 
             this.tsmMembersAddFooting.Name = "tsmMembersAddFooting";
+            this.tsmMembersAddFooting.Click += new System.EventHandler(this.tsmMembersAddFooting_Click);
             this.tsmMembersAddFooting.Text = "Footing";
             // 
             // tsmMembersAddBeam
             // 
             this.tsmMembersAddBeam.Name = "tsmMembersAddBeam";
+            this.tsmMembersAddBeam.Click += new System.EventHandler(this.tsmMembersAddBeam_Click);
             this.tsmMembersAddBeam.Text = "Beam";
             // 
             // tsmMembersAddWall
             // 
             this.tsmMembersAddWall.Name = "tsmMembersAddWall";
+            this.tsmMembersAddWall.Click += new System.EventHandler(this.tsmMembersAddWall_Click);
             this.tsmMembersAddWall.Text = "Wall";
             // 
             // tsmMembersAddSlab
             // 
             this.tsmMembersAddSlab.Name = "tsmMembersAddSlab";
+            this.tsmMembersAddSlab.Click += new System.EventHandler(this.tsmMembersAddSlab_Click);
             this.tsmMembersAddSlab.Text = "Slab";
             // 
             // tsmMembersAddStairCase
             // 
             this.tsmMembersAddStairCase.Name = "tsmMembersAddStairCase";
+            this.tsmMembersAddStairCase.Click += new System.EventHandler(this.tsmMembersAddStairCase_Click);
             this.tsmMembersAddStairCase.Text = "Staircase";
             // 
             // addColumnToolStripMenuItem
@@ -554,96 +585,115 @@ namespace MelnoNix
             this.architecturalColumnsToolStripMenuItem,
             this.taperedColumnsToolStripMenuItem});
             this.addColumnToolStripMenuItem.Name = "addColumnToolStripMenuItem";
+            this.addColumnToolStripMenuItem.Click += new System.EventHandler(this.addColumnToolStripMenuItem_Click);
             this.addColumnToolStripMenuItem.Text = "Add Column";
             // 
             // generalColumnsToolStripMenuItem
             // 
             this.generalColumnsToolStripMenuItem.Name = "generalColumnsToolStripMenuItem";
+            this.generalColumnsToolStripMenuItem.Click += new System.EventHandler(this.generalColumnsToolStripMenuItem_Click);
             this.generalColumnsToolStripMenuItem.Text = "General Columns";
             // 
             // slantedColumnsToolStripMenuItem
             // 
             this.slantedColumnsToolStripMenuItem.Name = "slantedColumnsToolStripMenuItem";
+            this.slantedColumnsToolStripMenuItem.Click += new System.EventHandler(this.slantedColumnsToolStripMenuItem_Click);
             this.slantedColumnsToolStripMenuItem.Text = "Slanted Columns";
             // 
             // architecturalColumnsToolStripMenuItem
             // 
             this.architecturalColumnsToolStripMenuItem.Name = "architecturalColumnsToolStripMenuItem";
+            this.architecturalColumnsToolStripMenuItem.Click += new System.EventHandler(this.architecturalColumnsToolStripMenuItem_Click);
             this.architecturalColumnsToolStripMenuItem.Text = "Architectural Columns";
             // 
             // taperedColumnsToolStripMenuItem
             // 
             this.taperedColumnsToolStripMenuItem.Name = "taperedColumnsToolStripMenuItem";
+            this.taperedColumnsToolStripMenuItem.Click += new System.EventHandler(this.taperedColumnsToolStripMenuItem_Click);
             this.taperedColumnsToolStripMenuItem.Text = "Tapered Columns";
             // 
             // addColumncapsToolStripMenuItem
             // 
             this.addColumncapsToolStripMenuItem.Name = "addColumncapsToolStripMenuItem";
+            this.addColumncapsToolStripMenuItem.Click += new System.EventHandler(this.addColumncapsToolStripMenuItem_Click);
             this.addColumncapsToolStripMenuItem.Text = "Add Column Caps";
             // 
             // extraBeamsToolStripMenuItem
             // 
             this.extraBeamsToolStripMenuItem.Name = "extraBeamsToolStripMenuItem";
+            this.extraBeamsToolStripMenuItem.Click += new System.EventHandler(this.extraBeamsToolStripMenuItem_Click);
             this.extraBeamsToolStripMenuItem.Text = "Extra Beams";
             // 
             // extraWallsToolStripMenuItem
             // 
             this.extraWallsToolStripMenuItem.Name = "extraWallsToolStripMenuItem";
+            this.extraWallsToolStripMenuItem.Click += new System.EventHandler(this.extraWallsToolStripMenuItem_Click);
             this.extraWallsToolStripMenuItem.Text = "Extra Walls";
             // 
             // addSlabToolStripMenuItem
             // 
             this.addSlabToolStripMenuItem.Name = "addSlabToolStripMenuItem";
+            this.addSlabToolStripMenuItem.Click += new System.EventHandler(this.addSlabToolStripMenuItem_Click);
             this.addSlabToolStripMenuItem.Text = "Add Slab";
             // 
             // addStaircaseToolStripMenuItem
             // 
             this.addStaircaseToolStripMenuItem.Name = "addStaircaseToolStripMenuItem";
+            this.addStaircaseToolStripMenuItem.Click += new System.EventHandler(this.addStaircaseToolStripMenuItem_Click);
             this.addStaircaseToolStripMenuItem.Text = "Add Staircase";
             // 
             // addHelicalstaircaseToolStripMenuItem
             // 
             this.addHelicalstaircaseToolStripMenuItem.Name = "addHelicalstaircaseToolStripMenuItem";
+            this.addHelicalstaircaseToolStripMenuItem.Click += new System.EventHandler(this.addHelicalstaircaseToolStripMenuItem_Click);
             this.addHelicalstaircaseToolStripMenuItem.Text = "Add Helical Staircase";
             // 
             // addRampToolStripMenuItem
             // 
             this.addRampToolStripMenuItem.Name = "addRampToolStripMenuItem";
+            this.addRampToolStripMenuItem.Click += new System.EventHandler(this.addRampToolStripMenuItem_Click);
             this.addRampToolStripMenuItem.Text = "Add Ramp...";
             // 
             // addDiapharmRetWallToolStripMenuItem
             // 
             this.addDiapharmRetWallToolStripMenuItem.Name = "addDiapharmRetWallToolStripMenuItem";
+            this.addDiapharmRetWallToolStripMenuItem.Click += new System.EventHandler(this.addDiapharmRetWallToolStripMenuItem_Click);
             this.addDiapharmRetWallToolStripMenuItem.Text = "Add Diaphragm Wall";
             // 
             // addRetaingWallToolStripMenuItem
             // 
             this.addRetaingWallToolStripMenuItem.Name = "addRetaingWallToolStripMenuItem";
+            this.addRetaingWallToolStripMenuItem.Click += new System.EventHandler(this.addRetaingWallToolStripMenuItem_Click);
             this.addRetaingWallToolStripMenuItem.Text = "Add Retaining Wall";
             // 
             // addPilesToolStripMenuItem
             // 
             this.addPilesToolStripMenuItem.Name = "addPilesToolStripMenuItem";
+            this.addPilesToolStripMenuItem.Click += new System.EventHandler(this.addPilesToolStripMenuItem_Click);
             this.addPilesToolStripMenuItem.Text = "Add Piles";
             // 
             // addOpenExcavationToolStripMenuItem
             // 
             this.addOpenExcavationToolStripMenuItem.Name = "addOpenExcavationToolStripMenuItem";
+            this.addOpenExcavationToolStripMenuItem.Click += new System.EventHandler(this.addOpenExcavationToolStripMenuItem_Click);
             this.addOpenExcavationToolStripMenuItem.Text = "Add Open Excavation";
             // 
             // addRoofToolStripMenuItem
             // 
             this.addRoofToolStripMenuItem.Name = "addRoofToolStripMenuItem";
+            this.addRoofToolStripMenuItem.Click += new System.EventHandler(this.addRoofToolStripMenuItem_Click);
             this.addRoofToolStripMenuItem.Text = "Add Roof";
             // 
             // addRailingToolStripMenuItem
             // 
             this.addRailingToolStripMenuItem.Name = "addRailingToolStripMenuItem";
+            this.addRailingToolStripMenuItem.Click += new System.EventHandler(this.addRailingToolStripMenuItem_Click);
             this.addRailingToolStripMenuItem.Text = "Add Railing";
             // 
             // addStailcaseRailingToolStripMenuItem
             // 
             this.addStailcaseRailingToolStripMenuItem.Name = "addStailcaseRailingToolStripMenuItem";
+            this.addStailcaseRailingToolStripMenuItem.Click += new System.EventHandler(this.addStailcaseRailingToolStripMenuItem_Click);
             this.addStailcaseRailingToolStripMenuItem.Text = "Add Staircase Railing";
             // 
             // toolStripSeparator5
@@ -662,26 +712,31 @@ namespace MelnoNix
             // controlToolStripMenuItem
             // 
             this.controlToolStripMenuItem.Name = "controlToolStripMenuItem";
+            this.controlToolStripMenuItem.Click += new System.EventHandler(this.controlToolStripMenuItem_Click);
             this.controlToolStripMenuItem.Text = "Copy &Down";
             // 
             // controlUpToolStripMenuItem
             // 
             this.controlUpToolStripMenuItem.Name = "controlUpToolStripMenuItem";
+            this.controlUpToolStripMenuItem.Click += new System.EventHandler(this.controlUpToolStripMenuItem_Click);
             this.controlUpToolStripMenuItem.Text = "Copy &Up";
             // 
             // controlAllToolStripMenuItem
             // 
             this.controlAllToolStripMenuItem.Name = "controlAllToolStripMenuItem";
+            this.controlAllToolStripMenuItem.Click += new System.EventHandler(this.controlAllToolStripMenuItem_Click);
             this.controlAllToolStripMenuItem.Text = "Copy to &All";
             // 
             // deleteOverlappingLinesToolStripMenuItem
             // 
             this.deleteOverlappingLinesToolStripMenuItem.Name = "deleteOverlappingLinesToolStripMenuItem";
+            this.deleteOverlappingLinesToolStripMenuItem.Click += new System.EventHandler(this.deleteOverlappingLinesToolStripMenuItem_Click);
             this.deleteOverlappingLinesToolStripMenuItem.Text = "Delete Overlapping Lines";
             // 
             // foundationLevelManagerToolStripMenuItem
             // 
             this.foundationLevelManagerToolStripMenuItem.Name = "foundationLevelManagerToolStripMenuItem";
+            this.foundationLevelManagerToolStripMenuItem.Click += new System.EventHandler(this.foundationLevelManagerToolStripMenuItem_Click);
             this.foundationLevelManagerToolStripMenuItem.Text = "Foundation Level Manager...";
             // 
             // tsm3DModel
@@ -713,11 +768,13 @@ namespace MelnoNix
             // allToolStripMenuItem
             // 
             this.allToolStripMenuItem.Name = "allToolStripMenuItem";
+            this.allToolStripMenuItem.Click += new System.EventHandler(this.allToolStripMenuItem_Click);
             this.allToolStripMenuItem.Text = "Whole &Building";
             // 
             // activeToolStripMenuItem
             // 
             this.activeToolStripMenuItem.Name = "activeToolStripMenuItem";
+            this.activeToolStripMenuItem.Click += new System.EventHandler(this.activeToolStripMenuItem_Click);
             this.activeToolStripMenuItem.Text = "Active &Storey";
             // 
             // toolStripSeparator6
@@ -727,31 +784,37 @@ namespace MelnoNix
             // foundationToolStripMenuItem
             // 
             this.foundationToolStripMenuItem.Name = "foundationToolStripMenuItem";
+            this.foundationToolStripMenuItem.Click += new System.EventHandler(this.foundationToolStripMenuItem_Click);
             this.foundationToolStripMenuItem.Text = "&Foundation";
             // 
             // pCCToolStripMenuItem
             // 
             this.pCCToolStripMenuItem.Name = "pCCToolStripMenuItem";
+            this.pCCToolStripMenuItem.Click += new System.EventHandler(this.pCCToolStripMenuItem_Click);
             this.pCCToolStripMenuItem.Text = "&PCC";
             // 
             // footingsToolStripMenuItem1
             // 
             this.footingsToolStripMenuItem1.Name = "footingsToolStripMenuItem1";
+            this.footingsToolStripMenuItem1.Click += new System.EventHandler(this.footingsToolStripMenuItem1_Click);
             this.footingsToolStripMenuItem1.Text = "F&ootings";
             // 
             // footingExcavationToolStripMenuItem
             // 
             this.footingExcavationToolStripMenuItem.Name = "footingExcavationToolStripMenuItem";
+            this.footingExcavationToolStripMenuItem.Click += new System.EventHandler(this.footingExcavationToolStripMenuItem_Click);
             this.footingExcavationToolStripMenuItem.Text = "Footing &Excavation";
             // 
             // pilesToolStripMenuItem
             // 
             this.pilesToolStripMenuItem.Name = "pilesToolStripMenuItem";
+            this.pilesToolStripMenuItem.Click += new System.EventHandler(this.pilesToolStripMenuItem_Click);
             this.pilesToolStripMenuItem.Text = "P&iles";
             // 
             // diaphramToolStripMenuItem
             // 
             this.diaphramToolStripMenuItem.Name = "diaphramToolStripMenuItem";
+            this.diaphramToolStripMenuItem.Click += new System.EventHandler(this.diaphramToolStripMenuItem_Click);
             this.diaphramToolStripMenuItem.Text = "&Diaphragm Walls";
             // 
             // tsm3DModelColumns
@@ -770,11 +833,13 @@ namespace MelnoNix
             // activeStoreyToolStripMenuItem
             // 
             this.activeStoreyToolStripMenuItem.Name = "activeStoreyToolStripMenuItem";
+            this.activeStoreyToolStripMenuItem.Click += new System.EventHandler(this.activeStoreyToolStripMenuItem_Click);
             this.activeStoreyToolStripMenuItem.Text = "Active Storey";
             // 
             // allStoriesToolStripMenuItem
             // 
             this.allStoriesToolStripMenuItem.Name = "allStoriesToolStripMenuItem";
+            this.allStoriesToolStripMenuItem.Click += new System.EventHandler(this.allStoriesToolStripMenuItem_Click);
             this.allStoriesToolStripMenuItem.Text = "All Storeys";
             // 
             // toolStripSeparator7
@@ -784,21 +849,25 @@ namespace MelnoNix
             // generalColumnsToolStripMenuItem1
             // 
             this.generalColumnsToolStripMenuItem1.Name = "generalColumnsToolStripMenuItem1";
+            this.generalColumnsToolStripMenuItem1.Click += new System.EventHandler(this.generalColumnsToolStripMenuItem1_Click);
             this.generalColumnsToolStripMenuItem1.Text = "General Columns";
             // 
             // slantedColumnsToolStripMenuItem1
             // 
             this.slantedColumnsToolStripMenuItem1.Name = "slantedColumnsToolStripMenuItem1";
+            this.slantedColumnsToolStripMenuItem1.Click += new System.EventHandler(this.slantedColumnsToolStripMenuItem1_Click);
             this.slantedColumnsToolStripMenuItem1.Text = "Slanted Columns";
             // 
             // architecturalColumnsToolStripMenuItem2
             // 
             this.architecturalColumnsToolStripMenuItem2.Name = "architecturalColumnsToolStripMenuItem2";
+            this.architecturalColumnsToolStripMenuItem2.Click += new System.EventHandler(this.architecturalColumnsToolStripMenuItem2_Click);
             this.architecturalColumnsToolStripMenuItem2.Text = "Architectural Columns";
             // 
             // allColumnsToolStripMenuItem
             // 
             this.allColumnsToolStripMenuItem.Name = "allColumnsToolStripMenuItem";
+            this.allColumnsToolStripMenuItem.Click += new System.EventHandler(this.allColumnsToolStripMenuItem_Click);
             this.allColumnsToolStripMenuItem.Text = "All Columns";
             // 
             // tsm3DModelColumnCaps
@@ -812,11 +881,13 @@ namespace MelnoNix
             // tsColCap3D
             // 
             this.tsColCap3D.Name = "tsColCap3D";
+            this.tsColCap3D.Click += new System.EventHandler(this.tsColCap3D_Click);
             this.tsColCap3D.Text = "All Caps";
             // 
             // allStoreysToolStripMenuItem
             // 
             this.allStoreysToolStripMenuItem.Name = "allStoreysToolStripMenuItem";
+            this.allStoreysToolStripMenuItem.Click += new System.EventHandler(this.allStoreysToolStripMenuItem_Click);
             this.allStoreysToolStripMenuItem.Text = "All Storeys";
             // 
             // tsm3DModelBeams
@@ -830,11 +901,13 @@ namespace MelnoNix
             // activeStoreyToolStripMenuItem1
             // 
             this.activeStoreyToolStripMenuItem1.Name = "activeStoreyToolStripMenuItem1";
+            this.activeStoreyToolStripMenuItem1.Click += new System.EventHandler(this.activeStoreyToolStripMenuItem1_Click);
             this.activeStoreyToolStripMenuItem1.Text = "Active Storey";
             // 
             // allStoriesToolStripMenuItem1
             // 
             this.allStoriesToolStripMenuItem1.Name = "allStoriesToolStripMenuItem1";
+            this.allStoriesToolStripMenuItem1.Click += new System.EventHandler(this.allStoriesToolStripMenuItem1_Click);
             this.allStoriesToolStripMenuItem1.Text = "All Storeys";
             // 
             // tsm3DModelWalls
@@ -848,11 +921,13 @@ namespace MelnoNix
             // activeStoreyToolStripMenuItem2
             // 
             this.activeStoreyToolStripMenuItem2.Name = "activeStoreyToolStripMenuItem2";
+            this.activeStoreyToolStripMenuItem2.Click += new System.EventHandler(this.activeStoreyToolStripMenuItem2_Click);
             this.activeStoreyToolStripMenuItem2.Text = "Active Storey";
             // 
             // allStoriesToolStripMenuItem2
             // 
             this.allStoriesToolStripMenuItem2.Name = "allStoriesToolStripMenuItem2";
+            this.allStoriesToolStripMenuItem2.Click += new System.EventHandler(this.allStoriesToolStripMenuItem2_Click);
             this.allStoriesToolStripMenuItem2.Text = "All Storeys";
             // 
             // tsm3DModelSlabs
@@ -866,11 +941,13 @@ namespace MelnoNix
             // activeToolStripMenuItem1
             // 
             this.activeToolStripMenuItem1.Name = "activeToolStripMenuItem1";
+            this.activeToolStripMenuItem1.Click += new System.EventHandler(this.activeToolStripMenuItem1_Click);
             this.activeToolStripMenuItem1.Text = "Active Storey";
             // 
             // allStoriesToolStripMenuItem4
             // 
             this.allStoriesToolStripMenuItem4.Name = "allStoriesToolStripMenuItem4";
+            this.allStoriesToolStripMenuItem4.Click += new System.EventHandler(this.allStoriesToolStripMenuItem4_Click);
             this.allStoriesToolStripMenuItem4.Text = "All Storeys";
             // 
             // tsm3DModelStairCases
@@ -886,21 +963,25 @@ namespace MelnoNix
             // activeStoreyToolStripMenuItem3
             // 
             this.activeStoreyToolStripMenuItem3.Name = "activeStoreyToolStripMenuItem3";
+            this.activeStoreyToolStripMenuItem3.Click += new System.EventHandler(this.activeStoreyToolStripMenuItem3_Click);
             this.activeStoreyToolStripMenuItem3.Text = "Active Storey";
             // 
             // allStoriesToolStripMenuItem3
             // 
             this.allStoriesToolStripMenuItem3.Name = "allStoriesToolStripMenuItem3";
+            this.allStoriesToolStripMenuItem3.Click += new System.EventHandler(this.allStoriesToolStripMenuItem3_Click);
             this.allStoriesToolStripMenuItem3.Text = "All Storeys";
             // 
             // helicalToolStripMenuItem
             // 
             this.helicalToolStripMenuItem.Name = "helicalToolStripMenuItem";
+            this.helicalToolStripMenuItem.Click += new System.EventHandler(this.helicalToolStripMenuItem_Click);
             this.helicalToolStripMenuItem.Text = "Helical";
             // 
             // tsmStairCase
             // 
             this.tsmStairCase.Name = "tsmStairCase";
+            this.tsmStairCase.Click += new System.EventHandler(this.tsmStairCase_Click);
             this.tsmStairCase.Text = "By Group";
             // 
             // tsm3DModelRamps
@@ -914,11 +995,13 @@ namespace MelnoNix
             // activeStoreyToolStripMenuItem4
             // 
             this.activeStoreyToolStripMenuItem4.Name = "activeStoreyToolStripMenuItem4";
+            this.activeStoreyToolStripMenuItem4.Click += new System.EventHandler(this.activeStoreyToolStripMenuItem4_Click);
             this.activeStoreyToolStripMenuItem4.Text = "Active Storey";
             // 
             // allStoreysToolStripMenuItem5
             // 
             this.allStoreysToolStripMenuItem5.Name = "allStoreysToolStripMenuItem5";
+            this.allStoreysToolStripMenuItem5.Click += new System.EventHandler(this.allStoreysToolStripMenuItem5_Click);
             this.allStoreysToolStripMenuItem5.Text = "All Storeys";
             // 
             // tsm3DModelRoofs
@@ -932,16 +1015,19 @@ namespace MelnoNix
             // roofToolStripMenuItem
             // 
             this.roofToolStripMenuItem.Name = "roofToolStripMenuItem";
+            this.roofToolStripMenuItem.Click += new System.EventHandler(this.roofToolStripMenuItem_Click);
             this.roofToolStripMenuItem.Text = "Roof";
             // 
             // roofToolStripMenuItem1
             // 
             this.roofToolStripMenuItem1.Name = "roofToolStripMenuItem1";
+            this.roofToolStripMenuItem1.Click += new System.EventHandler(this.roofToolStripMenuItem1_Click);
             this.roofToolStripMenuItem1.Text = "Roof (Load AutoCAD)";
             // 
             // railingToolStripMenuItem
             // 
             this.railingToolStripMenuItem.Name = "railingToolStripMenuItem";
+            this.railingToolStripMenuItem.Click += new System.EventHandler(this.railingToolStripMenuItem_Click);
             this.railingToolStripMenuItem.Text = "Railin&g";
             // 
             // toolStripSeparator8
@@ -954,6 +1040,7 @@ namespace MelnoNix
             this.dEnableToolStripMenuItem.CheckOnClick = true;
             this.dEnableToolStripMenuItem.CheckState = System.Windows.Forms.CheckState.Checked;
             this.dEnableToolStripMenuItem.Name = "dEnableToolStripMenuItem";
+            this.dEnableToolStripMenuItem.Click += new System.EventHandler(this.dEnableToolStripMenuItem_Click);
             this.dEnableToolStripMenuItem.Text = "3D &Enable";
             // 
             // tsmDetailing
@@ -986,11 +1073,13 @@ namespace MelnoNix
             // tsm2DDetailingFootingsPlanView
             // 
             this.tsm2DDetailingFootingsPlanView.Name = "tsm2DDetailingFootingsPlanView";
+            this.tsm2DDetailingFootingsPlanView.Click += new System.EventHandler(this.tsm2DDetailingFootingsPlanView_Click);
             this.tsm2DDetailingFootingsPlanView.Text = "Plan View";
             // 
             // tsm2DDetailingFootingsCrossSection
             // 
             this.tsm2DDetailingFootingsCrossSection.Name = "tsm2DDetailingFootingsCrossSection";
+            this.tsm2DDetailingFootingsCrossSection.Click += new System.EventHandler(this.tsm2DDetailingFootingsCrossSection_Click);
             this.tsm2DDetailingFootingsCrossSection.Text = "Cross Section";
             // 
             // tsm2DDetailingColumns
@@ -1005,16 +1094,19 @@ namespace MelnoNix
             // tsm2DDetailingColumnsCurrentColumn
             // 
             this.tsm2DDetailingColumnsCurrentColumn.Name = "tsm2DDetailingColumnsCurrentColumn";
+            this.tsm2DDetailingColumnsCurrentColumn.Click += new System.EventHandler(this.tsm2DDetailingColumnsCurrentColumn_Click);
             this.tsm2DDetailingColumnsCurrentColumn.Text = "Current Column";
             // 
             // tsm2DDetailingColumnsCurrentFloor
             // 
             this.tsm2DDetailingColumnsCurrentFloor.Name = "tsm2DDetailingColumnsCurrentFloor";
+            this.tsm2DDetailingColumnsCurrentFloor.Click += new System.EventHandler(this.tsm2DDetailingColumnsCurrentFloor_Click);
             this.tsm2DDetailingColumnsCurrentFloor.Text = "Current Floor";
             // 
             // tsm2DDetailingColumnsAllFloors
             // 
             this.tsm2DDetailingColumnsAllFloors.Name = "tsm2DDetailingColumnsAllFloors";
+            this.tsm2DDetailingColumnsAllFloors.Click += new System.EventHandler(this.tsm2DDetailingColumnsAllFloors_Click);
             this.tsm2DDetailingColumnsAllFloors.Text = "All Floors";
             // 
             // tsm2DDetailingBeams
@@ -1029,16 +1121,19 @@ namespace MelnoNix
             // tsm2DDetailingBeamsCurrentBeam
             // 
             this.tsm2DDetailingBeamsCurrentBeam.Name = "tsm2DDetailingBeamsCurrentBeam";
+            this.tsm2DDetailingBeamsCurrentBeam.Click += new System.EventHandler(this.tsm2DDetailingBeamsCurrentBeam_Click);
             this.tsm2DDetailingBeamsCurrentBeam.Text = "Current Beam";
             // 
             // tsm2DDetailingBeamsCurrentFloor
             // 
             this.tsm2DDetailingBeamsCurrentFloor.Name = "tsm2DDetailingBeamsCurrentFloor";
+            this.tsm2DDetailingBeamsCurrentFloor.Click += new System.EventHandler(this.tsm2DDetailingBeamsCurrentFloor_Click);
             this.tsm2DDetailingBeamsCurrentFloor.Text = "Current Floor";
             // 
             // tsm2DDetailingBeamsAllFloors
             // 
             this.tsm2DDetailingBeamsAllFloors.Name = "tsm2DDetailingBeamsAllFloors";
+            this.tsm2DDetailingBeamsAllFloors.Click += new System.EventHandler(this.tsm2DDetailingBeamsAllFloors_Click);
             this.tsm2DDetailingBeamsAllFloors.Text = "All Floors";
             // 
             // tsm2DDetailingSlab
@@ -1056,21 +1151,25 @@ namespace MelnoNix
             // tsm2DDetailingSlabCurrentPanel
             // 
             this.tsm2DDetailingSlabCurrentPanel.Name = "tsm2DDetailingSlabCurrentPanel";
+            this.tsm2DDetailingSlabCurrentPanel.Click += new System.EventHandler(this.tsm2DDetailingSlabCurrentPanel_Click);
             this.tsm2DDetailingSlabCurrentPanel.Text = "Current Panel";
             // 
             // tsm2DDetailingSlabCurrentSlab
             // 
             this.tsm2DDetailingSlabCurrentSlab.Name = "tsm2DDetailingSlabCurrentSlab";
+            this.tsm2DDetailingSlabCurrentSlab.Click += new System.EventHandler(this.tsm2DDetailingSlabCurrentSlab_Click);
             this.tsm2DDetailingSlabCurrentSlab.Text = "Current Slab";
             // 
             // tsm2DDetailingSlabCurrentFloor
             // 
             this.tsm2DDetailingSlabCurrentFloor.Name = "tsm2DDetailingSlabCurrentFloor";
+            this.tsm2DDetailingSlabCurrentFloor.Click += new System.EventHandler(this.tsm2DDetailingSlabCurrentFloor_Click);
             this.tsm2DDetailingSlabCurrentFloor.Text = "Current Floor";
             // 
             // tsm2DDetailingSlabAllFloors
             // 
             this.tsm2DDetailingSlabAllFloors.Name = "tsm2DDetailingSlabAllFloors";
+            this.tsm2DDetailingSlabAllFloors.Click += new System.EventHandler(this.tsm2DDetailingSlabAllFloors_Click);
             this.tsm2DDetailingSlabAllFloors.Text = "All Floors";
             // 
             // toolStripSeparator9
@@ -1080,6 +1179,7 @@ namespace MelnoNix
             // testToolStripMenuItem
             // 
             this.testToolStripMenuItem.Name = "testToolStripMenuItem";
+            this.testToolStripMenuItem.Click += new System.EventHandler(this.testToolStripMenuItem_Click);
             this.testToolStripMenuItem.Text = "Current Slab Cross Section";
             // 
             // tsm2DDetailingStairCase
@@ -1101,11 +1201,13 @@ namespace MelnoNix
             // tsm2DDetailingStairCasePlanViewCurrentFloor
             // 
             this.tsm2DDetailingStairCasePlanViewCurrentFloor.Name = "tsm2DDetailingStairCasePlanViewCurrentFloor";
+            this.tsm2DDetailingStairCasePlanViewCurrentFloor.Click += new System.EventHandler(this.tsm2DDetailingStairCasePlanViewCurrentFloor_Click);
             this.tsm2DDetailingStairCasePlanViewCurrentFloor.Text = "Current Floor";
             // 
             // tsm2DDetailingStairCasePlanViewAllFloors
             // 
             this.tsm2DDetailingStairCasePlanViewAllFloors.Name = "tsm2DDetailingStairCasePlanViewAllFloors";
+            this.tsm2DDetailingStairCasePlanViewAllFloors.Click += new System.EventHandler(this.tsm2DDetailingStairCasePlanViewAllFloors_Click);
             this.tsm2DDetailingStairCasePlanViewAllFloors.Text = "All Floors";
             // 
             // tsm2DDetailingStairCaseCrossSectionView
@@ -1119,11 +1221,13 @@ namespace MelnoNix
             // tsm2DDetailingStairCaseCrossSectionViewCurrentFloor
             // 
             this.tsm2DDetailingStairCaseCrossSectionViewCurrentFloor.Name = "tsm2DDetailingStairCaseCrossSectionViewCurrentFloor";
+            this.tsm2DDetailingStairCaseCrossSectionViewCurrentFloor.Click += new System.EventHandler(this.tsm2DDetailingStairCaseCrossSectionViewCurrentFloor_Click);
             this.tsm2DDetailingStairCaseCrossSectionViewCurrentFloor.Text = "Current Floor";
             // 
             // tsm2DDetailingStairCaseCrossSectionViewAllFloors
             // 
             this.tsm2DDetailingStairCaseCrossSectionViewAllFloors.Name = "tsm2DDetailingStairCaseCrossSectionViewAllFloors";
+            this.tsm2DDetailingStairCaseCrossSectionViewAllFloors.Click += new System.EventHandler(this.tsm2DDetailingStairCaseCrossSectionViewAllFloors_Click);
             this.tsm2DDetailingStairCaseCrossSectionViewAllFloors.Text = "All Floors";
             // 
             // tsm3DDetailing
@@ -1143,16 +1247,19 @@ namespace MelnoNix
             this.tsm3DDetailingFootingsCurrentFooting,
             this.tsm3DDetailingFootingsAllFootings});
             this.tsm3DDetailingFootings.Name = "tsm3DDetailingFootings";
+            this.tsm3DDetailingFootings.Click += new System.EventHandler(this.tsm3DDetailingFootings_Click);
             this.tsm3DDetailingFootings.Text = "&Footings";
             // 
             // tsm3DDetailingFootingsCurrentFooting
             // 
             this.tsm3DDetailingFootingsCurrentFooting.Name = "tsm3DDetailingFootingsCurrentFooting";
+            this.tsm3DDetailingFootingsCurrentFooting.Click += new System.EventHandler(this.tsm3DDetailingFootingsCurrentFooting_Click);
             this.tsm3DDetailingFootingsCurrentFooting.Text = "Current Footing";
             // 
             // tsm3DDetailingFootingsAllFootings
             // 
             this.tsm3DDetailingFootingsAllFootings.Name = "tsm3DDetailingFootingsAllFootings";
+            this.tsm3DDetailingFootingsAllFootings.Click += new System.EventHandler(this.tsm3DDetailingFootingsAllFootings_Click);
             this.tsm3DDetailingFootingsAllFootings.Text = "All Footings";
             // 
             // tsm3DDetailingColumns
@@ -1167,16 +1274,19 @@ namespace MelnoNix
             // tsm3DModelingColumnsCurrentColumn
             // 
             this.tsm3DModelingColumnsCurrentColumn.Name = "tsm3DModelingColumnsCurrentColumn";
+            this.tsm3DModelingColumnsCurrentColumn.Click += new System.EventHandler(this.tsm3DModelingColumnsCurrentColumn_Click);
             this.tsm3DModelingColumnsCurrentColumn.Text = "Current Column";
             // 
             // tsm3DModelingColumnsCurrentFloor
             // 
             this.tsm3DModelingColumnsCurrentFloor.Name = "tsm3DModelingColumnsCurrentFloor";
+            this.tsm3DModelingColumnsCurrentFloor.Click += new System.EventHandler(this.tsm3DModelingColumnsCurrentFloor_Click);
             this.tsm3DModelingColumnsCurrentFloor.Text = "Current Floor";
             // 
             // tsm3DModelingColumnsAllFloors
             // 
             this.tsm3DModelingColumnsAllFloors.Name = "tsm3DModelingColumnsAllFloors";
+            this.tsm3DModelingColumnsAllFloors.Click += new System.EventHandler(this.tsm3DModelingColumnsAllFloors_Click);
             this.tsm3DModelingColumnsAllFloors.Text = "All Floors";
             // 
             // tsm3DDetailingBeams
@@ -1191,16 +1301,19 @@ namespace MelnoNix
             // tsm3DDetailingBeamsCurrentBeam
             // 
             this.tsm3DDetailingBeamsCurrentBeam.Name = "tsm3DDetailingBeamsCurrentBeam";
+            this.tsm3DDetailingBeamsCurrentBeam.Click += new System.EventHandler(this.tsm3DDetailingBeamsCurrentBeam_Click);
             this.tsm3DDetailingBeamsCurrentBeam.Text = "Current Beam";
             // 
             // tsm3DDetailingBeamsCurrentFloor
             // 
             this.tsm3DDetailingBeamsCurrentFloor.Name = "tsm3DDetailingBeamsCurrentFloor";
+            this.tsm3DDetailingBeamsCurrentFloor.Click += new System.EventHandler(this.tsm3DDetailingBeamsCurrentFloor_Click);
             this.tsm3DDetailingBeamsCurrentFloor.Text = "Current Floor";
             // 
             // tsm3DDetailingBeamsAllFloors
             // 
             this.tsm3DDetailingBeamsAllFloors.Name = "tsm3DDetailingBeamsAllFloors";
+            this.tsm3DDetailingBeamsAllFloors.Click += new System.EventHandler(this.tsm3DDetailingBeamsAllFloors_Click);
             this.tsm3DDetailingBeamsAllFloors.Text = "All Floors";
             // 
             // tsm3DDetailingSlabs
@@ -1216,21 +1329,25 @@ namespace MelnoNix
             // tsm3DDetailingSlabsCurrentPanel
             // 
             this.tsm3DDetailingSlabsCurrentPanel.Name = "tsm3DDetailingSlabsCurrentPanel";
+            this.tsm3DDetailingSlabsCurrentPanel.Click += new System.EventHandler(this.tsm3DDetailingSlabsCurrentPanel_Click);
             this.tsm3DDetailingSlabsCurrentPanel.Text = "Current Panel";
             // 
             // tsm3DDetailingSlabsCurrentSlab
             // 
             this.tsm3DDetailingSlabsCurrentSlab.Name = "tsm3DDetailingSlabsCurrentSlab";
+            this.tsm3DDetailingSlabsCurrentSlab.Click += new System.EventHandler(this.tsm3DDetailingSlabsCurrentSlab_Click);
             this.tsm3DDetailingSlabsCurrentSlab.Text = "Current Slab";
             // 
             // tsm3DDetailingSlabsCurrentFloor
             // 
             this.tsm3DDetailingSlabsCurrentFloor.Name = "tsm3DDetailingSlabsCurrentFloor";
+            this.tsm3DDetailingSlabsCurrentFloor.Click += new System.EventHandler(this.tsm3DDetailingSlabsCurrentFloor_Click);
             this.tsm3DDetailingSlabsCurrentFloor.Text = "Current Floor";
             // 
             // tsm3DDetailingSlabsAllFloors
             // 
             this.tsm3DDetailingSlabsAllFloors.Name = "tsm3DDetailingSlabsAllFloors";
+            this.tsm3DDetailingSlabsAllFloors.Click += new System.EventHandler(this.tsm3DDetailingSlabsAllFloors_Click);
             this.tsm3DDetailingSlabsAllFloors.Text = "All Floors";
             // 
             // tsm3DDetailingStairCase
@@ -1244,11 +1361,13 @@ namespace MelnoNix
             // tsm3DDetailingStairCaseCurrentFloor
             // 
             this.tsm3DDetailingStairCaseCurrentFloor.Name = "tsm3DDetailingStairCaseCurrentFloor";
+            this.tsm3DDetailingStairCaseCurrentFloor.Click += new System.EventHandler(this.tsm3DDetailingStairCaseCurrentFloor_Click);
             this.tsm3DDetailingStairCaseCurrentFloor.Text = "Current Floor";
             // 
             // tsm3DDetailingStairCaseAllFloors
             // 
             this.tsm3DDetailingStairCaseAllFloors.Name = "tsm3DDetailingStairCaseAllFloors";
+            this.tsm3DDetailingStairCaseAllFloors.Click += new System.EventHandler(this.tsm3DDetailingStairCaseAllFloors_Click);
             this.tsm3DDetailingStairCaseAllFloors.Text = "All Floors";
             // 
             // tsmBBS
@@ -1268,16 +1387,19 @@ namespace MelnoNix
             this.tsmBBSFootingsCurrentFooting,
             this.tsmBBSFootingsAllFootings});
             this.tsmBBSFootings.Name = "tsmBBSFootings";
+            this.tsmBBSFootings.Click += new System.EventHandler(this.tsmBBSFootings_Click);
             this.tsmBBSFootings.Text = "&Footings";
             // 
             // tsmBBSFootingsCurrentFooting
             // 
             this.tsmBBSFootingsCurrentFooting.Name = "tsmBBSFootingsCurrentFooting";
+            this.tsmBBSFootingsCurrentFooting.Click += new System.EventHandler(this.tsmBBSFootingsCurrentFooting_Click);
             this.tsmBBSFootingsCurrentFooting.Text = "Current Footing";
             // 
             // tsmBBSFootingsAllFootings
             // 
             this.tsmBBSFootingsAllFootings.Name = "tsmBBSFootingsAllFootings";
+            this.tsmBBSFootingsAllFootings.Click += new System.EventHandler(this.tsmBBSFootingsAllFootings_Click);
             this.tsmBBSFootingsAllFootings.Text = "All Footings";
             // 
             // tsmBBSColumns
@@ -1292,16 +1414,19 @@ namespace MelnoNix
             // tsmBBSColumnsCurrentColumn
             // 
             this.tsmBBSColumnsCurrentColumn.Name = "tsmBBSColumnsCurrentColumn";
+            this.tsmBBSColumnsCurrentColumn.Click += new System.EventHandler(this.tsmBBSColumnsCurrentColumn_Click);
             this.tsmBBSColumnsCurrentColumn.Text = "Current Column";
             // 
             // tsmBBSColumnsCurrentFloor
             // 
             this.tsmBBSColumnsCurrentFloor.Name = "tsmBBSColumnsCurrentFloor";
+            this.tsmBBSColumnsCurrentFloor.Click += new System.EventHandler(this.tsmBBSColumnsCurrentFloor_Click);
             this.tsmBBSColumnsCurrentFloor.Text = "Current Floor";
             // 
             // tsmBBSColumnsAllFloors
             // 
             this.tsmBBSColumnsAllFloors.Name = "tsmBBSColumnsAllFloors";
+            this.tsmBBSColumnsAllFloors.Click += new System.EventHandler(this.tsmBBSColumnsAllFloors_Click);
             this.tsmBBSColumnsAllFloors.Text = "All Floors";
             // 
             // tsmBBSBeams
@@ -1316,16 +1441,19 @@ namespace MelnoNix
             // tsmBBSBeamsCurrentBeam
             // 
             this.tsmBBSBeamsCurrentBeam.Name = "tsmBBSBeamsCurrentBeam";
+            this.tsmBBSBeamsCurrentBeam.Click += new System.EventHandler(this.tsmBBSBeamsCurrentBeam_Click);
             this.tsmBBSBeamsCurrentBeam.Text = "Current Beam";
             // 
             // tsmBBSBeamsCurrentFloor
             // 
             this.tsmBBSBeamsCurrentFloor.Name = "tsmBBSBeamsCurrentFloor";
+            this.tsmBBSBeamsCurrentFloor.Click += new System.EventHandler(this.tsmBBSBeamsCurrentFloor_Click);
             this.tsmBBSBeamsCurrentFloor.Text = "Current Floor";
             // 
             // tsmBBSBeamsAllFloors
             // 
             this.tsmBBSBeamsAllFloors.Name = "tsmBBSBeamsAllFloors";
+            this.tsmBBSBeamsAllFloors.Click += new System.EventHandler(this.tsmBBSBeamsAllFloors_Click);
             this.tsmBBSBeamsAllFloors.Text = "All Floors";
             // 
             // tsmBBSSlabs
@@ -1341,21 +1469,25 @@ namespace MelnoNix
             // tsmBBSSlabsCurrentPanel
             // 
             this.tsmBBSSlabsCurrentPanel.Name = "tsmBBSSlabsCurrentPanel";
+            this.tsmBBSSlabsCurrentPanel.Click += new System.EventHandler(this.tsmBBSSlabsCurrentPanel_Click);
             this.tsmBBSSlabsCurrentPanel.Text = "Current Panel";
             // 
             // tsmBBSSlabsCurrentSlab
             // 
             this.tsmBBSSlabsCurrentSlab.Name = "tsmBBSSlabsCurrentSlab";
+            this.tsmBBSSlabsCurrentSlab.Click += new System.EventHandler(this.tsmBBSSlabsCurrentSlab_Click);
             this.tsmBBSSlabsCurrentSlab.Text = "Current Slab";
             // 
             // tsmBBSSlabsCurrentFloor
             // 
             this.tsmBBSSlabsCurrentFloor.Name = "tsmBBSSlabsCurrentFloor";
+            this.tsmBBSSlabsCurrentFloor.Click += new System.EventHandler(this.tsmBBSSlabsCurrentFloor_Click);
             this.tsmBBSSlabsCurrentFloor.Text = "Current Floor";
             // 
             // tsmBBSSlabsAllFloors
             // 
             this.tsmBBSSlabsAllFloors.Name = "tsmBBSSlabsAllFloors";
+            this.tsmBBSSlabsAllFloors.Click += new System.EventHandler(this.tsmBBSSlabsAllFloors_Click);
             this.tsmBBSSlabsAllFloors.Text = "All Floors";
             // 
             // tsmBBSStairCases
@@ -1369,11 +1501,13 @@ namespace MelnoNix
             // tsmBBSStairCasesCurrentFloor
             // 
             this.tsmBBSStairCasesCurrentFloor.Name = "tsmBBSStairCasesCurrentFloor";
+            this.tsmBBSStairCasesCurrentFloor.Click += new System.EventHandler(this.tsmBBSStairCasesCurrentFloor_Click);
             this.tsmBBSStairCasesCurrentFloor.Text = "Current Floor";
             // 
             // tsmBBSStairCasesAllFloors
             // 
             this.tsmBBSStairCasesAllFloors.Name = "tsmBBSStairCasesAllFloors";
+            this.tsmBBSStairCasesAllFloors.Click += new System.EventHandler(this.tsmBBSStairCasesAllFloors_Click);
             this.tsmBBSStairCasesAllFloors.Text = "All Floors";
             // 
             // tsmDesign
@@ -1404,31 +1538,37 @@ namespace MelnoNix
             // tsmDesignSlabCurrentPanel
             // 
             this.tsmDesignSlabCurrentPanel.Name = "tsmDesignSlabCurrentPanel";
+            this.tsmDesignSlabCurrentPanel.Click += new System.EventHandler(this.tsmDesignSlabCurrentPanel_Click);
             this.tsmDesignSlabCurrentPanel.Text = "Current Panel";
             // 
             // tsmDesignSlabCurrentSlab
             // 
             this.tsmDesignSlabCurrentSlab.Name = "tsmDesignSlabCurrentSlab";
+            this.tsmDesignSlabCurrentSlab.Click += new System.EventHandler(this.tsmDesignSlabCurrentSlab_Click);
             this.tsmDesignSlabCurrentSlab.Text = "Current Slab";
             // 
             // tsmDesignSlabCurrentFloor
             // 
             this.tsmDesignSlabCurrentFloor.Name = "tsmDesignSlabCurrentFloor";
+            this.tsmDesignSlabCurrentFloor.Click += new System.EventHandler(this.tsmDesignSlabCurrentFloor_Click);
             this.tsmDesignSlabCurrentFloor.Text = "Current Floor";
             // 
             // tsmDesignSlabAllFloors
             // 
             this.tsmDesignSlabAllFloors.Name = "tsmDesignSlabAllFloors";
+            this.tsmDesignSlabAllFloors.Click += new System.EventHandler(this.tsmDesignSlabAllFloors_Click);
             this.tsmDesignSlabAllFloors.Text = "All Floors";
             // 
             // tsmDesignStairCase
             // 
             this.tsmDesignStairCase.Name = "tsmDesignStairCase";
+            this.tsmDesignStairCase.Click += new System.EventHandler(this.tsmDesignStairCase_Click);
             this.tsmDesignStairCase.Text = "S&taircase";
             // 
             // form1ToolStripMenuItem
             // 
             this.form1ToolStripMenuItem.Name = "form1ToolStripMenuItem";
+            this.form1ToolStripMenuItem.Click += new System.EventHandler(this.form1ToolStripMenuItem_Click);
             this.form1ToolStripMenuItem.Text = "Staircase &Form...";
             // 
             // tsmAnalysis
@@ -1442,11 +1582,13 @@ namespace MelnoNix
             // tsmAnalysisExportToStaad
             // 
             this.tsmAnalysisExportToStaad.Name = "tsmAnalysisExportToStaad";
+            this.tsmAnalysisExportToStaad.Click += new System.EventHandler(this.tsmAnalysisExportToStaad_Click);
             this.tsmAnalysisExportToStaad.Text = "&Export to STAAD...";
             // 
             // tsmAnalysisImportFromStaad
             // 
             this.tsmAnalysisImportFromStaad.Name = "tsmAnalysisImportFromStaad";
+            this.tsmAnalysisImportFromStaad.Click += new System.EventHandler(this.tsmAnalysisImportFromStaad_Click);
             this.tsmAnalysisImportFromStaad.Text = "&Import from STAAD...";
             // 
             // tsmReports
@@ -1472,21 +1614,25 @@ namespace MelnoNix
             // quantityBasedToolStripMenuItem
             // 
             this.quantityBasedToolStripMenuItem.Name = "quantityBasedToolStripMenuItem";
+            this.quantityBasedToolStripMenuItem.Click += new System.EventHandler(this.quantityBasedToolStripMenuItem_Click);
             this.quantityBasedToolStripMenuItem.Text = "&Volume Based Items";
             // 
             // voToolStripMenuItem
             // 
             this.voToolStripMenuItem.Name = "voToolStripMenuItem";
+            this.voToolStripMenuItem.Click += new System.EventHandler(this.voToolStripMenuItem_Click);
             this.voToolStripMenuItem.Text = "&Area Based Items";
             // 
             // shutteringToolStripMenuItem
             // 
             this.shutteringToolStripMenuItem.Name = "shutteringToolStripMenuItem";
+            this.shutteringToolStripMenuItem.Click += new System.EventHandler(this.shutteringToolStripMenuItem_Click);
             this.shutteringToolStripMenuItem.Text = "&Shuttering";
             // 
             // reinforcementToolStripMenuItem
             // 
             this.reinforcementToolStripMenuItem.Name = "reinforcementToolStripMenuItem";
+            this.reinforcementToolStripMenuItem.Click += new System.EventHandler(this.reinforcementToolStripMenuItem_Click);
             this.reinforcementToolStripMenuItem.Text = "&Reinforcement";
             // 
             // toolStripSeparator10
@@ -1496,11 +1642,13 @@ namespace MelnoNix
             // summaryToolStripMenuItem
             // 
             this.summaryToolStripMenuItem.Name = "summaryToolStripMenuItem";
+            this.summaryToolStripMenuItem.Click += new System.EventHandler(this.summaryToolStripMenuItem_Click);
             this.summaryToolStripMenuItem.Text = "Volume Su&mmary";
             // 
             // summeryToolStripMenuItem
             // 
             this.summeryToolStripMenuItem.Name = "summeryToolStripMenuItem";
+            this.summeryToolStripMenuItem.Click += new System.EventHandler(this.summeryToolStripMenuItem_Click);
             this.summeryToolStripMenuItem.Text = "Area S&ummary";
             // 
             // toolStripSeparator11
@@ -1510,16 +1658,19 @@ namespace MelnoNix
             // publishToolStripMenuItem
             // 
             this.publishToolStripMenuItem.Name = "publishToolStripMenuItem";
+            this.publishToolStripMenuItem.Click += new System.EventHandler(this.publishToolStripMenuItem_Click);
             this.publishToolStripMenuItem.Text = "&Publish";
             // 
             // billingToolStripMenuItem
             // 
             this.billingToolStripMenuItem.Name = "billingToolStripMenuItem";
+            this.billingToolStripMenuItem.Click += new System.EventHandler(this.billingToolStripMenuItem_Click);
             this.billingToolStripMenuItem.Text = "&Billing...";
             // 
             // cPWDToolStripMenuItem
             // 
             this.cPWDToolStripMenuItem.Name = "cPWDToolStripMenuItem";
+            this.cPWDToolStripMenuItem.Click += new System.EventHandler(this.cPWDToolStripMenuItem_Click);
             this.cPWDToolStripMenuItem.Text = "&CPWD...";
             // 
             // toolStripSeparator12
@@ -1529,11 +1680,13 @@ namespace MelnoNix
             // contractorDetailsToolStripMenuItem
             // 
             this.contractorDetailsToolStripMenuItem.Name = "contractorDetailsToolStripMenuItem";
+            this.contractorDetailsToolStripMenuItem.Click += new System.EventHandler(this.contractorDetailsToolStripMenuItem_Click);
             this.contractorDetailsToolStripMenuItem.Text = "Con&tractor Details...";
             // 
             // cToolStripMenuItem
             // 
             this.cToolStripMenuItem.Name = "cToolStripMenuItem";
+            this.cToolStripMenuItem.Click += new System.EventHandler(this.cToolStripMenuItem_Click);
             this.cToolStripMenuItem.Text = "Task Abstract Setti&ngs...";
             // 
             // tsmSpecifications
@@ -1561,56 +1714,67 @@ namespace MelnoNix
             // tsmSpecificationsGeneral
             // 
             this.tsmSpecificationsGeneral.Name = "tsmSpecificationsGeneral";
+            this.tsmSpecificationsGeneral.Click += new System.EventHandler(this.tsmSpecificationsGeneral_Click);
             this.tsmSpecificationsGeneral.Text = "&General...";
             // 
             // tsmSpecificationsBeams
             // 
             this.tsmSpecificationsBeams.Name = "tsmSpecificationsBeams";
+            this.tsmSpecificationsBeams.Click += new System.EventHandler(this.tsmSpecificationsBeams_Click);
             this.tsmSpecificationsBeams.Text = "&Beams...";
             // 
             // tsmSpecificationsSlabs
             // 
             this.tsmSpecificationsSlabs.Name = "tsmSpecificationsSlabs";
+            this.tsmSpecificationsSlabs.Click += new System.EventHandler(this.tsmSpecificationsSlabs_Click);
             this.tsmSpecificationsSlabs.Text = "&Slabs...";
             // 
             // tsmSpecificationsColumns
             // 
             this.tsmSpecificationsColumns.Name = "tsmSpecificationsColumns";
+            this.tsmSpecificationsColumns.Click += new System.EventHandler(this.tsmSpecificationsColumns_Click);
             this.tsmSpecificationsColumns.Text = "&Columns...";
             // 
             // tsmSpecificationsFootings
             // 
             this.tsmSpecificationsFootings.Name = "tsmSpecificationsFootings";
+            this.tsmSpecificationsFootings.Click += new System.EventHandler(this.tsmSpecificationsFootings_Click);
             this.tsmSpecificationsFootings.Text = "&Footings...";
             // 
             // tsmSpecificationsStairCase
             // 
             this.tsmSpecificationsStairCase.Name = "tsmSpecificationsStairCase";
+            this.tsmSpecificationsStairCase.Click += new System.EventHandler(this.tsmSpecificationsStairCase_Click);
             this.tsmSpecificationsStairCase.Text = "S&taircase...";
             // 
             // tsmSpecificationsMaterails
             // 
             this.tsmSpecificationsMaterails.Name = "tsmSpecificationsMaterails";
+            this.tsmSpecificationsMaterails.Click += new System.EventHandler(this.tsmSpecificationsMaterails_Click);
             this.tsmSpecificationsMaterails.Text = "&Materials...";
             // 
             // tsmSpecificationsGeometryLimitations
             // 
             this.tsmSpecificationsGeometryLimitations.Name = "tsmSpecificationsGeometryLimitations";
+            this.tsmSpecificationsGeometryLimitations.Click += new System.EventHandler(this.tsmSpecificationsGeometryLimitations_Click);
             this.tsmSpecificationsGeometryLimitations.Text = "Geometry &Limitations...";
             // 
             // tsmSpecificationsColorsAndSolids
             // 
             this.tsmSpecificationsColorsAndSolids.Name = "tsmSpecificationsColorsAndSolids";
+            this.tsmSpecificationsColorsAndSolids.Click += new System.EventHandler(this.tsmSpecificationsColorsAndSolids_Click);
             this.tsmSpecificationsColorsAndSolids.Text = "C&olours and Solids...";
             // 
             // tsmSpecificationsBarShapes
             // 
             this.tsmSpecificationsBarShapes.Name = "tsmSpecificationsBarShapes";
+            this.tsmSpecificationsBarShapes.Click += new System.EventHandler(this.tsmSpecificationsBarShapes_Click);
             this.tsmSpecificationsBarShapes.Text = "Bar S&hapes...";
             // 
             // dDToolStripMenuItem
             // 
             this.dDToolStripMenuItem.Name = "dDToolStripMenuItem";
+            this.dDToolStripMenuItem.Click += new System.EventHandler(this.dDToolStripMenuItem_Click);
             this.dDToolStripMenuItem.Text = "&Ductile Detailing...";
             // 
             // toolStripSeparator13
@@ -1637,16 +1801,19 @@ namespace MelnoNix
             // tsmSpecificationsLoadingsLiveLoadingsFloors
             // 
             this.tsmSpecificationsLoadingsLiveLoadingsFloors.Name = "tsmSpecificationsLoadingsLiveLoadingsFloors";
+            this.tsmSpecificationsLoadingsLiveLoadingsFloors.Click += new System.EventHandler(this.tsmSpecificationsLoadingsLiveLoadingsFloors_Click);
             this.tsmSpecificationsLoadingsLiveLoadingsFloors.Text = "Floors";
             // 
             // tsmSpecificationsLoadingsLiveLoadingsRoofs
             // 
             this.tsmSpecificationsLoadingsLiveLoadingsRoofs.Name = "tsmSpecificationsLoadingsLiveLoadingsRoofs";
+            this.tsmSpecificationsLoadingsLiveLoadingsRoofs.Click += new System.EventHandler(this.tsmSpecificationsLoadingsLiveLoadingsRoofs_Click);
             this.tsmSpecificationsLoadingsLiveLoadingsRoofs.Text = "Roofs";
             // 
             // tsmSpecificationsLoadingsLiveLoadingsParapets
             // 
             this.tsmSpecificationsLoadingsLiveLoadingsParapets.Name = "tsmSpecificationsLoadingsLiveLoadingsParapets";
+            this.tsmSpecificationsLoadingsLiveLoadingsParapets.Click += new System.EventHandler(this.tsmSpecificationsLoadingsLiveLoadingsParapets_Click);
             this.tsmSpecificationsLoadingsLiveLoadingsParapets.Text = "Parapets";
             // 
             // tsmSpecificationsLoadingsDeadLoadings
@@ -1661,16 +1828,19 @@ namespace MelnoNix
             // tsmSpecificationsLoadingsDeadLoadingsBuildingMaterials
             // 
             this.tsmSpecificationsLoadingsDeadLoadingsBuildingMaterials.Name = "tsmSpecificationsLoadingsDeadLoadingsBuildingMaterials";
+            this.tsmSpecificationsLoadingsDeadLoadingsBuildingMaterials.Click += new System.EventHandler(this.tsmSpecificationsLoadingsDeadLoadingsBuildingMaterials_Click);
             this.tsmSpecificationsLoadingsDeadLoadingsBuildingMaterials.Text = "Building Materials";
             // 
             // tsmSpecificationsLoadingsDeadLoadingsBuildingParts
             // 
             this.tsmSpecificationsLoadingsDeadLoadingsBuildingParts.Name = "tsmSpecificationsLoadingsDeadLoadingsBuildingParts";
+            this.tsmSpecificationsLoadingsDeadLoadingsBuildingParts.Click += new System.EventHandler(this.tsmSpecificationsLoadingsDeadLoadingsBuildingParts_Click);
             this.tsmSpecificationsLoadingsDeadLoadingsBuildingParts.Text = "Building Parts";
             // 
             // tsmSpecificationsLoadingsDeadLoadingsStores
             // 
             this.tsmSpecificationsLoadingsDeadLoadingsStores.Name = "tsmSpecificationsLoadingsDeadLoadingsStores";
+            this.tsmSpecificationsLoadingsDeadLoadingsStores.Click += new System.EventHandler(this.tsmSpecificationsLoadingsDeadLoadingsStores_Click);
             this.tsmSpecificationsLoadingsDeadLoadingsStores.Text = "Stores";
             // 
             // toolStripSeparator14
@@ -1680,11 +1850,13 @@ namespace MelnoNix
             // tsmSpecificationsSpecifications
             // 
             this.tsmSpecificationsSpecifications.Name = "tsmSpecificationsSpecifications";
+            this.tsmSpecificationsSpecifications.Click += new System.EventHandler(this.tsmSpecificationsSpecifications_Click);
             this.tsmSpecificationsSpecifications.Text = "Rebar S&pecifications...";
             // 
             // tsmSpecificationsDefaults
             // 
             this.tsmSpecificationsDefaults.Name = "tsmSpecificationsDefaults";
+            this.tsmSpecificationsDefaults.Click += new System.EventHandler(this.tsmSpecificationsDefaults_Click);
             this.tsmSpecificationsDefaults.Text = "Rebar D&efaults...";
             // 
             // tsmView
@@ -1709,6 +1881,7 @@ namespace MelnoNix
             this.tsmViewToolBarProject.CheckOnClick = true;
             this.tsmViewToolBarProject.CheckState = System.Windows.Forms.CheckState.Checked;
             this.tsmViewToolBarProject.Name = "tsmViewToolBarProject";
+            this.tsmViewToolBarProject.Click += new System.EventHandler(this.tsmViewToolBarProject_Click);
             this.tsmViewToolBarProject.Text = "&Project";
             // 
             // tsmViewToolBarStoreyData
@@ -1717,6 +1890,7 @@ namespace MelnoNix
             this.tsmViewToolBarStoreyData.CheckOnClick = true;
             this.tsmViewToolBarStoreyData.CheckState = System.Windows.Forms.CheckState.Checked;
             this.tsmViewToolBarStoreyData.Name = "tsmViewToolBarStoreyData";
+            this.tsmViewToolBarStoreyData.Click += new System.EventHandler(this.tsmViewToolBarStoreyData_Click);
             this.tsmViewToolBarStoreyData.Text = "&Storey Data";
             // 
             // draw3DToolStripMenuItem
@@ -1725,6 +1899,7 @@ namespace MelnoNix
             this.draw3DToolStripMenuItem.CheckOnClick = true;
             this.draw3DToolStripMenuItem.CheckState = System.Windows.Forms.CheckState.Checked;
             this.draw3DToolStripMenuItem.Name = "draw3DToolStripMenuItem";
+            this.draw3DToolStripMenuItem.Click += new System.EventHandler(this.draw3DToolStripMenuItem_Click);
             this.draw3DToolStripMenuItem.Text = "&Draw 3D";
             // 
             // toolsMenu
@@ -1738,11 +1913,13 @@ namespace MelnoNix
             // optionsToolStripMenuItem
             // 
             this.optionsToolStripMenuItem.Name = "optionsToolStripMenuItem";
+            this.optionsToolStripMenuItem.Click += new System.EventHandler(this.optionsToolStripMenuItem_Click);
             this.optionsToolStripMenuItem.Text = "&Options...";
             // 
             // refLinesToolStripMenuItem
             // 
             this.refLinesToolStripMenuItem.Name = "refLinesToolStripMenuItem";
+            this.refLinesToolStripMenuItem.Click += new System.EventHandler(this.refLinesToolStripMenuItem_Click);
             this.refLinesToolStripMenuItem.Text = "&Reference Names...";
             // 
             // windowToolStripMenuItem
@@ -1755,6 +1932,7 @@ namespace MelnoNix
             // startUpToolStripMenuItem
             // 
             this.startUpToolStripMenuItem.Name = "startUpToolStripMenuItem";
+            this.startUpToolStripMenuItem.Click += new System.EventHandler(this.startUpToolStripMenuItem_Click);
             this.startUpToolStripMenuItem.Text = "&Start Page";
             // 
             // tsmHelp
@@ -1776,21 +1954,25 @@ namespace MelnoNix
             // contentsToolStripMenuItem
             // 
             this.contentsToolStripMenuItem.Name = "contentsToolStripMenuItem";
+            this.contentsToolStripMenuItem.Click += new System.EventHandler(this.contentsToolStripMenuItem_Click);
             this.contentsToolStripMenuItem.Text = "&Contents";
             // 
             // indexToolStripMenuItem
             // 
             this.indexToolStripMenuItem.Name = "indexToolStripMenuItem";
+            this.indexToolStripMenuItem.Click += new System.EventHandler(this.indexToolStripMenuItem_Click);
             this.indexToolStripMenuItem.Text = "&Index";
             // 
             // searchToolStripMenuItem
             // 
             this.searchToolStripMenuItem.Name = "searchToolStripMenuItem";
+            this.searchToolStripMenuItem.Click += new System.EventHandler(this.searchToolStripMenuItem_Click);
             this.searchToolStripMenuItem.Text = "&Search";
             // 
             // tutorialsToolStripMenuItem
             // 
             this.tutorialsToolStripMenuItem.Name = "tutorialsToolStripMenuItem";
+            this.tutorialsToolStripMenuItem.Click += new System.EventHandler(this.tutorialsToolStripMenuItem_Click);
             this.tutorialsToolStripMenuItem.Text = "&Tutorials";
             // 
             // toolStripSeparator15
@@ -1800,16 +1982,19 @@ namespace MelnoNix
             // licenseAgreementToolStripMenuItem
             // 
             this.licenseAgreementToolStripMenuItem.Name = "licenseAgreementToolStripMenuItem";
+            this.licenseAgreementToolStripMenuItem.Click += new System.EventHandler(this.licenseAgreementToolStripMenuItem_Click);
             this.licenseAgreementToolStripMenuItem.Text = "&License Agreement";
             // 
             // feedbackToolStripMenuItem
             // 
             this.feedbackToolStripMenuItem.Name = "feedbackToolStripMenuItem";
+            this.feedbackToolStripMenuItem.Click += new System.EventHandler(this.feedbackToolStripMenuItem_Click);
             this.feedbackToolStripMenuItem.Text = "&Feedback...";
             // 
             // updateNowToolStripMenuItem
             // 
             this.updateNowToolStripMenuItem.Name = "updateNowToolStripMenuItem";
+            this.updateNowToolStripMenuItem.Click += new System.EventHandler(this.updateNowToolStripMenuItem_Click);
             this.updateNowToolStripMenuItem.Text = "&Update Now...";
             // 
             // toolStripSeparator16
@@ -1819,6 +2004,7 @@ namespace MelnoNix
             // aboutToolStripMenuItem
             // 
             this.aboutToolStripMenuItem.Name = "aboutToolStripMenuItem";
+            this.aboutToolStripMenuItem.Click += new System.EventHandler(this.aboutToolStripMenuItem_Click);
             this.aboutToolStripMenuItem.Text = "&About...";
             // 
             // tbProject
@@ -1835,6 +2021,7 @@ namespace MelnoNix
             // 
             this.helpToolStripButton.DisplayStyle = System.Windows.Forms.ToolStripItemDisplayStyle.Text;
             this.helpToolStripButton.Name = "helpToolStripButton";
+            this.helpToolStripButton.Click += new System.EventHandler(this.helpToolStripButton_Click);
             this.helpToolStripButton.Text = "Help";
             this.helpToolStripButton.ToolTipText = "Help";
             // 
@@ -1879,6 +2066,10 @@ namespace MelnoNix
             // hpProEST
             // 
             this.hpProEST.HelpNamespace = "ProEST.chm";
+            this.bgACADLoad.DoWork += new System.ComponentModel.DoWorkEventHandler(this.bgACADLoad_DoWork);
+            this.bgACADLoad.RunWorkerCompleted += new System.ComponentModel.RunWorkerCompletedEventHandler(this.bgACADLoad_RunWorkerCompleted);
+            this.bgFormLoad.RunWorkerCompleted += new System.ComponentModel.RunWorkerCompletedEventHandler(this.bgFormLoad_RunWorkerCompleted);
+            this.bgTerrian.DoWork += new System.ComponentModel.DoWorkEventHandler(this.bgTerrian_DoWork);
             // 
             // ProESTMDI
             // 
@@ -1894,6 +2085,7 @@ namespace MelnoNix
             this.IsMdiContainer = true;
             this.MainMenuStrip = this.menuStrip;
             this.Name = "ProESTMDI";
+            this.FormClosing += new System.Windows.Forms.FormClosingEventHandler(this.ProESTMDI_FormClosing);
             this.Text = "MelnoNix";
             this.WindowState = System.Windows.Forms.FormWindowState.Maximized;
             this.menuStrip.ResumeLayout(false);

@@ -54,10 +54,10 @@ namespace MelnoNix
         private StartUp objStartUp;
 
         /// <summary>
-        /// The window is up: bgFormLoad opens a project given on the command line or shows the
-        /// start page (bgFormLoad_RunWorkerCompleted).
+        /// The program's start (Program.Main): once the window runs, bgFormLoad opens a project
+        /// given on the command line or shows the start page (bgFormLoad_RunWorkerCompleted).
         /// </summary>
-        private void ProESTMDI_Load(object sender, EventArgs e)
+        internal void LoadAtStart()
         {
             bgFormLoad.RunWorkerAsync();
         }
@@ -141,12 +141,21 @@ namespace MelnoNix
         /// </summary>
         public void OpenFile(string FilePath)
         {
+            if (!File.Exists(FilePath))
+            {
+                // Nothing to open (a command-line argument that is no file): no project is open.
+                SavePath = "";
+                ErrorSystem.TraceService("Error Message : File not found: " + FilePath + ", Method Name : OpenFile, Time : " + DateTime.Now);
+                return;
+            }
             try
             {
-                ClearData();
+                // The file is read before the open project is dropped, so a file that cannot be
+                // read leaves it as it was.
                 ProESTData data = new ProESTData();
                 ProESTDefaults defaults = new ProESTDefaults();
                 ReadProject(FilePath, data, defaults);
+                ClearData();
                 dsbuildingDBase = data.Data;
                 if (defaults.Data.Options.Rows.Count > 0)
                     dsDefaults = defaults.Data;

@@ -17,7 +17,9 @@ namespace MelnoNix
         {
             Application.EnableVisualStyles();
             Application.SetCompatibleTextRenderingDefault(false);
-            Application.Run(new ProESTMDI());
+            ProESTMDI main = new ProESTMDI();
+            main.LoadAtStart();
+            Application.Run(main);
         }
     }
 }

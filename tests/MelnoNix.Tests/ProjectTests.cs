@@ -1,0 +1,53 @@
+using System;
+using System.Data;
+using System.IO;
+using Xunit;
+
+namespace MelnoNix.Tests
+{
+    public class ProjectTests
+    {
+        [Fact]
+        public void ASavedProjectReadsBackWithItsBuildingAndDefaultsAndIsRecentOnce()
+        {
+            string dir = Path.Combine(Path.GetTempPath(), "melnonix-" + Guid.NewGuid().ToString("N")) + Path.DirectorySeparatorChar;
+            Directory.CreateDirectory(dir);
+            string saved = ProESTMDI.strApplicationPath;
+            ProESTMDI.strApplicationPath = dir;
+            try
+            {
+                string path = dir + "Tower.3rb";
+                using (var mdi = new ProESTMDI())
+                {
+                    BuildingDBase.FDRow fd = mdi.dsbuildingDBase.FD.NewFDRow();
+                    fd.FN = "Ground";
+                    fd.SP = 3.2;
+                    mdi.dsbuildingDBase.FD.AddFDRow(fd);
+                    mdi.dsDefaults.Options[0].Decimals = 2;
+                    mdi.SavePath = path;
+                    mdi.Save();
+                    mdi.Save();
+                    Assert.False(mdi.dsbuildingDBase.HasChanges());
+                    Assert.Equal("Tower", mdi.FileName);
+                }
+
+                var data = new ProESTData();
+                var defaults = new ProESTDefaults();
+                ProESTMDI.ReadProject(path, data, defaults);
+                Assert.Equal("Ground", data.Data.FD[0].FN);
+                Assert.Equal(3.2, data.Data.FD[0].SP);
+                Assert.Equal(36, data.Data.BarMark.Count);
+                Assert.Equal(2, defaults.Data.Options[0].Decimals);
+
+                var recent = new DataSet();
+                recent.ReadXml(dir + "RecentFiles.xml");
+                Assert.Equal(1, recent.Tables[0].Rows.Count);
+                Assert.Equal(path, recent.Tables[0].Rows[0]["FilePath"]);
+            }
+            finally
+            {
+                ProESTMDI.strApplicationPath = saved;
+            }
+        }
+    }
+}
