@@ -138,7 +138,7 @@ namespace MelnoNix
                     + x2 * Math.Pow((-(Math.Pow(x1, 2) - 4 * Math.Pow(R, 2) - 2 * x1 * x2 + Math.Pow(x2, 2)
                     + Math.Pow(y1, 2) - 2 * y1 * y2 + Math.Pow(y2, 2))
                     / (Math.Pow(x1, 2) - 2 * x1 * x2 + Math.Pow(x2, 2) + Math.Pow(y1, 2) - 2 * y1 * y2 + Math.Pow(y2, 2))), 0.5) / 2))
-                    - Math.Pow(x1, 2) + Math.Pow(x2, 2) - Math.Pow(y1, 2) + Math.Pow(y2, 2)) / (2 * x1 - 2 * x2);
+                    + Math.Pow(x1, 2) - Math.Pow(x2, 2) + Math.Pow(y1, 2) - Math.Pow(y2, 2)) / (2 * x1 - 2 * x2);
 
                 Cen[1] = y1 / 2 + y2 / 2 - x1 * Math.Pow((-(Math.Pow(x1, 2) - 4 * Math.Pow(R, 2) - 2 * x1 * x2 + Math.Pow(x2, 2)
                     + Math.Pow(y1, 2) - 2 * y1 * y2 + Math.Pow(y2, 2))

@@ -335,6 +335,7 @@ namespace MelnoNix
                 double StirrupBarDia = StirrupDia * SF;
 
                 double CoverMain = GARDENIA.UnitSystems.ConvertLength(drBeamSpec.MinCover, (GARDENIA.UnitSystems.LengthUnits)drUnit.L_MinCover, GARDENIA.UnitSystems.LengthUnits.m).value * SF;
+                // The hook's straight leg is a number of stirrup diameters (the general options').
                 int AnchorL;
                 double HookAngle;
                 HookValAngle(Convert.ToInt32(drBeamSpec.PrfHook), drGen, out AnchorL, out HookAngle);
@@ -345,7 +346,7 @@ namespace MelnoNix
                 // The crank drops from the top to the bottom bar layer.
                 double De = Height - 2 * CoverMain - 2 * StirrupBarDia - MainBarDia;
                 string BN = drBeam.BN.ToString();
-                RebarBeams2D(UCS, CoverMain, MainBarDia, StirrupBarDia, HookAngle * 180 / PI, AnchorL,
+                RebarBeams2D(UCS, CoverMain, MainBarDia, StirrupBarDia, HookAngle * 180 / PI, AnchorL * StirrupBarDia,
                     Width, Height, Length, drBeam.LF, SF, drFinal, drBeam, Length, De, 0.25, ref BN, reportMode);
             }
             catch
