@@ -208,7 +208,7 @@ namespace MelnoNix
             #region Footing
             try
             {
-                AutoCADUtility.AutoCADUtil.SetONScreenWindow(ref Program.objACAD, ref Program.isSetOnScreenWinPoints, ref Program.TopLeftPoint, ref Program.BottomRightPoint);
+                AutoCADUtil.SetONScreenWindow(ref Program.objACAD, ref Program.isSetOnScreenWinPoints, ref Program.TopLeftPoint, ref Program.BottomRightPoint);
                 AutoCADUtil.AddFootings(ref Program.objACAD, Program.TopLeftPoint, Program.BottomRightPoint);
             }
             catch (Exception err)
