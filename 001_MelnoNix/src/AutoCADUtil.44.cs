@@ -172,7 +172,9 @@ namespace MelnoNix
 				lbl_Slab_bend_Coords = lblpntAdj;
 				AcadText obSlb1 = Program.objACAD.ActiveDocument.ModelSpace.AddText("Slab Panel: " + drSlbpit.SPN, lbl_Slab_bend_Coords, 3 * TH);
 				obSlb1.color = ACAD_COLOR.acWhite;
-				obSlb1.StyleName = "Tahoma";
+				// A drawing without the style gets it, as for the floor title above.
+				try { obSlb1.StyleName = "Tahoma"; }
+				catch { Program.objACAD.ActiveDocument.TextStyles.Add("Tahoma"); obSlb1.StyleName = "Tahoma"; }
 				obSlb1.Rotate(lbl_Slab_bend_Coords, RotationAngle);
 			}
 			
