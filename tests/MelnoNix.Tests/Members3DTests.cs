@@ -1,0 +1,136 @@
+using System;
+using System.Linq;
+using System.Reflection;
+using System.Windows.Forms;
+using Autodesk.AutoCAD.Interop;
+using Autodesk.AutoCAD.Interop.Common;
+using Xunit;
+
+namespace MelnoNix.Tests
+{
+    // Members picked on the stand-in and their 3D solids, through the calls the Members and
+    // 3D Model handlers make.
+    public partial class MembersTests
+    {
+        private IAcadApplication Acad { get { return Program.objACAD; } }
+
+        private Acad3DSolid[] Solids(string layer)
+        {
+            return Acad.ActiveDocument.ModelSpace.Cast<AcadEntity>().OfType<Acad3DSolid>().Where(s => s.Layer == layer).ToArray();
+        }
+
+        // A menu item's handler of the main window, as its click runs it.
+        private void Menu(string handler)
+        {
+            typeof(ProESTMDI).GetMethod(handler, BindingFlags.NonPublic | BindingFlags.Instance).Invoke(form, new object[] { null, EventArgs.Empty });
+        }
+
+        // The handlers' first step: the drawing window's corners picked on screen.
+        private void SetOnScreenWindow()
+        {
+            Program.isSetOnScreenWinPoints = false;
+            AcadPicks.AddPoint(-50, 50);
+            AcadPicks.AddPoint(50, -50);
+            AutoCADUtil.SetONScreenWindow(ref Program.objACAD, ref Program.isSetOnScreenWinPoints, ref Program.TopLeftPoint, ref Program.BottomRightPoint);
+        }
+
+        [Fact]
+        public void SlabPickedAsClosedPolylineGetsItsAreaAndThePlinthSlabLosesItsBeams()
+        {
+            ground.FN = "Plinth";
+            Program.CurrentFloor = ground.ID.ToString();
+            var savedAsk = InputBox.Ask;
+            InputBox.Ask = (prompt, title, answer) => new InputBoxResult { ReturnCode = DialogResult.OK, Text = "S1" };
+            PEWizard.Show = (text, caption, buttons, icon) => buttons == MessageBoxButtons.YesNo ? DialogResult.No : DialogResult.OK;
+            try
+            {
+                SetOnScreenWindow();
+                AcadLWPolyline outline = Acad.ActiveDocument.ModelSpace.AddLightWeightPolyline(new double[] { 0, 0, 6, 0, 6, 4, 0, 4 });
+                outline.Closed = true;
+                AcadPicks.AddEntity(outline);
+                Menu("addSlabToolStripMenuItem_Click");
+            }
+            finally
+            {
+                InputBox.Ask = savedAsk;
+            }
+            BuildingDBase.SLABRow slab = ground.GetSLABRows().Single();
+            Assert.Equal("S1", slab.SN);
+            Assert.Equal(24.0, slab.A, 6);
+            Assert.Equal(24.0 * 0.15, (double)slab["C7"], 6);
+
+            // A plinth beam 0.23 wide from 2.55 to 3.0 runs along the slab at y = 2.
+            BuildingDBase.LINERow l = ds.LINE.AddLINERow("Beam", 0, 2, 0, 6, 2, 0, "", "B1", "", 6, 0, 0, 0, "", "", "", "", "", 0, 0, 0, 0, 0, false, false, true);
+            ds.BEAM.AddBEAMRow(ground, "Line", l.ID, l.LN, ground.BLF, ground.BLT, l.L, ground.BT, "", 0, 0, 0, 0, 0, "", "", "", "", "", 0, 1, 0, 0, 0, false, false, true, true, true, ground.BLT - ground.BLF);
+            // 3D Model > Slabs > Active Storey.
+            Menu("activeToolStripMenuItem1_Click");
+            Acad3DSolid solid = Solids("AEC_Plinth_SLAB").Single();
+            Assert.Equal(24 * 0.15 - 6 * 0.23 * 0.15, solid.Volume, 6);
+        }
+
+        [Fact]
+        public void PileDrawnAcrossAReferenceLineIsNamedAfterTheLinesReferenceName()
+        {
+            // Tools > Reference Names: the row reference line R01 is called "A".
+            ReferenceNames.htRefLines.Clear();
+            ds.RfLines.AddRfLinesRow("R01", "R01", 1, "", -5, 0, 5, 0);
+            using (var names = new ReferenceNames())
+            {
+                DataGridView grid = (DataGridView)names.Controls["dgvRefNames"];
+                Assert.Equal("R1", grid.Rows[0].Cells[0].Value);
+                grid.Rows[0].Cells[1].Value = "A";
+                Click(names, "btnOK");
+            }
+            Assert.Equal("A", ReferenceNames.htRefLines["R1"]);
+            Assert.Equal("A", ds.RfLines[0]["C1"]);
+
+            Acad.ActiveDocument.Layers.Add("AEC_RefLines");
+            AcadLine refLine = Acad.ActiveDocument.ModelSpace.AddLine(new double[] { -5, 0, 0 }, new double[] { 5, 0, 0 });
+            refLine.Layer = "AEC_RefLines";
+            refLine.SetXData(new short[] { 1001, 1070, 1000, 1000 }, new object[] { "Ref", (short)1, "R01", "Row" });
+            SetOnScreenWindow();
+            // The user draws a pile on the scratch pad while the "Current Step" box is up.
+            PEWizard.Show = (text, caption, buttons, icon) =>
+            {
+                if (text.Contains("Current Step: Piles"))
+                    Acad.ActiveDocument.ModelSpace.AddCircle(new double[] { 0, 0, 0 }, 0.3).Layer = "AEC_ScratchPad";
+                return buttons == MessageBoxButtons.YesNo ? DialogResult.No : DialogResult.OK;
+            };
+            Menu("addPilesToolStripMenuItem_Click");
+            BuildingDBase.PilesRow pile = ds.Piles.Single();
+            Assert.Equal("A", pile.CN);
+            Assert.Equal(Math.PI * 0.09, pile.PLINERow.A, 2);
+        }
+
+        [Fact]
+        public void ActiveStoreyExtrudesItsColumnsBeamsSlabAndRampsOnLayersThatTurnOff()
+        {
+            Program.CurrentFloor = ground.ID.ToString();
+            AddColumn(ground, "C1", 0);
+            BuildingDBase.LINERow l = ds.LINE.AddLINERow("Beam", 0, 0, 0, 6, 0, 0, "", "B1", "", 6, 0, 0, 0, "", "", "", "", "", 0, 0, 0, 0, 0, false, false, true);
+            ds.BEAM.AddBEAMRow(ground, "Line", l.ID, l.LN, ground.BLF, ground.BLT, l.L, ground.BT, "", 0, 0, 0, 0, 0, "", "", "", "", "", 0, 1, 0, 0, 0, false, false, true, true, true, ground.BLT - ground.BLF);
+            BuildingDBase.PLINERow pl = ds.PLINE.AddPLINERow("Slab", "0;0;6;0;6;4;0;4;", "0;0;0;0;", "", 24, 20, 0, 0, "S1", "", "", 0, "", 0, 0, 0, 0, 0, false, true, "G1", "S1", true);
+            ds.SLAB.AddSLABRow(ground, "S1", ground.SLF, ground.SLT, pl.P, pl.A, true, 3.6, "SLAB", "", pl, "Total Area", form.dsDefaults.Options[0].RFSlab);
+            AcadLine path = (AcadLine)Acad.ActiveDocument.ModelSpace.AddLine(new double[] { 0, 6, 0 }, new double[] { 8, 6, 0 });
+            Ramp.AddRamp(ground, path, "R1", 1.5, 0.2, 0.0, 1.5);
+            SetOnScreenWindow();
+
+            // 3D Model > Active Storey.
+            Menu("activeToolStripMenuItem_Click");
+            Acad3DSolid[] solids = Acad.ActiveDocument.ModelSpace.Cast<AcadEntity>().OfType<Acad3DSolid>().ToArray();
+            Assert.Equal(0.3 * 0.4 * 3, solids.Single(x => x.Layer.StartsWith("AEC_Ground") && x.Layer.Contains("Col")).Volume, 6);
+            Assert.Equal(0.23 * 0.45 * 6, Solids("AEC_Ground_Beams").Single().Volume, 6);
+            Assert.Equal(24 * 0.15, Solids("AEC_Ground_SLAB").Single().Volume, 6);
+            Assert.Equal(1.5 * 0.2 * Math.Sqrt(8 * 8 + 1.5 * 1.5), ground.GetRampRows().Single().Qty, 6);
+
+            // 3D Model > 3D Enable, cleared then checked: the storey's 3D layers off, then on.
+            var enable = (ToolStripMenuItem)typeof(ProESTMDI).GetField("dEnableToolStripMenuItem", BindingFlags.NonPublic | BindingFlags.Instance).GetValue(form);
+            enable.Checked = false;
+            Menu("dEnableToolStripMenuItem_Click");
+            Assert.False(Acad.ActiveDocument.Layers.Item("AEC_Ground_SLAB").LayerOn);
+            enable.Checked = true;
+            Menu("dEnableToolStripMenuItem_Click");
+            Assert.True(Acad.ActiveDocument.Layers.Item("AEC_Ground_SLAB").LayerOn);
+        }
+    }
+}
