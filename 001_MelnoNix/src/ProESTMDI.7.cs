@@ -262,7 +262,10 @@ namespace MelnoNix
                 // The current footing is the row chosen in the level manager's footing grid.
                 BuildingDBase.FootingsRow row = CurrentFooting();
                 if (row == null)
+                {
+                    PEWizard.wMsgBox("You are not selected any Footing row");
                     return;
+                }
                 LoadAutoCAD();
                 AutoCADUtil.Top_View(ref Program.objACAD);
                 Program.objACAD.Application.ZoomExtents();
@@ -298,7 +301,10 @@ namespace MelnoNix
 		{
             BuildingDBase.FootingsRow row = CurrentFooting();
             if (row == null)
+            {
+                PEWizard.wMsgBox("You are not selected any Footing row");
                 return;
+            }
             // The schedule of one footing: its cross-section bars, as FootingsGeometry writes
             // them for all footings, into the same file.
             string scfileName = "FootingGeometry";
