@@ -221,8 +221,9 @@ namespace MelnoNix
             try
             {
                 // The output folder is the project save path up to and including its last
-                // backslash, with a "BBS Files" subfolder created on demand.
-                ProESTMDI.ME.SaveFolderPath = ProESTMDI.ME.SavePath.Substring(0, ProESTMDI.ME.SavePath.LastIndexOfAny(new System.Char[] { '\\' }) + 1);
+                // separator (a backslash, or the slash of a path the file dialogs give on this
+                // system), with a "BBS Files" subfolder created on demand.
+                ProESTMDI.ME.SaveFolderPath = ProESTMDI.ME.SavePath.Substring(0, ProESTMDI.ME.SavePath.LastIndexOfAny(new System.Char[] { '\\', '/' }) + 1);
                 BBSFilesFolderPath= ProESTMDI.ME.SaveFolderPath + "BBS Files\\";
                 System.IO.DirectoryInfo SubFolder = new System.IO.DirectoryInfo(BBSFilesFolderPath);
                 if (!(SubFolder.Exists))
