@@ -515,7 +515,7 @@ namespace MelnoNix
             try
             {
                 RebarStairCaseDesign RC = new RebarStairCaseDesign();
-                MelnoNix.BuildingDBase.StairCaseRow AcB = (MelnoNix.BuildingDBase.StairCaseRow)ME.dsbuildingDBase.StairCase.Rows[1];
+                MelnoNix.BuildingDBase.StairCaseRow AcB = (MelnoNix.BuildingDBase.StairCaseRow)ME.dsbuildingDBase.StairCase.Rows[0];
                 RC.DesignStairCaseHTML(AcB, AutoCADUtil.ReportMode.Design, true);
             }
             catch (Exception err)
