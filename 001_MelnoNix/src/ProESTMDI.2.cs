@@ -182,10 +182,10 @@ namespace MelnoNix
                     SavePath = Path_Name;
                     OpenFile(SavePath);
                 }
-                else
+                else if (SavePath == "")
                 {
                     // The start-up form is created once and then reused; it is shown only when no
-                    // Path_Name is set.
+                    // Path_Name is set and no project was opened from the command line.
                     if (objStartUp == null)
                     {
                         objStartUp = new StartUp();

@@ -211,6 +211,11 @@ namespace MelnoNix
         /// </summary>
         internal void StartCapture()
         {
+            foreach (Form child in this.MdiChildren)
+            {
+                if (child.Name == "StartUp")
+                    child.Hide();
+            }
             frmStdBuilding = new StandardDWGWizard();
             frmStdBuilding.StartPosition = FormStartPosition.CenterParent;
             frmStdBuilding.Show(this);
@@ -241,14 +246,15 @@ namespace MelnoNix
         }
 
         /// <summary>
-        /// Start: only what starts or opens a project, the specifications, view, window and help.
+        /// Start: only what starts, imports or opens a project, the specifications, view, window
+        /// and help.
         /// New: every menu and tool bar.
         /// </summary>
         public void EnableMenuItems(MenuMode mode)
         {
             bool open = mode == MenuMode.New;
             foreach (ToolStripItem item in new ToolStripItem[] { tsmMembers, tsm3DModel, tsmDetailing, tsmBBS, tsmDesign, tsmAnalysis, tsmReports, toolsMenu,
-                tsmProjectClose, tsmProjectOpenContainingFolder, dXFToolStripMenuItem, tsmImportFiles })
+                tsmProjectClose, tsmProjectOpenContainingFolder, dXFToolStripMenuItem })
             {
                 item.Enabled = open;
             }
