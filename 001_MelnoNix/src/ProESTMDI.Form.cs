@@ -1524,6 +1524,7 @@ namespace MelnoNix
             // 
             this.tsmDesignColumns.Name = "tsmDesignColumns";
             this.tsmDesignColumns.Text = "&Columns...";
+            this.tsmDesignColumns.Click += new System.EventHandler(this.tsmDesignColumns_Click);
             // 
             // tsmDesignSlab
             // 
