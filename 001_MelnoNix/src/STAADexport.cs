@@ -87,13 +87,13 @@ namespace MelnoNix
                     // e.g. "C:\Jobs\Tower.3rb" gives "Tower". It needs both a backslash and a dot
                     // after it, or Substring throws and the outer catch ends the handler with no
                     // message.
-                    string name = Path.Substring(Path.LastIndexOf('\\') + 1, (Path.LastIndexOf('.')) - (Path.LastIndexOf('\\') + 1));
+                    string name = Path.Substring(Path.LastIndexOfAny(new char[] { '\\', '/' }) + 1, (Path.LastIndexOf('.')) - (Path.LastIndexOfAny(new char[] { '\\', '/' }) + 1));
                     sfdStaadFile.FileName = name;
                     sfdStaadFile.Filter = "STAAD Pro Files(.std)|*.std";
                     if (sfdStaadFile.ShowDialog(this) == DialogResult.OK)
                     {
                         string str1 = "";
-                        string SelectedName = sfdStaadFile.FileName.Substring(sfdStaadFile.FileName.LastIndexOf('\\') + 1, (sfdStaadFile.FileName.LastIndexOf('.')) - (sfdStaadFile.FileName.LastIndexOf('\\') + 1));
+                        string SelectedName = sfdStaadFile.FileName.Substring(sfdStaadFile.FileName.LastIndexOfAny(new char[] { '\\', '/' }) + 1, (sfdStaadFile.FileName.LastIndexOf('.')) - (sfdStaadFile.FileName.LastIndexOfAny(new char[] { '\\', '/' }) + 1));
                         // A name already inside its own "<name> STAAD Pro Files" folder goes to
                         // the else branch. A fresh pick gets a folder built beside it, e.g.
                         // "D:\Out\Tower.std" gives "D:\Out\Tower STAAD Pro Files".
@@ -217,7 +217,10 @@ namespace MelnoNix
 	                    }
                         #endregion
                         // The worker starts even when the unit copy above failed, using whatever
-                        // unit values the fields already held.
+                        // unit values the fields already held. As on Next and Back, the
+                        // earthquake and wind loads are written as their boxes are ticked.
+                        drEarthQuake.Visiable = chkEarthquake.Checked;
+                        drk1.Visiable = chkWind.Checked;
                         bgwExport.RunWorkerAsync();
                     }
                 }
@@ -249,7 +252,7 @@ namespace MelnoNix
                     {
                         this.AcceptButton = btnFinish;
                         string Path = ProESTMDI.ME.SavePath;
-                        string name = Path.Substring(Path.LastIndexOf('\\') + 1, (Path.LastIndexOf('.')) - (Path.LastIndexOf('\\') + 1));
+                        string name = Path.Substring(Path.LastIndexOfAny(new char[] { '\\', '/' }) + 1, (Path.LastIndexOf('.')) - (Path.LastIndexOfAny(new char[] { '\\', '/' }) + 1));
                         // The export folder sits beside the project: "C:\Jobs\Tower.3rb" gives
                         // "C:\Jobs\Tower STAAD Pro Files". Only the ".3rb" extension is removed. A
                         // project saved under any other extension keeps it in the folder name.
@@ -272,7 +275,7 @@ namespace MelnoNix
                         this.Text = "Import from STAAD Pro";
                         this.AcceptButton = btnReadOK;
                         string Path = ProESTMDI.ME.SavePath;
-                        string name = Path.Substring(Path.LastIndexOf('\\') + 1, (Path.LastIndexOf('.')) - (Path.LastIndexOf('\\') + 1));
+                        string name = Path.Substring(Path.LastIndexOfAny(new char[] { '\\', '/' }) + 1, (Path.LastIndexOf('.')) - (Path.LastIndexOfAny(new char[] { '\\', '/' }) + 1));
                         string FolderPath = Path.Replace(".3rb", "") + " STAAD Pro Files";
                         // The import default is the .anl result file inside the same folder under
                         // the project's name. It is left blank when that file is absent, so the
