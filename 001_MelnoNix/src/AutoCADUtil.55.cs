@@ -268,7 +268,7 @@ namespace MelnoNix
                 // into a "BBS Files" subfolder.
                 if (ProESTMDI.ME.SaveFolderPath == "")
                 {
-                    ProESTMDI.ME.SaveFolderPath = ProESTMDI.ME.SavePath.Substring(0, ProESTMDI.ME.SavePath.LastIndexOfAny(new char[] { '\\' }) + 1);
+                    ProESTMDI.ME.SaveFolderPath = ProESTMDI.ME.SavePath.Substring(0, ProESTMDI.ME.SavePath.LastIndexOfAny(new char[] { '\\', '/' }) + 1);
                     HTMLUtil.BBSFilesFolderPath = ProESTMDI.ME.SaveFolderPath + "BBS Files\\";
 
                 }

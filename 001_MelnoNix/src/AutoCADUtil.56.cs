@@ -31,10 +31,10 @@ namespace MelnoNix
             // The folder is only set once; later calls reuse it.
             if (HTMLUtil.BBSFilesFolderPath == "")
             {
-                // The folder is cut after the last backslash of the save path, so it keeps the
-                // trailing separator. A path with no backslash gives an empty folder, because -1 +
-                // 1 is 0.
-                ProESTMDI.ME.SaveFolderPath = ProESTMDI.ME.SavePath.Substring(0, ProESTMDI.ME.SavePath.LastIndexOfAny(new char[] { '\\' }) + 1);
+                // The folder is cut after the last backslash (or slash) of the save path, so it
+                // keeps the trailing separator. A path with neither gives an empty folder, because
+                // -1 + 1 is 0.
+                ProESTMDI.ME.SaveFolderPath = ProESTMDI.ME.SavePath.Substring(0, ProESTMDI.ME.SavePath.LastIndexOfAny(new char[] { '\\', '/' }) + 1);
                 HTMLUtil.BBSFilesFolderPath = ProESTMDI.ME.SaveFolderPath + "BBS Files\\";
             }
             MaxR = 0;

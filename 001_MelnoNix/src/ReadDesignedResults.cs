@@ -19,7 +19,9 @@ namespace MelnoNix
     ///   X Y Z displacements at equally spaced points from the start to the end of the member,
     ///   continued over several lines. The Y values are read into BeamDeflection.
     /// The echoed input ("12. LOAD 1 LOADTYPE DEAD TITLE SWT") gives the titles of the load cases;
-    /// an echoed command also ends the block being read.
+    /// an echoed command also ends the block being read. The echoed concrete design commands
+    /// ("FC 20000 ALL", "FYMAIN 415000 ALL", "FYSEC ...", in kN/m2 as the .std is written) give the
+    /// members their grades (M20, Fe415), which the column and beam designs need.
     /// </summary>
     internal class ReadDesignedResults : IDisposable
     {
@@ -28,7 +30,10 @@ namespace MelnoNix
         private static readonly Regex rxCommand = new Regex(@"^\s*\d+\.\s+[A-Za-z*]");
         private static readonly Regex rxLoadTitle = new Regex(@"^\s*\d+\.\s+LOAD\s+(?:COMB\s+)?(\d+)\s*(.*)$", RegexOptions.IgnoreCase);
 
+        private static readonly Regex rxGrade = new Regex(@"^\s*\d+\.\s+(FC|FYMAIN|FYSEC)\s+([0-9.Ee+-]+)", RegexOptions.IgnoreCase);
+
         private readonly Dictionary<int, string> LoadTitles = new Dictionary<int, string>();
+        private readonly Dictionary<string, double> Grades = new Dictionary<string, double>();
 
         /// <summary>
         /// Reads the results chosen by the three flags from the file at Path. The tables read are
@@ -58,6 +63,9 @@ namespace MelnoNix
                     Match m = rxLoadTitle.Match(line);
                     if (m.Success)
                         LoadTitles[Convert.ToInt32(m.Groups[1].Value)] = TitleOf(m.Groups[2].Value);
+                    Match g = rxGrade.Match(line);
+                    if (g.Success)
+                        Grades[g.Groups[1].Value.ToUpperInvariant()] = double.Parse(g.Groups[2].Value, CultureInfo.InvariantCulture) / 1000.0;
                     if (block == Block.Displacements)
                         rows += AddDeflections(member, load, points, BeamDeflections);
                     block = Block.None;
@@ -136,6 +144,20 @@ namespace MelnoNix
             }
             if (block == Block.Displacements)
                 rows += AddDeflections(member, load, points, BeamDeflections);
+            double fc, fy, fys;
+            if (rows > 0 && Grades.TryGetValue("FC", out fc) && Grades.TryGetValue("FYMAIN", out fy))
+            {
+                if (!Grades.TryGetValue("FYSEC", out fys))
+                    fys = fy;
+                foreach (BuildingDBase.ColumnMemberRow drClm in ds.ColumnMember)
+                {
+                    drClm.MID = "M" + fc; drClm.GOSMain = "Fe" + fy; drClm.GOSSec = fys;
+                }
+                foreach (BuildingDBase.BeamMemberRow drBm in ds.BeamMember)
+                {
+                    drBm.MID = "M" + fc; drBm.GOSMain = "Fe" + fy; drBm.GOSSec = "Fe" + fys;
+                }
+            }
             return rows > 0;
         }
 

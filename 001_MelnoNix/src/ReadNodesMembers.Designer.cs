@@ -918,6 +918,7 @@ namespace MelnoNix
 		{
 			DBOptions.OptionsRow drOptions = ProESTMDI.ME.dsReBarOptions.Options[0];
 			ProESTMDI.ME.dsbuildingDBase.ColumnMember.Clear();
+			ProESTMDI.ME.dsbuildingDBase.COLDesignForces.Clear();
 			ProESTMDI.ME.dsbuildingDBase.BeamMember.Clear();
 			ProESTMDI.ME.dsbuildingDBase.Nodes.Clear();
 			ProESTMDI.ME.dsbuildingDBase.FootingMember.Clear();
@@ -1022,14 +1023,24 @@ namespace MelnoNix
 
 					if (drsBottom.Length > 0 && drsTop.Length > 0)
 					{
+						BuildingDBase.ColumnMemberRow drMember;
 						if (drCol.Shape != "Circle")
 						{
-							ProESTMDI.ME.dsbuildingDBase.ColumnMember.AddColumnMemberRow((BuildingDBase.NodesRow)drsTop[0], (BuildingDBase.NodesRow)drsBottom[0], drCol.L, drCol.B, drCol.D5, drCol, "", "", "", 0, 0, 0, 0, drCol.CN, drCol.FID);
+							drMember = ProESTMDI.ME.dsbuildingDBase.ColumnMember.AddColumnMemberRow((BuildingDBase.NodesRow)drsTop[0], (BuildingDBase.NodesRow)drsBottom[0], drCol.L, drCol.B, drCol.D5, drCol, "", "", "", 0, 0, 0, 0, drCol.CN, drCol.FID);
 						}
 						else
 						{
-							ProESTMDI.ME.dsbuildingDBase.ColumnMember.AddColumnMemberRow((BuildingDBase.NodesRow)drsTop[0], (BuildingDBase.NodesRow)drsBottom[0], drCol.PLINERow.BX, 0, 0, drCol, "", "", "", 0, 0, 0, 0, drCol.CN, drCol.FID);
+							drMember = ProESTMDI.ME.dsbuildingDBase.ColumnMember.AddColumnMemberRow((BuildingDBase.NodesRow)drsTop[0], (BuildingDBase.NodesRow)drsBottom[0], drCol.PLINERow.BX, 0, 0, drCol, "", "", "", 0, 0, 0, 0, drCol.CN, drCol.FID);
 						}
+						// The section, length and cover in mm, as the column design reads them.
+						drMember.CS1 = drMember.YD * 1000; drMember.CS2 = drMember.ZD * 1000;
+						drMember.L = (drCol.LT - drCol.LF) * 1000;
+						drMember.C = GARDENIA.UnitSystems.ConvertLength(ProESTMDI.ME.dsReBarOptions.ColumnSpec[0].LsMnCover, (GARDENIA.UnitSystems.LengthUnits)ProESTMDI.ME.dsReBarOptions.UnitSysColumnSpec[0].L_MinCover, GARDENIA.UnitSystems.LengthUnits.mm).value;
+						// The member's design row, which the column designs look up by CMID and fill.
+						BuildingDBase.COLDesignForcesRow drDesign = ProESTMDI.ME.dsbuildingDBase.COLDesignForces.NewCOLDesignForcesRow();
+						drDesign.CMID = drMember.CMID; drDesign.CID = drCol.ID; drDesign.CN = drCol.CN; drDesign.FID = drCol.FID;
+						drDesign.MainRf = ""; drDesign.TieRf = "";
+						ProESTMDI.ME.dsbuildingDBase.COLDesignForces.AddCOLDesignForcesRow(drDesign);
 					}
 					if (drCol.FID == 1)
 					{

@@ -218,9 +218,11 @@ namespace MelnoNix
                         #endregion
                         // The worker starts even when the unit copy above failed, using whatever
                         // unit values the fields already held. As on Next and Back, the
-                        // earthquake and wind loads are written as their boxes are ticked.
+                        // earthquake and wind loads are written as their boxes are ticked, and
+                        // the options are kept.
                         drEarthQuake.Visiable = chkEarthquake.Checked;
                         drk1.Visiable = chkWind.Checked;
+                        SaveData();
                         bgwExport.RunWorkerAsync();
                     }
                 }
@@ -241,6 +243,9 @@ namespace MelnoNix
             try
             {
                 btnBack.Enabled = false;
+                // The boxes start as the options were last kept.
+                chkEarthquake.Checked = drEarthQuake.Visiable;
+                chkWind.Checked = drk1.Visiable;
                 pnlCovering.Location = new Point(0, 0);
                 this.Text = "Export to STAAD Pro - Material Properties";
                 if (ProESTMDI.ME.SavePath != "")
