@@ -344,7 +344,7 @@ namespace MelnoNix
                 // Proman.xml into the same folder and overwrites it without asking.
                 if (SavePath != string.Empty)
                 {
-                    String folder = SavePath.Substring(0, SavePath.LastIndexOf("\\") + 1);
+                    String folder = SavePath.Substring(0, SavePath.LastIndexOfAny(new char[] { '\\', '/' }) + 1);
                     Report objReport = new Report();
                     DataSet ds = objReport.WebReport();
                     if (ds != null)
@@ -414,7 +414,7 @@ namespace MelnoNix
                         dirlaj.Create();
                     }
 
-                    string FileNamee = sfd.FileName.Substring(sfd.FileName.LastIndexOf("\\") + 1, sfd.FileName.Length - sfd.FileName.LastIndexOf("\\") - 1);
+                    string FileNamee = sfd.FileName.Substring(sfd.FileName.LastIndexOfAny(new char[] { '\\', '/' }) + 1, sfd.FileName.Length - sfd.FileName.LastIndexOfAny(new char[] { '\\', '/' }) - 1);
                     sfd.FileName = sfd.FileName + @"\";
                     SavePath = sfd.FileName + FileNamee + @".xml";
 
