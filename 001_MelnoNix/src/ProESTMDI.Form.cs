@@ -277,6 +277,8 @@ namespace MelnoNix
             this.tsmSpecificationsSpecifications = new System.Windows.Forms.ToolStripMenuItem();
             this.tsmSpecificationsDefaults = new System.Windows.Forms.ToolStripMenuItem();
             this.tsmView = new System.Windows.Forms.ToolStripMenuItem();
+            this.tsmView3DView = new System.Windows.Forms.ToolStripMenuItem();
+            this.tsmReportsRailingImages = new System.Windows.Forms.ToolStripMenuItem();
             this.tsmViewToolBars = new System.Windows.Forms.ToolStripMenuItem();
             this.tsmViewToolBarProject = new System.Windows.Forms.ToolStripMenuItem();
             this.tsmViewToolBarStoreyData = new System.Windows.Forms.ToolStripMenuItem();
@@ -1608,7 +1610,8 @@ namespace MelnoNix
             this.cPWDToolStripMenuItem,
             this.toolStripSeparator12,
             this.contractorDetailsToolStripMenuItem,
-            this.cToolStripMenuItem});
+            this.cToolStripMenuItem,
+            this.tsmReportsRailingImages});
             this.tsmReports.Name = "tsmReports";
             this.tsmReports.Text = "&Reports";
             // 
@@ -1683,6 +1686,12 @@ namespace MelnoNix
             this.contractorDetailsToolStripMenuItem.Name = "contractorDetailsToolStripMenuItem";
             this.contractorDetailsToolStripMenuItem.Click += new System.EventHandler(this.contractorDetailsToolStripMenuItem_Click);
             this.contractorDetailsToolStripMenuItem.Text = "Con&tractor Details...";
+            // 
+            // tsmReportsRailingImages
+            // 
+            this.tsmReportsRailingImages.Name = "tsmReportsRailingImages";
+            this.tsmReportsRailingImages.Click += new System.EventHandler(this.tsmReportsRailingImages_Click);
+            this.tsmReportsRailingImages.Text = "Railing &Images";
             // 
             // cToolStripMenuItem
             // 
@@ -1863,9 +1872,16 @@ namespace MelnoNix
             // tsmView
             // 
             this.tsmView.DropDownItems.AddRange(new System.Windows.Forms.ToolStripItem[] {
-            this.tsmViewToolBars});
+            this.tsmViewToolBars,
+            this.tsmView3DView});
             this.tsmView.Name = "tsmView";
             this.tsmView.Text = "&View";
+            // 
+            // tsmView3DView
+            // 
+            this.tsmView3DView.Name = "tsmView3DView";
+            this.tsmView3DView.Click += new System.EventHandler(this.tsmView3DView_Click);
+            this.tsmView3DView.Text = "&3D View";
             // 
             // tsmViewToolBars
             // 
@@ -2326,6 +2342,8 @@ namespace MelnoNix
         private System.Windows.Forms.ToolStripMenuItem tsmSpecificationsSpecifications;
         private System.Windows.Forms.ToolStripMenuItem tsmSpecificationsDefaults;
         private System.Windows.Forms.ToolStripMenuItem tsmView;
+        private System.Windows.Forms.ToolStripMenuItem tsmView3DView;
+        private System.Windows.Forms.ToolStripMenuItem tsmReportsRailingImages;
         private System.Windows.Forms.ToolStripMenuItem tsmViewToolBars;
         private System.Windows.Forms.ToolStripMenuItem tsmViewToolBarProject;
         private System.Windows.Forms.ToolStripMenuItem tsmViewToolBarStoreyData;
@@ -2358,5 +2376,19 @@ namespace MelnoNix
         private System.ComponentModel.BackgroundWorker bgFootings;
         private System.ComponentModel.BackgroundWorker bgFormLoad;
         private System.ComponentModel.BackgroundWorker bgTerrian;
+
+        private void tsmView3DView_Click(object sender, System.EventArgs e)
+        {
+            View3D frm = new View3D();
+            frm.MdiParent = this;
+            frm.Show();
+        }
+
+        private void tsmReportsRailingImages_Click(object sender, System.EventArgs e)
+        {
+            ImageRailing frm = new ImageRailing();
+            frm.MdiParent = this;
+            frm.Show();
+        }
     }
 }
