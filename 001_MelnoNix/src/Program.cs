@@ -17,6 +17,13 @@ namespace MelnoNix
         {
             Application.EnableVisualStyles();
             Application.SetCompatibleTextRenderingDefault(false);
+            // As .NET Framework does by default (Mono here quits instead): an exception no
+            // handler catches (Help > Contents without ProEST.chm) is shown; Continue (Ignore) goes on.
+            Application.ThreadException += (s, e) =>
+            {
+                if (new ThreadExceptionDialog(e.Exception).ShowDialog() == DialogResult.Abort)
+                    Application.Exit();
+            };
             ProESTMDI main = new ProESTMDI();
             main.LoadAtStart();
             Application.Run(main);
