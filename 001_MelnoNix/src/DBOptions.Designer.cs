@@ -773,9 +773,9 @@ namespace MelnoNix {
             public int Count { get { return this.Rows.Count; } }
             public BeamSpecRow this[int index] { get { return ((BeamSpecRow)(this.Rows[index])); } }
             public void AddBeamSpecRow(BeamSpecRow row) { this.Rows.Add(row); }
-            public BeamSpecRow AddBeamSpecRow(double MinRF, double MaxRF, double C2, double MinDiaBar, double C4, double SpVMin, double C6, double C7, double MinCover, int C9, double TTMSL, double C11, double SpHMax, double SpHMin, int C14, double C15, double MinStrirrupDia, double MaxSpacEffDepth, int C18, int MainBarClr, int StirrupsClr, int C21, int C22, int C23, bool Solid, int SolidClr, int PrfHook) {
+            public BeamSpecRow AddBeamSpecRow(double MinRF, double MaxRF, double C2, double MinDiaBar, double C4, double MinCover, double C6, double C7, double SpHMin, double SpVMin, double TTMSL, double C11, double SpHMax, double C13, int C14, double C15, double MinStrirrupDia, double MaxSpacEffDepth, int C18, int MainBarClr, int StirrupsClr, int C21, int C22, int C23, bool Solid, int SolidClr, int PrfHook) {
                 BeamSpecRow rowBeamSpecRow = ((BeamSpecRow)(this.NewRow()));
-                object[] columnValuesArray = new object[] {MinRF, MaxRF, C2, MinDiaBar, C4, SpVMin, C6, C7, MinCover, C9, TTMSL, C11, SpHMax, SpHMin, C14, C15, MinStrirrupDia, MaxSpacEffDepth, C18, MainBarClr, StirrupsClr, C21, C22, C23, Solid, SolidClr, PrfHook};
+                object[] columnValuesArray = new object[] {MinRF, MaxRF, C2, MinDiaBar, C4, MinCover, C6, C7, SpHMin, SpVMin, TTMSL, C11, SpHMax, C13, C14, C15, MinStrirrupDia, MaxSpacEffDepth, C18, MainBarClr, StirrupsClr, C21, C22, C23, Solid, SolidClr, PrfHook};
                 rowBeamSpecRow.ItemArray = columnValuesArray;
                 this.Rows.Add(rowBeamSpecRow);
                 return rowBeamSpecRow;
@@ -809,15 +809,15 @@ namespace MelnoNix {
                 base.Columns.Add(new DataColumn("C2", typeof(double)) { DefaultValue = 0D });
                 base.Columns.Add(this.columnMinDiaBar = new DataColumn("MinDiaBar", typeof(double)) { DefaultValue = 0D });
                 base.Columns.Add(new DataColumn("C4", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(this.columnSpVMin = new DataColumn("SpVMin", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(this.columnMinCover = new DataColumn("MinCover", typeof(double)) { DefaultValue = 0D });
                 base.Columns.Add(new DataColumn("C6", typeof(double)) { DefaultValue = 0D });
                 base.Columns.Add(new DataColumn("C7", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(this.columnMinCover = new DataColumn("MinCover", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(new DataColumn("C9", typeof(int)) { DefaultValue = 0 });
+                base.Columns.Add(this.columnSpHMin = new DataColumn("SpHMin", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(this.columnSpVMin = new DataColumn("SpVMin", typeof(double)) { DefaultValue = 0D });
                 base.Columns.Add(this.columnTTMSL = new DataColumn("TTMSL", typeof(double)) { DefaultValue = 0D });
                 base.Columns.Add(new DataColumn("C11", typeof(double)) { DefaultValue = 0D });
                 base.Columns.Add(this.columnSpHMax = new DataColumn("SpHMax", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(this.columnSpHMin = new DataColumn("SpHMin", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(new DataColumn("C13", typeof(double)) { DefaultValue = 0D });
                 base.Columns.Add(new DataColumn("C14", typeof(int)) { DefaultValue = 0 });
                 base.Columns.Add(new DataColumn("C15", typeof(double)) { DefaultValue = 0D });
                 base.Columns.Add(this.columnMinStrirrupDia = new DataColumn("MinStrirrupDia", typeof(double)) { DefaultValue = 0D });
@@ -1026,9 +1026,9 @@ namespace MelnoNix {
             public int Count { get { return this.Rows.Count; } }
             public ColumnSpecRow this[int index] { get { return ((ColumnSpecRow)(this.Rows[index])); } }
             public void AddColumnSpecRow(ColumnSpecRow row) { this.Rows.Add(row); }
-            public ColumnSpecRow AddColumnSpecRow(double LsMnSteel, double LsMxSteel, int LsMnBarsPl, int C3, double LsMnDia, double LsMxSpcing, double LsMnCover, double MpSmMbartied, double LdCompr, double MpPhook, double LtMnDia, string C11, int C12, int C13, int C14, int C15, int C16, int C17, bool Solid, int MainBarsClr, int TieClr, int SolidClr) {
+            public ColumnSpecRow AddColumnSpecRow(double LsMnSteel, double LsMxSteel, int LsMnBarsPl, int C3, double LsMnDia, double LsMxSpcing, double LsMnCover, int C7, double LdCompr, int C9, double LtMnDia, string C11, double MpSmMbartied, int C13, int C14, int C15, int C16, double MpPhook, bool Solid, int MainBarsClr, int TieClr, int SolidClr) {
                 ColumnSpecRow rowColumnSpecRow = ((ColumnSpecRow)(this.NewRow()));
-                object[] columnValuesArray = new object[] {LsMnSteel, LsMxSteel, LsMnBarsPl, C3, LsMnDia, LsMxSpcing, LsMnCover, MpSmMbartied, LdCompr, MpPhook, LtMnDia, C11, C12, C13, C14, C15, C16, C17, Solid, MainBarsClr, TieClr, SolidClr};
+                object[] columnValuesArray = new object[] {LsMnSteel, LsMxSteel, LsMnBarsPl, C3, LsMnDia, LsMxSpcing, LsMnCover, C7, LdCompr, C9, LtMnDia, C11, MpSmMbartied, C13, C14, C15, C16, MpPhook, Solid, MainBarsClr, TieClr, SolidClr};
                 rowColumnSpecRow.ItemArray = columnValuesArray;
                 this.Rows.Add(rowColumnSpecRow);
                 return rowColumnSpecRow;
@@ -1063,17 +1063,17 @@ namespace MelnoNix {
                 base.Columns.Add(this.columnLsMnDia = new DataColumn("LsMnDia", typeof(double)) { DefaultValue = 0D });
                 base.Columns.Add(this.columnLsMxSpcing = new DataColumn("LsMxSpcing", typeof(double)) { DefaultValue = 0D });
                 base.Columns.Add(this.columnLsMnCover = new DataColumn("LsMnCover", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(this.columnMpSmMbartied = new DataColumn("MpSmMbartied", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(new DataColumn("C7", typeof(int)) { DefaultValue = 0 });
                 base.Columns.Add(this.columnLdCompr = new DataColumn("LdCompr", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(this.columnMpPhook = new DataColumn("MpPhook", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(new DataColumn("C9", typeof(int)) { DefaultValue = 0 });
                 base.Columns.Add(this.columnLtMnDia = new DataColumn("LtMnDia", typeof(double)) { DefaultValue = 0D });
                 base.Columns.Add(new DataColumn("C11", typeof(string)) { DefaultValue = "" });
-                base.Columns.Add(new DataColumn("C12", typeof(int)) { DefaultValue = 0 });
+                base.Columns.Add(this.columnMpSmMbartied = new DataColumn("MpSmMbartied", typeof(double)) { DefaultValue = 0D });
                 base.Columns.Add(new DataColumn("C13", typeof(int)) { DefaultValue = 0 });
                 base.Columns.Add(new DataColumn("C14", typeof(int)) { DefaultValue = 0 });
                 base.Columns.Add(new DataColumn("C15", typeof(int)) { DefaultValue = 0 });
                 base.Columns.Add(new DataColumn("C16", typeof(int)) { DefaultValue = 0 });
-                base.Columns.Add(new DataColumn("C17", typeof(int)) { DefaultValue = 0 });
+                base.Columns.Add(this.columnMpPhook = new DataColumn("MpPhook", typeof(double)) { DefaultValue = 0D });
                 base.Columns.Add(this.columnSolid = new DataColumn("Solid", typeof(bool)) { DefaultValue = false });
                 base.Columns.Add(this.columnMainBarsClr = new DataColumn("MainBarsClr", typeof(int)) { DefaultValue = 0 });
                 base.Columns.Add(this.columnTieClr = new DataColumn("TieClr", typeof(int)) { DefaultValue = 0 });
@@ -2040,9 +2040,9 @@ namespace MelnoNix {
             public int Count { get { return this.Rows.Count; } }
             public FootingSpecRow this[int index] { get { return ((FootingSpecRow)(this.Rows[index])); } }
             public void AddFootingSpecRow(FootingSpecRow row) { this.Rows.Add(row); }
-            public FootingSpecRow AddFootingSpecRow(double LeastCount, double MinCover, double C2, double C3, double C4, double C5, double C6, double C7, double C8, double C9, double MinDiaStBars, double XBarDia, double YBarDia, string C13, double C14, int NoofSteps, double StepHeight, double Stepoffset, string C18, double MinDimAboutLx, double MinDimAboutLy, double Thick, int C22, int C23, int C24, bool C25, int C26) {
+            public FootingSpecRow AddFootingSpecRow(double C0, double MinCover, double C2, double LeastCount, double C4, double C5, double C6, double C7, double C8, double C9, double MinDiaStBars, double XBarDia, double YBarDia, string C13, double C14, int NoofSteps, double StepHeight, double Stepoffset, string C18, double MinDimAboutLx, double MinDimAboutLy, double Thick, int C22, int C23, int C24, bool C25, int C26) {
                 FootingSpecRow rowFootingSpecRow = ((FootingSpecRow)(this.NewRow()));
-                object[] columnValuesArray = new object[] {LeastCount, MinCover, C2, C3, C4, C5, C6, C7, C8, C9, MinDiaStBars, XBarDia, YBarDia, C13, C14, NoofSteps, StepHeight, Stepoffset, C18, MinDimAboutLx, MinDimAboutLy, Thick, C22, C23, C24, C25, C26};
+                object[] columnValuesArray = new object[] {C0, MinCover, C2, LeastCount, C4, C5, C6, C7, C8, C9, MinDiaStBars, XBarDia, YBarDia, C13, C14, NoofSteps, StepHeight, Stepoffset, C18, MinDimAboutLx, MinDimAboutLy, Thick, C22, C23, C24, C25, C26};
                 rowFootingSpecRow.ItemArray = columnValuesArray;
                 this.Rows.Add(rowFootingSpecRow);
                 return rowFootingSpecRow;
@@ -2067,10 +2067,10 @@ namespace MelnoNix {
                 this.columnThick = base.Columns["Thick"];
             }
             private void InitClass() {
-                base.Columns.Add(this.columnLeastCount = new DataColumn("LeastCount", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(new DataColumn("C0", typeof(double)) { DefaultValue = 0D });
                 base.Columns.Add(this.columnMinCover = new DataColumn("MinCover", typeof(double)) { DefaultValue = 0D });
                 base.Columns.Add(new DataColumn("C2", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(new DataColumn("C3", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(this.columnLeastCount = new DataColumn("LeastCount", typeof(double)) { DefaultValue = 0D });
                 base.Columns.Add(new DataColumn("C4", typeof(double)) { DefaultValue = 0D });
                 base.Columns.Add(new DataColumn("C5", typeof(double)) { DefaultValue = 0D });
                 base.Columns.Add(new DataColumn("C6", typeof(double)) { DefaultValue = 0D });
@@ -2180,9 +2180,9 @@ namespace MelnoNix {
             public int Count { get { return this.Rows.Count; } }
             public GeneralRow this[int index] { get { return ((GeneralRow)(this.Rows[index])); } }
             public void AddGeneralRow(GeneralRow row) { this.Rows.Add(row); }
-            public GeneralRow AddGeneralRow(int HT180Bnd, int HT135Bnd, int HT90Bnd, double C3, double C4, double C5, double C6, double C7, double GrdConc, double GrdSteel, double C10, double YMConcrete, double CoCover, double C13, double TorSteel_k, double TieDia, double MxAgg, double LdDia, double LdBarStr, double LdBondStr, double C20, double C21, double SegAngl, double MSFC, double Density, double MSFS, double YM, double C27, double C28, double C29, double DeadLoad, double LiveLoad, double C32, int C33, double FtgCover, double C35, double C36, double C37, bool DrawRefOn3D) {
+            public GeneralRow AddGeneralRow(int HT180Bnd, int HT135Bnd, int HT90Bnd, double CoCover, double C4, double C5, double C6, double C7, double GrdConc, double GrdSteel, double C10, double YMConcrete, double C12, double C13, double C14, double TieDia, double MxAgg, double LdDia, double LdBarStr, double LdBondStr, double TorSteel_k, double C21, double SegAngl, double MSFC, double Density, double MSFS, double YM, double C27, double C28, double C29, double DeadLoad, double LiveLoad, double C32, int C33, double FtgCover, double C35, double C36, double C37, bool DrawRefOn3D) {
                 GeneralRow rowGeneralRow = ((GeneralRow)(this.NewRow()));
-                object[] columnValuesArray = new object[] {HT180Bnd, HT135Bnd, HT90Bnd, C3, C4, C5, C6, C7, GrdConc, GrdSteel, C10, YMConcrete, CoCover, C13, TorSteel_k, TieDia, MxAgg, LdDia, LdBarStr, LdBondStr, C20, C21, SegAngl, MSFC, Density, MSFS, YM, C27, C28, C29, DeadLoad, LiveLoad, C32, C33, FtgCover, C35, C36, C37, DrawRefOn3D};
+                object[] columnValuesArray = new object[] {HT180Bnd, HT135Bnd, HT90Bnd, CoCover, C4, C5, C6, C7, GrdConc, GrdSteel, C10, YMConcrete, C12, C13, C14, TieDia, MxAgg, LdDia, LdBarStr, LdBondStr, TorSteel_k, C21, SegAngl, MSFC, Density, MSFS, YM, C27, C28, C29, DeadLoad, LiveLoad, C32, C33, FtgCover, C35, C36, C37, DrawRefOn3D};
                 rowGeneralRow.ItemArray = columnValuesArray;
                 this.Rows.Add(rowGeneralRow);
                 return rowGeneralRow;
@@ -2221,7 +2221,7 @@ namespace MelnoNix {
                 base.Columns.Add(this.columnHT180Bnd = new DataColumn("HT180Bnd", typeof(int)) { DefaultValue = 0 });
                 base.Columns.Add(this.columnHT135Bnd = new DataColumn("HT135Bnd", typeof(int)) { DefaultValue = 0 });
                 base.Columns.Add(this.columnHT90Bnd = new DataColumn("HT90Bnd", typeof(int)) { DefaultValue = 0 });
-                base.Columns.Add(new DataColumn("C3", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(this.columnCoCover = new DataColumn("CoCover", typeof(double)) { DefaultValue = 0D });
                 base.Columns.Add(new DataColumn("C4", typeof(double)) { DefaultValue = 0D });
                 base.Columns.Add(new DataColumn("C5", typeof(double)) { DefaultValue = 0D });
                 base.Columns.Add(new DataColumn("C6", typeof(double)) { DefaultValue = 0D });
@@ -2230,15 +2230,15 @@ namespace MelnoNix {
                 base.Columns.Add(this.columnGrdSteel = new DataColumn("GrdSteel", typeof(double)) { DefaultValue = 0D });
                 base.Columns.Add(new DataColumn("C10", typeof(double)) { DefaultValue = 0D });
                 base.Columns.Add(this.columnYMConcrete = new DataColumn("YMConcrete", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(this.columnCoCover = new DataColumn("CoCover", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(new DataColumn("C12", typeof(double)) { DefaultValue = 0D });
                 base.Columns.Add(new DataColumn("C13", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(this.columnTorSteel_k = new DataColumn("TorSteel_k", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(new DataColumn("C14", typeof(double)) { DefaultValue = 0D });
                 base.Columns.Add(this.columnTieDia = new DataColumn("TieDia", typeof(double)) { DefaultValue = 0D });
                 base.Columns.Add(this.columnMxAgg = new DataColumn("MxAgg", typeof(double)) { DefaultValue = 0D });
                 base.Columns.Add(this.columnLdDia = new DataColumn("LdDia", typeof(double)) { DefaultValue = 0D });
                 base.Columns.Add(this.columnLdBarStr = new DataColumn("LdBarStr", typeof(double)) { DefaultValue = 0D });
                 base.Columns.Add(this.columnLdBondStr = new DataColumn("LdBondStr", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(new DataColumn("C20", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(this.columnTorSteel_k = new DataColumn("TorSteel_k", typeof(double)) { DefaultValue = 0D });
                 base.Columns.Add(new DataColumn("C21", typeof(double)) { DefaultValue = 0D });
                 base.Columns.Add(this.columnSegAngl = new DataColumn("SegAngl", typeof(double)) { DefaultValue = 0D });
                 base.Columns.Add(this.columnMSFC = new DataColumn("MSFC", typeof(double)) { DefaultValue = 0D });
@@ -3234,9 +3234,9 @@ namespace MelnoNix {
             public int Count { get { return this.Rows.Count; } }
             public SlabSpecRow this[int index] { get { return ((SlabSpecRow)(this.Rows[index])); } }
             public void AddSlabSpecRow(SlabSpecRow row) { this.Rows.Add(row); }
-            public SlabSpecRow AddSlabSpecRow(double C0, double EndCover, double MBMaxSp, double C3, double MinBarDia, double C5, double MinCover, double C7, double MinShortSpan, double MinRF, double C10, double C11, double C12, double C13, double C14, double C15, double C16, double C17, string C18, int LxClr, int LyClr, double SSBD, double LSBD, int C23, int C24, bool Solid, double LbyDRatio, double SpacingLeaseCount, int MSWidth, int C29, int C30, int C31, int C32, double ScanRadius, double C34, double LeastCount, int SolidClr) {
+            public SlabSpecRow AddSlabSpecRow(double C0, double EndCover, double MBMaxSp, double C3, double MinBarDia, double C5, double MinCover, double C7, double MinShortSpan, double MinRF, double C10, double C11, double C12, double C13, double MSWidth, double C15, double C16, double C17, string C18, int LxClr, int LyClr, double SSBD, double LSBD, int C23, int C24, bool Solid, double LbyDRatio, double SpacingLeaseCount, double C28, int C29, int C30, int C31, int C32, double ScanRadius, double C34, double LeastCount, int SolidClr) {
                 SlabSpecRow rowSlabSpecRow = ((SlabSpecRow)(this.NewRow()));
-                object[] columnValuesArray = new object[] {C0, EndCover, MBMaxSp, C3, MinBarDia, C5, MinCover, C7, MinShortSpan, MinRF, C10, C11, C12, C13, C14, C15, C16, C17, C18, LxClr, LyClr, SSBD, LSBD, C23, C24, Solid, LbyDRatio, SpacingLeaseCount, MSWidth, C29, C30, C31, C32, ScanRadius, C34, LeastCount, SolidClr};
+                object[] columnValuesArray = new object[] {C0, EndCover, MBMaxSp, C3, MinBarDia, C5, MinCover, C7, MinShortSpan, MinRF, C10, C11, C12, C13, MSWidth, C15, C16, C17, C18, LxClr, LyClr, SSBD, LSBD, C23, C24, Solid, LbyDRatio, SpacingLeaseCount, C28, C29, C30, C31, C32, ScanRadius, C34, LeastCount, SolidClr};
                 rowSlabSpecRow.ItemArray = columnValuesArray;
                 this.Rows.Add(rowSlabSpecRow);
                 return rowSlabSpecRow;
@@ -3281,7 +3281,7 @@ namespace MelnoNix {
                 base.Columns.Add(new DataColumn("C11", typeof(double)) { DefaultValue = 0D });
                 base.Columns.Add(new DataColumn("C12", typeof(double)) { DefaultValue = 0D });
                 base.Columns.Add(new DataColumn("C13", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(new DataColumn("C14", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(this.columnMSWidth = new DataColumn("MSWidth", typeof(double)) { DefaultValue = 0D });
                 base.Columns.Add(new DataColumn("C15", typeof(double)) { DefaultValue = 0D });
                 base.Columns.Add(new DataColumn("C16", typeof(double)) { DefaultValue = 0D });
                 base.Columns.Add(new DataColumn("C17", typeof(double)) { DefaultValue = 0D });
@@ -3295,7 +3295,7 @@ namespace MelnoNix {
                 base.Columns.Add(this.columnSolid = new DataColumn("Solid", typeof(bool)) { DefaultValue = false });
                 base.Columns.Add(this.columnLbyDRatio = new DataColumn("LbyDRatio", typeof(double)) { DefaultValue = 0D });
                 base.Columns.Add(this.columnSpacingLeaseCount = new DataColumn("SpacingLeaseCount", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(this.columnMSWidth = new DataColumn("MSWidth", typeof(int)) { DefaultValue = 0 });
+                base.Columns.Add(new DataColumn("C28", typeof(double)) { DefaultValue = 0D });
                 base.Columns.Add(new DataColumn("C29", typeof(int)) { DefaultValue = 0 });
                 base.Columns.Add(new DataColumn("C30", typeof(int)) { DefaultValue = 0 });
                 base.Columns.Add(new DataColumn("C31", typeof(int)) { DefaultValue = 0 });
@@ -3326,7 +3326,7 @@ namespace MelnoNix {
             public bool Solid { get { return ((bool)(this[this.tableSlabSpec.SolidColumn])); } set { this[this.tableSlabSpec.SolidColumn] = value; } }
             public double LbyDRatio { get { return ((double)(this[this.tableSlabSpec.LbyDRatioColumn])); } set { this[this.tableSlabSpec.LbyDRatioColumn] = value; } }
             public double SpacingLeaseCount { get { return ((double)(this[this.tableSlabSpec.SpacingLeaseCountColumn])); } set { this[this.tableSlabSpec.SpacingLeaseCountColumn] = value; } }
-            public int MSWidth { get { return ((int)(this[this.tableSlabSpec.MSWidthColumn])); } set { this[this.tableSlabSpec.MSWidthColumn] = value; } }
+            public double MSWidth { get { return ((double)(this[this.tableSlabSpec.MSWidthColumn])); } set { this[this.tableSlabSpec.MSWidthColumn] = value; } }
             public double ScanRadius { get { return ((double)(this[this.tableSlabSpec.ScanRadiusColumn])); } set { this[this.tableSlabSpec.ScanRadiusColumn] = value; } }
             public double LeastCount { get { return ((double)(this[this.tableSlabSpec.LeastCountColumn])); } set { this[this.tableSlabSpec.LeastCountColumn] = value; } }
             public int SolidClr { get { return ((int)(this[this.tableSlabSpec.SolidClrColumn])); } set { this[this.tableSlabSpec.SolidClrColumn] = value; } }
