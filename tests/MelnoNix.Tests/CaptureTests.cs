@@ -27,6 +27,11 @@ namespace MelnoNix.Tests
                     dxf.AddRange(new[] { "0", "VERTEX", "8", "COL", "10", (c[0] + d[0] * 0.25).ToString(), "20", (c[1] + d[1] * 0.25).ToString(), "30", "0.0" });
                 dxf.AddRange(new[] { "0", "SEQEND" });
             }
+            // The slab's outline round them, on layer SLAB: it must not be taken for a column.
+            dxf.AddRange(new[] { "0", "POLYLINE", "8", "SLAB", "66", "1" });
+            foreach (double[] v in new[] { new[] { -0.25, -0.25 }, new[] { 5.25, -0.25 }, new[] { 5.25, 4.25 }, new[] { -0.25, 4.25 }, new[] { -0.25, -0.25 } })
+                dxf.AddRange(new[] { "0", "VERTEX", "8", "SLAB", "10", v[0].ToString(), "20", v[1].ToString(), "30", "0.0" });
+            dxf.AddRange(new[] { "0", "SEQEND" });
             dxf.AddRange(new[] { "0", "ENDSEC", "0", "EOF" });
             string path = Path.Combine(Path.GetTempPath(), "melnonix_capture.dxf");
             File.WriteAllLines(path, dxf);
@@ -34,6 +39,7 @@ namespace MelnoNix.Tests
             ImportFromDXF.BasePoint = new double[] { 0, 0, 0 };
             ImportFromDXF.Scalling = 1;
             ImportFromDXF.ColumnLayerName = "COL";
+            ImportFromDXF.SlabLayerName = "SLAB";
             Assert.True(DxfReader.Read(path, false));
 
             var show = PEWizard.Show;
@@ -64,6 +70,7 @@ namespace MelnoNix.Tests
             {
                 PEWizard.Show = show;
                 Program.objACAD = null;
+                ImportFromDXF.SlabLayerName = "None";
             }
         }
     }
