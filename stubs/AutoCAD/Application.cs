@@ -49,16 +49,17 @@ namespace Autodesk.AutoCAD.Interop
         public AcadDocument Item(object Index) => Index is string s ? List.First(d => d.Name.Equals(s, StringComparison.OrdinalIgnoreCase)) : List[Convert.ToInt32(Index)];
         public IEnumerator GetEnumerator() => List.ToArray().GetEnumerator();
         public AcadDocument Add(object TemplateName = null) => Open("Drawing" + (List.Count + 1) + ".dwg");
-        /// <summary>Opens an empty drawing named after the file and makes it the active one.</summary>
+        /// <summary>Opens a drawing the stand-in saved, or else an empty drawing named after the file,
+        /// and makes it the active one.</summary>
         public AcadDocument Open(string Name, object ReadOnly = null, object Password = null)
         {
-            var d = new AcadDocument(app, app.Live(Name)); List.Add(d); app.Activate(d); return d;
+            var d = new AcadDocument(app, app.Live(Name)); DrawingFile.Read(d, Name); List.Add(d); app.Activate(d); return d;
         }
     }
 
     public class AcadDocument : IAcadDocument
     {
-        int next = 0x20;
+        internal int next = 0x20;
         internal readonly Dictionary<string, AcadObject> Handles = new Dictionary<string, AcadObject>(StringComparer.OrdinalIgnoreCase);
         internal readonly List<string> RegApps = new List<string> { "ACAD" };
         internal List<AcadEntity> Previous = new List<AcadEntity>();
@@ -147,35 +148,11 @@ namespace Autodesk.AutoCAD.Interop
             double f = double.Parse(rest[1], CultureInfo.CurrentCulture);
             foreach (AcadEntity e in ModelSpace.Items.ToList()) e.ScaleEntity(b.A3, f);
         }
-        /// <summary>Writes the drawing's lines, arcs, circles, polylines and texts as an R12 DXF
-        /// (what this stand-in can write for either format) and takes the new name.</summary>
+        /// <summary>Writes the drawing in the stand-in's own file form (DrawingFile), whatever the
+        /// format asked for, and takes the new name.</summary>
         public void SaveAs(string FullFileName, object SaveAsType = null, object vSecurityParams = null)
         {
-            var w = new StringWriter(CultureInfo.InvariantCulture);
-            Action<int, object> g = (c, v) => w.Write(c + "\n" + Convert.ToString(v, CultureInfo.InvariantCulture) + "\n");
-            Action<P3, int> pt = (p, b) => { g(10 + b, p.X); g(20 + b, p.Y); g(30 + b, p.Z); };
-            g(0, "SECTION"); g(2, "ENTITIES");
-            foreach (AcadEntity e in ModelSpace.Items)
-            {
-                if (e is AcadLine l) { g(0, "LINE"); g(8, e.Layer); pt(l.s, 0); pt(l.e, 1); }
-                else if (e is AcadCircle c) { g(0, "CIRCLE"); g(8, e.Layer); pt(c.g.C, 0); g(40, c.g.R); }
-                else if (e is AcadArc a) { g(0, "ARC"); g(8, e.Layer); pt(a.g.C, 0); g(40, a.g.R); g(50, a.StartAngle * 180 / Math.PI); g(51, a.EndAngle * 180 / Math.PI); }
-                else if (e is AcadText x) { g(0, "TEXT"); g(8, e.Layer); pt(x.at, 0); g(40, x.Height); g(1, x.TextString); g(50, x.Rotation * 180 / Math.PI); }
-                else if (e is AcadLWPolyline p)
-                {
-                    g(0, "POLYLINE"); g(8, e.Layer); g(66, 1); pt(new P3(0, 0, p.elevation), 0); g(70, p.closed ? 1 : 0);
-                    for (int i = 0; i < p.xy.Count / 2; i++) { g(0, "VERTEX"); g(8, e.Layer); pt(new P3(p.xy[2 * i], p.xy[2 * i + 1], p.elevation), 0); g(42, p.bulges[i]); }
-                    g(0, "SEQEND");
-                }
-                else if (e is AcadPolyline q)
-                {
-                    g(0, "POLYLINE"); g(8, e.Layer); g(66, 1); g(70, (q.closed ? 1 : 0) | 8);
-                    foreach (P3 v in q.pts) { g(0, "VERTEX"); g(8, e.Layer); pt(v, 0); g(70, 32); }
-                    g(0, "SEQEND");
-                }
-            }
-            g(0, "ENDSEC"); g(0, "EOF");
-            File.WriteAllText(FullFileName, w.ToString());
+            DrawingFile.Write(this, FullFileName);
             Rename(FullFileName);
         }
     }

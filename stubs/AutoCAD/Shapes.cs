@@ -81,7 +81,7 @@ namespace Autodesk.AutoCAD.Interop.Common
 
     public class AcadDimRotated : AcadEntity
     {
-        P3 p1, p2, loc; double rot;
+        internal P3 p1, p2, loc; double rot;
         internal AcadDimRotated(P3 a, P3 b, P3 at, double r) { p1 = a; p2 = b; loc = at; rot = r; }
         public override string ObjectName => "AcDbRotatedDimension";
         internal override string DxfName => "DIMENSION";
@@ -170,7 +170,7 @@ namespace Autodesk.AutoCAD.Interop.Common
 
     public class Acad3DFace : AcadEntity
     {
-        P3[] pts;
+        internal P3[] pts;
         internal Acad3DFace(P3[] p) { pts = p; }
         protected override void CopyParts() { pts = (P3[])pts.Clone(); }
         public override string ObjectName => "AcDbFace";

@@ -1,6 +1,8 @@
 using System;
 using System.Data;
 using System.IO;
+using Autodesk.AutoCAD.Interop;
+using Autodesk.AutoCAD.Interop.Common;
 using Xunit;
 
 namespace MelnoNix.Tests
@@ -24,11 +26,16 @@ namespace MelnoNix.Tests
                     fd.SP = 3.2;
                     mdi.dsbuildingDBase.FD.AddFDRow(fd);
                     mdi.dsDefaults.Options[0].Decimals = 2;
+                    Program.objACAD = new AcadApplication();
+                    string h = Program.objACAD.ActiveDocument.ModelSpace.AddLine(new double[] { 0, 0, 0 }, new double[] { 5, 0, 0 }).Handle;
                     mdi.SavePath = path;
                     mdi.Save();
                     mdi.Save();
                     Assert.False(mdi.dsbuildingDBase.HasChanges());
                     Assert.Equal("Tower", mdi.FileName);
+                    Program.objACAD = null;
+                    ProESTMDI.LoadAutoCAD(); // opens Tower.dwg as the program does
+                    Assert.IsType<AcadLine>(Program.objACAD.ActiveDocument.HandleToObject(h));
                 }
 
                 var data = new ProESTData();
@@ -47,6 +54,7 @@ namespace MelnoNix.Tests
             finally
             {
                 ProESTMDI.strApplicationPath = saved;
+                Program.objACAD = null;
             }
         }
     }
