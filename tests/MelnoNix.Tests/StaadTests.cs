@@ -137,6 +137,8 @@ namespace MelnoNix.Tests
             File.WriteAllLines(anl, new[]
             {
                 "   40. LOAD 5 LOADTYPE DEAD TITLE SWT",
+                "   60. FYMAIN 415000 ALL",
+                "   61. FC 20000 ALL",
                 "   90. PRINT MEMBER FORCES GLOBAL LIST 1001 TO 1004",
                 "  MEMBER END FORCES    STRUCTURE TYPE = SPACE",
                 "  ALL UNITS ARE -- KN   METE  (GLOBAL )",
@@ -170,6 +172,11 @@ namespace MelnoNix.Tests
             Assert.Equal(new object[] { member.CN, member.FID, "SWT", 5, 120.25, -110.0 },
                 new object[] { clm[0].CN, clm[0].FID, clm[0].LoadCase, clm[0].Load, clm[0].FY, clm[1].FY });
             Assert.Equal(1.5, clm[0].MZ);
+            // The column design's inputs: the member's design row and section (mm) from the
+            // export, the grades from the echoed design commands.
+            Assert.Equal(member.CMID, db.COLDesignForces.Single(r => r.CMID == member.CMID).CMID);
+            Assert.Equal(new object[] { 300.0, 300.0, 3000.0, "M20", "Fe415", 415.0 },
+                new object[] { member.CS1, member.CS2, member.L, member.MID, member.GOSMain, member.GOSSec });
 
             var env = db.BmWrostLoadCases.Rows.Cast<DataRow>().Select(r => string.Join(" ", r["MID"], r["Type"], r["Distance"], r["FY"], r["LD_FY"], r["MZ"])).ToArray();
             Assert.Equal(new[] { "5001 max 2.5 45.2 5 -30.1", "5001 min 2.5 -12 5 -41" }, env);
