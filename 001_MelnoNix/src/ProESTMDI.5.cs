@@ -340,11 +340,11 @@ namespace MelnoNix
         {
             try
             {
-                // SavePath is set by the Billing export. When it is set, this export writes
+                // BillPath is set by the Billing export. When it is set, this export writes
                 // Proman.xml into the same folder and overwrites it without asking.
-                if (SavePath != string.Empty)
+                if (BillPath != string.Empty)
                 {
-                    String folder = SavePath.Substring(0, SavePath.LastIndexOfAny(new char[] { '\\', '/' }) + 1);
+                    String folder = BillPath.Substring(0, BillPath.LastIndexOfAny(new char[] { '\\', '/' }) + 1);
                     Report objReport = new Report();
                     DataSet ds = objReport.WebReport();
                     if (ds != null)
@@ -416,22 +416,22 @@ namespace MelnoNix
 
                     string FileNamee = sfd.FileName.Substring(sfd.FileName.LastIndexOfAny(new char[] { '\\', '/' }) + 1, sfd.FileName.Length - sfd.FileName.LastIndexOfAny(new char[] { '\\', '/' }) - 1);
                     sfd.FileName = sfd.FileName + @"\";
-                    SavePath = sfd.FileName + FileNamee + @".xml";
+                    BillPath = sfd.FileName + FileNamee + @".xml";
 
-                    FileInfo fiOpen = new FileInfo(SavePath);
+                    FileInfo fiOpen = new FileInfo(BillPath);
                     if (fiOpen.Exists == true)
                     {
                         if (PEWizard.cMsgBox("File name already exists. Do you want to replace it?") == DialogResult.No)
                         {
-                            // SavePath is cleared when the user declines to overwrite, so the
+                            // BillPath is cleared when the user declines to overwrite, so the
                             // other export falls back to asking for a file name.
-                            SavePath = string.Empty;
+                            BillPath = string.Empty;
                             return;
                         }
                     }
                     Report objReport = new Report();
                     DataSet ds = objReport.WebReport();
-                    ds.WriteXml(SavePath);
+                    ds.WriteXml(BillPath);
                 }
             }
             catch (Exception ex)
