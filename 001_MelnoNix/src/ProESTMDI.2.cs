@@ -295,7 +295,8 @@ namespace MelnoNix
                             // returns at once, so AutoCAD and the data set stay untouched.
                             if (PEWizard.cMsgBox("Are you sure to Close?") == DialogResult.Yes)
                             {
-                                if (ME.dsbuildingDBase.HasChanges())
+                                // The project's options (Options dialog) are saved with it too.
+                                if (ME.dsbuildingDBase.HasChanges() || ME.dsDefaults.HasChanges())
                                 {
                                     if (PEWizard.cMsgBox("Click Yes to Save?") == DialogResult.Yes)
                                     {

@@ -340,11 +340,11 @@ namespace MelnoNix
         {
             try
             {
-                // BillPath is set by the Billing export. When it is set, this export writes
-                // Proman.xml into the same folder and overwrites it without asking.
-                if (BillPath != string.Empty)
+                // With a project open, this export writes Proman.xml into the project's folder
+                // and overwrites it without asking.
+                if (SavePath != string.Empty)
                 {
-                    String folder = BillPath.Substring(0, BillPath.LastIndexOfAny(new char[] { '\\', '/' }) + 1);
+                    String folder = SavePath.Substring(0, SavePath.LastIndexOfAny(new char[] { '\\', '/' }) + 1);
                     Report objReport = new Report();
                     DataSet ds = objReport.WebReport();
                     if (ds != null)
@@ -416,16 +416,14 @@ namespace MelnoNix
 
                     string FileNamee = sfd.FileName.Substring(sfd.FileName.LastIndexOfAny(new char[] { '\\', '/' }) + 1, sfd.FileName.Length - sfd.FileName.LastIndexOfAny(new char[] { '\\', '/' }) - 1);
                     sfd.FileName = sfd.FileName + @"\";
-                    BillPath = sfd.FileName + FileNamee + @".xml";
+                    // The bill's own path: the project's SavePath stays as it is.
+                    string BillPath = sfd.FileName + FileNamee + @".xml";
 
                     FileInfo fiOpen = new FileInfo(BillPath);
                     if (fiOpen.Exists == true)
                     {
                         if (PEWizard.cMsgBox("File name already exists. Do you want to replace it?") == DialogResult.No)
                         {
-                            // BillPath is cleared when the user declines to overwrite, so the
-                            // other export falls back to asking for a file name.
-                            BillPath = string.Empty;
                             return;
                         }
                     }

@@ -9,8 +9,6 @@ namespace MelnoNix
     public partial class ProESTMDI
     {
         public string SavePath = "";
-        /// <summary>The last bill written by Reports > Billing (kept apart from the project's SavePath); CPWD writes beside it.</summary>
-        public string BillPath = "";
         public string SaveFolderPath = "";
         public static ProESTPlus.ReportSchema.BarMarkDataTable dtMark = new ProESTPlus.ReportSchema.BarMarkDataTable();
 

@@ -54,8 +54,8 @@ namespace MelnoNix.Tests
             System.IO.Directory.CreateDirectory(dir);
             using (var main = SmallBuilding())
             {
-                main.SavePath = dir.Replace("/", "\\") + "B1.xml";
-                // Reports > CPWD... after a billing export has set the project's path.
+                main.SavePath = dir.Replace("/", "\\") + "B1.3rb";
+                // Reports > CPWD... with the project saved in dir.
                 typeof(ProESTMDI).GetMethod("cPWDToolStripMenuItem_Click", System.Reflection.BindingFlags.NonPublic | System.Reflection.BindingFlags.Instance).Invoke(main, new object[] { null, System.EventArgs.Empty });
             }
             var xml = new PubWeb();
