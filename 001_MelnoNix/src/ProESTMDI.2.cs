@@ -99,6 +99,14 @@ namespace MelnoNix
 
 
                 }
+                // The riser height that the 3D staircases and the quantities read (DT.RZR) is the
+                // options' standard riser height.
+                if (ME.dsbuildingDBase.DT.Rows.Count == 0)
+                {
+                    BuildingDBase.DTRow dt = ME.dsbuildingDBase.DT.NewDTRow();
+                    dt.RZR = ME.dsDefaults.Options[0].StdRaiserHt;
+                    ME.dsbuildingDBase.DT.AddDTRow(dt);
+                }
                 // The defaults are accepted so they do not count as user changes, and HasChanges
                 // in CloseProject does not ask to save for them alone.
                 ME.dsbuildingDBase.AcceptChanges();

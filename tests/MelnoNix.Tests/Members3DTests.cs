@@ -132,5 +132,20 @@ namespace MelnoNix.Tests
             Menu("dEnableToolStripMenuItem_Click");
             Assert.True(Acad.ActiveDocument.Layers.Item("AEC_Ground_SLAB").LayerOn);
         }
+
+        [Fact]
+        public void ActiveStoreysStaircaseRisesInStepsOfTheOptionsRiserHeight()
+        {
+            Program.CurrentFloor = ground.ID.ToString();
+            AcadPicks.AddEntity(Acad.ActiveDocument.ModelSpace.AddLine(new double[] { 0, 0, 0 }, new double[] { 3, 0, 0 }));
+            AutoCADUtil.AddStairCase(ref Program.objACAD, ground);
+            SetOnScreenWindow();
+
+            // 3D Model > Staircases > Active Storey: 3 m at most 0.15 m a riser is 21 steps.
+            Menu("activeStoreyToolStripMenuItem3_Click");
+            Assert.Equal(0.15, form.dsbuildingDBase.DT[0].RZR);
+            Assert.Equal(21, Acad.ActiveDocument.ModelSpace.Cast<AcadEntity>().OfType<AcadBlockReference>().Count(b => b.Layer == "AEC_Ground_StairCase"));
+            Assert.Single(Solids("AEC_Ground_StairCase"));
+        }
     }
 }
