@@ -478,13 +478,20 @@ namespace MelnoNix
         }
 
         /// <summary>
-        /// This handler neither calls SetONScreenWindow nor has a try block. It uses whatever
-        /// window points were last stored in Program, and any exception goes to the Windows Forms
-        /// handler instead of ErrorSystem.
+        /// This handler does not call SetONScreenWindow. It uses whatever window points were last
+        /// stored in Program; an exception (the pick cancelled with Esc) is traced as in the
+        /// diaphragm wall handler.
         /// </summary>
         private void addRetaingWallToolStripMenuItem_Click(object sender, EventArgs e)
         {
-            AutoCADUtil.AddDiaphramRetain(ref Program.objACAD, "Retaining Wall", Program.TopLeftPoint, Program.BottomRightPoint);
+            try
+            {
+                AutoCADUtil.AddDiaphramRetain(ref Program.objACAD, "Retaining Wall", Program.TopLeftPoint, Program.BottomRightPoint);
+            }
+            catch (Exception ex)
+            {
+                ErrorSystem.TraceService("Error Message : " + ex.Message + ", Method Name : " + System.Reflection.MethodInfo.GetCurrentMethod().Name.ToString() + ", Time : " + System.DateTime.Now);
+            }
         }
 
         private void diaphramToolStripMenuItem_Click(object sender, EventArgs e)

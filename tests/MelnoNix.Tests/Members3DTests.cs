@@ -147,5 +147,23 @@ namespace MelnoNix.Tests
             Assert.Equal(21, Acad.ActiveDocument.ModelSpace.Cast<AcadEntity>().OfType<AcadBlockReference>().Count(b => b.Layer == "AEC_Ground_StairCase"));
             Assert.Single(Solids("AEC_Ground_StairCase"));
         }
+
+        [Fact]
+        public void RetainingWallPickCancelledWithEscIsTracedNotThrown()
+        {
+            var savedAsk = InputBox.Ask;
+            InputBox.Ask = (prompt, title, answer) => new InputBoxResult { ReturnCode = DialogResult.OK, Text = "R1" };
+            try
+            {
+                // Members > Add Retaining Wall, the boundary pick answered with Esc.
+                Menu("addRetaingWallToolStripMenuItem_Click");
+            }
+            finally
+            {
+                InputBox.Ask = savedAsk;
+            }
+            Assert.Contains("Select retaining boundary", said);
+            Assert.Empty(ds.Diaphragm);
+        }
     }
 }
