@@ -132,5 +132,38 @@ namespace MelnoNix.Tests
             Menu("dEnableToolStripMenuItem_Click");
             Assert.True(Acad.ActiveDocument.Layers.Item("AEC_Ground_SLAB").LayerOn);
         }
+
+        [Fact]
+        public void ActiveStoreysStaircaseRisesInStepsOfTheOptionsRiserHeight()
+        {
+            Program.CurrentFloor = ground.ID.ToString();
+            AcadPicks.AddEntity(Acad.ActiveDocument.ModelSpace.AddLine(new double[] { 0, 0, 0 }, new double[] { 3, 0, 0 }));
+            AutoCADUtil.AddStairCase(ref Program.objACAD, ground);
+            SetOnScreenWindow();
+
+            // 3D Model > Staircases > Active Storey: 3 m at most 0.15 m a riser is 21 steps.
+            Menu("activeStoreyToolStripMenuItem3_Click");
+            Assert.Equal(0.15, form.dsbuildingDBase.DT[0].RZR);
+            Assert.Equal(21, Acad.ActiveDocument.ModelSpace.Cast<AcadEntity>().OfType<AcadBlockReference>().Count(b => b.Layer == "AEC_Ground_StairCase"));
+            Assert.Single(Solids("AEC_Ground_StairCase"));
+        }
+
+        [Fact]
+        public void RetainingWallPickCancelledWithEscIsTracedNotThrown()
+        {
+            var savedAsk = InputBox.Ask;
+            InputBox.Ask = (prompt, title, answer) => new InputBoxResult { ReturnCode = DialogResult.OK, Text = "R1" };
+            try
+            {
+                // Members > Add Retaining Wall, the boundary pick answered with Esc.
+                Menu("addRetaingWallToolStripMenuItem_Click");
+            }
+            finally
+            {
+                InputBox.Ask = savedAsk;
+            }
+            Assert.Contains("Select retaining boundary", said);
+            Assert.Empty(ds.Diaphragm);
+        }
     }
 }
