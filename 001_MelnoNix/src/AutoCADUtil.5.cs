@@ -119,7 +119,7 @@ namespace MelnoNix
                         dWidth = TerrainLib.MathFunctions.GetDistTwoPts2D(pt2, pCenter);
 
                         //Write DXF code into CAD plan;
-                        AECDXFWriter.WriteDXF_BlockRefrence(BoxBlockName, pCorner, dAngle, dLength, dWidth, drCol.CHet, LayerNameCol);
+                        AECDXFWriter.WriteDXF_BlockRefrence(BoxBlockName, pCorner, dAngle, dLength, dWidth, drCol.LT - drCol.LF, LayerNameCol);
                     }
 
                     if (drCol.Shape == "Circle")
@@ -127,7 +127,7 @@ namespace MelnoNix
                         pts1 = drCol.PLINERow.Coordinates;
                         pCenter=TerrainLib.MathFunctions.Get3DCircleCenterPoint(pts1);
                         // The cylinder has no rotation. Its size on both axes is twice BX.
-                        AECDXFWriter.WriteDXF_BlockRefrence(CylinderBlockName, new double[3] { pCenter[0], pCenter[1], drCol.LF }, 0, drCol.PLINERow.BX * 2, drCol.PLINERow.BX * 2, drCol.CHet, LayerNameCol);
+                        AECDXFWriter.WriteDXF_BlockRefrence(CylinderBlockName, new double[3] { pCenter[0], pCenter[1], drCol.LF }, 0, drCol.PLINERow.BX * 2, drCol.PLINERow.BX * 2, drCol.LT - drCol.LF, LayerNameCol);
                     }
                 }
             }//end drCol.ACT

@@ -587,6 +587,20 @@ namespace MelnoNix
 
         private void allToolStripMenuItem1_Click(object sender, EventArgs e)
         {
+            try
+            {
+                // The 3D rebar model of all members is written beside the BBS files, in the
+                // project's "BBS Files" folder.
+                SaveFolderPath = SavePath.Substring(0, SavePath.LastIndexOfAny(new char[] { '\\', '/' }) + 1);
+                HTMLUtil.BBSFilesFolderPath = DirctoryChecking(SaveFolderPath + "BBS Files\\");
+                string FileName = HTMLUtil.BBSFilesFolderPath + "AEC3DReBar_DXF_All.dxf";
+                AutoCADUtil.WriteReBarDXFFile(FileName);
+                PEWizard.iMsgBox("DXF file written to " + FileName);
+            }
+            catch (Exception ex)
+            {
+                ErrorSystem.TraceService("Error Message : " + ex.Message + ", Method Name : " + MethodInfo.GetCurrentMethod().Name.ToString() + ", Time : " + DateTime.Now);
+            }
         }
 
         /// <summary>
