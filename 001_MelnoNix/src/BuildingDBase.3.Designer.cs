@@ -3811,9 +3811,9 @@ namespace MelnoNix {
             public int Count { get { return this.Rows.Count; } }
             public DiaphragmRow this[int index] { get { return ((DiaphragmRow)(this.Rows[index])); } }
             public void AddDiaphragmRow(DiaphragmRow row) { this.Rows.Add(row); }
-            public DiaphragmRow AddDiaphragmRow(string Name, double LF, double LT, double Thick, PLINERow parentPLINERowByFK_PLINE_RetainDiafrom, bool Required, double Qty, double C7, double C8) {
+            public DiaphragmRow AddDiaphragmRow(string Name, double Thick, double LF, double LT, PLINERow parentPLINERowByFK_PLINE_RetainDiafrom, bool Required, double Qty, double C7, double C8) {
                 DiaphragmRow rowDiaphragmRow = ((DiaphragmRow)(this.NewRow()));
-                object[] columnValuesArray = new object[] {null, Name, LF, LT, Thick, null, Required, Qty, C7, C8};
+                object[] columnValuesArray = new object[] {null, Name, Thick, LF, LT, null, Required, Qty, C7, C8};
                 if ((parentPLINERowByFK_PLINE_RetainDiafrom != null)) { columnValuesArray[5] = parentPLINERowByFK_PLINE_RetainDiafrom["ID"]; }
                 rowDiaphragmRow.ItemArray = columnValuesArray;
                 this.Rows.Add(rowDiaphragmRow);
@@ -3838,9 +3838,9 @@ namespace MelnoNix {
             private void InitClass() {
                 base.Columns.Add(this.columnID = new DataColumn("ID", typeof(int)));
                 base.Columns.Add(this.columnName = new DataColumn("Name", typeof(string)) { DefaultValue = "" });
+                base.Columns.Add(this.columnThick = new DataColumn("Thick", typeof(double)) { DefaultValue = 0D });
                 base.Columns.Add(this.columnLF = new DataColumn("LF", typeof(double)) { DefaultValue = 0D });
                 base.Columns.Add(this.columnLT = new DataColumn("LT", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(this.columnThick = new DataColumn("Thick", typeof(double)) { DefaultValue = 0D });
                 base.Columns.Add(this.columnPath = new DataColumn("Path", typeof(int)));
                 base.Columns.Add(this.columnRequired = new DataColumn("Required", typeof(bool)) { DefaultValue = false });
                 base.Columns.Add(this.columnQty = new DataColumn("Qty", typeof(double)) { DefaultValue = 0D });
@@ -4111,9 +4111,9 @@ namespace MelnoNix {
             public int Count { get { return this.Rows.Count; } }
             public SpecialRow this[int index] { get { return ((SpecialRow)(this.Rows[index])); } }
             public void AddSpecialRow(SpecialRow row) { this.Rows.Add(row); }
-            public SpecialRow AddSpecialRow(string Name, string Cat, double LF, double LT, double C4, ARCRow parentARCRowByFK_ARC_Special, PLINERow parentPLINERowByFK_PLINE_Special, FDRow parentFDRowByFD_Special, bool ACT, double C9, double C10, double C11, double C12, double C13, double C14, double C15, double C16, double C17, double C18, double C19, double C20, double C21, SplStairCaseRow parentSplStairCaseRowByFK_SplStairCase_Special) {
+            public SpecialRow AddSpecialRow(string Name, string Cat, double LF, double LT, double C4, ARCRow parentARCRowByFK_ARC_Special, PLINERow parentPLINERowByFK_PLINE_Special, FDRow parentFDRowByFD_Special, bool ACT, double C9, double C10, double C11, double B2X, double B2Y, double B2Z, double CX, double CY, double C17, double C18, double C19, double C20, double C21, SplStairCaseRow parentSplStairCaseRowByFK_SplStairCase_Special) {
                 SpecialRow rowSpecialRow = ((SpecialRow)(this.NewRow()));
-                object[] columnValuesArray = new object[] {null, Name, Cat, LF, LT, C4, null, null, null, ACT, C9, C10, C11, C12, C13, C14, C15, C16, C17, C18, C19, C20, C21, null};
+                object[] columnValuesArray = new object[] {null, Name, Cat, LF, LT, C4, null, null, null, ACT, C9, C10, C11, B2X, B2Y, B2Z, CX, CY, C17, C18, C19, C20, C21, null};
                 if ((parentARCRowByFK_ARC_Special != null)) { columnValuesArray[6] = parentARCRowByFK_ARC_Special["ID"]; }
                 if ((parentPLINERowByFK_PLINE_Special != null)) { columnValuesArray[7] = parentPLINERowByFK_PLINE_Special["ID"]; }
                 if ((parentFDRowByFD_Special != null)) { columnValuesArray[8] = parentFDRowByFD_Special["ID"]; }
@@ -4160,22 +4160,17 @@ namespace MelnoNix {
                 base.Columns.Add(new DataColumn("C9", typeof(double)) { DefaultValue = 0D });
                 base.Columns.Add(new DataColumn("C10", typeof(double)) { DefaultValue = 0D });
                 base.Columns.Add(new DataColumn("C11", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(new DataColumn("C12", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(new DataColumn("C13", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(new DataColumn("C14", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(new DataColumn("C15", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(new DataColumn("C16", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(this.columnB2X = new DataColumn("B2X", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(this.columnB2Y = new DataColumn("B2Y", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(this.columnB2Z = new DataColumn("B2Z", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(this.columnCX = new DataColumn("CX", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(this.columnCY = new DataColumn("CY", typeof(double)) { DefaultValue = 0D });
                 base.Columns.Add(new DataColumn("C17", typeof(double)) { DefaultValue = 0D });
                 base.Columns.Add(new DataColumn("C18", typeof(double)) { DefaultValue = 0D });
                 base.Columns.Add(new DataColumn("C19", typeof(double)) { DefaultValue = 0D });
                 base.Columns.Add(new DataColumn("C20", typeof(double)) { DefaultValue = 0D });
                 base.Columns.Add(new DataColumn("C21", typeof(double)) { DefaultValue = 0D });
                 base.Columns.Add(this.columnSpl = new DataColumn("Spl", typeof(int)));
-                base.Columns.Add(this.columnB2X = new DataColumn("B2X", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(this.columnB2Y = new DataColumn("B2Y", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(this.columnB2Z = new DataColumn("B2Z", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(this.columnCX = new DataColumn("CX", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(this.columnCY = new DataColumn("CY", typeof(double)) { DefaultValue = 0D });
                 base.Columns.Add(this.columnVol = new DataColumn("Vol", typeof(double)) { DefaultValue = 0D });
                 this.Constraints.Add(new UniqueConstraint("Special_Key", new DataColumn[] {this.columnID}, true));
                 this.columnID.AutoIncrement = true;

@@ -165,5 +165,107 @@ namespace MelnoNix.Tests
             Assert.Contains("Select retaining boundary", said);
             Assert.Empty(ds.Diaphragm);
         }
+
+        // The user's drawing while a "Current Step" box is up, on the scratch pad.
+        private void DrawsOnStep(string step, Func<AcadEntity> draw)
+        {
+            PEWizard.Show = (text, caption, buttons, icon) =>
+            {
+                if (text.Contains("Current Step: " + step))
+                    draw().Layer = "AEC_ScratchPad";
+                return buttons == MessageBoxButtons.YesNo ? DialogResult.No : buttons == MessageBoxButtons.RetryCancel ? DialogResult.Cancel : DialogResult.OK;
+            };
+        }
+
+        private AcadLWPolyline Outline(params double[] xy)
+        {
+            AcadLWPolyline p = Acad.ActiveDocument.ModelSpace.AddLightWeightPolyline(xy);
+            p.Closed = xy.Length > 4;
+            return p;
+        }
+
+        [Fact]
+        public void ColumnCapDrawnOnTheScratchPadIsAddedAndExtrudedBetweenTheBeamLevels()
+        {
+            Program.CurrentFloor = ground.ID.ToString();
+            SetOnScreenWindow();
+            DrawsOnStep("Column Caps", () => Outline(-0.5, -0.5, 0.5, -0.5, 0.5, 0.5, -0.5, 0.5));
+            // Members > Add Column Caps.
+            Menu("addColumncapsToolStripMenuItem_Click");
+            BuildingDBase.CAPSRow cap = ground.GetCAPSRows().Single();
+            Assert.Equal(1.0, (double)cap["C4"], 6);
+            Assert.Equal(" CAP1", cap.CN);
+            Assert.Equal(ground.BLF, cap.LF);
+            // 3D Model > Column Caps > Active Storey.
+            Menu("activeStoreyToolStripMenuItem_Click_1");
+            Assert.Equal(1.0 * (ground.BLT - ground.BLF), Solids("AEC_Ground_CAP").Single().Volume, 6);
+        }
+
+        [Fact]
+        public void DiaphragmAndRetainingWallsPickedAsPolylinesAreSweptToTheirVolume()
+        {
+            var savedAsk = InputBox.Ask;
+            InputBox.Ask = (prompt, title, answer) => new InputBoxResult { ReturnCode = DialogResult.OK, Text = answer };
+            try
+            {
+                SetOnScreenWindow();
+                // Members > Add Diaphragm Wall, then Add Retaining Wall: each picks an open polyline.
+                AcadPicks.AddEntity(Outline(0, 0, 10, 0));
+                Menu("addDiapharmRetWallToolStripMenuItem_Click");
+                AcadPicks.AddEntity(Outline(0, 5, 4, 5));
+                Menu("addRetaingWallToolStripMenuItem_Click");
+            }
+            finally
+            {
+                InputBox.Ask = savedAsk;
+            }
+            Assert.Equal(new[] { 10.0, 4.0 }, ds.Diaphragm.Select(d => d.PLINERow.P).ToArray());
+            // 3D Model > Diaphragm: 1.5 thick from -2 to 0.
+            Menu("diaphramToolStripMenuItem_Click");
+            Assert.Equal(new[] { 30.0, 12.0 }, ds.Diaphragm.Select(d => Math.Round(d.Qty, 6)).ToArray());
+            Assert.Equal(2, Solids("AEC_3D_Diaphram").Length);
+        }
+
+        // A modal dialog the job opens, answered with OK once it is up, as the user would.
+        private static EventHandler AnswerDialogsWithOK()
+        {
+            EventHandler idle = (sender, e) =>
+            {
+                foreach (Form f in Application.OpenForms.Cast<Form>().ToArray())
+                    if (f is ValueDialog && f.Visible)
+                        f.DialogResult = DialogResult.OK;
+            };
+            Application.Idle += idle;
+            return idle;
+        }
+
+        [Fact]
+        public void HelicalStairPickedAsAnArcTakesTheDialogsDimensionsAndIsExtrudedInSteps()
+        {
+            Program.CurrentFloor = ground.ID.ToString();
+            SetOnScreenWindow();
+            AcadArc arc = Acad.ActiveDocument.ModelSpace.AddArc(new double[] { 0, 0, 0 }, 2, 0, Math.PI);
+            AcadPicks.AddEntity(arc);
+            AcadPicks.AddPoint(2, 0);
+            EventHandler idle = AnswerDialogsWithOK();
+            try
+            {
+                // Members > Add Helical Staircase: the arc, its base point, then the dimensions.
+                Menu("addHelicalstaircaseToolStripMenuItem_Click");
+            }
+            finally
+            {
+                Application.Idle -= idle;
+            }
+            BuildingDBase.SpecialRow stair = ds.Special.Single();
+            Assert.Equal(Math.PI * 2, stair.ARCRow.L, 6);
+            Assert.Equal(new[] { 3.0, 0.15, 1.0, 0.15, 1.0 }, new[] { stair.B2X, stair.B2Y, stair.B2Z, stair.CX, stair.CY });
+
+            // 3D Model > Helical Staircase.
+            Menu("helicalToolStripMenuItem_Click");
+            // The steps and the waist slab (at least its sloped run) make up the stair's volume.
+            Assert.Equal(Acad.ActiveDocument.ModelSpace.Cast<AcadEntity>().OfType<Acad3DSolid>().Sum(x => x.Volume), stair.Vol, 6);
+            Assert.True(stair.Vol > 1.0 * 0.15 * Math.Sqrt(Math.Pow(2 * Math.PI, 2) + 9));
+        }
     }
 }
