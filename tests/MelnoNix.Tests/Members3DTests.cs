@@ -267,5 +267,82 @@ namespace MelnoNix.Tests
             Assert.Equal(Acad.ActiveDocument.ModelSpace.Cast<AcadEntity>().OfType<Acad3DSolid>().Sum(x => x.Volume), stair.Vol, 6);
             Assert.True(stair.Vol > 1.0 * 0.15 * Math.Sqrt(Math.Pow(2 * Math.PI, 2) + 9));
         }
+
+        [Fact]
+        public void RailingPathTakesItsProfilesAndIsBuiltAsPostsAndRails()
+        {
+            var savedAsk = InputBox.Ask;
+            InputBox.Ask = (prompt, title, answer) => new InputBoxResult { ReturnCode = DialogResult.OK, Text = "R1" };
+            DrawsOnStep("none", null);
+            SetOnScreenWindow();
+            AcadLWPolyline path = Outline(0, 0, 4, 0);
+            AcadPicks.AddEntity(path);
+            AcadPicks.AddEntity(Outline(0, 0, 0.05, 0, 0.05, 0.05, 0, 0.05));
+            EventHandler idle = AnswerDialogsWithOK();
+            try
+            {
+                // Members > Add Railing: its name, the path, then one Normal profile 0.1 thick.
+                Menu("addRailingToolStripMenuItem_Click");
+            }
+            finally
+            {
+                Application.Idle -= idle;
+                InputBox.Ask = savedAsk;
+            }
+            BuildingDBase.RailngRow railing = ds.Railng.Single();
+            Assert.Equal(path.Handle, railing.PLINERow.H);
+            BuildingDBase.PLINERow profile = ds.PLINE.Single(p => p.Cat == "Railing");
+            Assert.Equal(new object[] { "Normal", 0.1, railing.PLINERow.ID }, new object[] { profile.Type, profile.P, profile.Self });
+
+            // 3D Model > Railing: the posts' block holds the profile; posts and two rails along the path.
+            int before = Acad.ActiveDocument.ModelSpace.Count;
+            Menu("railingToolStripMenuItem_Click");
+            Assert.NotNull(Acad.ActiveDocument.Blocks.Item("Railing"));
+            AcadEntity[] made = Acad.ActiveDocument.ModelSpace.Cast<AcadEntity>().Skip(before).ToArray();
+            Assert.Equal(2, made.OfType<Acad3DSolid>().Count());
+            Assert.True(made.OfType<AcadBlockReference>().Count(b => b.Name == "Railing") >= 2);
+        }
+
+        [Fact]
+        public void StaircaseRailingPutsAStepAndAPostOnEveryRiserOfTheChosenFlight()
+        {
+            Program.CurrentFloor = ground.ID.ToString();
+            AcadPicks.AddEntity(Acad.ActiveDocument.ModelSpace.AddLine(new double[] { 0, 0, 0 }, new double[] { 4.2, 0, 0 }));
+            AutoCADUtil.AddStairCase(ref Program.objACAD, ground);
+            BuildingDBase.StairCaseRow flight = ds.StairCase.Single();
+            // The posts' block, as 3D Model > Railing leaves it.
+            Acad.ActiveDocument.Blocks.Add(new double[] { 0, 0, 0 }, "Railing");
+            EventHandler idle = AnswerDialogsWithOK();
+            try
+            {
+                // Members > Add Staircase Railing: group 1, right side, continuous.
+                Menu("addStailcaseRailingToolStripMenuItem_Click");
+            }
+            finally
+            {
+                Application.Idle -= idle;
+            }
+            // 3 m at most 0.15 a riser: 21 steps 0.2 deep.
+            Assert.Equal(0.2, flight.T, 4);
+            AcadBlockReference[] blocks = Acad.ActiveDocument.ModelSpace.Cast<AcadEntity>().OfType<AcadBlockReference>().ToArray();
+            Assert.Equal(21, blocks.Count(b => b.Name == flight.SCN));
+            AcadBlockReference[] posts = blocks.Where(b => b.Name == "Railing").ToArray();
+            Assert.Equal(21, posts.Length);
+            Assert.Equal(flight.FW / 2 - 0.05, ((double[])posts[0].InsertionPoint)[0], 6);
+        }
+
+        [Fact]
+        public void DeleteOverlappingLinesKeepsOneOfEachOutlineOnAnyLayer()
+        {
+            SetOnScreenWindow();
+            Outline(0, 0, 2, 0, 2, 2, 0, 2);
+            Acad.ActiveDocument.Layers.Add("AEC_Walls");
+            Outline(0, 0, 2, 0, 2, 2, 0, 2).Layer = "AEC_Walls";
+            Outline(0, 0, 3, 0, 3, 2, 0, 2);
+            // Members > Delete Overlapping Lines.
+            Menu("deleteOverlappingLinesToolStripMenuItem_Click");
+            Assert.Equal(new[] { 4.0, 6.0 }, Acad.ActiveDocument.ModelSpace.Cast<AcadEntity>().OfType<AcadLWPolyline>().Select(p => p.Area).ToArray());
+            Assert.Contains("deleted all overlapping lines", said);
+        }
     }
 }

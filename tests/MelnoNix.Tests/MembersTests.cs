@@ -194,5 +194,29 @@ namespace MelnoNix.Tests
             Assert.Equal(0.4, pit.Depth, 6);
             Assert.Equal(4 * 0.4, pit.Volume, 6);
         }
+
+        [Fact]
+        public void LevelManagerCopiesTheStoreysBeamsDownAndToAllOtherStoreys()
+        {
+            BuildingDBase.FDRow second = AddFloor("Second", 6.0);
+            BuildingDBase.LINERow l = ds.LINE.AddLINERow("Beam", 0, 0, 0, 6, 0, 0, "", "B1", "", 6, 0, 0, 0, "", "", "", "", "", 0, 0, 0, 0, 0, false, false, true);
+            ds.BEAM.AddBEAMRow(first, "Line", l.ID, l.LN, first.BLF, first.BLT, l.L, first.BT, "", 0, 0, 0, 0, 0, "", "", "", "", "", 0, 1, 0, 0, 0, false, false, true, true, true, first.BLT - first.BLF);
+            Program.CurrentFloor = first.ID.ToString();
+            form.Show();
+            using (var lm = new LevelManager())
+            {
+                lm.MdiParent = form;
+                lm.Show();
+                Click(lm, "btnBeam");
+                // Members > Copy Storey Data > Copy Down, then Copy to All.
+                Menu("controlToolStripMenuItem_Click");
+                Assert.Equal(new[] { ground.BLF }, ground.GetBEAMRows().Select(b => b.LF).ToArray());
+                Menu("controlAllToolStripMenuItem_Click");
+            }
+            Assert.Equal(2, ground.GetBEAMRows().Length);
+            Assert.Equal(new[] { second.BLF }, second.GetBEAMRows().Select(b => Math.Round(b.LF, 6)).ToArray());
+            Assert.Single(first.GetBEAMRows());
+            Assert.Contains("2 row(s) of First copied to 2 storey(s).", said);
+        }
     }
 }
