@@ -459,7 +459,17 @@ namespace MelnoNix
 
         private void addStailcaseRailingToolStripMenuItem_Click(object sender, EventArgs e)
         {
+            // The posts' profiles are drawn first and built into the "Railing" block the flights take.
+            AutoCADUtil.RailingPost(ref Program.objACAD);
+            double VolRailing;
+            AutoCADUtil.Railing3D(ref Program.objACAD, "", out VolRailing);
             AutoCADUtil.RailingStaircase(ref Program.objACAD);
+        }
+
+        private void addSlabRailingToolStripMenuItem_Click(object sender, EventArgs e)
+        {
+            LoadAutoCAD();
+            AutoCADUtil.SlabRailing(ref Program.objACAD, Program.TopLeftPoint, Program.BottomRightPoint);
         }
 
         private void updateNowToolStripMenuItem_Click(object sender, EventArgs e)

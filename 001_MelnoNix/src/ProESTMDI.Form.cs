@@ -106,6 +106,7 @@ namespace MelnoNix
             this.addRoofToolStripMenuItem = new System.Windows.Forms.ToolStripMenuItem();
             this.addRailingToolStripMenuItem = new System.Windows.Forms.ToolStripMenuItem();
             this.addStailcaseRailingToolStripMenuItem = new System.Windows.Forms.ToolStripMenuItem();
+            this.addSlabRailingToolStripMenuItem = new System.Windows.Forms.ToolStripMenuItem();
             this.toolStripSeparator5 = new System.Windows.Forms.ToolStripSeparator();
             this.tsmMembersCopy = new System.Windows.Forms.ToolStripMenuItem();
             this.controlToolStripMenuItem = new System.Windows.Forms.ToolStripMenuItem();
@@ -466,6 +467,7 @@ namespace MelnoNix
             this.addRoofToolStripMenuItem,
             this.addRailingToolStripMenuItem,
             this.addStailcaseRailingToolStripMenuItem,
+            this.addSlabRailingToolStripMenuItem,
             this.toolStripSeparator5,
             this.tsmMembersCopy,
             this.deleteOverlappingLinesToolStripMenuItem,
@@ -697,6 +699,12 @@ namespace MelnoNix
             this.addStailcaseRailingToolStripMenuItem.Name = "addStailcaseRailingToolStripMenuItem";
             this.addStailcaseRailingToolStripMenuItem.Click += new System.EventHandler(this.addStailcaseRailingToolStripMenuItem_Click);
             this.addStailcaseRailingToolStripMenuItem.Text = "Add Staircase Railing";
+            // 
+            // addSlabRailingToolStripMenuItem
+            // 
+            this.addSlabRailingToolStripMenuItem.Name = "addSlabRailingToolStripMenuItem";
+            this.addSlabRailingToolStripMenuItem.Click += new System.EventHandler(this.addSlabRailingToolStripMenuItem_Click);
+            this.addSlabRailingToolStripMenuItem.Text = "Add Slab Railing";
             // 
             // toolStripSeparator5
             // 
@@ -2171,6 +2179,7 @@ namespace MelnoNix
         private System.Windows.Forms.ToolStripMenuItem addRoofToolStripMenuItem;
         private System.Windows.Forms.ToolStripMenuItem addRailingToolStripMenuItem;
         private System.Windows.Forms.ToolStripMenuItem addStailcaseRailingToolStripMenuItem;
+        private System.Windows.Forms.ToolStripMenuItem addSlabRailingToolStripMenuItem;
         private System.Windows.Forms.ToolStripSeparator toolStripSeparator5;
         private System.Windows.Forms.ToolStripMenuItem tsmMembersCopy;
         private System.Windows.Forms.ToolStripMenuItem controlToolStripMenuItem;

@@ -310,18 +310,20 @@ namespace MelnoNix.Tests
             AcadPicks.AddEntity(Acad.ActiveDocument.ModelSpace.AddLine(new double[] { 0, 0, 0 }, new double[] { 4.2, 0, 0 }));
             AutoCADUtil.AddStairCase(ref Program.objACAD, ground);
             BuildingDBase.StairCaseRow flight = ds.StairCase.Single();
-            // The posts' block, as 3D Model > Railing leaves it.
-            Acad.ActiveDocument.Blocks.Add(new double[] { 0, 0, 0 }, "Railing");
+            DrawsOnStep("none", null);
+            AcadPicks.AddEntity(Outline(0, 0, 0.05, 0, 0.05, 0.05, 0, 0.05));
             EventHandler idle = AnswerDialogsWithOK();
             try
             {
-                // Members > Add Staircase Railing: group 1, right side, continuous.
+                // Members > Add Staircase Railing: one Normal post profile 0.1 high, then
+                // group 1, right side, continuous.
                 Menu("addStailcaseRailingToolStripMenuItem_Click");
             }
             finally
             {
                 Application.Idle -= idle;
             }
+            Assert.Equal(0.05 * 0.05 * 0.1, Acad.ActiveDocument.Blocks.Item("Railing").Cast<AcadEntity>().OfType<Acad3DSolid>().Single().Volume, 9);
             // 3 m at most 0.15 a riser: 21 steps 0.2 deep.
             Assert.Equal(0.2, flight.T, 4);
             AcadBlockReference[] blocks = Acad.ActiveDocument.ModelSpace.Cast<AcadEntity>().OfType<AcadBlockReference>().ToArray();
@@ -329,6 +331,29 @@ namespace MelnoNix.Tests
             AcadBlockReference[] posts = blocks.Where(b => b.Name == "Railing").ToArray();
             Assert.Equal(21, posts.Length);
             Assert.Equal(flight.FW / 2 - 0.05, ((double[])posts[0].InsertionPoint)[0], 6);
+        }
+
+        [Fact]
+        public void SlabRailingStandsARevolvedPostOnEveryUnitOfThePathAndSweepsTheBottomRail()
+        {
+            DrawsOnStep("none", null);
+            // The elevation: axis line at x = 10, rails 0.1 x 0.05, a post 0.025 in radius.
+            AcadPicks.AddEntity(Acad.ActiveDocument.ModelSpace.AddLine(new double[] { 10, 0, 0 }, new double[] { 10, 1, 0 }));
+            AcadPicks.AddEntity(Outline(9.95, 0, 10.05, 0, 10.05, 0.05, 9.95, 0.05));
+            AcadPicks.AddEntity(Outline(9.95, 0.95, 10.05, 0.95, 10.05, 1, 9.95, 1));
+            AcadPicks.AddEntity(Outline(10, 0, 10.025, 0, 10.025, 1, 10, 1));
+            AcadLWPolyline path = Outline(0, 0, 4, 0);
+            AcadPicks.AddEntity(path);
+            int before = Acad.ActiveDocument.ModelSpace.Count;
+            // Members > Add Slab Railing.
+            Menu("addSlabRailingToolStripMenuItem_Click");
+            Acad3DSolid[] made = Acad.ActiveDocument.ModelSpace.Cast<AcadEntity>().Skip(before).OfType<Acad3DSolid>().ToArray();
+            Acad3DSolid[] posts = made.Where(x => Math.Abs(x.Volume - Math.PI * 0.025 * 0.025) < 1e-9).ToArray();
+            Assert.Equal(4, posts.Length);
+            object lo, hi;
+            posts[3].GetBoundingBox(out lo, out hi);
+            Assert.Equal(new[] { 3.0, 0.0, 1.0 }, new[] { Math.Round(((double[])lo)[0] + 0.025, 6), Math.Round(((double[])lo)[2], 6), Math.Round(((double[])hi)[2], 6) });
+            Assert.Equal(0.1 * 0.05 * 4, made.Except(posts).Single().Volume, 6);
         }
 
         [Fact]
