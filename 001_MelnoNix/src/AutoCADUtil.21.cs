@@ -169,11 +169,11 @@ namespace MelnoNix
                                     opLine = (BuildingDBase.LINERow[])ProESTMDI.ME.dsbuildingDBase.LINE.Select("H='" + handle + "'");
                                     if (opLine.Length == 0)
                                     {
-                                        sp = (double[])objWallLn.StartPoint;
-                                        ep = (double[])objWallLn.EndPoint;
+                                        double[] ws = (double[])objWallLn.StartPoint;
+                                        double[] we = (double[])objWallLn.EndPoint;
                                         opCount = opCount + 1;
                                         oName = "Ex.WallO " + opCount;
-                                        opLineW = ProESTMDI.ME.dsbuildingDBase.LINE.AddLINERow("Wall", sp[0], sp[1], sp[2], ep[0], ep[1], ep[2],
+                                        opLineW = ProESTMDI.ME.dsbuildingDBase.LINE.AddLINERow("Wall", ws[0], ws[1], ws[2], we[0], we[1], we[2],
                                                                                                 "", oName, objWallLn.Handle,
                                                                                                 objWallLn.Length, 0, 0, 0, "", "", "", "", "", 0, 0, 0, 0, 0, false, false, true);
                                     }

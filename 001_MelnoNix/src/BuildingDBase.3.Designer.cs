@@ -4845,9 +4845,9 @@ namespace MelnoNix {
             public int Count { get { return this.Rows.Count; } }
             public PWallRow this[int index] { get { return ((PWallRow)(this.Rows[index])); } }
             public void AddPWallRow(PWallRow row) { this.Rows.Add(row); }
-            public PWallRow AddPWallRow(PLINERow parentPLINERowByFK_PLINE_PWall, double LT, int C2, double Th, double LF, bool Act) {
+            public PWallRow AddPWallRow(PLINERow parentPLINERowByFK_PLINE_PWall, double LF, double LT, double Th, double Ext, bool Act) {
                 PWallRow rowPWallRow = ((PWallRow)(this.NewRow()));
-                object[] columnValuesArray = new object[] {null, null, LT, C2, Th, LF, Act};
+                object[] columnValuesArray = new object[] {null, null, LF, LT, Th, Ext, Act};
                 if ((parentPLINERowByFK_PLINE_PWall != null)) { columnValuesArray[1] = parentPLINERowByFK_PLINE_PWall["ID"]; }
                 rowPWallRow.ItemArray = columnValuesArray;
                 this.Rows.Add(rowPWallRow);
@@ -4871,12 +4871,11 @@ namespace MelnoNix {
             private void InitClass() {
                 base.Columns.Add(this.columnID = new DataColumn("ID", typeof(int)));
                 base.Columns.Add(this.columnPId = new DataColumn("PId", typeof(int)));
-                base.Columns.Add(this.columnLT = new DataColumn("LT", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(new DataColumn("C2", typeof(int)) { DefaultValue = 0 });
-                base.Columns.Add(this.columnTh = new DataColumn("Th", typeof(double)) { DefaultValue = 0D });
                 base.Columns.Add(this.columnLF = new DataColumn("LF", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(this.columnAct = new DataColumn("Act", typeof(bool)) { DefaultValue = false });
+                base.Columns.Add(this.columnLT = new DataColumn("LT", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(this.columnTh = new DataColumn("Th", typeof(double)) { DefaultValue = 0D });
                 base.Columns.Add(this.columnExt = new DataColumn("Ext", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(this.columnAct = new DataColumn("Act", typeof(bool)) { DefaultValue = false });
                 this.Constraints.Add(new UniqueConstraint("PWall_Key", new DataColumn[] {this.columnID}, true));
                 this.columnID.AutoIncrement = true;
                 this.columnID.AutoIncrementSeed = 1;

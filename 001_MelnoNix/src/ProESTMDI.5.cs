@@ -472,6 +472,24 @@ namespace MelnoNix
             AutoCADUtil.SlabRailing(ref Program.objACAD, Program.TopLeftPoint, Program.BottomRightPoint);
         }
 
+        private void addParapetWallToolStripMenuItem_Click(object sender, EventArgs e)
+        {
+            LoadAutoCAD();
+            AutoCADUtil.AddPerapateWall(ref Program.objACAD);
+        }
+
+        private void tsm3DModelParapetWalls_Click(object sender, EventArgs e)
+        {
+            LoadAutoCAD();
+            AutoCADUtil.Perepate3D(ref Program.objACAD);
+        }
+
+        private void tsmMembersAddOpening_Click(object sender, EventArgs e)
+        {
+            AutoCADUtil.SetONScreenWindow(ref Program.objACAD, ref Program.isSetOnScreenWinPoints, ref Program.TopLeftPoint, ref Program.BottomRightPoint);
+            AutoCADUtil.OpeningType(ref Program.objACAD, Program.TopLeftPoint, Program.BottomRightPoint);
+        }
+
         private void updateNowToolStripMenuItem_Click(object sender, EventArgs e)
         {
             try

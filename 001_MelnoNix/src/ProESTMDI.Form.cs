@@ -107,6 +107,9 @@ namespace MelnoNix
             this.addRailingToolStripMenuItem = new System.Windows.Forms.ToolStripMenuItem();
             this.addStailcaseRailingToolStripMenuItem = new System.Windows.Forms.ToolStripMenuItem();
             this.addSlabRailingToolStripMenuItem = new System.Windows.Forms.ToolStripMenuItem();
+            this.addParapetWallToolStripMenuItem = new System.Windows.Forms.ToolStripMenuItem();
+            this.tsmMembersAddOpening = new System.Windows.Forms.ToolStripMenuItem();
+            this.tsm3DModelParapetWalls = new System.Windows.Forms.ToolStripMenuItem();
             this.toolStripSeparator5 = new System.Windows.Forms.ToolStripSeparator();
             this.tsmMembersCopy = new System.Windows.Forms.ToolStripMenuItem();
             this.controlToolStripMenuItem = new System.Windows.Forms.ToolStripMenuItem();
@@ -468,6 +471,7 @@ namespace MelnoNix
             this.addRailingToolStripMenuItem,
             this.addStailcaseRailingToolStripMenuItem,
             this.addSlabRailingToolStripMenuItem,
+            this.addParapetWallToolStripMenuItem,
             this.toolStripSeparator5,
             this.tsmMembersCopy,
             this.deleteOverlappingLinesToolStripMenuItem,
@@ -541,7 +545,8 @@ namespace MelnoNix
             this.tsmMembersAddBeam,
             this.tsmMembersAddWall,
             this.tsmMembersAddSlab,
-            this.tsmMembersAddStairCase});
+            this.tsmMembersAddStairCase,
+            this.tsmMembersAddOpening});
             this.tsmMembersAdd.Name = "tsmMembersAdd";
             this.tsmMembersAdd.Text = "&Add";
             // 
@@ -580,6 +585,12 @@ namespace MelnoNix
             this.tsmMembersAddStairCase.Name = "tsmMembersAddStairCase";
             this.tsmMembersAddStairCase.Click += new System.EventHandler(this.tsmMembersAddStairCase_Click);
             this.tsmMembersAddStairCase.Text = "Staircase";
+            // 
+            // tsmMembersAddOpening
+            // 
+            this.tsmMembersAddOpening.Name = "tsmMembersAddOpening";
+            this.tsmMembersAddOpening.Click += new System.EventHandler(this.tsmMembersAddOpening_Click);
+            this.tsmMembersAddOpening.Text = "Openings";
             // 
             // addColumnToolStripMenuItem
             // 
@@ -706,6 +717,12 @@ namespace MelnoNix
             this.addSlabRailingToolStripMenuItem.Click += new System.EventHandler(this.addSlabRailingToolStripMenuItem_Click);
             this.addSlabRailingToolStripMenuItem.Text = "Add Slab Railing";
             // 
+            // addParapetWallToolStripMenuItem
+            // 
+            this.addParapetWallToolStripMenuItem.Name = "addParapetWallToolStripMenuItem";
+            this.addParapetWallToolStripMenuItem.Click += new System.EventHandler(this.addParapetWallToolStripMenuItem_Click);
+            this.addParapetWallToolStripMenuItem.Text = "Add Parapet Wall";
+            // 
             // toolStripSeparator5
             // 
             this.toolStripSeparator5.Name = "toolStripSeparator5";
@@ -769,6 +786,7 @@ namespace MelnoNix
             this.tsm3DModelStairCases,
             this.tsm3DModelRamps,
             this.tsm3DModelRoofs,
+            this.tsm3DModelParapetWalls,
             this.railingToolStripMenuItem,
             this.toolStripSeparator8,
             this.dEnableToolStripMenuItem});
@@ -1021,6 +1039,12 @@ namespace MelnoNix
             this.roofToolStripMenuItem1});
             this.tsm3DModelRoofs.Name = "tsm3DModelRoofs";
             this.tsm3DModelRoofs.Text = "Roo&fs";
+            // 
+            // tsm3DModelParapetWalls
+            // 
+            this.tsm3DModelParapetWalls.Name = "tsm3DModelParapetWalls";
+            this.tsm3DModelParapetWalls.Click += new System.EventHandler(this.tsm3DModelParapetWalls_Click);
+            this.tsm3DModelParapetWalls.Text = "&Parapet Walls";
             // 
             // roofToolStripMenuItem
             // 
@@ -2180,6 +2204,9 @@ namespace MelnoNix
         private System.Windows.Forms.ToolStripMenuItem addRailingToolStripMenuItem;
         private System.Windows.Forms.ToolStripMenuItem addStailcaseRailingToolStripMenuItem;
         private System.Windows.Forms.ToolStripMenuItem addSlabRailingToolStripMenuItem;
+        private System.Windows.Forms.ToolStripMenuItem addParapetWallToolStripMenuItem;
+        private System.Windows.Forms.ToolStripMenuItem tsmMembersAddOpening;
+        private System.Windows.Forms.ToolStripMenuItem tsm3DModelParapetWalls;
         private System.Windows.Forms.ToolStripSeparator toolStripSeparator5;
         private System.Windows.Forms.ToolStripMenuItem tsmMembersCopy;
         private System.Windows.Forms.ToolStripMenuItem controlToolStripMenuItem;

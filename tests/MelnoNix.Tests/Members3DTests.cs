@@ -357,6 +357,46 @@ namespace MelnoNix.Tests
         }
 
         [Fact]
+        public void ParapetWallPickedAsPolylineIsSweptAndItsVolumeIsReported()
+        {
+            SetOnScreenWindow();
+            AcadPicks.AddEntity(Outline(0, 0, 10, 0));
+            // Members > Add Parapet Wall, then 3D Model > Parapet Walls.
+            Menu("addParapetWallToolStripMenuItem_Click");
+            Menu("tsm3DModelParapetWalls_Click");
+            // 0.16 thick from 3.75 to 6 along 10 m.
+            BuildingDBase.PWallRow wall = ds.PWall.Single();
+            Assert.Equal(10 * 0.16 * 2.25, wall.Ext, 6);
+            Assert.Equal(wall.Ext, ((PubWeb)new Report().WebReport()).ProMan.Single(r => r.Activity == "ParaPateWall").Quantity, 6);
+        }
+
+        [Fact]
+        public void OpeningLineAcrossAWallBecomesAnOpeningAtItsDistanceAlongTheWall()
+        {
+            Program.CurrentFloor = ground.ID.ToString();
+            SetOnScreenWindow();
+            Acad.ActiveDocument.Layers.Add("AEC_IntWallCL");
+            Acad.ActiveDocument.ModelSpace.AddLine(new double[] { 0, 0, 0 }, new double[] { 20, 0, 0 }).Layer = "AEC_IntWallCL";
+            AcadPicks.AddEntity(Acad.ActiveDocument.ModelSpace.AddLine(new double[] { 8, 0, 0 }, new double[] { 5, 0, 0 }));
+            int question = 0;
+            PEWizard.Show = (text, caption, buttons, icon) => buttons == MessageBoxButtons.YesNo ? (question++ == 0 ? DialogResult.Yes : DialogResult.No) : DialogResult.OK;
+            EventHandler idle = AnswerDialogsWithOK();
+            try
+            {
+                // Members > Add > Openings: yes, 2.1 high, the line, then no other type.
+                Menu("tsmMembersAddOpening_Click");
+            }
+            finally
+            {
+                Application.Idle -= idle;
+            }
+            BuildingDBase.OpeningRow opening = ds.Opening.Single();
+            Assert.Equal("Ex.WallO 1", opening.LINERow.LN);
+            // 5 from the wall's start, 3 long, 2.1 high, 12 of the wall left.
+            Assert.Equal(new object[] { 5.0, 3.0, 2.1, 12.0 }, new object[] { opening["C2"], opening["C5"], opening["C7"], opening["C8"] });
+        }
+
+        [Fact]
         public void DeleteOverlappingLinesKeepsOneOfEachOutlineOnAnyLayer()
         {
             SetOnScreenWindow();
