@@ -227,7 +227,7 @@ namespace MelnoNix.Tests
         }
 
         // A modal dialog the job opens, answered with OK once it is up, as the user would.
-        private static EventHandler AnswerDialogsWithOK()
+        private void MenuAnsweringDialogs(string handler)
         {
             EventHandler idle = (sender, e) =>
             {
@@ -236,7 +236,14 @@ namespace MelnoNix.Tests
                         f.DialogResult = DialogResult.OK;
             };
             Application.Idle += idle;
-            return idle;
+            try
+            {
+                Menu(handler);
+            }
+            finally
+            {
+                Application.Idle -= idle;
+            }
         }
 
         [Fact]
@@ -247,16 +254,8 @@ namespace MelnoNix.Tests
             AcadArc arc = Acad.ActiveDocument.ModelSpace.AddArc(new double[] { 0, 0, 0 }, 2, 0, Math.PI);
             AcadPicks.AddEntity(arc);
             AcadPicks.AddPoint(2, 0);
-            EventHandler idle = AnswerDialogsWithOK();
-            try
-            {
-                // Members > Add Helical Staircase: the arc, its base point, then the dimensions.
-                Menu("addHelicalstaircaseToolStripMenuItem_Click");
-            }
-            finally
-            {
-                Application.Idle -= idle;
-            }
+            // Members > Add Helical Staircase: the arc, its base point, then the dimensions.
+            MenuAnsweringDialogs("addHelicalstaircaseToolStripMenuItem_Click");
             BuildingDBase.SpecialRow stair = ds.Special.Single();
             Assert.Equal(Math.PI * 2, stair.ARCRow.L, 6);
             Assert.Equal(new[] { 3.0, 0.15, 1.0, 0.15, 1.0 }, new[] { stair.B2X, stair.B2Y, stair.B2Z, stair.CX, stair.CY });
@@ -278,15 +277,13 @@ namespace MelnoNix.Tests
             AcadLWPolyline path = Outline(0, 0, 4, 0);
             AcadPicks.AddEntity(path);
             AcadPicks.AddEntity(Outline(0, 0, 0.05, 0, 0.05, 0.05, 0, 0.05));
-            EventHandler idle = AnswerDialogsWithOK();
             try
             {
                 // Members > Add Railing: its name, the path, then one Normal profile 0.1 thick.
-                Menu("addRailingToolStripMenuItem_Click");
+                MenuAnsweringDialogs("addRailingToolStripMenuItem_Click");
             }
             finally
             {
-                Application.Idle -= idle;
                 InputBox.Ask = savedAsk;
             }
             BuildingDBase.RailngRow railing = ds.Railng.Single();
@@ -312,17 +309,9 @@ namespace MelnoNix.Tests
             BuildingDBase.StairCaseRow flight = ds.StairCase.Single();
             DrawsOnStep("none", null);
             AcadPicks.AddEntity(Outline(0, 0, 0.05, 0, 0.05, 0.05, 0, 0.05));
-            EventHandler idle = AnswerDialogsWithOK();
-            try
-            {
-                // Members > Add Staircase Railing: one Normal post profile 0.1 high, then
-                // group 1, right side, continuous.
-                Menu("addStailcaseRailingToolStripMenuItem_Click");
-            }
-            finally
-            {
-                Application.Idle -= idle;
-            }
+            // Members > Add Staircase Railing: one Normal post profile 0.1 high, then
+            // group 1, right side, continuous.
+            MenuAnsweringDialogs("addStailcaseRailingToolStripMenuItem_Click");
             Assert.Equal(0.05 * 0.05 * 0.1, Acad.ActiveDocument.Blocks.Item("Railing").Cast<AcadEntity>().OfType<Acad3DSolid>().Single().Volume, 9);
             // 3 m at most 0.15 a riser: 21 steps 0.2 deep.
             Assert.Equal(0.2, flight.T, 4);
@@ -380,16 +369,8 @@ namespace MelnoNix.Tests
             AcadPicks.AddEntity(Acad.ActiveDocument.ModelSpace.AddLine(new double[] { 8, 0, 0 }, new double[] { 5, 0, 0 }));
             int question = 0;
             PEWizard.Show = (text, caption, buttons, icon) => buttons == MessageBoxButtons.YesNo ? (question++ == 0 ? DialogResult.Yes : DialogResult.No) : DialogResult.OK;
-            EventHandler idle = AnswerDialogsWithOK();
-            try
-            {
-                // Members > Add > Openings: yes, 2.1 high, the line, then no other type.
-                Menu("tsmMembersAddOpening_Click");
-            }
-            finally
-            {
-                Application.Idle -= idle;
-            }
+            // Members > Add > Openings: yes, 2.1 high, the line, then no other type.
+            MenuAnsweringDialogs("tsmMembersAddOpening_Click");
             BuildingDBase.OpeningRow opening = ds.Opening.Single();
             Assert.Equal("Ex.WallO 1", opening.LINERow.LN);
             // 5 from the wall's start, 3 long, 2.1 high, 12 of the wall left.
