@@ -892,9 +892,9 @@ namespace MelnoNix {
             public int Count { get { return this.Rows.Count; } }
             public LINERow this[int index] { get { return ((LINERow)(this.Rows[index])); } }
             public void AddLINERow(LINERow row) { this.Rows.Add(row); }
-            public LINERow AddLINERow(string Cat, double SX, double SY, double SZ, double EX, double EY, double EZ, string View, string LN, string H, double L, int SID, int C12, int C13, string C14, string C15, string C16, string C17, string C18, double D1, double C20, double C21, double C22, double C23, bool C24, bool C25, bool ACT) {
+            public LINERow AddLINERow(string Cat, double SX, double SY, double SZ, double EX, double EY, double EZ, string View, string LN, string H, double L, int SID, int C12, int C13, string C14, string C15, string C16, string C17, string C18, double D1, double C20, double C21, double D4, double C23, bool C24, bool C25, bool ACT) {
                 LINERow rowLINERow = ((LINERow)(this.NewRow()));
-                object[] columnValuesArray = new object[] {null, Cat, SX, SY, SZ, EX, EY, EZ, View, LN, H, L, SID, C12, C13, C14, C15, C16, C17, C18, D1, C20, C21, C22, C23, C24, C25, ACT};
+                object[] columnValuesArray = new object[] {null, Cat, SX, SY, SZ, EX, EY, EZ, View, LN, H, L, SID, C12, C13, C14, C15, C16, C17, C18, D1, C20, C21, D4, C23, C24, C25, ACT};
                 rowLINERow.ItemArray = columnValuesArray;
                 this.Rows.Add(rowLINERow);
                 return rowLINERow;
@@ -947,7 +947,7 @@ namespace MelnoNix {
                 base.Columns.Add(this.columnD1 = new DataColumn("D1", typeof(double)) { DefaultValue = 0D });
                 base.Columns.Add(new DataColumn("C20", typeof(double)) { DefaultValue = 0D });
                 base.Columns.Add(new DataColumn("C21", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(new DataColumn("C22", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(new DataColumn("D4", typeof(double)) { DefaultValue = 0D });
                 base.Columns.Add(new DataColumn("C23", typeof(double)) { DefaultValue = 0D });
                 base.Columns.Add(new DataColumn("C24", typeof(bool)) { DefaultValue = false });
                 base.Columns.Add(new DataColumn("C25", typeof(bool)) { DefaultValue = false });

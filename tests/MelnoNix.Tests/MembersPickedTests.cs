@@ -50,6 +50,50 @@ namespace MelnoNix.Tests
         }
 
         [Fact]
+        public void WholeBuildingExtrudesTheMembersOfEveryStorey()
+        {
+            AddColumn(ground, "C1", 0);
+            AddColumn(first, "C1", 0);
+            BuildingDBase.PLINERow pl = ds.PLINE.AddPLINERow("Slab", "0;0;6;0;6;4;0;4;", "0;0;0;0;", "", 24, 20, 0, 0, "S1", "", "", 0, "", 0, 0, 0, 0, 0, false, true, "G1", "S1", true);
+            ds.SLAB.AddSLABRow(first, "S1", first.SLF, first.SLT, pl.P, pl.A, true, 3.6, "SLAB", "", pl, "Total Area", form.dsDefaults.Options[0].RFSlab);
+            SetOnScreenWindow();
+            // 3D Model > Whole Building.
+            Menu("allToolStripMenuItem_Click");
+            Assert.Equal(0.3 * 0.4 * 3, Solids("AEC_Ground_Columns").Single().Volume, 6);
+            Assert.Equal(0.3 * 0.4 * 3, Solids("AEC_First_Columns").Single().Volume, 6);
+            Assert.Equal(24 * 0.15, Solids("AEC_First_SLAB").Single().Volume, 6);
+        }
+
+        [Fact]
+        public void AddRoofStaysBehindTheLicenceGate()
+        {
+            Program.CurrentFloor = ground.ID.ToString();
+            AcadPicks.AddEntity(Outline(0, 0, 6, 0, 6, 4, 0, 4));
+            // Members > Add Roof, unlicensed: the message, no roof and the pick left unused.
+            Menu("addRoofToolStripMenuItem_Click");
+            Assert.Contains(ProESTMDI.msgDongle, said);
+            Assert.Empty(ds.RoofVally);
+            Assert.Equal(1, AcadPicks.Count);
+        }
+
+        [Fact]
+        public void GableRoofIsBuiltFromItsOutlineRidgeAndSlopes()
+        {
+            // A 6 x 4 outline on the first floor, its ridge 1 high along y = 2, one slope from
+            // each corner to the nearer ridge end (as a licensed Add Roof leaves them).
+            BuildingDBase.PLINERow outline = ds.PLINE.AddPLINERow("Roof", "0;0;6;0;6;4;0;4;", "0;0;0;0;", "", 24, 20, 6, 4, "", "", "", 0, "", 0, 0, 0, 0, 0, false, true, "et", "Roof1", true);
+            ds.LINE.AddLINERow("Ridge", 0, 2, 0, 6, 2, 0, "Roof", "R1", "", 6, outline.ID, 0, 0, "", "", "", "", "", 0, 0, 0, 1.0, 0, false, false, true);
+            foreach (double[] c in new[] { new double[] { 0, 0, 0, 2 }, new double[] { 0, 4, 0, 2 }, new double[] { 6, 0, 6, 2 }, new double[] { 6, 4, 6, 2 } })
+                ds.LINE.AddLINERow("Slope", c[0], c[1], 0, c[2], c[3], 0, "Roof", "S", "", 2, outline.ID, 0, 0, "", "", "", "", "", 0, 0, 0, 0, 0, false, false, true);
+            BuildingDBase.RoofVallyRow roof = ds.RoofVally.AddRoofVallyRow("Roof1", outline, first.ID, first.CLF, first.CLF + 1.0, 0, 0, 0, 0.1, true, 0);
+            SetOnScreenWindow();
+            // 3D Model > Roofs: two slopes 6 x sqrt(5) and two gable ends 4 x 1 / 2.
+            Menu("roofToolStripMenuItem_Click");
+            Assert.Equal(2 * 6 * Math.Sqrt(5) + 4, roof.A, 6);
+            Assert.NotEmpty(Solids("AEC_3DRoof"));
+        }
+
+        [Fact]
         public void OpenAreaExcavationDrawnOnTheScratchPadBecomesARegion()
         {
             SetOnScreenWindow();
