@@ -94,6 +94,23 @@ namespace MelnoNix.Tests
         }
 
         [Fact]
+        public void FoundationLevelManagerEditsTheFootingsLevels()
+        {
+            BuildingDBase.FootingsRow f = ds.Footings.NewFootingsRow(); f.CN = "F1"; f.LF = -1.5; f.LT = -1.0; f.ACT = true; ds.Footings.AddFootingsRow(f);
+            // Members > Foundation Level Manager: the footing's level from typed as -1.8.
+            using (var manager = new FoundationLevelManager())
+            {
+                manager.Show();
+                var grid = (System.Windows.Forms.DataGridView)manager.Controls.Find("dgvFootings", true).Single();
+                Assert.Equal("F1", grid.Rows[0].Cells["CN"].Value);
+                grid.Rows[0].Cells["LF"].Value = -1.8;
+                grid.EndEdit();
+                manager.BindingContext[grid.DataSource].EndCurrentEdit();
+            }
+            Assert.Equal(-1.8, f.LF);
+        }
+
+        [Fact]
         public void OpenAreaExcavationDrawnOnTheScratchPadBecomesARegion()
         {
             SetOnScreenWindow();
