@@ -459,11 +459,18 @@ namespace MelnoNix
 
         private void addStailcaseRailingToolStripMenuItem_Click(object sender, EventArgs e)
         {
-            // The posts' profiles are drawn first and built into the "Railing" block the flights take.
-            AutoCADUtil.RailingPost(ref Program.objACAD);
-            double VolRailing;
-            AutoCADUtil.Railing3D(ref Program.objACAD, "", out VolRailing);
-            AutoCADUtil.RailingStaircase(ref Program.objACAD);
+            try
+            {
+                // The posts' profiles are drawn first and built into the "Railing" block the flights take.
+                AutoCADUtil.RailingPost(ref Program.objACAD);
+                double VolRailing;
+                AutoCADUtil.Railing3D(ref Program.objACAD, "", out VolRailing);
+                AutoCADUtil.RailingStaircase(ref Program.objACAD);
+            }
+            catch (Exception ex)
+            {
+                ErrorSystem.TraceService("Error Message : " + ex.Message + ", Method Name : " + MethodInfo.GetCurrentMethod().Name.ToString() + ", Time : " + DateTime.Now);
+            }
         }
 
         private void addSlabRailingToolStripMenuItem_Click(object sender, EventArgs e)
@@ -480,8 +487,15 @@ namespace MelnoNix
 
         private void tsm3DModelParapetWalls_Click(object sender, EventArgs e)
         {
-            LoadAutoCAD();
-            AutoCADUtil.Perepate3D(ref Program.objACAD);
+            try
+            {
+                LoadAutoCAD();
+                AutoCADUtil.Perepate3D(ref Program.objACAD);
+            }
+            catch (Exception ex)
+            {
+                ErrorSystem.TraceService("Error Message : " + ex.Message + ", Method Name : " + MethodInfo.GetCurrentMethod().Name.ToString() + ", Time : " + DateTime.Now);
+            }
         }
 
         private void tsmMembersAddOpening_Click(object sender, EventArgs e)
