@@ -32,6 +32,9 @@ namespace MelnoNix.Tests
             using (var form = new ProESTMDI())
             {
                 var db = form.dsbuildingDBase;
+                // Finishes 2 and live load 4 kN/m2, whatever the options in force hold.
+                form.dsReBarOptions.General[0].DeadLoad = 2;
+                form.dsReBarOptions.General[0].LiveLoad = 4;
                 var slab = Grid(form, 3);
                 var fd = slab.FDRow;
                 ProESTMDI.GetSlabPits(fd, slab);
