@@ -188,7 +188,7 @@ Partial Public Class RCDesign
         Stservo = RC.fck.value
         gc = RC.gc
         gs = RC.gs
-        Ds = D - cover
+        Ds = D - cover - dia / 2
         BarDia = RC.fy.value
         ec = RC.Ec.value
         Es = RC.Es.value
