@@ -226,23 +226,21 @@ namespace MelnoNix.Tests
             Assert.Equal(2, Solids("AEC_3D_Diaphram").Length);
         }
 
-        // A modal dialog the job opens, answered with OK once it is up, as the user would.
+        // A modal dialog the job opens, answered with OK once it is up, as the user would. A timer,
+        // not Application.Idle: idle may come once before the dialog is up, and then nothing wakes
+        // the dialog's loop again, so the test waited for ever; the ticks go on till it is closed.
         private void MenuAnsweringDialogs(string handler)
         {
-            EventHandler idle = (sender, e) =>
+            using (var answer = new System.Windows.Forms.Timer { Interval = 50 })
             {
-                foreach (Form f in Application.OpenForms.Cast<Form>().ToArray())
-                    if (f is ValueDialog && f.Visible)
-                        f.DialogResult = DialogResult.OK;
-            };
-            Application.Idle += idle;
-            try
-            {
+                answer.Tick += (sender, e) =>
+                {
+                    foreach (Form f in Application.OpenForms.Cast<Form>().ToArray())
+                        if (f is ValueDialog && f.Visible)
+                            f.DialogResult = DialogResult.OK;
+                };
+                answer.Start();
                 Menu(handler);
-            }
-            finally
-            {
-                Application.Idle -= idle;
             }
         }
 
