@@ -401,9 +401,6 @@ namespace MelnoNix
         {
             try
             {
-                // Accepting changes first marks the current defaults as unchanged, so only edits
-                // made in the dialog show up as pending changes afterwards.
-                ME.dsDefaults.AcceptChanges();
                 Options objOptions = new Options();
                 objOptions.ShowDialog();
             }

@@ -117,6 +117,7 @@ namespace MelnoNix
                 defaults.Data = dsDefaults;
                 WriteProject(SavePath, data, defaults);
                 dsbuildingDBase.AcceptChanges();
+                dsDefaults.AcceptChanges();
                 try
                 {
                     if (Program.objACAD != null)

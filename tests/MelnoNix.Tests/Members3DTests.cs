@@ -77,7 +77,7 @@ namespace MelnoNix.Tests
             using (var names = new ReferenceNames())
             {
                 DataGridView grid = (DataGridView)names.Controls["dgvRefNames"];
-                Assert.Equal("R1", grid.Rows[0].Cells[0].Value);
+                Assert.Equal("R01", grid.Rows[0].Cells[0].Value);
                 grid.Rows[0].Cells[1].Value = "A";
                 Click(names, "btnOK");
             }

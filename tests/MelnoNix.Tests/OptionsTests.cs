@@ -2,6 +2,7 @@ using System;
 using System.Data;
 using System.IO;
 using System.Linq;
+using System.Windows.Forms;
 using Xunit;
 
 // The main window is one per program (static ME and application path): its tests run one at a time.
@@ -39,6 +40,43 @@ namespace MelnoNix.Tests
                     Assert.Equal(counts, o.Tables.Cast<DataTable>().Select(t => t.TableName + t.Rows.Count).ToArray());
                     Assert.Equal("H", o.RebarShapes.FindByCode(0).GetLugsRows()[0].Offset);
                     Assert.Equal(45.0, o.SlabDefaults[1].MSA);
+                }
+            }
+            finally
+            {
+                ProESTMDI.strApplicationPath = saved;
+                Directory.Delete(dir, true);
+            }
+        }
+
+        [Fact]
+        public void CancelAfterAnEarlierSaveKeepsTheSavedOptionPendingForTheProject()
+        {
+            string dir = Path.Combine(Path.GetTempPath(), "melnonix-" + Guid.NewGuid().ToString("N")) + Path.DirectorySeparatorChar;
+            Directory.CreateDirectory(dir);
+            string saved = ProESTMDI.strApplicationPath;
+            ProESTMDI.strApplicationPath = dir;
+            try
+            {
+                using (var main = new ProESTMDI())
+                {
+                    main.dsDefaults.Options[0].TextSize = 0.2;
+                    main.dsDefaults.AcceptChanges();
+                    Action<string, double, string> options = (handler, size, button) => OtherWindowsTests.MenuAnswering<Options>(main, handler, f =>
+                    {
+                        ((DataGridView)f.Controls.Find("dgvProject", true).Single()).Rows[0].Cells["TextSize"].Value = size;
+                        ((Button)f.Controls.Find(button, true).Single()).PerformClick();
+                    });
+                    // Tools > Options: 0.35, Save; then Project > Options and Tools > Options: 0.5, Cancel.
+                    options("optionsToolStripMenuItem_Click", 0.35, "btnSave");
+                    options("tsmProjectOptions_Click", 0.5, "btnCancel");
+                    options("optionsToolStripMenuItem_Click", 0.5, "btnCancel");
+                    Assert.Equal(0.35, main.dsDefaults.Options[0].TextSize);
+                    // What Close asks about before offering to save; the project's save settles it.
+                    Assert.True(main.dsDefaults.HasChanges());
+                    main.SavePath = dir + "P.3rb";
+                    main.Save();
+                    Assert.False(main.dsDefaults.HasChanges());
                 }
             }
             finally

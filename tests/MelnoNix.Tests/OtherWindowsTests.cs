@@ -1,6 +1,7 @@
 using System;
 using System.IO;
 using System.Linq;
+using System.Reflection;
 using System.Windows.Forms;
 using Xunit;
 
@@ -8,6 +9,56 @@ namespace MelnoNix.Tests
 {
     public class OtherWindowsTests
     {
+        // A menu item's handler of the main window, its dialog answered once it is up, as the user would.
+        internal static void MenuAnswering<T>(ProESTMDI main, string handler, Action<T> answer) where T : Form
+        {
+            bool answered = false;
+            EventHandler idle = (sender, e) =>
+            {
+                T f = Application.OpenForms.OfType<T>().FirstOrDefault(x => x.Visible);
+                if (f == null || answered) return;
+                answered = true;
+                answer(f);
+            };
+            Application.Idle += idle;
+            try
+            {
+                typeof(ProESTMDI).GetMethod(handler, BindingFlags.NonPublic | BindingFlags.Instance).Invoke(main, new object[] { null, EventArgs.Empty });
+            }
+            finally
+            {
+                Application.Idle -= idle;
+            }
+            Assert.True(answered, handler);
+        }
+
+        [Fact]
+        public void RenamingOneReferenceLineChangesOnlyThatLinesName()
+        {
+            ReferenceNames.htRefLines.Clear();
+            using (var main = new ProESTMDI())
+            {
+                var lines = main.dsbuildingDBase.RfLines;
+                lines.AddRfLinesRow("ALL", "ALL", 0, "", 0, 0, 0, 0);
+                foreach (string code in new[] { "R01", "C01", "R02", "C02" })
+                    lines.AddRfLinesRow(code, code, 1, "", 0, 0, 0, 0);
+                // Tools > Reference Names: C01 is called "Grid A".
+                object[] shown = null;
+                MenuAnswering<ReferenceNames>(main, "refLinesToolStripMenuItem_Click", f =>
+                {
+                    DataGridView grid = (DataGridView)f.Controls["dgvRefNames"];
+                    shown = grid.Rows.Cast<DataGridViewRow>().Where(r => !r.IsNewRow).Select(r => r.Cells[0].Value).ToArray();
+                    grid.Rows[1].Cells[1].Value = "Grid A";
+                    ((Button)f.Controls["btnOK"]).PerformClick();
+                });
+                Assert.Equal(new object[] { "R01", "C01", "R02", "C02" }, shown);
+                Assert.Equal(new object[] { "ALL", "R01", "Grid A", "R02", "C02" }, lines.Rows.Cast<System.Data.DataRow>().Select(r => r["C1"]));
+                // The pile naming's keys ("R" + the line's counter) name the first line listed.
+                Assert.Equal("R01", ReferenceNames.htRefLines["R1"]);
+                Assert.Equal(2, ReferenceNames.htRefLines.Count);
+            }
+        }
+
         [Fact]
         public void FeedbackSendAddsTheCommentsToTheFeedbackFile()
         {
