@@ -13,21 +13,18 @@ namespace MelnoNix.Tests
         internal static void MenuAnswering<T>(ProESTMDI main, string handler, Action<T> answer) where T : Form
         {
             bool answered = false;
-            EventHandler idle = (sender, e) =>
+            // On a timer's ticks, as Members3DTests.MenuAnsweringDialogs does.
+            using (var timer = new System.Windows.Forms.Timer { Interval = 50 })
             {
-                T f = Application.OpenForms.OfType<T>().FirstOrDefault(x => x.Visible);
-                if (f == null || answered) return;
-                answered = true;
-                answer(f);
-            };
-            Application.Idle += idle;
-            try
-            {
+                timer.Tick += (sender, e) =>
+                {
+                    T f = Application.OpenForms.OfType<T>().FirstOrDefault(x => x.Visible);
+                    if (f == null || answered) return;
+                    answered = true;
+                    answer(f);
+                };
+                timer.Start();
                 typeof(ProESTMDI).GetMethod(handler, BindingFlags.NonPublic | BindingFlags.Instance).Invoke(main, new object[] { null, EventArgs.Empty });
-            }
-            finally
-            {
-                Application.Idle -= idle;
             }
             Assert.True(answered, handler);
         }
