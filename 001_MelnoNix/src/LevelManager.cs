@@ -12,7 +12,8 @@ namespace MelnoNix
     /// shows the grid of that member table for the storey. The grid last shown or entered is
     /// dgvCurrent, and its selected row gives CurColID, CurBeamID, CurSlabID and CurSlabPitID,
     /// which the detailing, design and schedule commands read. ControlDownCopy copies the shown
-    /// members of the storey to the storey below, above, or all others.
+    /// members of the storey to the storey below, above, or all others. The Storeys button shows
+    /// every storey's levels (FD) for editing; members added afterwards take them.
     /// </summary>
     public partial class LevelManager : Form
     {
@@ -29,9 +30,10 @@ namespace MelnoNix
         public Button btnDoors;
         public Button btnSlab;
         public Button btnStairCase;
+        public Button btnStoreys;
         private ComboBox cmbFloors;
         private Panel pnlGrids;
-        private DataGridView dgvFootings, dgvColumns, dgvCaps, dgvBeams, dgvOuterWalls, dgvWalls, dgvOpenings, dgvSlab, dgvSlabPits, dgvStairCase;
+        private DataGridView dgvStoreys, dgvFootings, dgvColumns, dgvCaps, dgvBeams, dgvOuterWalls, dgvWalls, dgvOpenings, dgvSlab, dgvSlabPits, dgvStairCase;
         private readonly List<DataGridView> grids = new List<DataGridView>();
 
         public LevelManager()
@@ -167,7 +169,7 @@ namespace MelnoNix
 
         private void MarkButton(Button btn)
         {
-            foreach (Button b in new Button[] { btnFootings, btnColumns, btnBeam, btnWalls, btnDoors, btnSlab, btnStairCase })
+            foreach (Button b in new Button[] { btnStoreys, btnFootings, btnColumns, btnBeam, btnWalls, btnDoors, btnSlab, btnStairCase })
             {
                 b.BackColor = SystemColors.Control;
                 b.ForeColor = SystemColors.ControlText;
@@ -177,6 +179,7 @@ namespace MelnoNix
             btn.ForeColor = Color.OrangeRed;
         }
 
+        public void sdStoreys() { ShowGrids(dgvStoreys); }
         public void sdFooting() { ShowGrids(dgvFootings); }
         public void sdColumns() { ShowGrids(dgvColumns); }
         public void sdColumnCpitals() { MarkButton(null); ShowGrids(dgvCaps); }
@@ -345,6 +348,7 @@ namespace MelnoNix
             pnlGrids = new Panel { Name = "pnlGrids", Dock = DockStyle.Fill };
             cmbFloors = new ComboBox { Name = "cmbFloors", Dock = DockStyle.Top, DropDownStyle = ComboBoxStyle.DropDownList };
             cmbFloors.SelectedIndexChanged += new EventHandler(cmbFloors_SelectedIndexChanged);
+            btnStoreys = NewButton("btnStoreys", "Storeys", sdStoreys);
             btnFootings = NewButton("btnFootings", "Footings", sdFooting);
             btnColumns = NewButton("btnColumns", "Columns", sdColumns);
             btnBeam = NewButton("btnBeam", "Beams", sdBeams);
@@ -353,11 +357,12 @@ namespace MelnoNix
             btnSlab = NewButton("btnSlab", "Slabs", sdSlab);
             btnStairCase = NewButton("btnStairCase", "Staircases", sdStairCase);
             // Docked to the top in reverse order, so the list shows first and the buttons below it.
-            pnlLeft.Controls.AddRange(new Control[] { btnStairCase, btnSlab, btnDoors, btnWalls, btnBeam, btnColumns, btnFootings, cmbFloors });
+            pnlLeft.Controls.AddRange(new Control[] { btnStairCase, btnSlab, btnDoors, btnWalls, btnBeam, btnColumns, btnFootings, btnStoreys, cmbFloors });
             Controls.Add(pnlGrids);
             Controls.Add(pnlLeft);
             if (ProESTMDI.ME != null && ProESTMDI.ME.dsbuildingDBase != null)
             {
+                dgvStoreys = NewGrid("dgvStoreys", DB.FD);
                 dgvFootings = NewGrid("dgvFootings", DB.Footings);
                 dgvColumns = NewGrid("dgvColumns", DB.COL);
                 dgvCaps = NewGrid("dgvCaps", DB.CAPS);

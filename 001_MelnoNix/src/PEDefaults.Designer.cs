@@ -133,6 +133,7 @@ namespace ProESTPlus {
             private DataColumn columnRFRoof;
             private DataColumn columnRFHBWall;
             private DataColumn columnStairCase;
+            private DataColumn columnStoreyHt;
             public OptionsDataTable() {
                 this.TableName = "Options";
                 this.BeginInit();
@@ -165,6 +166,7 @@ namespace ProESTPlus {
             public DataColumn RFRoofColumn { get { return this.columnRFRoof; } }
             public DataColumn RFHBWallColumn { get { return this.columnRFHBWall; } }
             public DataColumn StairCaseColumn { get { return this.columnStairCase; } }
+            public DataColumn StoreyHtColumn { get { return this.columnStoreyHt; } }
             [global::System.ComponentModel.Browsable(false)]
             public int Count { get { return this.Rows.Count; } }
             public OptionsRow this[int index] { get { return ((OptionsRow)(this.Rows[index])); } }
@@ -193,6 +195,7 @@ namespace ProESTPlus {
                 this.columnRFRoof = base.Columns["RFRoof"];
                 this.columnRFHBWall = base.Columns["RFHBWall"];
                 this.columnStairCase = base.Columns["StairCase"];
+                this.columnStoreyHt = base.Columns["StoreyHt"];
             }
             private void InitClass() {
                 base.Columns.Add(this.columnDatam = new DataColumn("Datam", typeof(double)) { DefaultValue = 0D });
@@ -212,6 +215,7 @@ namespace ProESTPlus {
                 base.Columns.Add(this.columnRFRoof = new DataColumn("RFRoof", typeof(double)) { DefaultValue = 80D });
                 base.Columns.Add(this.columnRFHBWall = new DataColumn("RFHBWall", typeof(double)) { DefaultValue = 60D });
                 base.Columns.Add(this.columnStairCase = new DataColumn("StairCase", typeof(double)) { DefaultValue = 100D });
+                base.Columns.Add(this.columnStoreyHt = new DataColumn("StoreyHt", typeof(double)) { DefaultValue = 3D });
             }
             public OptionsRow NewOptionsRow() { return ((OptionsRow)(this.NewRow())); }
             protected override DataRow NewRowFromBuilder(DataRowBuilder builder) { return new OptionsRow(builder); }
@@ -238,6 +242,7 @@ namespace ProESTPlus {
             public double RFRoof { get { return ((double)(this[this.tableOptions.RFRoofColumn])); } set { this[this.tableOptions.RFRoofColumn] = value; } }
             public double RFHBWall { get { return ((double)(this[this.tableOptions.RFHBWallColumn])); } set { this[this.tableOptions.RFHBWallColumn] = value; } }
             public double StairCase { get { return ((double)(this[this.tableOptions.StairCaseColumn])); } set { this[this.tableOptions.StairCaseColumn] = value; } }
+            public double StoreyHt { get { return ((double)(this[this.tableOptions.StoreyHtColumn])); } set { this[this.tableOptions.StoreyHtColumn] = value; } }
         }
     }
 }

@@ -1,4 +1,5 @@
 using System;
+using System.Data;
 using System.Drawing;
 using System.Globalization;
 using System.Windows.Forms;
@@ -117,8 +118,11 @@ namespace MelnoNix
                 case 0:
                     Program.isSetOnScreenWinPoints = false;
                     AutoCADUtil.SetONScreenWindow(ref Program.objACAD, ref Program.isSetOnScreenWinPoints, ref Program.TopLeftPoint, ref Program.BottomRightPoint);
+                    if (!Program.isSetOnScreenWinPoints)
+                        throw new InvalidOperationException("the floor's window needs its top left and bottom right corners.");
                     BuildingDBase.FDRow fd = ProESTMDI.ME.dsbuildingDBase.FD.NewFDRow();
                     fd.FN = txtFloor.Text.Trim();
+                    StartLevels(fd);
                     ProESTMDI.ME.dsbuildingDBase.FD.AddFDRow(fd);
                     Program.CurrentFloor = fd.ID.ToString();
                     break;
@@ -143,6 +147,23 @@ namespace MelnoNix
                         double.Parse(txtOHeight.Text, CultureInfo.CurrentCulture), txtOName.Text.Trim(), double.Parse(txtOOffset.Text, CultureInfo.CurrentCulture));
                     break;
             }
+        }
+
+        /// <summary>
+        /// A new storey's levels: it stands on the top of the highest storey (0 for the first) and
+        /// is the options' storey height high, its beams and slab at its top at the least beam
+        /// depth, slab depth and beam width of the geometry limitations. The level manager's
+        /// Storeys grid edits them.
+        /// </summary>
+        private static void StartLevels(BuildingDBase.FDRow fd)
+        {
+            DataRow[] below = ProESTMDI.ME.dsbuildingDBase.FD.Select("", "CLF DESC");
+            DBOptions.GeometrySpecRow g = ProESTMDI.ME.dsReBarOptions.GeometrySpec[0];
+            fd.CLF = below.Length > 0 ? ((BuildingDBase.FDRow)below[0]).CLT : 0;
+            fd.CLT = fd.BLT = fd.SLF = fd.CLF + ProESTMDI.ME.dsDefaults.Options[0].StoreyHt;
+            fd.BLF = fd.CLT - g.BeamMinD;
+            fd.SLT = fd.CLT - g.SlabMinD;
+            fd.BT = g.BeamMinW;
         }
 
         /// <summary>

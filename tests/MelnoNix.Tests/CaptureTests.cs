@@ -2,8 +2,10 @@ using System;
 using System.Collections.Generic;
 using System.IO;
 using System.Linq;
+using System.Reflection;
 using System.Windows.Forms;
 using Autodesk.AutoCAD.Interop;
+using Autodesk.AutoCAD.Interop.Common;
 using Xunit;
 
 namespace MelnoNix.Tests
@@ -71,6 +73,74 @@ namespace MelnoNix.Tests
                 PEWizard.Show = show;
                 Program.objACAD = null;
                 ImportFromDXF.SlabLayerName = "None";
+            }
+        }
+
+        [Fact]
+        public void CapturedStoreyStartsFromTheStoreyHeightAndTheLevelsEnteredInTheLevelManagerReachItsColumns()
+        {
+            var show = PEWizard.Show;
+            string said = "";
+            PEWizard.Show = (m, t, b, i) => { said += m + "\n"; return b == MessageBoxButtons.YesNo ? DialogResult.No : b == MessageBoxButtons.RetryCancel ? DialogResult.Cancel : DialogResult.OK; };
+            try
+            {
+                using (var mdi = new ProESTMDI())
+                {
+                    Program.objACAD = new AcadApplication();
+                    AcadPicks.Clear();
+                    mdi.dsDefaults.Options[0].StoreyHt = 3.2;
+                    DBOptions.GeometrySpecRow geometry = mdi.dsReBarOptions.GeometrySpec[0];
+                    geometry.BeamMinW = 0.23; geometry.BeamMinD = 0.45; geometry.SlabMinD = 0.15;
+                    var wizard = new StandardDWGWizard();
+                    MethodInfo next = typeof(StandardDWGWizard).GetMethod("btnNext_Click", BindingFlags.NonPublic | BindingFlags.Instance);
+
+                    // Step 1, Next, the window's first corner cancelled with Esc: no floor, step 1 again.
+                    next.Invoke(wizard, new object[] { null, EventArgs.Empty });
+                    Assert.Contains("The step was not completed", said);
+                    Assert.Empty(mdi.dsbuildingDBase.FD);
+                    Assert.StartsWith("Step 1 ", wizard.Controls.OfType<Label>().First().Text);
+                    // Both corners picked: the floor from 0 to the storey height, beams and slab at its top.
+                    AcadPicks.AddPoint(-10, 10);
+                    AcadPicks.AddPoint(10, -10);
+                    next.Invoke(wizard, new object[] { null, EventArgs.Empty });
+                    Assert.StartsWith("Step 2 ", wizard.Controls.OfType<Label>().First().Text);
+                    BuildingDBase.FDRow fd = mdi.dsbuildingDBase.FD.Single();
+                    Assert.Equal(new[] { 0, 3.2, 2.75, 3.2, 3.2, 3.05, 0.23 },
+                        new[] { fd.CLF, fd.CLT, fd.BLF, fd.BLT, fd.SLF, fd.SLT, fd.BT }.Select(v => Math.Round(v, 6)));
+
+                    // Level manager > Storeys: the storey's columns typed as from 0.45 to 4.05.
+                    mdi.Show();
+                    using (var lm = new LevelManager())
+                    {
+                        lm.MdiParent = mdi;
+                        lm.Show();
+                        Control storeys = lm.Controls.Find("btnStoreys", true).Single();
+                        typeof(Button).GetMethod("OnClick", BindingFlags.NonPublic | BindingFlags.Instance).Invoke(storeys, new object[] { EventArgs.Empty });
+                        DataGridView grid = LevelManager.dgvCurrent;
+                        Assert.Equal("dgvStoreys", grid.Name);
+                        grid.Rows[0].Cells["CLF"].Value = 0.45;
+                        grid.Rows[0].Cells["CLT"].Value = 4.05;
+                        grid.EndEdit();
+                        lm.BindingContext[grid.DataSource].EndCurrentEdit();
+                    }
+
+                    // Members > Add Column > General Columns (a 0.4 square), then 3D Model > Active Storey.
+                    AcadLWPolyline outline = Program.objACAD.ActiveDocument.ModelSpace.AddLightWeightPolyline(new double[] { -0.2, -0.2, 0.2, -0.2, 0.2, 0.2, -0.2, 0.2 });
+                    outline.Closed = true;
+                    AcadPicks.AddEntity(outline);
+                    AcadPicks.AddPoint(0, 0);
+                    typeof(ProESTMDI).GetMethod("generalColumnsToolStripMenuItem_Click", BindingFlags.NonPublic | BindingFlags.Instance).Invoke(mdi, new object[] { null, EventArgs.Empty });
+                    BuildingDBase.COLRow col = fd.GetCOLRows().Single();
+                    Assert.Equal(new[] { 0.45, 4.05 }, new[] { col.LF, col.LT });
+                    typeof(ProESTMDI).GetMethod("activeToolStripMenuItem_Click", BindingFlags.NonPublic | BindingFlags.Instance).Invoke(mdi, new object[] { null, EventArgs.Empty });
+                    Acad3DSolid solid = Program.objACAD.ActiveDocument.ModelSpace.Cast<AcadEntity>().OfType<Acad3DSolid>().Single(x => x.Layer == "AEC_Ground Floor_Columns");
+                    Assert.Equal(0.16 * 3.6, solid.Volume, 6);
+                }
+            }
+            finally
+            {
+                PEWizard.Show = show;
+                Program.objACAD = null;
             }
         }
     }
