@@ -568,7 +568,7 @@ public partial class AutoCADUtil
 
                 // Vol covers all steps plus the ramp, in drawing units cubed.
                 drSpecal.Vol = sum;
-                pObj.Delete(); pObj.Delete();
+                pObj.Delete();
                 acadRegion2.Delete(); acadRegion1.Delete();
             }
         }//drawstair3d

@@ -384,8 +384,8 @@ namespace MelnoNix
         /// picking). Each flight keeps or gets its LINE row ("StairCase", on AEC_StairCaseLines)
         /// and a StairCase row of the floor in the next group: from the floor's column bottom to
         /// its top, in risers of at most the standard riser height, with the standard tread, a
-        /// 1.0 wide flight and a 0.15 thick waist slab, a railing on the right side. The rows are
-        /// then edited in the level manager.
+        /// 1.0 wide flight and a 0.15 thick waist slab, a railing on the right side (its landing
+        /// posts a standard tread apart). The rows are then edited in the level manager.
         /// </summary>
         public static void AddStairCase(ref IAcadApplication objACAD, BuildingDBase.FDRow drFloor)
         {
@@ -453,6 +453,7 @@ namespace MelnoNix
                 drStair.WSW = 1.0;
                 drStair.WST = 0.15;
                 drStair.Space = 0.05;
+                drStair.WSpace = drOptions.TreadWidth;
                 drStair.Side = "Right Side";
                 drStair.Post = "Continuous";
                 drStair.WReq = true;

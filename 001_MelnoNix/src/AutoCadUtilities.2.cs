@@ -217,7 +217,7 @@ namespace MelnoNix
 				if (Math.Round(EntityPnt[0], 5) == Math.Round(cPnt[0], 5) & Math.Round(EntityPnt[1], 5) == Math.Round(cPnt[1], 5))
 				{
 
-					RampArcPath0 = objACAD.ActiveDocument.ModelSpace.AddArc(RampArcPath.Center, drArc.R - FlightWidth / 2, drArc.SA + (stepAngle) * j, drArc.SA + (stepAngle) * (j + 1) + ovDist);
+					RampArcPath0 = objACAD.ActiveDocument.ModelSpace.AddArc(RampArcPath.Center, drArc.R, drArc.SA + (stepAngle) * j, drArc.SA + (stepAngle) * (j + 1) + ovDist);
 				}
 				else
 				{

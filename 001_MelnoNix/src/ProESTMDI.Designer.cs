@@ -437,6 +437,12 @@ namespace MelnoNix
 
                 }
             }
+            // The storey's staircase layer and step colour, as the active storey's staircases take them.
+            AutoCADUtil.SetONScreenWindow(ref Program.objACAD, ref Program.isSetOnScreenWinPoints, ref Program.TopLeftPoint, ref Program.BottomRightPoint);
+            AutoCADUtil.ManagerLayer(ref Program.objACAD, FD.FN + "_StairCase", Autodesk.AutoCAD.Interop.Common.AcColor.acCyan, Program.TopLeftPoint, Program.BottomRightPoint);
+            Program.objACAD.ActiveDocument.ActiveLayer = Program.objACAD.ActiveDocument.Layers.Item("AEC_" + FD.FN + "_StairCase");
+            Autodesk.AutoCAD.Interop.Common.AcadAcCmColor acColor = (Autodesk.AutoCAD.Interop.Common.AcadAcCmColor)Program.objACAD.GetInterfaceObject("AutoCAD.AcCmColor." + Program.objACAD.Version.ToString().Substring(0, Program.objACAD.Version.ToString().IndexOf(".")));
+            acColor.SetRGB(230, 230, 230);
             int g = 0;
             foreach (string slabType in slabTypesList)
             {
@@ -448,6 +454,30 @@ namespace MelnoNix
                     rbfA = (MelnoNix.BuildingDBase.StairCaseRow)MyRowS[i];
                     try
                     {
+                        // One flight as StairCaseDivide extrudes it: whole risers of at most the
+                        // DT row's RZR over LT - LF, a step block per riser up the flight line,
+                        // then the waist slab (top at the step line) along that line.
+                        AutoCADUtil.MakeBlock_Step(ref Program.objACAD, acColor, rbfA.SCN);
+                        rbfA.R = Math.Round((rbfA.LT - rbfA.LF) / (Math.Round((rbfA.LT - rbfA.LF) / Convert.ToDouble(ME.dsbuildingDBase.DT.Rows[0]["RZR"]), 0) + 1), 5);
+                        double Risers = (rbfA.LT - rbfA.LF) / rbfA.R;
+                        rbfA.T = rbfA.FL / Risers;
+                        double[] Pt = { rbfA.LINERow.SX, rbfA.LINERow.SY, rbfA.LF };
+                        Autodesk.AutoCAD.Interop.Common.AcadLine lnStair = Program.objACAD.ActiveDocument.ModelSpace.AddLine(Pt, new double[] { rbfA.LINERow.EX, rbfA.LINERow.EY, rbfA.LT });
+                        for (int k = 0; k < Convert.ToInt32(Risers); k++)
+                        {
+                            AutoCADUtil.AddBlock_step(ref Program.objACAD, Pt, rbfA.SCN, rbfA.FW, rbfA.T, rbfA.R, lnStair.Angle - Math.PI / 2);
+                            Pt[0] += rbfA.T * Math.Cos(lnStair.Angle);
+                            Pt[1] += rbfA.T * Math.Sin(lnStair.Angle);
+                            Pt[2] += rbfA.R;
+                        }
+                        Autodesk.AutoCAD.Interop.Common.AcadRegion Waist;
+                        AutoCADUtil.regionAddFromWH(ref Program.objACAD, rbfA.WSW, rbfA.WST, out Waist, Program.TopLeftPoint);
+                        double[] Centroid = (double[])Waist.Centroid;
+                        Pt = new double[] { rbfA.LINERow.SX, rbfA.LINERow.SY, rbfA.LF - rbfA.WST / 2 };
+                        Waist.Move(new double[] { Centroid[0], Centroid[1], 0 }, Pt);
+                        AutoCADUtil.RotRegAbtXYZ(ref Program.objACAD, Pt, ref Waist, lnStair.Angle);
+                        Program.objACAD.ActiveDocument.ModelSpace.AddExtrudedSolidAlongPath(Waist, lnStair);
+                        Waist.Delete();
                     }
                     catch (Exception err)
                     {

@@ -474,9 +474,8 @@ namespace MelnoNix
 
             // The taper angle is stored in degrees; AddExtrudedSolid takes radians.
             Angle = drCol.Ta * PI / 180;
-            // The extrusion height is always 3.0 here, not the footing's level range, so the
-            // volume is that of a 3-unit-high solid.
-            h = 3.0;
+            // The extrusion height is the column's own level range.
+            h = drCol.LT - drCol.LF;
             direction = new double[3];
 
             direction[0] = drCol.CX;

@@ -260,11 +260,71 @@ namespace MelnoNix.Tests
             Assert.Equal(Math.PI * 2, stair.ARCRow.L, 6);
             Assert.Equal(new[] { 3.0, 0.15, 1.0, 0.15, 1.0 }, new[] { stair.B2X, stair.B2Y, stair.B2Z, stair.CX, stair.CY });
 
-            // 3D Model > Helical Staircase.
+            // 3D Model > Helical Staircase: drawn to the end (its message shown).
             Menu("helicalToolStripMenuItem_Click");
-            // The steps and the waist slab (at least its sloped run) make up the stair's volume.
+            Assert.Contains("extrudes helical staircase", said);
+            // By hand: steps 0.15 high and 1.0 wide along the 2 pi centre arc, and the waist
+            // slab 0.15 x 1.0 under them along the same arc.
             Assert.Equal(Acad.ActiveDocument.ModelSpace.Cast<AcadEntity>().OfType<Acad3DSolid>().Sum(x => x.Volume), stair.Vol, 6);
-            Assert.True(stair.Vol > 1.0 * 0.15 * Math.Sqrt(Math.Pow(2 * Math.PI, 2) + 9));
+            Assert.Equal(0.15 * 1.0 * 2 * Math.PI + 0.15 * 1.0 * 2 * Math.PI, stair.Vol, 1e-5);
+        }
+
+        // Members > Add Staircase on a storey 0 to 3.5: group 1 of two flights 4.2 long and 1.2
+        // apart, then group 2 of one flight.
+        private void AddTwoStaircases()
+        {
+            ground.CLT = 3.5;
+            Program.CurrentFloor = ground.ID.ToString();
+            AcadPicks.AddEntity(Acad.ActiveDocument.ModelSpace.AddLine(new double[] { 0, 0, 0 }, new double[] { 4.2, 0, 0 }));
+            AcadPicks.AddEntity(Acad.ActiveDocument.ModelSpace.AddLine(new double[] { 4.2, 1.2, 0 }, new double[] { 0, 1.2, 0 }));
+            Menu("addStaircaseToolStripMenuItem_Click");
+            AcadPicks.AddEntity(Acad.ActiveDocument.ModelSpace.AddLine(new double[] { 10, 0, 0 }, new double[] { 14.2, 0, 0 }));
+            Menu("addStaircaseToolStripMenuItem_Click");
+            SetOnScreenWindow();
+        }
+
+        // The step blocks on a layer: each the block's solid scaled by the reference.
+        private AcadBlockReference[] Steps(string layer)
+        {
+            return Acad.ActiveDocument.ModelSpace.Cast<AcadEntity>().OfType<AcadBlockReference>().Where(b => b.Layer == layer).ToArray();
+        }
+
+        private double Volume(AcadBlockReference step)
+        {
+            return Acad.ActiveDocument.Blocks.Item(step.Name).Cast<AcadEntity>().OfType<Acad3DSolid>().Single().Volume * step.XScaleFactor * step.YScaleFactor * step.ZScaleFactor;
+        }
+
+        [Fact]
+        public void ActiveStoreyDrawsASingleFlightGroupAfterATwoFlightGroup()
+        {
+            AddTwoStaircases();
+            // 3D Model > Staircases > Active Storey.
+            Menu("activeStoreyToolStripMenuItem3_Click");
+            Assert.DoesNotContain("difficult", said);
+            // 3.5 in risers of at most 0.15: 24 of 0.14583, each 0.175 deep along 4.2.
+            BuildingDBase.StairCaseRow single = ds.StairCase.Single(s => s.GP == "2");
+            Assert.Equal(new[] { 0.14583, 0.175 }, new[] { single.R, Math.Round(single.T, 4) });
+            // By hand, each flight: 24 steps of half 1.0 x T x R and the waist 1.0 x 0.15 along
+            // the sloped flight; the landing 1.0 x 0.15 across both flights (1.2 + 1.0).
+            AcadBlockReference[] steps = Steps("AEC_Ground_StairCase");
+            Assert.Equal(24, steps.Count(b => b.Name == single.SCN));
+            Assert.Equal(24 * 1.0 * single.T * single.R / 2, steps.Where(b => b.Name == single.SCN).Sum(Volume), 6);
+            Assert.Equal(3 * (24 * 1.0 * single.T * single.R / 2 + 0.15 * Math.Sqrt(4.2 * 4.2 + 3.5 * 3.5)) + 2.2 * 0.15,
+                steps.Sum(Volume) + Solids("AEC_Ground_StairCase").Sum(x => x.Volume), 6);
+        }
+
+        [Fact]
+        public void ByGroupDrawsTheFlightsOfTheChosenGroups()
+        {
+            AddTwoStaircases();
+            foreach (BuildingDBase.StairCaseRow s in ds.StairCase.Where(s => s.GP == "2"))
+                s.WReq = false;
+            // 3D Model > Staircases > By Group: group 1's two flights, their steps and waists.
+            Menu("tsmStairCase_Click");
+            BuildingDBase.StairCaseRow flight = ds.StairCase.First();
+            Assert.Equal(48, Steps("AEC_Ground_StairCase").Length);
+            Assert.Equal(2 * 24 * 1.0 * flight.T * flight.R / 2, Steps("AEC_Ground_StairCase").Sum(Volume), 6);
+            Assert.Equal(new[] { 0.82008, 0.82008 }, Solids("AEC_Ground_StairCase").Select(x => Math.Round(x.Volume, 5)));
         }
 
         [Fact]

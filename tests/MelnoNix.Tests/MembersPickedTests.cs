@@ -50,6 +50,22 @@ namespace MelnoNix.Tests
         }
 
         [Fact]
+        public void GeneralColumnsItemExtrudesEachColumnToItsOwnHeight()
+        {
+            ground.CLT = 3.5;
+            Program.CurrentFloor = ground.ID.ToString();
+            DrawsOnStep("none", null);
+            SetOnScreenWindow();
+            AcadPicks.AddEntity(Outline(-0.15, -0.2, 0.15, -0.2, 0.15, 0.2, -0.15, 0.2));
+            AcadPicks.AddPoint(0, 0);
+            // Members > Add General Columns on a storey 0 to 3.5, then 3D Model > Columns > General.
+            Menu("generalColumnsToolStripMenuItem_Click");
+            Menu("generalColumnsToolStripMenuItem1_Click");
+            Assert.Equal(0.3 * 0.4 * 3.5, ground.GetCOLRows().Single().D5, 6);
+            Assert.Equal(0.42, Acad.ActiveDocument.ModelSpace.Cast<AcadEntity>().OfType<Acad3DSolid>().Single().Volume, 6);
+        }
+
+        [Fact]
         public void WholeBuildingExtrudesTheMembersOfEveryStorey()
         {
             AddColumn(ground, "C1", 0);
