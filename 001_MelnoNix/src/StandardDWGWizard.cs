@@ -160,7 +160,9 @@ namespace MelnoNix
             DataRow[] below = ProESTMDI.ME.dsbuildingDBase.FD.Select("", "CLF DESC");
             DBOptions.GeometrySpecRow g = ProESTMDI.ME.dsReBarOptions.GeometrySpec[0];
             fd.CLF = below.Length > 0 ? ((BuildingDBase.FDRow)below[0]).CLT : 0;
-            fd.CLT = fd.BLT = fd.SLF = fd.CLF + ProESTMDI.ME.dsDefaults.Options[0].StoreyHt;
+            // A project saved before the option was added reads it as null: its default then.
+            DataRow o = ProESTMDI.ME.dsDefaults.Options[0];
+            fd.CLT = fd.BLT = fd.SLF = fd.CLF + (double)(o.IsNull("StoreyHt") ? o.Table.Columns["StoreyHt"].DefaultValue : o["StoreyHt"]);
             fd.BLF = fd.CLT - g.BeamMinD;
             fd.SLT = fd.CLT - g.SlabMinD;
             fd.BT = g.BeamMinW;
