@@ -134,10 +134,11 @@ namespace MelnoNix
 
             double new_x = splitterwid;
             double new_y = 1 - splitterwid;
-            // Bar count = SpacLen*(middle fraction)/(spacing in m) + 1, using the bar mark chosen
-            // just above. For example, SpacLen 3, fraction 0.5 and spacing 150 mm give 10 + 1 =
-            // 11. Convert.ToInt32 rounds halves to even.
-            int rebar_spacing=Convert.ToInt32(SpacLen*(new_y - new_x)/ (BarMarkRow.Spacing / 1000)) + 1;
+            // Bar count = Lx*(middle fraction)/(spacing in m) + 1, using the bar mark chosen just
+            // above: the bars run along SpacLen and are spread across the other span Lx. For
+            // example, Lx 3, fraction 0.5 and spacing 150 mm give 10 + 1 = 11. Convert.ToInt32
+            // rounds halves to even.
+            int rebar_spacing=Convert.ToInt32(Lx*(new_y - new_x)/ (BarMarkRow.Spacing / 1000)) + 1;
             no_of_bars_Left =rebar_spacing;
             int BarN = no_of_bars_Left;
 
@@ -218,7 +219,7 @@ namespace MelnoNix
             new_y = 1 - splitterwid;
             // The count uses the right bar mark's spacing, which was fetched in the branch just
             // above.
-            rebar_spacing = Convert.ToInt32(SpacLen * (new_y - new_x) / (BarMarkRow.Spacing / 1000)) + 1;
+            rebar_spacing = Convert.ToInt32(Lx * (new_y - new_x) / (BarMarkRow.Spacing / 1000)) + 1;
             no_of_bars_Right = rebar_spacing;
             BarN = no_of_bars_Right;
 
@@ -321,8 +322,8 @@ namespace MelnoNix
                 dpoint[2] = 0;
 
                 AcadText textO = null;
-                // A block name containing "LyBar" switches the titles and colours to the Ly
-                // direction. Any other name gets the Lx/front-back wording.
+                // A block name containing "LyBar" switches the title and its place to the Ly
+                // direction. Any other name gets the Lx title.
                 if (BN.Contains("LyBar"))
                 {
                     textO = blkLast.AddText("B-Ly-Crank", dpoint, 0.05);
@@ -348,9 +349,10 @@ namespace MelnoNix
                 }
 
                 AcadText texto=null;
-                // The two label lines are stacked 0.08 apart below the title position.
+                // The two label lines are stacked 0.08 apart below the title position. They name
+                // the bars drawn here (left/right or front/back), as their marks and counts do.
                 dpoint[1] = dpoint[1] - 0.08;
-                if (BN.Contains("LyBar"))
+                if (IsLeftRight)
                 {
                     texto = blkLast.AddText("  Left Crank : " + Left_BarMark + " mm c/c, No. of Bars : " + no_of_bars_Left, dpoint, 0.04);
                     texto.color = ACAD_COLOR.acCyan;
@@ -366,7 +368,7 @@ namespace MelnoNix
 
                 texto = null;
                 dpoint[1] = dpoint[1] - 0.08;
-                if (BN.Contains("LyBar"))
+                if (IsLeftRight)
                 {
                     texto = blkLast.AddText("Right Crank : " + Right_BarMark + " mm c/c, No. of Bars : " + no_of_bars_Right, dpoint, 0.04);
                     texto.color = ACAD_COLOR.acCyan;
