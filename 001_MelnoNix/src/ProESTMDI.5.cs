@@ -665,19 +665,23 @@ namespace MelnoNix
                     Vt.Add(Convert.ToDouble(Pts));
                 }
                 double[] Pt;
+                // A point on the outline counts as inside on every edge: a beam on the slab's
+                // edge supports it.
+                Func<double[], bool> InSlab = P => TerrainLib.MathFunctions.PointInsidePolygon(Vt.ToArray(), P, false)
+                    || Enumerable.Range(0, Vt.Count / 2).Any(k => TerrainLib.MathFunctions.IsPointLiesOnLine(new double[] { Vt[2 * k], Vt[2 * k + 1] }, new double[] { Vt[(2 * k + 2) % Vt.Count], Vt[(2 * k + 3) % Vt.Count] }, P, false));
 
                 // Nudges the test point 0.05 drawing units along the line's direction D1, so the
                 // point sits just inside the line rather than on its start vertex, where a
                 // point-in-polygon test on the boundary is unreliable. With SX = 10, SY = 5 and D1
                 // = 0 the tested point is (10.05, 5).
                 Pt = new double[2] { Line.SX + Math.Cos(Line.D1) * 0.05, Line.SY + Math.Sin(Line.D1) * 0.05 };
-                CheckStSlabBoundary = TerrainLib.MathFunctions.PointInsidePolygon(Vt.ToArray(), Pt, false);
+                CheckStSlabBoundary = InSlab(Pt);
 
                 // Same nudge from the end point, but backwards along D1, so both tested points lie
                 // between the line's ends. Both must fall inside the slab outline for the method
                 // to return true.
                 Pt = new double[2] { Line.EX - Math.Cos(Line.D1) * 0.05, Line.EY - Math.Sin(Line.D1) * 0.05 };
-                CheckEndSlabBoundary = TerrainLib.MathFunctions.PointInsidePolygon(Vt.ToArray(), Pt, false);
+                CheckEndSlabBoundary = InSlab(Pt);
 
                 if (CheckStSlabBoundary && CheckEndSlabBoundary )
                 {

@@ -6,13 +6,14 @@ namespace MelnoNix.Tests
 {
     public class SlabDesignTests
     {
-        // An n x n grid of 7.5 m panels between 230 wide beams, one beam a span, in one slab.
-        static BuildingDBase.SLABRow Grid(ProESTMDI form, int n)
+        // An n x n grid of 7.5 m panels between 230 wide beams, one beam a span, in one slab
+        // whose outline lies margin (1 m) outside the outer beams' centre lines.
+        static BuildingDBase.SLABRow Grid(ProESTMDI form, int n, double margin = 1)
         {
             var db = form.dsbuildingDBase;
             var fd = db.FD.NewFDRow(); fd.FN = "GF"; fd.SLF = 3; fd.SLT = 3.25; db.FD.AddFDRow(fd);
-            double e = 7.5 * n + 1;
-            var pl = db.PLINE.AddPLINERow("Slab", "-1;-1;" + e + ";-1;" + e + ";" + e + ";-1;" + e + ";", "0;0;0;0;", "", (e + 1) * (e + 1), 4 * (e + 1), 0, 0, "Slab1", "", "", 0, "", 0, 0, 0, 0, 0, false, false, "G1", "Slab1", true);
+            double s = -margin, e = 7.5 * n + margin;
+            var pl = db.PLINE.AddPLINERow("Slab", s + ";" + s + ";" + e + ";" + s + ";" + e + ";" + e + ";" + s + ";" + e + ";", "0;0;0;0;", "", (e - s) * (e - s), 4 * (e - s), 0, 0, "Slab1", "", "", 0, "", 0, 0, 0, 0, 0, false, false, "G1", "Slab1", true);
             var slab = db.SLAB.AddSLABRow(fd, "Slab1", 3, 3.25, pl.P, pl.A, true, 0.25 * pl.A, "SLAB", "", pl, "Total Area", 80);
             for (int i = 0; i <= n; i++)
                 for (int j = 0; j < n; j++)
@@ -91,6 +92,26 @@ namespace MelnoNix.Tests
                 PEWizard.Show = ask;
                 if (System.IO.Directory.Exists(dir)) System.IO.Directory.Delete(dir, true);
             }
+        }
+
+        [Fact]
+        public void SlabDrawnOnItsBeamsCentreLinesGetsThePanelsOfOneDrawnOutsideThem()
+        {
+            Func<double, string[]> panels = margin =>
+            {
+                using (var form = new ProESTMDI())
+                {
+                    var slab = Grid(form, 2, margin);
+                    ProESTMDI.GetSlabPits(slab.FDRow, slab);
+                    // Each panel's corners and the continuity of its left, right, front and back edges.
+                    return slab.GetSlabPitsRows().Select(p => string.Join(",", p.Coordinates) + " " + p.IsLeftContinuity + p.IsRightContinuity + p.IsFrontContinuity + p.IsBackContinuity).ToArray();
+                }
+            };
+            // The beams on the outline's top and right edges support the slab as those on its
+            // bottom and left edges do.
+            string[] onCentreLines = panels(0);
+            Assert.Equal(4, onCentreLines.Length);
+            Assert.Equal(panels(1), onCentreLines);
         }
     }
 }
