@@ -527,6 +527,8 @@ namespace MelnoNix
                 double[] PickPoint = new double[3];
                 double[] position = new double[3];
                 string FileName = "FootingGeometry";
+                // Footings without a detailing row get the defaults Draw3DRebarFootings gives them.
+                LevelManager.LoadRebarFootingsDefaults();
 
                 switch (reportMode)
                 {

@@ -278,7 +278,17 @@ namespace MelnoNix
 
         private void tsm3DDetailingFootingsAllFootings_Click(object sender, EventArgs e)
         {
-            tsm3DDetailingFootings_Click(sender, e);
+            try
+            {
+                LoadAutoCAD();
+                // Gives each footing its detailing row, then its rebar on the RebarFootings layer.
+                AutoCADUtil.Draw3DRebarFootings();
+            }
+            catch (System.Exception ex)
+            {
+                string[] str = { "Error Message : ", ex.Message, ", Method Name : ", System.Reflection.MethodBase.GetCurrentMethod().Name.ToString(), ", Time : ", DateTime.Now.ToString() };
+                ErrorSystem.TraceService(String.Concat(str));
+            }
         }
 
         /// <summary>
@@ -308,6 +318,7 @@ namespace MelnoNix
             // The schedule of one footing: its cross-section bars, as FootingsGeometry writes
             // them for all footings, into the same file.
             string scfileName = "FootingGeometry";
+            LevelManager.LoadRebarFootingsDefaults();
             HTMLUtil.HTMLFileOpenToWrite(scfileName, HTMLUtil.FCBSType.Footings);
             foreach (BuildingDBase.FootingDetailingRow drFD in row.GetFootingDetailingRows())
             {

@@ -170,8 +170,10 @@ namespace MelnoNix.Tests
             Assert.Equal(4 * (0.3 + form.dsReBarOptions.FootingSpec[0].Thick / 1000), footing.Vol, 6);
             Assert.Equal(4 * 0.1, Solids("AEC_3DPCC").Single().Volume, 6);
 
-            // The 3D footing rebar's defaults: plan sizes in mm, the specification's bars.
-            LevelManager.LoadRebarFootingsDefaults();
+            // 3D Detailing > Footings > All Footings: the footing first gets its detailing row
+            // (plan sizes in mm, the specification's bars), then its bars.
+            Menu("tsm3DDetailingFootingsAllFootings_Click");
+            Assert.Contains(Acad.ActiveDocument.ModelSpace.Cast<AcadEntity>().OfType<AcadBlockReference>(), r => r.Layer == "AEC_RebarFootings" && r.Name == "FootingShortSpanBar");
             BuildingDBase.FootingDetailingRow detailing = footing.GetFootingDetailingRows().Single();
             Assert.Equal(2000.0, detailing.Lx);
             Assert.Equal("#" + form.dsReBarOptions.FootingSpec[0].XBarDia + "@200", detailing.LxR);
