@@ -160,6 +160,13 @@ namespace MelnoNix
                 if (defaults.Data.Options.Rows.Count > 0)
                     dsDefaults = defaults.Data;
                 LoadReBarTypesData();
+                // The drawing window SetONScreenWindow saved: top left in String1, bottom right
+                // in C1, each "x;y;z;".
+                if (dsbuildingDBase.Temp.Rows.Count > 0)
+                {
+                    Program.TopLeftPoint = Array.ConvertAll(dsbuildingDBase.Temp[0].String1.Split(new char[] { ';' }, StringSplitOptions.RemoveEmptyEntries), Convert.ToDouble);
+                    Program.BottomRightPoint = Array.ConvertAll(dsbuildingDBase.Temp[0]["C1"].ToString().Split(new char[] { ';' }, StringSplitOptions.RemoveEmptyEntries), Convert.ToDouble);
+                }
                 SavePath = FilePath;
                 FileName = Path.GetFileNameWithoutExtension(FilePath);
                 this.Text = global::MelnoNix.Properties.Settings.Default.Product + " - " + FilePath;
