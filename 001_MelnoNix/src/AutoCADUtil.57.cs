@@ -237,9 +237,6 @@ namespace MelnoNix
                     }
                     RCDesigner.MyTables.StepsGeometryDataTable stepsGeometry = op_StairCase.StepsGeometry;
                     RCDesigner.MyTables.FlightGeometryDataTable flightGeometry = op_StairCase.FlightGeometry;
-                    double[] ccwPolyline = new double[4];
-                    double[] polyline = drStairSlab.PLINERow.Coordinates;
-                    MathFunctions.PolyLineToCounterClockWise(ref polyline, ref ccwPolyline);
 
                     double[] x1 = null;//Contour Profiles of Bent Type Drawings
                     double[] y1 = null;//Contour Profiles of Bent Type Drawings

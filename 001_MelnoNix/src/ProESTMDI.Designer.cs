@@ -150,23 +150,32 @@ namespace MelnoNix
         }
 
         /// <summary>
-        /// Extrudes the active helical staircases (of the current floor only, or of all floors)
-        /// with the riser height and tread width of the options, as the 3D model's helical item does.
+        /// Writes the 3D rebar of the flights (of the current floor only, or of all floors) as the
+        /// DXF writer does for its staircases: each flight designed, its bars and its solid as
+        /// blocks placed on the floor's layer, in "AEC3DReBar_DXF_Staircases.dxf" beside the BBS
+        /// files.
         /// </summary>
         private void Stairs3D(bool CurrentFloorOnly)
         {
             try
             {
-                LoadAutoCAD();
-                ProESTPlus.PEDefaults.OptionsRow OptionsRow = ME.dsDefaults.Options[0];
-                AutoCADUtil.SetONScreenWindow(ref Program.objACAD, ref Program.isSetOnScreenWinPoints, ref Program.TopLeftPoint, ref Program.BottomRightPoint);
-                AutoCADUtil.Top_View(ref Program.objACAD);
-                foreach (BuildingDBase.SpecialRow SR in ME.dsbuildingDBase.Special.Rows)
+                SaveFolderPath = SavePath.Substring(0, SavePath.LastIndexOfAny(new char[] { '\\', '/' }) + 1);
+                HTMLUtil.BBSFilesFolderPath = DirctoryChecking(SaveFolderPath + "BBS Files\\");
+                string FileName = HTMLUtil.BBSFilesFolderPath + "AEC3DReBar_DXF_Staircases.dxf";
+                using (ProESTPlus.AECDXFWriter DXF = new ProESTPlus.AECDXFWriter())
                 {
-                    if (SR.ACT && SR.Cat == "Helical" && (!CurrentFloorOnly || SR.FID.ToString() == Program.CurrentFloor))
-                        AutoCADUtil.DrawStair3D(ref Program.objACAD, SR, Program.TopLeftPoint, OptionsRow.StdRaiserHt, OptionsRow.TreadWidth);
+                    ProESTPlus.AECDXFWriter.Initialization();
+                    foreach (BuildingDBase.FDRow fdRow in ME.dsbuildingDBase.FD.Rows)
+                    {
+                        if (CurrentFloorOnly && fdRow.ID.ToString() != Program.CurrentFloor)
+                            continue;
+                        string LayerName = "AEC_RebarStairCases_" + fdRow.FN;
+                        DXF.WriteDXF_Layers(LayerName, "151");
+                        AutoCADUtil.StairCaseDesign(fdRow.GetStairCaseRows(), null, HTMLUtil.BBSFilesFolderPath, "AEC3DReBar_DXF_Staircases", DXF, LayerName, false);
+                    }
+                    DXF.WriteDXF(FileName);
                 }
-                Program.objACAD.Application.ZoomExtents();
+                PEWizard.iMsgBox("DXF file written to " + FileName);
             }
             catch (Exception ex)
             {
