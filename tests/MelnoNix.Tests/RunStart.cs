@@ -14,6 +14,11 @@ namespace MelnoNix.Tests
             // the test host's folder, which earlier runs wrote to.
             ProESTMDI.strApplicationPath = Path.Combine(Path.GetTempPath(), "melnonix-run-" + Guid.NewGuid().ToString("N")) + Path.DirectorySeparatorChar;
             Directory.CreateDirectory(ProESTMDI.strApplicationPath);
+            // xunit runs the tests on more than one thread, and a window's synchronization context
+            // posts to the thread that first made a window: a background worker (AutoCAD's load
+            // after opening a project) started on another test's thread never completed, and
+            // LoadAutoCAD waited for it for ever. Without it the workers complete on the pool.
+            System.Windows.Forms.WindowsFormsSynchronizationContext.AutoInstall = false;
             // A message box or prompt that no test answers would wait for ever under Xvfb (a
             // worker's box, or one of an earlier test's project that comes late): it fails instead.
             PEWizard.Show = (text, caption, buttons, icon) => throw new InvalidOperationException("A message box nobody answers: " + text);
