@@ -186,7 +186,9 @@ namespace MelnoNix
                         SetBarsOnCorners(coordsPL, BlkNameMainBars, ref fittedbs);
                     }
                 }
-                else
+                // The bars round the section are laid out on the drawing's polylines, which the
+                // schedule (BBS) has not: it goes on to the ties.
+                else if (reportmode == ReportMode.CAD2D)
                 {
                     objPLOP = objPLOffSetMainBar;
                     objPLOP2nd = objPLOffSetMainBar;

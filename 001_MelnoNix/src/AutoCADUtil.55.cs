@@ -294,7 +294,11 @@ namespace MelnoNix
                 inputs.bDia = GARDENIA.UnitSystems.ConvertLength(drBeamSpec.MinDiaBar, LengthUnits.mm, LengthUnits.mm);
                 inputs.dc = GARDENIA.UnitSystems.ConvertLength(drBmMem.C, LengthUnits.mm, LengthUnits.mm);
 
-                inputs.BeamTy = RCDesigner.RCDesign.BeamType.Cantilever;
+                // A frame member has both ends on nodes, so it is no cantilever: it is continuous
+                // at an end where the storey's next or previous beam runs on from it.
+                int ContinuousEnds = (drBmMem.BEAMRow.PreviousBeam != null ? 1 : 0) + (drBmMem.BEAMRow.NextBeam != null ? 1 : 0);
+                inputs.BeamTy = ContinuousEnds == 2 ? RCDesigner.RCDesign.BeamType.ContinuousBothEnds :
+                    ContinuousEnds == 1 ? RCDesigner.RCDesign.BeamType.ContinuousOneEnd : RCDesigner.RCDesign.BeamType.SimplySupported;
 
                 inputs.gs = drGen.MSFS;
                 inputs.gc = drGen.MSFC;

@@ -110,7 +110,8 @@ namespace MelnoNix
                 // The steel unit weight is fixed rather than read from the general options.
                 colProps.ws = UnitSystems.ConvertWeight(785, (ForceUnits)(ForceUnits.kN), (LengthUnits)(LengthUnits.m), (ForceUnits)(ForceUnits.kN), (LengthUnits)(LengthUnits.m), colProps.inSys, colProps.outSys);
                 colProps.fys = UnitSystems.ConvertStress(Convert.ToDouble(drColMem.GOSSec.ToString().Replace("Fe", "")), (ForceUnits)(ForceUnits.N), (LengthUnits)(LengthUnits.mm), (ForceUnits)(ForceUnits.N), (LengthUnits)(LengthUnits.mm), colProps.inSys, colProps.outSys);
-                colProps.s_bar = UnitSystems.ConvertLength(drColSpec.LtMnDia, (LengthUnits)drUnitCol.L_MinDia, (LengthUnits)(LengthUnits.mm), colProps.inSys, colProps.outSys);
+                // The tie bar: the user's (TieRf) or the specification's least tie diameter.
+                colProps.s_bar = UnitSystems.ConvertLength(spacing, (LengthUnits)(LengthUnits.mm), (LengthUnits)(LengthUnits.mm), colProps.inSys, colProps.outSys);
                 // The spacing is converted with explicit SI input and output systems, matching the
                 // rest of the design inputs.
                 colProps.Sv = UnitSystems.ConvertLength(maxofMm, (LengthUnits)(LengthUnits.mm), (LengthUnits)(LengthUnits.mm), colProps.inSys, colProps.outSys);

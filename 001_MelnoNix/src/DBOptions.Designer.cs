@@ -1026,9 +1026,9 @@ namespace MelnoNix {
             public int Count { get { return this.Rows.Count; } }
             public ColumnSpecRow this[int index] { get { return ((ColumnSpecRow)(this.Rows[index])); } }
             public void AddColumnSpecRow(ColumnSpecRow row) { this.Rows.Add(row); }
-            public ColumnSpecRow AddColumnSpecRow(double LsMnSteel, double LsMxSteel, int LsMnBarsPl, int C3, double LsMnDia, double LsMxSpcing, double LsMnCover, int C7, double LdCompr, int C9, double LtMnDia, string C11, double MpSmMbartied, int C13, int C14, int C15, int C16, double MpPhook, bool Solid, int MainBarsClr, int TieClr, int SolidClr) {
+            public ColumnSpecRow AddColumnSpecRow(double LsMnSteel, double LsMxSteel, int LsMnBarsPl, int C3, double LsMnDia, double LsMxSpcing, double LsMnCover, int C7, double LdCompr, double LtMnDia, double C10, string C11, double MpSmMbartied, int C13, int C14, int C15, int C16, double MpPhook, bool Solid, int MainBarsClr, int TieClr, int SolidClr) {
                 ColumnSpecRow rowColumnSpecRow = ((ColumnSpecRow)(this.NewRow()));
-                object[] columnValuesArray = new object[] {LsMnSteel, LsMxSteel, LsMnBarsPl, C3, LsMnDia, LsMxSpcing, LsMnCover, C7, LdCompr, C9, LtMnDia, C11, MpSmMbartied, C13, C14, C15, C16, MpPhook, Solid, MainBarsClr, TieClr, SolidClr};
+                object[] columnValuesArray = new object[] {LsMnSteel, LsMxSteel, LsMnBarsPl, C3, LsMnDia, LsMxSpcing, LsMnCover, C7, LdCompr, LtMnDia, C10, C11, MpSmMbartied, C13, C14, C15, C16, MpPhook, Solid, MainBarsClr, TieClr, SolidClr};
                 rowColumnSpecRow.ItemArray = columnValuesArray;
                 this.Rows.Add(rowColumnSpecRow);
                 return rowColumnSpecRow;
@@ -1065,8 +1065,8 @@ namespace MelnoNix {
                 base.Columns.Add(this.columnLsMnCover = new DataColumn("LsMnCover", typeof(double)) { DefaultValue = 0D });
                 base.Columns.Add(new DataColumn("C7", typeof(int)) { DefaultValue = 0 });
                 base.Columns.Add(this.columnLdCompr = new DataColumn("LdCompr", typeof(double)) { DefaultValue = 0D });
-                base.Columns.Add(new DataColumn("C9", typeof(int)) { DefaultValue = 0 });
                 base.Columns.Add(this.columnLtMnDia = new DataColumn("LtMnDia", typeof(double)) { DefaultValue = 0D });
+                base.Columns.Add(new DataColumn("C10", typeof(double)) { DefaultValue = 0D });
                 base.Columns.Add(new DataColumn("C11", typeof(string)) { DefaultValue = "" });
                 base.Columns.Add(this.columnMpSmMbartied = new DataColumn("MpSmMbartied", typeof(double)) { DefaultValue = 0D });
                 base.Columns.Add(new DataColumn("C13", typeof(int)) { DefaultValue = 0 });

@@ -247,9 +247,11 @@ namespace MelnoNix
         /// <summary>
         /// Gives each column that has no bars or ties the least the column specification allows:
         /// its minimum number of bars (rectangular or circular) of the minimum diameter over the
-        /// column's height, and single ties with 135 degree hooks of a quarter of the bar diameter
-        /// (6 mm at least) at the least of the column's smaller side, 16 bar diameters and the
-        /// specification's maximum spacing. Diameters and spacings are in metres.
+        /// column's height, and single ties with 135 degree hooks of the specification's share of
+        /// the bar diameter (its least tie diameter at least) at the least of the column's smaller
+        /// side, 16 bar diameters and the specification's maximum spacing. A column designed by
+        /// Design > Columns has the bars ("n#dia") and ties ("#dia@spacing", mm) of its design row.
+        /// Diameters and spacings are in metres.
         /// </summary>
         public static void LoadColumnBarsTies()
         {
@@ -258,6 +260,12 @@ namespace MelnoNix
             {
                 double dia = spec.LsMnDia / 1000;
                 bool circular = !col.IsNull("Shape") && col.Shape.ToLower().StartsWith("circ");
+                string[] mainRf = new string[0], tieRf = new string[0];
+                foreach (BuildingDBase.COLDesignForcesRow design in col.GetCOLDesignForcesRows())
+                {
+                    mainRf = design.MainRf.Split(new char[] { '#', '@' }, StringSplitOptions.RemoveEmptyEntries);
+                    tieRf = design.TieRf.Split(new char[] { '#', '@' }, StringSplitOptions.RemoveEmptyEntries);
+                }
                 if (col.GetBarsRows().Length == 0)
                 {
                     BuildingDBase.BarsRow bar = DB.Bars.NewBarsRow();
@@ -270,6 +278,11 @@ namespace MelnoNix
                     bar.Pos = 1;
                     DB.Bars.AddBarsRow(bar);
                 }
+                if (mainRf.Length > 1)
+                {
+                    col.GetBarsRows()[0].Nr = Convert.ToInt32(mainRf[0]);
+                    col.GetBarsRows()[0].Dia = Convert.ToDouble(mainRf[1]) / 1000;
+                }
                 if (col.GetTiesRows().Length == 0)
                 {
                     BuildingDBase.BarsRow first = col.GetBarsRows()[0];
@@ -279,12 +292,17 @@ namespace MelnoNix
                     if (side > 0) sp = Math.Min(sp, side);
                     BuildingDBase.TiesRow tie = DB.Ties.NewTiesRow();
                     tie.COLRow = col;
-                    tie.Dia = Math.Max(spec.LtMnDia * first.Dia, 0.006);
+                    tie.Dia = Math.Max(Convert.ToDouble(DBOptionsValue(spec, "C10", 0.25)) * first.Dia, spec.LtMnDia / 1000);
                     tie.Sp = Math.Round(sp, 3);
                     tie.LF = col.LF;
                     tie.Hty = 2;
                     tie.Ty = 1;
                     DB.Ties.AddTiesRow(tie);
+                }
+                if (tieRf.Length > 1)
+                {
+                    col.GetTiesRows()[0].Dia = Convert.ToDouble(tieRf[0]) / 1000;
+                    col.GetTiesRows()[0].Sp = Convert.ToDouble(tieRf[1]) / 1000;
                 }
             }
         }

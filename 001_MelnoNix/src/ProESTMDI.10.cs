@@ -492,6 +492,9 @@ RCDesigner.MyTables.tSteelTiesRow row17 = (RCDesigner.MyTables.tSteelTiesRow)((D
 // A tie spec is written as "L" + legs, "#" + diameter, "@" + spacing. For example, 2 legs, dia 10
 // and spacing 150 give "L2#10@150". The second tie row, if present, gives the second spec.
 str4 = string.Concat(new object[] { "L", row17.Legs, "#", row17.Dia, "@", row17.Spa });
+// The column's detailing, schedules and 3D rebar read the first ties from its design row as
+// "#dia@spacing".
+row12.TieRf = string.Concat(new object[] { "#", row17.Dia, "@", row17.Spa });
 if (((DataTable)table3).Rows.Count > 1)
 {
 row17 = (RCDesigner.MyTables.tSteelTiesRow)((DataTable)table3).Rows[1];
@@ -504,6 +507,7 @@ string str6 = output.Replace("&Phi;", "").Replace("-", "#");
 // A failure in the block above is swallowed by the empty catch, so this column gets no
 // ClmAECDesign row while the loop goes on to the next column.
 ME.dsbuildingDBase.ClmAECDesign.AddClmAECDesignRow(m, str6, str4, str5, m.CN, row, m.CID, row.FN);
+row12.MainRf = str6;
 }
 catch
 {

@@ -262,6 +262,30 @@ namespace MelnoNix
 
         #region MelnoNix Design Menu Events (Design Drven HTML Design CAL File)
 
+        //Beams
+        private void tsmDesignBeams_Click(object sender, EventArgs e)
+        {
+            try
+            {
+                // Each beam member of the current floor that the STAAD import gave forces (and the
+                // grades) is designed, and its results go to the beam detailing rows.
+                int designed = 0;
+                foreach (BuildingDBase.BeamMemberRow m in ME.dsbuildingDBase.BeamMember.Select("FID=" + Program.CurrentFloor))
+                {
+                    if (m.MID == "" || ME.dsbuildingDBase.BmWrostLoadCases.Select("MID='" + m.CMID + "'").Length == 0)
+                        continue;
+                    DesignBeam(m);
+                    designed++;
+                }
+                if (designed == 0)
+                    PEWizard.wMsgBox("Recently Exported STAAD data is not Imported!");
+            }
+            catch (Exception ex)
+            {
+                ErrorSystem.TraceService("Error Message : " + ex.Message + ", Method Name : " + MethodBase.GetCurrentMethod().Name.ToString() + ", Time : " + DateTime.Now);
+            }
+        }
+
         //Slabs
         private void tsmDesignSlabCurrentPanel_Click(object sender, EventArgs e)
         {

@@ -230,6 +230,7 @@ namespace MelnoNix
             this.tsmBBSStairCasesAllFloors = new System.Windows.Forms.ToolStripMenuItem();
             this.tsmDesign = new System.Windows.Forms.ToolStripMenuItem();
             this.tsmDesignColumns = new System.Windows.Forms.ToolStripMenuItem();
+            this.tsmDesignBeams = new System.Windows.Forms.ToolStripMenuItem();
             this.tsmDesignSlab = new System.Windows.Forms.ToolStripMenuItem();
             this.tsmDesignSlabCurrentPanel = new System.Windows.Forms.ToolStripMenuItem();
             this.tsmDesignSlabCurrentSlab = new System.Windows.Forms.ToolStripMenuItem();
@@ -1548,6 +1549,7 @@ namespace MelnoNix
             // 
             this.tsmDesign.DropDownItems.AddRange(new System.Windows.Forms.ToolStripItem[] {
             this.tsmDesignColumns,
+            this.tsmDesignBeams,
             this.tsmDesignSlab,
             this.tsmDesignStairCase,
             this.form1ToolStripMenuItem});
@@ -1559,6 +1561,12 @@ namespace MelnoNix
             this.tsmDesignColumns.Name = "tsmDesignColumns";
             this.tsmDesignColumns.Text = "&Columns...";
             this.tsmDesignColumns.Click += new System.EventHandler(this.tsmDesignColumns_Click);
+            // 
+            // tsmDesignBeams
+            // 
+            this.tsmDesignBeams.Name = "tsmDesignBeams";
+            this.tsmDesignBeams.Text = "&Beams";
+            this.tsmDesignBeams.Click += new System.EventHandler(this.tsmDesignBeams_Click);
             // 
             // tsmDesignSlab
             // 
@@ -2327,6 +2335,7 @@ namespace MelnoNix
         internal System.Windows.Forms.ToolStripMenuItem tsmBBSStairCasesAllFloors;
         private System.Windows.Forms.ToolStripMenuItem tsmDesign;
         private System.Windows.Forms.ToolStripMenuItem tsmDesignColumns;
+        private System.Windows.Forms.ToolStripMenuItem tsmDesignBeams;
         private System.Windows.Forms.ToolStripMenuItem tsmDesignSlab;
         private System.Windows.Forms.ToolStripMenuItem tsmDesignSlabCurrentPanel;
         private System.Windows.Forms.ToolStripMenuItem tsmDesignSlabCurrentSlab;

@@ -1514,6 +1514,15 @@ namespace MelnoNix
 				}
 			}
 
+			// The section, length and cover in mm, as the beam design reads them.
+			foreach (BuildingDBase.BeamMemberRow drMember in ProESTMDI.ME.dsbuildingDBase.BeamMember)
+			{
+				BuildingDBase.NodesRow sn = drMember.NodesRowByBeamStartNode, en = drMember.NodesRowByBeamEndNode;
+				drMember.Size1 = drMember.ZD * 1000; drMember.Size2 = drMember.YD * 1000;
+				drMember.L = Math.Round(Math.Sqrt(Math.Pow(en.X - sn.X, 2) + Math.Pow(en.Y - sn.Y, 2) + Math.Pow(en.Z - sn.Z, 2)) * 1000, 1);
+				drMember.C = GARDENIA.UnitSystems.ConvertLength(ProESTMDI.ME.dsReBarOptions.BeamSpec[0].MinCover, (GARDENIA.UnitSystems.LengthUnits)ProESTMDI.ME.dsReBarOptions.UnitSystemBeamSpec[0].L_MinCover, GARDENIA.UnitSystems.LengthUnits.mm).value;
+			}
+
 			#endregion
 		}
 

@@ -108,8 +108,9 @@ namespace MelnoNix.Tests
             Assert.Equal(form.dsReBarOptions.ColumnSpec[0].LsMnBarsPl, bar.Nr);
             Assert.Equal(c.LT, bar.LT);
             BuildingDBase.TiesRow tie = c.GetTiesRows().Single();
-            // A quarter of 20 mm, and the least of 16 x 20 mm, 300 mm and the 300 mm side.
-            Assert.Equal(0.006, tie.Dia, 6);
+            // A quarter of 20 mm (the specification's least tie diameter is 5 mm), and the least
+            // of 16 x 20 mm, 300 mm and the 300 mm side.
+            Assert.Equal(0.005, tie.Dia, 6);
             Assert.Equal(0.3, tie.Sp, 6);
         }
 

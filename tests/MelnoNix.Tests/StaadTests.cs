@@ -1,8 +1,11 @@
 using System;
+using System.Collections.Generic;
 using System.Data;
 using System.IO;
 using System.Linq;
+using System.Reflection;
 using System.Text.RegularExpressions;
+using System.Windows.Forms;
 using GARDENIA;
 using Xunit;
 
@@ -71,7 +74,7 @@ namespace MelnoNix.Tests
                 line.ID = f; line.Cat = "Beam"; line.StartPoint = new double[] { 0, 0, 3 * f }; line.EndPoint = new double[] { 5, 0, 3 * f };
                 db.LINE.Rows.Add(line);
                 var beam = Row<BuildingDBase.BEAMRow>(db.BEAM);
-                beam.FDRow = fd; beam.ID = f; beam.Tbl = "Line"; beam.RID = f; beam.BN = "B" + f; beam.B = 0.23; beam.D = 0.45; beam.LT = 3 * f; beam.ACT = true;
+                beam.FDRow = fd; beam.ID = f; beam.Tbl = "Line"; beam.RID = f; beam.BN = "B" + f; beam.B = 0.23; beam.D = 0.45; beam.LF = 3 * f - 0.45; beam.LT = 3 * f; beam.L = 5; beam.ACT = true;
                 db.BEAM.Rows.Add(beam);
             }
             return db;
@@ -89,6 +92,97 @@ namespace MelnoNix.Tests
                     SI, UnitSystems.LengthUnits.mm, UnitSystems.ForceUnits.N, null, "2", true, true, true, false);
             Assert.True(ok);
             return File.ReadAllText(std);
+        }
+
+        /// <summary>
+        /// The frame exported, analysed (results: the .anl's lines, with the grades M25 / Fe415)
+        /// and imported; then the menu handlers run on the first floor, message boxes answered
+        /// (No to "open?"). Returns the rows of the schedule "BBS Files/[schedule].html".
+        /// </summary>
+        private List<string[]> DesignAndSchedule(string schedule, string[] results, params string[] handlers)
+        {
+            Export();
+            string anl = Path.Combine(dir, "Frame.anl");
+            File.WriteAllLines(anl, new[] { "   60. FYMAIN 415000 ALL", "   61. FC 25000 ALL" }.Concat(results).Concat(new[] { "   93. FINISH" }));
+            using (var rdr = new ReadDesignedResults())
+                Assert.True(rdr.ReadData(anl, true, true, true));
+            form.SavePath = Path.Combine(dir, "Frame.3rb");
+            ProESTMDI.LoadReBarTypesData();
+            Program.objACAD = new Autodesk.AutoCAD.Interop.AcadApplication();
+            Program.CurrentFloor = "1";
+            var show = PEWizard.Show;
+            PEWizard.Show = (text, caption, buttons, icon) => buttons == MessageBoxButtons.OK ? DialogResult.OK : DialogResult.No;
+            try
+            {
+                foreach (string handler in handlers)
+                    typeof(ProESTMDI).GetMethod(handler, BindingFlags.NonPublic | BindingFlags.Instance).Invoke(form, new object[] { null, EventArgs.Empty });
+            }
+            finally
+            {
+                PEWizard.Show = show;
+            }
+            return DetailingTests.Rows(File.ReadAllText(Path.Combine(dir, "BBS Files", schedule + ".html")));
+        }
+
+        [Fact]
+        public void BeamDesignedOnTheImportedEnvelopeIsScheduledWithItsBarsAndStirrups()
+        {
+            // 80 kN and 60 kN m hogging at the supports, 45 kN m sagging at mid span.
+            var rows = DesignAndSchedule("Beam Scheduling", new[]
+            {
+                "   91. PRINT FORCE ENVELOPE NSECTION 2 LIST 5001 TO 5002",
+                "  MEMBER FORCE ENVELOPE",
+                " MEMB       DIST     FY    LD      MZ    LD",
+                "   5001 MAX  0.000  80.00    5   10.00    5",
+                "        MIN  0.000  10.00    5  -60.00    5",
+                "        MAX  2.500  10.00    5   45.00    5",
+                "        MIN  2.500 -10.00    5    0.00    5",
+                "        MAX  5.000 -10.00    5   10.00    5",
+                "        MIN  5.000 -80.00    5  -60.00    5",
+            }, "tsmDesignBeams_Click", "tsmBBSBeamsCurrentFloor_Click");
+            // 230 x 450, d = 450 - 25 - 12 / 2 = 419 (IS 456 G-1.1 b): 60 kN m needs 428 mm2, four
+            // bars of 12 (452) over the top; 45 kN m needs 315 mm2, three of 12 (339) below. Each
+            // section of the envelope is a section of the detailing.
+            var beam = form.dsbuildingDBase.BEAM.FindByID(1);
+            Assert.Equal(new[] { "0 4#12 3#12", "2500 4#12 3#12", "5000 4#12 3#12" }, beam.GetBeamFinalDetailingRows().Select(r => r.Sec + " " + r.TR + " " + r.BR));
+            // The end stirrups over twice the effective depth from either end: 838 mm.
+            var shear = beam.GetBeamMemberRows().Single().GetBeamShearDesignResultsRows().Single();
+            Assert.Equal(new object[] { "2L#8@300", 838.0, "2L#8@300", 4162.0 }, new object[] { shear.SSPrvd, shear.SResultAt, shear.ESPrvd, shear.EResultAt });
+            Assert.Equal(new[] { "Top Double Crank", "Bottom Straight", "2L#8@300 Tie" }, rows.Select(r => r[3]));
+            // 12 mm at 0.89 kg/m: 4 top bars of 6.07 m = 21.609 kg, 3 bottom bars of 5.06 m =
+            // 13.510 kg.
+            Assert.Equal(new[] { "12", "4", "21.609" }, rows[0].Skip(4).Take(3));
+            Assert.Equal(new[] { "12", "3", "13.510" }, rows[1].Skip(4).Take(3));
+            // 80 kN less the concrete's share leaves some 35 kN for two legs of 8 mm, about 440 mm
+            // apart: the beam options' most, 300, governs. The schedule counts one stirrup in its
+            // first zone, 5000 / 300 = 17, + 1 in the last and one more: 20 of 1.22 m at 0.39 kg/m
+            // = 9.516 kg.
+            Assert.Equal(new[] { "8", "20", "9.516" }, rows[2].Skip(4).Take(3));
+        }
+
+        [Fact]
+        public void DesignedColumnIsScheduledAndDrawnWithItsBarsAndTies()
+        {
+            // C1 of the first floor: 1.5 (DL + LL) gives 900 kN and 45 kN m.
+            var rows = DesignAndSchedule("Column Scheduling", new[]
+            {
+                "   90. PRINT MEMBER FORCES GLOBAL LIST 1001 TO 1004",
+                "  MEMBER END FORCES    STRUCTURE TYPE = SPACE",
+                " MEMBER  LOAD  JT     FX      FY      FZ      MX      MY      MZ",
+                "   1001    1     3     2.00  400.00    1.00    0.00    0.00   20.00",
+                "                 1    -2.00 -400.00   -1.00    0.00    0.00  -20.00",
+                "           4     3     1.00  200.00    1.00    0.00    0.00   10.00",
+                "                 1    -1.00 -200.00   -1.00    0.00    0.00  -10.00",
+            }, "tsmDesignColumns_Click", "tsmBBSColumnsCurrentFloor_Click", "tsm3DModelingColumnsCurrentFloor_Click");
+            // 16 bars of 12 on 300 x 300 (M25 / Fe415); ties of two legs of the column options'
+            // least tie diameter, 5 mm, at 187 mm.
+            Assert.Equal(new[] { "MainBar: 16#12", "12", "16", "42.720" }, rows[0].Skip(3).Take(4));
+            // 3000 / 187 = 16, + 1 = 17 ties, each 0.96 m round the section at 0.15 kg/m.
+            Assert.Equal(new[] { "Ties: #5@187", "5", "17", "2.448" }, rows[1].Skip(3).Take(4));
+            // The 3D rebar takes the same bars and ties.
+            var c1 = form.dsbuildingDBase.COL.FindByID(1);
+            Assert.Equal(new[] { 16, 0.012 }, new[] { c1.GetBarsRows().Single().Nr, c1.GetBarsRows().Single().Dia });
+            Assert.Equal(new[] { 0.005, 0.187 }, new[] { c1.GetTiesRows().Single().Dia, c1.GetTiesRows().Single().Sp });
         }
 
         [Fact]
