@@ -17,6 +17,10 @@ namespace MelnoNix.Tests
         private readonly string dir = Path.Combine(Path.GetTempPath(), "staad" + Guid.NewGuid().ToString("N"));
         private readonly string savedPath = ProESTMDI.strApplicationPath;
         private readonly ProESTMDI form;
+        // The column design's load combinations read the wind and seismic options from the rows
+        // PublicClass took from the first main window of the run (static fields): set there too.
+        private readonly DataRow[] combinationOptions;
+        private readonly object[] shown;
 
         public StaadTests()
         {
@@ -25,11 +29,18 @@ namespace MelnoNix.Tests
             form = new ProESTMDI();
             form.dsReBarOptions.Windk1[0].Visiable = false;
             form.dsReBarOptions.EarthQuakeDetails[0].Visiable = false;
+            combinationOptions = new[] { "drWind", "drEarthQuake" }.Select(f => (DataRow)typeof(ProESTMDI).Assembly
+                .GetType("MelnoNix.PublicClass").GetField(f, BindingFlags.Static | BindingFlags.NonPublic).GetValue(null)).ToArray();
+            shown = combinationOptions.Select(r => r["Visiable"]).ToArray();
+            foreach (DataRow r in combinationOptions)
+                r["Visiable"] = false;
             form.dsbuildingDBase = Frame();
         }
 
         public void Dispose()
         {
+            for (int i = 0; i < combinationOptions.Length; i++)
+                combinationOptions[i]["Visiable"] = shown[i];
             form.Dispose();
             ProESTMDI.strApplicationPath = savedPath;
             Directory.Delete(dir, true);
