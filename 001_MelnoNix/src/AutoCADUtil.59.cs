@@ -440,7 +440,7 @@ namespace MelnoNix
                 BuildingDBase.StairCaseRow drStair = dsBuilding.StairCase.NewStairCaseRow();
                 drStair.FDRow = drFloor;
                 drStair.LINERow = drLine;
-                drStair.SCN = "StairCase " + Group + " Flight " + Flight;
+                drStair.SCN = "StairCase " + Group + " Flight" + Flight;
                 drStair.GP = Group.ToString();
                 drStair.LF = drFloor.CLF;
                 drStair.LT = drFloor.CLT;

@@ -4329,9 +4329,9 @@ namespace MelnoNix {
             public int Count { get { return this.Rows.Count; } }
             public UnitSysStairCaseRow this[int index] { get { return ((UnitSysStairCaseRow)(this.Rows[index])); } }
             public void AddUnitSysStairCaseRow(UnitSysStairCaseRow row) { this.Rows.Add(row); }
-            public UnitSysStairCaseRow AddUnitSysStairCaseRow(int L_CoverMain, int L_MinDiaBar, int C2, int C3, int C4, int C5, int C6, int C7, int C8, int C9, int C10, int C11, int C12, int C13, int C14, int C15, string C16, string C17, int C18, int C19, int C20, int C21, int C22, int C23) {
+            public UnitSysStairCaseRow AddUnitSysStairCaseRow(int C0, int C1, int L_CoverMain, int L_MinDiaBar, int C4, int C5, int C6, int C7, int C8, int C9, int C10, int C11, int C12, int C13, int C14, int C15, string C16, string C17, int C18, int C19, int C20, int C21, int C22, int C23) {
                 UnitSysStairCaseRow rowUnitSysStairCaseRow = ((UnitSysStairCaseRow)(this.NewRow()));
-                object[] columnValuesArray = new object[] {L_CoverMain, L_MinDiaBar, C2, C3, C4, C5, C6, C7, C8, C9, C10, C11, C12, C13, C14, C15, C16, C17, C18, C19, C20, C21, C22, C23};
+                object[] columnValuesArray = new object[] {C0, C1, L_CoverMain, L_MinDiaBar, C4, C5, C6, C7, C8, C9, C10, C11, C12, C13, C14, C15, C16, C17, C18, C19, C20, C21, C22, C23};
                 rowUnitSysStairCaseRow.ItemArray = columnValuesArray;
                 this.Rows.Add(rowUnitSysStairCaseRow);
                 return rowUnitSysStairCaseRow;
@@ -4347,10 +4347,10 @@ namespace MelnoNix {
                 this.columnL_MinDiaBar = base.Columns["L_MinDiaBar"];
             }
             private void InitClass() {
+                base.Columns.Add(new DataColumn("C0", typeof(int)) { DefaultValue = 0 });
+                base.Columns.Add(new DataColumn("C1", typeof(int)) { DefaultValue = 0 });
                 base.Columns.Add(this.columnL_CoverMain = new DataColumn("L_CoverMain", typeof(int)) { DefaultValue = 0 });
                 base.Columns.Add(this.columnL_MinDiaBar = new DataColumn("L_MinDiaBar", typeof(int)) { DefaultValue = 0 });
-                base.Columns.Add(new DataColumn("C2", typeof(int)) { DefaultValue = 0 });
-                base.Columns.Add(new DataColumn("C3", typeof(int)) { DefaultValue = 0 });
                 base.Columns.Add(new DataColumn("C4", typeof(int)) { DefaultValue = 0 });
                 base.Columns.Add(new DataColumn("C5", typeof(int)) { DefaultValue = 0 });
                 base.Columns.Add(new DataColumn("C6", typeof(int)) { DefaultValue = 0 });
