@@ -154,10 +154,12 @@ namespace MelnoNix
             this.tsmStairCase = new System.Windows.Forms.ToolStripMenuItem();
             this.tsm3DModelRamps = new System.Windows.Forms.ToolStripMenuItem();
             this.activeStoreyToolStripMenuItem4 = new System.Windows.Forms.ToolStripMenuItem();
+            this.activeStoreyToolStripMenuItem5 = new System.Windows.Forms.ToolStripMenuItem();
             this.allStoreysToolStripMenuItem5 = new System.Windows.Forms.ToolStripMenuItem();
             this.tsm3DModelRoofs = new System.Windows.Forms.ToolStripMenuItem();
             this.roofToolStripMenuItem = new System.Windows.Forms.ToolStripMenuItem();
             this.roofToolStripMenuItem1 = new System.Windows.Forms.ToolStripMenuItem();
+            this.addRoofToolStripMenuItem1 = new System.Windows.Forms.ToolStripMenuItem();
             this.railingToolStripMenuItem = new System.Windows.Forms.ToolStripMenuItem();
             this.toolStripSeparator8 = new System.Windows.Forms.ToolStripSeparator();
             this.dEnableToolStripMenuItem = new System.Windows.Forms.ToolStripMenuItem();
@@ -903,6 +905,7 @@ namespace MelnoNix
             // 
             this.tsm3DModelColumnCaps.DropDownItems.AddRange(new System.Windows.Forms.ToolStripItem[] {
             this.tsColCap3D,
+            this.activeStoreyToolStripMenuItem5,
             this.allStoreysToolStripMenuItem});
             this.tsm3DModelColumnCaps.Name = "tsm3DModelColumnCaps";
             this.tsm3DModelColumnCaps.Text = "Column C&aps";
@@ -918,6 +921,12 @@ namespace MelnoNix
             this.allStoreysToolStripMenuItem.Name = "allStoreysToolStripMenuItem";
             this.allStoreysToolStripMenuItem.Click += new System.EventHandler(this.allStoreysToolStripMenuItem_Click);
             this.allStoreysToolStripMenuItem.Text = "All Storeys";
+            // 
+            // activeStoreyToolStripMenuItem5
+            // 
+            this.activeStoreyToolStripMenuItem5.Name = "activeStoreyToolStripMenuItem5";
+            this.activeStoreyToolStripMenuItem5.Click += new System.EventHandler(this.activeStoreyToolStripMenuItem_Click_1);
+            this.activeStoreyToolStripMenuItem5.Text = "Active Storey";
             // 
             // tsm3DModelBeams
             // 
@@ -1037,7 +1046,8 @@ namespace MelnoNix
             // 
             this.tsm3DModelRoofs.DropDownItems.AddRange(new System.Windows.Forms.ToolStripItem[] {
             this.roofToolStripMenuItem,
-            this.roofToolStripMenuItem1});
+            this.roofToolStripMenuItem1,
+            this.addRoofToolStripMenuItem1});
             this.tsm3DModelRoofs.Name = "tsm3DModelRoofs";
             this.tsm3DModelRoofs.Text = "Roo&fs";
             // 
@@ -1058,6 +1068,12 @@ namespace MelnoNix
             this.roofToolStripMenuItem1.Name = "roofToolStripMenuItem1";
             this.roofToolStripMenuItem1.Click += new System.EventHandler(this.roofToolStripMenuItem1_Click);
             this.roofToolStripMenuItem1.Text = "Roof (Load AutoCAD)";
+            // 
+            // addRoofToolStripMenuItem1
+            // 
+            this.addRoofToolStripMenuItem1.Name = "addRoofToolStripMenuItem1";
+            this.addRoofToolStripMenuItem1.Click += new System.EventHandler(this.addRoofToolStripMenuItem_Click_1);
+            this.addRoofToolStripMenuItem1.Text = "Add Roof";
             // 
             // railingToolStripMenuItem
             // 
@@ -2259,10 +2275,12 @@ namespace MelnoNix
         private System.Windows.Forms.ToolStripMenuItem tsmStairCase;
         private System.Windows.Forms.ToolStripMenuItem tsm3DModelRamps;
         private System.Windows.Forms.ToolStripMenuItem activeStoreyToolStripMenuItem4;
+        private System.Windows.Forms.ToolStripMenuItem activeStoreyToolStripMenuItem5;
         private System.Windows.Forms.ToolStripMenuItem allStoreysToolStripMenuItem5;
         private System.Windows.Forms.ToolStripMenuItem tsm3DModelRoofs;
         private System.Windows.Forms.ToolStripMenuItem roofToolStripMenuItem;
         private System.Windows.Forms.ToolStripMenuItem roofToolStripMenuItem1;
+        private System.Windows.Forms.ToolStripMenuItem addRoofToolStripMenuItem1;
         private System.Windows.Forms.ToolStripMenuItem railingToolStripMenuItem;
         private System.Windows.Forms.ToolStripSeparator toolStripSeparator8;
         private System.Windows.Forms.ToolStripMenuItem dEnableToolStripMenuItem;
