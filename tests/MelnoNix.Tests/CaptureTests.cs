@@ -129,10 +129,10 @@ namespace MelnoNix.Tests
                     outline.Closed = true;
                     AcadPicks.AddEntity(outline);
                     AcadPicks.AddPoint(0, 0);
-                    typeof(ProESTMDI).GetMethod("generalColumnsToolStripMenuItem_Click", BindingFlags.NonPublic | BindingFlags.Instance).Invoke(mdi, new object[] { null, EventArgs.Empty });
+                    MainMenu.Click(mdi, "Members > Add Column > General Columns");
                     BuildingDBase.COLRow col = fd.GetCOLRows().Single();
                     Assert.Equal(new[] { 0.45, 4.05 }, new[] { col.LF, col.LT });
-                    typeof(ProESTMDI).GetMethod("activeToolStripMenuItem_Click", BindingFlags.NonPublic | BindingFlags.Instance).Invoke(mdi, new object[] { null, EventArgs.Empty });
+                    MainMenu.Click(mdi, "3D Model > Active Storey");
                     Acad3DSolid solid = Program.objACAD.ActiveDocument.ModelSpace.Cast<AcadEntity>().OfType<Acad3DSolid>().Single(x => x.Layer == "AEC_Ground Floor_Columns");
                     Assert.Equal(0.16 * 3.6, solid.Volume, 6);
                 }

@@ -41,7 +41,7 @@ namespace MelnoNix.Tests
                             db.ClmWrostLoadCases.AddClmWrostLoadCasesRow(cm, fd.ID, "C1", "L" + load, load, jt, 1, 10, 1, 0, 0, 2, false);
                     }
                     Program.CurrentFloor = fd.ID.ToString();
-                    typeof(ProESTMDI).GetMethod("tsmDesignColumns_Click", System.Reflection.BindingFlags.NonPublic | System.Reflection.BindingFlags.Instance).Invoke(main, new object[] { null, EventArgs.Empty });
+                    MainMenu.Click(main, "Design > Columns...");
                     // The floor's design (Design > Columns) keeps the bars of each column.
                     Assert.Equal("12#12", db.ClmAECDesign.Single(r => r.CMID == cm.CMID)["C1"]);
                     // The column's own window designs the combinations it marks and writes the report.

@@ -1,6 +1,5 @@
 using System;
 using System.Linq;
-using System.Reflection;
 using System.Windows.Forms;
 using Autodesk.AutoCAD.Interop;
 using Autodesk.AutoCAD.Interop.Common;
@@ -19,10 +18,10 @@ namespace MelnoNix.Tests
             return Acad.ActiveDocument.ModelSpace.Cast<AcadEntity>().OfType<Acad3DSolid>().Where(s => s.Layer == layer).ToArray();
         }
 
-        // A menu item's handler of the main window, as its click runs it.
-        private void Menu(string handler)
+        // The main window's menu item at that path, clicked.
+        private void Menu(string item)
         {
-            typeof(ProESTMDI).GetMethod(handler, BindingFlags.NonPublic | BindingFlags.Instance).Invoke(form, new object[] { null, EventArgs.Empty });
+            MainMenu.Click(form, item);
         }
 
         // The handlers' first step: the drawing window's corners picked on screen.
@@ -48,7 +47,7 @@ namespace MelnoNix.Tests
                 AcadLWPolyline outline = Acad.ActiveDocument.ModelSpace.AddLightWeightPolyline(new double[] { 0, 0, 6, 0, 6, 4, 0, 4 });
                 outline.Closed = true;
                 AcadPicks.AddEntity(outline);
-                Menu("addSlabToolStripMenuItem_Click");
+                Menu("Members > Add Slab");
             }
             finally
             {
@@ -63,7 +62,7 @@ namespace MelnoNix.Tests
             BuildingDBase.LINERow l = ds.LINE.AddLINERow("Beam", 0, 2, 0, 6, 2, 0, "", "B1", "", 6, 0, 0, 0, "", "", "", "", "", 0, 0, 0, 0, 0, false, false, true);
             ds.BEAM.AddBEAMRow(ground, "Line", l.ID, l.LN, ground.BLF, ground.BLT, l.L, ground.BT, "", 0, 0, 0, 0, 0, "", "", "", "", "", 0, 1, 0, 0, 0, false, false, true, true, true, ground.BLT - ground.BLF);
             // 3D Model > Slabs > Active Storey.
-            Menu("activeToolStripMenuItem1_Click");
+            Menu("3D Model > Slabs > Active Storey");
             Acad3DSolid solid = Solids("AEC_Plinth_SLAB").Single();
             Assert.Equal(24 * 0.15 - 6 * 0.23 * 0.15, solid.Volume, 6);
         }
@@ -96,7 +95,7 @@ namespace MelnoNix.Tests
                     Acad.ActiveDocument.ModelSpace.AddCircle(new double[] { 0, 0, 0 }, 0.3).Layer = "AEC_ScratchPad";
                 return buttons == MessageBoxButtons.YesNo ? DialogResult.No : DialogResult.OK;
             };
-            Menu("addPilesToolStripMenuItem_Click");
+            Menu("Members > Add Piles");
             BuildingDBase.PilesRow pile = ds.Piles.Single();
             Assert.Equal("A", pile.CN);
             Assert.Equal(Math.PI * 0.09, pile.PLINERow.A, 2);
@@ -116,20 +115,17 @@ namespace MelnoNix.Tests
             SetOnScreenWindow();
 
             // 3D Model > Active Storey.
-            Menu("activeToolStripMenuItem_Click");
+            Menu("3D Model > Active Storey");
             Acad3DSolid[] solids = Acad.ActiveDocument.ModelSpace.Cast<AcadEntity>().OfType<Acad3DSolid>().ToArray();
             Assert.Equal(0.3 * 0.4 * 3, solids.Single(x => x.Layer.StartsWith("AEC_Ground") && x.Layer.Contains("Col")).Volume, 6);
             Assert.Equal(0.23 * 0.45 * 6, Solids("AEC_Ground_Beams").Single().Volume, 6);
             Assert.Equal(24 * 0.15, Solids("AEC_Ground_SLAB").Single().Volume, 6);
             Assert.Equal(1.5 * 0.2 * Math.Sqrt(8 * 8 + 1.5 * 1.5), ground.GetRampRows().Single().Qty, 6);
 
-            // 3D Model > 3D Enable, cleared then checked: the storey's 3D layers off, then on.
-            var enable = (ToolStripMenuItem)typeof(ProESTMDI).GetField("dEnableToolStripMenuItem", BindingFlags.NonPublic | BindingFlags.Instance).GetValue(form);
-            enable.Checked = false;
-            Menu("dEnableToolStripMenuItem_Click");
+            // 3D Model > 3D Enable (checked at the start) clicked twice: the storey's 3D layers off, then on.
+            Menu("3D Model > 3D Enable");
             Assert.False(Acad.ActiveDocument.Layers.Item("AEC_Ground_SLAB").LayerOn);
-            enable.Checked = true;
-            Menu("dEnableToolStripMenuItem_Click");
+            Menu("3D Model > 3D Enable");
             Assert.True(Acad.ActiveDocument.Layers.Item("AEC_Ground_SLAB").LayerOn);
         }
 
@@ -142,7 +138,7 @@ namespace MelnoNix.Tests
             SetOnScreenWindow();
 
             // 3D Model > Staircases > Active Storey: 3 m at most 0.15 m a riser is 21 steps.
-            Menu("activeStoreyToolStripMenuItem3_Click");
+            Menu("3D Model > Staircases > Active Storey");
             Assert.Equal(0.15, form.dsbuildingDBase.DT[0].RZR);
             Assert.Equal(21, Acad.ActiveDocument.ModelSpace.Cast<AcadEntity>().OfType<AcadBlockReference>().Count(b => b.Layer == "AEC_Ground_StairCase"));
             Assert.Single(Solids("AEC_Ground_StairCase"));
@@ -156,7 +152,7 @@ namespace MelnoNix.Tests
             try
             {
                 // Members > Add Retaining Wall, the boundary pick answered with Esc.
-                Menu("addRetaingWallToolStripMenuItem_Click");
+                Menu("Members > Add Retaining Wall");
             }
             finally
             {
@@ -191,14 +187,19 @@ namespace MelnoNix.Tests
             SetOnScreenWindow();
             DrawsOnStep("Column Caps", () => Outline(-0.5, -0.5, 0.5, -0.5, 0.5, 0.5, -0.5, 0.5));
             // Members > Add Column Caps.
-            Menu("addColumncapsToolStripMenuItem_Click");
+            Menu("Members > Add Column Caps");
             BuildingDBase.CAPSRow cap = ground.GetCAPSRows().Single();
             Assert.Equal(1.0, (double)cap["C4"], 6);
             Assert.Equal(" CAP1", cap.CN);
             Assert.Equal(ground.BLF, cap.LF);
-            // 3D Model > Column Caps > Active Storey.
-            Menu("activeStoreyToolStripMenuItem_Click_1");
+            // A cap on the first floor too; 3D Model > Column Caps > Active Storey on the ground's.
+            Program.CurrentFloor = first.ID.ToString();
+            Menu("Members > Add Column Caps");
+            Assert.Single(first.GetCAPSRows());
+            Program.CurrentFloor = ground.ID.ToString();
+            Menu("3D Model > Column Caps > Active Storey");
             Assert.Equal(1.0 * (ground.BLT - ground.BLF), Solids("AEC_Ground_CAP").Single().Volume, 6);
+            Assert.Empty(Solids("AEC_First_CAP"));
         }
 
         [Fact]
@@ -211,9 +212,9 @@ namespace MelnoNix.Tests
                 SetOnScreenWindow();
                 // Members > Add Diaphragm Wall, then Add Retaining Wall: each picks an open polyline.
                 AcadPicks.AddEntity(Outline(0, 0, 10, 0));
-                Menu("addDiapharmRetWallToolStripMenuItem_Click");
+                Menu("Members > Add Diaphragm Wall");
                 AcadPicks.AddEntity(Outline(0, 5, 4, 5));
-                Menu("addRetaingWallToolStripMenuItem_Click");
+                Menu("Members > Add Retaining Wall");
             }
             finally
             {
@@ -221,7 +222,7 @@ namespace MelnoNix.Tests
             }
             Assert.Equal(new[] { 10.0, 4.0 }, ds.Diaphragm.Select(d => d.PLINERow.P).ToArray());
             // 3D Model > Diaphragm: 1.5 thick from -2 to 0.
-            Menu("diaphramToolStripMenuItem_Click");
+            Menu("3D Model > Diaphragm Walls");
             Assert.Equal(new[] { 30.0, 12.0 }, ds.Diaphragm.Select(d => Math.Round(d.Qty, 6)).ToArray());
             Assert.Equal(2, Solids("AEC_3D_Diaphram").Length);
         }
@@ -229,7 +230,7 @@ namespace MelnoNix.Tests
         // A modal dialog the job opens, answered with OK once it is up, as the user would. A timer,
         // not Application.Idle: idle may come once before the dialog is up, and then nothing wakes
         // the dialog's loop again, so the test waited for ever; the ticks go on till it is closed.
-        private void MenuAnsweringDialogs(string handler)
+        private void MenuAnsweringDialogs(string item)
         {
             using (var answer = new System.Windows.Forms.Timer { Interval = 50 })
             {
@@ -240,7 +241,7 @@ namespace MelnoNix.Tests
                             f.DialogResult = DialogResult.OK;
                 };
                 answer.Start();
-                Menu(handler);
+                Menu(item);
             }
         }
 
@@ -253,13 +254,13 @@ namespace MelnoNix.Tests
             AcadPicks.AddEntity(arc);
             AcadPicks.AddPoint(2, 0);
             // Members > Add Helical Staircase: the arc, its base point, then the dimensions.
-            MenuAnsweringDialogs("addHelicalstaircaseToolStripMenuItem_Click");
+            MenuAnsweringDialogs("Members > Add Helical Staircase");
             BuildingDBase.SpecialRow stair = ds.Special.Single();
             Assert.Equal(Math.PI * 2, stair.ARCRow.L, 6);
             Assert.Equal(new[] { 3.0, 0.15, 1.0, 0.15, 1.0 }, new[] { stair.B2X, stair.B2Y, stair.B2Z, stair.CX, stair.CY });
 
             // 3D Model > Helical Staircase: drawn to the end (its message shown).
-            Menu("helicalToolStripMenuItem_Click");
+            Menu("3D Model > Staircases > Helical");
             Assert.Contains("extrudes helical staircase", said);
             // By hand: steps 0.15 high and 1.0 wide along the 2 pi centre arc, and the waist
             // slab 0.15 x 1.0 under them along the same arc.
@@ -275,9 +276,9 @@ namespace MelnoNix.Tests
             Program.CurrentFloor = ground.ID.ToString();
             AcadPicks.AddEntity(Acad.ActiveDocument.ModelSpace.AddLine(new double[] { 0, 0, 0 }, new double[] { 4.2, 0, 0 }));
             AcadPicks.AddEntity(Acad.ActiveDocument.ModelSpace.AddLine(new double[] { 4.2, 1.2, 0 }, new double[] { 0, 1.2, 0 }));
-            Menu("addStaircaseToolStripMenuItem_Click");
+            Menu("Members > Add Staircase");
             AcadPicks.AddEntity(Acad.ActiveDocument.ModelSpace.AddLine(new double[] { 10, 0, 0 }, new double[] { 14.2, 0, 0 }));
-            Menu("addStaircaseToolStripMenuItem_Click");
+            Menu("Members > Add Staircase");
             SetOnScreenWindow();
         }
 
@@ -297,7 +298,7 @@ namespace MelnoNix.Tests
         {
             AddTwoStaircases();
             // 3D Model > Staircases > Active Storey.
-            Menu("activeStoreyToolStripMenuItem3_Click");
+            Menu("3D Model > Staircases > Active Storey");
             Assert.DoesNotContain("difficult", said);
             // 3.5 in risers of at most 0.15: 24 of 0.14583, each 0.175 deep along 4.2.
             BuildingDBase.StairCaseRow single = ds.StairCase.Single(s => s.GP == "2");
@@ -318,7 +319,7 @@ namespace MelnoNix.Tests
             foreach (BuildingDBase.StairCaseRow s in ds.StairCase.Where(s => s.GP == "2"))
                 s.WReq = false;
             // 3D Model > Staircases > By Group: group 1's two flights, their steps and waists.
-            Menu("tsmStairCase_Click");
+            Menu("3D Model > Staircases > By Group");
             BuildingDBase.StairCaseRow flight = ds.StairCase.First();
             Assert.Equal(48, Steps("AEC_Ground_StairCase").Length);
             Assert.Equal(2 * 24 * 1.0 * flight.T * flight.R / 2, Steps("AEC_Ground_StairCase").Sum(Volume), 6);
@@ -338,7 +339,7 @@ namespace MelnoNix.Tests
             try
             {
                 // Members > Add Railing: its name, the path, then one Normal profile 0.1 thick.
-                MenuAnsweringDialogs("addRailingToolStripMenuItem_Click");
+                MenuAnsweringDialogs("Members > Add Railing");
             }
             finally
             {
@@ -351,7 +352,7 @@ namespace MelnoNix.Tests
 
             // 3D Model > Railing: the posts' block holds the profile; posts and two rails along the path.
             int before = Acad.ActiveDocument.ModelSpace.Count;
-            Menu("railingToolStripMenuItem_Click");
+            Menu("3D Model > Railing");
             Assert.NotNull(Acad.ActiveDocument.Blocks.Item("Railing"));
             AcadEntity[] made = Acad.ActiveDocument.ModelSpace.Cast<AcadEntity>().Skip(before).ToArray();
             Assert.Equal(2, made.OfType<Acad3DSolid>().Count());
@@ -369,7 +370,7 @@ namespace MelnoNix.Tests
             AcadPicks.AddEntity(Outline(0, 0, 0.05, 0, 0.05, 0.05, 0, 0.05));
             // Members > Add Staircase Railing: one Normal post profile 0.1 high, then
             // group 1, right side, continuous.
-            MenuAnsweringDialogs("addStailcaseRailingToolStripMenuItem_Click");
+            MenuAnsweringDialogs("Members > Add Staircase Railing");
             Assert.Equal(0.05 * 0.05 * 0.1, Acad.ActiveDocument.Blocks.Item("Railing").Cast<AcadEntity>().OfType<Acad3DSolid>().Single().Volume, 9);
             // 3 m at most 0.15 a riser: 21 steps 0.2 deep.
             Assert.Equal(0.2, flight.T, 4);
@@ -393,7 +394,7 @@ namespace MelnoNix.Tests
             AcadPicks.AddEntity(path);
             int before = Acad.ActiveDocument.ModelSpace.Count;
             // Members > Add Slab Railing.
-            Menu("addSlabRailingToolStripMenuItem_Click");
+            Menu("Members > Add Slab Railing");
             Acad3DSolid[] made = Acad.ActiveDocument.ModelSpace.Cast<AcadEntity>().Skip(before).OfType<Acad3DSolid>().ToArray();
             Acad3DSolid[] posts = made.Where(x => Math.Abs(x.Volume - Math.PI * 0.025 * 0.025) < 1e-9).ToArray();
             Assert.Equal(4, posts.Length);
@@ -409,8 +410,8 @@ namespace MelnoNix.Tests
             SetOnScreenWindow();
             AcadPicks.AddEntity(Outline(0, 0, 10, 0));
             // Members > Add Parapet Wall, then 3D Model > Parapet Walls.
-            Menu("addParapetWallToolStripMenuItem_Click");
-            Menu("tsm3DModelParapetWalls_Click");
+            Menu("Members > Add Parapet Wall");
+            Menu("3D Model > Parapet Walls");
             // 0.16 thick from 3.75 to 6 along 10 m.
             BuildingDBase.PWallRow wall = ds.PWall.Single();
             Assert.Equal(10 * 0.16 * 2.25, wall.Ext, 6);
@@ -428,7 +429,7 @@ namespace MelnoNix.Tests
             int question = 0;
             PEWizard.Show = (text, caption, buttons, icon) => buttons == MessageBoxButtons.YesNo ? (question++ == 0 ? DialogResult.Yes : DialogResult.No) : DialogResult.OK;
             // Members > Add > Openings: yes, 2.1 high, the line, then no other type.
-            MenuAnsweringDialogs("tsmMembersAddOpening_Click");
+            MenuAnsweringDialogs("Members > Add > Openings");
             BuildingDBase.OpeningRow opening = ds.Opening.Single();
             Assert.Equal("Ex.WallO 1", opening.LINERow.LN);
             // 5 from the wall's start, 3 long, 2.1 high, 12 of the wall left.
@@ -444,7 +445,7 @@ namespace MelnoNix.Tests
             Outline(0, 0, 2, 0, 2, 2, 0, 2).Layer = "AEC_Walls";
             Outline(0, 0, 3, 0, 3, 2, 0, 2);
             // Members > Delete Overlapping Lines.
-            Menu("deleteOverlappingLinesToolStripMenuItem_Click");
+            Menu("Members > Delete Overlapping Lines");
             Assert.Equal(new[] { 4.0, 6.0 }, Acad.ActiveDocument.ModelSpace.Cast<AcadEntity>().OfType<AcadLWPolyline>().Select(p => p.Area).ToArray());
             Assert.Contains("deleted all overlapping lines", said);
         }

@@ -18,21 +18,21 @@ namespace MelnoNix.Tests
             // General: a circle 0.25 in radius at 1,1.
             AcadPicks.AddEntity(Acad.ActiveDocument.ModelSpace.AddCircle(new double[] { 1, 1, 0 }, 0.25));
             AcadPicks.AddPoint(1, 1);
-            Menu("generalColumnsToolStripMenuItem_Click");
+            Menu("Members > Add Column > General Columns");
             // Slanted: 0.4 square at 5,1 leaning to 5.5,1.
             AcadPicks.AddEntity(Outline(4.8, 0.8, 5.2, 0.8, 5.2, 1.2, 4.8, 1.2));
             AcadPicks.AddPoint(5, 1);
             AcadPicks.AddPoint(5.5, 1);
-            Menu("slantedColumnsToolStripMenuItem_Click");
+            Menu("Members > Add Column > Slanted Columns");
             // Architectural: a half profile 0.2 wide and 3 high, its base point, the plan position.
             AcadPicks.AddEntity(Outline(20, 0, 20.2, 0, 20.2, 3, 20, 3));
             AcadPicks.AddPoint(20, 0);
             AcadPicks.AddPoint(9, 1);
-            Menu("architecturalColumnsToolStripMenuItem_Click");
+            Menu("Members > Add Column > Architectural Columns");
             // Tapered: 0.3 x 0.5 at 13,1.
             AcadPicks.AddEntity(Outline(12.85, 0.75, 13.15, 0.75, 13.15, 1.25, 12.85, 1.25));
             AcadPicks.AddPoint(13, 1);
-            Menu("taperedColumnsToolStripMenuItem_Click");
+            Menu("Members > Add Column > Tapered Columns");
 
             BuildingDBase.COLRow[] cols = ground.GetCOLRows();
             Assert.Equal(new[] { "General", "Slanted", "Architectural", "Tapered" }, cols.Select(c => c.Type));
@@ -42,7 +42,7 @@ namespace MelnoNix.Tests
             Assert.Equal(new[] { 0.3, 0.5 }, new[] { Math.Round(cols[3].L, 6), Math.Round(cols[3].B, 6) });
 
             // 3D Model > Active Storey.
-            Menu("activeToolStripMenuItem_Click");
+            Menu("3D Model > Active Storey");
             // 3 m high: the circle; the square along its slant; the profile turned about its
             // axis; the tapered column's section.
             Assert.Equal(new[] { Math.PI * 0.0625 * 3, 0.16 * Math.Sqrt(9.25), Math.PI * 0.04 * 3, 0.15 * 3 }.Select(v => Math.Round(v, 6)),
@@ -59,8 +59,8 @@ namespace MelnoNix.Tests
             AcadPicks.AddEntity(Outline(-0.15, -0.2, 0.15, -0.2, 0.15, 0.2, -0.15, 0.2));
             AcadPicks.AddPoint(0, 0);
             // Members > Add General Columns on a storey 0 to 3.5, then 3D Model > Columns > General.
-            Menu("generalColumnsToolStripMenuItem_Click");
-            Menu("generalColumnsToolStripMenuItem1_Click");
+            Menu("Members > Add Column > General Columns");
+            Menu("3D Model > Columns > General Columns");
             Assert.Equal(0.3 * 0.4 * 3.5, ground.GetCOLRows().Single().D5, 6);
             Assert.Equal(0.42, Acad.ActiveDocument.ModelSpace.Cast<AcadEntity>().OfType<Acad3DSolid>().Single().Volume, 6);
         }
@@ -74,7 +74,7 @@ namespace MelnoNix.Tests
             ds.SLAB.AddSLABRow(first, "S1", first.SLF, first.SLT, pl.P, pl.A, true, 3.6, "SLAB", "", pl, "Total Area", form.dsDefaults.Options[0].RFSlab);
             SetOnScreenWindow();
             // 3D Model > Whole Building.
-            Menu("allToolStripMenuItem_Click");
+            Menu("3D Model > Whole Building");
             Assert.Equal(0.3 * 0.4 * 3, Solids("AEC_Ground_Columns").Single().Volume, 6);
             Assert.Equal(0.3 * 0.4 * 3, Solids("AEC_First_Columns").Single().Volume, 6);
             Assert.Equal(24 * 0.15, Solids("AEC_First_SLAB").Single().Volume, 6);
@@ -86,27 +86,43 @@ namespace MelnoNix.Tests
             Program.CurrentFloor = ground.ID.ToString();
             AcadPicks.AddEntity(Outline(0, 0, 6, 0, 6, 4, 0, 4));
             // Members > Add Roof, unlicensed: the message, no roof and the pick left unused.
-            Menu("addRoofToolStripMenuItem_Click");
+            Menu("Members > Add Roof");
             Assert.Contains(ProESTMDI.msgDongle, said);
             Assert.Empty(ds.RoofVally);
             Assert.Equal(1, AcadPicks.Count);
         }
 
-        [Fact]
-        public void GableRoofIsBuiltFromItsOutlineRidgeAndSlopes()
+        // A 6 x 4 outline on the first floor, its ridge 1 high along y = 2, one slope from each
+        // corner to the nearer ridge end (as a licensed Add Roof leaves them).
+        private BuildingDBase.RoofVallyRow GableRoof(string name)
         {
-            // A 6 x 4 outline on the first floor, its ridge 1 high along y = 2, one slope from
-            // each corner to the nearer ridge end (as a licensed Add Roof leaves them).
-            BuildingDBase.PLINERow outline = ds.PLINE.AddPLINERow("Roof", "0;0;6;0;6;4;0;4;", "0;0;0;0;", "", 24, 20, 6, 4, "", "", "", 0, "", 0, 0, 0, 0, 0, false, true, "et", "Roof1", true);
+            BuildingDBase.PLINERow outline = ds.PLINE.AddPLINERow("Roof", "0;0;6;0;6;4;0;4;", "0;0;0;0;", "", 24, 20, 6, 4, "", "", "", 0, "", 0, 0, 0, 0, 0, false, true, "et", name, true);
             ds.LINE.AddLINERow("Ridge", 0, 2, 0, 6, 2, 0, "Roof", "R1", "", 6, outline.ID, 0, 0, "", "", "", "", "", 0, 0, 0, 1.0, 0, false, false, true);
             foreach (double[] c in new[] { new double[] { 0, 0, 0, 2 }, new double[] { 0, 4, 0, 2 }, new double[] { 6, 0, 6, 2 }, new double[] { 6, 4, 6, 2 } })
                 ds.LINE.AddLINERow("Slope", c[0], c[1], 0, c[2], c[3], 0, "Roof", "S", "", 2, outline.ID, 0, 0, "", "", "", "", "", 0, 0, 0, 0, 0, false, false, true);
-            BuildingDBase.RoofVallyRow roof = ds.RoofVally.AddRoofVallyRow("Roof1", outline, first.ID, first.CLF, first.CLF + 1.0, 0, 0, 0, 0.1, true, 0);
+            return ds.RoofVally.AddRoofVallyRow(name, outline, first.ID, first.CLF, first.CLF + 1.0, 0, 0, 0, 0.1, true, 0);
+        }
+
+        [Fact]
+        public void GableRoofIsBuiltFromItsOutlineRidgeAndSlopes()
+        {
+            BuildingDBase.RoofVallyRow roof = GableRoof("Roof1");
             SetOnScreenWindow();
             // 3D Model > Roofs: two slopes 6 x sqrt(5) and two gable ends 4 x 1 / 2.
-            Menu("roofToolStripMenuItem_Click");
+            Menu("3D Model > Roofs > Roof");
             Assert.Equal(2 * 6 * Math.Sqrt(5) + 4, roof.A, 6);
             Assert.NotEmpty(Solids("AEC_3DRoof"));
+        }
+
+        [Fact]
+        public void AddRoofItemExtrudesOnlyTheRoofsNamedAddRoof()
+        {
+            BuildingDBase.RoofVallyRow other = GableRoof("Roof1"), added = GableRoof("Add Roof");
+            SetOnScreenWindow();
+            // 3D Model > Roofs > Add Roof.
+            Menu("3D Model > Roofs > Add Roof");
+            Assert.Equal(2 * 6 * Math.Sqrt(5) + 4, added.A, 6);
+            Assert.Equal(0, other.A);
         }
 
         [Fact]
@@ -132,7 +148,7 @@ namespace MelnoNix.Tests
             SetOnScreenWindow();
             DrawsOnStep("Open Area Excavation", () => Outline(0, 0, 10, 0, 10, 8, 0, 8));
             // Members > Add Open Excavation.
-            Menu("addOpenExcavationToolStripMenuItem_Click");
+            Menu("Members > Add Open Excavation");
             BuildingDBase.AreaExcavationRow region = ds.AreaExcavation.Single();
             Assert.Equal(new object[] { "Region 1", 80.0, "0;0;10;0;10;8;0;8;" }, new object[] { region.CN, region.A, region["C4"] });
         }

@@ -85,9 +85,9 @@ namespace MelnoNix.Tests
                 Assert.Equal(c2.ID, LevelManager.CurColID);
 
                 // Members > Copy Storey Data > Copy Down, then Copy Up.
-                Menu("controlToolStripMenuItem_Click");
+                Menu("Members > Copy Storey Data > Copy Down");
                 Assert.Contains("no storey below Ground", said);
-                Menu("controlUpToolStripMenuItem_Click");
+                Menu("Members > Copy Storey Data > Copy Up");
                 BuildingDBase.COLRow[] copied = first.GetCOLRows();
                 Assert.Equal(new[] { "C1", "C2" }, copied.Select(c => c.CN).OrderBy(n => n).ToArray());
                 Assert.All(copied, c => { Assert.Equal(3.0, c.LF, 6); Assert.Equal(6.0, c.LT, 6); });
@@ -149,7 +149,7 @@ namespace MelnoNix.Tests
             AcadPicks.AddEntity(outline);
             try
             {
-                Menu("tsmMembersAddFooting_Click");
+                Menu("Members > Add > Footing");
             }
             finally
             {
@@ -167,13 +167,13 @@ namespace MelnoNix.Tests
 
             // 3D Model > Foundation: the extrusion adds the specification's thickness (mm) to the
             // footing's depth.
-            Menu("foundationToolStripMenuItem_Click");
+            Menu("3D Model > Foundation");
             Assert.Equal(4 * (0.3 + form.dsReBarOptions.FootingSpec[0].Thick / 1000), footing.Vol, 6);
             Assert.Equal(4 * 0.1, Solids("AEC_3DPCC").Single().Volume, 6);
 
             // 3D Detailing > Footings > All Footings: the footing first gets its detailing row
             // (plan sizes in mm, the specification's bars), then its bars.
-            Menu("tsm3DDetailingFootingsAllFootings_Click");
+            Menu("Detailing > 3D Detailing > Footings > All Footings");
             Assert.Contains(Acad.ActiveDocument.ModelSpace.Cast<AcadEntity>().OfType<AcadBlockReference>(), r => r.Layer == "AEC_RebarFootings" && r.Name == "FootingShortSpanBar");
             BuildingDBase.FootingDetailingRow detailing = footing.GetFootingDetailingRows().Single();
             Assert.Equal(2000.0, detailing.Lx);
@@ -190,7 +190,7 @@ namespace MelnoNix.Tests
             var worker = (BackgroundWorker)typeof(ProESTMDI).GetField("bgFootings", BindingFlags.NonPublic | BindingFlags.Instance).GetValue(form);
             var done = new ManualResetEvent(false);
             worker.RunWorkerCompleted += (sender, e) => { Assert.Null(e.Error); done.Set(); };
-            Menu("footingExcavationToolStripMenuItem_Click");
+            Menu("3D Model > Footing Excavation");
             Assert.True(done.WaitOne(10000));
             SynchronizationContext.SetSynchronizationContext(context);
             TerrainLib.TerrainData.FoundationBoundaryRow pit = TerrainLib.BL.dsTerrainData.FoundationBoundary[0];
@@ -212,9 +212,9 @@ namespace MelnoNix.Tests
                 lm.Show();
                 Click(lm, "btnBeam");
                 // Members > Copy Storey Data > Copy Down, then Copy to All.
-                Menu("controlToolStripMenuItem_Click");
+                Menu("Members > Copy Storey Data > Copy Down");
                 Assert.Equal(new[] { ground.BLF }, ground.GetBEAMRows().Select(b => b.LF).ToArray());
-                Menu("controlAllToolStripMenuItem_Click");
+                Menu("Members > Copy Storey Data > Copy to All");
             }
             Assert.Equal(2, ground.GetBEAMRows().Length);
             Assert.Equal(new[] { second.BLF }, second.GetBEAMRows().Select(b => Math.Round(b.LF, 6)).ToArray());

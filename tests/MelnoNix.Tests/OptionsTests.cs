@@ -62,15 +62,15 @@ namespace MelnoNix.Tests
                 {
                     main.dsDefaults.Options[0].TextSize = 0.2;
                     main.dsDefaults.AcceptChanges();
-                    Action<string, double, string> options = (handler, size, button) => OtherWindowsTests.MenuAnswering<Options>(main, handler, f =>
+                    Action<string, double, string> options = (item, size, button) => OtherWindowsTests.MenuAnswering<Options>(main, item, f =>
                     {
                         ((DataGridView)f.Controls.Find("dgvProject", true).Single()).Rows[0].Cells["TextSize"].Value = size;
                         ((Button)f.Controls.Find(button, true).Single()).PerformClick();
                     });
                     // Tools > Options: 0.35, Save; then Project > Options and Tools > Options: 0.5, Cancel.
-                    options("optionsToolStripMenuItem_Click", 0.35, "btnSave");
-                    options("tsmProjectOptions_Click", 0.5, "btnCancel");
-                    options("optionsToolStripMenuItem_Click", 0.5, "btnCancel");
+                    options("Tools > Options...", 0.35, "btnSave");
+                    options("Project > Options...", 0.5, "btnCancel");
+                    options("Tools > Options...", 0.5, "btnCancel");
                     Assert.Equal(0.35, main.dsDefaults.Options[0].TextSize);
                     // What Close asks about before offering to save; the project's save settles it.
                     Assert.True(main.dsDefaults.HasChanges());

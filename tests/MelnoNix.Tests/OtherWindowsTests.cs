@@ -1,7 +1,6 @@
 using System;
 using System.IO;
 using System.Linq;
-using System.Reflection;
 using System.Windows.Forms;
 using Xunit;
 
@@ -9,8 +8,8 @@ namespace MelnoNix.Tests
 {
     public class OtherWindowsTests
     {
-        // A menu item's handler of the main window, its dialog answered once it is up, as the user would.
-        internal static void MenuAnswering<T>(ProESTMDI main, string handler, Action<T> answer) where T : Form
+        // The main window's menu item at that path, its dialog answered once it is up, as the user would.
+        internal static void MenuAnswering<T>(ProESTMDI main, string item, Action<T> answer) where T : Form
         {
             bool answered = false;
             // On a timer's ticks, as Members3DTests.MenuAnsweringDialogs does.
@@ -24,9 +23,9 @@ namespace MelnoNix.Tests
                     answer(f);
                 };
                 timer.Start();
-                typeof(ProESTMDI).GetMethod(handler, BindingFlags.NonPublic | BindingFlags.Instance).Invoke(main, new object[] { null, EventArgs.Empty });
+                MainMenu.Click(main, item);
             }
-            Assert.True(answered, handler);
+            Assert.True(answered, item);
         }
 
         [Fact]
@@ -41,7 +40,7 @@ namespace MelnoNix.Tests
                     lines.AddRfLinesRow(code, code, 1, "", 0, 0, 0, 0);
                 // Tools > Reference Names: C01 is called "Grid A".
                 object[] shown = null;
-                MenuAnswering<ReferenceNames>(main, "refLinesToolStripMenuItem_Click", f =>
+                MenuAnswering<ReferenceNames>(main, "Tools > Reference Names...", f =>
                 {
                     DataGridView grid = (DataGridView)f.Controls["dgvRefNames"];
                     shown = grid.Rows.Cast<DataGridViewRow>().Where(r => !r.IsNewRow).Select(r => r.Cells[0].Value).ToArray();

@@ -56,7 +56,7 @@ namespace MelnoNix.Tests
             {
                 main.SavePath = dir.Replace("/", "\\") + "B1.3rb";
                 // Reports > CPWD... with the project saved in dir.
-                typeof(ProESTMDI).GetMethod("cPWDToolStripMenuItem_Click", System.Reflection.BindingFlags.NonPublic | System.Reflection.BindingFlags.Instance).Invoke(main, new object[] { null, System.EventArgs.Empty });
+                MainMenu.Click(main, "Reports > CPWD...");
             }
             var xml = new PubWeb();
             xml.ReadXml(dir + "Proman.xml");

@@ -79,7 +79,7 @@ namespace MelnoNix.Tests
                 {
                     form.SavePath = dir.Replace("/", "\\") + "p.3rb";
                     var slab = Grid(form, 2);
-                    typeof(ProESTMDI).GetMethod("tsmDesignSlabAllFloors_Click", System.Reflection.BindingFlags.NonPublic | System.Reflection.BindingFlags.Instance).Invoke(form, new object[] { null, EventArgs.Empty });
+                    MainMenu.Click(form, "Design > Slabs > All Floors");
                     Assert.Equal(4, slab.GetSlabPitsRows().Length);
                 }
                 string html = System.IO.File.ReadAllText(dir + "BBS Files/Slab Design (All Floors).html");

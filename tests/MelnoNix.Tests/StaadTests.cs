@@ -110,7 +110,7 @@ namespace MelnoNix.Tests
         /// and imported; then the menu handlers run on the first floor, message boxes answered
         /// (No to "open?"). Returns the rows of the schedule "BBS Files/[schedule].html".
         /// </summary>
-        private List<string[]> DesignAndSchedule(string schedule, string[] results, params string[] handlers)
+        private List<string[]> DesignAndSchedule(string schedule, string[] results, params string[] items)
         {
             Export();
             string anl = Path.Combine(dir, "Frame.anl");
@@ -125,8 +125,8 @@ namespace MelnoNix.Tests
             PEWizard.Show = (text, caption, buttons, icon) => buttons == MessageBoxButtons.OK ? DialogResult.OK : DialogResult.No;
             try
             {
-                foreach (string handler in handlers)
-                    typeof(ProESTMDI).GetMethod(handler, BindingFlags.NonPublic | BindingFlags.Instance).Invoke(form, new object[] { null, EventArgs.Empty });
+                foreach (string item in items)
+                    MainMenu.Click(form, item);
             }
             finally
             {
@@ -150,7 +150,7 @@ namespace MelnoNix.Tests
                 "        MIN  2.500 -10.00    5    0.00    5",
                 "        MAX  5.000 -10.00    5   10.00    5",
                 "        MIN  5.000 -80.00    5  -60.00    5",
-            }, "tsmDesignBeams_Click", "tsmBBSBeamsCurrentFloor_Click");
+            }, "Design > Beams", "BBS > Beams > Current Floor");
             // 230 x 450, d = 450 - 25 - 12 / 2 = 419 (IS 456 G-1.1 b): 60 kN m needs 428 mm2, four
             // bars of 12 (452) over the top; 45 kN m needs 315 mm2, three of 12 (339) below. Each
             // section of the envelope is a section of the detailing.
@@ -184,7 +184,7 @@ namespace MelnoNix.Tests
                 "                 1    -2.00 -400.00   -1.00    0.00    0.00  -20.00",
                 "           4     3     1.00  200.00    1.00    0.00    0.00   10.00",
                 "                 1    -1.00 -200.00   -1.00    0.00    0.00  -10.00",
-            }, "tsmDesignColumns_Click", "tsmBBSColumnsCurrentFloor_Click", "tsm3DModelingColumnsCurrentFloor_Click");
+            }, "Design > Columns...", "BBS > Columns > Current Floor", "Detailing > 3D Detailing > Columns > Current Floor");
             // 16 bars of 12 on 300 x 300 (M25 / Fe415); ties of two legs of the column options'
             // least tie diameter, 5 mm, at 187 mm.
             Assert.Equal(new[] { "MainBar: 16#12", "12", "16", "42.720" }, rows[0].Skip(3).Take(4));

@@ -1,6 +1,5 @@
 using System;
 using System.IO;
-using System.Reflection;
 using System.Windows.Forms;
 using Xunit;
 
@@ -34,7 +33,7 @@ namespace MelnoNix.Tests
                         flight.NoOfSteps = 10; flight.R = 0.15; flight.T = 0.3; flight.WSW = 1.2; flight.WST = 0.2;
                         db.StairCase.Rows.Add(flight);
                     }
-                    typeof(ProESTMDI).GetMethod("tsmDesignStairCase_Click", BindingFlags.NonPublic | BindingFlags.Instance).Invoke(main, new object[] { null, EventArgs.Empty });
+                    MainMenu.Click(main, "Design > Staircase");
                 }
                 string html = File.ReadAllText(dir + "BBS Files/Stair Case Supporting Beams1.html");
                 // d = 200 - 20 cover - 12 / 2.
