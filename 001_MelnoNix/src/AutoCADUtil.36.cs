@@ -243,7 +243,7 @@ public partial class AutoCADUtil
     /// 14, 18 or 20 values, and every slot is written, so nothing from the array passed in
     /// survives.
     /// </summary>
-    public static void CrankedBarLD(bool flgBottom, ref double[] CrankBarCoords, Autodesk.AutoCAD.Interop.Common.AcadLine BeamPath, BuildingDBase.BEAMRow drBeam, double SF, double Cover, double MainBar, double[] RC)
+    public static void CrankedBarLD(bool flgBottom, ref double[] CrankBarCoords, double BeamLength, BuildingDBase.BEAMRow drBeam, double SF, double Cover, double MainBar, double[] RC)
     {
         DBOptions.Beam2DScalingRow DrB2D = (DBOptions.Beam2DScalingRow)ProESTMDI.ME.dsReBarOptions.Beam2DScaling.Rows[0];
         DBOptions.GeneralRow DrGen = (DBOptions.GeneralRow)ProESTMDI.ME.dsReBarOptions.General.Rows[0];
@@ -403,9 +403,9 @@ public partial class AutoCADUtil
             CrankBarCoords[13] = RC[9];
             CrankBarCoords[14] = RC[10];
             CrankBarCoords[15] = RC[11];
-            CrankBarCoords[16] = BeamPath.Length + AEndSup;
+            CrankBarCoords[16] = BeamLength + AEndSup;
             CrankBarCoords[17] = 0;
-            CrankBarCoords[18] = BeamPath.Length + AEndSup;
+            CrankBarCoords[18] = BeamLength + AEndSup;
             CrankBarCoords[19] = Bottom2 + Right1;
 
         }
@@ -434,7 +434,7 @@ public partial class AutoCADUtil
             CrankBarCoords[13] = RC[9];
             CrankBarCoords[14] = RC[10];
             CrankBarCoords[15] = RC[11];
-            CrankBarCoords[16] = BeamPath.Length + Top2;
+            CrankBarCoords[16] = BeamLength + Top2;
             CrankBarCoords[17] = 0;
 
         }
@@ -460,9 +460,9 @@ public partial class AutoCADUtil
             CrankBarCoords[11] = RC[9];
             CrankBarCoords[12] = RC[10];
             CrankBarCoords[13] = RC[11];
-            CrankBarCoords[14] = BeamPath.Length + AEndSup;
+            CrankBarCoords[14] = BeamLength + AEndSup;
             CrankBarCoords[15] = 0;
-            CrankBarCoords[16] = BeamPath.Length + AEndSup;
+            CrankBarCoords[16] = BeamLength + AEndSup;
             CrankBarCoords[17] = Bottom2 + Right1;
 
         }
@@ -507,9 +507,9 @@ public partial class AutoCADUtil
             CrankBarCoords[11] = RC[9];
             CrankBarCoords[12] = RC[10];
             CrankBarCoords[13] = RC[11];
-            CrankBarCoords[14] = BeamPath.Length + AEndSup;
+            CrankBarCoords[14] = BeamLength + AEndSup;
             CrankBarCoords[15] = 0;
-            CrankBarCoords[16] = BeamPath.Length + AEndSup;
+            CrankBarCoords[16] = BeamLength + AEndSup;
             CrankBarCoords[17] = Bottom2 + Right1;
         }
         else if ((Top1 > AStSup && Top2 < AEndSup && flgAct1 == false && flgAct2 == false))
@@ -534,7 +534,7 @@ public partial class AutoCADUtil
             CrankBarCoords[13] = RC[9];
             CrankBarCoords[14] = RC[10];
             CrankBarCoords[15] = RC[11];
-            CrankBarCoords[16] = BeamPath.Length + AEndSup;
+            CrankBarCoords[16] = BeamLength + AEndSup;
             CrankBarCoords[17] = 0;
         }
         else

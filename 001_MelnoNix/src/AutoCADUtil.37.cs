@@ -283,8 +283,8 @@ namespace MelnoNix
                 
                 Origin[0] = UCS[0];
                 // The beam centreline sits at half the height above UCS and runs Length along X.
-                // In CAD2D mode it is drawn as a line so CrankedBarLD can use it as reference,
-                // then deleted after the bar block is made.
+                // In CAD2D mode it is drawn as a line, then deleted after the bar block is made;
+                // CrankedBarLD takes the beam's length Le in both modes.
                 Origin[1] = UCS[1] + Height / 2;
                 Origin[2] = UCS[2];
 
@@ -367,7 +367,7 @@ namespace MelnoNix
 
                     table[10] = Le;
                     table[11] = 0;
-                    CrankedBarLD(false, ref BPts, acadLine, drBeamRow, SF, CoverMain, MainBarDia, table);
+                    CrankedBarLD(false, ref BPts, Le, drBeamRow, SF, CoverMain, MainBarDia, table);
                     if (reportMode == AutoCADUtil.ReportMode.CAD2D)
                     {
                         // The block name joins all bend-point coordinates, so identical bar shapes

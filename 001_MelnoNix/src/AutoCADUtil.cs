@@ -151,8 +151,9 @@ namespace MelnoNix
         #region Draw Extra Beams
         /// <summary>
         /// Lets the user draw extra beams on the scratch pad layer, then gives each line, arc or
-        /// polyline a row, a number and a text label. Beam rows for the floor are added only when
-        /// ExternalCall is true, and then CurrentFloor must parse as an FD row ID.
+        /// polyline a row, a number and a text label. Beam rows for the floor, with their supports'
+        /// widths and direction (SetBeamSupports), are added only when ExternalCall is true, and
+        /// then CurrentFloor must parse as an FD row ID.
         /// </summary>
         public static void DrawExtraBeams(ref IAcadApplication objACAD, string CurrentFloor, object TopLeftPoint, object BottomRightPoint, bool ExternalCall)
         {
@@ -307,8 +308,8 @@ namespace MelnoNix
                                 // The last argument is the beam depth, taken as BLT minus BLF of
                                 // the floor. The beam's length comes from the stored LINE or ARC
                                 // row.
-                                ProESTMDI.ME.dsbuildingDBase.BEAM.AddBEAMRow(pFloorRow, "Line", pLineRow.ID, pLineRow.LN, pFloorRow.BLF, pFloorRow.BLT, pLineRow.L, pFloorRow.BT,
-                                "", 0, 0, 0, 0, 0, "", "", "", "", "", 0, pOR.RFBeams, 0, 0, 0, false, false, true, false, false, pFloorRow.BLT - pFloorRow.BLF);
+                                SetBeamSupports(ProESTMDI.ME.dsbuildingDBase.BEAM.AddBEAMRow(pFloorRow, "Line", pLineRow.ID, pLineRow.LN, pFloorRow.BLF, pFloorRow.BLT, pLineRow.L, pFloorRow.BT,
+                                "", 0, 0, 0, 0, 0, "", "", "", "", "", 0, pOR.RFBeams, 0, 0, 0, false, false, true, false, false, pFloorRow.BLT - pFloorRow.BLF));
                             }
                             // The exploded segments and the source polyline are deleted once the
                             // rows are made, so the drawing keeps only the text for that beam.
@@ -332,8 +333,8 @@ namespace MelnoNix
 
                             if (ExternalCall)
                             {
-                                ProESTMDI.ME.dsbuildingDBase.BEAM.AddBEAMRow(pFloorRow, "Line", pLineRow.ID, pLineRow.LN, pFloorRow.BLF, pFloorRow.BLT, pLineRow.L, pFloorRow.BT,
-                                "", 0, 0, 0, 0, 0, "", "", "", "", "", 0, pOR.RFBeams, 0, 0, 0, false, false, true, false, false, pFloorRow.BLT - pFloorRow.BLF);
+                                SetBeamSupports(ProESTMDI.ME.dsbuildingDBase.BEAM.AddBEAMRow(pFloorRow, "Line", pLineRow.ID, pLineRow.LN, pFloorRow.BLF, pFloorRow.BLT, pLineRow.L, pFloorRow.BT,
+                                "", 0, 0, 0, 0, 0, "", "", "", "", "", 0, pOR.RFBeams, 0, 0, 0, false, false, true, false, false, pFloorRow.BLT - pFloorRow.BLF));
                             }
                         }
                         else if (applineObj.ObjectName == "AcDbArc")
@@ -349,8 +350,8 @@ namespace MelnoNix
 
                             if (ExternalCall)
                             {
-                                ProESTMDI.ME.dsbuildingDBase.BEAM.AddBEAMRow(pFloorRow, "Arc", pArcRow.ID, pArcRow.LN, pFloorRow.BLF, pFloorRow.BLT, pArcRow.L, pFloorRow.BT,
-                                "", 0, 0, 0, 0, 0, "", "", "", "", "", 0, pOR.RFBeams, 0, 0, 0, false, false, true, false, false, pFloorRow.BLT - pFloorRow.BLF);
+                                SetBeamSupports(ProESTMDI.ME.dsbuildingDBase.BEAM.AddBEAMRow(pFloorRow, "Arc", pArcRow.ID, pArcRow.LN, pFloorRow.BLF, pFloorRow.BLT, pArcRow.L, pFloorRow.BT,
+                                "", 0, 0, 0, 0, 0, "", "", "", "", "", 0, pOR.RFBeams, 0, 0, 0, false, false, true, false, false, pFloorRow.BLT - pFloorRow.BLF));
                             }
                         }
 
@@ -390,6 +391,37 @@ namespace MelnoNix
             {
 
             }
+        }
+
+        /// <summary>
+        /// The new beam's direction in degrees (0 to 360) and, at each end, the width along the
+        /// beam of the column (its outline) or else the wall (its thickness) the end stands on;
+        /// 0 at a free end.
+        /// </summary>
+        private static void SetBeamSupports(BuildingDBase.BEAMRow drBeam)
+        {
+            drBeam.AngleinDeg = TerrainLib.MathFunctions.GetAngleinDegreesOfLine2D(drBeam.StartPoint, drBeam.EndPoint);
+            drBeam.StaringSupprotWidth = SupportWidthAlong(drBeam.StartColumn, drBeam.StartingSupport, drBeam.AngleinDeg * PI / 180);
+            drBeam.EndingSupprotWidth = SupportWidthAlong(drBeam.EndColumn, drBeam.EndingSupport, drBeam.AngleinDeg * PI / 180);
+        }
+
+        private static double SupportWidthAlong(BuildingDBase.COLRow drCol, BuildingDBase.WALLRow drWall, double Angle)
+        {
+            if (drCol != null)
+            {
+                double[] xy = drCol.PLINERow.Coordinates;
+                double Min = double.MaxValue, Max = double.MinValue;
+                for (int i = 0; i < xy.Length; i += 2)
+                {
+                    double d = xy[i] * Math.Cos(Angle) + xy[i + 1] * Math.Sin(Angle);
+                    Min = Math.Min(Min, d);
+                    Max = Math.Max(Max, d);
+                }
+                return Max - Min;
+            }
+            if (drWall != null)
+                return drWall.B / Math.Abs(Math.Sin(TerrainLib.MathFunctions.GetAngleinRadiansOfLine2D(drWall.StartPoint, drWall.EndPoint) - Angle));
+            return 0;
         }
         #endregion
     }

@@ -27,8 +27,6 @@ namespace MelnoNix.Tests
             Directory.CreateDirectory(dir);
             ProESTMDI.strApplicationPath = dir + Path.DirectorySeparatorChar;
             form = new ProESTMDI();
-            form.dsReBarOptions.Windk1[0].Visiable = false;
-            form.dsReBarOptions.EarthQuakeDetails[0].Visiable = false;
             combinationOptions = new[] { "drWind", "drEarthQuake" }.Select(f => (DataRow)typeof(ProESTMDI).Assembly
                 .GetType("MelnoNix.PublicClass").GetField(f, BindingFlags.Static | BindingFlags.NonPublic).GetValue(null)).ToArray();
             shown = combinationOptions.Select(r => r["Visiable"]).ToArray();
@@ -91,8 +89,11 @@ namespace MelnoNix.Tests
             return db;
         }
 
-        private string Export()
+        /// <summary>The open project written to dir/Frame.std, without wind or seismic loads.</summary>
+        internal static string Export(string dir)
         {
+            ProESTMDI.ME.dsReBarOptions.Windk1[0].Visiable = false;
+            ProESTMDI.ME.dsReBarOptions.EarthQuakeDetails[0].Visiable = false;
             string std = Path.Combine(dir, "Frame.std");
             var SI = UnitSystems.DefineSystemSI();
             bool ok;
@@ -105,18 +106,24 @@ namespace MelnoNix.Tests
             return File.ReadAllText(std);
         }
 
-        /// <summary>
-        /// The frame exported, analysed (results: the .anl's lines, with the grades M25 / Fe415)
-        /// and imported; then the menu handlers run on the first floor, message boxes answered
-        /// (No to "open?"). Returns the rows of the schedule "BBS Files/[schedule].html".
-        /// </summary>
-        private List<string[]> DesignAndSchedule(string schedule, string[] results, params string[] handlers)
+        /// <summary>The exported project's analysis (results: the .anl's lines, with the grades M25 / Fe415) imported.</summary>
+        internal static void Import(string dir, IEnumerable<string> results)
         {
-            Export();
             string anl = Path.Combine(dir, "Frame.anl");
             File.WriteAllLines(anl, new[] { "   60. FYMAIN 415000 ALL", "   61. FC 25000 ALL" }.Concat(results).Concat(new[] { "   93. FINISH" }));
             using (var rdr = new ReadDesignedResults())
                 Assert.True(rdr.ReadData(anl, true, true, true));
+        }
+
+        /// <summary>
+        /// The frame exported, analysed and imported; then the menu handlers run on the first
+        /// floor, message boxes answered (No to "open?"). Returns the rows of the schedule
+        /// "BBS Files/[schedule].html".
+        /// </summary>
+        private List<string[]> DesignAndSchedule(string schedule, string[] results, params string[] handlers)
+        {
+            Export(dir);
+            Import(dir, results);
             form.SavePath = Path.Combine(dir, "Frame.3rb");
             ProESTMDI.LoadReBarTypesData();
             Program.objACAD = new Autodesk.AutoCAD.Interop.AcadApplication();
@@ -159,7 +166,7 @@ namespace MelnoNix.Tests
             // The end stirrups over twice the effective depth from either end: 838 mm.
             var shear = beam.GetBeamMemberRows().Single().GetBeamShearDesignResultsRows().Single();
             Assert.Equal(new object[] { "2L#8@300", 838.0, "2L#8@300", 4162.0 }, new object[] { shear.SSPrvd, shear.SResultAt, shear.ESPrvd, shear.EResultAt });
-            Assert.Equal(new[] { "Top Double Crank", "Bottom Straight", "2L#8@300 Tie" }, rows.Select(r => r[3]));
+            Assert.Equal(new[] { "Top Double Crank", "Bottom Straight", "Crank", "2L#8@300 Tie" }, rows.Select(r => r[3]));
             // 12 mm at 0.89 kg/m: 4 top bars of 6.07 m = 21.609 kg, 3 bottom bars of 5.06 m =
             // 13.510 kg.
             Assert.Equal(new[] { "12", "4", "21.609" }, rows[0].Skip(4).Take(3));
@@ -168,7 +175,7 @@ namespace MelnoNix.Tests
             // apart: the beam options' most, 300, governs. The schedule counts one stirrup in its
             // first zone, 5000 / 300 = 17, + 1 in the last and one more: 20 of 1.22 m at 0.39 kg/m
             // = 9.516 kg.
-            Assert.Equal(new[] { "8", "20", "9.516" }, rows[2].Skip(4).Take(3));
+            Assert.Equal(new[] { "8", "20", "9.516" }, rows[3].Skip(4).Take(3));
         }
 
         [Fact]
@@ -199,7 +206,7 @@ namespace MelnoNix.Tests
         [Fact]
         public void TwoStoreyFrameIsWrittenToStd()
         {
-            string std = Export();
+            string std = Export(dir);
             string Part(string from, string to) => std.Substring(std.IndexOf(from), std.IndexOf(to) - std.IndexOf(from));
 
             // joints: x, height, -y; two at each of the three levels
@@ -237,7 +244,7 @@ namespace MelnoNix.Tests
         [Fact]
         public void AnlResultsAreReadIntoTheForceTables()
         {
-            Export();
+            Export(dir);
             string anl = Path.Combine(dir, "Frame.anl");
             File.WriteAllLines(anl, new[]
             {
