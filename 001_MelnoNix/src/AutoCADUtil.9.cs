@@ -152,8 +152,8 @@ namespace MelnoNix
                                     // the slab row through drPL.ID, so summing areas by parent
                                     // gives the net slab area.
                                     PLINERow drPL1 = ProESTMDI.ME.dsbuildingDBase.PLINE.AddPLINERow("SKO", Pts, Blg, alPoly.Handle, -alPoly.Area, alPoly.Length, 0.0, 0.0, objinputbox.Text + "-SkyOpen " + Cnt.ToString(), "", "", drPL.ID, "", 0, 0, 0, 0, 0, false, false, "G1", objinputbox.Text + "-SkyOpen " + Cnt.ToString(), true);
-                                    // The opening's volume is the negated depth times its area;
-                                    // with SLF 3.3, SLT 3.15 and area 4, it is -(0.15)*4 = -0.6,
+                                    // The opening's volume is the depth times its negated area;
+                                    // with SLF 3.15, SLT 3.3 and area 4, it is 0.15*(-4) = -0.6,
                                     // which offsets the slab volume.
                                     ProESTMDI.ME.dsbuildingDBase.SLAB.AddSLABRow(drFD, drPL1.Type, drFD.SLF, drFD.SLT, drPL1.P, drPL1.A, true, -(drFD.SLF-drFD.SLT)*drPL1.A, "SKO", "", drPL1, "SkyOpen", drOpt.RFSlab);
                                     if (PEWizard.cMsgBox("Click Yes to select another sky opening/staircase pit boundary?") == DialogResult.Yes) { bRepeat = true; } else bRepeat = false;
@@ -204,9 +204,9 @@ namespace MelnoNix
 
                     }
                     // The slab row is added only after its openings, and only when a polyline was
-                    // stored in this pass; volume is (SLF-SLT)*area, so 0.15 * 20 = 3.0.
+                    // stored in this pass; volume is (SLT-SLF)*area, so 0.15 * 20 = 3.0.
                     if (drPL != null)
-                        ProESTMDI.ME.dsbuildingDBase.SLAB.AddSLABRow(drFD, objinputbox.Text, drFD.SLF, drFD.SLT, drPL.P, drPL.A, true, (drFD.SLF-drFD.SLT)*drPL.A, "SLAB", "", drPL, "Total Area", drOpt.RFSlab);
+                        ProESTMDI.ME.dsbuildingDBase.SLAB.AddSLABRow(drFD, objinputbox.Text, drFD.SLF, drFD.SLT, drPL.P, drPL.A, true, (drFD.SLT-drFD.SLF)*drPL.A, "SLAB", "", drPL, "Total Area", drOpt.RFSlab);
                 }                
                 catch
                 {

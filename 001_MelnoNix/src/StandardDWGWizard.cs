@@ -162,9 +162,9 @@ namespace MelnoNix
             fd.CLF = below.Length > 0 ? ((BuildingDBase.FDRow)below[0]).CLT : 0;
             // A project saved before the option was added reads it as null: its default then.
             DataRow o = ProESTMDI.ME.dsDefaults.Options[0];
-            fd.CLT = fd.BLT = fd.SLF = fd.CLF + (double)(o.IsNull("StoreyHt") ? o.Table.Columns["StoreyHt"].DefaultValue : o["StoreyHt"]);
+            fd.CLT = fd.BLT = fd.SLT = fd.CLF + (double)(o.IsNull("StoreyHt") ? o.Table.Columns["StoreyHt"].DefaultValue : o["StoreyHt"]);
             fd.BLF = fd.CLT - g.BeamMinD;
-            fd.SLT = fd.CLT - g.SlabMinD;
+            fd.SLF = fd.CLT - g.SlabMinD;
             fd.BT = g.BeamMinW;
         }
 

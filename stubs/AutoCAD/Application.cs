@@ -115,7 +115,8 @@ namespace Autodesk.AutoCAD.Interop
             {
                 e.Owner?.Items.Remove(e);
                 foreach (AcadGroup g in Groups.List) g.Items.Remove(e);
-                foreach (AcadSelectionSet s in SelectionSets.List) s.Items.Remove(e);
+                // A selection set keeps its erased entities, as AutoCAD's does: its count and
+                // indices stay while a loop over it deletes some of them.
                 if (Last == e) Last = ModelSpace.Items.LastOrDefault();
             }
         }

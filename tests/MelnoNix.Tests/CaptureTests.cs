@@ -18,7 +18,7 @@ namespace MelnoNix.Tests
         }
 
         [Fact]
-        public void ADxfPlanImportedAndCapturedGivesTheFloorItsColumnsAndTheBeamsBetweenThem()
+        public void ADxfPlanCapturedGivesTheFloorItsColumnsAndEachReferenceAndBeamLineOnceAndASlabAddedOnItRisesToItsTop()
         {
             // Four 0.5 x 0.5 columns at the corners of a 5 x 4 bay, on layer COL.
             var dxf = new List<string> { "0", "SECTION", "2", "ENTITIES" };
@@ -44,12 +44,25 @@ namespace MelnoNix.Tests
             ImportFromDXF.SlabLayerName = "SLAB";
             Assert.True(DxfReader.Read(path, false));
 
+            string dir = Path.Combine(Path.GetTempPath(), "capture" + Guid.NewGuid().ToString("N")) + "/";
             var show = PEWizard.Show;
-            PEWizard.Show = (m, t, b, i) => DialogResult.OK;
+            var ask = InputBox.Ask;
+            PEWizard.Show = (m, t, b, i) =>
+            {
+                // Members > Extra Beams: the user draws the bay's beams on the scratch pad.
+                if (m.EndsWith("Draw extra beam lines."))
+                    foreach (double[] l in new[] { new[] { 0.0, 0, 5, 0 }, new[] { 0.0, 4, 5, 4 }, new[] { 0.0, 0, 0, 4 }, new[] { 5.0, 0, 5, 4 } })
+                        Program.objACAD.ActiveDocument.ModelSpace.AddLine(new[] { l[0], l[1], 0 }, new[] { l[2], l[3], 0 }).Layer = "AEC_ScratchPad";
+                return b == MessageBoxButtons.YesNo ? DialogResult.No : DialogResult.OK;
+            };
+            InputBox.Ask = (p, t, d) => new InputBoxResult { ReturnCode = DialogResult.OK, Text = "S1" };
             try
             {
                 using (var mdi = new ProESTMDI())
                 {
+                    mdi.SavePath = dir.Replace("/", "\\") + "p.3rb";
+                    mdi.dsDefaults.Options[0].StoreyHt = 3;
+                    mdi.dsReBarOptions.GeometrySpec[0].SlabMinD = 0.1;
                     Program.objACAD = new AcadApplication();
                     ImportFromDXF.DrawImported(Program.objACAD);
                     // The floor's window: top left, then bottom right.
@@ -61,18 +74,40 @@ namespace MelnoNix.Tests
 
                     Assert.Equal("Ground Floor", mdi.dsbuildingDBase.FD.Single().FN);
                     Assert.Equal(4, mdi.dsbuildingDBase.PLINE.Count(r => r.Cat == "Column"));
+                    // Each reference line once (the columns' X-Lines give each twice), so each
+                    // side of the bay once, from column face to column face.
+                    Assert.Equal(new[] { "ALL", "C01", "C02", "R01", "R02" }, mdi.dsbuildingDBase.RfLines.Select(r => (string)r["C0"]).OrderBy(n => n));
                     var beams = mdi.dsbuildingDBase.LINE.Where(r => r.Cat == "Beam")
                         .Select(r => string.Join(",", new[] { r.SX, r.SY, r.EX, r.EY }.Select(v => Math.Round(v, 3) + 0.0)))
-                        .Distinct().OrderBy(s => s).ToArray();
-                    // Each side of the bay, from column face to column face.
+                        .OrderBy(s => s).ToArray();
                     Assert.Equal(new[] { "0,0.25,0,3.75", "0.25,0,4.75,0", "0.25,4,4.75,4", "5,0.25,5,3.75" }, beams);
+
+                    // Members > Add Slab on its outline: from the storey's slab level up to its top.
+                    AcadLWPolyline outline = Program.objACAD.ActiveDocument.ModelSpace.AddLightWeightPolyline(new double[] { -0.25, -0.25, 5.25, -0.25, 5.25, 4.25, -0.25, 4.25 });
+                    outline.Closed = true;
+                    AcadPicks.AddEntity(outline);
+                    MainMenu.Click(mdi, "Members > Add Slab");
+                    BuildingDBase.SLABRow slab = mdi.dsbuildingDBase.SLAB.Single();
+                    Assert.Equal(new[] { 2.9, 3, 0.1 * 5.5 * 4.5 }, new[] { slab.LF, slab.LT, (double)slab["C7"] }.Select(v => Math.Round(v, 6)));
+                    // Its beams by Members > Extra Beams, then Design > Slabs > Current Floor on the
+                    // storey's slabs in the project's window: the panel stands at the slab's top.
+                    MainMenu.Click(mdi, "Members > Extra Beams");
+                    mdi.Show();
+                    mdi.ShowBuildingWindow();
+                    MainMenu.Click(mdi, "Members > Slab");
+                    MainMenu.Click(mdi, "Design > Slabs > Current Floor");
+                    BuildingDBase.SlabPitsRow pit = slab.GetSlabPitsRows().Single();
+                    Assert.Equal(3, pit.LT);
+                    Assert.True(pit.LF < pit.LT);
                 }
             }
             finally
             {
                 PEWizard.Show = show;
+                InputBox.Ask = ask;
                 Program.objACAD = null;
                 ImportFromDXF.SlabLayerName = "None";
+                if (Directory.Exists(dir)) Directory.Delete(dir, true);
             }
         }
 
@@ -105,7 +140,7 @@ namespace MelnoNix.Tests
                     next.Invoke(wizard, new object[] { null, EventArgs.Empty });
                     Assert.StartsWith("Step 2 ", wizard.Controls.OfType<Label>().First().Text);
                     BuildingDBase.FDRow fd = mdi.dsbuildingDBase.FD.Single();
-                    Assert.Equal(new[] { 0, 3.2, 2.75, 3.2, 3.2, 3.05, 0.23 },
+                    Assert.Equal(new[] { 0, 3.2, 2.75, 3.2, 3.05, 3.2, 0.23 },
                         new[] { fd.CLF, fd.CLT, fd.BLF, fd.BLT, fd.SLF, fd.SLT, fd.BT }.Select(v => Math.Round(v, 6)));
 
                     // Level manager > Storeys: the storey's columns typed as from 0.45 to 4.05.

@@ -47,7 +47,7 @@ namespace MelnoNix.Tests
         private BuildingDBase.FDRow AddFloor(string name, double level)
         {
             BuildingDBase.FDRow fd = ds.FD.NewFDRow();
-            fd.FN = name; fd.CLF = level; fd.CLT = level + 3.0; fd.SLF = level + 3.0; fd.SLT = level + 2.85; fd.BLF = level + 2.55; fd.BLT = level + 3.0; fd.BT = 0.23;
+            fd.FN = name; fd.CLF = level; fd.CLT = level + 3.0; fd.SLF = level + 2.85; fd.SLT = level + 3.0; fd.BLF = level + 2.55; fd.BLT = level + 3.0; fd.BT = 0.23;
             ds.FD.AddFDRow(fd);
             return fd;
         }
