@@ -13,7 +13,8 @@ namespace MelnoNix
     /// dgvCurrent, and its selected row gives CurColID, CurBeamID, CurSlabID and CurSlabPitID,
     /// which the detailing, design and schedule commands read. ControlDownCopy copies the shown
     /// members of the storey to the storey below, above, or all others. The Storeys button shows
-    /// every storey's levels (FD) for editing; members added afterwards take them.
+    /// every storey's levels (FD) for editing; members added afterwards take them. A name typed
+    /// in the Storeys grid's new row adds a storey on top of the highest.
     /// </summary>
     public partial class LevelManager : Form
     {
@@ -179,7 +180,47 @@ namespace MelnoNix
             btn.ForeColor = Color.OrangeRed;
         }
 
-        public void sdStoreys() { ShowGrids(dgvStoreys); }
+        /// <summary>
+        /// The Storeys grid shows every storey's levels (FD) as they are now, and writes what is
+        /// typed there back to the storey. A name typed in the grid's new row adds a storey: it
+        /// takes the next ID and stands on the highest storey as a captured one does.
+        /// </summary>
+        public void sdStoreys()
+        {
+            dgvStoreys.Rows.Clear();
+            foreach (BuildingDBase.FDRow fd in DB.FD.Select("", "CLF"))
+            {
+                DataGridViewRow row = new DataGridViewRow { Tag = fd };
+                row.CreateCells(dgvStoreys, fd.ItemArray);
+                dgvStoreys.Rows.Add(row);
+            }
+            ShowGrids(dgvStoreys);
+        }
+
+        private void dgvStoreys_CellValueChanged(object sender, DataGridViewCellEventArgs e)
+        {
+            if (e.RowIndex < 0) return;
+            DataGridViewRow row = dgvStoreys.Rows[e.RowIndex];
+            BuildingDBase.FDRow fd = row.Tag as BuildingDBase.FDRow;
+            if (fd != null)
+            {
+                fd[e.ColumnIndex] = row.Cells[e.ColumnIndex].Value ?? DBNull.Value;
+                return;
+            }
+            // The new row gives its cells' values only once it is a row of the grid (under Mono,
+            // after the edit): the name is read as it was typed.
+            string name = Convert.ToString(row.Cells[e.ColumnIndex].EditedFormattedValue).Trim();
+            if (dgvStoreys.Columns[e.ColumnIndex].Name != "FN" || name == "") return;
+            fd = DB.FD.NewFDRow();
+            fd.FN = name;
+            StandardDWGWizard.StartLevels(fd);
+            DB.FD.AddFDRow(fd);
+            foreach (DataGridViewCell cell in row.Cells)
+                if (cell.ColumnIndex != e.ColumnIndex) cell.Value = fd[cell.ColumnIndex];
+            row.Tag = fd;
+            LoadFloors();
+        }
+
         public void sdFooting() { ShowGrids(dgvFootings); }
         public void sdColumns() { ShowGrids(dgvColumns); }
         public void sdColumnCpitals() { MarkButton(null); ShowGrids(dgvCaps); }
@@ -381,6 +422,14 @@ namespace MelnoNix
             if (ProESTMDI.ME != null && ProESTMDI.ME.dsbuildingDBase != null)
             {
                 dgvStoreys = NewGrid("dgvStoreys", DB.FD);
+                // The Storeys grid holds rows of its own (sdStoreys), not a view of FD: bound to a
+                // view, Mono's grid adds an empty storey as soon as its new row is entered.
+                dgvStoreys.DataSource = null;
+                dgvStoreys.AllowUserToAddRows = true;
+                foreach (DataColumn c in DB.FD.Columns)
+                    dgvStoreys.Columns.Add(new DataGridViewTextBoxColumn { Name = c.ColumnName, HeaderText = c.ColumnName, ValueType = c.DataType, ReadOnly = c.AutoIncrement });
+                dgvStoreys.CellValueChanged += dgvStoreys_CellValueChanged;
+                dgvStoreys.UserDeletingRow += delegate (object sender, DataGridViewRowCancelEventArgs e) { if (e.Row.Tag != null) ((DataRow)e.Row.Tag).Delete(); };
                 dgvFootings = NewGrid("dgvFootings", DB.Footings);
                 dgvColumns = NewGrid("dgvColumns", DB.COL);
                 dgvCaps = NewGrid("dgvCaps", DB.CAPS);

@@ -191,19 +191,21 @@ namespace MelnoNix
         {
             try
             {
-                BuildingDBase.FDRow fdRow = (BuildingDBase.FDRow)ME.dsbuildingDBase.FD.Rows[1];
-
                 if (ME.dsbuildingDBase.FD.Rows.Count != 0)
                 {
                     string Title = "Slab Scheduling";
 
                     double maxFrameDepth = 0;
 
-                    // The frame depth is taken from the panels of only the single row at index 1,
-                    // and that depth is then used for every floor.
-                    foreach (BuildingDBase.SlabPitsRow SlbPit in fdRow.GetSlabPitsRows())
+                    // The frame depth is taken from the largest panel of every floor the schedule
+                    // covers, and that depth is then used for every floor.
+                    foreach (BuildingDBase.FDRow fdRow in ME.dsbuildingDBase.FD.Rows)
                     {
-                        maxFrameDepth = (maxFrameDepth < SlbPit.Ly ? SlbPit.Ly : maxFrameDepth);
+                        if (fdRow.FN == "Plinth") continue;
+                        foreach (BuildingDBase.SlabPitsRow SlbPit in fdRow.GetSlabPitsRows())
+                        {
+                            maxFrameDepth = (maxFrameDepth < SlbPit.Ly ? SlbPit.Ly : maxFrameDepth);
+                        }
                     }
                     maxFrameDepth = Math.Ceiling(1.25 * maxFrameDepth);
                     HTMLUtil.HTMLFileOpenToWrite(Title, HTMLUtil.FCBSType.Slabs, maxFrameDepth);

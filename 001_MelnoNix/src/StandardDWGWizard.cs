@@ -153,9 +153,9 @@ namespace MelnoNix
         /// A new storey's levels: it stands on the top of the highest storey (0 for the first) and
         /// is the options' storey height high, its beams and slab at its top at the least beam
         /// depth, slab depth and beam width of the geometry limitations. The level manager's
-        /// Storeys grid edits them.
+        /// Storeys grid edits them, and a storey added there starts from them too.
         /// </summary>
-        private static void StartLevels(BuildingDBase.FDRow fd)
+        internal static void StartLevels(BuildingDBase.FDRow fd)
         {
             DataRow[] below = ProESTMDI.ME.dsbuildingDBase.FD.Select("", "CLF DESC");
             DBOptions.GeometrySpecRow g = ProESTMDI.ME.dsReBarOptions.GeometrySpec[0];

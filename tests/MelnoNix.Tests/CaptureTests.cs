@@ -17,8 +17,8 @@ namespace MelnoNix.Tests
             public static bool Read(string path, bool isBrowse) { return ReadDXFFile(path, isBrowse); }
         }
 
-        [Fact]
-        public void ADxfPlanImportedAndCapturedGivesTheFloorItsColumnsAndTheBeamsBetweenThem()
+        // A DXF plan imported and captured by the wizard's first four steps: one storey.
+        private static void CaptureBay()
         {
             // Four 0.5 x 0.5 columns at the corners of a 5 x 4 bay, on layer COL.
             var dxf = new List<string> { "0", "SECTION", "2", "ENTITIES" };
@@ -35,7 +35,7 @@ namespace MelnoNix.Tests
                 dxf.AddRange(new[] { "0", "VERTEX", "8", "SLAB", "10", v[0].ToString(), "20", v[1].ToString(), "30", "0.0" });
             dxf.AddRange(new[] { "0", "SEQEND" });
             dxf.AddRange(new[] { "0", "ENDSEC", "0", "EOF" });
-            string path = Path.Combine(Path.GetTempPath(), "melnonix_capture.dxf");
+            string path = Path.Combine(Path.GetTempPath(), "melnonix_capture" + Guid.NewGuid().ToString("N") + ".dxf");
             File.WriteAllLines(path, dxf);
             ImportFromDXF.BoundaryPoint = new double[] { -3, -3, 8, -3, 8, 7, -3, 7 };
             ImportFromDXF.BasePoint = new double[] { 0, 0, 0 };
@@ -43,36 +43,162 @@ namespace MelnoNix.Tests
             ImportFromDXF.ColumnLayerName = "COL";
             ImportFromDXF.SlabLayerName = "SLAB";
             Assert.True(DxfReader.Read(path, false));
+            File.Delete(path);
+            Program.objACAD = new AcadApplication();
+            ImportFromDXF.DrawImported(Program.objACAD);
+            // The floor's window: top left, then bottom right.
+            AcadPicks.AddPoint(-2, 6);
+            AcadPicks.AddPoint(7, -2);
+            var wizard = new StandardDWGWizard();
+            for (int step = 0; step < 4; step++)
+                wizard.RunStep(step);
+        }
 
+        // The message boxes answered OK or No. While the box of Members > Add > Beam is open the
+        // user draws the bay's four sides on its centre lines.
+        private static DialogResult Answer(string text, string caption, MessageBoxButtons buttons, MessageBoxIcon icon)
+        {
+            if (text.Contains("Draw extra beam lines"))
+                foreach (double[] l in new[] { new[] { 0.0, 0, 5, 0 }, new[] { 0.0, 4, 5, 4 }, new[] { 0.0, 0, 0, 4 }, new[] { 5.0, 0, 5, 4 } })
+                    Program.objACAD.ActiveDocument.ModelSpace.AddLine(new[] { l[0], l[1], 0 }, new[] { l[2], l[3], 0 });
+            return buttons == MessageBoxButtons.OK ? DialogResult.OK : DialogResult.No;
+        }
+
+        // A main window for the job, its message boxes answered, and the capture's settings put back.
+        private static void WithMainWindow(Action<ProESTMDI> job)
+        {
             var show = PEWizard.Show;
-            PEWizard.Show = (m, t, b, i) => DialogResult.OK;
+            PEWizard.Show = Answer;
             try
             {
                 using (var mdi = new ProESTMDI())
-                {
-                    Program.objACAD = new AcadApplication();
-                    ImportFromDXF.DrawImported(Program.objACAD);
-                    // The floor's window: top left, then bottom right.
-                    AcadPicks.AddPoint(-2, 6);
-                    AcadPicks.AddPoint(7, -2);
-                    var wizard = new StandardDWGWizard();
-                    for (int step = 0; step < 4; step++)
-                        wizard.RunStep(step);
-
-                    Assert.Equal("Ground Floor", mdi.dsbuildingDBase.FD.Single().FN);
-                    Assert.Equal(4, mdi.dsbuildingDBase.PLINE.Count(r => r.Cat == "Column"));
-                    var beams = mdi.dsbuildingDBase.LINE.Where(r => r.Cat == "Beam")
-                        .Select(r => string.Join(",", new[] { r.SX, r.SY, r.EX, r.EY }.Select(v => Math.Round(v, 3) + 0.0)))
-                        .Distinct().OrderBy(s => s).ToArray();
-                    // Each side of the bay, from column face to column face.
-                    Assert.Equal(new[] { "0,0.25,0,3.75", "0.25,0,4.75,0", "0.25,4,4.75,4", "5,0.25,5,3.75" }, beams);
-                }
+                    job(mdi);
             }
             finally
             {
                 PEWizard.Show = show;
                 Program.objACAD = null;
                 ImportFromDXF.SlabLayerName = "None";
+            }
+        }
+
+        private static void Click(Control parent, string name)
+        {
+            Control b = parent.Controls.Find(name, true).Single();
+            typeof(Button).GetMethod("OnClick", BindingFlags.NonPublic | BindingFlags.Instance).Invoke(b, new object[] { EventArgs.Empty });
+        }
+
+        [Fact]
+        public void ADxfPlanImportedAndCapturedGivesTheFloorItsColumnsAndTheBeamsBetweenThem()
+        {
+            WithMainWindow(mdi =>
+            {
+                CaptureBay();
+                Assert.Equal("Ground Floor", mdi.dsbuildingDBase.FD.Single().FN);
+                Assert.Equal(4, mdi.dsbuildingDBase.PLINE.Count(r => r.Cat == "Column"));
+                var beams = mdi.dsbuildingDBase.LINE.Where(r => r.Cat == "Beam")
+                    .Select(r => string.Join(",", new[] { r.SX, r.SY, r.EX, r.EY }.Select(v => Math.Round(v, 3) + 0.0)))
+                    .Distinct().OrderBy(s => s).ToArray();
+                // Each side of the bay, from column face to column face.
+                Assert.Equal(new[] { "0,0.25,0,3.75", "0.25,0,4.75,0", "0.25,4,4.75,4", "5,0.25,5,3.75" }, beams);
+            });
+        }
+
+        [Fact]
+        public void AStoreyAddedInTheStoreysGridStandsOnTheCapturedOneAndCopyUpFillsItAtItsLevels()
+        {
+            WithMainWindow(mdi =>
+            {
+                mdi.dsDefaults.Options[0].StoreyHt = 3;
+                DBOptions.GeometrySpecRow geometry = mdi.dsReBarOptions.GeometrySpec[0];
+                geometry.BeamMinW = 0.23; geometry.BeamMinD = 0.45; geometry.SlabMinD = 0.15;
+                CaptureBay();
+                // Members > Add Column > General Columns on each captured column, then Members > Add > Beam.
+                foreach (AcadLWPolyline c in Program.objACAD.ActiveDocument.ModelSpace.Cast<AcadEntity>().OfType<AcadLWPolyline>().Where(x => x.Layer == "AEC_Column").ToArray())
+                {
+                    double[] xy = (double[])c.Coordinates;
+                    AcadPicks.AddEntity(c);
+                    AcadPicks.AddPoint(xy.Where((v, k) => k % 2 == 0).Average(), xy.Where((v, k) => k % 2 == 1).Average());
+                    MainMenu.Click(mdi, "Members > Add Column > General Columns");
+                }
+                MainMenu.Click(mdi, "Members > Add > Beam");
+                BuildingDBase.FDRow ground = mdi.dsbuildingDBase.FD.Single();
+                Assert.Equal(new[] { 4, 4 }, new[] { ground.GetCOLRows().Length, ground.GetBEAMRows().Length });
+                mdi.Show();
+                using (var lm = new LevelManager())
+                {
+                    lm.MdiParent = mdi;
+                    lm.Show();
+                    // Storeys: the name typed in the grid's new row.
+                    Click(lm, "btnStoreys");
+                    DataGridView grid = LevelManager.dgvCurrent;
+                    grid.CurrentCell = grid.Rows[grid.NewRowIndex].Cells["FN"];
+                    grid.BeginEdit(false);
+                    grid.EditingControl.Text = "First Floor";
+                    grid.EndEdit();
+                    BuildingDBase.FDRow first = mdi.dsbuildingDBase.FD.FindByID(2);
+                    Assert.Equal("First Floor", first.FN);
+                    Assert.Equal(new[] { 3, 6, 5.55, 6, 0.23 }, new[] { first.CLF, first.CLT, first.BLF, first.BLT, first.BT }.Select(v => Math.Round(v, 6)));
+                    Assert.Equal(new[] { 5.85, 6 }, new[] { first.SLF, first.SLT }.Select(v => Math.Round(v, 6)).OrderBy(v => v));
+                    ComboBox floors = (ComboBox)lm.Controls.Find("cmbFloors", true).Single();
+                    Assert.Equal(new[] { "Ground Floor", "First Floor" }, floors.Items.Cast<object>().Select(x => x.ToString()));
+                    // The ground floor's columns, then its beams: Members > Copy Storey Data > Copy Up.
+                    floors.SelectedIndex = 0;
+                    Click(lm, "btnColumns");
+                    MainMenu.Click(mdi, "Members > Copy Storey Data > Copy Up");
+                    Click(lm, "btnBeam");
+                    MainMenu.Click(mdi, "Members > Copy Storey Data > Copy Up");
+                    Assert.Equal(4, first.GetCOLRows().Length);
+                    Assert.All(first.GetCOLRows(), c => Assert.Equal(new[] { 3.0, 6 }, new[] { c.LF, c.LT }.Select(v => Math.Round(v, 6))));
+                    Assert.Equal(4, first.GetBEAMRows().Length);
+                    Assert.All(first.GetBEAMRows(), b => Assert.Equal(new[] { 5.55, 6 }, new[] { b.LF, b.LT }.Select(v => Math.Round(v, 6))));
+                }
+                // 3D Model > Columns > All Storeys: each storey's columns from its floor to its top.
+                MainMenu.Click(mdi, "3D Model > Columns > All Storeys");
+                foreach (BuildingDBase.FDRow fd in mdi.dsbuildingDBase.FD)
+                {
+                    var solids = Program.objACAD.ActiveDocument.ModelSpace.Cast<AcadEntity>().OfType<Acad3DSolid>().Where(x => x.Layer == "AEC_" + fd.FN + "_Columns").ToArray();
+                    Assert.Equal(4, solids.Length);
+                    foreach (Acad3DSolid solid in solids)
+                    {
+                        object lo, hi;
+                        solid.GetBoundingBox(out lo, out hi);
+                        Assert.Equal(new[] { fd.CLF, fd.CLT }, new[] { ((double[])lo)[2], ((double[])hi)[2] }.Select(v => Math.Round(v, 6)));
+                    }
+                }
+            });
+        }
+
+        [Fact]
+        public void SlabScheduleOfAllFloorsIsWrittenForTheCapturedStorey()
+        {
+            string dir = Path.Combine(Path.GetTempPath(), "melnonix-" + Guid.NewGuid().ToString("N"));
+            var ask = InputBox.Ask;
+            InputBox.Ask = (prompt, title, answer) => new InputBoxResult { ReturnCode = DialogResult.OK, Text = "S1" };
+            try
+            {
+                WithMainWindow(mdi =>
+                {
+                    mdi.SavePath = dir.Replace('/', '\\') + "\\p.3rb";
+                    CaptureBay();
+                    // Members > Add > Beam, Members > Add > Slab on an outline drawn on the beams,
+                    // Design > Slabs > All Floors, then the schedule.
+                    MainMenu.Click(mdi, "Members > Add > Beam");
+                    AcadLWPolyline outline = Program.objACAD.ActiveDocument.ModelSpace.AddLightWeightPolyline(new double[] { 0, 0, 5, 0, 5, 4, 0, 4 });
+                    outline.Closed = true;
+                    AcadPicks.AddEntity(outline);
+                    MainMenu.Click(mdi, "Members > Add > Slab");
+                    MainMenu.Click(mdi, "Design > Slabs > All Floors");
+                    MainMenu.Click(mdi, "BBS > Slabs > All Floors");
+                });
+                List<string[]> rows = DetailingTests.Rows(File.ReadAllText(Path.Combine(dir, "BBS Files", "Slab Scheduling.html")));
+                Assert.NotEmpty(rows);
+                Assert.All(rows, r => Assert.Equal(new[] { "S1", "Ground Floor" }, r.Take(2)));
+            }
+            finally
+            {
+                InputBox.Ask = ask;
+                if (Directory.Exists(dir)) Directory.Delete(dir, true);
             }
         }
 
@@ -121,7 +247,6 @@ namespace MelnoNix.Tests
                         grid.Rows[0].Cells["CLF"].Value = 0.45;
                         grid.Rows[0].Cells["CLT"].Value = 4.05;
                         grid.EndEdit();
-                        lm.BindingContext[grid.DataSource].EndCurrentEdit();
                     }
 
                     // Members > Add Column > General Columns (a 0.4 square), then 3D Model > Active Storey.
