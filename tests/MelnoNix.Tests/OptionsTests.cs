@@ -15,7 +15,7 @@ namespace MelnoNix.Tests
         [Fact]
         public void FirstStartWritesTheDefaultsAndLaterStartsReadThemBack()
         {
-            string dir = Path.Combine(Path.GetTempPath(), "melnonix-" + Guid.NewGuid().ToString("N")) + Path.DirectorySeparatorChar;
+            string dir = Path.Combine(Path.GetTempPath(), "melnonix-" + Guid.NewGuid().ToString("N")) + "\\";
             Directory.CreateDirectory(dir);
             string saved = ProESTMDI.strApplicationPath;
             ProESTMDI.strApplicationPath = dir;
@@ -52,7 +52,7 @@ namespace MelnoNix.Tests
         [Fact]
         public void CancelAfterAnEarlierSaveKeepsTheSavedOptionPendingForTheProject()
         {
-            string dir = Path.Combine(Path.GetTempPath(), "melnonix-" + Guid.NewGuid().ToString("N")) + Path.DirectorySeparatorChar;
+            string dir = Path.Combine(Path.GetTempPath(), "melnonix-" + Guid.NewGuid().ToString("N")) + "\\";
             Directory.CreateDirectory(dir);
             string saved = ProESTMDI.strApplicationPath;
             ProESTMDI.strApplicationPath = dir;

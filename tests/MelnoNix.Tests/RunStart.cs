@@ -11,8 +11,9 @@ namespace MelnoNix.Tests
         {
             // The program's built-in options: the application path, where PERDefaults.dat,
             // ErrorLog.txt and the recent projects are kept, is a new folder of this run and not
-            // the test host's folder, which earlier runs wrote to.
-            ProESTMDI.strApplicationPath = Path.Combine(Path.GetTempPath(), "melnonix-run-" + Guid.NewGuid().ToString("N")) + Path.DirectorySeparatorChar;
+            // the test host's folder, which earlier runs wrote to. It ends in a backslash as the
+            // program's own does (the option dialogs' saves cut it there).
+            ProESTMDI.strApplicationPath = Path.Combine(Path.GetTempPath(), "melnonix-run-" + Guid.NewGuid().ToString("N")) + "\\";
             Directory.CreateDirectory(ProESTMDI.strApplicationPath);
             // xunit runs the tests on more than one thread, and a window's synchronization context
             // posts to the thread that first made a window: a background worker (AutoCAD's load
