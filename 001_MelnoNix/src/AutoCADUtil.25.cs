@@ -609,7 +609,8 @@ namespace MelnoNix
                         double dist01 = Math.Round(MathFunctions.GetDistTwoPts2D(pt1, pt2), 6);
 
                         double[] pt3 = { xy[2], xy[3] };
-                        double[] pt4 = { xy[4], xy[5] };
+                        // A round column's outline has two vertices; its tie is a circle and takes no side.
+                        double[] pt4 = xy.Length > 4 ? new double[] { xy[4], xy[5] } : pt3;
                         double dist03 = Math.Round( MathFunctions.GetDistTwoPts2D(pt3, pt4),6);
 
                         if (dist01 > dist03)
@@ -761,7 +762,8 @@ namespace MelnoNix
                         double dist01 = Math.Round( MathFunctions.GetDistTwoPts2D(pt1, pt2),6);
 
                         double[] pt3 = { xy[2], xy[3] };
-                        double[] pt4 = { xy[4], xy[5] };
+                        // A round column's outline has two vertices; its tie is a circle and takes no side.
+                        double[] pt4 = xy.Length > 4 ? new double[] { xy[4], xy[5] } : pt3;
                         double dist03 = Math.Round(MathFunctions.GetDistTwoPts2D(pt3, pt4),6);
 
                         if (dist01 > dist03)

@@ -148,6 +148,10 @@ namespace MelnoNix
         {
             AcadCircle CirCol = null;
             double[] coords = (double[])Poly.Coordinates;
+            // A round outline (two vertices) is the circle on the diameter between them.
+            if (coords.Length == 4)
+                return Program.objACAD.ActiveDocument.ModelSpace.AddCircle(new double[] { (coords[0] + coords[2]) / 2, (coords[1] + coords[3]) / 2, Poly.Elevation },
+                    TerrainLib.MathFunctions.GetDistTwoPts2D(new double[] { coords[0], coords[1] }, new double[] { coords[2], coords[3] }) / 2);
             double[] CorO = new double[3];
             double[] pt1, pt2, pt3, pt4 = null;
             double dia = 0;

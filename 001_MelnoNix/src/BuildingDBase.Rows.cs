@@ -88,6 +88,18 @@ namespace MelnoNix {
                     return n == 0 ? new double[] { 0, 0 } : new double[] { x / n, y / n };
                 }
             }
+            // A round outline is a closed polyline of two bulged vertices: the circle on the
+            // diameter between them.
+            public bool IsRound { get { return this.Coordinates.Length == 4; } }
+            public double Diameter {
+                get { double[] xy = this.Coordinates; return Math.Sqrt(Math.Pow(xy[2] - xy[0], 2) + Math.Pow(xy[3] - xy[1], 2)); }
+            }
+            // Whether the point is in the outline, points on its edge counted in.
+            public bool Holds(double[] pt) {
+                if (!this.IsRound) return InsidePolygon(this.Coordinates, pt);
+                double[] c = this.Center;
+                return Math.Sqrt(Math.Pow(pt[0] - c[0], 2) + Math.Pow(pt[1] - c[1], 2)) <= this.Diameter / 2 + PointTolerance;
+            }
         }
 
         // Orders points by x, then y, then z: along any straight line this is the order of the
@@ -194,7 +206,7 @@ namespace MelnoNix {
                 if (pt == null || floor == null) return null;
                 foreach (COLRow c in floor.GetCOLRows()) {
                     PLINERow outline = c.PLINERow;
-                    if (outline != null && InsidePolygon(outline.Coordinates, pt)) return c;
+                    if (outline != null && outline.Holds(pt)) return c;
                 }
                 return null;
             }

@@ -229,7 +229,7 @@ namespace MelnoNix
                             // The circle branch reads its first two vertex pairs and takes sjFTLa
                             // as the diameter. Shuttering is the circumference times the height.
                             // For example, d = 0.6 and h = 1 give π × 0.6 = 1.885.
-                            sjFTLa = Math.Sqrt(Math.Pow((sjFTLx + sjFTLx1), 2) + Math.Pow((sjFTLy + sjFTLy1), 2));
+                            sjFTLa = Math.Sqrt(Math.Pow((sjFTLx - sjFTLx1), 2) + Math.Pow((sjFTLy - sjFTLy1), 2));
                             objWebRpt.ProMan.AddProManRow("Foundation Footing Shuttering", drFooting.CN, sjFTLa, 1, sjFTH, (((2 * Math.PI) * (sjFTLa / 2)) * sjFTH), "Sqm");
                         }
                     }
@@ -394,7 +394,7 @@ namespace MelnoNix
                                         sjslY = Convert.ToDouble(shs[1]);
                                         sjslX1 = Convert.ToDouble(shs[2]);
                                         sjslY1 = Convert.ToDouble(shs[3]);
-                                        sjs1 = Math.Sqrt(Math.Pow((sjslX + sjslX1), 2) + Math.Pow((sjslY + sjslY1), 2));
+                                        sjs1 = Math.Sqrt(Math.Pow((sjslX - sjslX1), 2) + Math.Pow((sjslY - sjslY1), 2));
                                         // For a circle, shuttering is the circumference from the
                                         // derived diameter, times the column height.
                                         objWebRpt.ProMan.AddProManRow(dr.FN + "Column Shuttering Area", drWebCol.CN, sjs1, 1, shH, (((2 * Math.PI) * (sjs1 / 2)) * shH), "Sqm");

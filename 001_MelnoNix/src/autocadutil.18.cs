@@ -91,6 +91,8 @@ namespace MelnoNix
                             // BoolStatus is cleared first, so once the row is added the inner loop
                             // ends even if a later step fails.
                             dr = ProESTMDI.ME.dsbuildingDBase.PLINE.AddPLINERow("General Columns", coords, Bulges, acPoly.Handle, acPoly.Area, acPoly.Length, A, B, "", UM, "", 0, "", 0.00, 0.00, 0.00, 0.00, 0.00, false, false, "et","General Columns",true);
+                            // A round column's BX is its radius: the STAAD section and the DXF cylinder read it.
+                            if (dr.IsRound) dr.BX = dr.Diameter / 2;
 
                             // Id 0 adds a new column row. Any other Id reuses that existing row
                             // and points it at the new outline and centre.
@@ -266,15 +268,13 @@ namespace MelnoNix
         {
             AcadCircle ele = (AcadCircle)acEntity;
             double[] Cen = (double[])ele.Center;
-            // Three points make two vertices and a closing point: top of the circle, bottom of the
-            // circle, then top again. Example: centre (0,0), radius 1 gives (0,1), (0,-1), (0,1).
-            double[] acPoints = new double[6];
+            // Two vertices: top of the circle, then bottom of the circle; the closed polyline
+            // returns to the top. Example: centre (0,0), radius 1 gives (0,1), (0,-1).
+            double[] acPoints = new double[4];
             acPoints[0] = Cen[0];
             acPoints[1] = Cen[1] + ele.Radius;
             acPoints[2] = Cen[0];
             acPoints[3] = acPoints[1] - 2 * ele.Radius;
-            acPoints[4] = acPoints[0];
-            acPoints[5] = acPoints[1];
             GetAcadStatus(ref objACAD);
             acPoly = ((IAcadDocument)objACAD.ActiveDocument).ModelSpace.AddLightWeightPolyline(acPoints);
             // A bulge of 1 makes each segment a half circle, so the two segments together trace

@@ -48,6 +48,24 @@ namespace MelnoNix.Tests
         }
 
         [Fact]
+        public void RoundFootingAndColumnAreShutteredRoundTheirDiameter()
+        {
+            using (var main = SmallBuilding())
+            {
+                // Round outlines (two vertices, each a half circle): a footing 1 across, 0.5 deep,
+                // and a column 0.4 across from 0 to 3 on GF.
+                var db = main.dsbuildingDBase;
+                var ft = db.PLINE.AddPLINERow("Footing", "5;1;5;0;", "1;1;", "", System.Math.PI / 4, System.Math.PI, 0, 0, "", "", "", 0, "", 0, 0, 0, 0, 0, false, false, "", "F2", true);
+                var f = db.Footings.NewFootingsRow(); f.CN = "F2"; f.A = System.Math.PI / 4; f.LF = -1.9; f.LT = -1.4; f.ACT = true; f.PID = ft.ID; db.Footings.AddFootingsRow(f);
+                var cl = db.PLINE.AddPLINERow("General Columns", "0;0.2;0;-0.2;", "1;1;", "", System.Math.PI * 0.04, System.Math.PI * 0.4, 0, 0, "", "Circle", "", 0, "", 0.2, 0, 0, 0, 0, false, false, "et", "General Columns", true);
+                db.COL.AddCOLRow(db.FD[0], "General Columns1", 0, 3, cl.A, cl.Vtx, cl, 0, 0, 0, 0, "", "Circle", "General", "", "", 0, 0, 0, 0, 0, false, false, true, 3);
+                var rpt = (PubWeb)new Report().WebReport();
+                Assert.Equal(4 * 2 * 0.5 + System.Math.PI * 0.5, Sum(rpt.ProMan, "Foundation Footing Shuttering"), 6);
+                Assert.Equal(System.Math.PI * 0.4 * 3, Sum(rpt.ProMan, "GFColumn Shuttering Area"), 6);
+            }
+        }
+
+        [Fact]
         public void CpwdExportWritesTheTakeOffBesideTheProject()
         {
             string dir = System.IO.Path.Combine(System.IO.Path.GetTempPath(), "cpwd" + System.Guid.NewGuid().ToString("N")) + "/";
