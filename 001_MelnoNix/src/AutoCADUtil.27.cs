@@ -150,8 +150,11 @@ namespace MelnoNix
             double[] coords = (double[])Poly.Coordinates;
             // A round outline (two vertices) is the circle on the diameter between them.
             if (coords.Length == 4)
-                return Program.objACAD.ActiveDocument.ModelSpace.AddCircle(new double[] { (coords[0] + coords[2]) / 2, (coords[1] + coords[3]) / 2, Poly.Elevation },
-                    TerrainLib.MathFunctions.GetDistTwoPts2D(new double[] { coords[0], coords[1] }, new double[] { coords[2], coords[3] }) / 2);
+            {
+                double[] Centre = TerrainLib.MathFunctions.Get3DCircleCenterPoint(coords);
+                Centre[2] = Poly.Elevation;
+                return Program.objACAD.ActiveDocument.ModelSpace.AddCircle(Centre, TerrainLib.MathFunctions.GetDistTwoPts2D(coords, new double[] { coords[2], coords[3] }) / 2);
+            }
             double[] CorO = new double[3];
             double[] pt1, pt2, pt3, pt4 = null;
             double dia = 0;

@@ -409,9 +409,9 @@ namespace MelnoNix
         {
             if (drCol != null)
             {
-                double[] xy = drCol.PLINERow.Coordinates;
                 // A round column is as wide as its diameter along any beam.
                 if (drCol.PLINERow.IsRound) return drCol.PLINERow.Diameter;
+                double[] xy = drCol.PLINERow.Coordinates;
                 double Min = double.MaxValue, Max = double.MinValue;
                 for (int i = 0; i < xy.Length; i += 2)
                 {

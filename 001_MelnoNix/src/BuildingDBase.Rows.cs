@@ -92,13 +92,12 @@ namespace MelnoNix {
             // diameter between them.
             public bool IsRound { get { return this.Coordinates.Length == 4; } }
             public double Diameter {
-                get { double[] xy = this.Coordinates; return Math.Sqrt(Math.Pow(xy[2] - xy[0], 2) + Math.Pow(xy[3] - xy[1], 2)); }
+                get { double[] xy = this.Coordinates; return TerrainLib.MathFunctions.GetDistTwoPts2D(xy, new double[] { xy[2], xy[3] }); }
             }
             // Whether the point is in the outline, points on its edge counted in.
             public bool Holds(double[] pt) {
                 if (!this.IsRound) return InsidePolygon(this.Coordinates, pt);
-                double[] c = this.Center;
-                return Math.Sqrt(Math.Pow(pt[0] - c[0], 2) + Math.Pow(pt[1] - c[1], 2)) <= this.Diameter / 2 + PointTolerance;
+                return TerrainLib.MathFunctions.GetDistTwoPts2D(pt, this.Center) <= this.Diameter / 2 + PointTolerance;
             }
         }
 
