@@ -16,8 +16,8 @@ namespace MelnoNix
         /// </summary>
         public static void FindExternalWalls(ref IAcadApplication objACAD, object TopLeftPoint, object BottomRightPoint)
         {
-            // Any exception ends the whole routine without a message, so a failure partway leaves
-            // earlier steps already applied to the drawing.
+            // Any exception ends the whole routine and goes to the caller, so a failure partway
+            // leaves earlier steps already applied to the drawing.
             try
             {
                 AcadLWPolyline PLine = null;
@@ -372,9 +372,9 @@ namespace MelnoNix
                         }
                     }
                 }
-                catch { }
+                catch { throw; }
             }
-            catch { }
+            catch { throw; }
         }
     }
 }
