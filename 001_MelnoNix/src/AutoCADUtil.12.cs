@@ -561,6 +561,10 @@ namespace MelnoNix
                         try
                         {
                             Theline1 = (AcadLine)LinesList[i];
+                            if (ReferenceEquals(Theline1, Theline2))
+                            {
+                                continue;
+                            }
                         
                             LinePoint1Coords = (double[])(Theline1.StartPoint);
                             LinePoint2Coords = (double[])(Theline1.EndPoint);
