@@ -22,9 +22,9 @@ namespace MelnoNix
                 DBOptions.OptionsRow optRow = ProESTMDI.ME.dsReBarOptions.Options[0];
                 Double vd_scaleFactorDefault = optRow.Scale_Default;
                 // The suffix is stripped first, so reopening an existing diagram does not give
-                // "_ReBarLineDiagram_ReBarLineDiagram.dwg". A name without ".dwg" gets no suffix
-                // and SaveAs overwrites the same path.
-                nfilePath = objACAD.ActiveDocument.Path + @"\" + objACAD.ActiveDocument.Name.Replace("_ReBarLineDiagram", "").Replace(".dwg", "_ReBarLineDiagram.dwg");
+                // "_ReBarLineDiagram_ReBarLineDiagram.dwg". The extension is dropped whatever its
+                // case and "_ReBarLineDiagram.dwg" is always added.
+                nfilePath = objACAD.ActiveDocument.Path + @"\" + System.IO.Path.GetFileNameWithoutExtension(objACAD.ActiveDocument.Name).Replace("_ReBarLineDiagram", "") + "_ReBarLineDiagram.dwg";
                 try
                 {
                     // Saving under the new name first means the erasing and scaling below change
@@ -48,7 +48,7 @@ namespace MelnoNix
                     catch { }
 
                 }
-                catch { }
+                catch { throw; }
                 // The loop repeats until a non-zero distance comes back, so a zero pick is never
                 // used; the distance is only shown in the scale prompt.
                 do
@@ -216,14 +216,16 @@ namespace MelnoNix
                     if (InputBoxResultValue.ReturnCode == DialogResult.OK)
                     {
                         bAgainCheck = true;
-                        Double vd_scaleFactor = Convert.ToDouble(InputBoxResultValue.Text);
+                        Double vd_scaleFactor;
+                        if (!Double.TryParse(InputBoxResultValue.Text, out vd_scaleFactor))
+                            continue;
 
                         try
                         {
                             // SCALE runs with base point 0,0,0 so every coordinate is multiplied
                             // by the factor; for example 0.001 turns millimetres into metres. The
                             // trailing space ends the command the same way Enter would.
-                            objACAD.ActiveDocument.SendCommand("SCALE ALL  0,0,0 " + vd_scaleFactor + " ");
+                            objACAD.ActiveDocument.SendCommand("SCALE ALL  0,0,0 " + vd_scaleFactor.ToString(System.Globalization.CultureInfo.InvariantCulture) + " ");
 
                         }
                         catch
@@ -268,9 +270,9 @@ namespace MelnoNix
             {
                 DBOptions.OptionsRow optRow = ProESTMDI.ME.dsReBarOptions.Options[0];
                 Double vd_scaleFactorDefault = optRow.Scale_Default;
-                // The same stripping as the DWG overload, but keyed on ".dxf"; for a .dwg source
-                // the name is unchanged and SaveAs targets the open file's own path.
-                nfilePath = objACAD.ActiveDocument.Path + @"\" + objACAD.ActiveDocument.Name.Replace("_ReBarLineDiagram", "").Replace(".dxf", "_ReBarLineDiagram.dxf");
+                // The same stripping as the DWG overload, but the copy always ends in
+                // "_ReBarLineDiagram.dxf", whatever the source extension.
+                nfilePath = objACAD.ActiveDocument.Path + @"\" + System.IO.Path.GetFileNameWithoutExtension(objACAD.ActiveDocument.Name).Replace("_ReBarLineDiagram", "") + "_ReBarLineDiagram.dxf";
                 try
                 {
                     objACAD.ActiveDocument.SaveAs(nfilePath, AcSaveAsType.acR12_dxf);
@@ -292,7 +294,7 @@ namespace MelnoNix
                     catch { }
 
                 }
-                catch { }
+                catch { throw; }
                 foreach (AcadLayer items in objACAD.ActiveDocument.Layers)
                 {
                     if (!items.LayerOn)
