@@ -101,12 +101,19 @@ namespace MelnoNix
                             objLine = (AcadLine)objReturnsLines[0];
                             #region Rotate
                             // The two X-Lines follow the first two edges of the outline. Outlines
-                            // with fewer than two segments, or a line followed by an arc, make the
-                            // casts fail.
+                            // with fewer than two segments make the casts fail; when the second
+                            // segment is an arc, the second X-Line is set square to the first.
                             objXline.Rotate(dFristCentroidsXLIne, objLine.Angle);
                             objLine.color = ACAD_COLOR.acGreen;
-                            objLine = (AcadLine)objReturnsLines[1];
-                            objXline2.Rotate(dFristCentroidsXLIne, objLine.Angle);
+                            if (objReturnsLines[1] is AcadLine)
+                            {
+                                objLine = (AcadLine)objReturnsLines[1];
+                                objXline2.Rotate(dFristCentroidsXLIne, objLine.Angle);
+                            }
+                            else
+                            {
+                                objXline2.Rotate(dFristCentroidsXLIne, objLine.Angle + Math.PI / 2.0);
+                            }
                             objLine.color = ACAD_COLOR.acGreen;
                             #endregion
 
