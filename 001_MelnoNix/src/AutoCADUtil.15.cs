@@ -66,6 +66,7 @@ namespace MelnoNix
             int SideFlag = 0;
             foreach (string StaircaseNames in alNoOfStairs)
             {
+                SideFlag = 0;
                 do
                 {
                     DataRow[] StairRows = ProESTMDI.ME.dsbuildingDBase.StairCase.Select("GP='" + StaircaseNames + "' and FID='" + CurrentFloor + "'");
@@ -171,13 +172,13 @@ namespace MelnoNix
                         }
                         // "One" records a post on every second step and "Two" on every third, so
                         // PosCount is moved on inside the body to skip the steps between. StairPnt
-                        // is stepped by a single tread along X but by two or three treads along Y.
+                        // is stepped by two or three treads along both X and Y.
                         for (int PosCount = 0; PosCount < Convert.ToInt32(FlDist); PosCount++)
                         {
                             if (StairCaseRowCur.Post == "One")
                             {
                                 lstFlights.Add(new AEC_Flights(new double[] { StairPnt[0] + ((StairCaseRowCur.FW / 2f) - StairCaseRowCur.Space) * Math.Cos(lnStair.Angle - (ptsModi * PI / 2f)), StairPnt[1] + (StairCaseRowCur.T / 2f) * Math.Sin(lnStair.Angle) + ((StairCaseRowCur.FW / 2f) - StairCaseRowCur.Space) * Math.Sin(lnStair.Angle - (ptsModi * PI / 2f)), StairPnt[2] + StairCaseRowCur.R }));
-                                StairPnt[0] = StairPnt[0] + StairCaseRowCur.T * Math.Cos(lnStair.Angle);
+                                StairPnt[0] = StairPnt[0] + (2 * (StairCaseRowCur.T * Math.Cos(lnStair.Angle)));
                                 StairPnt[1] = StairPnt[1] + (2 * (StairCaseRowCur.T * Math.Sin(lnStair.Angle)));
                                 StairPnt[2] = StairPnt[2] + (2 * StairCaseRowCur.R);
                                 PosCount += 1;
@@ -185,7 +186,7 @@ namespace MelnoNix
                             else if (StairCaseRowCur.Post == "Two")
                             {
                                 lstFlights.Add(new AEC_Flights(new double[] { StairPnt[0] + ((StairCaseRowCur.FW / 2f) - StairCaseRowCur.Space) * Math.Cos(lnStair.Angle - (ptsModi * PI / 2f)), StairPnt[1] + (StairCaseRowCur.T / 2f) * Math.Sin(lnStair.Angle) + ((StairCaseRowCur.FW / 2f) - StairCaseRowCur.Space) * Math.Sin(lnStair.Angle - (ptsModi * PI / 2f)), StairPnt[2] + StairCaseRowCur.R }));
-                                StairPnt[0] = StairPnt[0] + StairCaseRowCur.T * Math.Cos(lnStair.Angle);
+                                StairPnt[0] = StairPnt[0] + (3 * (StairCaseRowCur.T * Math.Cos(lnStair.Angle)));
                                 StairPnt[1] = StairPnt[1] + (3 * (StairCaseRowCur.T * Math.Sin(lnStair.Angle)));
                                 StairPnt[2] = StairPnt[2] + (3 * StairCaseRowCur.R);
                                 PosCount += 2;
