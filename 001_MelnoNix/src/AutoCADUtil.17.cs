@@ -126,8 +126,8 @@ namespace MelnoNix
                 }
                 else
                 {
-                    // Exploding leaves CurrentFooting in place. The loop below deletes each
-                    // exploded piece while a taper angle is set.
+                    // Exploding leaves CurrentFooting in place. Each exploded piece is deleted
+                    // below.
                     Currentfootings = (object[])CurrentFooting.Explode();
                 }
                 AcadLine CurrLine1 = null;
@@ -175,6 +175,13 @@ namespace MelnoNix
                         }
                         // This sits outside the inner try, so each exploded line is deleted even
                         // when its offset step throws.
+                        CurrLine.Delete();/*Delete the Current Line*/
+                    }
+                }
+                else
+                {
+                    foreach (AcadEntity CurrLine in Currentfootings)
+                    {
                         CurrLine.Delete();/*Delete the Current Line*/
                     }
                 }
@@ -609,6 +616,8 @@ namespace MelnoNix
                         CurrentLinePoly.Layer = "AEC_Column";
 
                         double[] TmpCoord = (double[])CurrentLinePoly.Coordinates;
+                        TmpStr = "";
+                        TmpStr1 = "";
                         int iCnt = 0;
                         for (int iVt = 0; iVt < TmpCoord.Length; iVt++)
                         {
