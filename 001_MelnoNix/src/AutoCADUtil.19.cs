@@ -82,13 +82,13 @@ namespace MelnoNix
                         }
                         catch
                         {
-                            // On Cancel the loop ends with objPoly still null or still the earlier
-                            // roof's polyline. A null objPoly throws in the block below and falls
-                            // into its catch.
+                            // On Cancel the loop ends with objPoly cleared to null. A null objPoly
+                            // throws in the block below and falls into its catch.
                             if (PEWizard.ariMsgBox("Selected boundary roof edge is not a polyline.") == DialogResult.Cancel)
                             {
                                 blnRepeat = false;
                                 CountRf = CountRf - 1;
+                                objPoly = null;
                             }
                         }
 
@@ -285,7 +285,8 @@ namespace MelnoNix
                     }
                     catch
                     {
-                        CountRf = CountRf - 1;
+                        if (objPoly != null)
+                            CountRf = CountRf - 1;
                     }
                     // The outer loop runs again on Yes. Any other answer ends the capture.
                     if (PEWizard.cMsgBox("Click Yes to create another Roof Structure?") == DialogResult.Yes)
