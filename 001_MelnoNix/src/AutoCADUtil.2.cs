@@ -137,13 +137,13 @@ namespace MelnoNix
                         newAngle = acadRefLine.Angle;
                     }
                     #region Calculating Angle of Reference Lines for Naming for Beams
-                    // A line counts as a row when its angle, or its angle less π, falls within 45°
-                    // of the X axis (0–45° or 315–405°), so both directions of a near-horizontal
+                    // A line counts as a row when its angle (0–45° or 315–405°), or its angle less
+                    // π (-45–45°), falls within 45° of the X axis, so both directions of a near-horizontal
                     // line count as rows. Every other line is a column. For example, 170° less π
-                    // gives -10°, which fails both tests, but 170° itself fails too, so that line
-                    // is a column.
+                    // gives -10°, which falls within 45° of the X axis, so that line
+                    // is a row.
                     if ((newAngle * 180 / PI >= 0 && newAngle * 180 / PI < 45) || (newAngle * 180 / PI >= 315 && newAngle * 180 / PI < 405) ||
-                       ((newAngle - PI) * 180 / PI >= 0 && (newAngle - PI) * 180 / PI < 45) || ((newAngle - PI) * 180 / PI >= 315 && (newAngle - PI) * 180 / PI < 405))
+                       ((newAngle - PI) * 180 / PI >= 0 && (newAngle - PI) * 180 / PI < 45) || ((newAngle - PI) * 180 / PI >= -45 && (newAngle - PI) * 180 / PI < 0))
                     {
                         ckunter++;
                         xValue[1] = (Int16)ckunter;
@@ -408,6 +408,7 @@ namespace MelnoNix
                     }
 
                 }
+                ent.Delete();
             }
 
             //to verify whether the shape is triangle and rectangle based on no.of co-ordinates
