@@ -229,6 +229,10 @@ namespace MelnoNix
                                             line9 = line13;
                                             array = (double[]) line13.EndPoint;
                                         }
+                                        else if ((line10 == null) || (Math.Round(((double[]) line10.EndPoint)[2], num) < Math.Round(numArray8[2], num)))
+                                        {
+                                            line10 = line13;
+                                        }
                                     }
                                     else
                                     {
@@ -246,6 +250,10 @@ namespace MelnoNix
                                             line12 = line11;
                                             line11 = line13;
                                             entity2 = (double[]) line13.EndPoint;
+                                        }
+                                        else if ((line12 == null) || (Math.Round(((double[]) line12.EndPoint)[2], num) < Math.Round(numArray8[2], num)))
+                                        {
+                                            line12 = line13;
                                         }
                                     }
                                     else
