@@ -68,7 +68,17 @@ namespace MelnoNix
                 foreach (Autodesk.AutoCAD.Interop.Common.AcadBlock ExistingBlock in objACAD.ActiveDocument.Blocks)
                 {
                     if (ExistingBlock.Name == "Railing")
-                        ExistingBlock.Delete();
+                    {
+                        try
+                        {
+                            ExistingBlock.Delete();
+                        }
+                        catch
+                        {
+                            // Still referenced by earlier posts: keep it under its own name.
+                            ExistingBlock.Name = "Railing" + ExistingBlock.Handle;
+                        }
+                    }
                 }
             }
             catch
@@ -122,7 +132,17 @@ namespace MelnoNix
                 foreach (Autodesk.AutoCAD.Interop.Common.AcadBlock ExistingBlock in objACAD.ActiveDocument.Blocks)
                 {
                     if (ExistingBlock.Name == RailingName + "Railing")
-                        ExistingBlock.Delete();
+                    {
+                        try
+                        {
+                            ExistingBlock.Delete();
+                        }
+                        catch
+                        {
+                            // Still referenced by earlier posts: keep it under its own name.
+                            ExistingBlock.Name = RailingName + "Railing" + ExistingBlock.Handle;
+                        }
+                    }
                 }
             }
             catch
@@ -408,9 +428,9 @@ namespace MelnoNix
 
             foreach (object c in Curves)
             {
-                ln = (Autodesk.AutoCAD.Interop.Common.AcadLine)c;
                 try
                 {
+                    ln = (Autodesk.AutoCAD.Interop.Common.AcadLine)c;
                     pntn = (double[])ln.StartPoint;
                     pntn1 = (double[])ln.EndPoint;
                     double l1 = Math.Sqrt(Math.Pow(pntn1[1] - pntn[1], 2) + Math.Pow(pntn1[0] - pntn[0], 2));
