@@ -653,12 +653,13 @@ namespace MelnoNix
             totalrebars = (int)drBars.Nr;
 
             PLCoords = (double[])Plines.Coordinates;
-            // With exactly four bars, one bar goes at each corner here. The branch below still
-            // runs after this.
+            // With exactly four bars, one bar goes at each corner here. These corners are counted
+            // as done, so they are not placed again below.
             if (totalrebars == 4)
             {
                 //arrange 4 main bars around a polygon with 4 coordinates
                 RebarPolygonCorners_Footings(PLCoords, blockName, (int)(layout), ref vertices, bottomelevation, ref objAcad);
+                nMinusnVDone = nMinusnVDone + (int)vertices;
             }
 
 
@@ -687,7 +688,8 @@ namespace MelnoNix
                         numrate = 1 / numdist;
                         SetLineToDistributeBarsOnLines_Footing(true, Plines, newCoords, totalrebars, blockName, (int)(layout), numdist, numrate, ref objAcad, bottomelevation);
 
-                        nRebars = totalrebars - ((vertices + local_erro));
+                        nMinusnVDone = nMinusnVDone + nRebars;
+                        nRebars = totalrebars - nMinusnVDone;
                     }
                     else
                     {
@@ -728,7 +730,7 @@ namespace MelnoNix
                     }
                 }
             }
-            else
+            else if (totalrebars != 4)
             {
                 switch (drBars.ColBarPositionsRow.CTID)
                 {
