@@ -202,6 +202,7 @@ namespace MelnoNix
                         kj++;
                         i++;
                     }
+                    linedistLine.Delete();
                 }
                 // Shifts the base index by one corner, so the indices below pick the edge opposite
                 // the one used above. In the first branch, ii+4..ii+7 are corners 3 to 4, which
@@ -252,6 +253,7 @@ namespace MelnoNix
                         kj++;
                         i++;
                     }
+                    linedistLine.Delete();
                 }
             }
             catch (Exception ex)
@@ -331,10 +333,11 @@ namespace MelnoNix
                         kj++;
                         i++;
                     }
+                    linedistLine.Delete();
 
                 }
-                // Both branches then read ii+2..ii+5, which are corners 2 to 3, the edge opposite
-                // corners 0 to 1.
+                // The first branch then reads ii+2..ii+5, corners 2 to 3, the edge opposite corners
+                // 0 to 1. The second reads ii+4..ii+7, corners 3 to 4, opposite corners 1 to 2.
                 ii += 2;
                 for (int l = 0; l < 1; l++)
                 {
@@ -351,12 +354,12 @@ namespace MelnoNix
                     }
                     else
                     {
-                        p0[0] = CoordsR1[ii + 2];
-                        p0[1] = CoordsR1[ii + 3];
+                        p0[0] = CoordsR1[ii + 4];
+                        p0[1] = CoordsR1[ii + 5];
                         p0[2] = 0;
 
-                        p1[0] = CoordsR1[ii + 4];
-                        p1[1] = CoordsR1[ii + 5];
+                        p1[0] = CoordsR1[ii + 6];
+                        p1[1] = CoordsR1[ii + 7];
                         p1[2] = 0;
                         Rot = Rot - PI;
                     }
@@ -380,6 +383,7 @@ namespace MelnoNix
                         kj++;
                         i++;
                     }
+                    linedistLine.Delete();
                 }
             }
             catch (Exception ex)
