@@ -721,23 +721,34 @@ namespace MelnoNix
                                    drColRow.LF, drColRow.LT, GetColorByRGB(drColSpec.SolidClr),
                                        "Block_" + drColRow.CN + "_" + drColRow.FDRow.FN);
                             }
-                            // The temporary offset geometry is removed after each bar row. Delete
+                            // The inner circle made for this bar row is removed after the row. Delete
                             // failures are ignored.
                             try
                             {
-                                if (drColRow.Shape != "Circle")
+                                if (drColRow.Shape == "Circle")
                                 {
-                                    objTMPPoly.Delete();
-                                }
-                                else
-                                {
-                                    objCirCle.Delete();
                                     objCirCleInner.Delete();
                                 }
                             }
                             catch
                             {
                             }
+                        }
+                        // The temporary offset geometry is removed once all bar rows are drawn.
+                        // Delete failures are ignored.
+                        try
+                        {
+                            if (drColRow.Shape != "Circle")
+                            {
+                                objTMPPoly.Delete();
+                            }
+                            else
+                            {
+                                objCirCle.Delete();
+                            }
+                        }
+                        catch
+                        {
                         }
                     }
 
