@@ -161,12 +161,11 @@ namespace MelnoNix
             AcadCircle CircleSpace;
 
             pt1 = new double[] { coords[0], coords[1] };
-            // coords holds X,Y pairs, so (Length-2)/2 is an even index only when the vertex count
-            // is odd. With 8 vertices (16 values) the index is 7, a Y value, so pt2 mixes
-            // coordinates of two vertices.
-            pt2 = new double[] { coords[(coords.Length - 2) / 2], coords[((coords.Length - 2) / 2) + 1] };
+            // coords holds X,Y pairs, so the index is kept even and points at the X value of the
+            // vertex about halfway along the list. With 8 vertices (16 values) the index is 8.
+            pt2 = new double[] { coords[(coords.Length / 4) * 2], coords[((coords.Length / 4) * 2) + 1] };
             pt3 = new double[] { coords[2], coords[3] };
-            pt4 = new double[] { coords[((coords.Length - 2) / 2) + 2], coords[((coords.Length - 2) / 2) + 3] };
+            pt4 = new double[] { coords[((coords.Length / 4) * 2) + 2], coords[((coords.Length / 4) * 2) + 3] };
             CorO = TerrainLib.MathFunctions.GetIntersectPointTwoLines2D(pt1, pt2, pt3, pt4, false);
             CorO[2] = Poly.Elevation;
             dia = 2 * (coords[0] - CorO[0]);
