@@ -160,9 +160,9 @@ namespace MelnoNix
                 DBOptions.GeneralRow drGeneral = ProESTMDI.ME.dsReBarOptions.General[0];
                 DBOptions.BeamSpecRow drBeamSpec = ProESTMDI.ME.dsReBarOptions.BeamSpec[0];
                 DBOptions.UnitSystemBeamSpecRow drBeamSpecUnitSys = ProESTMDI.ME.dsReBarOptions.UnitSystemBeamSpec[0];
-                // The cover is taken in millimetre units here, while the solid and DXF paths
-                // divide MinCover by 1000; both forms are used in this method.
-                double PCover = UnitSystems.ConvertLength(drBeamSpec.MinCover, (UnitSystems.LengthUnits)drBeamSpecUnitSys.L_MinCover, UnitSystems.LengthUnits.mm).value;
+                // The cover is taken in millimetre units and then brought to metres, as the solid
+                // and DXF paths divide MinCover by 1000.
+                double PCover = UnitSystems.ConvertLength(drBeamSpec.MinCover, (UnitSystems.LengthUnits)drBeamSpecUnitSys.L_MinCover, UnitSystems.LengthUnits.mm).value / 1000.0;
                 double PStirrupDia = 0, PStirrupSp = 0;
                 int i = 0;
                 object[] objLineArc = null;
@@ -180,6 +180,8 @@ namespace MelnoNix
                     List<Autodesk.AutoCAD.Interop.Common.AcadEntity> Stirrups = null;
                     Autodesk.AutoCAD.Interop.Common.AcadLine oLine = null;
                     Autodesk.AutoCAD.Interop.Common.AcadArc oArc = null;
+                    try
+                    {
 
                     if (drBeam.Tbl.ToLower() == "line")
                     {
@@ -217,7 +219,7 @@ namespace MelnoNix
                                     PStirrupDia = Convert.ToDouble(tempStArrP[1]) / 1000;
                                     PStirrupSp = Convert.ToDouble(tempStArrP[2]) / 1000;
                                 }
-                                else { SType = "0"; PStirrupDia = UnitSystems.ConvertLength(drBeamSpec.MinDiaBar, (UnitSystems.LengthUnits)drBeamSpecUnitSys.L_MinDia, UnitSystems.LengthUnits.mm).value; PStirrupSp = UnitSystems.ConvertLength(drBeamSpec.SpHMax, (UnitSystems.LengthUnits)drBeamSpecUnitSys.L_MaxSpacingH, UnitSystems.LengthUnits.mm).value; }
+                                else { SType = "0"; PStirrupDia = UnitSystems.ConvertLength(drBeamSpec.MinDiaBar, (UnitSystems.LengthUnits)drBeamSpecUnitSys.L_MinDia, UnitSystems.LengthUnits.mm).value / 1000; PStirrupSp = UnitSystems.ConvertLength(drBeamSpec.SpHMax, (UnitSystems.LengthUnits)drBeamSpecUnitSys.L_MaxSpacingH, UnitSystems.LengthUnits.mm).value / 1000; }
                             }
                             catch (System.Exception es)
                             {
@@ -344,19 +346,20 @@ namespace MelnoNix
                                 B = (drBeam.B);
                                 codsR = new List<double>();
                                 double Angle = Math.Round(MathFunctions.GetAngleinDegreesOfLine2D(new double[] { codsR1[0], codsR1[1] }, new double[] { codsR2[0], codsR2[1] }), 0);
-                                // A line whose angle rounds to 0 or 360 is treated as running
+                                // A line whose angle rounds to 0, 180 or 360 is treated as running
                                 // along X and extended by the support widths at each end; any
                                 // other angle is treated as running along Y. Lines at other angles
                                 // get an axis-aligned box.
-                                if (Angle == 0 || Angle == 360)
+                                if (Angle == 0 || Angle == 360 || Angle == 180)
                                 {
-                                    codsR.Add(codsR1[0] - drBeam.StaringSupprotWidth);
+                                    double sx = Angle == 180 ? -1 : 1;
+                                    codsR.Add(codsR1[0] - sx * drBeam.StaringSupprotWidth);
                                     codsR.Add(codsR1[1] + B / 2);
-                                    codsR.Add(codsR1[0] - drBeam.StaringSupprotWidth);
+                                    codsR.Add(codsR1[0] - sx * drBeam.StaringSupprotWidth);
                                     codsR.Add(codsR1[1] - B / 2);
-                                    codsR.Add(codsR2[0] + drBeam.EndingSupprotWidth);
+                                    codsR.Add(codsR2[0] + sx * drBeam.EndingSupprotWidth);
                                     codsR.Add(codsR2[1] - B / 2);
-                                    codsR.Add(codsR2[0] + drBeam.EndingSupprotWidth);
+                                    codsR.Add(codsR2[0] + sx * drBeam.EndingSupprotWidth);
                                     codsR.Add(codsR2[1] + B / 2);
                                 }
                                 else
@@ -383,14 +386,18 @@ namespace MelnoNix
                         object[] s = new object[6] { "Error Message : ", es.Message, ", Method Name : ", MethodInfo.GetCurrentMethod().Name.ToString(), ", Time : ", System.DateTime.Now };
                         ErrorSystem.TraceService(string.Concat(s));
                     }
+                    }
+                    finally
+                    {
                     //Delete Lines/Arcs After Finish
-                    if (drBeam.Tbl.ToLower() == "line")
+                    if (drBeam.Tbl.ToLower() == "line" && oLine != null)
                     {
                         oLine.Delete();
                     }
-                    else if (drBeam.Tbl.ToLower() == "arc")
+                    else if (drBeam.Tbl.ToLower() == "arc" && oArc != null)
                     {
                         oArc.Delete();
+                    }
                     }
                 }
                 else if (drBeam.ACT == true)// DXF
@@ -428,7 +435,7 @@ namespace MelnoNix
                                     PStirrupDia = Convert.ToDouble(tempStArrP[1]) / 1000;
                                     PStirrupSp = Convert.ToDouble(tempStArrP[2]) / 1000;
                                 }
-                                else { SType = "0"; PStirrupDia = UnitSystems.ConvertLength(drBeamSpec.MinDiaBar, (UnitSystems.LengthUnits)drBeamSpecUnitSys.L_MinDia, UnitSystems.LengthUnits.mm).value; PStirrupSp = UnitSystems.ConvertLength(drBeamSpec.SpHMax, (UnitSystems.LengthUnits)drBeamSpecUnitSys.L_MaxSpacingH, UnitSystems.LengthUnits.mm).value; }
+                                else { SType = "0"; PStirrupDia = UnitSystems.ConvertLength(drBeamSpec.MinDiaBar, (UnitSystems.LengthUnits)drBeamSpecUnitSys.L_MinDia, UnitSystems.LengthUnits.mm).value / 1000; PStirrupSp = UnitSystems.ConvertLength(drBeamSpec.SpHMax, (UnitSystems.LengthUnits)drBeamSpecUnitSys.L_MaxSpacingH, UnitSystems.LengthUnits.mm).value / 1000; }
                             }
                             catch (System.Exception es)
                             {
@@ -478,10 +485,10 @@ namespace MelnoNix
             // Level.
             codsBTR1[2] = codsBTR2[2] = Level;
             PCover = drBeamSpec.MinCover / 1000.0;
-            // StYBB is the clear height LT-LF less two covers and half of each bar diameter,
-            // divided by 1000 once more; StYTT is the same with L. Both are passed to each side.
-            double StYBB = drBeamRow.LT - drBeamRow.LF - ((2 * PCover) + ((BBTDia / 2) + (BTTDia / 2)) / 1000);
-            double StYTT = drBeamRow.L - ((2 * PCover) + (BBTDia / 2 + BTTDia / 2) / 1000);
+            // StYBB is the clear height LT-LF less two covers and half of each bar diameter;
+            // StYTT is the same with L. Both are passed to each side.
+            double StYBB = drBeamRow.LT - drBeamRow.LF - ((2 * PCover) + ((BBTDia / 2) + (BTTDia / 2)));
+            double StYTT = drBeamRow.L - ((2 * PCover) + (BBTDia / 2 + BTTDia / 2));
             try
             {
                 // false lays the top bars with the top diameter and count; the depth of the next
