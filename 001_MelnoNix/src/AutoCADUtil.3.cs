@@ -254,7 +254,10 @@ namespace MelnoNix
             {
 
                 AcadSelectionSet sel = null;
-                foreach (AcadGroup acadgroup in objACAD.ActiveDocument.Groups)
+                ArrayList alGroups = new ArrayList();
+                foreach (AcadGroup grp in objACAD.ActiveDocument.Groups)
+                    alGroups.Add(grp);
+                foreach (AcadGroup acadgroup in alGroups)
                 {
                     short[] Xcode = new short[2];
                     object[] XData = new object[2];
@@ -276,8 +279,8 @@ namespace MelnoNix
                         Textobj.color = Autodesk.AutoCAD.Interop.Common.ACAD_COLOR.acGreen;
                     }
 
-                    // Deleting while iterating over Groups changes the collection being
-                    // enumerated.
+                    // The loop runs over a copy of Groups, so deleting here does not change the
+                    // list being enumerated.
                     acadgroup.Delete();
                 }
                 objACAD.ActiveDocument.PurgeAll();
@@ -340,7 +343,10 @@ namespace MelnoNix
             try
             {
                 AcadSelectionSet sel = null;
-                foreach (AcadGroup acadgroup in objACAD.ActiveDocument.Groups)
+                ArrayList alGroups = new ArrayList();
+                foreach (AcadGroup grp in objACAD.ActiveDocument.Groups)
+                    alGroups.Add(grp);
+                foreach (AcadGroup acadgroup in alGroups)
                 {
                     short[] Xcode = new short[2];
                     object[] XData = new object[2];
