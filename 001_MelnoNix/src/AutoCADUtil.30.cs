@@ -175,7 +175,7 @@ namespace MelnoNix
                     InsertPoints.Add(Z);
                 }
 
-                if (HookAngleDegree == 135 | HookAngleDegree == 135)
+                if (HookAngleDegree == 135 | HookAngleDegree == 180)
                 {
                     // Straight anchor of AnchorL bar diameters leaving the bend end at the final
                     // bend angle.
