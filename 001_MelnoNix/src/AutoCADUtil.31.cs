@@ -517,7 +517,7 @@ namespace MelnoNix
             coordCollection.Add(BeamPath.Length + RtSupportWidth);
             coordCollection.Add(0);
             coordCollection.Add(0);
-            return null;
+            return coordCollection.ToArray();
         }
     }
 }
