@@ -137,7 +137,7 @@ namespace MelnoNix
 					BarCoords.Add(0);
 				}
 				BarCoords.Add(BeamCenterLine.Length + RtSupportWidth);
-				BarCoords.Add(-LtBendLen + LtSupportWidth);
+				BarCoords.Add(-RtBendLen + RtSupportWidth);
 				BarCoords.Add(0);
 			}
 
@@ -194,9 +194,7 @@ namespace MelnoNix
 				}
 
 				BarCoords.Add(BeamCenterLine.Length + RtSupportWidth);
-				// The right hook leg here takes its depth from LtBendLen with RtSupportWidth, not
-				// from RtBendLen.
-				BarCoords.Add(-LtBendLen + RtSupportWidth);
+				BarCoords.Add(-RtBendLen + RtSupportWidth);
 				BarCoords.Add(0);
 			}
 
@@ -237,7 +235,7 @@ namespace MelnoNix
 				}
 
 				BarCoords.Add(BeamCenterLine.Length + RtSupportWidth);
-				BarCoords.Add(-LtBendLen + RtSupportWidth);
+				BarCoords.Add(-RtBendLen + RtSupportWidth);
 				BarCoords.Add(0);
 
 			}
@@ -620,7 +618,7 @@ namespace MelnoNix
 							}
 
 							BarCoords.Add(BeamLenght + RtSupportWidth);
-							BarCoords.Add(-LtBendLen + RtSupportWidth);
+							BarCoords.Add(-RtBendLen + RtSupportWidth);
 							BarCoords.Add(0);
 						}
 					}
@@ -645,7 +643,7 @@ namespace MelnoNix
 						}
 
 						BarCoords.Add(BeamLenght + RtSupportWidth);
-						BarCoords.Add(-LtBendLen + RtSupportWidth);
+						BarCoords.Add(-RtBendLen + RtSupportWidth);
 						BarCoords.Add(0);
 					}
 				}
@@ -689,7 +687,7 @@ namespace MelnoNix
 						}
 
 						BarCoords.Add(BeamLenght + RtSupportWidth);
-						BarCoords.Add(-LtBendLen + RtSupportWidth);
+						BarCoords.Add(-RtBendLen + RtSupportWidth);
 						BarCoords.Add(0);
 					}
 					else
@@ -778,7 +776,7 @@ namespace MelnoNix
 						BarCoords.Add(0);
 					}
 					BarCoords.Add(BeamLenght + RtSupportWidth);
-					BarCoords.Add(-LtBendLen + RtSupportWidth);
+					BarCoords.Add(-RtBendLen + RtSupportWidth);
 					BarCoords.Add(0);
 				}
 				else
