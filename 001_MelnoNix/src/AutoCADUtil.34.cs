@@ -312,7 +312,7 @@ namespace MelnoNix
                     if (IsLeftRight == true)
                     {
                         // Select(...)[0] throws when no detailing row exists for this pit. The
-                        // outer catch then ends the method silently, and any bars not yet drawn
+                        // outer catch then reports it and ends the method, and any bars not yet drawn
                         // are skipped.
                         FDL = (BuildingDBase.FinalDetailingLRow)ProESTMDI.ME.dsbuildingDBase.FinalDetailingL.Select("SPID=" + PitID)[0];
                         BMR = ProESTMDI.ME.dsbuildingDBase.BarMark.FindByID(FDL.BMID);
@@ -401,8 +401,8 @@ namespace MelnoNix
                     // metres, plus one so both end bars are included. Example: 4 m span, Covers
                     // 0.1 and spacing 200 mm give 4*0.8/0.2 = 16, so 17 bars. Convert.ToInt32
                     // rounds to the nearest integer rather than truncating. A zero spacing makes
-                    // the quotient infinite, and Convert then throws. The outer catch swallows
-                    // that, so this pit draws no further bars.
+                    // the quotient infinite, and Convert then throws. The outer catch reports
+                    // that, and this pit draws no further bars.
                     x = Convert.ToInt32((SpacingLength) * (EPercent - SPercent) / (BMR.Spacing / 1e3)) + 1;
 
                     // Sp and Ep are the start and end of the bar line, taken at the SPercent and
@@ -670,8 +670,9 @@ namespace MelnoNix
 
 
             }
-            catch
+            catch (Exception ex)
             {
+                PEWizard.wMsgBox("Slab bars for pit " + PitID + " could not be drawn: " + ex.Message);
             }
         }
 
