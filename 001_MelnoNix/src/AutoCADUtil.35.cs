@@ -393,9 +393,9 @@ namespace MelnoNix
             }
             finally
             {
-                cir1.Delete();
-                reg.Delete();
-                app3dPoly.Delete();
+                if (cir1 != null) cir1.Delete();
+                if (reg != null) reg.Delete();
+                if (app3dPoly != null) app3dPoly.Delete();
             }
         }
 
@@ -430,9 +430,9 @@ namespace MelnoNix
             }
             finally
             {
-                cir1.Delete();
-                reg.Delete();
-                app3dPoly.Delete();
+                if (cir1 != null) cir1.Delete();
+                if (reg != null) reg.Delete();
+                if (app3dPoly != null) app3dPoly.Delete();
             }
         }
 
