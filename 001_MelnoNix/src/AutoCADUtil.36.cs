@@ -359,7 +359,7 @@ public partial class AutoCADUtil
                 else if (drBeam.EndingSupport != null)
                     Bottom2 = AEndSup;
                 else
-                    Bottom2 = Cover;
+                    Bottom2 =  0-Cover;
             }
             else
             {
