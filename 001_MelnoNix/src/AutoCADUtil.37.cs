@@ -215,7 +215,11 @@ namespace MelnoNix
                     AngEdpt = AngEdpt + 8 * Math.Atan(1);
                 }
             }
-            // Clockwise arcs are not unwrapped, so they take the plain average of the two angles.
+            else if ((AngEdpt) > (AngStpt))
+            {
+                // Clockwise arcs are unwrapped the other way, so the end angle lies below the start.
+                AngEdpt = AngEdpt - 8 * Math.Atan(1);
+            }
             Angcurr = AngStpt + (AngEdpt - AngStpt) / 2;
 
             intersect[0] = Centre[0] + R * Math.Cos(Angcurr);
