@@ -278,9 +278,9 @@ namespace MelnoNix
                     AcadEntity objBarTolineConnectEnt = null;
                     // Only the first inserted bar is rotated and exploded. Its 3D path is traced
                     // as a light-weight polyline in model space.
-                    for (i = 0; i <= 0; i++)
+                    for (int k = 0; k <= 0; k++)
                     {
-                        objBarTolineConnectEnt = (AcadEntity)MainBarsGenerated[i];
+                        objBarTolineConnectEnt = (AcadEntity)MainBarsGenerated[k];
                         if (objBarTolineConnectEnt != null)
                         {
                             RotateObjAbtXYZAxes2D(ref objBarTolineConnectEnt, BeamPath);
@@ -304,9 +304,9 @@ namespace MelnoNix
                         int Xc = 1;
 
                         double[] Vertices = (double[])objPl.Coordinates;
-                        for (i = 1; i <= Vertices.Length / 2 - 1; i++)
+                        for (int k = 1; k <= Vertices.Length / 2 - 1; k++)
                         {
-                            RoundVertices(TrBar, MainBarDia, i, ref Xc, ref objPl);
+                            RoundVertices(TrBar, MainBarDia, k, ref Xc, ref objPl);
                         }
                         TrBar.Delete();
                     }
@@ -323,10 +323,10 @@ namespace MelnoNix
                     InsertRebarBetweenGivenPoints(p1, p2, NrOfBarsInRow, MainBarBeamBlkNameCS, lineWtMainBar, ref MainBarsGeneratedCS, 0);
                     for (j = 0; j < NrOfBarsInRow; j++)
                     {
-                        i = 0;
-                        // With i reset to 0, the index reduces to j.
-                        MainBarsCaptured[FittableBars * i + j] = MainBarsGenerated[j];
-                        MainBarsCapturedCS[FittableBars * i + j] = MainBarsGeneratedCS[j];
+                        int k = 0;
+                        // With k at 0, the index reduces to j.
+                        MainBarsCaptured[FittableBars * k + j] = MainBarsGenerated[j];
+                        MainBarsCapturedCS[FittableBars * k + j] = MainBarsGeneratedCS[j];
                     }
                 }
                 else
