@@ -204,10 +204,10 @@ namespace MelnoNix
                         }
                         else
                         {
-                            // On the bottom bar's free right end, Rt is +Cover while the left side
-                            // uses -Cover. This sign is what decides which of the branches below
+                            // On the bottom bar's free right end, Rt is -Cover, as on the left
+                            // side. This sign is what decides which of the branches below
                             // is taken.
-                            Rt = Cover;
+                            Rt = -Cover;
                         }
                     }
                 }
@@ -655,7 +655,7 @@ namespace MelnoNix
                 ptn2[2] = UCS[2];
 
                 ptn3[0] = UCS[0];
-                ptn3[1] = UCS[1] - drShearDesign.BeamMemberRow.BEAMRow.B * SF / 2;
+                ptn3[1] = UCS[1];
                 ptn3[2] = UCS[2];
                 acadDimRotated = Program.objACAD.ActiveDocument.ModelSpace.AddDimRotated(ptn1, ptn2, ptn3, 0);
 
