@@ -51,13 +51,13 @@ namespace MelnoNix
                  for (int i = 0; i < objSelSet.Count; i++)
                  {
                      objLWPolyline = (AutoCAD.Common.AcadLWPolyline)objSelSet.Item(i);
-                     // Two shapes count as matching only if both area and perimeter agree to 4
-                     // decimals. A 2×3 and a 3×2 rectangle share the key "6.0000;10.0000".
-                     LabelNew = Math.Round(objLWPolyline.Area, 4).ToString("#0.0000") + ";" + Math.Round(objLWPolyline.Length, 4).ToString("#0.0000");
                          // Each polyline is forced closed before its area is tested. Only
                          // zero-area outlines, such as collinear points, fall into the delete
                          // branch.
                          objLWPolyline.Closed = true;
+                     // Two shapes count as matching only if both area and perimeter agree to 4
+                     // decimals. A 2×3 and a 3×2 rectangle share the key "6.0000;10.0000".
+                     LabelNew = Math.Round(objLWPolyline.Area, 4).ToString("#0.0000") + ";" + Math.Round(objLWPolyline.Length, 4).ToString("#0.0000");
                          objLWPolyline.color = AutoCAD.Common.ACAD_COLOR.acRed;
                          bool b = (objLWPolyline.Closed) ? (objLWPolyline.Area == 0) : true;
                          if (!b)
