@@ -131,7 +131,7 @@ namespace MelnoNix
                         // The middle-zone spacing comes from the effective depth (height less
                         // cover and half a main bar) and is converted from millimetres to drawing
                         // units.
-                        StirrupSep = MinimumStirrupDiaAndSpacing(Height - CoverMain - 0.5 * MainBarDia) / 1000 * SF;
+                        StirrupSep = MinimumStirrupDiaAndSpacing((Height - CoverMain - 0.5 * MainBarDia) / SF * 1000) / 1000 * SF;
                         // The gap between the zones is split into i equal parts, so the drawn
                         // spacing Dim1 never exceeds the gap's even share. For example, a gap of
                         // 1.0 with a spacing of 0.3 gives i = round(3.33) + 1 = 4 and Dim1 = 0.25.
@@ -156,9 +156,8 @@ namespace MelnoNix
                         oAcadDimRotated = Program.objACAD.ActiveDocument.ModelSpace.AddDimRotated(p51, p52, p53, 0);
                         DimensionFormat(oAcadDimRotated, SF);
                         // The label shows the drawn spacing followed by the computed one in
-                        // brackets, both in millimetres, for example "2#10@250(300)" before
-                        // scaling by SF.
-                        oAcadDimRotated.TextOverride = strSplit[0] + "#" + strSplit[1] + "@" + (Dim1*1000).ToString() + "(" + (StirrupSep*1000).ToString() + ")";
+                        // brackets, both in millimetres, for example "2#10@250(300)".
+                        oAcadDimRotated.TextOverride = strSplit[0] + "#" + strSplit[1] + "@" + (Dim1 / SF * 1000).ToString() + "(" + (StirrupSep / SF * 1000).ToString() + ")";
                         oAcadDimRotated.TextHeight = 0.025 * SF;
                         oAcadDimRotated.color = Autodesk.AutoCAD.Interop.Common.ACAD_COLOR.acWhite;
                     }
@@ -193,15 +192,14 @@ namespace MelnoNix
         }
 
         /// <summary>
-        /// Returns 0.75 of the effective depth, in the caller's units, unless that falls below
-        /// TTMSL, in which case it returns 300. For example, an effective depth of 500 gives 375.
+        /// Returns 0.75 of the effective depth, both in millimetres, but no more than 300. For
+        /// example, an effective depth of 300 gives 225, and one of 500 gives 300.
         /// </summary>
         public static double MinimumStirrupDiaAndSpacing(double effDepth)
         {
-            DBOptions.BeamSpecRow drBeamSpec = (DBOptions.BeamSpecRow)ProESTMDI.ME.dsReBarOptions.BeamSpec.Rows[0];
             double Dim1 = 0.75 * effDepth, RetVal = 0;
 
-            if (Dim1 < drBeamSpec.TTMSL)
+            if (Dim1 > 300)
             {
                 Dim1 = 300;
             }
