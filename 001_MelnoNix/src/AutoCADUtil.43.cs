@@ -377,7 +377,6 @@ namespace MelnoNix
         public static void CreateCranckedBarOnBlock(ref AcadBlock BarBlock, double Length, ref Acad3DSolid BarSolid)
         {
             AcadLWPolyline aBLWPoly = null;
-            AcadRegion aRegn = null;
 
             double[] Coords = new double[12];
 
@@ -395,7 +394,6 @@ namespace MelnoNix
             aBLWPoly = BarBlock.AddLightWeightPolyline(Coords);
             aBLWPoly.Lineweight = ACAD_LWEIGHT.acLnWt050;
 
-            aRegn.Delete();
             aBLWPoly.Delete();
         }
 
