@@ -182,7 +182,7 @@ namespace MelnoNix
                 xy8[3] = -0.1;
                 xy8[4] = xy8[2] + (Math.Cos(System.Math.PI / 4) * Thickness);
                 xy8[5] = Math.Sin(System.Math.PI / 4) * Thickness - 0.1;
-                xy8[6] = Le + Wr / 2 + (LeN) * (drSlabDefaults.MAASL / 100);
+                xy8[6] = Le + Wr / 2 + (LeN) * (drSlabDefaults.MAASL / 100) - Thickness;
                 xy8[7] = Math.Sin(System.Math.PI / 4) * Thickness - 0.1;
             }
             else
@@ -238,8 +238,8 @@ namespace MelnoNix
             }
 
 
-            // The section marks and labels are annotation only, so the schedule run skips them.
-            if (reportMode != ReportMode.BBS)
+            // The section marks and labels are annotation only, so only the CAD2D run, which creates the block, draws them.
+            if (reportMode == ReportMode.CAD2D)
             {
                 ltspt[0] = (0.5 * Le);
                 ltspt[1] = 0;
