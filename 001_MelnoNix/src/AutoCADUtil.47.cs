@@ -125,7 +125,7 @@ namespace MelnoNix
                     // Convert.ToInt32 rounds half to even, so 1.2 / 0.15 = 8 bars and 1.25 / 0.1 =
                     // 12 bars. A zero or non-finite spacing makes the conversion overflow, and the
                     // count then falls back to 3.
-                    nBars = System.Convert.ToInt32(SLW / mSp);
+                    nBars = System.Convert.ToInt32(WSW / mSp);
                 }
                 catch
                 {
@@ -797,6 +797,7 @@ namespace MelnoNix
             }
             catch
             {
+                throw;
             }
         }
 
