@@ -93,7 +93,6 @@ namespace MelnoNix
                 double[] p2 = new double[3];
                 double[] centerpoint;
                 double[] cc;
-                double[] centerpoint1;
                 if (Nr < 2)
                 {
                     Nr = 2;
@@ -129,13 +128,9 @@ namespace MelnoNix
                     {
                         if (IsLastBar)
                         {
-                            centerpoint1 = new double[CPoint.Length];
-                            Util.StaircaseGeometryRightView(CPoint, ref centerpoint1);
-
-                            Cir = Program.objACAD.ActiveDocument.ModelSpace.AddCircle(centerpoint1, Math.Abs(dBar) / 2);
-                            p2[0] = centerpoint1[0];
-                            p2[1] = centerpoint1[1] + 1;
-                            Cir.Rotate3D(centerpoint1, p2, 2 * Math.Atan(1));
+                            Cir = Program.objACAD.ActiveDocument.ModelSpace.AddCircle(CPoint, Math.Abs(dBar) / 2);
+                            Cir.color = ACAD_COLOR.acWhite;
+                            Cir.Lineweight = ACAD_LWEIGHT.acLnWt025;
                         }
                     }
 
