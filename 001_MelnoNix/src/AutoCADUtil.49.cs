@@ -683,16 +683,16 @@ namespace MelnoNix
                         // Row 1 is left to the heading added by AddTable, so the bar rows start at
                         // 2.
                         slno = 2;
-                        // The dia column is filled with the distribution bar diameter in
-                        // millimetres, while the label uses the main bar dia and spacing. Each
+                        // The dia column is filled with the main bar diameter in millimetres,
+                        // matching the label's main bar dia and spacing. Each
                         // crank is counted once per main bar.
-                        AddDataToTable(oTable, "#" + strdiaforreport + "@" + strspacingforreport, "Bottom Main Crank", DistBarDia * 1000, NoOfMainBars, slno, bottomdists, Po1o, dtTableDetails, isLandingAtStart);
+                        AddDataToTable(oTable, "#" + strdiaforreport + "@" + strspacingforreport, "Bottom Main Crank", DiaBarMain * 1000, NoOfMainBars, slno, bottomdists, Po1o, dtTableDetails, isLandingAtStart);
                         slno = slno + 1;
-                        AddDataToTable(oTable, "#" + strdiaforreport + "@" + strspacingforreport, "End Landing Crank", DistBarDia * 1000, NoOfMainBars, slno, lTOendlandingdists, Po2o, dtTableDetails, isLandingAtStart);
+                        AddDataToTable(oTable, "#" + strdiaforreport + "@" + strspacingforreport, "End Landing Crank", DiaBarMain * 1000, NoOfMainBars, slno, lTOendlandingdists, Po2o, dtTableDetails, isLandingAtStart);
                         slno = slno + 1;
-                        AddDataToTable(oTable, "#" + strdiaforreport + "@" + strspacingforreport, "Start Landing Crank", DistBarDia * 1000, NoOfMainBars, slno, startleveldists, Po3o, dtTableDetails, isLandingAtStart);
+                        AddDataToTable(oTable, "#" + strdiaforreport + "@" + strspacingforreport, "Start Landing Crank", DiaBarMain * 1000, NoOfMainBars, slno, startleveldists, Po3o, dtTableDetails, isLandingAtStart);
                         slno = slno + 1;
-                        AddDataToTable(oTable, "#" + strdiaforreport + "@" + strspacingforreport, "Start Landing Additional", DistBarDia * 1000, NoOfMainBars, slno, startleveldistsadditional, Po4o, dtTableDetails, isLandingAtStart);
+                        AddDataToTable(oTable, "#" + strdiaforreport + "@" + strspacingforreport, "Start Landing Additional", DiaBarMain * 1000, NoOfMainBars, slno, startleveldistsadditional, Po4o, dtTableDetails, isLandingAtStart);
                         slno = slno + 1;
                     }
                     else if (reportMode == ReportMode.BBS)
@@ -708,7 +708,7 @@ namespace MelnoNix
                         // Only the first schedule call carries the storey and flight name. The
                         // following calls pass empty strings and are listed under it.
                         BarBendingScheduleOutputs.BBSStairCaseBars(drCurFlight.FDRow.FN.ToString(), drCurFlight.GP.ToString() + "(FLIGHT@2)", "#" + strdiaforreport + "@" + strspacingforreport,
-                            "Bottom Main Crank", DistBarDia * 1000, NoOfMainBars, DistsEntities, 1);
+                            "Bottom Main Crank", DiaBarMain * 1000, NoOfMainBars, DistsEntities, 1);
 
                         RotateObjAbtXYZAxes2D(ref pEndLandingCrank2, true);
                         pEndLandingCrank2 = TerrainLib.MathFunctions.Convert3Dto2DCoordinates(pEndLandingCrank2);
@@ -716,7 +716,7 @@ namespace MelnoNix
                         double[] DistsEntities2 = new double[pEndLandingCrank2.Length];
                         ReverseCoords(pEndLandingCrank2, ref DistsEntities2);
                         BarBendingScheduleOutputs.BBSStairCaseBars("", "", "#" + strdiaforreport + "@" + strspacingforreport,
-                            "End Landing Crank", DistBarDia * 1000, NoOfMainBars, DistsEntities2, 1);
+                            "End Landing Crank", DiaBarMain * 1000, NoOfMainBars, DistsEntities2, 1);
 
                         RotateObjAbtXYZAxes2D(ref pStartLandingCrank2, true);
                         pStartLandingCrank2 = TerrainLib.MathFunctions.Convert3Dto2DCoordinates(pStartLandingCrank2);
@@ -724,7 +724,7 @@ namespace MelnoNix
                         double[] DistsEntities3 = new double[pStartLandingCrank2.Length];
                         ReverseCoords(pStartLandingCrank2, ref DistsEntities3);
                         BarBendingScheduleOutputs.BBSStairCaseBars("", "", "#" + strdiaforreport + "@" + strspacingforreport,
-                            "Start Landing Crank", DistBarDia * 1000, NoOfMainBars, DistsEntities3, 1);
+                            "Start Landing Crank", DiaBarMain * 1000, NoOfMainBars, DistsEntities3, 1);
 
                         RotateObjAbtXYZAxes2D(ref pStartLandingAdditional2, true);
                         pStartLandingAdditional2 = TerrainLib.MathFunctions.Convert3Dto2DCoordinates(pStartLandingAdditional2);
@@ -732,12 +732,12 @@ namespace MelnoNix
                         double[] DistsEntities4 = new double[pStartLandingAdditional2.Length];
                         ReverseCoords(pStartLandingAdditional2, ref DistsEntities4);
                         BarBendingScheduleOutputs.BBSStairCaseBars("", "", "#" + strdiaforreport + "@" + strspacingforreport,
-                            "Start Landing Additional", DistBarDia * 1000, NoOfMainBars, DistsEntities4, 1);
+                            "Start Landing Additional", DiaBarMain * 1000, NoOfMainBars, DistsEntities4, 1);
 
-                        // Distribution bars are reported with a fixed 8 mm diameter and the
-                        // accumulated DistCount. They do not use DistBarDia.
+                        // Distribution bars are reported with the DistBarDia diameter in
+                        // millimetres and the accumulated DistCount.
                         BarBendingScheduleOutputs.BBSStairCaseBars("", "", "",
-                            "Distribution Bars", 8, DistCount, PointPerDanglerForDistributionOnly, 1);
+                            "Distribution Bars", DistBarDia * 1000, DistCount, PointPerDanglerForDistributionOnly, 1);
                     }
                 }
                 else
@@ -1260,13 +1260,13 @@ namespace MelnoNix
 
                         AddTable(dtTableDetails, ref oTable, drCurFlight.FDRow.FN.ToString(), drCurFlight.GP.ToString() + "(FLIGHT@1)");
                         slno = 2;
-                        AddDataToTable(oTable, "#" + strdiaforreport + "@" + strspacingforreport, "Bottom Main Crank", DistBarDia * 1000, NoOfMainBars, slno, bottomdists, Po1o, dtTableDetails, isLandingAtStart);
+                        AddDataToTable(oTable, "#" + strdiaforreport + "@" + strspacingforreport, "Bottom Main Crank", DiaBarMain * 1000, NoOfMainBars, slno, bottomdists, Po1o, dtTableDetails, isLandingAtStart);
                         slno = slno + 1;
-                        AddDataToTable(oTable, "#" + strdiaforreport + "@" + strspacingforreport, "End Landing Crank", DistBarDia * 1000, NoOfMainBars, slno, lTOendlandingdists, Po2o, dtTableDetails, isLandingAtStart);
+                        AddDataToTable(oTable, "#" + strdiaforreport + "@" + strspacingforreport, "End Landing Crank", DiaBarMain * 1000, NoOfMainBars, slno, lTOendlandingdists, Po2o, dtTableDetails, isLandingAtStart);
                         slno = slno + 1;
-                        AddDataToTable(oTable, "#" + strdiaforreport + "@" + strspacingforreport, "Start Landing Crank", DistBarDia * 1000, NoOfMainBars, slno, startleveldists, Po3o, dtTableDetails, isLandingAtStart);
+                        AddDataToTable(oTable, "#" + strdiaforreport + "@" + strspacingforreport, "Start Landing Crank", DiaBarMain * 1000, NoOfMainBars, slno, startleveldists, Po3o, dtTableDetails, isLandingAtStart);
                         slno = slno + 1;
-                        AddDataToTable(oTable, "#" + strdiaforreport + "@" + strspacingforreport, "Start Landing Additional", DistBarDia * 1000, NoOfMainBars, slno, startleveldistsadditional, Po4o, dtTableDetails, isLandingAtStart);
+                        AddDataToTable(oTable, "#" + strdiaforreport + "@" + strspacingforreport, "Start Landing Additional", DiaBarMain * 1000, NoOfMainBars, slno, startleveldistsadditional, Po4o, dtTableDetails, isLandingAtStart);
                         slno = slno + 1;
                     }
                     else if (reportMode == ReportMode.BBS)
@@ -1279,7 +1279,7 @@ namespace MelnoNix
                         double[] DistsEntities = new double[pBottomCrank1.Length];
                         ReverseCoords(pBottomCrank1, ref DistsEntities);
                         BarBendingScheduleOutputs.BBSStairCaseBars(drCurFlight.FDRow.FN.ToString(), drCurFlight.GP.ToString() + "(FLIGHT@1)", "#" + strdiaforreport + "@" + strspacingforreport,
-                            "Bottom Main Crank", DistBarDia * 1000, NoOfMainBars, DistsEntities, 1);
+                            "Bottom Main Crank", DiaBarMain * 1000, NoOfMainBars, DistsEntities, 1);
 
                         RotateObjAbtXYZAxes2D(ref pEndLandingCrank1, false);
                         pEndLandingCrank1 = TerrainLib.MathFunctions.Convert3Dto2DCoordinates(pEndLandingCrank1);
@@ -1287,7 +1287,7 @@ namespace MelnoNix
                         double[] DistsEntities2 = new double[pEndLandingCrank1.Length];
                         ReverseCoords(pEndLandingCrank1, ref DistsEntities2);
                         BarBendingScheduleOutputs.BBSStairCaseBars("", "", "#" + strdiaforreport + "@" + strspacingforreport,
-                            "End Landing Crank", DistBarDia * 1000, NoOfMainBars, DistsEntities2, 1);
+                            "End Landing Crank", DiaBarMain * 1000, NoOfMainBars, DistsEntities2, 1);
 
                         RotateObjAbtXYZAxes2D(ref pStartLandingCrank1, false);
                         pStartLandingCrank1 = TerrainLib.MathFunctions.Convert3Dto2DCoordinates(pStartLandingCrank1);
@@ -1295,7 +1295,7 @@ namespace MelnoNix
                         double[] DistsEntities3 = new double[pStartLandingCrank1.Length];
                         ReverseCoords(pStartLandingCrank1, ref DistsEntities3);
                         BarBendingScheduleOutputs.BBSStairCaseBars("", "", "#" + strdiaforreport + "@" + strspacingforreport,
-                            "Start Landing Crank", DistBarDia * 1000, NoOfMainBars, DistsEntities3, 1);
+                            "Start Landing Crank", DiaBarMain * 1000, NoOfMainBars, DistsEntities3, 1);
 
                         RotateObjAbtXYZAxes2D(ref pStartLandingAdditional1, false);
                         pStartLandingAdditional1 = TerrainLib.MathFunctions.Convert3Dto2DCoordinates(pStartLandingAdditional1);
@@ -1303,10 +1303,10 @@ namespace MelnoNix
                         double[] DistsEntities4 = new double[pStartLandingAdditional1.Length];
                         ReverseCoords(pStartLandingAdditional1, ref DistsEntities4);
                         BarBendingScheduleOutputs.BBSStairCaseBars("", "", "#" + strdiaforreport + "@" + strspacingforreport,
-                            "Start Landing Additional", DistBarDia * 1000, NoOfMainBars, DistsEntities4, 1);
+                            "Start Landing Additional", DiaBarMain * 1000, NoOfMainBars, DistsEntities4, 1);
 
                         BarBendingScheduleOutputs.BBSStairCaseBars("", "", "",
-                            "Distribution Bars", 8, DistCount, PointPerDanglerForDistributionOnly, 1);
+                            "Distribution Bars", DistBarDia * 1000, DistCount, PointPerDanglerForDistributionOnly, 1);
                     }
                 }
             }
