@@ -522,6 +522,7 @@ namespace MelnoNix
         /// </summary>
         public static void FootingsGeometry(ReportMode reportMode, FootingView ftView)
         {
+            bool htmlOpen = false;
             try
             {
                 double[] PickPoint = new double[3];
@@ -551,6 +552,7 @@ namespace MelnoNix
                         break;
                     case AutoCADUtil.ReportMode.BBS:
                         HTMLUtil.HTMLFileOpenToWrite(FileName, HTMLUtil.FCBSType.Footings);
+                        htmlOpen = true;
                         break;
                     case AutoCADUtil.ReportMode.Design:
                         break;
@@ -585,6 +587,7 @@ namespace MelnoNix
                         }
                         HTMLUtil.HTMLEndTitleWithTableAndBody();
                         HTMLUtil.HTMLFileClose();
+                        htmlOpen = false;
                         if (PEWizard.cMsgBox("File Created !" + System.Environment.NewLine + " Do you want to open?") == System.Windows.Forms.DialogResult.Yes)
                         {
                             // The path is built by plain concatenation, so BBSFilesFolderPath must
@@ -597,6 +600,14 @@ namespace MelnoNix
 
             }//try end
             catch { }
+            finally
+            {
+                if (htmlOpen)
+                {
+                    try { HTMLUtil.HTMLFileClose(); }
+                    catch { }
+                }
+            }
         }//FootingsGeometry func end
         #endregion
     }//Class end
