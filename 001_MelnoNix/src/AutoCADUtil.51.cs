@@ -227,7 +227,7 @@ namespace MelnoNix
                         // The count is span over spacing, rounded, plus one. For example, Ly = 2.0
                         // m at 0.2 m gives 10 + 1 = 11 bars. Convert.ToInt32 rounds halves to
                         // even.
-                        nr1 = Convert.ToInt32(Ly * 1 / spacingLy) + 1; // Number of bars in the short direction with long span bars
+                        nr1 = Convert.ToInt32(Ly * 1 / spacingLx) + 1; // Number of bars in the short direction with long span bars
                         BarBendingScheduleOutputs.BBSFootingBars(drFDetailed.FootingMemberRow.COLRow.CN, "Lx" ,dBarLx* 1000, drFDetailed.LxR, nr1, Coords, 1);
 
                     }
@@ -329,7 +329,7 @@ namespace MelnoNix
                         Coords = TerrainLib.MathFunctions.Convert3Dto2DCoordinates(Coords);
                         // Same count rule as for Lx. For example, Lx = 1.5 m at 0.15 m gives 10 +
                         // 1 = 11 bars.
-                        nr2 = Convert.ToInt32(Lx * 1 / spacingLx) + 1; // Number of bars in the short direction with long span bars
+                        nr2 = Convert.ToInt32(Lx * 1 / spacingLy) + 1; // Number of bars in the short direction with long span bars
                         BarBendingScheduleOutputs.BBSFootingBars("", "Ly", dBarLy * 1000, drFDetailed.LyR, nr2, Coords, 1);
                     }
 
@@ -521,7 +521,7 @@ private static AcadLWPolyline ConvertPLineRowToAcadLWPolyline(ref IAcadApplicati
                     {
                         circle = ((AcadCircle)(Program.objACAD.ActiveDocument.ModelSpace.AddCircle(insertionPt, System.Math.Abs(dBar) / 2)));
                         CentrePt[0] = insertionPt[0];
-                        CentrePt[1] = insertionPt[1];
+                        CentrePt[1] = insertionPt[1] + 1;
                         CentrePt[2] = insertionPt[2];
                         ((AcadCircle)(circle)).Rotate3D(insertionPt, CentrePt, Angle);
                     }
@@ -605,7 +605,7 @@ private static AcadLWPolyline ConvertPLineRowToAcadLWPolyline(ref IAcadApplicati
                 edgelength = EdgeStripEdFraction - EdgeStripStFraction;
 
                 // EdgeStripStFraction and EdgeStripEdFraction are fractions (0.0,0.25,0.5,0.75, 1.0)
-                nr = (Convert.ToInt32(ly.Length * edgelength / spacing) + 1);
+                nr = Math.Max(1, Convert.ToInt32(ly.Length * edgelength / spacing));
                 //For Plan Views
 
                 sp = ly.StartPoint;
