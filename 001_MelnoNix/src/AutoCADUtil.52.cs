@@ -26,8 +26,8 @@ namespace MelnoNix
 
                 nr = 0;
                 MainSpacing = EdgeStripEdFraction - EdgeStripStFraction;
-                // Only one bar count is passed on, whatever the strip width or spacing.
-                nr =1;
+                // The strip's share of ly's length over the spacing gives the divisions; bars go between them.
+                nr = Math.Max(1, Convert.ToInt32(ly.Length * MainSpacing / spacing));
                 xIns = (double[])ly.StartPoint;
                 retXyzStart[0] = xIns[0];
                 retXyzStart[1] = xIns[1];
