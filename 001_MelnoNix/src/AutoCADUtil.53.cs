@@ -429,7 +429,7 @@ namespace MelnoNix
                 if (deff > d)
                 {
                     HTMLUtil.WriteHTMLHeaderRow("DESIGN FAILED AS MINUMUM DEPTH CRITERIA DOES NOT MEET", "#FF0000");
-                    PEWizard.wMsgBox("Minimum Depth required shall not be less than: " + System.Math.Round((deff + 1.5) * (XbarDia + Cover) * 1000, 0) + " mm; You may redesign the footing accordingly");
+                    PEWizard.wMsgBox("Minimum Depth required shall not be less than: " + System.Math.Round((deff + XbarDia / 2 + Cover) * 1000, 0) + " mm; You may redesign the footing accordingly");
                 }
                 else
                 {
@@ -495,7 +495,7 @@ namespace MelnoNix
                 csy = lx - (lx / 2 + cs1 / 2 + d - XbarDia);
                 q31 = System.Math.Round(gr + (lx - csy) / lx * (gf - gr), 2);
                 q41 = System.Math.Round(gl + (lx - csy) / lx * (gc - gl), 2);
-                PmPm = System.Math.Round(gF * csy * ly * ((gf + gc + q11 + q21) / 4), 2);
+                PmPm = System.Math.Round(gF * csy * ly * ((gf + gc + q31 + q41) / 4), 2);
 
                 // The unrounded counterparts of the section pressures feed the shear stress that
                 // decides the XX check.
@@ -505,7 +505,7 @@ namespace MelnoNix
                 csyExact = lx - (lx / 2 + cs1 / 2 + d - XbarDia);
                 q3 = xu + (lx - csy) / lx * (xs - xu);
                 q4 = gl + (lx - csy) / lx * (add - ads);
-                vuyExact = gF * csy * ly * ((xs + add + q1 + q2) / 4);
+                vuyExact = gF * csy * ly * ((xs + add + q3 + q4) / 4);
 
                 heading = "Critical Section along XX ";
                 HTMLUtil.WriteHTMLRow(heading, " = " + ly + "-(" + ly + " / 2 + " + cs2 + " / 2 + " + d + ")", "CSx", Convert.ToString(csx * 1000), " mm", "from face of column; Ly - (Ly / 2 + Dy / 2 + D):");
@@ -559,11 +559,11 @@ namespace MelnoNix
                 HTMLUtil.HTMLPolyline2D(heading, xy2, true, 0.75, true, "#cccc00");
                 // This depth is used for the shear stress. It is reduced further by one X bar
                 // diameter for the YY direction.
-                double wc = d - XbarDia / 2 - Cover;
+                double wc = d;
                 // kN·10³ gives N, and m·m·10⁶ gives mm², so the result is in N/mm².
                 vway = System.Math.Round(PmPt * System.Math.Pow(10, 3) / (lx * wc * System.Math.Pow(10, 6)), 3);
                 vwY = 0;
-                vwX = 0;
+                vwX = vuyExact * System.Math.Pow(10, 3) / (ly * (wc - XbarDia) * System.Math.Pow(10, 6));
                 vwY = vuxExact * System.Math.Pow(10, 3) / (lx * wc * System.Math.Pow(10, 6));
                 heading = "Shear stress long span";
                 HTMLUtil.WriteHTMLRow(heading, "=" + PmPt + "* 10&sup3; / (" + lx + "*" + wc + " * 10&sup6;)", "tvx", Convert.ToString(vway), "N/mm&sup2;", "Vux * 10&sup3; / (Lx * Dcs * 10&sup6;)");
@@ -643,22 +643,23 @@ namespace MelnoNix
                 xx1a = HTMLUtil.BarSpacingFromPt(pt, 1000.0, d, XbarDia * 1000, IsWrite) / 10 * 10;
                 HTMLUtil.WriteHTMLHeaderRow("Steel along YY", "blue");
 
-                d -= XbarDia;
+                d -= XbarDia * 1000;
                 astl = HTMLUtil.SteelAreaForGivenEmmuSinglyReinforced(b, qmaxyy * gF * System.Math.Pow(10, 6), fy, msFs, YM, fck, msFc, 1000.0, d, IsWrite);
-                pt = astl / (UPSTest * (d - XbarDia)) * 100;
-                xx2a = HTMLUtil.BarSpacingFromPt(pt, 1000.0, d - XbarDia, XbarDia * 1000, IsWrite) / 10 * 10;
+                pt = astl / (UPSTest * d) * 100;
+                xx2a = HTMLUtil.BarSpacingFromPt(pt, 1000.0, d, YbarDia * 1000, IsWrite) / 10 * 10;
 
                 // The base depth and column sizes are saved before the loop changes d, cs1 and cs2
                 // in place. The final drawing uses these saved values.
                 finalDepth = d;
                 finalCs1 = cs1;
                 finalCs2 = cs2;
-                // The loop runs nr + 1 times, one check per step level. k = 0 uses the full
-                // stepped depth, finalDepth + nr·sh1, and each later k drops one step height. cs1
-                // and cs2 accumulate, since each pass adds k·so1 to the previous value.
+                // The loop runs nr + 1 times, one check per step level, with the depth in metres
+                // as the punching check takes it. k = 0 uses the full stepped depth, finalDepth +
+                // nr·sh1, and each later k drops one step height. cs1 and cs2 accumulate, since
+                // each pass adds k·so1 to the previous value.
                 for (k = 0; k <= nr; k++)
                 {
-                    d = finalDepth + (nr - k) * sh1;
+                    d = finalDepth / 1000 + (nr - k) * sh1;
                     cs1 = cs1 + k * so1;
                     cs2 = cs2 + k * so1;
                     HTMLUtil.FootingPunchingShearChecks(htmlFactor, lx, ly, cs1, cs2, d, gf, gr, gc, gl, gF, vway, v, fck, k);
