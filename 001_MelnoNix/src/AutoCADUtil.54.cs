@@ -311,8 +311,7 @@ namespace MelnoNix
 					minMR = HTMLUtil.EmmuSteel(fy, fs, Es, fck, fc, B, EstD, ptMin, Kay3, Z) / Math.Pow(10, 6);
 
 					double Mmax;
-					// ptProvided is still 0 here and is passed as pt, which is then used for the
-					// My steel row.
+					// ptProvided is still 0 here and is passed as pt.
 					WriteSlabFinalSteelandSpacingHTML(fy, Es, Ec, fck, fs, fc, ptMin, ptProvided, minMR, Mx, My, Mx1, Mx2, My1, My2, arx, ary, B, EstD, cover, SBD, out Mmax);
 				}
 				else if (slabtype == SlabType.All)
@@ -389,7 +388,7 @@ namespace MelnoNix
 
 				if (My > minMR)
 				{
-					HTMLUtil.CalculateSteel("Steel>> mid span: My", My, fy, fs, Es, fck, fc, B, D, pt, MainBarDia, true);
+					HTMLUtil.CalculateSteel("Steel>> mid span: My", My, fy, fs, Es, fck, fc, B, D, ptMin, MainBarDia, true);
 				}
 				if (My1 > minMR)
 				{
