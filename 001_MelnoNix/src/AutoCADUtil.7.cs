@@ -58,7 +58,7 @@ namespace MelnoNix
                     ListPts.Add(ar.CY + ((B / 2) + ar.R) * Math.Sin(SA + i * f1));
                     ListPts.Add(LF);
 
-                    ProESTPlus.AECDXFWriter.WriteDXF_BlockRefrence("BOX_Blk", new double[3] { ar.CX + ((B / 2) + ar.R) * Math.Cos(SA + i * f1), ar.CY + ((B / 2) + ar.R) * Math.Sin(SA + i * f1), LF }, SA, ar.L / (n + ar.R), B, WallHeight, Layer);
+                    ProESTPlus.AECDXFWriter.WriteDXF_BlockRefrence("BOX_Blk", new double[3] { ar.CX + ((B / 2) + ar.R) * Math.Cos(SA + i * f1), ar.CY + ((B / 2) + ar.R) * Math.Sin(SA + i * f1), LF }, SA + i * f1, ar.L / n, B, WallHeight, Layer);
                 }
 
                 // The count is captured before the next loop appends to the same list, so the loop
@@ -71,7 +71,6 @@ namespace MelnoNix
                 for (int i = t1 - 1; i >= 0; i = i - 3)
                 {
                     ListPts.Add(ListPts[i - 2]); ListPts.Add(ListPts[i - 1]); ListPts.Add(LT);
-                    ProESTPlus.AECDXFWriter.WriteDXF_BlockRefrence("BOX_Blk", new double[3] { ListPts[i - 2], ListPts[i - 1], LF }, SA, ar.L / (n + ar.R), B, WallHeight, Layer);
                     
                 }
                
