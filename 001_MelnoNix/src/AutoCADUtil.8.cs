@@ -254,7 +254,7 @@ namespace MelnoNix
                 Acad3DSolid acadObject = null;
                 // Setting RowFilter changes the table's shared DefaultView. It is reset to
                 // FID-only at the end, so other users of that view see this filter until then.
-                view.RowFilter = "FID='" + CurrentFloor + "' and Cat='SLAB' and ACT=1";
+                view.RowFilter = "FID='" + CurrentFloor + "' and Cat='SLAB' and ACT=true";
                 BuildingDBase.FDRow row = ProESTMDI.ME.dsbuildingDBase.FD.FindByID(CurrentFloor);
                 ManagerLayer(ref objACAD, row.FN + "_SLAB", AcColor.acRed, Program.TopLeftPoint, Program.BottomRightPoint);
                 objACAD.ActiveDocument.ActiveLayer = objACAD.ActiveDocument.Layers.Item("AEC_" + row.FN + "_SLAB");
