@@ -228,6 +228,7 @@ namespace MelnoNix
 
 
                         int count = 0;
+                        bool stepsDrawn = false;
                         // The loop only ends when count equals 2. Right-only and left-only set it
                         // to 2 at once, so one pass is made. Two sides makes a right pass, then
                         // resets to the flight start and offsets left for the second pass. If none
@@ -274,13 +275,16 @@ namespace MelnoNix
 
                                 GetAcadStatus(ref objACAD);
 
-                                AddBlock_step(ref objACAD, inSL, r.SCN, r.FW, r.T, r.R, angle2);
+                                if (!stepsDrawn)
+                                {
+                                    AddBlock_step(ref objACAD, inSL, r.SCN, r.FW, r.T, r.R, angle2);
 
-                                // Each step moves one tread along the flight direction and one
-                                // rise up.
-                                inSL[0] = inSL[0] + r.T * System.Math.Cos(l.Angle);
-                                inSL[1] = inSL[1] + r.T * System.Math.Sin(l.Angle);
-                                inSL[2] = inSL[2] + r.R;
+                                    // Each step moves one tread along the flight direction and one
+                                    // rise up.
+                                    inSL[0] = inSL[0] + r.T * System.Math.Cos(l.Angle);
+                                    inSL[1] = inSL[1] + r.T * System.Math.Sin(l.Angle);
+                                    inSL[2] = inSL[2] + r.R;
+                                }
 
 
                                 if (sc.Continous == true)
@@ -292,33 +296,34 @@ namespace MelnoNix
                                 }
                                 else if (sc.OneInterval == true)
                                 {
-                                    AddBlock_step(ref objACAD, InsPtR, "Railing", r.FW, 1, 1, angle2);
+                                    if (k % 2 == 0)
+                                    {
+                                        AddBlock_step(ref objACAD, InsPtR, "Railing", r.FW, 1, 1, angle2);
 
-                                    InsPtR[0] = InsPtR[0] + r.T * System.Math.Cos(l.Angle);
-                                    // Every-other spacing moves the post two treads in Y and two
-                                    // rises in Z, but only one tread in X, and skips the next step
-                                    // through k. The post positions therefore follow the flight
-                                    // direction only where the flight has no X component.
-                                    InsPtR[1] = InsPtR[1] + 2 * (r.T * System.Math.Sin(l.Angle));
-                                    InsPtR[2] = InsPtR[2] + 2 * r.R;
-
-                                    k = k + 1;
+                                        InsPtR[0] = InsPtR[0] + 2 * (r.T * System.Math.Cos(l.Angle));
+                                        // Every-other spacing places a post on every second step and
+                                        // moves it two treads along the flight and two rises in Z.
+                                        InsPtR[1] = InsPtR[1] + 2 * (r.T * System.Math.Sin(l.Angle));
+                                        InsPtR[2] = InsPtR[2] + 2 * r.R;
+                                    }
                                 }
                                 else
                                 {
-                                    AddBlock_step(ref objACAD, InsPtR, "Railing", r.FW, 1, 1, angle2);
+                                    if (k % 3 == 0)
+                                    {
+                                        AddBlock_step(ref objACAD, InsPtR, "Railing", r.FW, 1, 1, angle2);
 
-                                    InsPtR[0] = InsPtR[0] + r.T * System.Math.Cos(l.Angle);
-                                    // Every-third spacing works the same way with a factor of 3 in
-                                    // Y and Z, and k skips two steps.
-                                    InsPtR[1] = InsPtR[1] + 3 * (r.T * System.Math.Sin(l.Angle));
-                                    InsPtR[2] = InsPtR[2] + 3 * r.R;
-
-                                    k = k + 2;
+                                        InsPtR[0] = InsPtR[0] + 3 * (r.T * System.Math.Cos(l.Angle));
+                                        // Every-third spacing works the same way with a factor of 3 in
+                                        // X, Y and Z, on every third step.
+                                        InsPtR[1] = InsPtR[1] + 3 * (r.T * System.Math.Sin(l.Angle));
+                                        InsPtR[2] = InsPtR[2] + 3 * r.R;
+                                    }
                                 }
 
                                 #endregion
                             }
+                            stepsDrawn = true;
                         } while (count != 2);
 
 
