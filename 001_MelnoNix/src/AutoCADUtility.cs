@@ -222,6 +222,8 @@ namespace MelnoNix
                 PP[0] = B1P[0]; PP[2] = B1P[2] + 1;
                 acadRegion.Rotate3D(B1P, PP, (TheM.Angle + System.Math.PI / 2));
                 Point1[2] = B1P[1] - start_pt[1];
+                acadRegion.Move(B1P, Point1);
+                Acad3DSolid X2 = objACAD.ActiveDocument.ModelSpace.AddExtrudedSolidAlongPath(acadRegion, AXPL);
                 acadRegion.Delete();
             }
             catch (Exception)
