@@ -77,6 +77,7 @@ namespace MelnoNix
             // A new table on every call, so earlier filters on the old DefaultView are dropped
             // with it.
             dtLoadCase = new BuildingDBase.ClmWrostLoadCasesDataTable();
+            table = null;
             // Number of generated cases: 13 when both EQ and WL cases exist, 9 when only one kind
             // does, 5 when neither does. It is passed by ref, so it is worked out again before
             // each call.
@@ -721,8 +722,8 @@ namespace MelnoNix
             {
                 // Refreshes IsMax for the rows currently shown before they are collected.
                 ChangeMaxCellsColor();
-                // A set built earlier by Critical is reused as it is. A fresh set is collected
-                // only when none exists or it is empty.
+                // A set built earlier by Critical is reused as it is until the rows are reloaded.
+                // A fresh set is collected only when none exists or it is empty.
                 if (table == null || table.Rows.Count == 0)
                 {
                     DataGridView dgv = dgvclmWLC;
