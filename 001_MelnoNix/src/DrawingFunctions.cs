@@ -132,9 +132,8 @@ namespace MelnoNix
 
         public void GSEllipse(Graphics gr, Pen Pn, float X, float Y, float W, float H)
         {
-            // Here the offset is added before dividing by the scale, so the result differs from
-            // the other shapes whenever ScaleX or ScaleY is not 1.
-            gr.DrawEllipse(Pn, (X + OX) / ScaleX, (-Y + OY) / ScaleY, W / ScaleX, H / ScaleY);
+            // Here the offset is added after dividing by the scale, as for the other shapes.
+            gr.DrawEllipse(Pn, OX + X / ScaleX, OY - Y / ScaleY, W / ScaleX, H / ScaleY);
         }
 
         public void GSPie(Graphics gr, Pen Pn, float X, float Y, float W, float H, float STA, float SWA)
@@ -206,14 +205,13 @@ namespace MelnoNix
 
         public void GSEllipseFill(Graphics gr, Brush Br, float X, float Y, float W, float H)
         {
-            gr.FillEllipse(Br, (X +OX) / ScaleX , (-Y + OY) / ScaleY , W / ScaleX, H / ScaleY);
+            gr.FillEllipse(Br, OX + X / ScaleX, OY - Y / ScaleY, W / ScaleX, H / ScaleY);
         }
 
         public void GSPieFill(Graphics gr, Brush Br, float X, float Y, float W, float H, float STA, float SWA)
         {
-            // Both angles are given as 360 minus the value passed in, which is not applied in
-            // GSPie.
-            gr.FillPie(Br, OX + X / ScaleX, OY - Y / ScaleY, W / ScaleX, H / ScaleY, 360f - STA, 360f - SWA);
+            // Both angles are used as passed in, as in GSPie.
+            gr.FillPie(Br, OX + X / ScaleX, OY - Y / ScaleY, W / ScaleX, H / ScaleY, STA, SWA);
         }
 
         public void GSClosedCurveFill(Graphics gr, Brush Br, PointF[] Points)
