@@ -2862,6 +2862,10 @@ namespace MelnoNix
                     ProESTMDI.ME.dsReBarOptions.UnitSystemDD.AddUnitSystemDDRow(2, 2, 2, 2, 2, 2, 2, 2);
                     ProESTMDI.ME.dsReBarOptions.UnitSysDDBeams.AddUnitSysDDBeamsRow(2, 2, 2, 2, 2, 2, 2, 2, 1, 1, 2, 1, 1, 2, 1, 1, 2, 2);
                     ProESTMDI.ME.dsReBarOptions.AcceptChanges();
+                    drUnitsDD = (DBOptions.UnitSystemDDRow)ProESTMDI.ME.dsReBarOptions.UnitSystemDD.Rows[0];
+                    drDD = (DBOptions.DuctileDetailingColumnsRow)ProESTMDI.ME.dsReBarOptions.DuctileDetailingColumns.Rows[0];
+                    drBeams = (DBOptions.DuctileDetailingBeamsRow)ProESTMDI.ME.dsReBarOptions.DuctileDetailingBeams.Rows[0];
+                    drBeamUnits = (DBOptions.UnitSysDDBeamsRow)ProESTMDI.ME.dsReBarOptions.UnitSysDDBeams.Rows[0];
                     isDataBinding = true;
                     BSUnitSysDDColumns.DataSource = ProESTMDI.ME.dsReBarOptions.UnitSystemDD.Rows;
                     bindDDColumns.DataSource = ProESTMDI.ME.dsReBarOptions.DuctileDetailingColumns;
@@ -3103,8 +3107,9 @@ namespace MelnoNix
                 int ForceUnit = 0;
                 GARDENIA.UnitSystems.UnitSystem UnitSystem = new GARDENIA.UnitSystems.UnitSystem();
                 FTXT = GetControlUnits_Values(cmbUnits, ref UnitSystem, ref LengthUnit, ref ForceUnit);
-                double stressValue = System.Convert.ToDouble(FTXT.Text);
-                switch (cmbUnits.Name.Split('_')[1])
+                double stressValue = 0;
+                bool hasValue = double.TryParse(FTXT.Text, out stressValue);
+                switch (hasValue ? cmbUnits.Name.Split('_')[1] : string.Empty)
                 {
                     case ("fck"):
                         Stressfck = GARDENIA.UnitSystems.ConvertStress(stressValue, (GARDENIA.UnitSystems.ForceUnits)PrevForceUnitID, (GARDENIA.UnitSystems.LengthUnits)PrevLengthUnitID, (GARDENIA.UnitSystems.ForceUnits)ForceUnit, (GARDENIA.UnitSystems.LengthUnits)LengthUnit, PrevUnitSystem, UnitSystem);
@@ -3245,7 +3250,7 @@ namespace MelnoNix
             }
             catch (System.Exception)
             {
-                return;
+                throw;
             }
         }
         #endregion
