@@ -45,8 +45,8 @@ namespace GardeniaBeam.ReBarV831
             _Nature = loadorForce;
             _Exponent = exponent;
 
-            // _Area and _Centroid are computed only here. Changing Magnitude, LengthOfSpread,
-            // Exponent or Rate later leaves them stale, and EquationLoad results from LoadVector
+            // _Area and _Centroid are computed here and again whenever Magnitude, LengthOfSpread,
+            // Exponent or Rate is set, and EquationLoad results from LoadVector
             // and CenterOfGravity use these stored values.
             CalculateEquationAreaMomentsGross();
         
@@ -58,7 +58,7 @@ namespace GardeniaBeam.ReBarV831
         public double Magnitude
         {
             get  {return _Magnitude;}
-            set  {_Magnitude = value; }
+            set  {_Magnitude = value; CalculateEquationAreaMomentsGross(); }
         }
         /// <summary>
         /// Location in ft from left support
@@ -86,6 +86,7 @@ namespace GardeniaBeam.ReBarV831
             set
             {
                 _LengthOfSpread = value;
+                CalculateEquationAreaMomentsGross();
             }
         }
         
@@ -156,6 +157,7 @@ namespace GardeniaBeam.ReBarV831
             set
             {
                 _Variation = value;
+                CalculateEquationAreaMomentsGross();
             }
         }
         /// <summary>
@@ -170,6 +172,7 @@ namespace GardeniaBeam.ReBarV831
             set
             {
                 _Exponent = value;
+                CalculateEquationAreaMomentsGross();
             }
         }
         /// <summary>
