@@ -1802,7 +1802,7 @@ namespace MelnoNix
                 Lx1 = 6 * ex * 100 / 100;
                 Ly1 = 6 * ey * 100 / 100;
                 //initial size for bigger dimension
-                Ly = Math.Round(Math.Round(Math.Sqrt(Pg / SBCqs) / YbyX * 100, 3) / 100, 0);
+                Ly = Math.Ceiling(Math.Round(Math.Sqrt(Pg / SBCqs) / YbyX * 100, 3)) / 100;
                 //take lower dimension proportional
                 Lx = Math.Round(Ly * YbyX, 2);
                 //check depending on whether dim is biggerfor eccentricity
@@ -2006,7 +2006,7 @@ namespace MelnoNix
             }
             else
             {
-                isPtMaximum = true;
+                isPtMaximum = false;
             }
             return isPtMaximum;
         }
@@ -2045,7 +2045,7 @@ namespace MelnoNix
                 {
                     pT = ptMin(fy, b, d);
                 }
-                if (pT >= PtLimit(fy, gs, Es, fck, gc, b, d, xu, xu1, k1))
+                if (pT <= PtLimit(fy, gs, Es, fck, gc, b, d, xu, xu1, k1))
                 {
                     {
                         PEWizard.iMsgBox("The section is under reinforced");
@@ -2056,9 +2056,9 @@ namespace MelnoNix
                 else
                 {
                     PEWizard.iMsgBox("The section is over reinforced");
-                    // The concrete moment here is divided by 12, not 10^6, so the figure shown
-                    // does not match the kN-m label of the steel branch.
-                    emMuc = Math.Round(EmmuConcrete(fck, b, d, xu, ref k1, k2Emmu, IsWrite) / 12, 0);
+                    // EmmuConcrete already returns kN-m, so the concrete moment is only rounded
+                    // here.
+                    emMuc = Math.Round(EmmuConcrete(fck, b, d, xu, ref k1, k2Emmu, IsWrite), 0);
                     PEWizard.iMsgBox("Muc= " + emMuc + " KN-m");
                 }
             }
@@ -2112,14 +2112,22 @@ namespace MelnoNix
                 if (i > 0)
                 {
                     slope = (fit[i, ind] - fit[(i - 1), ind]) / (fit[i, 0] - fit[(i - 1), 0]);
-                    // Each pass overwrites the result, so only the last segment (97 to 100 %) sets
-                    // the return value, extrapolated linearly in strain. Column 1 is used for fy =
-                    // 415 and column 2 for any other grade.
+                    // The loop stops at the first segment whose upper strain reaches esc and
+                    // interpolates linearly in it; beyond the last point the last segment is
+                    // extrapolated. Column 1 is used for fy = 415 and column 2 for any other grade.
                     stressOnSteel = fit[(i - 1), 0] + ((esc - fit[(i - 1), ind]) / slope);
+                    if (esc <= fit[i, ind])
+                    {
+                        break;
+                    }
                 }
                 else
                 {
                     stressOnSteel = fit[0, 0];
+                    if (esc <= fit[0, ind])
+                    {
+                        break;
+                    }
                 }
             }
             return stressOnSteel;
@@ -2164,7 +2172,7 @@ namespace MelnoNix
             teT = TensionInSteel(Ast, fy, gs);
             if ((cP + comp) < teT)
             {
-                mmRes = cP * (d - dc) + (cP) * (d - k2 * xu);
+                mmRes = cP * (d - dc) + (comp) * (d - k2 * xu);
             }
             else
             {
@@ -2185,7 +2193,7 @@ namespace MelnoNix
             {
                 pt = ptMin(fy, b, d);
             }
-            if (pt >= PtLimit(fy, gs, Es, fck, gc, b, d, x, x1, k1))
+            if (pt <= PtLimit(fy, gs, Es, fck, gc, b, d, x, x1, k1))
             {
                 PEWizard.wMsgBox("The section is under reinforced");
                 emmu1 = Math.Round(EmmuSteel(fy, gs, Es, fck, gc, b, d, pt, k1, k2) / System.Math.Pow(10, 6), 0);
@@ -2194,7 +2202,7 @@ namespace MelnoNix
             else
             {
                 PEWizard.wMsgBox("The section is over reinforced");
-                emmu2 = Math.Round(EmmuConcrete(fck, b, d, x, ref k1, k2, IsWrite) / System.Math.Pow(10, 6), 0);
+                emmu2 = Math.Round(EmmuConcrete(fck, b, d, x, ref k1, k2, IsWrite), 0);
                 emmu = emmu2;
             }
             return emmu;
@@ -2360,11 +2368,10 @@ namespace MelnoNix
                         break;
                     }
                     ppt = pT;
-                    // ast is set only after a step that did not yet meet MuNmm, so it holds the
-                    // area for the ratio reached when the loop stops; if ptMin suffices on the
-                    // first pass, ast stays 0.
-                    ast = pT * B * D / 100;
                 }
+                // ast is set once the loop stops, so it holds the area for the ratio reached then,
+                // ptMin included.
+                ast = pT * B * D / 100;
                 if (IsWrite)
                 {
                     if (pT == ptMin)
