@@ -68,19 +68,20 @@ foreach (BuildingDBase.ColumnMemberRow m in ME.dsbuildingDBase.ColumnMember.Sele
 {
 string cN = m.CN;
 int qS = m.FID;
+num = 0;
+num3 = 0;
 // The filter takes COLDesignForces rows for the same column name on the floors FID-1 to FID+1. The
 // FID bounds are quoted strings, so the comparison relies on the DataSet coercing them against the
 // column type.
 DataRow[] rowArray7 = ME.dsbuildingDBase.COLDesignForces.Select("CN='" + m.CN + "'AND FID <='" + (row.ID + 1) + "'AND FID >='" + (row.ID - 1) + "'");
-// Two rows mean the column exists on only one neighbouring floor. If the current floor is not
-// floor 1, the first row is taken as the member below. The next check marks the second row as the
-// member above unless this is the top floor (ID equals the FD row count). Both can fire on a
-// middle floor, so the result relies on the row order of the Select.
-if ((rowArray7.Length == 2) && (row.ID != 1))
+// Two rows mean the column exists on only one neighbouring floor. The first row is taken as the
+// member below when its FID is lower than the current floor, and the second row as the member
+// above when its FID is higher, which assumes the rows come back in ascending FID order.
+if ((rowArray7.Length == 2) && (Convert.ToInt32(rowArray7[0]["FID"]) < row.ID))
 {
 num3 = Convert.ToInt32(rowArray7[0].ItemArray[1]);
 }
-if ((rowArray7.Length == 2) && (row.ID != ME.dsbuildingDBase.FD.Rows.Count))
+if ((rowArray7.Length == 2) && (Convert.ToInt32(rowArray7[1]["FID"]) > row.ID))
 {
 num = Convert.ToInt32(rowArray7[1].ItemArray[1]);
 }
@@ -94,8 +95,8 @@ if (rowArray7.Length == 3)
 {
 num = Convert.ToInt32(rowArray7[2].ItemArray[1]);
 }
-// num and num3 are set only when the matching case fires. They are never reset inside the loop, so
-// a column with no neighbour can carry the previous column's member IDs.
+// num and num3 are reset for each column and set only when the matching case fires, so 0 means
+// the column has no member on that side.
 if (num != 0)
 {
 if (ME.dsbuildingDBase.DL.Rows.Count > 0)
@@ -469,9 +470,13 @@ table2.AddClmWrostLoadCasesRow(row9, row5.FID, row5.CN, row5.LoadCase, row5.Load
 // settings row each.
 DBOptions.ColumnSpecRow row10 = ME.dsReBarOptions.ColumnSpec[0];
 BuildingDBase.ColumnMemberRow row11 = ME.dsbuildingDBase.ColumnMember.FindByCMID(m.CMID);
-// Indexing [0] throws when no COLDesignForces row has this CMID. The outer catch then silently
-// ends the design for all remaining columns.
-BuildingDBase.COLDesignForcesRow row12 = (BuildingDBase.COLDesignForcesRow)ME.dsbuildingDBase.COLDesignForces.Select("CMID='" + m.CMID + "'")[0];
+// A column with no COLDesignForces row for its CMID is skipped and gets no ClmAECDesign row.
+DataRow[] forceRows = ME.dsbuildingDBase.COLDesignForces.Select("CMID='" + m.CMID + "'");
+if (forceRows.Length == 0)
+{
+continue;
+}
+BuildingDBase.COLDesignForcesRow row12 = (BuildingDBase.COLDesignForcesRow)forceRows[0];
 DBOptions.UnitSysColumnSpecRow row13 = ME.dsReBarOptions.UnitSysColumnSpec[0];
 DBOptions.UnitSysGeneralSpecsRow row14 = ME.dsReBarOptions.UnitSysGeneralSpecs[0];
 DBOptions.GeneralSpecsRow row15 = ME.dsReBarOptions.GeneralSpecs[0];
@@ -515,8 +520,9 @@ catch
 }
 }
 }
-catch
+catch (Exception ex)
 {
+PEWizard.wMsgBox(ex.Message);
 }
 }
 }
