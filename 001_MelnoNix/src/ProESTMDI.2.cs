@@ -131,11 +131,12 @@ namespace MelnoNix
         /// </summary>
         private void bgACADLoad_DoWork(object sender, DoWorkEventArgs e)
         {
+            AcadApplication objACADTemp = null;
             try
             {
                 GC.Collect();
                 e.Result = e.Argument;
-                AcadApplication objACADTemp = new AcadApplication();
+                objACADTemp = new AcadApplication();
                 objACADTemp.Documents.Open(e.Argument.ToString(), false, Type.Missing);
                 // The instance is published to Program.objACAD only after Open succeeds, so on
                 // failure it stays as before and the completed handler sees null when nothing was
@@ -158,6 +159,14 @@ namespace MelnoNix
                 if (ex.Message.Contains("is not a valid drawing file"))
                 {
                     PEWizard.iMsgBox("AutoCAD Plan is drawn in another version so cannot open.");
+                }
+                if (objACADTemp != null && !ReferenceEquals(objACADTemp, Program.objACAD))
+                {
+                    try
+                    {
+                        objACADTemp.Quit();
+                    }
+                    catch { }
                 }
                 ErrorSystem.TraceService("Error Message : " + ex.Message + ", Method Name : "
                         + System.Reflection.MethodBase.GetCurrentMethod().Name + ", Time : " + System.DateTime.Now);
@@ -312,6 +321,10 @@ namespace MelnoNix
                                         // tell it was started from a close.
                                         FlgClose = true;
                                        ME.Save();
+                                        // Save reports its own failure and keeps the changes, so
+                                        // a project that was not saved stays open.
+                                        if (ME.dsbuildingDBase.HasChanges() || ME.dsDefaults.HasChanges())
+                                            return;
                                     }
                                 }
                                 // The child is hidden before closing so it leaves the screen
