@@ -293,6 +293,7 @@ namespace MelnoNix
                                 if (rr + diverFactor >= intcntIntBLines)
                                     break;
 
+                                double[] nearPoint = (double[])htIntPoints[arIntBLines[rr]];
                                 if (diverFactor > 1)
                                 {
                                     // The outer index jumps past the skipped crossings. After the
@@ -308,7 +309,7 @@ namespace MelnoNix
 
                                 // dist is the panel width along the scan line, between the two
                                 // chosen crossings.
-                                double dist = MathFunctions.GetDistTwoPts2D(bigStartPoint, (double[])((double[])htIntPoints[arIntBLines[rr]]).Clone());
+                                double dist = MathFunctions.GetDistTwoPts2D(bigStartPoint, (double[])nearPoint.Clone());
 
                                 Hashtable htIntBLines_R;
                                 ArrayList arIntBLines_R;
@@ -351,10 +352,9 @@ namespace MelnoNix
                                             BigNxtLine = (BeamRowExt)htIntBLines_R[arIntBLines_R[diverFactor]];
 
                                             // The same MinShortSpan skip is applied to the
-                                            // perpendicular crossings. Its stop test reuses rr and
-                                            // intcntIntBLines, and index errors are swallowed by
-                                            // the empty catch, leaving BigNxtLine as the last
-                                            // candidate read.
+                                            // perpendicular crossings. It stops when the
+                                            // perpendicular crossings run out, and the panel is
+                                            // then skipped.
                                             if ((double)arIntBLines_R[diverFactor] - (double)arIntBLines_R[0] >= MinShortSpan)
                                             {
                                                 TakenVariables = true;
@@ -363,7 +363,7 @@ namespace MelnoNix
                                             {
 
                                                 diverFactor = diverFactor + 1;
-                                                if (rr + diverFactor >= intcntIntBLines)
+                                                if (diverFactor >= IntBlinecntR)
                                                     break;
                                             }
                                         } while (TakenVariables == false);
@@ -371,6 +371,9 @@ namespace MelnoNix
                                     catch
                                     {
                                     }
+
+                                    if (TakenVariables == false)
+                                        continue;
 
 
 
@@ -660,7 +663,7 @@ namespace MelnoNix
 
                     double ldst = 0.0;
                     double wdst = 0.0;
-                    double[] ret = GetSlabPitCoordinateBy4Lines(drFD.ID.ToString(), slabRow.LINERowByLINE_SlabPits, slabRow.LINERowByLINE_SlabPits1, hsLine, NextLineRow);
+                    double[] ret = GetSlabPitCoordinateBy4Lines(drFD.ID.ToString(), NextLineRow, hsLine, slabRow.LINERowByLINE_SlabPits2, slabRow.LINERowByLINE_SlabPits3);
 
                     // Checking for Lx and Ly 
                     if (ret[0] - ret[2] < ret[1] - ret[ret.Length - 1])
