@@ -716,6 +716,8 @@ namespace MelnoNix
 		#region 2D Detailing		
         private void tsm2DDetailingBeamsCurrentBeam_Click(object sender, EventArgs e)
         {
+            try
+            {
             DataGridView dgView = LevelManager.dgvCurrent;
             // Only the beam-related grids count as a beam selection.
             if (dgView.Name == "dgvBeams" || dgView.Name == "dgvBmDesignShear" || dgView.Name == "dgvBmDesignSteel" || dgView.Name == "dgvBmFinalDetailing" || dgView.Name == "dgvBmAECDesign")
@@ -734,8 +736,8 @@ namespace MelnoNix
                 #region Read Drawing Position
                 PEWizard.iMsgBox("Pick draw position on your drawing");
                 object o = Program.objACAD.ActiveDocument.Utility.GetPoint(Type.Missing, "Pick draw position on your drawing");
-                // Nothing in this handler catches exceptions, so cancelling the pick throws from
-                // here.
+                // Cancelling the pick throws from here, and the outer catch logs it, so nothing
+                // is drawn.
                 p12 = (double[])o;
                 p3d[0] = p12[0];
                 p3d[1] = p12[1];
@@ -749,6 +751,12 @@ namespace MelnoNix
             else
             {
                 PEWizard.wMsgBox("You are not selected any Beam row");
+            }
+            }
+            catch (System.Exception ex)
+            {
+                string[] str = { "Error Message : ", ex.Message, ", Method Name : ", System.Reflection.MethodBase.GetCurrentMethod().Name.ToString(), ", Time : ", DateTime.Now.ToString() };
+                ErrorSystem.TraceService(String.Concat(str));
             }
         }
 
