@@ -1,6 +1,7 @@
 using System;
 using System.Collections.Generic;
 using System.Collections;
+using System.Globalization;
 using System.IO;
 using System.Windows.Forms;
 
@@ -641,11 +642,11 @@ namespace ProESTPlus
             StreamWriter.WriteLine("70");
             StreamWriter.WriteLine("0");
             StreamWriter.WriteLine("10");
-            StreamWriter.WriteLine(InsertionPoint[0].ToString());
+            StreamWriter.WriteLine(InsertionPoint[0].ToString(CultureInfo.InvariantCulture));
             StreamWriter.WriteLine("20");
-            StreamWriter.WriteLine(InsertionPoint[1].ToString());
+            StreamWriter.WriteLine(InsertionPoint[1].ToString(CultureInfo.InvariantCulture));
             StreamWriter.WriteLine("30");
-            StreamWriter.WriteLine(InsertionPoint[2].ToString());
+            StreamWriter.WriteLine(InsertionPoint[2].ToString(CultureInfo.InvariantCulture));
             StreamWriter.WriteLine("3");
             StreamWriter.WriteLine(BlockName);
             StreamWriter.WriteLine("1");
@@ -713,19 +714,19 @@ namespace ProESTPlus
                 StreamWriter.WriteLine("10");
                 // Coordinates and scales are rounded to 6 decimals. The rotation uses 10 decimals
                 // and is written in the units the caller supplies.
-                StreamWriter.WriteLine(Math.Round(InsertionPoint[0], 6));
+                StreamWriter.WriteLine(Math.Round(InsertionPoint[0], 6).ToString(CultureInfo.InvariantCulture));
                 StreamWriter.WriteLine("20");
-                StreamWriter.WriteLine(Math.Round(InsertionPoint[1], 6));
+                StreamWriter.WriteLine(Math.Round(InsertionPoint[1], 6).ToString(CultureInfo.InvariantCulture));
                 StreamWriter.WriteLine("30");
-                StreamWriter.WriteLine(Math.Round(InsertionPoint[2], 6));
+                StreamWriter.WriteLine(Math.Round(InsertionPoint[2], 6).ToString(CultureInfo.InvariantCulture));
                 StreamWriter.WriteLine("41");
-                StreamWriter.WriteLine(Math.Round(ScaleX, 6));
+                StreamWriter.WriteLine(Math.Round(ScaleX, 6).ToString(CultureInfo.InvariantCulture));
                 StreamWriter.WriteLine("42");
-                StreamWriter.WriteLine(Math.Round(ScaleY, 6));
+                StreamWriter.WriteLine(Math.Round(ScaleY, 6).ToString(CultureInfo.InvariantCulture));
                 StreamWriter.WriteLine("43");
-                StreamWriter.WriteLine(Math.Round(ScaleZ, 6));
+                StreamWriter.WriteLine(Math.Round(ScaleZ, 6).ToString(CultureInfo.InvariantCulture));
                 StreamWriter.WriteLine("50");
-                StreamWriter.WriteLine(Math.Round(RotationAngle, 10));
+                StreamWriter.WriteLine(Math.Round(RotationAngle, 10).ToString(CultureInfo.InvariantCulture));
 
                 StreamWriter.AutoFlush = true;
                 StreamWriter.Close();
@@ -1119,32 +1120,32 @@ namespace ProESTPlus
             }
 
             streamWriter.WriteLine("10");
-            streamWriter.WriteLine(Math.Round(p1[0], 6));
+            streamWriter.WriteLine(Math.Round(p1[0], 6).ToString(CultureInfo.InvariantCulture));
             streamWriter.WriteLine("20");
-            streamWriter.WriteLine(Math.Round(p1[1], 6));
+            streamWriter.WriteLine(Math.Round(p1[1], 6).ToString(CultureInfo.InvariantCulture));
             streamWriter.WriteLine("30");
-            streamWriter.WriteLine(Math.Round(p1[2], 6));
+            streamWriter.WriteLine(Math.Round(p1[2], 6).ToString(CultureInfo.InvariantCulture));
 
             streamWriter.WriteLine("11");
-            streamWriter.WriteLine(Math.Round(p2[0], 6));
+            streamWriter.WriteLine(Math.Round(p2[0], 6).ToString(CultureInfo.InvariantCulture));
             streamWriter.WriteLine("21");
-            streamWriter.WriteLine(Math.Round(p2[1], 6));
+            streamWriter.WriteLine(Math.Round(p2[1], 6).ToString(CultureInfo.InvariantCulture));
             streamWriter.WriteLine("31");
-            streamWriter.WriteLine(Math.Round(p2[2], 6));
+            streamWriter.WriteLine(Math.Round(p2[2], 6).ToString(CultureInfo.InvariantCulture));
 
             streamWriter.WriteLine("12");
-            streamWriter.WriteLine(Math.Round(p3[0], 6));
+            streamWriter.WriteLine(Math.Round(p3[0], 6).ToString(CultureInfo.InvariantCulture));
             streamWriter.WriteLine("22");
-            streamWriter.WriteLine(Math.Round(p3[1], 6));
+            streamWriter.WriteLine(Math.Round(p3[1], 6).ToString(CultureInfo.InvariantCulture));
             streamWriter.WriteLine("32");
-            streamWriter.WriteLine(Math.Round(p3[2], 6));
+            streamWriter.WriteLine(Math.Round(p3[2], 6).ToString(CultureInfo.InvariantCulture));
 
             streamWriter.WriteLine("13");
-            streamWriter.WriteLine(Math.Round(p4[0], 6));
+            streamWriter.WriteLine(Math.Round(p4[0], 6).ToString(CultureInfo.InvariantCulture));
             streamWriter.WriteLine("23");
-            streamWriter.WriteLine(Math.Round(p4[1], 6));
+            streamWriter.WriteLine(Math.Round(p4[1], 6).ToString(CultureInfo.InvariantCulture));
             streamWriter.WriteLine("33");
-            streamWriter.WriteLine(Math.Round(p4[2], 6));
+            streamWriter.WriteLine(Math.Round(p4[2], 6).ToString(CultureInfo.InvariantCulture));
 
             streamWriter.AutoFlush = true;
             streamWriter.Close();
@@ -1304,25 +1305,25 @@ namespace ProESTPlus
             }
 
             StreamWriter.WriteLine("10");
-            StreamWriter.WriteLine(StartPoint[0].ToString());
+            StreamWriter.WriteLine(StartPoint[0].ToString(CultureInfo.InvariantCulture));
             StreamWriter.WriteLine("20");
-            StreamWriter.WriteLine(StartPoint[1].ToString());
+            StreamWriter.WriteLine(StartPoint[1].ToString(CultureInfo.InvariantCulture));
 
             if (StartPoint.Length > 2)
             {
                 StreamWriter.WriteLine("30");
-                StreamWriter.WriteLine(StartPoint[2].ToString());
+                StreamWriter.WriteLine(StartPoint[2].ToString(CultureInfo.InvariantCulture));
             }
 
             StreamWriter.WriteLine("11");
-            StreamWriter.WriteLine(EndPoint[0].ToString());
+            StreamWriter.WriteLine(EndPoint[0].ToString(CultureInfo.InvariantCulture));
             StreamWriter.WriteLine("21");
-            StreamWriter.WriteLine(EndPoint[1].ToString());
+            StreamWriter.WriteLine(EndPoint[1].ToString(CultureInfo.InvariantCulture));
 
             if (EndPoint.Length > 2)
             {
                 StreamWriter.WriteLine("31");
-                StreamWriter.WriteLine(EndPoint[2].ToString());
+                StreamWriter.WriteLine(EndPoint[2].ToString(CultureInfo.InvariantCulture));
             }
 
             StreamWriter.AutoFlush = true;
@@ -1462,13 +1463,13 @@ namespace ProESTPlus
                 }
 
                 StreamWriter.WriteLine("10");
-                StreamWriter.WriteLine(Vertex[0]);
+                StreamWriter.WriteLine(Vertex[0].ToString(CultureInfo.InvariantCulture));
 
                 StreamWriter.WriteLine("20");
-                StreamWriter.WriteLine(Vertex[1]);
+                StreamWriter.WriteLine(Vertex[1].ToString(CultureInfo.InvariantCulture));
 
                 StreamWriter.WriteLine("30");
-                StreamWriter.WriteLine(Vertex[2]);
+                StreamWriter.WriteLine(Vertex[2].ToString(CultureInfo.InvariantCulture));
 
                 // Every vertex gets group 70 = 32 whatever PFlag is.
                 StreamWriter.WriteLine("70");
@@ -1529,7 +1530,7 @@ namespace ProESTPlus
             StreamWriter.WriteLine("30");
             if (Elevation != null)
             {
-                StreamWriter.WriteLine(Elevation.ToString());
+                StreamWriter.WriteLine(Elevation.Value.ToString(CultureInfo.InvariantCulture));
             }
             else
             {
@@ -1543,14 +1544,14 @@ namespace ProESTPlus
             }
 
             StreamWriter.WriteLine("39");
-            StreamWriter.WriteLine(Thickness.ToString());
+            StreamWriter.WriteLine(Thickness.ToString(CultureInfo.InvariantCulture));
 
             if (GW != null)
             {
                 StreamWriter.WriteLine("40");
-                StreamWriter.WriteLine(GW.ToString());
+                StreamWriter.WriteLine(GW.Value.ToString(CultureInfo.InvariantCulture));
                 StreamWriter.WriteLine("41");
-                StreamWriter.WriteLine(GW.ToString());
+                StreamWriter.WriteLine(GW.Value.ToString(CultureInfo.InvariantCulture));
             }
 
             Double[] Vertex = null;
@@ -1577,18 +1578,18 @@ namespace ProESTPlus
                     StreamWriter.WriteLine("0");
                 }
                 StreamWriter.WriteLine("10");
-                StreamWriter.WriteLine(Vertex[0]);
+                StreamWriter.WriteLine(Vertex[0].ToString(CultureInfo.InvariantCulture));
 
                 StreamWriter.WriteLine("20");
-                StreamWriter.WriteLine(Vertex[1]);
+                StreamWriter.WriteLine(Vertex[1].ToString(CultureInfo.InvariantCulture));
 
                 StreamWriter.WriteLine("30");
-                StreamWriter.WriteLine(Vertex[2]);
+                StreamWriter.WriteLine(Vertex[2].ToString(CultureInfo.InvariantCulture));
 
                 if (Vertex.Length > 3)
                 {
                     StreamWriter.WriteLine("40");
-                    StreamWriter.WriteLine(Vertex[3]);
+                    StreamWriter.WriteLine(Vertex[3].ToString(CultureInfo.InvariantCulture));
                 }
             }
 
@@ -1741,19 +1742,19 @@ namespace ProESTPlus
                 }
 
                 StreamWriter.WriteLine("10");
-                StreamWriter.WriteLine(Vertex[0]);
+                StreamWriter.WriteLine(Vertex[0].ToString(CultureInfo.InvariantCulture));
 
                 StreamWriter.WriteLine("20");
-                StreamWriter.WriteLine(Vertex[1]);
+                StreamWriter.WriteLine(Vertex[1].ToString(CultureInfo.InvariantCulture));
 
                 StreamWriter.WriteLine("30");
-                StreamWriter.WriteLine(Vertex[2]);
+                StreamWriter.WriteLine(Vertex[2].ToString(CultureInfo.InvariantCulture));
 
                 // A fourth vertex element becomes the vertex's group 70 flag.
                 if (Vertex.Length > 3)
                 {
                     StreamWriter.WriteLine("70");
-                    StreamWriter.WriteLine(Vertex[3]);
+                    StreamWriter.WriteLine(Vertex[3].ToString(CultureInfo.InvariantCulture));
                 }
             }
 
@@ -1774,23 +1775,23 @@ namespace ProESTPlus
             }
 
             StreamWriter.WriteLine("10");
-            StreamWriter.WriteLine(CenterPoint[0].ToString());
+            StreamWriter.WriteLine(CenterPoint[0].ToString(CultureInfo.InvariantCulture));
             StreamWriter.WriteLine("20");
-            StreamWriter.WriteLine(CenterPoint[1].ToString());
+            StreamWriter.WriteLine(CenterPoint[1].ToString(CultureInfo.InvariantCulture));
             StreamWriter.WriteLine("30");
-            StreamWriter.WriteLine(CenterPoint[2].ToString());
+            StreamWriter.WriteLine(CenterPoint[2].ToString(CultureInfo.InvariantCulture));
 
             StreamWriter.WriteLine("40");
-            StreamWriter.WriteLine(Radius.ToString());
+            StreamWriter.WriteLine(Radius.ToString(CultureInfo.InvariantCulture));
 
             // Groups 210/220/230 give the circle's extrusion direction. ExtDirection needs three
             // elements.
             StreamWriter.WriteLine("210");
-            StreamWriter.WriteLine(ExtDirection[0].ToString());
+            StreamWriter.WriteLine(ExtDirection[0].ToString(CultureInfo.InvariantCulture));
             StreamWriter.WriteLine("220");
-            StreamWriter.WriteLine(ExtDirection[1].ToString());
+            StreamWriter.WriteLine(ExtDirection[1].ToString(CultureInfo.InvariantCulture));
             StreamWriter.WriteLine("230");
-            StreamWriter.WriteLine(ExtDirection[2].ToString());
+            StreamWriter.WriteLine(ExtDirection[2].ToString(CultureInfo.InvariantCulture));
 
             StreamWriter.WriteLine("0");
             StreamWriter.WriteLine("ENDBLK");
@@ -1846,14 +1847,14 @@ namespace ProESTPlus
             }
 
             StreamWriter.WriteLine("10");
-            StreamWriter.WriteLine(CenterPoint[0].ToString());
+            StreamWriter.WriteLine(CenterPoint[0].ToString(CultureInfo.InvariantCulture));
             StreamWriter.WriteLine("20");
-            StreamWriter.WriteLine(CenterPoint[1].ToString());
+            StreamWriter.WriteLine(CenterPoint[1].ToString(CultureInfo.InvariantCulture));
 
             StreamWriter.WriteLine("30");
             if (CenterPoint.Length > 2)
             {
-                StreamWriter.WriteLine(CenterPoint[2].ToString());
+                StreamWriter.WriteLine(CenterPoint[2].ToString(CultureInfo.InvariantCulture));
             }
             else
             {
@@ -1863,10 +1864,10 @@ namespace ProESTPlus
             if (Thickness != null)
             {
                 StreamWriter.WriteLine("39");
-                StreamWriter.WriteLine(Thickness.ToString());
+                StreamWriter.WriteLine(Thickness.Value.ToString(CultureInfo.InvariantCulture));
             }
             StreamWriter.WriteLine("40");
-            StreamWriter.WriteLine(Radius.ToString());
+            StreamWriter.WriteLine(Radius.ToString(CultureInfo.InvariantCulture));
 
             StreamWriter.AutoFlush = true;
             StreamWriter.Close();
@@ -1888,14 +1889,14 @@ namespace ProESTPlus
             }
 
             StreamWriter.WriteLine("10");
-            StreamWriter.WriteLine(CenterPoint[0].ToString());
+            StreamWriter.WriteLine(CenterPoint[0].ToString(CultureInfo.InvariantCulture));
             StreamWriter.WriteLine("20");
-            StreamWriter.WriteLine(CenterPoint[1].ToString());
+            StreamWriter.WriteLine(CenterPoint[1].ToString(CultureInfo.InvariantCulture));
 
             StreamWriter.WriteLine("30");
             if (CenterPoint.Length > 2)
             {
-                StreamWriter.WriteLine(CenterPoint[2].ToString());
+                StreamWriter.WriteLine(CenterPoint[2].ToString(CultureInfo.InvariantCulture));
             }
             else
             {
@@ -1905,10 +1906,10 @@ namespace ProESTPlus
             if (Thickness != null)
             {
                 StreamWriter.WriteLine("39");
-                StreamWriter.WriteLine(Thickness.ToString());
+                StreamWriter.WriteLine(Thickness.Value.ToString(CultureInfo.InvariantCulture));
             }
             StreamWriter.WriteLine("40");
-            StreamWriter.WriteLine(Radius.ToString());
+            StreamWriter.WriteLine(Radius.ToString(CultureInfo.InvariantCulture));
 
             StreamWriter.AutoFlush = true;
             StreamWriter.Close();
@@ -1991,29 +1992,29 @@ namespace ProESTPlus
             if (Thickness != null)
             {
                 StreamWriter.WriteLine("39");
-                StreamWriter.WriteLine(Thickness.ToString());
+                StreamWriter.WriteLine(Thickness.Value.ToString(CultureInfo.InvariantCulture));
             }
             StreamWriter.WriteLine("10");
-            StreamWriter.WriteLine(Position[0].ToString());
+            StreamWriter.WriteLine(Position[0].ToString(CultureInfo.InvariantCulture));
             StreamWriter.WriteLine("20");
-            StreamWriter.WriteLine(Position[1].ToString());
+            StreamWriter.WriteLine(Position[1].ToString(CultureInfo.InvariantCulture));
             StreamWriter.WriteLine("30");
-            StreamWriter.WriteLine(Position[2].ToString());
+            StreamWriter.WriteLine(Position[2].ToString(CultureInfo.InvariantCulture));
 
             StreamWriter.WriteLine("40");
-            StreamWriter.WriteLine(Height.ToString());
+            StreamWriter.WriteLine(Height.ToString(CultureInfo.InvariantCulture));
             StreamWriter.WriteLine("1");
             StreamWriter.WriteLine(Content);
 
             if (RotationAngle != null)
             {
                 StreamWriter.WriteLine("50");
-                StreamWriter.WriteLine(RotationAngle.ToString());
+                StreamWriter.WriteLine(RotationAngle.Value.ToString(CultureInfo.InvariantCulture));
             }
             if (ObliqueAngle != null)
             {
                 StreamWriter.WriteLine("51");
-                StreamWriter.WriteLine(ObliqueAngle.ToString());
+                StreamWriter.WriteLine(ObliqueAngle.Value.ToString(CultureInfo.InvariantCulture));
             }
 
             // An empty TextStyle omits group 7.
@@ -2075,11 +2076,11 @@ namespace ProESTPlus
             {
 
                 StreamWriter.WriteLine("11");
-                StreamWriter.WriteLine(Alignment[0].ToString());
+                StreamWriter.WriteLine(Alignment[0].ToString(CultureInfo.InvariantCulture));
                 StreamWriter.WriteLine("21");
-                StreamWriter.WriteLine(Alignment[1].ToString());
+                StreamWriter.WriteLine(Alignment[1].ToString(CultureInfo.InvariantCulture));
                 StreamWriter.WriteLine("31");
-                StreamWriter.WriteLine(Alignment[2].ToString());
+                StreamWriter.WriteLine(Alignment[2].ToString(CultureInfo.InvariantCulture));
             }
 
             StreamWriter.AutoFlush = true;
@@ -2148,7 +2149,7 @@ namespace ProESTPlus
             StreamWriter.WriteLine("40");
             if (FixedTextHeight != null)
             {
-                StreamWriter.WriteLine(FixedTextHeight.ToString());
+                StreamWriter.WriteLine(FixedTextHeight.Value.ToString(CultureInfo.InvariantCulture));
             }
             else
             {
@@ -2158,7 +2159,7 @@ namespace ProESTPlus
             StreamWriter.WriteLine("41");
             if (WidthFactor != null)
             {
-                StreamWriter.WriteLine(WidthFactor.ToString());
+                StreamWriter.WriteLine(WidthFactor.Value.ToString(CultureInfo.InvariantCulture));
             }
             else
             {
@@ -2168,7 +2169,7 @@ namespace ProESTPlus
             StreamWriter.WriteLine("50");
             if (ObliqueAnlge != null)
             {
-                StreamWriter.WriteLine(ObliqueAnlge.ToString());
+                StreamWriter.WriteLine(ObliqueAnlge.Value.ToString(CultureInfo.InvariantCulture));
             }
             else
             {
@@ -2194,7 +2195,7 @@ namespace ProESTPlus
             StreamWriter.WriteLine("42");
             if (LastHeight != null)
             {
-                StreamWriter.WriteLine(LastHeight.ToString());
+                StreamWriter.WriteLine(LastHeight.Value.ToString(CultureInfo.InvariantCulture));
             }
             else
             {
