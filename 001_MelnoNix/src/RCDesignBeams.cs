@@ -393,9 +393,9 @@ namespace MelnoNix
             Loc = Coords[0];
             MaxY = System.Math.Abs(Coords[1]);
 
-            // The loop stops two items short of the end, so the final pair is not compared. At
-            // least two items are needed for the first read.
-            for (I = 2; I < Coords.Count - 2; I += 2)
+            // The loop runs through the final pair. At least two items are needed for the first
+            // read.
+            for (I = 2; I < Coords.Count - 1; I += 2)
             {
                 if (System.Math.Round(System.Math.Abs(Coords[I + 1]), 10) > System.Math.Round(MaxY, 10))
                 {
@@ -524,6 +524,7 @@ namespace MelnoNix
                 Z = HTMLUtil.usEmmuConcreteWrite(YGrdSteel, EMcon, Dg, X1, ref X3, k2, true);
 
                 StressblockBeam(DesignParams, X1, k2, EMcon, Ec, Dg, dc, dia);
+                AddDerivedParameter(ref DerivedParams, "Xu", X1, Convert.ToString(DesignParams[11, 3]), GARDENIA.UnitSystems.LengthUnits.mm);
 
                 //'*******************************************************************
                 //'    Minimum effective d
@@ -1849,6 +1850,8 @@ namespace MelnoNix
                 HTMLUtil.WriteHTMLRow("Cracking UnitSystems.Moment", "=" + (fcr.value) + "*" + (Igr.value) + "/ ((" + (d.value) + "+" + (dc.value) + ") / 2)", "Mr", Convert.ToString(Math.Round(Mr.value, 0)), "", "");
             }
 
+            Xc.value = Xu.value;
+            z.value = d.value - Xc.value / 3;
             Ieff.value = (Ir.value) / (1.2 - ((Mr.value) / Ms.value) * ((z.value) / d.value) * (1 - (Xc.value) / (d.value)) * ((bw.value) / bf.value));
             // Short-term deflection reuses the moment constant with the effective inertia.
             alpha.value = (MomCon) / ((Ec.value) * (Ieff.value));
@@ -1873,8 +1876,6 @@ namespace MelnoNix
             double Beeta = 0;
             double Sum1 = 0;
             var I = 0;
-
-            MRedF = Beeta * (X1 + X2) / 2 + (1 - Beeta) * X0;
 
             double[,] PArr = new double[10, 2];
 
@@ -1930,6 +1931,8 @@ namespace MelnoNix
                     }
                 }
             }
+
+            MRedF = Beeta * (X1 + X2) / 2 + (1 - Beeta) * X0;
 
             return MRedF;
         }
@@ -2288,25 +2291,25 @@ namespace MelnoNix
                     Hx.value = System.Math.Round(System.Math.Sqrt(2 * Math.Pow(h2, 2)) - m_bar.value / 2, 2);
 
                     // Crack width = 3 acr εm / (1 + 2 (acr - cmin) / (h - x)).
-                    Z.value = System.Math.Round(3 * Hx.value * e1 / (1 + (2 * Hx.value - dc.value) / (Dg.value - Xu.value)), 3);
+                    Z.value = System.Math.Round(3 * Hx.value * e1 / (1 + (2 * (Hx.value - dc.value)) / (Dg.value - Xu.value)), 3);
 
                     if (WriteToFile == true)
                     {
                         HTMLUtil.WriteHTMLRow("Eff cover corner", "=" + dc.value + "+" + m_bar.value + "/ 2", "effCover", Convert.ToString(h2), "mm", "effCover = dc.Value + m_bar.Value / 2");
                         txtCheck = "=Sqrt(2 * " + h2 + "^ 2)-" + m_bar.value + " / 2";
                         HTMLUtil.WriteHTMLRow("Dist surface of bar ", txtCheck, "acr", Convert.ToString(Hx.value), "mm", "Sqrt(2 * effCover ^ 2) - m_bar / 2");
-                        txtCheck = "=3 *" + Hx.value + "*" + e1 + "/ (1 + (2 *" + Hx.value + "-" + dc.value + ")/(" + Dg.value + "-" + Xu.value + "))";
+                        txtCheck = "=3 *" + Hx.value + "*" + e1 + "/ (1 + 2 * (" + Hx.value + "-" + dc.value + ")/(" + Dg.value + "-" + Xu.value + "))";
                         HTMLUtil.WriteHTMLRow("Crack width at mid span bottom corner", txtCheck, "Wcr", Convert.ToString(Math.Round(Z.value, 4)), "mm", " Annex-F of IS 456");
                     }
 
                     //'distance from the crack considered to the surface of the nearest longitudinal bar (soffit)
                     Hx.value = dc.value;
-                    Z2.value = System.Math.Round(3 * Hx.value * e1 / (1 + (2 * Hx.value - dc.value) / (Dg.value - Xu.value)), 3);
+                    Z2.value = System.Math.Round(3 * Hx.value * e1 / (1 + (2 * (Hx.value - dc.value)) / (Dg.value - Xu.value)), 3);
 
                     if (WriteToFile == true)
                     {
                         HTMLUtil.WriteHTMLRow("Dist surface of bar", "=" + dc.value, "dc", Convert.ToString(dc.value), "mm", "= dc");
-                        txtCheck = "=3 *" + Hx.value + "*" + e1 + "/ (1 + (2 *" + Hx.value + "-" + dc.value + ")/(" + Dg.value + "-" + Xu.value + "))";
+                        txtCheck = "=3 *" + Hx.value + "*" + e1 + "/ (1 + 2 * (" + Hx.value + "-" + dc.value + ")/(" + Dg.value + "-" + Xu.value + "))";
                         HTMLUtil.WriteHTMLRow("Crack width at mid span soffit", txtCheck, "Wcr", Convert.ToString(Math.Round(Z2.value, 3)), "mm", " Annex-F of IS 456");
                     }
                 }
@@ -2474,7 +2477,7 @@ namespace MelnoNix
 
         public static void sqBeamCompressionTensionSteelRatio(ref GARDENIA.UnitSystems.Percentage pc, GARDENIA.UnitSystems.Percentage pt)
         {
-            pt.value = ((pc.value) < (pt.value / 2d)) ? pt.value / 2d : pc.value;
+            pc.value = ((pc.value) < (pt.value / 2d)) ? pt.value / 2d : pc.value;
         }
 
         //'Pmin >= Pmax/4
