@@ -6,6 +6,7 @@ using System.Data;
 using System.Diagnostics;
 using System.IO;
 using System.Collections;
+using System.Globalization;
 using TerrainLib;
 
 namespace MelnoNix
@@ -307,17 +308,17 @@ namespace MelnoNix
                                                     {
                                                         if (Result[0].ToString() == "10")
                                                         {
-                                                            // A value written as exactly "0.0" does not use a
-                                                            // slot, so the next coordinate moves into it.
+                                                            // A value written as exactly "0.0" still uses its
+                                                            // slot, which stays zero.
+                                                            i = i + 1;
                                                             if (Result[1] != "0.0")
                                                             {
-                                                                i = i + 1;
                                                                 // Only empty slots are filled, so the first boundary
                                                                 // read keeps its corners. Any later BOUN polyline
                                                                 // changes nothing already set.
                                                                 if (ImportFromDXF.BoundaryPoint[i] == 0)
                                                                 {
-                                                                    ImportFromDXF.BoundaryPoint[i] = Convert.ToDouble(Result[1]);
+                                                                    ImportFromDXF.BoundaryPoint[i] = Convert.ToDouble(Result[1], CultureInfo.InvariantCulture);
                                                                 }
                                                             }
                                                             // Two reads move from the X value to the Y value.
@@ -325,12 +326,12 @@ namespace MelnoNix
                                                             // ["5.0","20"] and then to ["20","7.0"].
                                                             Result = Next(Result[1], Objsr);
                                                             Result = Next(Result[1], Objsr);
+                                                            i = i + 1;
                                                             if (Result[1] != "0.0")
                                                             {
-                                                                i = i + 1;
                                                                 if (ImportFromDXF.BoundaryPoint[i] == 0)
                                                                 {
-                                                                    ImportFromDXF.BoundaryPoint[i] = Convert.ToDouble(Result[1]);
+                                                                    ImportFromDXF.BoundaryPoint[i] = Convert.ToDouble(Result[1], CultureInfo.InvariantCulture);
                                                                 }
                                                             }
                                                         }
@@ -460,13 +461,13 @@ namespace MelnoNix
                                                     {
                                                         // Scales about the base point: with base x 100,
                                                         // value 110 and Scalling 2, x = 100 + 10 * 2 = 120.
-                                                        l1[0] = ImportFromDXF.BasePoint[0] + (Convert.ToDouble(Result[1]) - ImportFromDXF.BasePoint[0]) * ImportFromDXF.Scalling;
+                                                        l1[0] = ImportFromDXF.BasePoint[0] + (Convert.ToDouble(Result[1], CultureInfo.InvariantCulture) - ImportFromDXF.BasePoint[0]) * ImportFromDXF.Scalling;
                                                     }
                                                     Result = Next(Result[1], Objsr);
                                                     Result = Next(Result[1], Objsr);
                                                     if (Result[1] != "0.0")
                                                     {
-                                                        l1[1] = ImportFromDXF.BasePoint[1] + (Convert.ToDouble(Result[1]) - ImportFromDXF.BasePoint[1]) * ImportFromDXF.Scalling;
+                                                        l1[1] = ImportFromDXF.BasePoint[1] + (Convert.ToDouble(Result[1], CultureInfo.InvariantCulture) - ImportFromDXF.BasePoint[1]) * ImportFromDXF.Scalling;
                                                     }
                                                     // The start point text is built only if the point
                                                     // lies inside the boundary. A line outside leaves
@@ -488,13 +489,13 @@ namespace MelnoNix
                                                 {
                                                     if (Result[1] != "0.0")
                                                     {
-                                                        l2[0] = ImportFromDXF.BasePoint[0] + (Convert.ToDouble(Result[1]) - ImportFromDXF.BasePoint[0]) * ImportFromDXF.Scalling;
+                                                        l2[0] = ImportFromDXF.BasePoint[0] + (Convert.ToDouble(Result[1], CultureInfo.InvariantCulture) - ImportFromDXF.BasePoint[0]) * ImportFromDXF.Scalling;
                                                     }
                                                     Result = Next(Result[1], Objsr);
                                                     Result = Next(Result[1], Objsr);
                                                     if (Result[1] != "0.0")
                                                     {
-                                                        l2[1] = ImportFromDXF.BasePoint[1] + (Convert.ToDouble(Result[1]) - ImportFromDXF.BasePoint[1]) * ImportFromDXF.Scalling;
+                                                        l2[1] = ImportFromDXF.BasePoint[1] + (Convert.ToDouble(Result[1], CultureInfo.InvariantCulture) - ImportFromDXF.BasePoint[1]) * ImportFromDXF.Scalling;
                                                     }
                                                     if (TerrainLib.MathFunctions.PointInsidePolygon(ImportFromDXF.BoundaryPoint, l2, false) == true) //End Point
                                                     {
@@ -587,13 +588,13 @@ namespace MelnoNix
                 {
                     if (Result[1] != "0.0")
                     {
-                        p1[0] = ImportFromDXF.BasePoint[0] + (Convert.ToDouble(Result[1]) - ImportFromDXF.BasePoint[0]) * ImportFromDXF.Scalling;
+                        p1[0] = ImportFromDXF.BasePoint[0] + (Convert.ToDouble(Result[1], CultureInfo.InvariantCulture) - ImportFromDXF.BasePoint[0]) * ImportFromDXF.Scalling;
                     }
                     Result = Next(Result[1], Objsr);
                     Result = Next(Result[1], Objsr);
                     if (Result[1] != "0.0")
                     {
-                        p1[1] = ImportFromDXF.BasePoint[1] + (Convert.ToDouble(Result[1]) - ImportFromDXF.BasePoint[1]) * ImportFromDXF.Scalling;
+                        p1[1] = ImportFromDXF.BasePoint[1] + (Convert.ToDouble(Result[1], CultureInfo.InvariantCulture) - ImportFromDXF.BasePoint[1]) * ImportFromDXF.Scalling;
                     }
                     // The centre is recorded only if it lies inside the boundary. Otherwise p1r
                     // stays empty and no row is written.
@@ -617,7 +618,7 @@ namespace MelnoNix
                     {
                         // The radius is scaled by the same factor as the coordinates but not
                         // shifted, for example 0.3 * 2 = 0.6.
-                        r = Convert.ToDouble(Result[1]) * ImportFromDXF.Scalling;
+                        r = Convert.ToDouble(Result[1], CultureInfo.InvariantCulture) * ImportFromDXF.Scalling;
                     }
                 }
             } while (Result[0].ToString() != "40");
@@ -672,13 +673,13 @@ namespace MelnoNix
                     polyVertex = polyVertex + 1;
                     if (Result[1] != "0.0")
                     {
-                        p1[0] = ImportFromDXF.BasePoint[0] + (Convert.ToDouble(Result[1]) - ImportFromDXF.BasePoint[0]) * ImportFromDXF.Scalling;
+                        p1[0] = ImportFromDXF.BasePoint[0] + (Convert.ToDouble(Result[1], CultureInfo.InvariantCulture) - ImportFromDXF.BasePoint[0]) * ImportFromDXF.Scalling;
                     }
                     Result = Next(Result[1], Objsr);
                     Result = Next(Result[1], Objsr);
                     if (Result[1] != "0.0")
                     {
-                        p1[1] = ImportFromDXF.BasePoint[1] + (Convert.ToDouble(Result[1]) - ImportFromDXF.BasePoint[1]) * ImportFromDXF.Scalling;
+                        p1[1] = ImportFromDXF.BasePoint[1] + (Convert.ToDouble(Result[1], CultureInfo.InvariantCulture) - ImportFromDXF.BasePoint[1]) * ImportFromDXF.Scalling;
                     }
                     if (TerrainLib.MathFunctions.PointInsidePolygon(ImportFromDXF.BoundaryPoint, p1, false) == true)
                     {
