@@ -468,8 +468,11 @@ namespace MelnoNix
 						}
 					}
 				}
-				catch
+				catch (Exception ex)
 				{
+					Result = false;
+					ErrorSystem.TraceService("Error Message : " + ex.Message + ", Method Name : " +
+						System.Reflection.MethodBase.GetCurrentMethod().Name.ToString() + ", Time : " + DateTime.Now);
 				}
 
 				#endregion DerivingWallLoadIntervals
@@ -1174,8 +1177,11 @@ namespace MelnoNix
 								}
 							}
 						}
-						catch
+						catch (Exception ex)
 						{
+							Result = false;
+							ErrorSystem.TraceService("Error Message : " + ex.Message + ", Method Name : " +
+								System.Reflection.MethodBase.GetCurrentMethod().Name.ToString() + ", Time : " + DateTime.Now);
 						}
 					}
 					else if (drBeam.Tbl.ToLower() == "arc")
@@ -1187,6 +1193,10 @@ namespace MelnoNix
 							BuildingDBase.ARCRow drArc = ProESTMDI.ME.dsbuildingDBase.ARC.FindByID(drBeam.RID);
 							double[] arcStart = new double[3];
 							double[] arcEnd = new double[3];
+							arcStart[0] = drArc.CX + drArc.R * Math.Cos(drArc.SA);
+							arcStart[1] = drArc.CY + drArc.R * Math.Sin(drArc.SA);
+							arcEnd[0] = drArc.CX + drArc.R * Math.Cos(drArc.EA);
+							arcEnd[1] = drArc.CY + drArc.R * Math.Sin(drArc.EA);
 
 							foreach (DictionaryEntry entry in htColumnArcs)
 							{
@@ -1377,8 +1387,11 @@ namespace MelnoNix
 								}
 							}
 						}
-						catch
+						catch (Exception ex)
 						{
+							Result = false;
+							ErrorSystem.TraceService("Error Message : " + ex.Message + ", Method Name : " +
+								System.Reflection.MethodBase.GetCurrentMethod().Name.ToString() + ", Time : " + DateTime.Now);
 						}
 					}
 				}
