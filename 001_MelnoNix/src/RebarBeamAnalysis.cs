@@ -329,9 +329,9 @@ namespace MelnoNix
                 double AlphaA = 0.5;
                 double AlphaB = .5;
                 
-                // This runs with the unconverted span value. L is converted to metres only further
+                // This runs with the span in metres, the same unit that L is converted to further
                 // down, for drawing.
-                CalculateBMSFDeflections(lstLoadsAndForces, L.value, FinalShearCoords, ref BMCoords, DeflCoords, ref R1, ref R2, e.value, Iz, interval, S1, S2);
+                CalculateBMSFDeflections(lstLoadsAndForces, GARDENIA.UnitSystems.ConvertLength(L.value, L.Unit, GARDENIA.UnitSystems.LengthUnits.m).value, FinalShearCoords, ref BMCoords, DeflCoords, ref R1, ref R2, e.value, Iz, interval, S1, S2);
 
                 double canvaswidth = 400;
                 double canvasheight = 250;
@@ -680,7 +680,10 @@ namespace MelnoNix
 
                 #region Shear Force Diagram
                 CN = "Shear Force";
-                DiagramShearForces(CN, L, Orgin, ordinates, ordinates2, FinalShearCoords, canvaswidth, canvasheight);
+                if (IsWrite == true)
+                {
+                    DiagramShearForces(CN, L, Orgin, ordinates, ordinates2, FinalShearCoords, canvaswidth, canvasheight);
+                }
 
                 // Calculating Fixed End Moments
                 double q1 = 0;
@@ -978,14 +981,14 @@ namespace MelnoNix
                              }
                             
                              Counter = i1  - 1;
-                             // The strip count comes from the spread divided by the interval. Each
+                             // Strips run from the load start until the end of the load. Each
                              // strip uses the next mesh gap as its width, so strips follow
                              // stations that came from load ends as well as grid points.
-                             for(i1 = Counter; i1 <= (loads[i].LengthOfSpread/Interval -1 + Counter ) ; i1 ++)
+                             for(i1 = Counter; i1 < TempLocs.Count - 1; i1 ++)
                              {
                                 chinage = TempLocs[i1];
-                                // Strips that start past the end of the load are not applied.
-                                if(chinage <= loads[i].Location + loads[i].LengthOfSpread ) 
+                                // Strips that start at or past the end of the load are not applied.
+                                if(chinage < loads[i].Location + loads[i].LengthOfSpread ) 
                                     CalculateLocationShears(chinage, LoadorForce.Nature.Load, LoadorForce.Rotation.CCW, loads[i].Pattern, loads[i].Rate, loads[i].Magnitude, loads[i].Direction, loads[i].LengthOfSpread, loads[i].Exponent, TempLocs[i1+1]- TempLocs[i1], Locations, TempLocs, loads[i].Location);
                                 else break;
                              }
@@ -1283,10 +1286,10 @@ namespace MelnoNix
                 //========Calculate Support Reaction due to Bending Moment============
 
                 double FR1 = R1;
-                // If either end is fixed, reactions are recomputed from the propped or fixed-beam
-                // formulas in SupportReactions. The same sin(3π/2) = -1 sign convention is
-                // applied.
-                if (S1 == Support.Fixed || S2 == Support.Fixed)
+                // If either end is fixed and neither end is free, reactions are recomputed from the
+                // propped or fixed-beam formulas in SupportReactions. The same sin(3π/2) = -1 sign
+                // convention is applied.
+                if ((S1 == Support.Fixed || S2 == Support.Fixed) && S1 != Support.Free && S2 != Support.Free)
                 {
                     R1 = 0;
                     R2 = 0;
@@ -2771,14 +2774,14 @@ namespace MelnoNix
                 double[] TempCoords = new double[Coords.Count + 4];
 
                 // The vertical scale uses the absolute peak deflection, so the curve reaches 80%
-                // of the canvas height. An all-zero deflection leaves no scale.
+                // of the canvas height. An all-zero deflection is drawn on the baseline.
                 maxord = MaxYwithXAbs(Coords, ref a, b);
                 HTMLUtil.HTMLConvas(CN, CNW, CNH, "", "", "", Convert.ToString(System.Math.Round(maxord, 2)) + " mm occurs at " + a);
 
                 //Scale Factor,OX
                 SFx = CNW * 0.8 / L;
                 //Scale Factor, OY
-                SFy = 0.8 * CNH / maxord;
+                SFy = maxord == 0 ? 0 : 0.8 * CNH / maxord;
 
 
                 O[1] = 10;
@@ -3019,7 +3022,7 @@ namespace MelnoNix
                         if (variation == LoadorForce.Variation.Increasing)
                         {
                             // Use Equation
-                            CalculateEquationAreaMoments(Magnitude, spread, exponent, Chainage, Math.Round(Interval, 2), ref ShearMag, ref Area, LoadorForce.Variation.Increasing, ref Centroid);
+                            CalculateEquationAreaMoments(Magnitude, spread, exponent, Chainage - StartChainage, Math.Round(Interval, 2), ref ShearMag, ref Area, LoadorForce.Variation.Increasing, ref Centroid);
                             shearElement.Chinage = Chainage + Centroid;
                             shearElement.Shear = ShearMag * Math.Sin(Angle);
                             shearElement.Moment = shearElement.Shear * shearElement.Chinage;
