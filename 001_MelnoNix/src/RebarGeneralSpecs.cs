@@ -285,6 +285,7 @@ namespace MelnoNix
             catch (System.Exception ex)
             {
                 ErrorSystem.TraceService("Error Message : " + ex.Message + ", Form Name : " + this.Name.ToString() + " Method Name : " + System.Reflection.MethodBase.GetCurrentMethod().Name.ToString() + ", Time : " + System.DateTime.Now);
+                PEWizard.wMsgBox("Settings could not be saved. Please check that every value is a valid number.\n" + ex.Message);
 
             }
         }
