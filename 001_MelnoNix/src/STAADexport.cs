@@ -108,7 +108,7 @@ namespace MelnoNix
                             {
                                 FileInfo fi = new FileInfo(sfdStaadFile.FileName);
                                 fi.Delete();
-                                str1 = sfdStaadFile.FileName.Replace(".std", "") + " STAAD Pro Files";
+                                str1 = System.IO.Path.GetDirectoryName(sfdStaadFile.FileName);
                             }
                             catch
                             {
@@ -434,10 +434,9 @@ namespace MelnoNix
                 lblXLeu.Text = Math.Round(drk3.Xup / Convert.ToDouble(lblLeu.Text) * -1, 2).ToString();
                 lblHLeu.Text = Math.Round(drk3.Hup / Convert.ToDouble(lblLeu.Text), 2).ToString();
                 double UpSlope = drk3.UpSlope;
-                // C is 1 for a slope up to 3, 1.2·Z/Le for a slope above 3 up to 17, and 0.36
-                // above 17. In the middle band, 1.2·Z/Le is 1.2·0.3, which is 0.36 whatever Z is,
-                // as long as Le is not rounded.
-                txtC_up.Text = Math.Round(((UpSlope <= 3) ? 1 : ((UpSlope > 3 && UpSlope <= 17) ? (1.2 * Convert.ToDouble(drk3.Z) / Convert.ToDouble(lblLeu.Text)) : 0.36)), 3).ToString();
+                // C is 1 for a slope up to 3, 1.2·Z/L for a slope above 3 up to 17, and 0.36
+                // above 17. In the middle band, L is the slope length shown in txtLu.
+                txtC_up.Text = Math.Round(((UpSlope <= 3) ? 1 : ((UpSlope > 3 && UpSlope <= 17) ? (1.2 * Convert.ToDouble(drk3.Z) / drk3.Lup) : 0.36)), 3).ToString();
 
                 // The downwind side uses the same formulas with theta down and the Xdown and Hdown
                 // values.
@@ -446,7 +445,7 @@ namespace MelnoNix
                 lblLed.Text = Math.Round(drk3.Z / .3, 2).ToString();
                 lblXLed.Text = Math.Round(drk3.Xdown / Convert.ToDouble(lblLed.Text), 2).ToString();
                 lblHLed.Text = Math.Round(drk3.Hdown / Convert.ToDouble(lblLed.Text), 2).ToString();
-                txtC_down.Text = Math.Round((drk3.DownSlope <= 3 ? 1 : (drk3.DownSlope > 3 && drk3.DownSlope <= 17 ? (1.2 * Convert.ToDouble(drk3.Z) / Convert.ToDouble(lblLed.Text)) : 0.36)), 3).ToString();
+                txtC_down.Text = Math.Round((drk3.DownSlope <= 3 ? 1 : (drk3.DownSlope > 3 && drk3.DownSlope <= 17 ? (1.2 * Convert.ToDouble(drk3.Z) / drk3.Ldown) : 0.36)), 3).ToString();
                 //---- Weblnk Code ------//
                 LinkLabel.Link lnk1 = new LinkLabel.Link();
                 lnk1.LinkData = "http://www.iitk.ac.in/nicee/IITK-GSDMA/W02.pdf";
