@@ -203,7 +203,7 @@ namespace MelnoNix
                 {
                     try
                     {
-                        DataRow[] dtrsp = ProESTMDI.ME.dsbuildingDBase.SlabPits.Select("SID=" + v3.SlabID + "AND FID=" + Program.CurrentFloor + "");
+                        DataRow[] dtrsp = ProESTMDI.ME.dsbuildingDBase.SlabPits.Select("SID=" + v3.SlabID + " AND FID=" + Program.CurrentFloor + "");
                         if (dtrsp.Length > 0)
                         {
                             foreach (BuildingDBase.SlabPitsRow SpR in dtrsp)
