@@ -161,8 +161,8 @@ namespace MelnoNix
                         if (!(
                             (ang >= 0 && ang < 45) ||
                             (ang >= 315 && ang < 405) ||
-                            (ang - Math.PI >= 0 && ang - Math.PI < 45) ||
-                            (ang - Math.PI >= 315 && ang - Math.PI < 405)))
+                            (ang - 180 >= 0 && ang - 180 < 45) ||
+                            (ang - 180 >= -45 && ang - 180 < 0)))
                         {
                             // Each side keeps the longest active beam found, not a mean. Beams
                             // whose angle falls in the listed ranges count toward the long side
@@ -233,7 +233,7 @@ namespace MelnoNix
                         fetchd[i] = GARDENIA.UnitSystems.ConvertLength(fetchd[i].value, fetchd[i].Unit, LengthUnits.km);
                         HTMLUtil.WriteHTMLRow("Fetch", "Input", "", fetchd[i].value.ToString(), fetchd[i].Unit.ToString(), "7 for Km");
 
-                        spleveld[i] = (getDevlopedHeightFromFetch(fetchd[i], int.Parse(xMultiEnabled[0].ToString())));
+                        spleveld[i] = (getDevlopedHeightFromFetch(fetchd[i], int.Parse(xMultiEnabled[i].ToString())));
 
                         HTMLUtil.WriteHTMLRow("Development Height", "For Primary Exposure", "", spleveld[i].value.ToString(), "m", "Table 3 of IS 875(3)");
                     }
@@ -268,7 +268,7 @@ namespace MelnoNix
             compLowhigh[1] = compLowhigh[1] + cPf[1];
             compLowhigh[2] = (Math.Abs(coeff[0, 2]) < Math.Abs(coeff[1, 2])) ? coeff[1, 2] : coeff[0, 2];
             compLowhigh[2] = compLowhigh[2] + cPf[0];
-            compLowhigh[3] = (Math.Abs(coeff[0, 3]) < Math.Abs(coeff[1, 1])) ? coeff[1, 3] : coeff[0, 3];
+            compLowhigh[3] = (Math.Abs(coeff[0, 3]) < Math.Abs(coeff[1, 3])) ? coeff[1, 3] : coeff[0, 3];
             compLowhigh[3] = compLowhigh[3] + cPf[1];
             double Rb = 0, S1 = 0, Sp = 0, C1 = 0;
             double[] KaValue = new double[3];
@@ -337,8 +337,8 @@ namespace MelnoNix
                     Vel.value = windBasicMeansSpeed;
                     pd[ctb] = DesignWindPressure(L, B, HVal, Vel, subV, Rb, S1, Sp, C1, KaValue[0]);
 
-                    fWc[0, ctb].value = compLowhigh[0] * pd[ctb].value;
-                    fWc[1, ctb].value = compLowhigh[1] * pd[ctb].value;
+                    fWc[0, ctb].value = compLowhigh[2] * pd[ctb].value;
+                    fWc[1, ctb].value = compLowhigh[3] * pd[ctb].value;
 
                     HTMLUtil.WriteHTMLRow("Pressure on Cladding", "=" + compLowhigh[1] + "*" + pd[ctb].value, "Fwc", (Math.Abs(fWc[0, ctb].value) > Math.Abs(fWc[1, ctb].value) ? fWc[0, ctb].value : fWc[1, ctb].value).ToString(), "kN/m^2", "Cpnet*Pd");
                 }
@@ -793,15 +793,15 @@ namespace MelnoNix
             }
             else if ((TributoryArea > 10 & TributoryArea < 25))
             {
-                // This is a linear form in the area. Example: 20 m² gives 0.9 + 0.4 / 60 × 20 ≈
-                // 1.033.
-                ka = 0.9 + (0.4 / 60 * TributoryArea);
+                // This interpolates linearly from 1 at 10 m² to 0.9 at 25 m². Example: 20 m² gives
+                // 1 - 0.1 / 15 × 10 ≈ 0.933.
+                ka = 1 - (0.1 / 15 * (TributoryArea - 10));
             }
             else if (TributoryArea >= 25 & TributoryArea < 100)
             {
-                // Example: 50 m² gives 0.8 + 0.4 / 300 × 50 ≈ 0.867. Areas of 100 m² or more fall
+                // Example: 50 m² gives 0.9 - 0.1 / 75 × 25 ≈ 0.867. Areas of 100 m² or more fall
                 // through to a flat 0.8.
-                ka = 0.8 + (0.4 / 300 * TributoryArea);
+                ka = 0.9 - (0.1 / 75 * (TributoryArea - 25));
             }
             else
             {
