@@ -87,9 +87,9 @@ namespace UnitsSysLib
             oda.SelectCommand.CommandText = "SELECT * FROM T_D_uTimes"; ;
             oda.Fill(Dsmasters.T_D_uTimes);
 
-            // The output goes to a fixed path rather than SavePath. A new instance reads this data
-            // only if its SavePath points at the same file.
-            Dsmasters.WriteXml(@"D:\UnitsData\UnitSystem\sample\bin\Debug\units\UnitSystem.xml");
+            // The output goes to SavePath, so a new instance built with the same SavePath reads
+            // this data.
+            Dsmasters.WriteXml(SavePath);
             // This always returns 1 when no exception is thrown. A failed query or write surfaces
             // as an exception.
             return 1;
