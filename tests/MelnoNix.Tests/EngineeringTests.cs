@@ -50,6 +50,39 @@ namespace MelnoNix.Tests
         }
 
         [Fact]
+        public void CantileverFixedAtTheRightTakesTheWholeLoadThere()
+        {
+            // 3 m cantilever, free at the left and fixed at the right, 10 kN/m over the whole span.
+            var loads = new List<LoadorForce>
+            {
+                new LoadorForce(10, 0, 3, LoadorForce.Nature.Load, LoadorForce.LoadingPattern.UniformLoad, Down, LoadorForce.Variation.None, .5)
+            };
+            double r1 = 0, r2 = 0;
+            Report(() => RebarBeamAnalysis.BeamAnalysis(3, 230, 450, 25000, loads,
+                RebarBeamAnalysis.Support.Free, RebarBeamAnalysis.Support.Fixed, ref r1, ref r2));
+
+            Assert.Equal(0, r1, 2);
+            Assert.Equal(30, r2, 2);
+        }
+
+        [Fact]
+        public void TriangularLoadAwayFromTheLeftSupportMatchesStatics()
+        {
+            // 6 m span, a load rising from 0 at 3 m to 12 kN/m at 6 m: 18 kN at 5 m, so R1 = 3 kN.
+            var loads = new List<LoadorForce>
+            {
+                new LoadorForce(12, 3, 3, LoadorForce.Nature.Load, LoadorForce.LoadingPattern.TriangularLoad, Down, LoadorForce.Variation.Increasing, 1)
+            };
+            double r1 = 0, r2 = 0;
+            string html = Report(() => RebarBeamAnalysis.BeamAnalysis(6, 230, 450, 25000, loads,
+                RebarBeamAnalysis.Support.Pinned, RebarBeamAnalysis.Support.Pinned, ref r1, ref r2));
+
+            // Shear is zero where 2 u^2 = 3 (u past 3 m): M = 3 (3 + u) - 2 u^3 / 3 = 11.45 kNm.
+            double u = Math.Sqrt(1.5);
+            Assert.Equal(3 * (3 + u) - 2 * u * u * u / 3, Row(html, "Max Sagging Moment"), 0);
+        }
+
+        [Fact]
         public void WindPressureTakesTheTerrainFactorForHeightAndCategory()
         {
             using (new ProESTMDI())
