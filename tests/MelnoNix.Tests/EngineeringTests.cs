@@ -103,6 +103,20 @@ namespace MelnoNix.Tests
                 Assert.Equal(1.40, wind.TerrainFactor(l, new Length { value = 600 }, 1), 9);
             }
         }
+
+        [Fact]
+        public void AreaAveragingFactorFallsFromOneAt10To08At100SquareMetres()
+        {
+            using (new ProESTMDI())
+            using (var wind = new WindLoad())
+            {
+                double ka20 = 0, ka50 = 0;
+                Report(() => { ka20 = wind.AreaAveragingFactor(20); ka50 = wind.AreaAveragingFactor(50); });
+                // IS 875 (3) Table 4: 1.0 at 10 m2, 0.9 at 25 m2, 0.8 at 100 m2, linear between.
+                Assert.Equal(1 - 0.1 * 10 / 15, ka20, 9);
+                Assert.Equal(0.9 - 0.1 * 25 / 75, ka50, 9);
+            }
+        }
             /// <summary>HTMLUtil's file writer is reached from within the program or a derived class.</summary>
         private class Html : HTMLUtil
         {
