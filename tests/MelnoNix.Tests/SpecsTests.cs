@@ -59,6 +59,26 @@ namespace MelnoNix.Tests
         }
 
         [Fact]
+        public void GeneralSpecsSaveOfAValueThatIsNoNumberWarnsAndKeepsTheDialogOpen()
+        {
+            string told = null;
+            var answer = PEWizard.Show;
+            PEWizard.Show = (text, caption, buttons, icon) => { told = text; return DialogResult.OK; };
+            try
+            {
+                using (var f = new RebarGeneralSpecs())
+                {
+                    f.Show();
+                    Find<TextBox>(f, "txt_Tensile").Text = "three";
+                    Find<Button>(f, "btnSave").PerformClick();
+                    Assert.True(f.Visible);
+                }
+            }
+            finally { PEWizard.Show = answer; }
+            Assert.StartsWith("Settings could not be saved.", told);
+        }
+
+        [Fact]
         public void DevelopmentLengthIsTheIS456Figure()
         {
             // Ld = phi * 0.87 fy / (4 tau_bd): 20 * 0.87 * 415 / (4 * 1.2) = 1504 mm for plain
