@@ -50,6 +50,20 @@ namespace MelnoNix.Tests
         }
 
         [Fact]
+        public void LoadStartingBetweenGridPointsIsAppliedToItsEnd()
+        {
+            // 10 kN/m from 0.05 to 3.95 m on a 4 m span: 19.5 x 2 - 10 x 1.95^2 / 2 = 19.99 kNm.
+            var loads = new List<LoadorForce>
+            {
+                new LoadorForce(10, 0.05, 3.9, LoadorForce.Nature.Load, LoadorForce.LoadingPattern.UniformLoad, Down, LoadorForce.Variation.None, .5)
+            };
+            double r1 = 0, r2 = 0;
+            string html = Report(() => RebarBeamAnalysis.BeamAnalysis(4, 230, 450, 25000, loads,
+                RebarBeamAnalysis.Support.Pinned, RebarBeamAnalysis.Support.Pinned, ref r1, ref r2));
+            Assert.Equal(19.99, Row(html, "Max Sagging Moment"), 1);
+        }
+
+        [Fact]
         public void CantileverFixedAtTheRightTakesTheWholeLoadThere()
         {
             // 3 m cantilever, free at the left and fixed at the right, 10 kN/m over the whole span.
