@@ -182,12 +182,12 @@ Partial Public Class RCDesign
                         Next j
 
                         new2 = j - 1
-                        ' Walks about LengthOfSpread / Interval grid points from the start and
-                        ' stops once past the end of the spread. Each call gets the width to the
-                        ' next grid point as its strip length.
-                        For j = new2 To CInt(loads(f).LengthOfSpread / Interval - 1 + new2)
+                        ' Walks the grid points from the start and stops at the end of the
+                        ' spread. Each call gets the width to the next grid point as its strip
+                        ' length.
+                        For j = new2 To XPositions.Count - 2
                             NewPosition = CType(XPositions(j), Double)
-                            If NewPosition <= loads(f).Location + loads(f).LengthOfSpread Then
+                            If NewPosition < loads(f).Location + loads(f).LengthOfSpread Then
                                 CalculateLocationShears(CType(NewPosition, Double), LoadorForce.Nature.Load, LoadorForce.Rotation.CCW, loads(f).Pattern, loads(f).Rate, loads(f).Magnitude, loads(f).Direction, loads(f).LengthOfSpread, loads(f).Exponent, CType(XPositions(j + 1) - XPositions(j), Double), InterSectionLookUp, XPositions, CType(loads(f).Location, Double))
                             Else
                                 Exit For
