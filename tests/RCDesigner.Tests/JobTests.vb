@@ -203,6 +203,24 @@ Public Class JobTests
     End Sub
 
     <Fact>
+    Public Sub BeamAnalysisAppliesALoadStartingBetweenGridPointsToItsEnd()
+        ' 10 kN/m from 0.05 to 3.95 m on a 4 m pinned beam: 19.5 kN at each end, and
+        ' 19.5 x 2 - 10 x 1.95^2 / 2 = 19.99 kNm at mid-span.
+        Dim loads As New List(Of LoadorForce)
+        loads.Add(New LoadorForce(10, 0.05, 3.9, LoadorForce.Nature.Load, LoadorForce.LoadingPattern.UniformLoad, 2 * Math.Atan(1), LoadorForce.Variation.None, 0))
+        Dim r1, r2 As Double
+        Dim sf As New List(Of Double), bm As New List(Of Double), df As New List(Of Double)
+        RCDesign.BeamAnalysis(4, 1, 0.15, 25000000.0, loads, RCDesign.Support.Pinned, RCDesign.Support.Pinned, r1, r2, sf, bm, df, False)
+
+        Dim maxBM As Double
+        For i As Integer = 1 To bm.Count - 1 Step 2
+            maxBM = Math.Max(maxBM, Math.Abs(bm(i)))
+        Next
+        Assert.InRange(maxBM, 19.9, 20.0)
+        Assert.Equal(0, sf(sf.Count - 1), 6)
+    End Sub
+
+    <Fact>
     Public Sub DxfWritesBoxAndStairCase()
         Dim dir As String = NewDir()
         Dim p As New RCDesignProperties
