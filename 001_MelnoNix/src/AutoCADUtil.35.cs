@@ -324,9 +324,9 @@ namespace MelnoNix
             }
             catch
             {
-                cir1.Delete();
-                reg.Delete();
-                app3dPoly.Delete();
+                if (cir1 != null) cir1.Delete();
+                if (reg != null) reg.Delete();
+                if (app3dPoly != null) app3dPoly.Delete();
             }
         }
         /// <summary>
@@ -358,9 +358,9 @@ namespace MelnoNix
             }
             catch
             {
-                cir1.Delete();
-                reg.Delete();
-                app3dPoly.Delete();
+                if (cir1 != null) cir1.Delete();
+                if (reg != null) reg.Delete();
+                if (app3dPoly != null) app3dPoly.Delete();
             }
         }
         /// <summary>
