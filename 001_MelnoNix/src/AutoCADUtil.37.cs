@@ -456,7 +456,7 @@ namespace MelnoNix
                         NumbersOfBars = NumbersOfBars + (int)Math.Round((Bar2 - Bar1) / BarSpacing, 0) + 1;
 
                         // tor bars
-                        BarSpacing = MinimumStirrupDiaAndSpacing(Height - CoverMain - 0.5 * MainBarDia)/1000 * SF;
+                        BarSpacing = MinimumStirrupDiaAndSpacing((Height - CoverMain - 0.5 * MainBarDia) / SF * 1000)/1000 * SF;
                         // TorBarsStart and TorBarsEnd are both 0 here, so this term always adds
                         // exactly 1.
                         NumbersOfBars = NumbersOfBars + (int)Math.Round((TorBarsEnd - TorBarsStart) / BarSpacing, 0) + 1;
