@@ -574,7 +574,7 @@ namespace MelnoNix
 
 
                     // Section 3
-                    SSlablDia = MinimumStirrupDiaAndSpacing(Height - CoverMain - 0.5 * MainBarDia) / 1000 * SF;
+                    SSlablDia = MinimumStirrupDiaAndSpacing((Height - CoverMain - 0.5 * MainBarDia) / SF * 1000) / 1000 * SF;
 
                     // The middle zone runs from the last left stirrup (ee) to the first right
                     // stirrup (es). If the left and right zones overlap, es - ee is negative and
