@@ -1834,10 +1834,10 @@ namespace MelnoNix
                 // Same anchorage formula as the shorter overload, but using the spec's main bar
                 // size in millimetres.
                 DG = Di * Math.Round(BarDia * 0.87 * laBarStr / 4 / (1.6 * laBondStr), 0) / 1000;
-                // Bars across the landing width at the main spacing. Worked case: 1.2/0.15 gives
+                // Bars across the flight width at the main spacing. Worked case: 1.2/0.15 gives
                 // 8. A zero spacing gives Infinity or NaN, Convert.ToInt32 throws
                 // OverflowException, and 3 is used.
-                try { nBars = Convert.ToInt32(SLW / mSp); }
+                try { nBars = Convert.ToInt32(WSW / mSp); }
                 catch { nBars = 3; }
                 qsBarDia = Convert.ToString(BarDia);
                 // The spacing is shown in millimetres. A bar size of 10 and a spacing of 0.15
