@@ -139,6 +139,21 @@ namespace MelnoNix.Tests
         }
 
         [Fact]
+        public void BrowsingADxfKeepsEachBoundaryCornerAtZeroInItsOwnSlot()
+        {
+            // A 10 x 8 site from the origin on layer BOUNDARY, then a line on another layer.
+            var dxf = new List<string> { "0", "SECTION", "2", "ENTITIES", "0", "POLYLINE", "8", "BOUNDARY", "66", "1" };
+            foreach (string[] v in new[] { new[] { "0.0", "0.0" }, new[] { "10.0", "0.0" }, new[] { "10.0", "8.0" }, new[] { "0.0", "8.0" } })
+                dxf.AddRange(new[] { "0", "VERTEX", "8", "BOUNDARY", "10", v[0], "20", v[1], "30", "0.0" });
+            dxf.AddRange(new[] { "0", "SEQEND", "0", "LINE", "8", "WALL", "10", "1.0", "20", "1.0", "11", "2.0", "21", "1.0", "0", "ENDSEC", "0", "EOF" });
+            string path = Path.Combine(Path.GetTempPath(), "melnonix_boundary" + Guid.NewGuid().ToString("N") + ".dxf");
+            File.WriteAllLines(path, dxf);
+            Assert.True(DxfReader.Read(path, true));
+            File.Delete(path);
+            Assert.Equal(new double[] { 0, 0, 10, 0, 10, 8, 0, 8 }, ImportFromDXF.BoundaryPoint);
+        }
+
+        [Fact]
         public void AStoreyAddedInTheStoreysGridStandsOnTheCapturedOneAndCopyUpFillsItAtItsLevels()
         {
             WithMainWindow(mdi =>
