@@ -1,6 +1,7 @@
 using System;
 using System.Data;
 using System.IO;
+using System.Windows.Forms;
 using Autodesk.AutoCAD.Interop;
 using Autodesk.AutoCAD.Interop.Common;
 using Xunit;
@@ -55,6 +56,35 @@ namespace MelnoNix.Tests
             {
                 ProESTMDI.strApplicationPath = saved;
                 Program.objACAD = null;
+            }
+        }
+
+        [Fact]
+        public void CloseWhoseSaveFailsKeepsTheProjectOpen()
+        {
+            var ask = PEWizard.Show;
+            // Yes to close and to save, OK to the box that tells the save failed.
+            PEWizard.Show = (m, c, b, i) => b == MessageBoxButtons.OK ? DialogResult.OK : DialogResult.Yes;
+            try
+            {
+                using (var mdi = new ProESTMDI())
+                {
+                    mdi.Show();
+                    BuildingDBase.FDRow fd = mdi.dsbuildingDBase.FD.NewFDRow();
+                    fd.FN = "Ground";
+                    mdi.dsbuildingDBase.FD.AddFDRow(fd);
+                    mdi.ShowBuildingWindow();
+                    // The project's folder is not there, so the save fails.
+                    mdi.SavePath = Path.Combine(Path.GetTempPath(), "melnonix-" + Guid.NewGuid().ToString("N"), "Tower.3rb");
+                    BuildingDBase building = mdi.dsbuildingDBase;
+                    MainMenu.Click(mdi, "Project > Close");
+                    Assert.Same(building, mdi.dsbuildingDBase);
+                    Assert.True(mdi.dsbuildingDBase.HasChanges());
+                }
+            }
+            finally
+            {
+                PEWizard.Show = ask;
             }
         }
     }
