@@ -88,7 +88,7 @@ Partial Public Class RCDesign
             D.Value = Round(Sqrt(2 * (Hypot.Value ^ 2)) - m_bar.Value / 2, 2)
 
             'Max crack width
-            Wcr(0).Value = Round((3 * D.Value * epsilon_m) / (1 + (2 * D.Value - RC.dc.Value) / (Depth.Value - _Xumax.Value)), 3)
+            Wcr(0).Value = Round((3 * D.Value * epsilon_m) / (1 + 2 * (D.Value - RC.dc.Value) / (Depth.Value - _Xumax.Value)), 3)
             If WriteToFile = True Then
                 WriteHtmlRow("Eff cover corner", "=" & RC.dc.Value & "+" & m_bar.Value & "/ 2", "effCover", _
                             Hypot.Value, "mm", _
@@ -96,20 +96,20 @@ Partial Public Class RCDesign
                 WriteHtmlRow("Dist surface of bar ", "=Sqrt(2 * " & Hypot.Value & "^ 2)-" & m_bar.Value & " / 2", "acr", _
                             D.Value, "mm", _
                             "Sqrt(2 * effCover ^ 2) - m_bar / 2")
-                Formula = "=3 *" & D.Value & "*" & epsilon_m & "/ (1 + (2 *" & D.Value & "-" & RC.dc.Value & ")/(" & Depth.Value & "-" & _Xumax.Value & "))"
+                Formula = "=3 *" & D.Value & "*" & epsilon_m & "/ (1 + 2 * (" & D.Value & "-" & RC.dc.Value & ")/(" & Depth.Value & "-" & _Xumax.Value & "))"
                 WriteHtmlRow("Crack width at mid span bottom corner", Formula, "Wcr", _
                             Math.Round(Wcr(0).Value, 4), "mm", _
                             " Annex-F of IS 456")
             End If
 
             ' This overwrites the corner acr, so it must follow Wcr(0) and its report row. With
-            ' acr equal to dc, the denominator reduces to 1 + dc/(Dg - Xu).
+            ' acr equal to dc, the denominator reduces to 1.
             D.Value = RC.dc.Value   'Dist of side face = Effective cover
-            Wcr(1).Value = Round((3 * D.Value * epsilon_m) / (1 + (2 * D.Value - RC.dc.Value) / (Depth.Value - _Xumax.Value)), 3)
+            Wcr(1).Value = Round((3 * D.Value * epsilon_m) / (1 + 2 * (D.Value - RC.dc.Value) / (Depth.Value - _Xumax.Value)), 3)
             If WriteToFile = True Then
                 WriteHtmlRow("Dist surface of bar", "=" & RC.dc.Value, "dc", _
                             RC.dc.Value, "mm", "= dc")
-                Formula = "=3 *" & D.Value & "*" & epsilon_m & "/ (1 + (2 *" & D.Value & "-" & RC.dc.Value & ")/(" & Depth.Value & "-" & _Xumax.Value & "))"
+                Formula = "=3 *" & D.Value & "*" & epsilon_m & "/ (1 + 2 * (" & D.Value & "-" & RC.dc.Value & ")/(" & Depth.Value & "-" & _Xumax.Value & "))"
                 WriteHtmlRow("Crack width at mid span soffit", Formula, "Wcr", _
                             Math.Round(Wcr(1).Value, 3), "mm", " Annex-F of IS 456")
             End If
