@@ -366,6 +366,8 @@ Partial Public Class RCDesign
         bw.value = bf.value
         If WriteToFile Then WriteHtmlRow("Cracking moment", "=" & fcr.value & "*" & Igr.value & "/ ((" & d.value & "+" & dc.value & ") / 2)", "Mr", Round(Mr.value, 0), "", "")
         ' Ms must be non-zero.
+        Xur.value = Xu.value
+        ZR.value = d.value - Xur.value / 3
         Ieff.value = Ir.value / (1.2 - Mr.value / Ms.value * (ZR.value / d.value) * (1.0# - Xur.value / d.value) * (bw.value / bf.value))
         tempI.value = MomCon / (Ec.value * Ieff.value)
         tempI.Unit = d.Unit
