@@ -86,6 +86,8 @@ Public Class JobTests
         Assert.Equal("Min", ties(1).Remarks)
         Dim html As String = File.ReadAllText(dir & "BEAM B1 DESIGN IS 456.html")
         Assert.Contains("2L8mm @259c/c", html)
+        ' At the soffit acr is the cover, so IS 456 F-1 gives 3 x 25 x 0.00341 / 1 = 0.256 mm.
+        Assert.Matches("Crack width at mid span soffit</TD><TD>[^<]*</TD><TD>Wcr</TD><TD>=</TD><TD>0.256</TD>", html)
         Assert.EndsWith("</HTML>", html.TrimEnd())
     End Sub
 
