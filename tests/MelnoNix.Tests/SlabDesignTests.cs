@@ -86,6 +86,9 @@ namespace MelnoNix.Tests
                 // Every panel goes into the one file, with the loads its row holds.
                 Assert.Equal(4, System.Text.RegularExpressions.Regex.Matches(html, @"DESIGN OF SLAB \(Panel Reference: 0[1-4]\)").Count);
                 Assert.Contains("=250/1000*25", html);
+                // Where the minimum steel (0.15 % of 1000 x 234 = 351 mm2) already resists the moment,
+                // it is the steel: 8 mm bars at 1000 / (351 / 50.3) = 143, to 150.
+                Assert.Contains("Provide #8@150</td>", html);
             }
             finally
             {
