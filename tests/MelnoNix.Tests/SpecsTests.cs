@@ -137,6 +137,28 @@ namespace MelnoNix.Tests
         }
 
         [Fact]
+        public void DuctileDetailingSaveAfterResetKeepsTheEdit()
+        {
+            var ask = PEWizard.Show;
+            PEWizard.Show = (m, c, b, i) => DialogResult.Yes;
+            try
+            {
+                using (var f = new DuctileDetailing())
+                {
+                    f.Show();
+                    Find<Button>(f, "btnReset").PerformClick();
+                    Find<TextBox>(f, "txtC_LeastDim").Text = "250";
+                    Find<Button>(f, "btnSave").PerformClick();
+                }
+            }
+            finally
+            {
+                PEWizard.Show = ask;
+            }
+            Assert.Equal(250.0, NextStart().DuctileDetailingColumns[0].LeastDim);
+        }
+
+        [Fact]
         public void LoadDialogsShowTheTableTheirKindNames()
         {
             using (var f = new LiveLoadsDetails(LiveLoadsDetails.LLoad.Roofs))
