@@ -1,7 +1,6 @@
 ''' <summary>
-''' One load on a beam. The area and centroid of an equation load are computed only in the
-''' constructor, so later changes to Magnitude, LengthOfSpread, Exponent or Rate do not reach
-''' LoadVector or CenterOfGravity for that pattern.
+''' One load on a beam. The area and centroid of an equation load are computed in the
+''' constructor and again whenever Magnitude, LengthOfSpread, Exponent or Rate is set.
 ''' </summary>
 <Serializable()>
 Public Class LoadorForce
@@ -31,6 +30,7 @@ Public Class LoadorForce
         End Get
         Set(ByVal value As Double)
             _Magnitude = value
+            CalculateEquationAreaMomentsGross()
         End Set
     End Property
     Private _Location As Double
@@ -50,6 +50,7 @@ Public Class LoadorForce
         End Get
         Set(ByVal value As Double)
             _LengthOfSpread = value
+            CalculateEquationAreaMomentsGross()
         End Set
     End Property
     Private _Nature As Nature
@@ -98,6 +99,7 @@ Public Class LoadorForce
         End Get
         Set(ByVal value As Variation)
             _Variation = value
+            CalculateEquationAreaMomentsGross()
         End Set
     End Property
     Private _Exponent As Double
@@ -108,6 +110,7 @@ Public Class LoadorForce
         End Get
         Set(ByVal value As Double)
             _Exponent = value
+            CalculateEquationAreaMomentsGross()
         End Set
     End Property
 
