@@ -17,8 +17,9 @@ namespace MelnoNix.Tests
             public static bool Read(string path, bool isBrowse) { return ReadDXFFile(path, isBrowse); }
         }
 
-        // A DXF plan imported and captured by the wizard's first four steps: one storey.
-        private static void CaptureBay()
+        // A DXF plan imported and captured by the wizard's first four steps: one storey. The
+        // column at 5,4 may get arcs of the given bulge for its second and fourth sides.
+        private static void CaptureBay(double bulge = 0)
         {
             // Four 0.5 x 0.5 columns at the corners of a 5 x 4 bay, on layer COL.
             var dxf = new List<string> { "0", "SECTION", "2", "ENTITIES" };
@@ -46,6 +47,12 @@ namespace MelnoNix.Tests
             File.Delete(path);
             Program.objACAD = new AcadApplication();
             ImportFromDXF.DrawImported(Program.objACAD);
+            if (bulge != 0)
+            {
+                AcadLWPolyline column = Program.objACAD.ActiveDocument.ModelSpace.Cast<AcadEntity>().OfType<AcadLWPolyline>().Single(p => ((double[])p.Coordinates)[0] == 4.75 && ((double[])p.Coordinates)[1] == 3.75);
+                column.SetBulge(1, bulge);
+                column.SetBulge(3, bulge);
+            }
             // The floor's window: top left, then bottom right.
             AcadPicks.AddPoint(-2, 6);
             AcadPicks.AddPoint(7, -2);
@@ -136,6 +143,19 @@ namespace MelnoNix.Tests
                 InputBox.Ask = ask;
                 if (Directory.Exists(dir)) Directory.Delete(dir, true);
             }
+        }
+
+        // A column whose first side is straight and second an arc: its X-Lines are laid, the
+        // later columns too, and each row and column line of the bay is named once.
+        [Fact]
+        public void ACurvedColumnIsCapturedWithTheBaysRowsAndColumns()
+        {
+            WithMainWindow(mdi =>
+            {
+                CaptureBay(0.2);
+                Assert.Equal(4, mdi.dsbuildingDBase.PLINE.Count(r => r.Cat == "Column"));
+                Assert.Equal(new[] { "ALL", "C01", "C02", "R01", "R02" }, mdi.dsbuildingDBase.RfLines.Select(r => (string)r["C0"]).OrderBy(n => n));
+            });
         }
 
         [Fact]
