@@ -360,6 +360,33 @@ namespace MelnoNix.Tests
         }
 
         [Fact]
+        public void TwoRailingsKeepEachItsOwnPostProfile()
+        {
+            var savedAsk = InputBox.Ask;
+            InputBox.Ask = (prompt, title, answer) => new InputBoxResult { ReturnCode = DialogResult.OK, Text = "R1" };
+            DrawsOnStep("none", null);
+            SetOnScreenWindow();
+            try
+            {
+                // Members > Add Railing twice: two paths, each with one Normal profile.
+                foreach (double y in new[] { 0.0, 10 })
+                {
+                    AcadPicks.AddEntity(Outline(0, y, 4, y));
+                    AcadPicks.AddEntity(Outline(0, 0, 0.05, 0, 0.05, 0.05, 0, 0.05));
+                    MenuAnsweringDialogs("Members > Add Railing");
+                }
+            }
+            finally
+            {
+                InputBox.Ask = savedAsk;
+            }
+            // 3D Model > Railing: the second railing's profile does not pile onto the first one's posts.
+            Menu("3D Model > Railing");
+            AcadBlockReference[] posts = Acad.ActiveDocument.ModelSpace.Cast<AcadEntity>().OfType<AcadBlockReference>().ToArray();
+            Assert.All(posts, b => Assert.Single(Acad.ActiveDocument.Blocks.Item(b.Name).Cast<AcadEntity>().OfType<Acad3DSolid>()));
+        }
+
+        [Fact]
         public void StaircaseRailingPutsAStepAndAPostOnEveryRiserOfTheChosenFlight()
         {
             Program.CurrentFloor = ground.ID.ToString();
