@@ -158,6 +158,49 @@ namespace MelnoNix.Tests
             });
         }
 
+        // Step 5 (external walls) on a storey whose beams step was skipped: the failure is told and
+        // the step stays, to be run again or skipped.
+        [Fact]
+        public void AFailedExternalWallsStepIsToldAndStays()
+        {
+            var show = PEWizard.Show;
+            string said = "";
+            PEWizard.Show = (m, t, b, i) =>
+            {
+                said += m + "\n";
+                if (m.Contains("Current Step: Draw closed polylines"))
+                {
+                    AcadLWPolyline outline = Program.objACAD.ActiveDocument.ModelSpace.AddLightWeightPolyline(new double[] { 0, 0, 5, 0, 5, 4, 0, 4 });
+                    outline.Closed = true;
+                    outline.Layer = "AEC_ScratchPad";
+                }
+                return b == MessageBoxButtons.YesNo ? (m.StartsWith("Click Yes to draw") ? DialogResult.Yes : DialogResult.No) : DialogResult.OK;
+            };
+            try
+            {
+                using (var mdi = new ProESTMDI())
+                {
+                    Program.objACAD = new AcadApplication();
+                    AcadPicks.AddPoint(-2, 6);
+                    AcadPicks.AddPoint(7, -2);
+                    var wizard = new StandardDWGWizard();
+                    MethodInfo next = typeof(StandardDWGWizard).GetMethod("btnNext_Click", BindingFlags.NonPublic | BindingFlags.Instance);
+                    next.Invoke(wizard, new object[] { null, EventArgs.Empty });
+                    // Skip, three times: to step 5.
+                    for (int k = 0; k < 3; k++)
+                        typeof(StandardDWGWizard).GetMethod("NextStep", BindingFlags.NonPublic | BindingFlags.Instance).Invoke(wizard, null);
+                    next.Invoke(wizard, new object[] { null, EventArgs.Empty });
+                    Assert.Contains("The step was not completed", said);
+                    Assert.StartsWith("Step 5 ", wizard.Controls.OfType<Label>().First().Text);
+                }
+            }
+            finally
+            {
+                PEWizard.Show = show;
+                Program.objACAD = null;
+            }
+        }
+
         [Fact]
         public void BrowsingADxfKeepsEachBoundaryCornerAtZeroInItsOwnSlot()
         {
