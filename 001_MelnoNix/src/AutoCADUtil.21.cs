@@ -86,8 +86,8 @@ namespace MelnoNix
                 IAcadLine initlaL = null;
                 GetAcadStatus(ref objACAD);
                 Top_View(ref objACAD);
-                // Layers.Item throws when the layer is absent. The outer catch then ends the
-                // method with nothing done.
+                // Layers.Item throws when the layer is absent. The outer catch then passes it to
+                // the caller with nothing done.
                 objACAD.ActiveDocument.ActiveLayer = objACAD.ActiveDocument.Layers.Item("AEC_IntWallCL");
                 // The -4 "<Or"/"Or>" pairs bracket alternatives, and the two groups are ANDed.
                 // Group 8 (layer) must be either wall centre-line layer, and group 0 (entity type)
@@ -287,7 +287,7 @@ namespace MelnoNix
                 {
                 }
             }
-            catch { }
+            catch { throw; }
         }
 
         /// <summary>
