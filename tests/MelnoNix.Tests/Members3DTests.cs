@@ -428,7 +428,12 @@ namespace MelnoNix.Tests
             object lo, hi;
             posts[3].GetBoundingBox(out lo, out hi);
             Assert.Equal(new[] { 3.0, 0.0, 1.0 }, new[] { Math.Round(((double[])lo)[0] + 0.025, 6), Math.Round(((double[])lo)[2], 6), Math.Round(((double[])hi)[2], 6) });
-            Assert.Equal(0.1 * 0.05 * 4, made.Except(posts).Single().Volume, 6);
+            // The bottom rail and the top rail, each swept along the 4 long path at its height.
+            Acad3DSolid[] rails = made.Except(posts).ToArray();
+            Assert.Equal(2, rails.Length);
+            Assert.All(rails, r => Assert.Equal(0.1 * 0.05 * 4, r.Volume, 6));
+            rails[1].GetBoundingBox(out lo, out hi);
+            Assert.Equal(new[] { 0.95, 1.0 }, new[] { Math.Round(((double[])lo)[2], 6), Math.Round(((double[])hi)[2], 6) });
         }
 
         [Fact]
