@@ -413,7 +413,7 @@ namespace MelnoNix
                              DataView dvSLAB = ProESTMDI.ME.dsbuildingDBase.SLAB.DefaultView;
                              // This sets the RowFilter on the shared DefaultView, so the filter
                              // stays in place after this method for any other user of that view.
-                             dvSLAB.RowFilter = "FID='" + drF.ID + "' and Cat='SLAB' and ACT=1";
+                             dvSLAB.RowFilter = "FID='" + drF.ID + "' and Cat='SLAB' and ACT=true";
                              foreach (DataRowView SLAB in dvSLAB)
                              {
                                  BuildingDBase.SLABRow drSLAB = ProESTMDI.ME.dsbuildingDBase.SLAB.FindByID(Convert.ToInt32(SLAB["ID"]));
