@@ -456,7 +456,7 @@ namespace MelnoNix
                         // following rows group under it.
                         BarBendingScheduleOutputs.BBSStairCaseBars(Flights.FDRow.FN.ToString(),
                             Flights.GP.ToString() + "(FLIGHT@2)", "#" + barDesig + "@" + barMark, "Bottom Main Crank",
-                            dBar * 1000.0, nBars, baFlight1, 1);
+                            dBarDBS, nBars, baFlight1, 1);
 
                         RotateObjAbtXYZAxes2D(ref baLS, true);
                         baLS = TerrainLib.MathFunctions.Convert3Dto2DCoordinates(baLS);
@@ -464,7 +464,7 @@ namespace MelnoNix
                         ReverseCoords(baLS, ref baLS1);
                         BarBendingScheduleOutputs.BBSStairCaseBars("", "",
                             "#" + barDesig + "@" + barMark, "End Landing Crank",
-                            dBar * 1000.0, nBars, baLS1, 1);
+                            dBarDBS, nBars, baLS1, 1);
 
                         RotateObjAbtXYZAxes2D(ref baLE, true);
                         baLE = TerrainLib.MathFunctions.Convert3Dto2DCoordinates(baLE);
@@ -472,7 +472,7 @@ namespace MelnoNix
                         ReverseCoords(baLE, ref baLE1);
                         BarBendingScheduleOutputs.BBSStairCaseBars("", "",
                             "#" + barDesig + "@" + barMark, "Start Landing Crank",
-                            dBar * 1000.0, nBars, baLE1, 1);
+                            dBarDBS, nBars, baLE1, 1);
 
                         RotateObjAbtXYZAxes2D(ref baLBlS, true);
                         baLBlS = TerrainLib.MathFunctions.Convert3Dto2DCoordinates(baLBlS);
@@ -480,12 +480,12 @@ namespace MelnoNix
                         ReverseCoords(baLBlS, ref baLBlS1);
                         BarBendingScheduleOutputs.BBSStairCaseBars("", "",
                             "#" + barDesig + "@" + barMark, "Start Landing Additional",
-                            dBar * 1000.0, nBars, baLBlS1, 1);
+                            dBarDBS, nBars, baLBlS1, 1);
 
                         //Write Distribution bars
                         BarBendingScheduleOutputs.BBSStairCaseBars("", "",
                             "", "Distribution Bars",
-                            8.0, nBarsTotal, xxyyzz, 1);
+                            dBar * 1000.0, nBarsTotal, xxyyzz, 1);
                     }
                     #endregion
                 }
@@ -761,7 +761,7 @@ namespace MelnoNix
                         ReverseCoords(baMainLDST, ref baMainLDST0);
                         BarBendingScheduleOutputs.BBSStairCaseBars(Flights.FDRow.FN.ToString(),
                             Flights.GP.ToString() + "(FLIGHT@1)", "#" + barDesig + "@" + barMark, "Bottom Main Crank",
-                            dBar * 1000.0, nBars, baMainLDST0, 1);
+                            dBarDBS, nBars, baMainLDST0, 1);
 
                         RotateObjAbtXYZAxes2D(ref baFlightL, false);
                         baFlightL = TerrainLib.MathFunctions.Convert3Dto2DCoordinates(baFlightL);
@@ -769,7 +769,7 @@ namespace MelnoNix
                         ReverseCoords(baFlightL, ref baFlightL0);
                         BarBendingScheduleOutputs.BBSStairCaseBars("", "",
                             "#" + barDesig + "@" + barMark, "End Landing Crank",
-                            dBar * 1000.0, nBars, baFlightL0, 1);
+                            dBarDBS, nBars, baFlightL0, 1);
 
                         RotateObjAbtXYZAxes2D(ref baFlightR, false);
                         baFlightR = TerrainLib.MathFunctions.Convert3Dto2DCoordinates(baFlightR);
@@ -777,7 +777,7 @@ namespace MelnoNix
                         ReverseCoords(baFlightR, ref baFlightR0);
                         BarBendingScheduleOutputs.BBSStairCaseBars("", "",
                             "#" + barDesig + "@" + barMark, "Start Landing Crank",
-                            dBar * 1000.0, nBars, baFlightR0, 1);
+                            dBarDBS, nBars, baFlightR0, 1);
 
                         RotateObjAbtXYZAxes2D(ref baFlightM, false);
                         baFlightM = TerrainLib.MathFunctions.Convert3Dto2DCoordinates(baFlightM);
@@ -785,12 +785,12 @@ namespace MelnoNix
                         ReverseCoords(baFlightM, ref baFlightM0);
                         BarBendingScheduleOutputs.BBSStairCaseBars("", "",
                             "#" + barDesig + "@" + barMark, "Start Landing Additional",
-                            dBar * 1000.0, nBars, baFlightM0, 1);
+                            dBarDBS, nBars, baFlightM0, 1);
 
                         //Write Distribution bars
                         BarBendingScheduleOutputs.BBSStairCaseBars("", "",
                             "", "Distribution Bars",
-                            8.0, nBarsTotal, xxyyzz, 1);
+                            dBar * 1000.0, nBarsTotal, xxyyzz, 1);
                     }
                     #endregion
                 }
