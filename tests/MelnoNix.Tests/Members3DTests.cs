@@ -230,7 +230,7 @@ namespace MelnoNix.Tests
         // A modal dialog the job opens, answered with OK once it is up, as the user would. A timer,
         // not Application.Idle: idle may come once before the dialog is up, and then nothing wakes
         // the dialog's loop again, so the test waited for ever; the ticks go on till it is closed.
-        private void MenuAnsweringDialogs(string item)
+        private void MenuAnsweringDialogs(string item, Action<Form> fill = null)
         {
             using (var answer = new System.Windows.Forms.Timer { Interval = 50 })
             {
@@ -238,7 +238,10 @@ namespace MelnoNix.Tests
                 {
                     foreach (Form f in Application.OpenForms.Cast<Form>().ToArray())
                         if (f is ValueDialog && f.Visible)
+                        {
+                            fill?.Invoke(f);
                             f.DialogResult = DialogResult.OK;
+                        }
                 };
                 answer.Start();
                 Menu(item);
@@ -406,6 +409,26 @@ namespace MelnoNix.Tests
             AcadBlockReference[] posts = blocks.Where(b => b.Name == "Railing").ToArray();
             Assert.Equal(21, posts.Length);
             Assert.Equal(flight.FW / 2 - 0.05, ((double[])posts[0].InsertionPoint)[0], 6);
+        }
+
+        [Fact]
+        public void StaircaseRailingAtOneIntervalPutsAPostOnEverySecondRiserAndStillDrawsEveryStep()
+        {
+            Program.CurrentFloor = ground.ID.ToString();
+            AcadPicks.AddEntity(Acad.ActiveDocument.ModelSpace.AddLine(new double[] { 0, 0, 0 }, new double[] { 4.2, 0, 0 }));
+            AutoCADUtil.AddStairCase(ref Program.objACAD, ground);
+            BuildingDBase.StairCaseRow flight = ds.StairCase.Single();
+            DrawsOnStep("none", null);
+            AcadPicks.AddEntity(Outline(0, 0, 0.05, 0, 0.05, 0.05, 0, 0.05));
+            // As above, with the railing "One interval".
+            MenuAnsweringDialogs("Members > Add Staircase Railing", f => { if (f is StairCase) f.Controls.Cast<Control>().SelectMany(c => c.Controls.Cast<Control>()).OfType<ComboBox>().Last().SelectedIndex = 1; });
+            AcadBlockReference[] blocks = Acad.ActiveDocument.ModelSpace.Cast<AcadEntity>().OfType<AcadBlockReference>().ToArray();
+            Assert.Equal(21, blocks.Count(b => b.Name == flight.SCN));
+            double[][] posts = blocks.Where(b => b.Name == "Railing").Select(b => (double[])b.InsertionPoint).ToArray();
+            Assert.Equal(11, posts.Length);
+            // The eleventh post stands twenty treads along and twenty risers up from the first.
+            Assert.Equal(20 * flight.T, posts[10][0] - posts[0][0], 3);
+            Assert.Equal(20 * flight.R, posts[10][2] - posts[0][2], 3);
         }
 
         [Fact]
