@@ -128,7 +128,7 @@ Public Class JobTests
         Assert.Contains("context.bezierCurveTo(", html)
     End Sub
 
-    ' The inputs AutoCADUtil.57 (001) gives: a flight of 10 steps rising 1.5 m over 3 m, 1.2 m wide.
+    ' The inputs AutoCADUtil.StairCaseDesign (001) gives: a flight of 10 steps rising 1.5 m over 3 m, 1.2 m wide.
     Friend Shared Function StairInputs(ByVal dir As String) As RCDesignProperties
         Dim p As RCDesignProperties = BeamInputs(dir)
         Dim m As Func(Of Double, Length) = Function(v) ConvertLength(v, LengthUnits.m, LengthUnits.m)
