@@ -188,17 +188,8 @@ namespace UnitsSysLib
                 InputTime = InputForceOrMassOrTimeSymID;
                 OutputTime = OutForceOrMassOrTimeSymID;
             }
-            // These derived IDs pair length with mass.
+            // These derived IDs pair length with force.
             if (DerivedUnitID == 7 || DerivedUnitID == 8 || DerivedUnitID == 10 || DerivedUnitID == 11)
-            {
-                InputLength = InputLengthSymID;
-                OutputLength = OuttLengthSymID;
-
-                InputMass = InputForceOrMassOrTimeSymID;
-                OutputMass = OutForceOrMassOrTimeSymID;
-            }
-            // Derived unit 9 pairs length with force.
-            if (DerivedUnitID == 9)
             {
                 InputLength = InputLengthSymID;
                 OutputLength = OuttLengthSymID;
@@ -206,10 +197,19 @@ namespace UnitsSysLib
                 InputForce = InputForceOrMassOrTimeSymID;
                 OutputForce = OutForceOrMassOrTimeSymID;
             }
+            // Derived unit 9 pairs length with mass.
+            if (DerivedUnitID == 9)
+            {
+                InputLength = InputLengthSymID;
+                OutputLength = OuttLengthSymID;
+
+                InputMass = InputForceOrMassOrTimeSymID;
+                OutputMass = OutForceOrMassOrTimeSymID;
+            }
 
             // The arguments are passed by position, so their order must follow the parameter list
             // of DGETDefineSystem.
-            outStr = DGETDefineSystem(UserValue, InputMass, OutputMass, InputLength, OutputLength, InputForce, OutputForce, InputTime, OutputTime, DerivedUnitID);
+            outStr = DGETDefineSystem(UserValue, InputForce, OutputForce, InputLength, OutputLength, InputMass, OutputMass, InputTime, OutputTime, DerivedUnitID);
 
             return outStr;
         }
