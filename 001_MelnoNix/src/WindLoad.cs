@@ -340,7 +340,7 @@ namespace MelnoNix
                     fWc[0, ctb].value = compLowhigh[2] * pd[ctb].value;
                     fWc[1, ctb].value = compLowhigh[3] * pd[ctb].value;
 
-                    HTMLUtil.WriteHTMLRow("Pressure on Cladding", "=" + compLowhigh[1] + "*" + pd[ctb].value, "Fwc", (Math.Abs(fWc[0, ctb].value) > Math.Abs(fWc[1, ctb].value) ? fWc[0, ctb].value : fWc[1, ctb].value).ToString(), "kN/m^2", "Cpnet*Pd");
+                    HTMLUtil.WriteHTMLRow("Pressure on Cladding", "=" + compLowhigh[3] + "*" + pd[ctb].value, "Fwc", (Math.Abs(fWc[0, ctb].value) > Math.Abs(fWc[1, ctb].value) ? fWc[0, ctb].value : fWc[1, ctb].value).ToString(), "kN/m^2", "Cpnet*Pd");
                 }
                 sideNo = sideNo + 1;
             }
