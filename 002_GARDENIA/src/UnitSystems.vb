@@ -299,10 +299,14 @@ Public Class UnitSystems
                 iForce = 0
                 iTime = 0
                 iNumber = 1
-            ' Only the length exponent is set; the other exponents keep the Integer default of 0.
+            ' Force times length over time.
             Case enumDerivedUnits.ePower
                 sName = "Power"
                 iLength = 1
+                iMass = 0
+                iForce = 1
+                iTime = -1
+                iNumber = 0
         End Select
 
         ar(0) = sName
@@ -341,9 +345,9 @@ Public Class UnitSystems
     ''' <summary>
     ''' Builds labels by walking the exponents from force down to length, so stress comes out as
     ''' "N/mm^2". A negative exponent adds "/" and a magnitude above 1 adds "^n". InUnitStr is
-    ''' ByVal, so the input label built here stays local.
+    ''' ByRef, so the input label built here reaches the caller.
     ''' </summary>
-    Private Shared Sub UnitString(ByVal IOU() As String, ByVal vDU As Object, ByVal InUnitStr As String, ByRef OutUnitStr As String)
+    Private Shared Sub UnitString(ByVal IOU() As String, ByVal vDU As Object, ByRef InUnitStr As String, ByRef OutUnitStr As String)
 
         Dim i As New Integer
         Dim l As New Integer
@@ -584,7 +588,7 @@ Public Class UnitSystems
             Case ForceUnits.tUKf
                 DefineForces.ufName = "ton-UK force"
                 DefineForces.ufCode = "tUkf"
-                DefineForces.ufMultiplier = 1.0 / 32.174049 / 1000.0
+                DefineForces.ufMultiplier = 1.0 / 32.174049 / 2240.0
             Case ForceUnits.Kipf
                 DefineForces.ufName = "kilo pound force"
                 DefineForces.ufCode = "kipf"
@@ -610,7 +614,7 @@ Public Class UnitSystems
             Case MassUnits.cg
                 DefineMasses.uMName = "centigram"
                 DefineMasses.uMCode = "cg"
-                DefineMasses.uMMultiplier = 100.0
+                DefineMasses.uMMultiplier = 100000.0
             Case MassUnits.qtl
                 DefineMasses.uMName = "quintol"
                 DefineMasses.uMCode = "qtl"

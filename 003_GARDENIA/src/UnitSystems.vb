@@ -337,10 +337,10 @@ Public Class UnitSystems
             Case enumDerivedUnits.eConstant
                 du = "Constant"
                 lu = 0 : mu = 0 : fu = 0 : tu = 0 : nr = 1
-            ' Only the length exponent is assigned here; the others keep their initial 0.
+            ' Force times length over time.
             Case enumDerivedUnits.ePower
                 du = "Power"
-                lu = 1
+                lu = 1 : mu = 0 : fu = 1 : tu = -1 : nr = 0
             Case enumDerivedUnits.eVelocity
                 ' UnitString tests for this lowercase name to switch to prepending.
                 du = "velocity"
