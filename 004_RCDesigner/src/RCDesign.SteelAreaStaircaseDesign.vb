@@ -303,7 +303,7 @@ Partial Public Class RCDesign
             WriteHtmlRow("", "Steps Span", "L2", effectiveSpan, "m", "")
             WriteHtmlRow("", "End Landing Span", "L3", L3, "m", "")
             WriteHtmlRow("", "Start Support Beam Width", " ", RC.StartSupportBeamWidth.value, "m", "")
-            WriteHtmlRow("", "End Support Beam Width", " ", RC.EndSupportBeamWidth.value / 2, "m", "")
+            WriteHtmlRow("", "End Support Beam Width", " ", RC.EndSupportBeamWidth.value, "m", "")
 
             WriteHtmlRow("Total Eff Span", "", "L", L, "m", "L1+L2+L3+ 1/2 Support widths")
             WriteHtmlRow("", "Number of Steps", "Nr", nrOfSteps, "n", "")
