@@ -541,8 +541,8 @@ Partial Public Class RCDesign
                 If j = 0 Then
                     Coords.AddCoordsMainRow(c.Narration, c.X, c.Y, c.Z)
                 Else
-                    Coords.AddCoordsMainRow(c.Narration, c.X - ((j + 1) * mBarSpacing), c.Y, c.Z)
-                    Coords.AddCoordsMainRow(c.Narration, c.X + ((j + 1) * mBarSpacing), c.Y, c.Z)
+                    Coords.AddCoordsMainRow(c.Narration, c.X - (j * mBarSpacing), c.Y, c.Z)
+                    Coords.AddCoordsMainRow(c.Narration, c.X + (j * mBarSpacing), c.Y, c.Z)
                 End If
             Next
 
