@@ -68,14 +68,13 @@ Partial Public Class RCDesign
         TaCeeVal.value = Round(TaCeeVal.value, 3)
         Dim TaCeeMaxVal As GARDENIA.UnitSystems.Stress
         TaCeeMaxVal = TaCeeMax(fck, False, inSys, outSys)
-        ' Without a report the section gets a FAIL row. With a report only a red row is written.
-        ' Processing continues either way, so the same section can also get a row further down.
+        ' The section gets a FAIL row, with or without a report, and no further design is done.
         If tv.value > TaCeeMaxVal.value Then
             If WriteToFile Then
                 WriteHtmlHeader1Row("Shear stress " & Round(tv.value, 2) & " can not exceed " & TaCeeMaxVal.value, "red")
-            Else
-                RC.tSteelTies.AddtSteelTiesRow(Section, 0.0, 0.0, 0.0, "FAIL")
             End If
+            RC.tSteelTies.AddtSteelTiesRow(Section, 0.0, 0.0, 0.0, "FAIL")
+            Exit Sub
         End If
         If TaCeeVal.value < tv.value Then
             If WriteToFile Then WriteHtmlHeader1Row("Shear reinforcement required since" & TaCeeVal.value & "<" & tv.value, "blue")
@@ -140,13 +139,13 @@ Partial Public Class RCDesign
                     ' Legs rise one at a time. Past 8 the bar size grows by 2 and legs reset to 2,
                     ' so Asv keeps growing and Sv rises until it exceeds minSv.
                     Do
+                        Legs = Legs + 1
                         If Legs > 8 Then
                             s_bar.value = s_bar.value + 2
                             Legs = 2
                         End If
                         Asv.value = Round((Legs) * 4 * Atan(1.0#) * s_bar.value ^ 2 / 4, 0)
                         Sv.value = Round(0.87 * fys.value * Asv.value * de.value / Vus.value, 0)
-                        Legs = Legs + 1
                         If Sv.value > minSv.value Then
                             Exit Do
                         End If
@@ -233,9 +232,10 @@ Partial Public Class RCDesign
 
         '1) find Leff/d for relavant beam type = 35, 30 ,25 ....
         Dim LdFR As Double
-        ' Beams and one-way slabs take this branch. Only two-way slabs reach the Else, where LdFR
-        ' stays 0, so the ratio check below fails and the full deflection calculation runs.
-        If Not IsSlab Or Not IsTwoWay Then
+        ' Only beams take this branch. Slabs reach the Else, where one-way slabs get slab limits
+        ' and two-way slabs leave LdFR at 0, so the ratio check below fails and the full
+        ' deflection calculation runs.
+        If Not IsSlab Then
 
             Select Case BeamTy
                 Case BeamType.Cantilever
@@ -362,8 +362,6 @@ Partial Public Class RCDesign
         Mr.value = fcr.value * Igr.value / ((d.value + dc.value) / 2.0#)
         Mr = GARDENIA.UnitSystems.ConvertMoment(Mr.value, fcr.UnitForce, fcr.UnitLength, fcr.UnitForce, fcr.UnitLength, inSys, outSys)
 
-        ' From here bw equals bf, so the bw/bf term in Ieff and in the report is always 1.
-        bw.value = bf.value
         If WriteToFile Then WriteHtmlRow("Cracking moment", "=" & fcr.value & "*" & Igr.value & "/ ((" & d.value & "+" & dc.value & ") / 2)", "Mr", Round(Mr.value, 0), "", "")
         ' Ms must be non-zero.
         Xur.value = Xu.value
@@ -407,10 +405,9 @@ Partial Public Class RCDesign
         End If
         If MRR > modiFactorIgrMsAndIr(0, 0) And MRR < modiFactorIgrMsAndIr(9, 0) Then
             ' This is a step lookup, not interpolation: DxP takes the last row whose ratio is
-            ' strictly below MRR. MRR 0.75 gives 0.08, and MRR 0.8 also gives 0.08 because the 0.8
-            ' row is not strictly below it.
+            ' at or below MRR. MRR 0.75 gives 0.08, and MRR 0.8 gives 0.16.
             For i = 0 To 9
-                If (MRR > modiFactorIgrMsAndIr(i, 0)) Then
+                If (MRR >= modiFactorIgrMsAndIr(i, 0)) Then
                     DxP = modiFactorIgrMsAndIr(i, 1)
                 End If
             Next

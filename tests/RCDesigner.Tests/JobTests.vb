@@ -91,6 +91,30 @@ Public Class JobTests
         Assert.EndsWith("</HTML>", html.TrimEnd())
     End Sub
 
+    ' 600 kN at the support gives 600000 / (300 x 467) = 4.28 N/mm2, over tc,max 3.1 for M25: with
+    ' the report too, the section is recorded as FAIL only, with no stirrups designed.
+    <Fact>
+    Public Sub BeamDesignRecordsShearAboveTcMaxAsFail()
+        Dim p As RCDesignProperties = BeamInputs(NewDir())
+        p.SevereBeamForces(0).FY = 600
+        RCDesign.BeamDesign(p, p.tblSteelMain, p.tSteelTies, True)
+        Dim support As System.Data.DataRow() = p.tSteelTies.Select("Sec='0'")
+        Assert.Single(support)
+        Assert.Equal("FAIL", support(0)("Remarks"))
+    End Sub
+
+    ' 350 kN at the support needs more than 2 legs of 8 (75 mm minimum spacing): 3 legs give
+    ' 0.87 x 415 x 151 x 467 / (350000 - tc b d) = 86 mm, and the ties record 3 legs.
+    <Fact>
+    Public Sub BeamDesignRecordsTheLegsItSpacedTheTiesFor()
+        Dim p As RCDesignProperties = BeamInputs(NewDir())
+        p.SevereBeamForces(0).FY = 350
+        RCDesign.BeamDesign(p, p.tblSteelMain, p.tSteelTies, True)
+        Assert.Equal("Design", p.tSteelTies(0).Remarks)
+        Assert.Equal(3, p.tSteelTies(0).Legs)
+        Assert.Equal(86.0, p.tSteelTies(0).Spa)
+    End Sub
+
     ' The inputs AutoCADUtil.ColumnDesign (001) gives: a 400 x 400 column 3 m high, M25, Fe415.
     Friend Shared Function ColumnInputs(ByVal dir As String) As RCDesignProperties
         Dim p As RCDesignProperties = BeamInputs(dir)
