@@ -260,14 +260,20 @@ Partial Public Class RCDesign
                   Case 0
                      CaseLabel = "BIAX @ ZZ"
                      ele = ColumnDesignShortWithMoment(DimLf, DimTLf, oRCD.dc, oRCD.fck, oRCD.fy, oRCD.Ec, oRCD.Es, oRCD.gc, oRCD.gs, ele, itc, oRCD.bDia, oRCD.minSp, RebarFaceID, StressStrainCurvevs, IIsAdequate, CaseLabel, LL3000, WriteToFile)
+                     u_MuzF = PeeUZ(ColumnShape.Rectangle, ele, oRCD.fck, oRCD.fy, TempUnsuppLength, DimLf, DimTLf, FFP, True, WriteToFile)
 
                   Case 1
                      CaseLabel = "BIAX @ XX"
                      ele = ColumnDesignShortWithMoment(DimTLf, DimLf, oRCD.dc, oRCD.fck, oRCD.fy, oRCD.Ec, oRCD.Es, oRCD.gc, oRCD.gs, ele, itc, oRCD.bDia, oRCD.minSp, RebarFaceID, StressStrainCurvevs, IIsAdequate, CaseLabel, LL3000, WriteToFile)
+                     u_MuzF = PeeUZ(ColumnShape.Rectangle, ele, oRCD.fck, oRCD.fy, TempUnsuppLengthL, DimTLf, DimLf, FFP, True, WriteToFile)
                End Select
 
                SwapArrayOrdinatesXY(StressStrainCurvevs, StressStrainCurvefd)
-               IhaveGotSteel = BiaxialCheck(oRCD.fck, DimTLf, DimLf, FFP, u_MuzF, AxFb, MuzFb, MuxFb, StressStrainCurvefd, WriteToFile)
+               If lk = 0 Then
+                  IhaveGotSteel = BiaxialCheck(oRCD.fck, DimTLf, DimLf, FFP, u_MuzF, AxFb, MuzFb, MuxFb, StressStrainCurvefd, WriteToFile)
+               Else
+                  IhaveGotSteel = BiaxialCheck(oRCD.fck, DimLf, DimTLf, FFP, u_MuzF, AxFbY, MuzFb, MuxFb, StressStrainCurvefd, WriteToFile)
+               End If
             Loop Until IhaveGotSteel = "PASS"
 
          End If
@@ -388,12 +394,12 @@ Partial Public Class RCDesign
          DesignShearReinforcement(oRCD, "Mid >> ZZ", BalanceShear, tSteelTies, fys, EffDepth, soMarea, SpacingY, minSv, A5best, False, WriteToFile)
       End If
 
-      Sv = IIf((SpacingX.value < SpacingY.value), SpacingX, SpacingY)
+      If SpacingX.value > 0 AndAlso (SpacingY.value <= 0 OrElse SpacingX.value < SpacingY.value) Then Sv = SpacingX Else Sv = SpacingY
 
       Dim hoopSpacing As Length
       hoopSpacing = sqColHoopSpacingMax(oRCD, IIf((DimTLf.value < DimLf.value), DimTLf, DimLf), WriteToFile)
 
-      Stg = soMarea.value & "&Phi;" & "@" & IIf((Sv.value < hoopSpacing.value), Sv.value, hoopSpacing.value) & "mm C/C"
+      Stg = soMarea.value & "&Phi;" & "@" & IIf((Sv.value > 0 AndAlso Sv.value < hoopSpacing.value), Sv.value, hoopSpacing.value) & "mm C/C"
       If WriteToFile = True Then Call WriteHtmlRow("Mid height ties", Stg, "", " ", "", "")
 
       ' Confining reinforcement at the column ends
@@ -423,7 +429,7 @@ Partial Public Class RCDesign
       ConfSteelArea = sqColSplConfReinfRectangular(ConfHoopSpacing, AsIS, CoreArea, fck, fy, HalfDim, WriteToFile)
       ' Math.Atan(1) is pi/4, so this is the area of one bar of diameter soMarea. For example, 8
       ' gives about 50.3.
-      IhaveGotSteel = IIf((Math.Atan(1) * soMarea.value ^ 2 < ConfSteelArea.value), soMarea.value & " mm adequate", "needs next higer bar dia")
+      IhaveGotSteel = IIf((Math.Atan(1) * soMarea.value ^ 2 >= ConfSteelArea.value), soMarea.value & " mm adequate", "needs next higer bar dia")
       If WriteToFile = True Then Call WriteHtmlRow("Adequacy", IhaveGotSteel, "Check", "OK", " ", "")
 
       ConfiningHoops = soMarea.value & "&Phi;-" & A5best & " leg@" & ConfHoopSpacing.value & "mm c/c on Lo=" & LO.value

@@ -152,6 +152,36 @@ Public Class JobTests
         Assert.Contains("context.bezierCurveTo(", html)
     End Sub
 
+    <Fact>
+    Public Sub ColumnDesignReportsMidHeightTiesAndConfiningBarAdequacy()
+        Dim dir As String = NewDir()
+        Dim p As RCDesignProperties = ColumnInputs(dir)
+        Dim bars As Object = Nothing, coords As Object = Nothing, hoops As String = Nothing, stg As String = Nothing
+        RCDesign.ColumnDesign13920(p, bars, coords, stg, p.tSteelTies, hoops)
+
+        Dim html As String = File.ReadAllText(dir & "COLUMN C1 DESIGN IS 13920.html")
+        ' The concrete carries the shear on both axes, so the ties take the 400 / 2 = 200 mm limit.
+        Assert.Contains("<TD>8&Phi;@200mm C/C</TD>", html)
+        ' One 8 mm bar (50.3 mm2) is less than the Ash of 155 mm2 the hoops need.
+        Assert.Contains("<TD>needs next higer bar dia</TD>", html)
+    End Sub
+
+    <Fact>
+    Public Sub ColumnDesignRaisesSteelUntilTheBiaxialCheckPassesAtItsOwnCapacity()
+        Dim dir As String = NewDir()
+        Dim p As RCDesignProperties = ColumnInputs(dir)
+        ' A 300 x 400 column; the EQ cases bend it 60 kN m about both axes.
+        p.Dx = mm(300)
+        p.SevereColumnForces(1).MX = 60 : p.SevereColumnForces(1).MZ = 60
+        p.SevereColumnForces(2).FY = 1100 : p.SevereColumnForces(2).MX = 60 : p.SevereColumnForces(2).MZ = 60
+        Dim bars As Object = Nothing, coords As Object = Nothing, hoops As String = Nothing, stg As String = Nothing
+        RCDesign.ColumnDesign13920(p, bars, coords, stg, p.tSteelTies, hoops)
+
+        ' 20 bars of 12 (1.88 %) give Puz 2,026,800 N and a biaxial factor of 1.022 under 1100 kN,
+        ' so the steel goes up to 2.39 %.
+        Assert.Equal("4-16&Phi;+20-12&Phi;", stg)
+    End Sub
+
     ' The inputs AutoCADUtil.StairCaseDesign (001) gives: a flight of 10 steps rising 1.5 m over 3 m, 1.2 m wide.
     Friend Shared Function StairInputs(ByVal dir As String) As RCDesignProperties
         Dim p As RCDesignProperties = BeamInputs(dir)
