@@ -52,6 +52,7 @@ Partial Public Class RCDesign
         'draw for Bent polygon
         Polel(0).Delete()
         Dim plncolpoints As Object
+        plncolpoints = Pl.Document.ModelSpace.AddLightWeightPolyline(tiePolygon)
 
         ReDim BentPoly(1)
         Dim IJ As Integer
@@ -92,6 +93,8 @@ Partial Public Class RCDesign
             BentPoly(0) = vv(0) - (xDist + barDia * AnchorL * Math.Cos((k - 1) * theta))
             BentPoly(1) = vv(1) - (yDist + barDia * AnchorL * Math.Sin((k - 1) * theta))
         End If
+        IJ = (UBound(plncolpoints.Coordinates) + 1) / 2
+        plncolpoints.AddVertex(IJ, BentPoly)
 
         vv(0) = plncolpoints.Coordinates(0)
         vv(1) = plncolpoints.Coordinates(1)
