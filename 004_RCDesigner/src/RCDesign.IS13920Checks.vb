@@ -222,6 +222,7 @@ Partial Public Class RCDesign
         Dim name As String = "Min of 50% of pt"
         Dim CodeRefNumber As String = Nothing
         Dim pCMin As Percentage
+        pCMin.value = pt.value
         If WriteToFile Then
             WriteHtmlRow("Compr/Tension Steel %", name, "pcMin", pt.value, "%", GetCodeRef(RC, CodeRefNumber, "SteelRatio"))
         End If
