@@ -59,21 +59,30 @@ Partial Public Class RCDesign
         WriteLine("DEFINE 1893 LOAD")
         Dim HazardIntensity As Double
         Dim LDLL, WnLLXMinus, WnLLZPlus, WnLLZMinus, LLLL, DLLL, DLEqLLXPlus, DLEqLLXMinus, DLEqLLZPlus, DLEqLLZMinus, DLWLComXPlus, DLWLComXMinus, DLWLComZPlus, DLWLComZMinus, WLLX, WLLZ, EqLLXPlus, EqLLXMinus, EqLLZPlus, EqLLZMinus, WnLLXPlus As Integer
+        ' Load case ids in the order the cases are written: dead and live load, the four seismic
+        ' and four wind cases, then the combinations.
+        LDLL = 1 : LLLL = 2 : EqLLXPlus = 3 : EqLLXMinus = 4 : EqLLZPlus = 5 : EqLLZMinus = 6
+        WnLLXPlus = 7 : WnLLXMinus = 8 : WnLLZPlus = 9 : WnLLZMinus = 10 : WLLX = WnLLXPlus : WLLZ = WnLLZPlus
+        DLLL = 11 : DLEqLLXPlus = 12 : DLEqLLXMinus = 13 : DLEqLLZPlus = 14 : DLEqLLZMinus = 15
+        DLWLComXPlus = 16 : DLWLComXMinus = 17 : DLWLComZPlus = 18 : DLWLComZMinus = 19
         Dim ZONE, RF, I, SS, ST, DM As Double
-        WriteLine("ZONE" & ZONE & "RF" & RF & "I" & I & "SS" & SS & "ST" & ST & "DM" & DM)
+        ' As eqSeisCoefft takes them: zone II, reduction factor 3, importance 1.5, hard soil, RC
+        ' frame and 5% damping.
+        ZONE = 0.1 : RF = 3 : I = 1.5 : SS = 1 : ST = 1 : DM = 0.05
+        WriteLine("ZONE " & ZONE & " RF " & RF & " I " & I & " SS " & SS & " ST " & ST & " DM " & DM)
         ' Four seismic cases, one per direction. The factor 1 or -1 reverses the load along that
         ' axis.
-        WriteLine("LOAD" & EqLLXPlus & "LOADTYPE Seismic  TITLE EQ+X")
+        WriteLine("LOAD " & EqLLXPlus & " LOADTYPE Seismic  TITLE EQ+X")
         WriteLine("1893 LOAD X 1")
-        WriteLine("LOAD" & EqLLXMinus & "LOADTYPE Seismic  TITLE EQ-X")
+        WriteLine("LOAD " & EqLLXMinus & " LOADTYPE Seismic  TITLE EQ-X")
         WriteLine("1893 LOAD X -1")
-        WriteLine("LOAD" & EqLLZPlus & "LOADTYPE Seismic  TITLE EQ+Z")
+        WriteLine("LOAD " & EqLLZPlus & " LOADTYPE Seismic  TITLE EQ+Z")
         WriteLine("1893 LOAD Z 1")
-        WriteLine("LOAD" & EqLLZMinus & "LOADTYPE Seismic  TITLE EQ-Z")
+        WriteLine("LOAD " & EqLLZMinus & " LOADTYPE Seismic  TITLE EQ-Z")
         WriteLine("1893 LOAD Z -1")
 
         WriteLine("MEMBER WEIGHT")
-        WriteLine("8701 TO 8716 8772 8773 8780  UNI" & 2)
+        WriteLine("8701 TO 8716 8772 8773 8780  UNI " & 2)
         WriteLine("FLOOR WEIGHT")
 
 #Region "TYPE 1 / PG 52"
@@ -83,20 +92,20 @@ Partial Public Class RCDesign
         Dim YR1, YR2 As Double
 
         ' The five intensities pair in order with the five heights that follow HEIG.
-        WriteLine("INT" & Pz1 & " " & Pz2 & " " & Pz3 & " " & Pz4 & " " & Pz5 & " HEIG " & Ht1 & " " & Ht2 & " " & Ht3 & " " & Ht4 & " " & Ht5)
+        WriteLine("INT " & Pz1 & " " & Pz2 & " " & Pz3 & " " & Pz4 & " " & Pz5 & " HEIG " & Ht1 & " " & Ht2 & " " & Ht3 & " " & Ht4 & " " & Ht5)
 
-        WriteLine("LOAD" & WnLLXPlus & "LOADTYPE Wind  TITLE WL+X")
+        WriteLine("LOAD " & WnLLXPlus & " LOADTYPE Wind  TITLE WL+X")
         ''STATUTORY NOTATION
-        WriteLine("WIND LOAD X 1 TYPE 1YR" & YR1 & " " & YR2)
-        WriteLine("LOAD" & WnLLXMinus & "LOADTYPE Wind  TITLE WL-X")
+        WriteLine("WIND LOAD X 1 TYPE 1 YR " & YR1 & " " & YR2)
+        WriteLine("LOAD " & WnLLXMinus & " LOADTYPE Wind  TITLE WL-X")
         ''STATUTORY NOTATION
-        WriteLine("WIND LOAD X -1 TYPE 1YR" & YR1 & " " & YR2)
-        WriteLine("LOAD" & WnLLZPlus & "LOADTYPE Wind  TITLE WL+Z")
+        WriteLine("WIND LOAD X -1 TYPE 1 YR " & YR1 & " " & YR2)
+        WriteLine("LOAD " & WnLLZPlus & " LOADTYPE Wind  TITLE WL+Z")
         ''STATUTORY NOTATION
-        WriteLine("WIND LOAD Z 1 TYPE 1YR" & YR1 & " " & YR2)
-        WriteLine("LOAD" & WnLLZMinus & "LOADTYPE Wind  TITLE WL-Z")
+        WriteLine("WIND LOAD Z 1 TYPE 1 YR " & YR1 & " " & YR2)
+        WriteLine("LOAD " & WnLLZMinus & " LOADTYPE Wind  TITLE WL-Z")
         ''STATUTORY NOTATION
-        WriteLine("WIND LOAD Z -1 TYPE 1YR" & YR1 & " " & YR2)
+        WriteLine("WIND LOAD Z -1 TYPE 1 YR " & YR1 & " " & YR2)
 #End Region
 
         ''INFACT ALL BASIC LOAD CASES MUST BE NAMED AND LOADED 
@@ -106,37 +115,39 @@ Partial Public Class RCDesign
         ''BLT DL LL CDL AS PER IS 456  TABLE(18) PG.54
         Dim w1, w2, w3, w4, w5, w6, w7, LLF_WnLsd, F, Q As Double
         LLF_WnLsd = 1.5
-        WriteLine("LOAD COMB" & DLLL & LLF_WnLsd & "(DL+LL)")
+        WriteLine("LOAD COMB " & DLLL & " " & LLF_WnLsd & " (DL+LL)")
         WriteLine(LDLL & " " & LLF_WnLsd & " " & LLLL & " " & LLF_WnLsd & " " & WLLX & " " & LLF_WnLsd & " " & WLLZ & " " & LLF_WnLsd)
-        WriteLine("LOAD COMB" & DLEqLLXPlus & LLF_WnLsd & "(DL+ EQX+ve")
+        WriteLine("LOAD COMB " & DLEqLLXPlus & " " & LLF_WnLsd & " (DL+ EQX+ve")
         WriteLine(LDLL & " " & LLF_WnLsd & " " & LLLL & " " & LLF_WnLsd & " " & WLLX & " " & LLF_WnLsd & " " & EqLLXPlus & " " & LLF_WnLsd)
-        WriteLine("LOAD COMB" & DLEqLLXMinus & LLF_WnLsd & "(DL+ EQX-ve")
+        WriteLine("LOAD COMB " & DLEqLLXMinus & " " & LLF_WnLsd & " (DL+ EQX-ve")
         WriteLine(LDLL & " " & LLF_WnLsd & " " & LLLL & " " & LLF_WnLsd & " " & WLLX & " " & LLF_WnLsd & " " & EqLLXMinus & " " & LLF_WnLsd)
-        WriteLine("LOAD COMB" & DLEqLLZPlus & LLF_WnLsd & "(DL+ EQZ+ve")
+        WriteLine("LOAD COMB " & DLEqLLZPlus & " " & LLF_WnLsd & " (DL+ EQZ+ve")
         WriteLine(LDLL & " " & LLF_WnLsd & " " & LLLL & " " & LLF_WnLsd & " " & WLLX & " " & LLF_WnLsd & " " & EqLLZPlus & " " & LLF_WnLsd)
-        WriteLine("LOAD COMB" & DLEqLLZMinus & LLF_WnLsd & "(DL+ EQZ-ve")
+        WriteLine("LOAD COMB " & DLEqLLZMinus & " " & LLF_WnLsd & " (DL+ EQZ-ve")
         WriteLine(LDLL & " " & LLF_WnLsd & " " & LLLL & " " & LLF_WnLsd & " " & WLLX & " " & LLF_WnLsd & " " & EqLLZMinus & " " & LLF_WnLsd)
         ' A reduced dead load factor of 0.9 with the full 1.5 on earthquake covers the case where
         ' less dead load governs.
         Dim ULF_WnLsd As Double = 0.9
-        WriteLine("LOAD COMB" & DLWLComXPlus & ULF_WnLsd & "(DL+" & LLF_WnLsd & "EQX+ve")
+        WriteLine("LOAD COMB " & DLWLComXPlus & " " & ULF_WnLsd & " (DL+" & LLF_WnLsd & "EQX+ve")
         WriteLine(LDLL & " " & ULF_WnLsd & " " & LLLL & " " & ULF_WnLsd & " " & WLLX & " " & ULF_WnLsd & " " & EqLLXPlus & " " & LLF_WnLsd)
-        WriteLine("LOAD COMB" & DLWLComXMinus & ULF_WnLsd & "(DL+" & LLF_WnLsd & "EQX-ve")
+        WriteLine("LOAD COMB " & DLWLComXMinus & " " & ULF_WnLsd & " (DL+" & LLF_WnLsd & "EQX-ve")
         WriteLine(LDLL & " " & ULF_WnLsd & " " & LLLL & " " & ULF_WnLsd & " " & WLLX & " " & ULF_WnLsd & " " & EqLLXMinus & " " & LLF_WnLsd)
-        WriteLine("LOAD COMB" & DLWLComZPlus & ULF_WnLsd & "(DL+" & LLF_WnLsd & "EQZ+ve")
+        WriteLine("LOAD COMB " & DLWLComZPlus & " " & ULF_WnLsd & " (DL+" & LLF_WnLsd & "EQZ+ve")
         WriteLine(LDLL & " " & ULF_WnLsd & " " & LLLL & " " & ULF_WnLsd & " " & WLLX & " " & ULF_WnLsd & " " & EqLLZPlus & " " & LLF_WnLsd)
-        WriteLine("LOAD COMB" & DLWLComZMinus & ULF_WnLsd & "(DL+" & LLF_WnLsd & "EQZ-ve")
+        WriteLine("LOAD COMB " & DLWLComZMinus & " " & ULF_WnLsd & " (DL+" & LLF_WnLsd & "EQZ-ve")
         WriteLine(LDLL & " " & ULF_WnLsd & " " & LLLL & " " & ULF_WnLsd & " " & WLLX & " " & ULF_WnLsd & " " & EqLLZMinus & " " & LLF_WnLsd)
 
-        ' A single factor of 1.2 applies to every load in these combined cases.
+        ' A single factor of 1.2 applies to every load in these combined cases. They take the
+        ' ids after the 0.9 combinations.
         Dim CDLF_WnLsd = 1.2
-        WriteLine("LOAD COMB" & DLWLComXPlus & CDLF_WnLsd & "(DL+" & LLF_WnLsd & "EQX+ve")
+        Dim CDLComXPlus As Integer = 20, CDLComXMinus As Integer = 21, CDLComZPlus As Integer = 22, CDLComZMinus As Integer = 23
+        WriteLine("LOAD COMB " & CDLComXPlus & " " & CDLF_WnLsd & " (DL+" & CDLF_WnLsd & "EQX+ve")
         WriteLine(LDLL & " " & CDLF_WnLsd & " " & LLLL & " " & CDLF_WnLsd & " " & WLLX & " " & CDLF_WnLsd & " " & WLLZ & " " & CDLF_WnLsd & " " & EqLLXPlus & " " & CDLF_WnLsd)
-        WriteLine("LOAD COMB" & DLWLComXMinus & CDLF_WnLsd & "(DL+" & LLF_WnLsd & "EQX-ve")
+        WriteLine("LOAD COMB " & CDLComXMinus & " " & CDLF_WnLsd & " (DL+" & CDLF_WnLsd & "EQX-ve")
         WriteLine(LDLL & " " & CDLF_WnLsd & " " & LLLL & " " & CDLF_WnLsd & " " & WLLX & " " & CDLF_WnLsd & " " & WLLZ & " " & CDLF_WnLsd & " " & EqLLXMinus & " " & CDLF_WnLsd)
-        WriteLine("LOAD COMB" & DLWLComZPlus & CDLF_WnLsd & "(DL+" & LLF_WnLsd & "EQZ+ve")
+        WriteLine("LOAD COMB " & CDLComZPlus & " " & CDLF_WnLsd & " (DL+" & CDLF_WnLsd & "EQZ+ve")
         WriteLine(LDLL & " " & CDLF_WnLsd & " " & LLLL & " " & CDLF_WnLsd & " " & WLLX & " " & CDLF_WnLsd & " " & WLLZ & " " & CDLF_WnLsd & " " & EqLLZPlus & " " & CDLF_WnLsd)
-        WriteLine("LOAD COMB" & DLWLComZMinus & CDLF_WnLsd & "(DL+" & LLF_WnLsd & "EQZ-ve")
+        WriteLine("LOAD COMB " & CDLComZMinus & " " & CDLF_WnLsd & " (DL+" & CDLF_WnLsd & "EQZ-ve")
         WriteLine(LDLL & " " & CDLF_WnLsd & " " & LLLL & " " & CDLF_WnLsd & " " & WLLX & " " & CDLF_WnLsd & " " & WLLZ & " " & CDLF_WnLsd & " " & EqLLZMinus & " " & CDLF_WnLsd)
     End Sub
 #End Region
@@ -147,6 +158,9 @@ Partial Public Class RCDesign
         Dim F_W(6) As Force
         ' Each earthquake combination comes in a plus and minus pair because the seismic load can
         ' reverse.
+        ' FQ is the square root of the sum of squares of the three directional forces. Example: 3,
+        ' 0 and 4 give 5.
+        FQ.value = Math.Sqrt(FEX.value ^ 2 + FEY.value ^ 2 + FEZ.value ^ 2)
         F_W(0).value = 1.5 * DL.value + 1.5 * IL.value 'D & L for LLs carried by structure (3.5.1.1)
         F_W(1).value = 1.2 * DL.value + 1.2 * IL.value + 1.2 * FQ.value
         F_W(2).value = 1.2 * DL.value + 1.2 * IL.value - 1.2 * FQ.value
@@ -154,9 +168,6 @@ Partial Public Class RCDesign
         F_W(4).value = 1.5 * DL.value - 1.5 * FQ.value
         F_W(5).value = 0.9 * DL.value + 1.5 * FQ.value
         F_W(6).value = 0.9 * DL.value - 1.5 * FQ.value
-        ' FQ is the square root of the sum of squares of the three directional forces. Example: 3,
-        ' 0 and 4 give 5.
-        FQ.value = Math.Sqrt(FEX.value ^ 2 + FEY.value ^ 2 + FEZ.value ^ 2)
     End Sub
 
 #Region "2. Design Base Shear"
@@ -203,7 +214,7 @@ Partial Public Class RCDesign
         Vb.value = Sa_g * Qi
         'Time Period Methode 1
         Tx = 0.075 * Math.Pow(hx.value, 0.75) 'RCC Building Frame
-        Tx = 0.09 / (Math.Sqrt(Lx.value)) 'RC Shear Wall
+        Dim TxWall As Double = 0.09 * hx.value / (Math.Sqrt(Lx.value)) 'RC Shear Wall
     End Sub
 
 #End Region
