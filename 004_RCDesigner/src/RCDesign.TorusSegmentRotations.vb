@@ -271,22 +271,23 @@ Partial Public Class RCDesign
         coordinate(0) = p1(0)
         coordinate(1) = p1(1)
         coordinate(2) = p1(2)
-        p1(0) = p2(0) * Math.Cos(RotationAngle)
+        p1(0) = p2(0) * Math.Cos(RotationAngle) - p2(2) * Math.Sin(RotationAngle)
         p1(1) = p2(1)
-        p1(2) = p2(0) * Math.Sin(RotationAngle)
-        p2(0) = coordinate(0) * Math.Cos(RotationAngle)
+        p1(2) = p2(0) * Math.Sin(RotationAngle) + p2(2) * Math.Cos(RotationAngle)
+        p2(0) = coordinate(0) * Math.Cos(RotationAngle) - coordinate(2) * Math.Sin(RotationAngle)
         p2(1) = coordinate(1)
-        p2(2) = coordinate(0) * Math.Sin(RotationAngle)
+        p2(2) = coordinate(0) * Math.Sin(RotationAngle) + coordinate(2) * Math.Cos(RotationAngle)
 
 
         coordinate(0) = p3(0)
         coordinate(1) = p3(1)
-        p3(0) = p4(0) * Math.Cos(RotationAngle)
+        coordinate(2) = p3(2)
+        p3(0) = p4(0) * Math.Cos(RotationAngle) - p4(2) * Math.Sin(RotationAngle)
         p3(1) = p4(1)
-        p3(2) = p4(0) * Math.Sin(RotationAngle)
-        p4(0) = coordinate(0) * Math.Cos(RotationAngle)
+        p3(2) = p4(0) * Math.Sin(RotationAngle) + p4(2) * Math.Cos(RotationAngle)
+        p4(0) = coordinate(0) * Math.Cos(RotationAngle) - coordinate(2) * Math.Sin(RotationAngle)
         p4(1) = coordinate(1)
-        p4(2) = coordinate(0) * Math.Sin(RotationAngle)
+        p4(2) = coordinate(0) * Math.Sin(RotationAngle) + coordinate(2) * Math.Cos(RotationAngle)
 
     End Sub
     ''' <summary>
@@ -301,21 +302,22 @@ Partial Public Class RCDesign
         coordinate(1) = p1(1)
         coordinate(2) = p1(2)
         p1(0) = p3(0)
-        p1(1) = p3(1) * Math.Cos(RotationAngle)
-        p1(2) = p3(1) * Math.Sin(RotationAngle)
+        p1(1) = p3(1) * Math.Cos(RotationAngle) - p3(2) * Math.Sin(RotationAngle)
+        p1(2) = p3(1) * Math.Sin(RotationAngle) + p3(2) * Math.Cos(RotationAngle)
         p3(0) = coordinate(0)
-        p3(1) = coordinate(1) * Math.Cos(RotationAngle)
-        p3(2) = coordinate(1) * Math.Sin(RotationAngle)
+        p3(1) = coordinate(1) * Math.Cos(RotationAngle) - coordinate(2) * Math.Sin(RotationAngle)
+        p3(2) = coordinate(1) * Math.Sin(RotationAngle) + coordinate(2) * Math.Cos(RotationAngle)
 
 
         coordinate(0) = p2(0)
         coordinate(1) = p2(1)
+        coordinate(2) = p2(2)
         p2(0) = p4(0)
-        p2(1) = p4(1) * Math.Cos(RotationAngle)
-        p2(2) = p4(1) * Math.Sin(RotationAngle)
+        p2(1) = p4(1) * Math.Cos(RotationAngle) - p4(2) * Math.Sin(RotationAngle)
+        p2(2) = p4(1) * Math.Sin(RotationAngle) + p4(2) * Math.Cos(RotationAngle)
         p4(0) = coordinate(0)
-        p4(1) = coordinate(1) * Math.Cos(RotationAngle)
-        p4(2) = coordinate(1) * Math.Sin(RotationAngle)
+        p4(1) = coordinate(1) * Math.Cos(RotationAngle) - coordinate(2) * Math.Sin(RotationAngle)
+        p4(2) = coordinate(1) * Math.Sin(RotationAngle) + coordinate(2) * Math.Cos(RotationAngle)
 
     End Sub
     ''' <summary>
@@ -518,7 +520,7 @@ Partial Public Class RCDesign
     End Sub
 
 
-    Public Sub ValidateAngle(ByVal x As Double, ByVal DirCos() As Double, ByVal Angle As Double)
+    Public Sub ValidateAngle(ByVal x As Double, ByVal DirCos() As Double, ByRef Angle As Double)
 
         If DirCos(1) > 0 Then
             If (x = -1) Then
