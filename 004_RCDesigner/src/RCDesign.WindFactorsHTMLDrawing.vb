@@ -387,7 +387,7 @@ Partial Public Class RCDesign
     Public Shared Sub HTMLFileOpenToWrite(ByVal fileName As String)
         Dim OutPutFileName
         OutPutFileName = "D:\" & fileName & ".html"
-        FileOpen(1, fileName, OpenMode.Output)
+        FileOpen(1, OutPutFileName, OpenMode.Output)
     End Sub
     ''' <summary>
     ''' This leaves HTML, BODY and TABLE open, and HtMLEndTitleWithTable closes them. Title is
@@ -644,17 +644,18 @@ Partial Public Class RCDesign
         OutputName = "Output"
         CreateOutPutFile(OutputName)
         OpenFile(OutputName)
-        WriteLine("Trail")
+        PrintLine(1, "Trail")
         CloseFile(1)
     End Sub
     Public Shared Sub CreateOutPutFile(ByVal F As String)
         Dim fso = CreateObject("Scripting.FileSystemObject")
         Dim s = fso.CreateTextFile("D:\" & F & ".txt", True)
+        s.Close()
     End Sub
     Public Shared Sub OpenFile(ByVal F As String)
         Dim OutPutFileName
         OutPutFileName = "D:\" & F & ".txt"
-        FileOpen(1, F, OpenMode.Output)
+        FileOpen(1, OutPutFileName, OpenMode.Output)
     End Sub
     Public Shared Sub CloseFile(ByVal F As Integer)
         Dim FN(0) As Integer
@@ -674,5 +675,6 @@ Partial Public Class RCDesign
     Public Shared Sub CreateOutPutHTMLFile(ByVal F As String)
         Dim fso = CreateObject("Scripting.FileSystemObject")
         Dim s = fso.CreateTextFile("D:\" & F & ".html", True)
+        s.Close()
     End Sub
 End Class
