@@ -17,8 +17,10 @@ Partial Public Class RCDesign
             ' name.
             If d.DriveType = 3 Then
                 n = d.ShareName
-            Else
+            ElseIf d.IsReady Then
                 n = d.VolumeName
+            Else
+                n = ""
             End If
             msg = msg & n & vbCrLf
         Next
@@ -323,7 +325,7 @@ Partial Public Class RCDesign
             Factor = 0.4
         End If
 
-        AstMinHtml = "=(" & Factor & "/" & fy & ") *" & b & "*" & d
+        AstMinHtml = "=(" & Factor & "/" & fy & ") * 100"
 
         ' ptMin works out to Factor*100/fy whatever b and d are, so fy 415 gives 0.205 % for
         ' beams. Any Purpose other than "Beam" or "Shear" leaves Factor at 0 and no clause text,
@@ -331,7 +333,9 @@ Partial Public Class RCDesign
         AstMin = (Factor / fy) * b * d
         ptMin = (AstMin / (b * d)) * 100
 
-        WriteHtmlRow("Minimum Steel % Required", AstMinHtml, "ptMin", Math.Round(ptMin, 3), "%", Cl)
+        If IsWrite = True Then
+            WriteHtmlRow("Minimum Steel % Required", AstMinHtml, "ptMin", Math.Round(ptMin, 3), "%", Cl)
+        End If
 
         Return ptMin
 
