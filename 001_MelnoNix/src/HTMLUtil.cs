@@ -888,12 +888,12 @@ namespace MelnoNix
                 HTMLWriteLine("context.font='12px verdana';");
                 HTMLWriteLine("context.save();");
                 //text positioning helps in drawing the text from the set point
-                if (rotAngle > 0)
+                if (rotAngle != 0)
                 {
                     HTMLWriteLine("context.translate(" + X + "," + Y + ");");
                 }
                 HTMLWriteLine("context.rotate(" + rotAngle + ");");
-                if (rotAngle > 0)
+                if (rotAngle != 0)
                 {
                     HTMLWriteLine("context.translate(" + (-X) + "," + (-Y) + ");");
                 }

@@ -22,7 +22,9 @@ Partial Public Class RCDesign
 
         strFormula = "= Max((" & CoeffMin & "*" & b & "*" & d & "/ 100),(" & b & "/ " & maxSpacing & "* Math.Atan(1) *" & minDia & "^ 2))"
 
-        WriteHtmlRow("Minimum Steel % Required", strFormula, "ptMin", Math.Round(ptMinWriteSlabs, 3), "%", "Max (Value * B * d / 100), (B / maxSpacing * PI/4 * MinDia ^ 2); IS 456 cl 26.5.2.1 min As = 0.12*b*d/100 for deformed bars")
+        If IsWrite Then
+            WriteHtmlRow("Minimum Steel % Required", strFormula, "ptMin", Math.Round(ptMinWriteSlabs, 3), "%", "Max (Value * B * d / 100), (B / maxSpacing * PI/4 * MinDia ^ 2); IS 456 cl 26.5.2.1 min As = 0.12*b*d/100 for deformed bars")
+        End If
 
     End Function
 
@@ -114,11 +116,11 @@ Partial Public Class RCDesign
         WriteLine("<HTML>")
         WriteLine("<head>")
         WriteLine("<Style>")
-        WriteLine("<BODY>")
     End Sub
     Public Sub WriteHtmlEndStyleTag()
-        WriteLine("</head>")
         WriteLine("</Style>")
+        WriteLine("</head>")
+        WriteLine("<BODY>")
     End Sub
     Public Sub WriteHtmlEndTag()
         WriteLine("</BODY>")
@@ -367,14 +369,14 @@ Partial Public Class RCDesign
         HTMLWriteLine("context.font='12px verdana';")
 
         HTMLWriteLine("context.save();")
-        ' For a positive rotAngle the translate pair makes the text turn about (X, Y). Save and
+        ' For a nonzero rotAngle the translate pair makes the text turn about (X, Y). Save and
         ' restore keep the rotation from reaching later drawing on this canvas. rotAngle is in
         ' radians.
-        If rotAngle > 0 Then
+        If rotAngle <> 0 Then
             HTMLWriteLine("context.translate(" & X & "," & Y & ");")
         End If
         HTMLWriteLine("context.rotate(" & rotAngle & ");")
-        If rotAngle > 0 Then
+        If rotAngle <> 0 Then
             HTMLWriteLine("context.translate(" & -X & "," & -Y & ");")
         End If
         HTMLWriteLine("context.fillText('" & text & " '," & X & "," & Y & ");")
