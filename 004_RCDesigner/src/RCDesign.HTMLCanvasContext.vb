@@ -93,7 +93,6 @@ Partial Public Class RCDesign
     Public Shared Sub ContextRotate(ByVal Radians As Double)
         WriteLine("context.save();")
         WriteLine("context.rotate(" & Radians & ");")
-        WriteLine("context.restore()")
 
     End Sub
 
@@ -101,7 +100,7 @@ Partial Public Class RCDesign
     Sub ContextScale(ByVal Xs As Double, ByVal Ys As Double)
         ' scale multiplies into the current transform: two calls with 2, 2 give four times the
         ' size. A negative factor mirrors, as ContextFlip does.
-        WriteLine("context.scale(" & Xs & "," & Ys & ");")
+        WriteLine("context.scale(" & Xs.ToString(System.Globalization.CultureInfo.InvariantCulture) & "," & Ys.ToString(System.Globalization.CultureInfo.InvariantCulture) & ");")
     End Sub
     ''' <summary>
     ''' Writes straight to fileName rather than through WriteLine, so fileName must be open here;
@@ -217,6 +216,7 @@ Partial Public Class RCDesign
         ' ImagePath goes into a single-quoted JavaScript string as it stands, so it must not hold
         ' a single quote or backslash.
         WriteLine("imageObj.src = '" & ImagePath & "';")
+        WriteLine("</script>")
     End Sub
 
 
