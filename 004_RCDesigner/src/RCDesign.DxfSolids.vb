@@ -355,7 +355,7 @@ Partial Public Class RCDesign
                                    ByVal p4() As Double, _
                                    ByVal Thickness As Double, _
                                    ByVal Elevation As Double, _
-                                   ByVal Faces(,) As Object)
+                                   ByRef Faces(,) As Object)
 
         ReDim Faces(5, 11)
 
@@ -802,7 +802,7 @@ Partial Public Class RCDesign
     End Sub
 
 
-    Public Shared Sub CircleAlgorithm(ByVal Centre() As Double, ByVal radius As Double, ByVal Isolines As Integer, ByVal LocusPoints() As Double)
+    Public Shared Sub CircleAlgorithm(ByVal Centre() As Double, ByVal radius As Double, ByVal Isolines As Integer, ByRef LocusPoints() As Double)
 
         Dim count As Integer
         Dim a As Double = 0 'Incremental Angle between two Isolines
