@@ -10,7 +10,7 @@ Partial Public Class RCDesign
     ''' Writes Isolines points as X,Y pairs, one more when the degree span is not a multiple of
     ''' Isolines; angles are in radians.
     ''' </summary>
-    Public Shared Sub ArcAlgorithm(ByVal Centre() As Double, ByVal radius As Double, ByVal Isolines As Integer, ByVal StartAngle As Double, ByVal EndAngle As Double, ByVal LocusPoints() As Double)
+    Public Shared Sub ArcAlgorithm(ByVal Centre() As Double, ByVal radius As Double, ByVal Isolines As Integer, ByVal StartAngle As Double, ByVal EndAngle As Double, ByRef LocusPoints() As Double)
 
         'UPGRADE_NOTE: StartAng was upgraded to StartAng_Renamed. Click for more: 'ms-help://MS.VSCC.v90/dv_commoner/local/redirect.htm?keyword="A9E4979A-37FA-4718-9994-97DD76ED70A7"'
         Dim StartAng_Renamed As Double
@@ -28,10 +28,10 @@ Partial Public Class RCDesign
 
         'interpolation
         angleIncrement = (EndAng_Renamed - StartAng_Renamed) / Isolines
-        ' The test works on degrees while remainder below is taken on radians.
+        ' The test and remainder below both work on degrees; remainder is turned back into radians.
         modResult = (EndAng_Renamed * 180 / Math.PI - StartAng_Renamed * 180 / Math.PI) Mod Isolines <> 0
         If modResult Then
-            remainder = (EndAng_Renamed - StartAng_Renamed) Mod Isolines
+            remainder = ((EndAng_Renamed * 180 / Math.PI - StartAng_Renamed * 180 / Math.PI) Mod Isolines) * Math.PI / 180
             Isolines += 1
         End If
 
@@ -330,7 +330,7 @@ Partial Public Class RCDesign
         phi = 0
 
         'Interpolation of the ARC
-        For Ring = 0 To CInt(n / 2)
+        For Ring = 0 To CInt(n / 2) - 1
 
             LocusPointsCount = 0
             Column = 0
@@ -367,22 +367,22 @@ Partial Public Class RCDesign
 
                     vertice1(0) = x(LocusPointsCount - 4)
                     vertice1(1) = x(LocusPointsCount - 3)
-                    ' Z is radius·Sin(latitude) measured from zero; Centre(2) is not added, unlike
-                    ' X and Y.
-                    vertice1(2) = radius * Math.Sin(theta * Ring)
+                    ' Z is Centre(2) + radius·Sin(latitude), like X and Y measured from the
+                    ' centre.
+                    vertice1(2) = Centre(2) + radius * Math.Sin(theta * Ring)
 
                     vertice2(0) = x(LocusPointsCount - 2)
                     vertice2(1) = x(LocusPointsCount - 1)
-                    vertice2(2) = radius * Math.Sin(theta * Ring)
+                    vertice2(2) = Centre(2) + radius * Math.Sin(theta * Ring)
 
                     vertice3(0) = y(LocusPointsCount - 2)
                     vertice3(1) = y(LocusPointsCount - 1)
-                    vertice3(2) = radius * Math.Sin(theta * (Ring + 1))
+                    vertice3(2) = Centre(2) + radius * Math.Sin(theta * (Ring + 1))
 
 
                     vertice4(0) = y(LocusPointsCount - 4)
                     vertice4(1) = y(LocusPointsCount - 3)
-                    vertice4(2) = radius * Math.Sin(theta * (Ring + 1))
+                    vertice4(2) = Centre(2) + radius * Math.Sin(theta * (Ring + 1))
 
 
                     DxfDefine3DFace(RC, vertice1, vertice2, vertice3, vertice4, output)
@@ -396,27 +396,27 @@ Partial Public Class RCDesign
             ' Closing face of the band joins the last column to column 0. With m = 0 x is never
             ' allocated and UBound fails, and m = 1 gives a face whose corners coincide in pairs.
             vertice1(1) = x(UBound(x))
-            vertice1(2) = radius * Math.Sin(theta * Ring)
+            vertice1(2) = Centre(2) + radius * Math.Sin(theta * Ring)
 
             vertice2(0) = x(0)
             vertice2(1) = x(1)
-            vertice2(2) = radius * Math.Sin(theta * Ring)
+            vertice2(2) = Centre(2) + radius * Math.Sin(theta * Ring)
 
             vertice3(0) = y(0)
             vertice3(1) = y(1)
-            vertice3(2) = radius * Math.Sin(theta * (Ring + 1))
+            vertice3(2) = Centre(2) + radius * Math.Sin(theta * (Ring + 1))
 
             vertice4(0) = y(UBound(y) - 1)
             vertice4(1) = y(UBound(y))
-            vertice4(2) = radius * Math.Sin(theta * (Ring + 1))
+            vertice4(2) = Centre(2) + radius * Math.Sin(theta * (Ring + 1))
 
             DxfDefine3DFace(RC, vertice1, vertice2, vertice3, vertice4, output)
 
 
         Next Ring
 
-        ' CInt rounds half to even, so n = 5 runs Ring 0 to 2 while n = 7 runs 0 to 4.
-        For Ring = 0 To CInt(n / 2)
+        ' CInt rounds half to even, so n = 5 runs Ring 0 to 1 while n = 7 runs 0 to 3.
+        For Ring = 0 To CInt(n / 2) - 1
 
             LocusPointsCount = 0
             Column = 0
@@ -448,19 +448,19 @@ Partial Public Class RCDesign
 
                     vertice1(0) = x(LocusPointsCount - 4)
                     vertice1(1) = x(LocusPointsCount - 3)
-                    vertice1(2) = radius * Math.Sin(-theta * Ring)
+                    vertice1(2) = Centre(2) + radius * Math.Sin(-theta * Ring)
 
                     vertice2(0) = x(LocusPointsCount - 2)
                     vertice2(1) = x(LocusPointsCount - 1)
-                    vertice2(2) = radius * Math.Sin(-theta * Ring)
+                    vertice2(2) = Centre(2) + radius * Math.Sin(-theta * Ring)
 
                     vertice3(0) = y(LocusPointsCount - 2)
                     vertice3(1) = y(LocusPointsCount - 1)
-                    vertice3(2) = radius * Math.Sin(-theta * (Ring + 1))
+                    vertice3(2) = Centre(2) + radius * Math.Sin(-theta * (Ring + 1))
 
                     vertice4(0) = y(LocusPointsCount - 4)
                     vertice4(1) = y(LocusPointsCount - 3)
-                    vertice4(2) = radius * Math.Sin(-theta * (Ring + 1))
+                    vertice4(2) = Centre(2) + radius * Math.Sin(-theta * (Ring + 1))
 
                     DxfDefine3DFace(RC, vertice1, vertice2, vertice3, vertice4, output)
 
@@ -471,20 +471,20 @@ Partial Public Class RCDesign
 
             vertice1(0) = x(UBound(x) - 1)
             vertice1(1) = x(UBound(x))
-            vertice1(2) = radius * Math.Sin(-theta * Ring)
+            vertice1(2) = Centre(2) + radius * Math.Sin(-theta * Ring)
 
             vertice2(0) = x(0)
             vertice2(1) = x(1)
-            vertice2(2) = radius * Math.Sin(-theta * Ring)
+            vertice2(2) = Centre(2) + radius * Math.Sin(-theta * Ring)
 
 
             vertice3(0) = y(0)
             vertice3(1) = y(1)
-            vertice3(2) = radius * Math.Sin(-theta * (Ring + 1))
+            vertice3(2) = Centre(2) + radius * Math.Sin(-theta * (Ring + 1))
 
             vertice4(0) = y(UBound(y) - 1)
             vertice4(1) = y(UBound(y))
-            vertice4(2) = radius * Math.Sin(-theta * (Ring + 1))
+            vertice4(2) = Centre(2) + radius * Math.Sin(-theta * (Ring + 1))
 
             DxfDefine3DFace(RC, vertice1, vertice2, vertice3, vertice4, output)
 
@@ -574,21 +574,21 @@ Partial Public Class RCDesign
 
                     vertice1(0) = x(LocusPointsCount - 4)
                     vertice1(1) = x(LocusPointsCount - 3)
-                    ' Z is theta·Ring from zero; Centre(2) is not added.
-                    vertice1(2) = theta * Ring
+                    ' Z is Centre(2) + theta·Ring.
+                    vertice1(2) = Centre(2) + theta * Ring
 
                     vertice2(0) = x(LocusPointsCount - 2)
                     vertice2(1) = x(LocusPointsCount - 1)
-                    vertice2(2) = theta * Ring
+                    vertice2(2) = Centre(2) + theta * Ring
 
                     vertice3(0) = y(LocusPointsCount - 2)
                     vertice3(1) = y(LocusPointsCount - 1)
-                    vertice3(2) = theta * (Ring + 1)
+                    vertice3(2) = Centre(2) + theta * (Ring + 1)
 
 
                     vertice4(0) = y(LocusPointsCount - 4)
                     vertice4(1) = y(LocusPointsCount - 3)
-                    vertice4(2) = theta * (Ring + 1)
+                    vertice4(2) = Centre(2) + theta * (Ring + 1)
 
 
                     DxfDefine3DFace(RC, vertice1, vertice2, vertice3, vertice4, output)
@@ -600,19 +600,19 @@ Partial Public Class RCDesign
             'This gets the remaining vertices and Defines the 3D Face
             vertice1(0) = x(UBound(x) - 1)
             vertice1(1) = x(UBound(x))
-            vertice1(2) = theta * Ring
+            vertice1(2) = Centre(2) + theta * Ring
 
             vertice2(0) = x(0)
             vertice2(1) = x(1)
-            vertice2(2) = theta * Ring
+            vertice2(2) = Centre(2) + theta * Ring
 
             vertice3(0) = y(0)
             vertice3(1) = y(1)
-            vertice3(2) = theta * (Ring + 1)
+            vertice3(2) = Centre(2) + theta * (Ring + 1)
 
             vertice4(0) = y(UBound(y) - 1)
             vertice4(1) = y(UBound(y))
-            vertice4(2) = theta * (Ring + 1)
+            vertice4(2) = Centre(2) + theta * (Ring + 1)
 
             DxfDefine3DFace(RC, vertice1, vertice2, vertice3, vertice4, output)
 
@@ -683,7 +683,7 @@ Partial Public Class RCDesign
 
                 x(LocusPointsCount + 1) = Centre(1) + (TorusRadius - TubeRadius + TubeRadius * Math.Cos((Column - 1) * theta)) * Math.Sin((TubeLoop - 1) * theta)
 
-                ' Unlike SolidSphere and SolidCone, Centre(2) is added to Z here.
+                ' As in SolidSphere and SolidCone, Centre(2) is added to Z.
                 x(LocusPointsCount + 2) = Centre(2) + TubeRadius * Math.Sin((Column - 1) * theta)
 
                 'lower tube
