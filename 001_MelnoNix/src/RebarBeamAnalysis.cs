@@ -2260,12 +2260,12 @@ namespace MelnoNix
                 MaxBM3 = MaxYwithX(BMCoords, ref a, horzOrd);
                 if (S1 == Support.Free && S2 == Support.Fixed)
                 {
-                    HTMLUtil.WriteHTMLRow("FEM at support B", "Iteration Method", "Mba", string.Format(MaxBM3.ToString(), "###,##.00"), "kNm", "");
+                    HTMLUtil.WriteHTMLRow("FEM at support B", "Iteration Method", "Mba", MaxBM3.ToString("###,##.00"), "kNm", "");
                     NetBM = MaxBM3;
                 }
                 else if (S1 == Support.Fixed && S2 == Support.Free)
                 {
-                    HTMLUtil.WriteHTMLRow("FEM at support A", "Iteration Method", "Mba", string.Format(MaxBM3.ToString(), "###,##.00"), "kNm", "");
+                    HTMLUtil.WriteHTMLRow("FEM at support A", "Iteration Method", "Mba", MaxBM3.ToString("###,##.00"), "kNm", "");
                     NetBM = MaxBM3;
                 }
                 else
@@ -2422,7 +2422,7 @@ namespace MelnoNix
                 {
                     if (IsWrite == true)
                     {
-                        HTMLUtil.WriteHTMLRow("FEM at support B", "Iteration Method", "Mba", string.Format(MaxBM3.ToString(), "###,##.00"), "kNm", "");
+                        HTMLUtil.WriteHTMLRow("FEM at support B", "Iteration Method", "Mba", MaxBM3.ToString("###,##.00"), "kNm", "");
                     }
                     NetBM = MaxBM3;
                 }
@@ -2430,7 +2430,7 @@ namespace MelnoNix
                 {
                     if (IsWrite == true)
                     {
-                        HTMLUtil.WriteHTMLRow("FEM at support A", "Iteration Method", "Mba", string.Format(MaxBM3.ToString(), "###,##.00"), "kNm", "");
+                        HTMLUtil.WriteHTMLRow("FEM at support A", "Iteration Method", "Mba", MaxBM3.ToString("###,##.00"), "kNm", "");
                     }
                     NetBM = MaxBM3;
                 }

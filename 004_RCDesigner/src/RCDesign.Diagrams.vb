@@ -46,11 +46,11 @@ Partial Public Class RCDesign
 
             If S1 = Support.Free AndAlso S2 = Support.Fixed Then
                 WriteHtmlRow("FEM at support B", "Iteration Method", "Mba",
-                             String.Format(MaxBM3.ToString, "###,##.00"), "kNm", "")
+                             MaxBM3.ToString("###,##.00"), "kNm", "")
                 NetBM = MaxBM3
             ElseIf S1 = Support.Fixed AndAlso S2 = Support.Free Then
                 WriteHtmlRow("FEM at support A", "Iteration Method", "Mab",
-                             String.Format(MaxBM3.ToString, "###,##.00"), "kNm", "")
+                             MaxBM3.ToString("###,##.00"), "kNm", "")
                 NetBM = MaxBM3
             Else
                 WriteHtmlRow("FEM at support A", "Iteration Method", "Mab",
@@ -470,7 +470,7 @@ Partial Public Class RCDesign
                                                ByVal Interval As Double, ByVal Locations As Hashtable, _
                                                ByVal ShearLocations As List(Of Double), ByVal StartChainage As Double)
         ' Magnitude in kN,kN.m
-        ' Angle in degree
+        ' Angle in radians
         Try
             Dim ShearLocTemp As List(Of Shears)
             Dim shearLoc As Shears = New Shears()
@@ -537,7 +537,7 @@ Partial Public Class RCDesign
 
                     'for increasing Eq, areamoments about support lower than load
                     If variation = LoadorForce.Variation.Increasing Then
-                        CalculateEquationAreaMoments(Magnitude, spread, exponent, Chainage, _
+                        CalculateEquationAreaMoments(Magnitude, spread, exponent, Chainage - StartChainage, _
                                     Math.Round(Interval, 2), EqArea, EqHx, Rate.Increasing, xbar)
                         ' xbar is the centroid offset of this strip's area, as returned with
                         ' EqArea, so the lumped shear sits at the strip's centroid rather than its
