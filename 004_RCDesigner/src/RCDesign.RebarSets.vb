@@ -77,6 +77,7 @@ Partial Public Class RCDesign
             ' Once the total count exceeds what fits around the perimeter, the search restarts
             ' with a single row of the next larger diameter.
             If rtblSteelMain2 > 2 * riLoc1 + 2 * riLoc2 Then
+                If rj = UBound(ReBarSet) Then Exit Do
                 ri = 0
                 rj = rj + 1
                 bDiaMin.value = ReBarSet(rj)
@@ -157,6 +158,7 @@ Partial Public Class RCDesign
             Next
 
             If rtblSteelMain2 > 2 * riLoc1 + 2 * riLoc2 Then
+                If rj = UBound(ReBarSet) Then Exit Do
                 ri = 0
                 rj = rj + 1
                 bDia.value = ReBarSet(rj)
