@@ -290,11 +290,11 @@ Partial Public Class RCDesign
             'Placing short sides bars
             If BarDistribution = 1 Then
                 'Dividing Bars distribution between long side and Short side evenly
-                ShSQty = IIf((BarQty - 2 * LSQTY) / 2 > 0, (BarQty - 2 * LSQTY) / 2, 0)
+                ShSQty = IIf((BarQty - 4 - 2 * LSQTY) / 2 > 0, (BarQty - 4 - 2 * LSQTY) / 2, 0)
                 ' Option Strict Off lets the Double quotient be rounded into the Integer, with
                 ' halves going to the even number, so an odd remainder never leaves a fractional
                 ' count.
-                LSQTY = (BarQty - 2 * ShSQty) / 2
+                LSQTY = (BarQty - 4 - 2 * ShSQty) / 2
             ElseIf BarDistribution = 2 Then
                 'Placing all bars on Short side and putting 2 extra bars to make the bars in pairs
                 LSQTY = IIf((BarQty - 4 - 2 * ShSQty) / 2 > 0, (BarQty - 4 - 2 * ShSQty) / 2, 0)
@@ -314,18 +314,24 @@ Partial Public Class RCDesign
                                         GraphON)
         Else
             'Front Layers
+            If LSQTY > 0 Then Call DrawColBarsOnShortSideNoGraph(CN, LL, SFx, b, d, dec, reCorner, LSQTY, ReBars, RebarCoords,
+                                                                 BarID, minSp, GraphON)
+            If ShSQty > 0 Then Call DrawColBarsOnLongSideNoGraph(CN, LL, SFx, b, d, dec, reCorner, ShSQty, ReBars, RebarCoords,
+                                                                 BarID, minSp, GraphON)
             Dim BarResidual As Integer
-            If BAQty < BarQty Then
-                BarResidual = BarQty - BAQty
+            If BarID < BarQty Then
+                BarResidual = BarQty - BarID
                 Do
                     ' Each pass moves one layer inwards; capacity is recomputed with the cover
                     ' taken (reCorner + 1) times from each face. Example: b = 400, cover 50, pitch
                     ' 60, reCorner = 2 gives Fix(100 / 60) = 1.
                     reCorner += 1
                     LSQTY = IIf(Fix((b.value - 2 * (reCorner + 1) * dec.value) / (minSp.value + ReBars(0, 1))) <= 0, 0, Fix((b.value - 2 * (reCorner + 1) * dec.value) / (minSp.value + ReBars(0, 1))))
+                    LSQTY = Math.Min(LSQTY, BarResidual \ 2)
                     If Not LSQTY = 0 Then Call DrawColBarsOnShortSideNoGraph(CN, LL, SFx, b, d, dec, reCorner, LSQTY, ReBars, RebarCoords,
                                                                        BarID, minSp, GraphON)
                     ShSQty = IIf(Fix((d.value - 2 * (reCorner + 1) * dec.value) / (minSp.value + ReBars(0, 1))) <= 0, 0, Fix((d.value - 2 * (reCorner + 1) * dec.value) / (minSp.value + ReBars(0, 1))))
+                    ShSQty = Math.Min(ShSQty, (BarResidual - 2 * LSQTY) \ 2)
                     If Not ShSQty = 0 Then Call DrawColBarsOnLongSideNoGraph(CN, LL, SFx, b, d, dec, reCorner, ShSQty, ReBars, RebarCoords,
                                                                        BarID, minSp, GraphON)
                     ' Stop once a layer takes no bars on either side, since deeper layers are
@@ -479,14 +485,14 @@ Partial Public Class RCDesign
 
                 RebarCoords(0, BarID) = 0
                 RebarCoords(1, BarID) = dec.value + (minSp.value + TopBarRadius) * CL
-                RebarCoords(2, BarID) = dec.value
+                RebarCoords(2, BarID) = re * dec.value
                 RebarCoords(3, BarID) = TopBarRadius
 
                 BarID += 1
 
                 RebarCoords(0, BarID) = 0
                 RebarCoords(1, BarID) = b.value - dec.value - (minSp.value + TopBarRadius) * CL
-                RebarCoords(2, BarID) = dec.value
+                RebarCoords(2, BarID) = re * dec.value
                 RebarCoords(3, BarID) = TopBarRadius
 
 

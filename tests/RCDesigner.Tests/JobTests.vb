@@ -182,6 +182,28 @@ Public Class JobTests
         Assert.Equal("4-16&Phi;+20-12&Phi;", stg)
     End Sub
 
+    <Fact>
+    Public Sub ColumnDesignPlacesBarsBeyondThePerimeterInAnInnerLayer()
+        Dim dir As String = NewDir()
+        Dim p As RCDesignProperties = ColumnInputs(dir)
+        ' A 460 x 460 column under 3200 kN.
+        p.Dx = mm(460) : p.Dz = mm(460)
+        p.SevereColumnForces(0).FY = 3200
+        Dim bars As Object = Nothing, coords As Object = Nothing, hoops As String = Nothing, stg As String = Nothing
+        RCDesign.ColumnDesign13920(p, bars, coords, stg, p.tSteelTies, hoops)
+
+        ' 40 bars of 12; at a pitch of 25 + 12 the faces of 460 hold 36 (46 mm to the bar centres),
+        ' so the last 4 go in the next layer in, whose top pair lies 2 x 46 mm deep.
+        Assert.Equal("40-12&Phi;", stg)
+        Dim c As Object(,) = coords
+        Assert.Equal(40, c.GetLength(1))
+        For i As Integer = 0 To 39
+            Assert.NotNull(c(2, i))
+        Next
+        Assert.Equal(92.0, CDbl(c(2, 36)))
+        Assert.Equal(92.0, CDbl(c(2, 37)))
+    End Sub
+
     ' The inputs AutoCADUtil.StairCaseDesign (001) gives: a flight of 10 steps rising 1.5 m over 3 m, 1.2 m wide.
     Friend Shared Function StairInputs(ByVal dir As String) As RCDesignProperties
         Dim p As RCDesignProperties = BeamInputs(dir)
