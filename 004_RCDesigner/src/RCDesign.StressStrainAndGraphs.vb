@@ -362,7 +362,7 @@ Partial Public Class RCDesign
             scaleX = IIf(0.8 * canW / (maxX - minX) < 0.8 * canH / (maxY - minY), 0.8 * canW / (maxX - minX), 0.8 * canH / (maxY - minY))
             scaleY = scaleX
         End If
-        Origin(0) = minX * scaleX + 0.15 * canW
+        Origin(0) = -minX * scaleX + 0.15 * canW
         Origin(1) = maxY * scaleY + 0.05 * canH
         HTMLLineOrds2(canv, Origin(0), Origin(1), Origin(0) + scaleX * maxX, Origin(1), 1, "blue", 2, "5 1")
         HTMLLineOrds2(canv, Origin(0), Origin(1), Origin(0), Origin(1) - scaleY * maxY, 1, "blue", 2, "5 1")
@@ -452,7 +452,7 @@ Partial Public Class RCDesign
                     scaleY = scaleX
                 End If
                 ' Positions are rounded to whole pixels.
-                Origin(0) = Math.Round(minX * scaleX + 0.15 * canW, 0)
+                Origin(0) = Math.Round(-minX * scaleX + 0.15 * canW, 0)
                 Origin(1) = Math.Round(maxY * scaleY + 0.05 * canH, 0)
                 HTMLLineOrds2(canv, Origin(0), Origin(1), Origin(0) + scaleX * maxX, Origin(1), 1, "blue", 2, "5 1")
                 HTMLLineOrds2(canv, Origin(0), Origin(1), Origin(0), Origin(1) - scaleY * maxY, 1, "blue", 2, "5 1")
