@@ -54,7 +54,7 @@ Partial Public Class RCDesign
         bool1 = sqBeamMaxAxialStressCheck(AxialStress, fck)
         If WriteToFile Then
             If Not bool1 Then
-                WriteHtmlRow("Axial Stress > 0.1 fck", AxialStress.value & ">" & 0.1 * fck.value, "", "fc.value", "", " Acts as Beam 6.1.1 IS 13920")
+                WriteHtmlRow("Axial Stress > 0.1 fck", AxialStress.value & ">" & 0.1 * fck.value, "", CStr(fck.value), "", " Acts as Beam 6.1.1 IS 13920")
             Else : WriteHtmlRow("Axial Stress < 0.1 fck", "= " & CStr(AxialStress.value), "", "", "", "Acts as beam 6.1.1 IS 13920")
             End If
         End If
@@ -227,6 +227,7 @@ Partial Public Class RCDesign
             If barDia.value = s_bars(er) Then BarDiaObjectIndex = er
             er = er + 1
         Next
+        Dim StartIndex As Integer = BarDiaObjectIndex
         ''''''''''''
         Dim barArea As Area
         Dim clearCover As Length = RC.dc
@@ -241,6 +242,8 @@ Partial Public Class RCDesign
         Dim delbars As Integer
         For Each rcbeam As MyTables.tblSteelMainRow In RC.tblSteelMain
             For intloops As Integer = 0 To 1 ' 0 is for tension; 1 is for compression
+                BarDiaObjectIndex = StartIndex
+                barDia = RC.bDia
                 If intloops = 0 Then
                     barArea.value = rcbeam.AstR
                 Else
@@ -275,7 +278,7 @@ Partial Public Class RCDesign
                         If barArea.value / (Atan(1) * s_bars(BarDiaObjectIndex) ^ 2) > 2 Then delbars = 1
                         For n = 1 To y
                             bars(n, 0) = delbars
-                            If BarDiaObjectIndex > er Then
+                            If BarDiaObjectIndex > StartIndex Then
                                 ' the bar dia of the added rows should be one behind
                                 bars(n, 1) = s_bars((BarDiaObjectIndex - 1))
                             Else
@@ -291,8 +294,8 @@ Partial Public Class RCDesign
                         delbars = delbars + bars(n, 0)
                     Next n
                     ' If the bars do not fit in width, start again from a single row using the
-                    ' next entry in UsableBarDias.
-                    If delbars > barsAccomm Then
+                    ' next entry in UsableBarDias, while one remains.
+                    If delbars > barsAccomm AndAlso BarDiaObjectIndex < UBound(s_bars) Then
                         y = 0
                         'since you are making a departure now
                         BarDiaObjectIndex = BarDiaObjectIndex + 1
