@@ -37,9 +37,9 @@ Partial Public Class RCDesign
         Dim Ratio As Double
         Dim TxtDisp As Double
 
-        ' The scale is set by the width b alone. For example, b = 300 gives Ratio 0.4167, so the
-        ' width is drawn 125 px, and d = 562.5 is drawn about 234 px.
-        Ratio = (CanvasHt * 0.5) / b  'Ratio of canvas to section dims.
+        ' The scale is set by the width b, or by the depth d when that gives a smaller Ratio. For
+        ' example, b = 300 and d = 562.5 give Ratio 0.3556, so d is drawn 200 px.
+        Ratio = Math.Min((CanvasHt * 0.5) / b, (CanvasHt * 0.8) / d)  'Ratio of canvas to section dims.
 
         StartPt(0) = CanvasWd * 0.1
         StartPt(1) = CanvasHt * 0.1
@@ -321,7 +321,7 @@ Partial Public Class RCDesign
         arr(1, 0) = 85 : arr(1, 1) = 0.00163 : arr(1, 2) = 0.00195
         arr(2, 0) = 90 : arr(2, 1) = 0.00192 : arr(2, 2) = 0.00226
         arr(3, 0) = 95 : arr(3, 1) = 0.00241 : arr(3, 2) = 0.00277
-        arr(4, 0) = 97.5 : arr(4, 1) = 0.00276 : arr(4, 2) = 0.00322
+        arr(4, 0) = 97.5 : arr(4, 1) = 0.00276 : arr(4, 2) = 0.00312
         arr(5, 0) = 100 : arr(5, 1) = 0.0038 : arr(5, 2) = 0.00417
 
         ' Column 1 is used only when fy is exactly 415. Every other fy reads column 2.
