@@ -3150,7 +3150,7 @@ namespace MelnoNix
                 {
                     // For a decreasing load the areas are taken from the far end s, so the curve
                     // is mirrored.
-                    d2 = w - b * Math.Pow((x + dx), e);
+                    d2 = b * Math.Pow(s - (x + dx), e);
                     areatriangle2 = b * Math.Pow((s - (x + dx)), e + 1) / (e + 1);
                     areatriangle1 = b * Math.Pow((s - (x + dx)), e + 2) / (e + 2);
                     // When the strip reaches the end of the spread, the remaining area is zero.
@@ -3166,7 +3166,7 @@ namespace MelnoNix
                         centroidtriangle2 = s - centroidtriangle2;
                     }
 
-                    d1 = w - b * Math.Pow(x, e);
+                    d1 = b * Math.Pow(s - x, e);
 
                     if ((s - x) == 0)
                     {

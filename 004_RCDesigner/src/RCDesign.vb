@@ -44,7 +44,7 @@ Partial Public Class RCDesign
     ''' <param name="Centroid">Center of Gravity of each area taking moments about the origin of length</param>
     ''' <param name="Rate">The rate of spread is "Asscending "</param>
     ''' <param name="MidStrip">The height of the mid strip area containted between X and X+dx</param>
-    Public Shared Function CalculateEquationAreaMoments(ByVal W As Double, ByVal s As Double, ByVal e As Double, ByVal X As Double, ByVal dX As Double, ByVal Area As Double, ByVal Centroid As Double, ByVal Rate As Rate, ByVal MidStrip As Double)
+    Public Shared Function CalculateEquationAreaMoments(ByVal W As Double, ByVal s As Double, ByVal e As Double, ByVal X As Double, ByVal dX As Double, ByRef Area As Double, ByRef Centroid As Double, ByVal Rate As Rate, ByRef MidStrip As Double)
         Dim Factor, EndArea, StartArea As Double
         Dim EndMoment, StartMoment As Double
         Dim EndCentroid, StartCentroid As Double
@@ -81,11 +81,11 @@ Partial Public Class RCDesign
             ' is the horizontal distance of its centroid from X, not a height. For example Y1 = 0
             ' and Y2 = 1 gives 2·dX/3.
             MidStrip = dX / 3 * (2 * Y2 + Y1) / (Y2 + Y1)     'Height of the strip
-            Centroid = EndCentroid - StartCentroid            'Centroid of strip
+            Centroid = (EndMoment - StartMoment) / Area       'Centroid of strip
 
         Else 'Descending Rate( Start Dynamic Equation - Equation at X )
 
-            Y2 = W - Factor * (X + dX) ^ e                                              'Y2 Factor at lenth X + dx
+            Y2 = Factor * (s - (X + dX)) ^ e                                            'Y2 Factor at lenth X + dx
             ' A descending load is handled as the ascending curve mirrored about s. The integrals
             ' run from the point back to the far end, s - (X + dX), and the difference gives the
             ' strip.
@@ -104,7 +104,7 @@ Partial Public Class RCDesign
                 EndCentroid = s - EndCentroid
             End If
 
-            Y1 = W - Factor * X ^ e                                                             'Y1 Factor at lenth X
+            Y1 = Factor * (s - X) ^ e                                                           'Y1 Factor at lenth X
 
             ' At X = s the mirrored integrals vanish, and StartMoment / StartArea would be 0/0.
             If s - X = 0 Then                                                                   ' this if statement has to be done to avoid grater errors when X = s
@@ -122,7 +122,7 @@ Partial Public Class RCDesign
             ' The weights are swapped compared with the ascending case, so here the distance is
             ' measured from the X + dX edge.
             MidStrip = dX / 3 * (2 * Y1 + Y2) / (Y2 + Y1)                               'Height of the strip
-            Centroid = EndCentroid - StartCentroid                                              'Centroid of strip
+            Centroid = s - (StartMoment - EndMoment) / Area                                     'Centroid of strip
         End If
 
 

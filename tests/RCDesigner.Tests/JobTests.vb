@@ -311,6 +311,25 @@ Public Class JobTests
     End Sub
 
     <Fact>
+    Public Sub BeamAnalysisSpreadsATriangularLoadStartingInsideTheSpan()
+        ' 6 m pinned beam, a load rising from 0 at 3 m to 12 kN/m at 6 m: 18 kN at 5 m, so
+        ' 3 kN and 15 kN at the ends; shear is zero 1.22 m past 3 m, where M = 11.45 kNm.
+        Dim loads As New List(Of LoadorForce)
+        loads.Add(New LoadorForce(12, 3, 3, LoadorForce.Nature.Load, LoadorForce.LoadingPattern.TriangularLoad, 2 * Math.Atan(1), LoadorForce.Variation.Increasing, 1))
+        Dim r1, r2 As Double
+        Dim sf As New List(Of Double), bm As New List(Of Double), df As New List(Of Double)
+        RCDesign.BeamAnalysis(6, 1, 0.15, 25000000.0, loads, RCDesign.Support.Pinned, RCDesign.Support.Pinned, r1, r2, sf, bm, df, False)
+
+        Dim maxBM As Double
+        For i As Integer = 1 To bm.Count - 1 Step 2
+            maxBM = Math.Max(maxBM, Math.Abs(bm(i)))
+        Next
+        Assert.Equal(-3, r1, 6)
+        Assert.InRange(maxBM, 11.4, 11.46)
+        Assert.Equal(0, sf(sf.Count - 1), 6)
+    End Sub
+
+    <Fact>
     Public Sub DxfWritesBoxAndStairCase()
         Dim dir As String = NewDir()
         Dim p As New RCDesignProperties
