@@ -186,7 +186,7 @@ Partial Public Class RCDesign
 
                     ' k2 is the depth of the compression resultant from the compressed edge,
                     ' divided by Xu.
-                    k2 = Math.Round((xuc.value - (2 / 3 / gc * fck.value * xuc.value * b.value * (xuc.value / 2) - 0.67 / gc * fck.value * b.value * xp.value ^ 2 / 12) / (k1 * fck.value * xuc.value * b.value)) / xuc.value, 3)
+                    k2 = Math.Round((xuc.value - (0.67 / gc * fck.value * xuc.value * b.value * (xuc.value / 2) - 0.67 / gc * fck.value * b.value * xp.value ^ 2 / 12) / (k1 * fck.value * xuc.value * b.value)) / xuc.value, 3)
                     If WriteToFile = True Then
                         sideOption = "=(" & xuc.value & "-(((0.67/" & gc & ")*" & fck.value & "*" & xuc.value & "*" & b.value & "*(" & xuc.value & "/2)-((0.67/" & gc & ") *" & fck.value & "*" & b.value & "*" & xp.value & "^ 2 /12))/(" & k1 & "*" & fck.value & "*" & xuc.value & "*" & b.value & "))) /" & xuc.value
                         WriteHtmlRow("CG from compr edge", "", "k2", k2, "", " 37.1c IS 456 clause " & sideOption)
