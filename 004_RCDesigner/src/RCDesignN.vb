@@ -59,7 +59,7 @@ Partial Public Class RCDesign
                 ' Canvas y grows downward, so the origin sits MaxY*Eta below the top and plotted y
                 ' values are subtracted from it. The 15% left margin leaves room for the y-axis
                 ' labels.
-                CoOrd(0) = Math.Round(MinX * Ksi + 0.15 * canW, 0)
+                CoOrd(0) = Math.Round(-MinX * Ksi + 0.15 * canW, 0)
                 CoOrd(1) = Math.Round(MaxY * Eta + 0.05 * canH, 0)
 
                 Call HTMLLineOrds2(canv, CoOrd(0), CoOrd(1), CoOrd(0) + Ksi * MaxX, CoOrd(1), 1, "blue", 2, "5 1")
@@ -344,7 +344,7 @@ Partial Public Class RCDesign
         fileName = New StreamWriter(fPath & fName & ".html", True)
     End Sub
 
-    Public Shared Sub SlabBendingMomentCoeficientsForCornersNotHeldDown(Lx As Double, Ly As Double, AlphaX As Double, AlphaY As Double)
+    Public Shared Sub SlabBendingMomentCoeficientsForCornersNotHeldDown(Lx As Double, Ly As Double, ByRef AlphaX As Double, ByRef AlphaY As Double)
         ' Both use r = Ly/Lx. For a square panel (r = 1), each coefficient is 1/16 = 0.0625.
         AlphaX = ((Ly / Lx) ^ 4) / (8 * (1 + (Ly / Lx) ^ 4))
         AlphaY = ((Ly / Lx) ^ 2) / (8 * (1 + (Ly / Lx) ^ 4))
