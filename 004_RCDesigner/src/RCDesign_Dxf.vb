@@ -34,7 +34,7 @@ Partial Public Class RCDesign
     ''' Coords holds flat X,Y pairs; returns the smallest |Y| and works out in Loc the X
     ''' midpoint of the segment where it occurs.
     ''' </summary>
-    Public Shared Function MinYwithX_AbsoluteMin(ByVal Coords() As Double, ByVal Loc As Double) As Double
+    Public Shared Function MinYwithX_AbsoluteMin(ByVal Coords() As Double, ByRef Loc As Double) As Double
 
         Loc = Coords(0)
         Dim i As Integer
@@ -128,7 +128,7 @@ Partial Public Class RCDesign
         Next IDim
     End Sub
 
-    Public Sub sortDoubleDimensionArrayAscendingSecondDimensionFirstIndex(ByVal array1(,) As Object, ByVal array2(,) As Object)
+    Public Sub sortDoubleDimensionArrayAscendingSecondDimensionFirstIndex(ByVal array1(,) As Object, ByRef array2(,) As Object)
 
         Dim Temp1(,), Temp0(,) As Object
         Dim totRows, totCol, cnt, Col As Integer
@@ -137,7 +137,7 @@ Partial Public Class RCDesign
 
         ReDim Temp1(0, totCol)
         ReDim Temp0(0, totCol)
-        ReDim Preserve array2(UBound(array1, 1), 3)
+        ReDim Preserve array2(UBound(array1, 1), totCol)
 
         ' Bubble sort on column 0; after pass totRows the row at UBound - totRows is final, so
         ' it is copied out in the same pass.
@@ -526,7 +526,7 @@ Partial Public Class RCDesign
         Dim outputFilePath As String = RC.outputFilePath
         ' outputFilePath is joined without a separator, so it must end in one. False
         ' overwrites any existing file.
-        Dim DxFile As New StreamWriter(outputFilePath & DxfFileName & ".dxf", False)
+        Using DxFile As New StreamWriter(outputFilePath & DxfFileName & ".dxf", False)
         ' Every line is flushed as written, so whatever was produced before an exception stays
         ' in the file.
         DxFile.AutoFlush = True
@@ -583,13 +583,14 @@ Partial Public Class RCDesign
 
         DXFEOF(DxFile)
         DxFile.Close()
+        End Using
     End Sub
 
     Public Shared Sub DXFStairCase(ByRef RC As RCDesignProperties, ByVal SolidInsPnt() As Double)
 
         Dim DxfFileName As String = RC.DxfFileName
         Dim outputFilePath As String = RC.outputFilePath
-        Dim DxFile As New StreamWriter(outputFilePath & DxfFileName & ".dxf", False)
+        Using DxFile As New StreamWriter(outputFilePath & DxfFileName & ".dxf", False)
         DxFile.AutoFlush = True
 
         Dim BlockOrigin(2) As Double
@@ -669,6 +670,7 @@ Partial Public Class RCDesign
 
         DXFEOF(DxFile)
         DxFile.Close()
+        End Using
 
     End Sub
 
