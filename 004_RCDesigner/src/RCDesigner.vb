@@ -221,13 +221,13 @@ Partial Public Class RCDesign
         DesignParameters(30, 0) = SpMin.value
         DesignParameters(30, 1) = "SpMin"
         DesignParameters(30, 2) = "Min Bar Spacing"
-        DesignParameters(30, 3) = minSv.UnitString
+        DesignParameters(30, 3) = SpMin.UnitString
         DesignParameters(30, 4) = ""
 
         DesignParameters(31, 0) = SpMax.value
         DesignParameters(31, 1) = "SpMax"
         DesignParameters(31, 2) = "Max bar Spacing"
-        DesignParameters(31, 3) = minSv.UnitString
+        DesignParameters(31, 3) = SpMax.UnitString
         DesignParameters(31, 4) = ""
 
         WriteHtmlHeader1Row("Design Parameters", "blue")
@@ -261,13 +261,12 @@ Partial Public Class RCDesign
                 ShearCoords(i) = bndz.Loc
                 ShearCoords(i + 1) = bndz.FY
                 i = i + 2
-                If WriteToFile Then WriteHtmlRow("Section " & Format(bndz.Loc, "###,##0.00"), " Load Case: " & bndz.LC, "SF", Format(bndz.FY, "###,##0.00"), "kN", Format(bndz.MZ * 1000.0#, "###,##0") & " N")
+                If WriteToFile Then WriteHtmlRow("Section " & Format(bndz.Loc, "###,##0.00"), " Load Case: " & bndz.LC, "SF", Format(bndz.FY, "###,##0.00"), "kN", Format(bndz.FY * 1000.0#, "###,##0") & " N")
             End If
         Next
 
 
         'get min
-        i = 0
         If WriteToFile Then WriteHtmlHeader1Row("Max -Ve Shear Forces", "blue")
 
 
@@ -277,7 +276,7 @@ Partial Public Class RCDesign
                 ShearCoords(i) = bndz.Loc
                 ShearCoords(i + 1) = bndz.FY
                 i = i + 2
-                If WriteToFile Then WriteHtmlRow("Section " & Format(bndz.Loc, "###,##0.00"), " Load Case: " & bndz.LC, "SF", Format(bndz.FY, "###,##0.00"), "kN", Format(bndz.MZ * 1000.0#, "###,##0") & " N")
+                If WriteToFile Then WriteHtmlRow("Section " & Format(bndz.Loc, "###,##0.00"), " Load Case: " & bndz.LC, "SF", Format(bndz.FY, "###,##0.00"), "kN", Format(bndz.FY * 1000.0#, "###,##0") & " N")
             End If
         Next
         i = 0
@@ -303,7 +302,6 @@ Partial Public Class RCDesign
             End If
         Next
 
-        i = 0
         If WriteToFile Then WriteHtmlHeader1Row("Max -Ve Bending Moments", "blue")
 
 
@@ -566,6 +564,7 @@ Partial Public Class RCDesign
             WriteHtmlHeader1Row("BEAM GEOMETRY", "blue")
         End If
 
+        d.value = Dg.value - dc.value - bDia.value / 2.0#
         Ast.value = (Pt.value) * b.value * d.value / 100.0#
         Asc.value = (Pc.value) * b.value * d.value / 100.0#
 
