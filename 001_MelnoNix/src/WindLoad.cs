@@ -278,8 +278,9 @@ namespace MelnoNix
             tempAve[2] = tribuRoof;
             HTMLUtil.WriteHTMLHeaderBoldRow("Wind Pressure Affecting Coefficients", "blue");
 
-            // Rb, S1, Sp and C1 receive k1, k3, k4 and kd in that order. Only KaValue[0], the
-            // long-side factor, is passed on to the floor pressure.
+            // Rb, S1, Sp and C1 receive k1, k3, k4 and kd in that order. KaValue[0], the
+            // long-side factor, goes to the long sides' floor pressure and KaValue[1] to the short
+            // sides'.
             GetFactors(StrcutureClass, StructureNature, windBasicMeansSpeed, isCircular, isCyclone, tempAve, ref Rb, ref S1, ref Sp, ref C1, ref KaValue, isTopo);
 
             HTMLUtil.WriteHTMLHeaderBoldRow("Design wind Pressure Diff Ht", "blue");
@@ -335,7 +336,7 @@ namespace MelnoNix
                     HTMLUtil.WriteHTMLRow("Elevation/Height", "Input", "H" + ctb, HVal.value.ToString(), "m", "");
                     Velocity Vel = new Velocity();
                     Vel.value = windBasicMeansSpeed;
-                    pd[ctb] = DesignWindPressure(L, B, HVal, Vel, subV, Rb, S1, Sp, C1, KaValue[0]);
+                    pd[ctb] = DesignWindPressure(L, B, HVal, Vel, subV, Rb, S1, Sp, C1, KaValue[1]);
 
                     fWc[0, ctb].value = compLowhigh[2] * pd[ctb].value;
                     fWc[1, ctb].value = compLowhigh[3] * pd[ctb].value;

@@ -182,7 +182,7 @@ Partial Public Class RCDesign
                     WriteHtmlRow("Fetch", "Input", "", fetchIn(i).value, fetchIn(i).Unit, "7 for Km")
                     ' With a 200 m fetch (0.2 km) and category 3, the fetch is not above 0.2, so
                     ' the first table height of 35 m is returned without interpolation.
-                    devHt(i) = getDevlopedHeightFromFetch(fetchIn(i), TerrainCategory(0))
+                    devHt(i) = getDevlopedHeightFromFetch(fetchIn(i), TerrainCategory(i))
                     WriteHtmlRow("Development Height", "for primary exposure", "", devHt(i).value, "m", "Table 3 of IS 875(3)")
                 Else
                     ' A development height of 1000 m is above every elevation in windLoadInputData
@@ -266,12 +266,12 @@ Partial Public Class RCDesign
                 End If
                 devHtFromFetch.value = windLoadInputData(J)
                 WriteHtmlRow("Elevation/Height", "Input", "H" & J, devHtFromFetch.value, "m", "")
-                H_Stress(J) = DesignWindPressure(L, B, devHtFromFetch, Vb, terrainCat, k1, k3, k4, kd, k2(0))
+                H_Stress(J) = DesignWindPressure(L, B, devHtFromFetch, Vb, terrainCat, k1, k3, k4, kd, k2(1))
 
                 'calculate JK For Windward and Lee side
-                JK_Stress(0, J).value = Cpn(0) * H_Stress(J).value
-                JK_Stress(1, J).value = Cpn(1) * H_Stress(J).value
-                WriteHtmlRow("Pressure on Cladding", "=" & Cpn(1) & "*" & H_Stress(J).value, "Fwc", IIf(Abs(JK_Stress(0, J).value) > Abs(JK_Stress(1, J).value), JK_Stress(0, J).value, JK_Stress(1, J).value), "kN/m^2", "Cpnet*Pd")
+                JK_Stress(0, J).value = Cpn(2) * H_Stress(J).value
+                JK_Stress(1, J).value = Cpn(3) * H_Stress(J).value
+                WriteHtmlRow("Pressure on Cladding", "=" & Cpn(3) & "*" & H_Stress(J).value, "Fwc", IIf(Abs(JK_Stress(0, J).value) > Abs(JK_Stress(1, J).value), JK_Stress(0, J).value, JK_Stress(1, J).value), "kN/m^2", "Cpnet*Pd")
 
             Next J
         Next K
