@@ -12,26 +12,21 @@ Partial Public Class RCDesign
     ''' </summary>
     Public Shared Sub ArcAlgorithm(ByVal Centre() As Double, ByVal radius As Double, ByVal Isolines As Integer, ByVal StartAngle As Double, ByVal EndAngle As Double, ByRef LocusPoints() As Double)
 
-        'UPGRADE_NOTE: StartAng was upgraded to StartAng_Renamed. Click for more: 'ms-help://MS.VSCC.v90/dv_commoner/local/redirect.htm?keyword="A9E4979A-37FA-4718-9994-97DD76ED70A7"'
-        Dim StartAng_Renamed As Double
-        'UPGRADE_NOTE: EndAng was upgraded to EndAng_Renamed. Click for more: 'ms-help://MS.VSCC.v90/dv_commoner/local/redirect.htm?keyword="A9E4979A-37FA-4718-9994-97DD76ED70A7"'
-        Dim EndAng_Renamed As Double
+        Dim StartAng As Double
         Dim angleIncrement As Double
         Dim i As Integer
         Dim remainder As Double
         Dim modResult As Boolean
         Dim LocusCounter As Integer
 
-        StartAng_Renamed = StartAngle
-
-        EndAng_Renamed = EndAngle
+        StartAng = StartAngle
 
         'interpolation
-        angleIncrement = (EndAng_Renamed - StartAng_Renamed) / Isolines
+        angleIncrement = (EndAngle - StartAng) / Isolines
         ' The test and remainder below both work on degrees; remainder is turned back into radians.
-        modResult = (EndAng_Renamed * 180 / Math.PI - StartAng_Renamed * 180 / Math.PI) Mod Isolines <> 0
+        modResult = (EndAngle * 180 / Math.PI - StartAng * 180 / Math.PI) Mod Isolines <> 0
         If modResult Then
-            remainder = ((EndAng_Renamed * 180 / Math.PI - StartAng_Renamed * 180 / Math.PI) Mod Isolines) * Math.PI / 180
+            remainder = ((EndAngle * 180 / Math.PI - StartAng * 180 / Math.PI) Mod Isolines) * Math.PI / 180
             Isolines += 1
         End If
 
@@ -43,22 +38,22 @@ Partial Public Class RCDesign
             ReDim Preserve LocusPoints(1 + i * 2)
 
             'Calculates the X and Y coordinates for the intermediate locus points
-            LocusPoints(LocusCounter) = Centre(0) + radius * Math.Cos(StartAng_Renamed)
+            LocusPoints(LocusCounter) = Centre(0) + radius * Math.Cos(StartAng)
             ' X goes to even indexes and Y to odd ones; each point uses the angle before this
             ' pass's step, so the first point sits at StartAngle.
-            LocusPoints(LocusCounter + 1) = Centre(1) + radius * Math.Sin(StartAng_Renamed)
+            LocusPoints(LocusCounter + 1) = Centre(1) + radius * Math.Sin(StartAng)
             LocusCounter = LocusCounter + 2
 
             'Range of the interpolation
             If remainder = 0 Then
-                StartAng_Renamed = StartAng_Renamed + angleIncrement
+                StartAng = StartAng + angleIncrement
             Else
                 ' With a remainder, the second-to-last pass steps by it instead of angleIncrement,
                 ' which sets only the last point's spacing.
                 If i = Isolines - 2 Then
-                    StartAng_Renamed = StartAng_Renamed + remainder
+                    StartAng = StartAng + remainder
                 Else
-                    StartAng_Renamed = StartAng_Renamed + angleIncrement
+                    StartAng = StartAng + angleIncrement
                 End If
             End If
 
