@@ -513,21 +513,21 @@ Partial Public Class RCDesign
             ElseIf Nature = LoadorForce.Nature.Force Then
                 ' Only the Sin(Angle) part of the magnitude is kept as shear.
                 shearLoc.Shear = Magnitude * Sin(Angle)
-                shearLoc.Moment = CDbl(shearLoc.Shear) * CDbl(shearLoc.Chinage)
+                shearLoc.Moment = shearLoc.Shear * shearLoc.Chinage
             ElseIf Nature = LoadorForce.Nature.Load Then
                 EqHx = 0
                 EqArea = 0
                 xbar = 0
                 If pattern = LoadorForce.LoadingPattern.PointLoad Then
                     shearLoc.Shear = Magnitude * Sin(Angle)
-                    shearLoc.Moment = CDbl(shearLoc.Shear) * CDbl(shearLoc.Chinage)
+                    shearLoc.Moment = shearLoc.Shear * shearLoc.Chinage
                 ElseIf pattern = LoadorForce.LoadingPattern.UniformLoad Then
                     ' It is divided to interval
                     ' No R Transfer
                     ' force shearloc magnitude to interval size
                     shearLoc.Chinage = Chainage + (Interval / 2)
                     shearLoc.Shear = Magnitude * Sin(Angle) * Interval
-                    shearLoc.Moment = CDbl(shearLoc.Shear) * CDbl(shearLoc.Chinage)
+                    shearLoc.Moment = shearLoc.Shear * shearLoc.Chinage
                 ElseIf pattern = LoadorForce.LoadingPattern.TriangularLoad Then
                     '   The shearloc.Shear is integration of Eq.(triangular area) between the loaction
                     'and its increament
@@ -544,14 +544,14 @@ Partial Public Class RCDesign
                         ' start.
                         shearLoc.Chinage = Chainage + xbar
                         shearLoc.Shear = EqArea * Sin(Angle)
-                        shearLoc.Moment = CDbl(shearLoc.Shear) * CDbl(shearLoc.Chinage)
+                        shearLoc.Moment = shearLoc.Shear * shearLoc.Chinage
                     Else ' for decreasing Eq
                         CalculateEquationAreaMoments(Magnitude, spread, exponent, Chainage - _
                             StartChainage + Interval / 2, Math.Round(Interval, 2), EqArea, EqHx, _
                             Rate.Decreasing, xbar)
                         shearLoc.Chinage = Chainage + xbar
                         shearLoc.Shear = EqArea * Sin(Angle)
-                        shearLoc.Moment = CDbl(shearLoc.Shear) * CDbl(shearLoc.Chinage)
+                        shearLoc.Moment = shearLoc.Shear * shearLoc.Chinage
                     End If
                 ElseIf pattern = LoadorForce.LoadingPattern.EquationLoad Then
                     If variation = LoadorForce.Variation.Increasing Then
@@ -560,14 +560,14 @@ Partial Public Class RCDesign
                                     EqArea, EqHx, Rate.Increasing, xbar)
                         shearLoc.Chinage = Chainage + xbar
                         shearLoc.Shear = EqArea * Sin(Angle)
-                        shearLoc.Moment = CDbl(shearLoc.Shear) * CDbl(shearLoc.Chinage)
+                        shearLoc.Moment = shearLoc.Shear * shearLoc.Chinage
                     Else
                         CalculateEquationAreaMoments(Magnitude, spread, exponent, Chainage - _
                             StartChainage + Interval / 2, Math.Round(Interval, 2), EqArea, _
                             EqHx, Rate.Decreasing, xbar)
                         shearLoc.Chinage = Chainage + xbar
                         shearLoc.Shear = EqArea * Sin(Angle)
-                        shearLoc.Moment = CDbl(shearLoc.Shear) * CDbl(shearLoc.Chinage)
+                        shearLoc.Moment = shearLoc.Shear * shearLoc.Chinage
                     End If
                 End If
             End If
