@@ -796,8 +796,8 @@ Public Class UnitSystems
 
         ' CStr of an enum gives its number as a string, and CType turns it back into the same enum
         ' value, so the unit is unchanged.
-        vil = DefineLengths(CType(LCase(Trim(CStr(inVar.Unit))), UnitSystems.LengthUnits))
-        vol = DefineLengths(CType(LCase(Trim(CStr(OutVar.Unit))), UnitSystems.LengthUnits))
+        vil = DefineLengths(inVar.Unit)
+        vol = DefineLengths(OutVar.Unit)
 
         If Trim(inSys.uSysName) = "SI" And Trim(outSys.uSysName) = "FPS" Then
             ' For SI to FPS: 1 mm gives 1 * 1 / 1000 / 0.3048 * 12 ≈ 0.03937 inch. This uses
@@ -834,8 +834,8 @@ Public Class UnitSystems
         Dim vim As UnitSystems.uMasses
         Dim vom As UnitSystems.uMasses
 
-        vim = DefineMasses(CType(LCase(Trim(CStr(InMass.Unit))), UnitSystems.MassUnits))
-        vom = DefineMasses(CType(LCase(Trim(CStr(OutMass.Unit))), UnitSystems.MassUnits))
+        vim = DefineMasses(InMass.Unit)
+        vom = DefineMasses(OutMass.Unit)
 
         If Trim(inSys.uSysName) = "SI" And Trim(outSys.uSysName) = "FPS" Then
             ' Same shape as the length formula, on index 1. 1 kg gives 1 / 0.453592 ≈ 2.20462 lb.
@@ -863,8 +863,8 @@ Public Class UnitSystems
     Private Shared Function ConvertSysToSys(ByVal inForce As Force, ByVal outForce As Force, ByVal inSys As UnitSystem, ByVal outSys As UnitSystem, ByRef IOU() As String) As Force
         ConvertSysToSys = New Force
         Dim inAcc, outAcc As Acceleration
-        Dim vif As UnitSystems.uForces = DefineForces(CType(LCase(Trim(CStr(inForce.Unit))), UnitSystems.ForceUnits))
-        Dim vof As UnitSystems.uForces = DefineForces(CType(LCase(Trim(CStr(outForce.Unit))), UnitSystems.ForceUnits))
+        Dim vif As UnitSystems.uForces = DefineForces(inForce.Unit)
+        Dim vof As UnitSystems.uForces = DefineForces(outForce.Unit)
         inAcc = New Acceleration
         outAcc = New Acceleration
 
@@ -1398,8 +1398,8 @@ Public Class UnitSystems
     ''' </summary>
     Private Shared Function ConvertPercentage(ByVal inPercentage As Percentage, ByVal outPercentage As Percentage) As Percentage
         Dim vpc As New Percentage
-        Dim vin As uNumbers = DefineNumbers(CType(LCase(Trim(CStr(inPercentage.NumberUnit))), NumberUnits))
-        Dim vout As uNumbers = DefineNumbers(CType(LCase(Trim(CStr(outPercentage.NumberUnit))), NumberUnits))
+        Dim vin As uNumbers = DefineNumbers(inPercentage.NumberUnit)
+        Dim vout As uNumbers = DefineNumbers(outPercentage.NumberUnit)
         ' An enum value with no Case in DefineNumbers gives a zero multiplier. A zero input
         ' multiplier makes this division return Infinity or NaN instead of raising an error.
         vpc.value = inPercentage.value * vout.unMultiplier / vin.unMultiplier
@@ -1420,8 +1420,8 @@ Public Class UnitSystems
         Dim vin As uNumbers
         Dim vout As uNumbers
         opc.NumberUnit = outNumUnit
-        vin = DefineNumbers(CType(LCase(Trim(CStr(inVar.NumberUnit))), NumberUnits))
-        vout = DefineNumbers(CType(LCase(Trim(CStr(opc.NumberUnit))), NumberUnits))
+        vin = DefineNumbers(inVar.NumberUnit)
+        vout = DefineNumbers(opc.NumberUnit)
         opc.value = inVar.value * vout.unMultiplier / vin.unMultiplier
         inVar.UnitString = Trim(vin.unCode)
         ConvertPercentage.NumberUnit = outNumUnit

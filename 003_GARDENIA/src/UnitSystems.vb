@@ -898,8 +898,8 @@ Public Class UnitSystems
         ' VB's CStr of an enum yields its number, so CInt recovers the same value, and LCase and
         ' Trim leave digits unchanged. A value with no Case gets a zero multiplier, and the Double
         ' divisions below then give Infinity or NaN instead of raising.
-        icLen = DefineLengths(CInt(LCase(Trim(CStr(inVar.Unit)))))
-        ocLen = DefineLengths(CInt(LCase(Trim(CStr(OutVar.Unit)))))
+        icLen = DefineLengths(inVar.Unit)
+        ocLen = DefineLengths(OutVar.Unit)
         '==================================================================================================
         '--- Length Conversion 
         '--- SI to FPS
@@ -941,8 +941,8 @@ Public Class UnitSystems
         Dim oTime As uTimes
         Dim timeRes As New Time
 
-        iTime = DefineTimes(CInt(LCase(Trim(CStr(inVar.UnitTime)))))
-        oTime = DefineTimes(CInt(LCase(Trim(CStr(OutVar.UnitTime)))))
+        iTime = DefineTimes(inVar.UnitTime)
+        oTime = DefineTimes(OutVar.UnitTime)
 
         OutVar.value = inVar.value * oTime.utMultiplier / iTime.utMultiplier
 
@@ -964,8 +964,8 @@ Public Class UnitSystems
         Dim oMass As uMasses
         Dim massRes As New Mass
 
-        iMass = DefineMasses(CInt(LCase(Trim(CStr(InMass.Unit)))))
-        oMass = DefineMasses(CInt(LCase(Trim(CStr(OutMass.Unit)))))
+        iMass = DefineMasses(InMass.Unit)
+        oMass = DefineMasses(OutMass.Unit)
 
         ' Example 1 kg to lb: 1 × 1 / 1 / 0.453592 × 1 ≈ 2.20462.
         If Trim(inSys.uSysName) = "SI" And Trim(outSys.uSysName) = "FPS" Then
@@ -1001,9 +1001,9 @@ Public Class UnitSystems
                                             ByRef IOU() As String) As Force
 
         Dim iForce As uForces = _
-               DefineForces(CInt(LCase(Trim(CStr(inForce.Unit)))))
+               DefineForces(inForce.Unit)
         Dim oForce As uForces = _
-              DefineForces(CInt(LCase(Trim(CStr(outForce.Unit)))))
+              DefineForces(outForce.Unit)
         Dim iAcc As New Acceleration ' acceleration
         Dim oAcc As New Acceleration ' acceleration
         Dim oAcc1 As Acceleration ' acceleration
@@ -1829,8 +1829,8 @@ Public Class UnitSystems
         Dim unit As uNumbers
         Dim res As New Percentage
 
-        cnunit = DefineNumbers(CInt(LCase(Trim(CStr(inPercentage.NumberUnit)))))
-        unit = DefineNumbers(CInt(LCase(Trim(CStr(outPercentage.NumberUnit)))))
+        cnunit = DefineNumbers(inPercentage.NumberUnit)
+        unit = DefineNumbers(outPercentage.NumberUnit)
 
         ' The output equals the input times the output multiplier divided by the input multiplier.
         ' Examples: 0.25 uni gives 25 pct, and 0.025 uni gives 25 tho.
@@ -1857,8 +1857,8 @@ Public Class UnitSystems
         ' caller's structure keeps its fields.
         inVar.NumberUnit = inNumUnit
         outVar.NumberUnit = outNumUnit
-        inNU = DefineNumbers(CInt(LCase(Trim(CStr(inVar.NumberUnit)))))
-        outNU = DefineNumbers(CInt(LCase(Trim(CStr(outVar.NumberUnit)))))
+        inNU = DefineNumbers(inVar.NumberUnit)
+        outNU = DefineNumbers(outVar.NumberUnit)
         outVar.value = inVar.value * outNU.unMultiplier / inNU.unMultiplier
         inVar.UnitString = Trim(inNU.unCode)
         res.NumberUnit = outNumUnit
