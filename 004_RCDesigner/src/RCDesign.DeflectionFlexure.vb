@@ -237,7 +237,7 @@ Partial Public Class RCDesign
         Else
             DesignedAs.value = SteelAreaForGivenEmmuSinglyReinforcedWrite(UserPt.value, val.value, BarDia, gs, Es, Stservo, gc, b, Ds, WriteToFile)
             DesignedAs.UnitString = DesignParams(13, 3)
-            DesignedAs.Unit = 2  'AEC.UnitSystems.LengthUnits.mm
+            DesignedAs.Unit = LengthUnits.mm
             AddDerivedParameter(DerivedParams, "AstReq", DesignedAs.value, DesignedAs.UnitString)
             AddDerivedParameter(DerivedParams, "AscReq", 0, DesignedAs.UnitString)
         End If
