@@ -292,20 +292,26 @@ Public Class JobTests
         Assert.InRange(maxDf, 0.00474 * 0.99, 0.00474 * 1.01)
     End Sub
 
-    <Fact>
-    Public Sub BeamAnalysisAppliesALoadStartingBetweenGridPointsToItsEnd()
-        ' 10 kN/m from 0.05 to 3.95 m on a 4 m pinned beam: 19.5 kN at each end, and
-        ' 19.5 x 2 - 10 x 1.95^2 / 2 = 19.99 kNm at mid-span.
-        Dim loads As New List(Of LoadorForce)
-        loads.Add(New LoadorForce(10, 0.05, 3.9, LoadorForce.Nature.Load, LoadorForce.LoadingPattern.UniformLoad, 2 * Math.Atan(1), LoadorForce.Variation.None, 0))
-        Dim r1, r2 As Double
-        Dim sf As New List(Of Double), bm As New List(Of Double), df As New List(Of Double)
-        RCDesign.BeamAnalysis(4, 1, 0.15, 25000000.0, loads, RCDesign.Support.Pinned, RCDesign.Support.Pinned, r1, r2, sf, bm, df, False)
-
+    ' Analyses a pinned beam (1 m x 0.15 m, E = 25e6 kN/m2) under one load and returns the largest
+    ' moment; r1 and the shear list come back for the caller's checks.
+    Private Shared Function PinnedBeamMaxMoment(ByVal span As Double, ByVal load As LoadorForce, ByRef r1 As Double, ByVal sf As List(Of Double)) As Double
+        Dim loads As New List(Of LoadorForce) From {load}
+        Dim r2 As Double
+        Dim bm As New List(Of Double), df As New List(Of Double)
+        RCDesign.BeamAnalysis(span, 1, 0.15, 25000000.0, loads, RCDesign.Support.Pinned, RCDesign.Support.Pinned, r1, r2, sf, bm, df, False)
         Dim maxBM As Double
         For i As Integer = 1 To bm.Count - 1 Step 2
             maxBM = Math.Max(maxBM, Math.Abs(bm(i)))
         Next
+        Return maxBM
+    End Function
+
+    <Fact>
+    Public Sub BeamAnalysisAppliesALoadStartingBetweenGridPointsToItsEnd()
+        ' 10 kN/m from 0.05 to 3.95 m on a 4 m pinned beam: 19.5 kN at each end, and
+        ' 19.5 x 2 - 10 x 1.95^2 / 2 = 19.99 kNm at mid-span.
+        Dim r1 As Double, sf As New List(Of Double)
+        Dim maxBM As Double = PinnedBeamMaxMoment(4, New LoadorForce(10, 0.05, 3.9, LoadorForce.Nature.Load, LoadorForce.LoadingPattern.UniformLoad, 2 * Math.Atan(1), LoadorForce.Variation.None, 0), r1, sf)
         Assert.InRange(maxBM, 19.9, 20.0)
         Assert.Equal(0, sf(sf.Count - 1), 6)
     End Sub
@@ -314,16 +320,8 @@ Public Class JobTests
     Public Sub BeamAnalysisSpreadsATriangularLoadStartingInsideTheSpan()
         ' 6 m pinned beam, a load rising from 0 at 3 m to 12 kN/m at 6 m: 18 kN at 5 m, so
         ' 3 kN and 15 kN at the ends; shear is zero 1.22 m past 3 m, where M = 11.45 kNm.
-        Dim loads As New List(Of LoadorForce)
-        loads.Add(New LoadorForce(12, 3, 3, LoadorForce.Nature.Load, LoadorForce.LoadingPattern.TriangularLoad, 2 * Math.Atan(1), LoadorForce.Variation.Increasing, 1))
-        Dim r1, r2 As Double
-        Dim sf As New List(Of Double), bm As New List(Of Double), df As New List(Of Double)
-        RCDesign.BeamAnalysis(6, 1, 0.15, 25000000.0, loads, RCDesign.Support.Pinned, RCDesign.Support.Pinned, r1, r2, sf, bm, df, False)
-
-        Dim maxBM As Double
-        For i As Integer = 1 To bm.Count - 1 Step 2
-            maxBM = Math.Max(maxBM, Math.Abs(bm(i)))
-        Next
+        Dim r1 As Double, sf As New List(Of Double)
+        Dim maxBM As Double = PinnedBeamMaxMoment(6, New LoadorForce(12, 3, 3, LoadorForce.Nature.Load, LoadorForce.LoadingPattern.TriangularLoad, 2 * Math.Atan(1), LoadorForce.Variation.Increasing, 1), r1, sf)
         Assert.Equal(-3, r1, 6)
         Assert.InRange(maxBM, 11.4, 11.46)
         Assert.Equal(0, sf(sf.Count - 1), 6)
