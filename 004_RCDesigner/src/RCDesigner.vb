@@ -564,6 +564,8 @@ Partial Public Class RCDesign
             WriteHtmlHeader1Row("BEAM GEOMETRY", "blue")
         End If
 
+        ' Effective depth = overall depth - clear cover - half the main bar. Example: 500 - 25 -
+        ' 16/2 = 467 mm.
         d.value = Dg.value - dc.value - bDia.value / 2.0#
         Ast.value = (Pt.value) * b.value * d.value / 100.0#
         Asc.value = (Pc.value) * b.value * d.value / 100.0#
@@ -582,9 +584,6 @@ Partial Public Class RCDesign
         ' Location receives the chainage of the largest MZ. It is used later to pick where
         ' deflection is calculated.
         GetMaxBMx(oRBeam, MaxMoM.value, Location)
-        ' Effective depth = overall depth - clear cover - half the main bar. Example: 500 - 25 -
-        ' 16/2 = 467 mm.
-        d.value = Dg.value - dc.value - bDia.value / 2.0#
 
         Dim bndz As MyTables.BeamsRow
         For Each bndz In oRBeam.SevereBeamForces
