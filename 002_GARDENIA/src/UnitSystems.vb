@@ -1436,19 +1436,18 @@ Public Class UnitSystems
         Dim UnitString As String
     End Structure
     ''' <summary>
-    ''' The force-unit numbers are stored into the Mass fields as they stand. As in ConvertStress,
-    ''' the length checks run last and decide the systems.
+    ''' As in ConvertStress, the length checks run last and decide the systems.
     ''' </summary>
-    Public Shared Function ConvertDensity(ByVal value As Double, ByVal inForceUnits As ForceUnits, ByVal inLengthUnits _
-                                 As LengthUnits, ByVal outForceUnits As ForceUnits, ByVal outLengthUnits As LengthUnits) As Density
+    Public Shared Function ConvertDensity(ByVal value As Double, ByVal inMassUnits As MassUnits, ByVal inLengthUnits _
+                                 As LengthUnits, ByVal outMassUnits As MassUnits, ByVal outLengthUnits As LengthUnits) As Density
         Dim inUnitSystem, outUnitSystem As New UnitSystem
         Dim inDensity, outDensity As New Density
-        If inForceUnits > 20 Then
+        If inMassUnits > 20 Then
             inUnitSystem = DefineSystemFPS()
         Else
             inUnitSystem = DefineSystemSI()
         End If
-        If outForceUnits > 20 Then
+        If outMassUnits > 20 Then
             outUnitSystem = DefineSystemFPS()
         Else
             outUnitSystem = DefineSystemSI()
@@ -1466,9 +1465,9 @@ Public Class UnitSystems
 
         inDensity.value = value
         inDensity.Length = inLengthUnits
-        inDensity.Mass = CInt(inForceUnits)
+        inDensity.Mass = inMassUnits
         outDensity.Length = outLengthUnits
-        outDensity.Mass = CInt(outForceUnits)
+        outDensity.Mass = outMassUnits
 
         Return ConvertDensity(inDensity, outDensity, inUnitSystem, outUnitSystem)
     End Function
