@@ -1774,7 +1774,7 @@ namespace MelnoNix
                 }
                 else
                 {
-                    var alpha = DeflectionShortTerm(bf, d, dc, Dg, bw, Xu, Asc, AsProv, IgrStar, ItrStar, Ir, IeffCalc, Es, Ec, fck, FcR, Ms, Mrr, MomCon,
+                    var alpha = DeflectionShortTerm(bf, d, dc, Dg, bw, Xu, Asc, AsProv, ref IgrStar, ref ItrStar, ref Ir, IeffCalc, Es, Ec, fck, FcR, Ms, Mrr, MomCon,
                                                     inSys, outSys, WriteToFile);
 
                     var acs = DeflectionShrinkage(L, bw, d, dc, AsProv, Asc, BeamTy, WriteToFile);
@@ -1818,7 +1818,7 @@ namespace MelnoNix
 
         public static GARDENIA.UnitSystems.Length DeflectionShortTerm(GARDENIA.UnitSystems.Length bf, GARDENIA.UnitSystems.Length d, GARDENIA.UnitSystems.Length dc,
                     GARDENIA.UnitSystems.Length Dg, GARDENIA.UnitSystems.Length bw, GARDENIA.UnitSystems.Length Xu, GARDENIA.UnitSystems.Area Asc, GARDENIA.UnitSystems.Area Ast,
-                     GARDENIA.UnitSystems.MomentOfInertia Igr, GARDENIA.UnitSystems.MomentOfInertia Itr, GARDENIA.UnitSystems.MomentOfInertia Ir, GARDENIA.UnitSystems.MomentOfInertia Ieff,
+                     ref GARDENIA.UnitSystems.MomentOfInertia Igr, ref GARDENIA.UnitSystems.MomentOfInertia Itr, ref GARDENIA.UnitSystems.MomentOfInertia Ir, GARDENIA.UnitSystems.MomentOfInertia Ieff,
                      GARDENIA.UnitSystems.Stress Es, GARDENIA.UnitSystems.Stress Ec, GARDENIA.UnitSystems.Stress fck, GARDENIA.UnitSystems.Stress fcr, GARDENIA.UnitSystems.Moment Ms,
                      GARDENIA.UnitSystems.Moment Mr, double MomCon, GARDENIA.UnitSystems.UnitSystem inSys, GARDENIA.UnitSystems.UnitSystem outSys, bool WriteToFile)
         {
@@ -2061,7 +2061,7 @@ namespace MelnoNix
             }
 
 
-            MomentsOfInteriaCrackedSection(Igr, Ir, Es, Ece, b, d, dc, Asc, Ast, inSys, outSys, WriteToFile);
+            MomentsOfInteriaCrackedSection(Igr, ref Ir, Es, Ece, b, d, dc, Asc, Ast, inSys, outSys, WriteToFile);
 
             // Creep deflection uses the smaller of the cracked and gross inertia.
             Ieff.value = (Ir.value < Igr.value) ? Ir.value : Igr.value;
@@ -2077,7 +2077,7 @@ namespace MelnoNix
 
 
             //'***********   ' correction for ai based on Ir
-            MomentsOfInteriaCrackedSection(Igr, Ir, Es, Ec, b, d, dc, Asc, Ast, inSys, outSys, WriteToFile);
+            MomentsOfInteriaCrackedSection(Igr, ref Ir, Es, Ec, b, d, dc, Asc, Ast, inSys, outSys, WriteToFile);
 
             ai = MRedF * MomCon / (Ec.value * Ir.value);
 
@@ -2098,7 +2098,7 @@ namespace MelnoNix
 
         }
 
-        public static void MomentsOfInteriaCrackedSection(GARDENIA.UnitSystems.MomentOfInertia Igr, GARDENIA.UnitSystems.MomentOfInertia Ir,
+        public static void MomentsOfInteriaCrackedSection(GARDENIA.UnitSystems.MomentOfInertia Igr, ref GARDENIA.UnitSystems.MomentOfInertia Ir,
         GARDENIA.UnitSystems.Stress Es, GARDENIA.UnitSystems.Stress Ec, GARDENIA.UnitSystems.Length b, GARDENIA.UnitSystems.Length d, GARDENIA.UnitSystems.Length dc,
         GARDENIA.UnitSystems.Area Asc, GARDENIA.UnitSystems.Area Ast, GARDENIA.UnitSystems.UnitSystem inSys, GARDENIA.UnitSystems.UnitSystem outSys, bool WriteToFile)
         {

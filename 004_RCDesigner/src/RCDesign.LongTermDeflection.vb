@@ -181,7 +181,7 @@ Partial Public Class RCDesign
     ''' and Pc here are plain ratios, not percentages.
     ''' </summary>
     Public Shared Sub MomentsOfInteriaCrackedSection(ByVal Igr As MomentOfInertia, _
-                                       ByVal Ir As MomentOfInertia, _
+                                       ByRef Ir As MomentOfInertia, _
                                        ByVal Es As Stress, _
                                        ByVal Ec As Stress, _
                                        ByVal b As Length, _

@@ -91,6 +91,19 @@ Public Class JobTests
         Assert.EndsWith("</HTML>", html.TrimEnd())
     End Sub
 
+    ' A 16 m span is over the span/depth limit, so the report works the deflections out: the creep
+    ' part takes the gross inertia 300 x 525^3 / 12 and its own long-term cracked inertia, not zeros.
+    <Fact>
+    Public Sub BeamDesignReportsTheCreepDeflectionFromTheWorkedOutInertias()
+        Dim dir As String = NewDir()
+        Dim p As RCDesignProperties = BeamInputs(dir)
+        p.L = mm(16000)
+        RCDesign.BeamDesign(p, p.tblSteelMain, p.tSteelTies, True)
+        Dim html As String = File.ReadAllText(dir & "BEAM B1 DESIGN IS 456.html")
+        Assert.Contains("IIf(3181053657.6<3617578125,", html)
+        Assert.DoesNotContain("NaN", html)
+    End Sub
+
     ' 600 kN at the support gives 600000 / (300 x 467) = 4.28 N/mm2, over tc,max 3.1 for M25: with
     ' the report too, the section is recorded as FAIL only, with no stirrups designed.
     <Fact>
