@@ -482,6 +482,9 @@ Partial Public Class RCDesign
                 ElseIf S1 = Support.Fixed AndAlso S2 = Support.Fixed Then
                     ' Both ends fixed: R2 = c·a²(a + 3b)/L³.
                     r2 = r2 + ((c * (a ^ 2)) / (L ^ 3)) * (a + (3 * b))
+                ElseIf S1 = Support.Free AndAlso S2 = Support.Fixed Then
+                    ' A cantilever fixed at the far end carries the whole load there.
+                    r2 = r2 + c
                 End If
             Next f
         Catch ex As Exception

@@ -305,6 +305,21 @@ Public Class JobTests
         Assert.InRange(maxDf, 0.00474 * 0.99, 0.00474 * 1.01)
     End Sub
 
+    <Fact>
+    Public Sub BeamAnalysisPutsTheCantileverReactionAtItsFixedFarEnd()
+        ' 10 kN/m over a 4 m cantilever, free at the home end: the fixed far end takes all 40 kN
+        ' and the shear starts from zero at the free end.
+        Dim loads As New List(Of LoadorForce)
+        loads.Add(New LoadorForce(10, 0, 4, LoadorForce.Nature.Load, LoadorForce.LoadingPattern.UniformLoad, 2 * Math.Atan(1), LoadorForce.Variation.None, 0))
+        Dim r1, r2 As Double
+        Dim sf As New List(Of Double), bm As New List(Of Double), df As New List(Of Double)
+        RCDesign.BeamAnalysis(4, 1, 0.15, 25000000.0, loads, RCDesign.Support.Free, RCDesign.Support.Fixed, r1, r2, sf, bm, df, False)
+
+        Assert.Equal(0, r1, 6)
+        Assert.Equal(-40, r2, 6)
+        Assert.Equal(0, sf(1), 6)
+    End Sub
+
     ' Analyses a pinned beam (1 m x 0.15 m, E = 25e6 kN/m2) under one load and returns the largest
     ' moment; r1 and the shear list come back for the caller's checks.
     Private Shared Function PinnedBeamMaxMoment(ByVal span As Double, ByVal load As LoadorForce, ByRef r1 As Double, ByVal sf As List(Of Double)) As Double
