@@ -165,8 +165,8 @@ Partial Public Class RCDesign
             End If
             'Get the Severest Axial Stress and Moments
             If (row.MID = oRCD.MemberID) Then
-                If (FoX < (Math.Abs(row.FX))) Then FoX = row.FX
-                If (FoZ < (Math.Abs(row.FZ))) Then FoZ = row.FZ
+                If (FoX < (Math.Abs(row.FX))) Then FoX = Math.Abs(row.FX)
+                If (FoZ < (Math.Abs(row.FZ))) Then FoZ = Math.Abs(row.FZ)
             End If
         Next
 

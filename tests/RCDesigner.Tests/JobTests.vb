@@ -165,6 +165,20 @@ Public Class JobTests
         Assert.Contains("context.bezierCurveTo(", html)
     End Sub
 
+    ' A shear of -40 kN in the first row outweighs the 12 and 15 kN after it: the XX design shear
+    ' starts from its size, 40000 N.
+    <Fact>
+    Public Sub ColumnDesignTakesTheLargestShearWhateverItsSign()
+        Dim dir As String = NewDir()
+        Dim p As RCDesignProperties = ColumnInputs(dir)
+        p.SevereColumnForces(0).FX = -40
+        Dim bars As Object = Nothing, coords As Object = Nothing, hoops As String = Nothing, stg As String = Nothing
+        RCDesign.ColumnDesign13920(p, bars, coords, stg, p.tSteelTies, hoops)
+
+        Dim html As String = File.ReadAllText(dir & "COLUMN C1 DESIGN IS 13920.html")
+        Assert.Contains("= If(40000>", html)
+    End Sub
+
     <Fact>
     Public Sub ColumnDesignReportsMidHeightTiesAndConfiningBarAdequacy()
         Dim dir As String = NewDir()
