@@ -76,8 +76,8 @@ namespace MelnoNix
                     if (objEnt.ObjectName == "AcDbPolyline")
                     {
                         objEnt.Layer = "AEC_SlabLines";
-                        // sLevel numbers the slabs ("Slab1", "Slab2", ...). A wrong pick undoes
-                        // the step in the else branch.
+                        // sLevel numbers the slabs ("Slab1", "Slab2", ...). A pick that is no
+                        // polyline does not reach this step, so it takes no number.
                         sLevel = sLevel + 1;
                         // The sky opening counter restarts for each slab, so opening names restart
                         // at 1 under every slab.
@@ -474,9 +474,6 @@ namespace MelnoNix
                     }
                     else
                     {
-                        // Undo the slab number for a rejected pick. sLevel had not been raised
-                        // yet, so it can go below zero.
-                        sLevel = sLevel - 1;
                         dResult = PEWizard.ariMsgBox("Selected object is not a Closed Polyline, Pick up correct one." + Environment.NewLine +
                            "If not already created draw one to select before pressing RETRY.");
                         if (dResult == DialogResult.Cancel)

@@ -168,6 +168,25 @@ namespace MelnoNix.Tests
         }
 
         [Fact]
+        public void FindSlabNamesTheFirstSlabSlab1AfterAWrongPickIsRetried()
+        {
+            BuildingDBase ds = form.dsbuildingDBase;
+            AcadModelSpace ms = acad.ActiveDocument.ModelSpace;
+            // A line picked first, Retry, then the slab's closed outline.
+            AcadPicks.AddEntity(ms.AddLine(new double[] { 0, 0, 0 }, new double[] { 6, 0, 0 }));
+            AcadLWPolyline outline = ms.AddLightWeightPolyline(new double[] { 0, 0, 6, 0, 6, 4, 0, 4 });
+            outline.Closed = true;
+            AcadPicks.AddEntity(outline);
+            // No sky opening, no staircase, no other slab.
+            PEWizard.Show = (text, caption, buttons, icon) =>
+                buttons == MessageBoxButtons.RetryCancel ? DialogResult.Retry : buttons == MessageBoxButtons.YesNo ? DialogResult.No : DialogResult.OK;
+
+            AutoCADUtil.FindSlab(ref Program.objACAD, Program.TopLeftPoint, Program.BottomRightPoint);
+
+            Assert.Equal("Slab1", ds.PLINE.Single(r => r.Cat == "Slab").PN);
+        }
+
+        [Fact]
         public void AddStairCaseMakesAFlightRowPerPickedLineInTheNextGroup()
         {
             BuildingDBase ds = form.dsbuildingDBase;
