@@ -33,6 +33,9 @@ namespace MelnoNix
                     {
                         objACADBlockRef = objACADBlockRef_loopVariable;
                         objACADBlockRef.Explode();
+                        // Explode leaves the insert itself in the drawing; it is erased, so the
+                        // selection below does not find it again.
+                        objACADBlockRef.Delete();
                     }
                     // Select again after exploding, because exploding a nested block creates new
                     // inserts in the window. The loop ends only when the window holds no INSERT

@@ -187,6 +187,21 @@ namespace MelnoNix.Tests
         }
 
         [Fact]
+        public void ExplodeBlockRefLeavesTheWindowWithTheBlocksLinesAndNoInsert()
+        {
+            AcadBlock block = acad.ActiveDocument.Blocks.Add(new double[] { 0, 0, 0 }, "Door");
+            block.AddLine(new double[] { 0, 0, 0 }, new double[] { 1, 0, 0 });
+            acad.ActiveDocument.ModelSpace.InsertBlock(new double[] { 5, 5, 0 }, "Door", 1, 1, 1, 0);
+
+            // The window holds one insert; exploding it must end.
+            IAcadApplication app = acad;
+            Assert.True(System.Threading.Tasks.Task.Run(() => AutoCADUtil.ExplodeBlockRef(ref app, Program.TopLeftPoint, Program.BottomRightPoint)).Wait(TimeSpan.FromSeconds(30)));
+
+            Assert.DoesNotContain(ModelSpace(), e => e is AcadBlockReference);
+            Assert.Single(ModelSpace().OfType<AcadLine>());
+        }
+
+        [Fact]
         public void AddStairCaseMakesAFlightRowPerPickedLineInTheNextGroup()
         {
             BuildingDBase ds = form.dsbuildingDBase;
