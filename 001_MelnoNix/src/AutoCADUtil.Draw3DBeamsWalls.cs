@@ -300,7 +300,7 @@ namespace MelnoNix
                         {
                             df = Wr.LT - Wr.LF;
                             GetAcadStatus(ref objACAD);
-                            DrawArcWall(ref objACAD, Wr.ID, Wr.RID, Wr.LF, Wr.LT, df, Wr.B, false, fdr.SP, fdr.SST, fdr.SET);
+                            DrawArcWall(ref objACAD, Wr.ID, Wr.RID, Wr.LF, Wr.LT, df, Wr.B, false, fdr.SP, fdr.SST, fdr.SET, "1");
                         }
                     }
                 }
@@ -321,7 +321,7 @@ namespace MelnoNix
                         {
                             df = Wr_x.LT - Wr_x.LF;
                             GetAcadStatus(ref objACAD);
-                            DrawArcWall(ref objACAD, Wr_x.ID, Wr_x.RID, Wr_x.LF, Wr_x.LT, df, Wr_x.B, Wr_x.SReq, fdr.SP, fdr.SST, fdr.SET);
+                            DrawArcWall(ref objACAD, Wr_x.ID, Wr_x.RID, Wr_x.LF, Wr_x.LT, df, Wr_x.B, Wr_x.SReq, fdr.SP, fdr.SST, fdr.SET, "2");
                         }
                     }
                 }
@@ -332,7 +332,7 @@ namespace MelnoNix
             }
         }
 
-        public static void DrawArcWall(ref IAcadApplication objACAD, int WallID, int WallRef, double WallFrom, double WallTo, double WallHeight, double WallBreadth, bool HaveSunShade, double Projection, double StTh, double EndTh)
+        public static void DrawArcWall(ref IAcadApplication objACAD, int WallID, int WallRef, double WallFrom, double WallTo, double WallHeight, double WallBreadth, bool HaveSunShade, double Projection, double StTh, double EndTh, string Type)
         {
             try
             {
@@ -365,7 +365,8 @@ namespace MelnoNix
                 // The profile region has been consumed by the extrusion and is deleted, so it does
                 // not stay in the drawing.
                 region.Delete();
-                Ops = (BuildingDBase.OpensRow[])ProESTMDI.ME.dsbuildingDBase.Opens.Select("WID='" + WallID + "' and ACT=true");
+                // Type "2" (external) walls keep their openings under EWID and the others under WID.
+                Ops = (BuildingDBase.OpensRow[])ProESTMDI.ME.dsbuildingDBase.Opens.Select((Type == "2" ? "EWID='" : "WID='") + WallID + "' and ACT=true");
                 double StA, EnA;
                 // A wall with no active openings is kept as the plain extruded arc solid.
                 if (Ops.Length > 0)

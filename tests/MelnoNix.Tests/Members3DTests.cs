@@ -492,6 +492,34 @@ namespace MelnoNix.Tests
         }
 
         [Fact]
+        public void AnExternalArcWallIsCutByItsOwnOpeningAndNotByTheInternalWallOfTheSameId()
+        {
+            Program.CurrentFloor = ground.ID.ToString();
+            // An internal wall on a quarter circle of radius 5 and an external one of radius 10,
+            // 0.23 thick from 0 to 2.55: each is wall 1 of its table.
+            foreach (double r in new[] { 5.0, 10.0 })
+            {
+                BuildingDBase.ARCRow arc = ds.ARC.AddARCRow("Wall", 0, Math.PI / 2, r, 0, 0, 0, "", "W", "", r * Math.PI / 2, 0, 0, 0, "", "", "", "", "", 0, 0, 0, Math.PI / 2, 0, false, false, true);
+                System.Data.DataRow w = r == 5 ? ds.WALL.NewRow() : ds.ExtWall.NewRow();
+                w["FID"] = ground.ID; w["Tbl"] = "Arc"; w["RID"] = arc.ID; w["LF"] = ground.CLF; w["LT"] = ground.BLF; w["B"] = 0.23; w["ACT"] = true;
+                w.Table.Rows.Add(w);
+                Assert.Equal(1, w["ID"]);
+                // The internal wall's opening is 1 wide, the external wall's 2, both 2.1 high
+                // with a lintel 0.15 deep reaching 0.15 past each side.
+                BuildingDBase.OpensRow op = ds.Opens.NewOpensRow();
+                op.FID = ground.ID; op[r == 5 ? "WID" : "EWID"] = 1; op.X = 1; op.W = r == 5 ? 1 : 2; op.H = 2.1; op.LH = 0.15; op.LO = 0.15; op.RO = 0.15; op.ACT = true;
+                ds.Opens.AddOpensRow(op);
+            }
+            SetOnScreenWindow();
+
+            // 3D Model > Walls > Active Storey.
+            Menu("3D Model > Walls > Active Storey");
+            double external = Solids("AEC_Ground_3DWalls").Max(x => x.Volume);
+            double expected = 0.23 * (2.55 * 10 * Math.PI / 2 - 2 * 2.1 - 2.3 * 0.15);
+            Assert.InRange(external, expected - 0.1, expected + 0.1);
+        }
+
+        [Fact]
         public void DeleteOverlappingLinesKeepsOneOfEachOutlineOnAnyLayer()
         {
             SetOnScreenWindow();
