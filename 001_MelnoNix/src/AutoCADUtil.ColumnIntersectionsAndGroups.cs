@@ -108,7 +108,7 @@ namespace MelnoNix
                         GetAcadStatus(ref objACAD);
                         BeamLine = objACAD.ActiveDocument.ModelSpace.AddLine(minPoint, maxPoint);
                         // No fallback here, so the AEC_BeamCL layer has to exist already or the
-                        // outer catch ends the whole run.
+                        // outer catch ends the whole run and passes the error to the caller.
                         BeamLine.Layer = "AEC_BeamCL";
 
 
@@ -142,7 +142,8 @@ namespace MelnoNix
                         SelectEntitiesOnScreen_MultipleFilter(ref objACAD, ref sel7, "SELSETRefName", (Autodesk.AutoCAD.Interop.Common.AcadEntity)alLWPolies[i], Xcode, XData, Autodesk.AutoCAD.Interop.Common.AcSelect.acSelectionSetCrossing);
 
                         // Column names come from the "Col" extended data, item 1; a column without
-                        // that data throws and ends the loop through the outer catch.
+                        // that data throws and ends the loop through the outer catch, which passes
+                        // the error to the caller.
                         strCol1 = "";
                         ((Autodesk.AutoCAD.Interop.Common.IAcadLWPolyline)((Autodesk.AutoCAD.Interop.Common.AcadLWPolyline)alLWPolies[i])).GetXData("Col", out Xcode3, out XData3);
 
@@ -205,6 +206,7 @@ namespace MelnoNix
             }
             catch 
             {
+                throw;
             }
             
 

@@ -202,6 +202,25 @@ namespace MelnoNix.Tests
         }
 
         [Fact]
+        public void ColumnsWithoutTheirColDataOnAReferenceLineFailTheBeamsStepAloud()
+        {
+            AcadModelSpace ms = acad.ActiveDocument.ModelSpace;
+            AcadLine refLine = ms.AddLine(new double[] { -1, 0, 0 }, new double[] { 7, 0, 0 });
+            AcadSelectionSet columns = acad.ActiveDocument.SelectionSets.Add("Columns");
+            foreach (double x in new[] { 0.0, 6.0 })
+            {
+                AcadLWPolyline c = ms.AddLightWeightPolyline(new double[] { x - 0.15, -0.2, x + 0.15, -0.2, x + 0.15, 0.2, x - 0.15, 0.2 });
+                c.Closed = true;
+                columns.AddItems(new AcadEntity[] { c });
+            }
+            acad.ActiveDocument.Layers.Add("AEC_BeamCL");
+
+            // The span's beam line is drawn, then its name cannot be read: the caller is told.
+            Assert.ThrowsAny<Exception>(() => AutoCADUtil.IdentifyColumnIntersectionPts_AndDrawGap3Dpolies_Beams(ref Program.objACAD, refLine, ref columns, new System.Collections.Hashtable()));
+            Assert.Single(ModelSpace(), e => e.Layer == "AEC_BeamCL");
+        }
+
+        [Fact]
         public void AddStairCaseMakesAFlightRowPerPickedLineInTheNextGroup()
         {
             BuildingDBase ds = form.dsbuildingDBase;
