@@ -113,8 +113,6 @@ namespace MelnoNix
                 HTMLUtil.WriteHTMLHeaderRow("", "");
                 HTMLUtil.WriteHTMLHeaderRow("BEAM GEOMETRY", "blue");
 
-                L.value = 5.7;
-                L.Unit = GARDENIA.UnitSystems.LengthUnits.m;
                 YB.value = 250;
                 YB.Unit = GARDENIA.UnitSystems.LengthUnits.mm; // 'Width of beam
                 YD.value = 400;

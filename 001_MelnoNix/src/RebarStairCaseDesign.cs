@@ -448,7 +448,7 @@ namespace MelnoNix
                                                          LoadorForce.Variation.None, .5));
 
                 LoadID += 1;
-                GARDENIA.UnitSystems.Length DesignLength = default(GARDENIA.UnitSystems.Length);
+                GARDENIA.UnitSystems.Length DesignLength = GARDENIA.UnitSystems.ConvertLength(ExQU101, GARDENIA.UnitSystems.LengthUnits.m, GARDENIA.UnitSystems.LengthUnits.m);
                 RCDesignBeams.BeamDesign(DesignLength, lstLoadsAndForces, (RebarBeamAnalysis.Support)FSupport, (RebarBeamAnalysis.Support)LSupport);
 
                 HTMLUtil.HTMLFileClose();

@@ -41,6 +41,8 @@ namespace MelnoNix.Tests
                 // About 1087 mm2 per m (0.625 % of 1000 x 174): 12 mm bars at 1000 / (1087 / 113) = 104, to 100.
                 Assert.Contains("Ast = (pt * B * D) / 100", html);
                 Assert.Contains("Spacing Required: #12@100c/c", html);
+                // The supporting beam is designed over the span its loads lie on: 1 + 3 + 1.2 + 0.3 = 5.5 m.
+                Assert.Contains("Member UnitSystems.Length</td><td style='vertical-align: top;'>L</td><td colspan='2' style='vertical-align: top;'>=</td><td style='vertical-align: top;'>5.5</td>", html);
             }
             finally
             {
