@@ -488,25 +488,25 @@ namespace MelnoNix
 
                 dbWindSlopeDownRow = dbOptions.WindSlopedown.AddWindSlopedownRow(0.5, 2, 0.05);
 
-                // The first value of 0.5 appears again here, so a second run of nine rows follows
-                // the one that started above. The table carries two sets of rows for 0.5.
-                dbWindSlopeDownRow = dbOptions.WindSlopedown.AddWindSlopedownRow(0.5, 0, 0.2);
+                // The 0.65 group lies between the 0.5 and 1.0 groups, as -0.65 does in the
+                // upward table.
+                dbWindSlopeDownRow = dbOptions.WindSlopedown.AddWindSlopedownRow(0.65, 0, 0.2);
 
-                dbWindSlopeDownRow = dbOptions.WindSlopedown.AddWindSlopedownRow(0.5, 0.25, 0.18);
+                dbWindSlopeDownRow = dbOptions.WindSlopedown.AddWindSlopedownRow(0.65, 0.25, 0.18);
 
-                dbWindSlopeDownRow = dbOptions.WindSlopedown.AddWindSlopedownRow(0.5, 0.5, 0.16);
+                dbWindSlopeDownRow = dbOptions.WindSlopedown.AddWindSlopedownRow(0.65, 0.5, 0.16);
 
-                dbWindSlopeDownRow = dbOptions.WindSlopedown.AddWindSlopedownRow(0.5, 0.75, 0.14);
+                dbWindSlopeDownRow = dbOptions.WindSlopedown.AddWindSlopedownRow(0.65, 0.75, 0.14);
 
-                dbWindSlopeDownRow = dbOptions.WindSlopedown.AddWindSlopedownRow(0.5, 1, 0.12);
+                dbWindSlopeDownRow = dbOptions.WindSlopedown.AddWindSlopedownRow(0.65, 1, 0.12);
 
-                dbWindSlopeDownRow = dbOptions.WindSlopedown.AddWindSlopedownRow(0.5, 1.25, 0.09);
+                dbWindSlopeDownRow = dbOptions.WindSlopedown.AddWindSlopedownRow(0.65, 1.25, 0.09);
 
-                dbWindSlopeDownRow = dbOptions.WindSlopedown.AddWindSlopedownRow(0.5, 1.5, 0.08);
+                dbWindSlopeDownRow = dbOptions.WindSlopedown.AddWindSlopedownRow(0.65, 1.5, 0.08);
 
-                dbWindSlopeDownRow = dbOptions.WindSlopedown.AddWindSlopedownRow(0.5, 1.75, 0.06);
+                dbWindSlopeDownRow = dbOptions.WindSlopedown.AddWindSlopedownRow(0.65, 1.75, 0.06);
 
-                dbWindSlopeDownRow = dbOptions.WindSlopedown.AddWindSlopedownRow(0.5, 2, 0);
+                dbWindSlopeDownRow = dbOptions.WindSlopedown.AddWindSlopedownRow(0.65, 2, 0);
 
                 // This group starts the 1.0 block.
                 dbWindSlopeDownRow = dbOptions.WindSlopedown.AddWindSlopedownRow(1, 0, 0.15);

@@ -40,6 +40,8 @@ namespace MelnoNix.Tests
                     Assert.Equal(counts, o.Tables.Cast<DataTable>().Select(t => t.TableName + t.Rows.Count).ToArray());
                     Assert.Equal("H", o.RebarShapes.FindByCode(0).GetLugsRows()[0].Offset);
                     Assert.Equal(45.0, o.SlabDefaults[1].MSA);
+                    // The downward slope factors hold one row per slope and ratio (0.5 once, then 0.65).
+                    Assert.Equal(o.WindSlopedown.Count, o.WindSlopedown.Select(r => r["C0"] + ";" + r["C1"]).Distinct().Count());
                 }
             }
             finally
