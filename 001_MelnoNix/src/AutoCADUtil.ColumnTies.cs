@@ -98,15 +98,15 @@ namespace MelnoNix
             double[] ptCenter = (double[])CirCol.Center;
             Location[0] = ptCenter[0];
             Location[1] = ptCenter[1];
-            // The z offset is subtracted from stCh because the block points already start at stCh.
-            Location[2] = stCh - ptCenter[2];
+            // The block points already start at stCh, so the insert adds no level of its own.
+            Location[2] = 0;
 
             AcadBlockReference Blk;
             for (int i = 0; i < loopCount; i++)
             {
                 Location[0] = ptCenter[0];
                 Location[1] = ptCenter[1];
-                Location[2] = stCh - ptCenter[2] + i * Pitch;
+                Location[2] = i * Pitch;
                 Blk = Program.objACAD.ActiveDocument.ModelSpace.InsertBlock(Location.Clone(), blkName, 1.0, 1.0, 1.0, PI / 2, System.Reflection.Missing.Value);
             }
         }
