@@ -44,9 +44,8 @@ namespace MelnoNix
             // Inner stirrup width is half the beam width less one stirrup bar and half a main bar,
             // so the bends wrap the corner main bars.
             WidthMarker = drBeam.B / 2 - StirrupBarDia - MainBarDia / 2;
-            // The double minus adds StirrupBarDia here, unlike the width, so the height marker
-            // comes out two stirrup diameters larger than a width-style formula would give.
-            HeightMarker = drBeam.D / 2 - -StirrupBarDia - MainBarDia / 2;
+            // The height marker takes the same deductions from half the beam depth.
+            HeightMarker = drBeam.D / 2 - StirrupBarDia - MainBarDia / 2;
 
             // Four corner centres in counter-clockwise order starting top right: (+,+), (-,+),
             // (-,-), (+,-), each at half the marker around ptLocation, which is always the origin
