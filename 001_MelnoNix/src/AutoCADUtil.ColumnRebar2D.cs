@@ -218,6 +218,9 @@ namespace MelnoNix
                             // every pass, so each pass counts four more corner bars.
                             for (incr = 0; NrLeft > 0; incr++)
                             {
+                                // Each pass after the first lays its ring on an outline one bar diameter
+                                // further in, removed again at the end of the pass.
+                                if (incr > 0) objPLOP = (AcadLWPolyline)((object[])objPLOffSetMainBar.Offset(-MainBarDia * incr))[0];
                                 coordsPL = (double[])objPLOP.Coordinates;
                                 if (reportmode == ReportMode.CAD2D)
                                 {
@@ -303,6 +306,7 @@ namespace MelnoNix
                                     NrLeft = NrOfLs - fittedbs;
                                 }
                                 NrLeft = NrOfLs - fittedbs;
+                                if (incr > 0) objPLOP.Delete();
                             }
                         }
                         else
