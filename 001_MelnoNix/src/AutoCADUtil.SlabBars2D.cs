@@ -366,8 +366,8 @@ namespace MelnoNix
 				double[] blkfBar =MathFunctions.GetMidPoint2D(lbl_RightBarf, lbl_RightBarb);
 				
 				
-				BlkInsPnt[0] = blkLBar[0] * SF;
-				BlkInsPnt[1] = blkLBar[1] * SF;
+				BlkInsPnt[0] = blkfBar[0] * SF;
+				BlkInsPnt[1] = blkfBar[1] * SF;
 				BlkInsPnt[2] = 0;
 				if (reportMode == ReportMode.CAD2D) {
 					
