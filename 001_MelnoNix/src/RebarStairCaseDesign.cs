@@ -17,8 +17,8 @@ namespace MelnoNix
     public class RebarStairCaseDesign
     {
         /// <summary>
-        /// Shared by all design calls on one instance. StairCaseDesign and DesignStairCaseSlabHTML
-        /// append without clearing, while DesignStairCaseHTML clears it only after the depth check.
+        /// Shared by all design calls on one instance. StairCaseDesign and DesignStairCaseHTML clear
+        /// it before adding a flight's loads; DesignStairCaseSlabHTML appends without clearing.
         /// </summary>
         List<LoadorForce> lstLoadsAndForces = new List<LoadorForce>();
         /// <summary>
@@ -163,6 +163,8 @@ namespace MelnoNix
                 qw2 = Math.Round((WidthFlight) * bOb + FinishesLoad + LiveLoad, 3);
                 // 6·Atan(1) is 3π/2, or 270°. This class turns the angle into a signed shear with
                 // Math.Sin, which is −1 there. The three loads cover 0..EffSpanFinal with no gap.
+                // An earlier flight's loads are cleared first, so only this flight's are analysed.
+                lstLoadsAndForces.Clear();
                 lstLoadsAndForces.Add(new LoadorForce(qwTotal, BeamWoutLength, FlightHoriBeforeRise, LoadorForce.Nature.Load,
                                                   LoadorForce.LoadingPattern.UniformLoad, (6 * Math.Atan(1)),
                                                   LoadorForce.Variation.None, .5));
@@ -367,6 +369,7 @@ namespace MelnoNix
                 int LoadID = 0;
                 // Here the sloped part starts after the start landing, BeamWinLength. The three
                 // loads cover 0..EffSpanFinal in the order start landing, steps, end landing.
+                lstLoadsAndForces.Clear();
                 AddLoad(qwTotal, BeamWinLength, FlightHoriBeforeRise, LoadorForce.LoadingPattern.UniformLoad, (6 * Math.Atan(1)), LoadorForce.Variation.None, 0, LoadID, ref ExLoad);
                 lstLoadsAndForces.Add(new LoadorForce(qwTotal, BeamWinLength, FlightHoriBeforeRise, LoadorForce.Nature.Load,
                                                          LoadorForce.LoadingPattern.UniformLoad, (6 * Math.Atan(1)),

@@ -50,5 +50,32 @@ namespace MelnoNix.Tests
                 Directory.Delete(dir, true);
             }
         }
+
+        [Fact]
+        public void SecondFlightDesignedByTheSameDesignerCarriesOnlyItsOwnLoads()
+        {
+            using (var main = new ProESTMDI())
+            {
+                var db = main.dsbuildingDBase;
+                var flights = new BuildingDBase.StairCaseRow[2];
+                for (int k = 0; k < 2; k++)
+                {
+                    var line = db.LINE.NewLINERow();
+                    line.SX = 0; line.SY = 3 * k; line.EX = 3; line.EY = 3 * k;
+                    db.LINE.Rows.Add(line);
+                    flights[k] = db.StairCase.NewStairCaseRow();
+                    flights[k].LINERow = line;
+                    flights[k].LF = 0; flights[k].LT = 1.5; flights[k].LW = 1; flights[k].FW = 1.2;
+                    flights[k].NoOfSteps = 10; flights[k].R = 0.15; flights[k].T = 0.3; flights[k].WSW = 1.2; flights[k].WST = 0.15;
+                    db.StairCase.Rows.Add(flights[k]);
+                }
+                var designer = new RebarStairCaseDesign();
+                designer.StairCaseDesign(flights[0]);
+                designer.StairCaseDesign(flights[1]);
+                // Two like flights: the second's moment is the first's, not that of both flights' loads.
+                Assert.True(flights[0].MaxBM > 0);
+                Assert.Equal(flights[0].MaxBM, flights[1].MaxBM, 6);
+            }
+        }
     }
 }
