@@ -25,7 +25,8 @@ namespace MelnoNix
         /// <summary>
         /// Designs each flight in the array and writes its bar blocks and a solid block, with their
         /// placed references, into the shared DXF writer. Each flight reads the first row of each
-        /// option table, so those tables must hold at least one row.
+        /// option table, so those tables must hold at least one row. A flight that fails ends the
+        /// pass and its error goes to the caller.
         /// </summary>
         public static void StairCaseDesign(BuildingDBase.StairCaseRow[] drStairFlight, BuildingDBase.StairCaseSLABRow drStairSlab, string Path, string DXFFileName, ProESTPlus.AECDXFWriter aecDXF, string LayerName, bool IsIntial)
         {
@@ -533,7 +534,7 @@ namespace MelnoNix
                     }
                 }
             }
-            catch { }
+            catch { throw; }
         }
 
 
