@@ -114,6 +114,7 @@ namespace MelnoNix
 
                         catch
                         {
+                            throw;
                         }
                     }
                     g++;
@@ -125,8 +126,9 @@ namespace MelnoNix
                     Process.Start(HTMLUtil.BBSFilesFolderPath + itemName + ".html");
                 }
             }
-            catch
+            catch (Exception ex)
             {
+                ErrorSystem.TraceService("Error Message : " + ex.Message + ", Method Name : " + MethodInfo.GetCurrentMethod().Name.ToString() + ", Time : " + DateTime.Now);
             }
         }
 

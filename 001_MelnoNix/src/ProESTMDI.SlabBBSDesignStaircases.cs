@@ -746,8 +746,8 @@ namespace MelnoNix
             // The staircase frame depth is always 100 and does not depend on the geometry.
             double maxFrameDepth = 100;
 
-            // Nothing in this method is inside a try block. Any exception outside the per-row try
-            // is raised to the caller, and an open file stays unclosed.
+            // Nothing in this method catches for good. Any exception, in a row or outside, is
+            // raised to the caller, and an open file stays unclosed.
             HTMLUtil.HTMLFileOpenToWrite(Title, HTMLUtil.FCBSType.StairCase, maxFrameDepth);
 
             BuildingDBase.StairCaseRow drStairCase = null;
@@ -794,7 +794,7 @@ namespace MelnoNix
                     }
                     catch
                     {
-
+                        throw;
                     }
                 }
             }
