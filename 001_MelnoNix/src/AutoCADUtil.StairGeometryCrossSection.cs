@@ -10,9 +10,8 @@ namespace MelnoNix
         /// <summary>
         /// Draws one staircase flight as a block, plus a right-view outline, main bar polyline and
         /// four crank shapes in model space. It then either fills a cutting-list table (CAD2D) or
-        /// sends the bar shapes and counts to the bar bending schedule (BBS). Any exception is
-        /// swallowed by the outer catch, so a failure part way leaves whatever entities were
-        /// already added and reports nothing.
+        /// sends the bar shapes and counts to the bar bending schedule (BBS). Any exception goes
+        /// to the caller, and whatever entities were already added stay.
         /// </summary>
         public void StairGeometryCrossSection(BuildingDBase.StairCaseRow drCurFlight, double[] UCS, bool isLandingAtStart, double LF, double LT, AutoCADUtil.ReportMode reportMode)
         {
@@ -20,7 +19,7 @@ namespace MelnoNix
             {
                 RebarStairCaseDesign clsRebarStaircase = new RebarStairCaseDesign();
                 // Both option tables are read from row 0. An empty General or StairCaseSpec table
-                // throws here, and the outer catch then ends the method silently.
+                // throws here, and the outer catch passes it to the caller.
                 DBOptions.GeneralRow drGeneral = (DBOptions.GeneralRow)ProESTMDI.ME.dsReBarOptions.General.Rows[0];
                 DBOptions.StairCaseSpecRow drStairCaseSpec = (DBOptions.StairCaseSpecRow)ProESTMDI.ME.dsReBarOptions.StairCaseSpec.Rows[0];
                 double LsDia = drGeneral.LdDia;
@@ -353,7 +352,7 @@ namespace MelnoNix
                     // Number of bars along a run is its length over the spacing, rounded, plus one
                     // for the end. For example, 1.0 / 0.15 = 6.67 rounds to 7, giving 8 points.
                     // Math.Round uses banker's rounding at .5, and a zero lSpac makes the division
-                    // infinite so Convert.ToInt32 throws into the outer catch.
+                    // infinite so Convert.ToInt32 throws, through the outer catch, to the caller.
                     DistrubutionpointCountStairCase = Convert.ToInt32(Math.Round(clsRebarStaircase.GetDistTwoPs(Q1, Q2) / lSpac, 0) + 1);
                     DistributeBarsTwoPointsStairCase(Q1, Q2, DistrubutionpointCountStairCase, DistBarDia, true, false, curblock);
 
@@ -1310,7 +1309,7 @@ namespace MelnoNix
                     }
                 }
             }
-            catch { }
+            catch { throw; }
         }
     }
 }

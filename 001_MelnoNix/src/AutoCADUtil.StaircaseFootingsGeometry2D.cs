@@ -114,8 +114,7 @@ namespace MelnoNix
                         double lF = 0;
                         double lT = 0;
                         bool posLeft = true;
-                        // A failure on one flight is swallowed, so the remaining flights are still
-                        // drawn.
+                        // A failure on one flight ends the drawing and goes to the caller.
                         try
                         {
                             lF = drStair.LF;
@@ -143,11 +142,11 @@ namespace MelnoNix
 
                             obj.StairGeometryCrossSection(drStair, PickPoint, posLeft, lF, lT, reportMode);
                         }
-                        catch { }
+                        catch { throw; }
                     }
                 }//foreach
             }
-            catch { }
+            catch { throw; }
         }
 
         /// <summary>
@@ -210,7 +209,7 @@ namespace MelnoNix
                         }
                         StairGeometryCrossSection(drStair, PickPoint, posLeft, lF, lT, reportMode);
                     }
-                    catch { }
+                    catch { throw; }
                 }
                 x = x + 1;
             }//foreach

@@ -663,10 +663,9 @@ namespace MelnoNix
                     AutoCADUtil.StairCaseGeometryDetailing(fdRow, AutoCADUtil.ReportMode.CAD2D);
                     PEWizard.iMsgBox("StairCase 2D ReBar Current Floor detailing drawn");
                 }
-                catch
+                catch (Exception ex)
                 {
-
-
+                    ErrorSystem.TraceService("Error Message : " + ex.Message + ", Method Name : " + MethodBase.GetCurrentMethod().Name.ToString() + ", Time : " + DateTime.Now);
                 }
 
             }
@@ -707,10 +706,9 @@ namespace MelnoNix
                 ST2DDraw.StaircaseGeometryAllFloors(Grp, AutoCADUtil.ReportMode.CAD2D);
                 PEWizard.iMsgBox("StairCase 2DReBar  All Floors detailing drawn");
             }
-            catch
+            catch (Exception ex)
             {
-
-
+                ErrorSystem.TraceService("Error Message : " + ex.Message + ", Method Name : " + MethodBase.GetCurrentMethod().Name.ToString() + ", Time : " + DateTime.Now);
             }
 
         }
