@@ -548,19 +548,19 @@ namespace MelnoNix
                         }
                         catch
                         {
-
+                            throw;
                         }
 
                     }
                 }
 
-                // This message is shown even when every staircase failed, because the per-row
-                // errors are swallowed.
+                // A staircase that fails ends the drawing before this message, and its error is
+                // logged.
                 PEWizard.iMsgBox("StairCase 2D ReBar Current Floor detailing drawn");
             }
-            catch
+            catch (Exception ex)
             {
-
+                ErrorSystem.TraceService("Error Message : " + ex.Message + ", Method Name : " + MethodBase.GetCurrentMethod().Name.ToString() + ", Time : " + DateTime.Now);
             }
 
         }
@@ -632,7 +632,7 @@ namespace MelnoNix
                         }
                         catch
                         {
-
+                            throw;
                         }
 
                     }
@@ -643,9 +643,9 @@ namespace MelnoNix
                 }
                 PEWizard.iMsgBox("StairCase 2DReBar  All Floors detailing drawn");
             }
-            catch
+            catch (Exception ex)
             {
-
+                ErrorSystem.TraceService("Error Message : " + ex.Message + ", Method Name : " + MethodBase.GetCurrentMethod().Name.ToString() + ", Time : " + DateTime.Now);
             }
         }
 
