@@ -128,6 +128,7 @@ namespace MelnoNix
             }
             catch (Exception ex)
             {
+                HTMLUtil.HTMLFileClose();
                 ErrorSystem.TraceService("Error Message : " + ex.Message + ", Method Name : " + MethodInfo.GetCurrentMethod().Name.ToString() + ", Time : " + DateTime.Now);
             }
         }

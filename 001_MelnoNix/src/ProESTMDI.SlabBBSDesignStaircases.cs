@@ -744,8 +744,8 @@ namespace MelnoNix
             // The staircase frame depth is always 100 and does not depend on the geometry.
             double maxFrameDepth = 100;
 
-            // Nothing in this method catches for good. Any exception, in a row or outside, is
-            // raised to the caller, and an open file stays unclosed.
+            // Nothing in this method catches for good. Any exception is raised to the caller; one
+            // in a row closes the file first, while one outside the rows leaves it unclosed.
             HTMLUtil.HTMLFileOpenToWrite(Title, HTMLUtil.FCBSType.StairCase, maxFrameDepth);
 
             BuildingDBase.StairCaseRow drStairCase = null;
@@ -792,6 +792,7 @@ namespace MelnoNix
                     }
                     catch
                     {
+                        HTMLUtil.HTMLFileClose();
                         throw;
                     }
                 }
