@@ -178,7 +178,12 @@ namespace MelnoNix
                     MidTies = colProps.tSteelTies;
 
                 }
-                catch { }
+                catch (Exception ex)
+                {
+                    // A failed design is told to the user, and no file is offered as created.
+                    PEWizard.wMsgBox(ex.Message);
+                    return;
+                }
                 // The file name built here must match the one the designer writes: "COLUMN", the
                 // member id, then "DESIGN IS 13920.html".
                 if (IsWrite)
