@@ -76,8 +76,8 @@ namespace MelnoNix
             // This holds the smaller of the two section dimensions. For example, 300 and 450 give
             // 300. It becomes the starting tie spacing Sv.
             maxofMm = Lmax < Lmin ? Lmax : Lmin;
-            // The design runs only once the imported member carries a concrete or steel grade.
-            if (drColMem.MID != "" || drColMem.GOSMain != "")
+            // The design runs only once the imported member carries a concrete and a steel grade.
+            if (drColMem.MID != "" && drColMem.GOSMain != "")
             {
                 RCDesignProperties colProps = new RCDesignProperties();
                 colProps.HtmlFileName = drColMem.CMID.ToString();

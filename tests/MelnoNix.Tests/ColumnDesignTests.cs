@@ -125,5 +125,11 @@ namespace MelnoNix.Tests
             Assert.Single(shown);
             Assert.DoesNotContain("Created", shown[0]);
         }
+
+        [Fact]
+        public void ColumnWithoutItsSteelGradeIsNotDesigned()
+        {
+            Assert.Equal(new[] { "Recently Exported STAAD data is not Imported!" }, DesignColumn("M25", "", 400, false));
+        }
     }
 }
