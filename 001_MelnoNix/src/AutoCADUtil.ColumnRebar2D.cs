@@ -248,13 +248,13 @@ namespace MelnoNix
                                     DBs = SideBrs / 2;
                                     if (reportmode == ReportMode.CAD2D)
                                     {
-                                        DistributeBarsTwoSides2D(true, objPLNew, DBs, SideBrs, BlkNameMainBars);
+                                        DistributeBarsTwoSides2D(false, objPLNew, DBs, SideBrs, BlkNameMainBars);
                                     }
                                     SideBrs = 2 * XI;
                                     DBs = SideBrs / 2;
                                     if (reportmode == ReportMode.CAD2D)
                                     {
-                                        DistributeBarsTwoSides2D(false, objPLNew, DBs, SideBrs, BlkNameMainBars);
+                                        DistributeBarsTwoSides2D(true, objPLNew, DBs, SideBrs, BlkNameMainBars);
                                     }
 
                                     fittedbs += DistrbtdBrs;
@@ -278,7 +278,7 @@ namespace MelnoNix
                                     else { DBs = SideBrs; }
                                     if (reportmode == ReportMode.CAD2D)
                                     {
-                                        DistributeBarsTwoSides2D(false, objPLNew, DBs, SideBrs, BlkNameMainBars);
+                                        DistributeBarsTwoSides2D(true, objPLNew, DBs, SideBrs, BlkNameMainBars);
                                     }
 
                                     // Both opposite sides receive DBs bars each, so the fitted
@@ -286,7 +286,7 @@ namespace MelnoNix
                                     // is not counted here.
                                     fittedbs += (DBs + DBs);//all left 2 sides complete
                                     NrLeft = NrOfLs - fittedbs;
-                                    if (!(NrLeft == 0)) { }
+                                    if (NrLeft == 0) { }
                                     else { SideBrs = 2 * ConstBrs; }
                                     if (SideBrs >= NrLeft)
                                     {
@@ -300,7 +300,7 @@ namespace MelnoNix
                                     else { DBs = SideBrs; }
                                     if (reportmode == ReportMode.CAD2D)
                                     {
-                                        DistributeBarsTwoSides2D(true, objPLNew, DBs, SideBrs, BlkNameMainBars);
+                                        DistributeBarsTwoSides2D(false, objPLNew, DBs, SideBrs, BlkNameMainBars);
                                     }
                                     fittedbs += (DBs + DBs);//all left 2 sides complete
                                     NrLeft = NrOfLs - fittedbs;
@@ -577,8 +577,8 @@ namespace MelnoNix
                 lenY = Math.Sqrt(Math.Pow(codsR[j + 2] - codsR[j + 4], 2) + Math.Pow(codsR[j + 3] - codsR[j + 5], 2));
                 if (Side)
                 {
-                    // With Side true, bars go on the longer of the two edges being tested; with
-                    // Side false, on the shorter. Which edge is longer decides which pair of
+                    // With Side true, bars go on the shorter of the two edges being tested; with
+                    // Side false, on the longer. Which edge is longer decides which pair of
                     // vertices is used.
                     if (lenX < lenY)
                     {
