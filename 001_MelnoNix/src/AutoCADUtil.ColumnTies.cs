@@ -171,14 +171,14 @@ namespace MelnoNix
                 objDBPref = Program.objACAD.ActiveDocument.Preferences;
                 objDBPref.LineWeightDisplay = true;
             }
-            catch { }
+            catch { throw; }
             finally
             {
-                // Temporary path, circle and region are removed even after a failure; if a failure
-                // happened before they were created they are still null and these calls throw.
-                objPoly3D.Delete();
-                ent1.Delete();
-                objAcadRegion.Delete();
+                // Temporary path, circle and region are removed even after a failure, those that
+                // were made; the failure itself goes on to the caller.
+                if (objPoly3D != null) objPoly3D.Delete();
+                if (ent1 != null) ent1.Delete();
+                if (objAcadRegion != null) objAcadRegion.Delete();
             }
         }
         public static AcLineWeight LineWtForDifferentRebars(double BarSize)
