@@ -136,10 +136,9 @@ namespace MelnoNix
                     acPoly.color = ACAD_COLOR.acCyan;
                     acPoly.Layer = "AEC_Column";                   
 
-                    // Answering No returns false even after a column has been stored.
+                    // Answering No ends the picking; a column stored keeps the result true.
                     if (PEWizard.cMsgBox("Do you want to add another column?.") == DialogResult.No)
                     {
-                        GenStatus = false;
                         K = false;
                     }
 

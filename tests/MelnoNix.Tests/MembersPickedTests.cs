@@ -66,6 +66,18 @@ namespace MelnoNix.Tests
         }
 
         [Fact]
+        public void GeneralColumnStoredAndNoOtherAddedIsReportedAsStored()
+        {
+            DrawsOnStep("none", null);
+            SetOnScreenWindow();
+            AcadPicks.AddEntity(Outline(-0.15, -0.2, 0.15, -0.2, 0.15, 0.2, -0.15, 0.2));
+            AcadPicks.AddPoint(0, 0);
+            // The General Columns item's call: one column picked, then No to adding another.
+            Assert.True(AutoCADUtil.DrawGeneralColumns(ref Program.objACAD, ground, 0, "General", "General Columns"));
+            Assert.Single(ground.GetCOLRows());
+        }
+
+        [Fact]
         public void WholeBuildingExtrudesTheMembersOfEveryStorey()
         {
             AddColumn(ground, "C1", 0);
