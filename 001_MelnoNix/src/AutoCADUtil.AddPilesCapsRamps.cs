@@ -300,6 +300,9 @@ public partial class AutoCADUtil
                         foreach (object objPnt in pSelectionSet)
                         {
                             obj = (AcadLWPolyline)objPnt;
+                            // Moving each cap off AEC_ScratchPad keeps it out of the next pass's
+                            // selection; Add returns the layer when it already exists.
+                            obj.Layer = objACAD.ActiveDocument.Layers.Add("AEC_Caps").Name;
                             string ea = "";
                             short[] pCode1 = new short[2];
                             object[] pValue1 = new object[2];

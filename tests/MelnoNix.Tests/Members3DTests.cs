@@ -203,6 +203,25 @@ namespace MelnoNix.Tests
         }
 
         [Fact]
+        public void ColumnCapStepClosedWithoutOkAddsItsCapOnceOnTheNextPass()
+        {
+            Program.CurrentFloor = ground.ID.ToString();
+            SetOnScreenWindow();
+            int steps = 0;
+            // The first "Current Step" box, after a cap is drawn, closed without OK; the second OK.
+            PEWizard.Show = (text, caption, buttons, icon) =>
+            {
+                if (!text.Contains("Current Step: Column Caps") || ++steps > 1)
+                    return DialogResult.OK;
+                Outline(-0.5, -0.5, 0.5, -0.5, 0.5, 0.5, -0.5, 0.5).Layer = "AEC_ScratchPad";
+                return DialogResult.Cancel;
+            };
+            Menu("Members > Add Column Caps");
+            Assert.Equal(2, steps);
+            Assert.Single(ground.GetCAPSRows());
+        }
+
+        [Fact]
         public void DiaphragmAndRetainingWallsPickedAsPolylinesAreSweptToTheirVolume()
         {
             var savedAsk = InputBox.Ask;
