@@ -41,7 +41,7 @@ namespace MelnoNix
 
                 double DefaultClearnessToAggregate;
                 DefaultClearnessToAggregate = (UnitSystems.ConvertLength(drGeneral.MxAgg,
-                    (UnitSystems.LengthUnits)drUnitSysGeneralSpecs.MaxSizeAgg, UnitSystems.LengthUnits.mm)).value;
+                    (UnitSystems.LengthUnits)drUnitSysGeneralSpecs.MaxSizeAgg, UnitSystems.LengthUnits.m)).value;
 
                 if (MainBarDia > DefaultClearnessToAggregate)
                 {
@@ -65,7 +65,7 @@ namespace MelnoNix
 
                 narTmpSpacing = (UnitSystems.ConvertLength(
                     drBeamSpec.SpVMin, (UnitSystems.LengthUnits)
-                    drUnitSystemBeamSpec.L_MinSpacingV, UnitSystems.LengthUnits.mm)).value;
+                    drUnitSystemBeamSpec.L_MinSpacingV, UnitSystems.LengthUnits.m)).value;
 
                 // Bars per layer: clear width inside cover and stirrups divided by bar diameter
                 // plus clear gap, plus one for the first bar. The gap is the larger of bar
