@@ -515,10 +515,9 @@ namespace MelnoNix
                          List<double> XYLevelOfInnerVtx = new List<double>();
                          BuildingDBase.PLINERow r = (BuildingDBase.PLINERow)row;
 
-                         // Only the first slab row found on this polyline and floor decides
-                         // whether openings are used. On the Plinth floor, openings are never cut
-                         // out.
-                         BuildingDBase.SLABRow[] drPLSlabin = (BuildingDBase.SLABRow[])ProESTMDI.ME.dsbuildingDBase.SLAB.Select("PID='" + (drPL.ID) + "' AND FID='" + drFD.ID + "'");
+                         // The opening's own slab row on this floor decides whether it is cut
+                         // out. On the Plinth floor, openings are never cut out.
+                         BuildingDBase.SLABRow[] drPLSlabin = (BuildingDBase.SLABRow[])ProESTMDI.ME.dsbuildingDBase.SLAB.Select("PID='" + (r.ID) + "' AND FID='" + drFD.ID + "'");
                          if (drPLSlabin.Length > 0)
                          {
                              BuildingDBase.SLABRow drPLSlab = (BuildingDBase.SLABRow)drPLSlabin[0];
