@@ -252,6 +252,7 @@ namespace MelnoNix
                 DataView view = ProESTMDI.ME.dsbuildingDBase.SLAB.DefaultView;
                 Acad3DSolid solid = null;
                 Acad3DSolid acadObject = null;
+                System.Collections.Generic.List<Acad3DSolid> slabs = new System.Collections.Generic.List<Acad3DSolid>();
                 // Setting RowFilter changes the table's shared DefaultView. It is reset to
                 // FID-only at the end, so other users of that view see this filter until then.
                 view.RowFilter = "FID='" + CurrentFloor + "' and Cat='SLAB' and ACT=true";
@@ -269,6 +270,7 @@ namespace MelnoNix
                             BuildingDBase.PLINERow row3 = ProESTMDI.ME.dsbuildingDBase.PLINE.FindByID(row2.PID);
                             GetAcadStatus(ref objACAD);
                             solid = ExtrudeColumn(ref objACAD, ref row3, row2.LF, row2.LT);
+                            slabs.Add(solid);
                             foreach (DataRow row4 in ProESTMDI.ME.dsbuildingDBase.PLINE.Select("Self='" + row3.ID + "'"))
                             {
                                 row3 = (BuildingDBase.PLINERow) row4;
@@ -294,8 +296,9 @@ namespace MelnoNix
                     }
                 }
                 view.RowFilter = "FID='" + CurrentFloor + "'";
-                // Here solid is the last slab extruded in the loop. With no slabs it is null, the
-                // subtraction throws, and the outer message is shown.
+                // Here solid is the last slab extruded in the loop; each other slab takes a copy
+                // of every deduction. With no slabs solid is null, the subtraction throws, and the
+                // outer message is shown.
                 if (row.FN == "Plinth")
                 {
                     // The list is cleared before the beam and column calls refill it, so solids
@@ -305,6 +308,8 @@ namespace MelnoNix
                     Draw3DColumns(ref objACAD, 1, RmSlab);
                     foreach (AEC_AcadSlabSolid slabSolid in DeductPlinthSlab)
                     {
+                        foreach (Acad3DSolid other in slabs)
+                            if (other != solid) other.Boolean(AcBooleanType.acSubtraction, (Acad3DSolid)slabSolid.Solid.Copy());
                         solid.Boolean(AcBooleanType.acSubtraction, slabSolid.Solid);
                     }
                 }

@@ -68,6 +68,25 @@ namespace MelnoNix.Tests
         }
 
         [Fact]
+        public void EachPlinthSlabLosesThePartOfTheBeamThatCrossesIt()
+        {
+            ground.FN = "Plinth";
+            Program.CurrentFloor = ground.ID.ToString();
+            SetOnScreenWindow();
+            // Two 6 x 4 slabs side by side, and a plinth beam 0.23 wide along y = 2 through both.
+            foreach (double x in new[] { 0.0, 6.0 })
+            {
+                BuildingDBase.PLINERow pl = ds.PLINE.AddPLINERow("Slab", x + ";0;" + (x + 6) + ";0;" + (x + 6) + ";4;" + x + ";4;", "0;0;0;0;", "", 24, 20, 0, 0, "S", "", "", 0, "", 0, 0, 0, 0, 0, false, true, "G1", "S", true);
+                ds.SLAB.AddSLABRow(ground, "S", ground.SLF, ground.SLT, pl.P, pl.A, true, 3.6, "SLAB", "", pl, "Total Area", form.dsDefaults.Options[0].RFSlab);
+            }
+            BuildingDBase.LINERow l = ds.LINE.AddLINERow("Beam", 0, 2, 0, 12, 2, 0, "", "B1", "", 12, 0, 0, 0, "", "", "", "", "", 0, 0, 0, 0, 0, false, false, true);
+            ds.BEAM.AddBEAMRow(ground, "Line", l.ID, l.LN, ground.BLF, ground.BLT, l.L, ground.BT, "", 0, 0, 0, 0, 0, "", "", "", "", "", 0, 1, 0, 0, 0, false, false, true, true, true, ground.BLT - ground.BLF);
+            // 3D Model > Slabs > Active Storey.
+            Menu("3D Model > Slabs > Active Storey");
+            Assert.Equal(new[] { 24 * 0.15 - 6 * 0.23 * 0.15, 24 * 0.15 - 6 * 0.23 * 0.15 }, Solids("AEC_Plinth_SLAB").Select(s => Math.Round(s.Volume, 6)));
+        }
+
+        [Fact]
         public void PileDrawnAcrossAReferenceLineIsNamedAfterTheLinesReferenceName()
         {
             // Tools > Reference Names: the row reference line R01 is called "A".
