@@ -1101,7 +1101,7 @@ namespace MelnoNix
                                     CV = CV + (SFCoords[j1 + 2] - SFCoords[j1]) * (SFCoords[j1 + 1] - SFCoords[i - 1]);
                                 }
 
-                                BMcoords.Add(SFCoords[i + 1]);
+                                BMcoords.Add(SFCoords[i - 1]);
                                 BMcoords.Add(CV);
                             }
 

@@ -281,7 +281,7 @@ Partial Public Class RCDesign
                         For i = x - 2 To f Step -2
                             d1 = d1 + (SFCoords((i + 2)) - SFCoords(i)) * (SFCoords(i + 1) - SFCoords(f - 1))
                         Next i
-                        BMcoords.Add(SFCoords(f + 1)) : BMcoords.Add(d1)
+                        BMcoords.Add(SFCoords(f - 1)) : BMcoords.Add(d1)
                     Next f
                     x = BMcoords.Count
                     ' Reverses the pair order while keeping each (x, value) pair together, so

@@ -334,6 +334,22 @@ Public Class JobTests
         Assert.Equal(0, sf(1), 6)
     End Sub
 
+    <Fact>
+    Public Sub BeamAnalysisLabelsTheCantileverMomentsAtTheirOwnPoints()
+        ' 10 kN/m over a 4 m cantilever fixed at the home end, taken as 1 kN at the middle of each
+        ' 0.1 m strip: wL2/2 = 80 at x = 0, and 0.1 + 0.2 + ... + 3.9 = 78 at the first strip, 0.05.
+        Dim loads As New List(Of LoadorForce)
+        loads.Add(New LoadorForce(10, 0, 4, LoadorForce.Nature.Load, LoadorForce.LoadingPattern.UniformLoad, 2 * Math.Atan(1), LoadorForce.Variation.None, 0))
+        Dim r1, r2 As Double
+        Dim sf As New List(Of Double), bm As New List(Of Double), df As New List(Of Double)
+        RCDesign.BeamAnalysis(4, 1, 0.15, 25000000.0, loads, RCDesign.Support.Fixed, RCDesign.Support.Free, r1, r2, sf, bm, df, False)
+
+        Assert.Equal(0, bm(0), 6)
+        Assert.Equal(80, bm(1), 6)
+        Assert.Equal(0.05, bm(2), 6)
+        Assert.Equal(78, bm(3), 6)
+    End Sub
+
     ' Analyses a pinned beam (1 m x 0.15 m, E = 25e6 kN/m2) under one load and returns the largest
     ' moment; r1 and the shear list come back for the caller's checks.
     Private Shared Function PinnedBeamMaxMoment(ByVal span As Double, ByVal load As LoadorForce, ByRef r1 As Double, ByVal sf As List(Of Double)) As Double
