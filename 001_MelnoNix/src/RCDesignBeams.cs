@@ -2835,6 +2835,8 @@ namespace MelnoNix
             try
             {
                 var D1 = default(GARDENIA.UnitSystems.Length);
+                // Ak is the core's area, Pi / 4 * D^2, so the core diameter D comes from it.
+                D1.value = Math.Sqrt(4 * Ak.value / Math.PI);
 
 
                 // Circular hoops: Ash = 0.09 s D (fck / fy)(Ag / Ak - 1).

@@ -8,6 +8,8 @@ Partial Public Class RCDesign
     ''' </summary>
     Public Shared Sub sqColSplConfReinfCircular(ByRef Ash As Area, ByVal Spacing As Length, ByVal Ag As Area, ByVal Ak As Area, ByVal fck As Stress, ByVal fy As Stress)
         Dim coreDia As Length
+        ' Ak is the core's area, Pi / 4 * Dk^2, so the core diameter Dk comes from it.
+        coreDia.value = Math.Sqrt(4 * Ak.value / Math.PI)
         Ash.value = 0.09 * Spacing.value * coreDia.value * fck.value / fy.value * ((Ag.value / Ak.value) - 1)
     End Sub
 

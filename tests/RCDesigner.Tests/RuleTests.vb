@@ -19,6 +19,18 @@ Public Class RuleTests
         Assert.Equal(k3 * Scs * 6000 ^ 2, acs.value, 9)
     End Sub
 
+    ' IS 13920 7.4.7: circular hoops need Ash = 0.09 s Dk fck / fy (Ag / Ak - 1), Dk the core's
+    ' diameter. A 400 column with a 300 core, s = 100, M25, Fe415: 2700 x 25 / 415 x 7 / 9 = 126.5.
+    <Fact>
+    Public Sub CircularHoopAreaTakesTheCoreDiameter()
+        Dim Ash, Ag, Ak As Area
+        Dim fck, fy As Stress
+        Ag.value = Math.PI / 4 * 400 ^ 2 : Ak.value = Math.PI / 4 * 300 ^ 2
+        fck.value = 25 : fy.value = 415
+        RCDesign.sqColSplConfReinfCircular(Ash, mm(100), Ag, Ak, fck, fy)
+        Assert.Equal(0.09 * 100 * 300 * 25 / 415 * 7 / 9, Ash.value, 6)
+    End Sub
+
     <Fact>
     Public Sub ShearsSortByChainage()
         Dim list As New List(Of Shears)
