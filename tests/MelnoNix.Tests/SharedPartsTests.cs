@@ -40,6 +40,30 @@ namespace MelnoNix.Tests
         }
 
         [Fact]
+        public void DxfTextStylesFollowTheLayerTableNotInsideIt()
+        {
+            ProESTPlus.AECDXFWriter.Initialization();
+            string path = Path.Combine(Path.GetTempPath(), "melnonix_styles" + Guid.NewGuid().ToString("N") + ".dxf");
+            using (var dxf = new ProESTPlus.AECDXFWriter())
+            {
+                dxf.WriteDXF_Layers("L1");
+                ProESTPlus.AECDXFWriter.WriteDXF_StartTextStyle();
+                ProESTPlus.AECDXFWriter.WriteDXF_TextStyle("Arial");
+                ProESTPlus.AECDXFWriter.WriteDXF_EndTextStyle();
+                dxf.WriteDXF(path);
+            }
+            string[] lines = File.ReadAllLines(path);
+            File.Delete(path);
+            // Each table is closed before the next opens, the layer in the LAYER table, the style after it.
+            var tables = Enumerable.Range(0, lines.Length / 2).Where(k => lines[2 * k] == "0" && (lines[2 * k + 1] == "TABLE" || lines[2 * k + 1] == "ENDTAB"))
+                .Select(k => lines[2 * k + 1] == "TABLE" ? lines[2 * k + 3] : "END").ToArray();
+            Assert.Equal(new[] { "LAYER", "END", "STYLE", "END", "STYLE", "END" }, tables);
+            int end = Array.IndexOf(lines, "ENDTAB");
+            Assert.InRange(Array.IndexOf(lines, "L1"), 0, end);
+            Assert.True(Array.IndexOf(lines, "Arial") > end);
+        }
+
+        [Fact]
         public void NodeVisibilityAndLineAnglesFollowThePlanGeometry()
         {
             var view = new RectangleF(0, 0, 10, 10);

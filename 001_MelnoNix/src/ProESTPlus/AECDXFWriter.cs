@@ -12,8 +12,9 @@ using AEC.DelaunayTriangulator;
 namespace ProESTPlus
 {
     /// <summary>
-    /// Writes the exchange file in two passes. Entity, block and table records are first appended
-    /// to three temporary files beside the executable. WriteDXF then wraps them in section headers.
+    /// Writes the exchange file in two passes. Entity, block, layer and text style records are first
+    /// appended to four temporary files beside the executable. WriteDXF then wraps them in section
+    /// headers.
     /// All state is static, so every instance shares the same files, block table and extents.
     /// </summary>
     public class AECDXFWriter : IDisposable
@@ -25,6 +26,7 @@ namespace ProESTPlus
         private static String _TablesFile = "";
         private static String _BlocksFile = "";
         private static String _EntityFile = "";
+        private static String _StylesFile = "";
 
         // For calculating the bounding box.
         static double MinX = double.MaxValue;
@@ -154,6 +156,7 @@ namespace ProESTPlus
             _TablesFile = Application.StartupPath + "\\dxf_tables.dat";
             _BlocksFile = Application.StartupPath + "\\dxf_blocks.dat";
             _EntityFile = Application.StartupPath + "\\dxf_entities.dat";
+            _StylesFile = Application.StartupPath + "\\dxf_styles.dat";
 
             // Replaces the block dictionary, dropping any names from a previous export.
             DXFBlocks = new Hashtable();
@@ -178,6 +181,11 @@ namespace ProESTPlus
             w.Close();
 
             w = new StreamWriter(_EntityFile, false);
+            w.Write("");
+            w.AutoFlush = true;
+            w.Close();
+
+            w = new StreamWriter(_StylesFile, false);
             w.Write("");
             w.AutoFlush = true;
             w.Close();
@@ -223,8 +231,7 @@ namespace ProESTPlus
             StreamWriter.WriteLine("CONTINUOUS");
 
             // Every line of the tables file is copied verbatim before this ENDTAB. Anything
-            // written through Section.Tables, such as layers and styles, ends up inside the LAYER
-            // table.
+            // written through Section.Tables, such as layers, ends up inside the LAYER table.
             StreamReader StreamReader = new StreamReader(_TablesFile);
             
             String Val = null;
@@ -241,6 +248,15 @@ namespace ProESTPlus
             #endregion
 
             #region Text Styles
+
+            // The STYLE table written through WriteDXF_StartTextStyle, WriteDXF_TextStyle and
+            // WriteDXF_EndTextStyle follows the closed LAYER table.
+            StreamReader = new StreamReader(_StylesFile);
+            while ((Val = StreamReader.ReadLine()) != null)
+            {
+                StreamWriter.WriteLine(Val);
+            }
+            StreamReader.Close();
 
             // A fixed STYLE table holding only "Tahoma". It uses height 0 (variable), width factor
             // 1 and last height 0.2, with the style name doubling as the font file entry (group
@@ -2135,7 +2151,7 @@ namespace ProESTPlus
         /// </summary>
         public static void WriteDXF_TextStyle(string Style, double? FixedTextHeight, double? WidthFactor, double? ObliqueAnlge, TextGeneration _TextGeneration, double? LastHeight)
         {
-            StreamWriter StreamWriter = StreamWriterInit(Section.Tables);
+            StreamWriter StreamWriter = new StreamWriter(_StylesFile, true);
 
             StreamWriter.WriteLine("0");
             StreamWriter.WriteLine("STYLE");
@@ -2217,7 +2233,7 @@ namespace ProESTPlus
         /// </summary>
         public static void WriteDXF_StartTextStyle()
         {
-            StreamWriter StreamWriter = StreamWriterInit(Section.Tables);
+            StreamWriter StreamWriter = new StreamWriter(_StylesFile, true);
 
             StreamWriter.WriteLine("0");
             StreamWriter.WriteLine("TABLE");
@@ -2235,7 +2251,7 @@ namespace ProESTPlus
         /// </summary>
         public static void WriteDXF_EndTextStyle()
         {
-            StreamWriter StreamWriter = StreamWriterInit(Section.Tables);
+            StreamWriter StreamWriter = new StreamWriter(_StylesFile, true);
 
             StreamWriter.WriteLine("0");
             StreamWriter.WriteLine("ENDTAB");
