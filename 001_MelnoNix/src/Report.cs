@@ -614,17 +614,16 @@ namespace MelnoNix
                             }
 
 
-                            // Exterior walls get external plaster on one long face and internal
-                            // plaster on the other. The other rows mirror the inner-wall
-                            // deductions.
+                            // Exterior walls get external plaster on their outer long face. The
+                            // internal plastering and other rows mirror the inner-wall rows.
                             objWebRpt.ProMan.AddProManRow(dr.FN + "External Plastering", drWebextwall.WN, drWebextwall.L, 1, Math.Abs(drWebextwall.LT - drWebextwall.LF), drWebextwall.L * Math.Abs(drWebextwall.LT - drWebextwall.LF), "Sqm");
 
                             if (dr.FN != "Plinth")
                             {
                                 objWebRpt.ProMan.AddProManRow(dr.FN + "Internal Plastering", drWebextwall.WN, 1, drWebextwall.B, Math.Abs(drWebextwall.LT - drWebextwall.LF), -(drWebextwall.B * Math.Abs(drWebextwall.LT - drWebextwall.LF)), "Sqm");
                                 objWebRpt.ProMan.AddProManRow(dr.FN + "Internal Plastering", drWebextwall.WN, 1, drWebextwall.B, Math.Abs(drWebextwall.LT - drWebextwall.LF), -(drWebextwall.B * Math.Abs(drWebextwall.LT - drWebextwall.LF)), "Sqm");
-                                objWebRpt.ProMan.AddProManRow(dr.FN + "Internal Plastering", drWebextwall.WN, drWebextwall.L, 1, Math.Abs(drWebextwall.LT - drWebextwall.LF), (drWebextwall.B * Math.Abs(drWebextwall.LT - drWebextwall.LF)), "Sqm");
-                                objWebRpt.ProMan.AddProManRow(dr.FN + "Internal Plastering", drWebextwall.WN, drWebextwall.L, 1, Math.Abs(drWebextwall.LT - drWebextwall.LF), (drWebextwall.B * Math.Abs(drWebextwall.LT - drWebextwall.LF)), "Sqm");
+                                objWebRpt.ProMan.AddProManRow(dr.FN + "Internal Plastering", drWebextwall.WN, drWebextwall.L, 1, Math.Abs(drWebextwall.LT - drWebextwall.LF), (drWebextwall.L * Math.Abs(drWebextwall.LT - drWebextwall.LF)), "Sqm");
+                                objWebRpt.ProMan.AddProManRow(dr.FN + "Internal Plastering", drWebextwall.WN, drWebextwall.L, 1, Math.Abs(drWebextwall.LT - drWebextwall.LF), (drWebextwall.L * Math.Abs(drWebextwall.LT - drWebextwall.LF)), "Sqm");
                                 objWebRpt.ProMan.AddProManRow(dr.FN + "Internal Plastering", drWebextwall.WN, drWebextwall.L, drWebextwall.B, 1, -drWebextwall.B * drWebextwall.L, "Sqm");
                             }
                             objWebRpt.ProMan.AddProManRow(dr.FN + "Outer Wall", drWebextwall.WN, drWebextwall.L, drWebextwall.B, Math.Abs(drWebextwall.LT - drWebextwall.LF), drWebextwall.L * drWebextwall.B * Math.Abs(drWebextwall.LT - drWebextwall.LF), "Cum");

@@ -66,6 +66,20 @@ namespace MelnoNix.Tests
         }
 
         [Fact]
+        public void OuterWallsLongFacesArePlasteredOverTheirLength()
+        {
+            using (var main = SmallBuilding())
+            {
+                // An outer wall 5 long, 0.23 thick, 3 high on GF, without openings or beams.
+                var db = main.dsbuildingDBase;
+                var w = db.ExtWall.NewExtWallRow(); w.WN = "W1"; w.L = 5; w.B = 0.23; w.LF = 0; w.LT = 3; w.ACT = true; w.FID = db.FD[0].ID; db.ExtWall.AddExtWallRow(w);
+                var rpt = (PubWeb)new Report().WebReport();
+                // As an inner wall's: the long faces 5 x 3 less the two ends 0.23 x 3 and the top 5 x 0.23.
+                Assert.Equal(2 * 5 * 3 - 2 * 0.23 * 3 - 5 * 0.23, rpt.ProMan.Where(r => r.Activity == "GFInternal Plastering" && r.Desc == "W1").Sum(r => r.Quantity), 6);
+            }
+        }
+
+        [Fact]
         public void CpwdExportWritesTheTakeOffBesideTheProject()
         {
             string dir = System.IO.Path.Combine(System.IO.Path.GetTempPath(), "cpwd" + System.Guid.NewGuid().ToString("N")) + "/";
