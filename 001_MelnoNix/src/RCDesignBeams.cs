@@ -2118,7 +2118,7 @@ namespace MelnoNix
             at = System.Math.Round(Es.value / Ec.value, 2);
             // Neutral axis of the cracked transformed section, with modular ratio m = Es / Ec. pt
             // and pc here are ratios, not percentages.
-            xc.value = System.Math.Round(d.value * System.Math.Sqrt(at * Math.Pow(pt + pc, 2) + 2 * at * (pc * dc.value / d.value + pt)) - at * d.value * (pt + pc), 0);
+            xc.value = System.Math.Round(d.value * System.Math.Sqrt(at * at * Math.Pow(pt + pc, 2) + 2 * at * (pc * dc.value / d.value + pt)) - at * d.value * (pt + pc), 0);
 
             xc.UnitString = dc.UnitString;
             k = xc.value / d.value;
@@ -2164,13 +2164,13 @@ namespace MelnoNix
             pc = System.Math.Round(Asc.value / (b.value * d.value), 3);
 
             at = System.Math.Round(Es.value / Ec.value, 2);
-            Xc.value = System.Math.Round(d.value * System.Math.Sqrt(at * Math.Pow(pt + pc, 2) + 2 * at * (pc * dc.value / d.value + pt)) - at * d.value * (pt + pc), 0);
+            Xc.value = System.Math.Round(d.value * System.Math.Sqrt(at * at * Math.Pow(pt + pc, 2) + 2 * at * (pc * dc.value / d.value + pt)) - at * d.value * (pt + pc), 0);
 
             Xc.UnitString = dc.UnitString;
 
             if (WriteToFile == true)
             {
-                txtCheck = "=" + d.value + "* Sqrt(" + at + "* (" + pt + "+" + pc + ") ^ 2 + 2 *" + at + "* (" + pc + "*" + dc.value +
+                txtCheck = "=" + d.value + "* Sqrt(" + at + "^ 2 * (" + pt + "+" + pc + ") ^ 2 + 2 *" + at + "* (" + pc + "*" + dc.value +
                     "/" + d.value + "+" + pt + ")) -" + at + "*" + d.value + "* (" + pt + "+" + pc + ")";
                 HTMLUtil.WriteHTMLRow("Depth of NA with Prov Steel", txtCheck, "Xu", Convert.ToString(Math.Round(Xc.value)), Xc.UnitString, "");
                 txtCheck = "=1 / 12 *" + b.value + "*" + d.value + "^ 3 +" + b.value + "*" + d.value + "* (" + Xc.value + "-" + d.value +

@@ -204,8 +204,8 @@ Partial Public Class RCDesign
         Dim x As Length
 
         ' Neutral axis depth, rounded to whole units. Example: m=8, Pt=0.009, Pc=0.003, dc=50,
-        ' d=450 gives 450*Sqrt(0.15049) - 43.2 = 131.
-        x.value = Math.Round(d.value * Math.Sqrt(m * ((Pt + Pc) ^ 2) + _
+        ' d=450 gives 450*Sqrt(0.15855) - 43.2 = 136.
+        x.value = Math.Round(d.value * Math.Sqrt(m ^ 2 * ((Pt + Pc) ^ 2) + _
                      2 * m * ((Pc * dc.value / d.value) + Pt)) - _
                      m * d.value * (Pt + Pc), 0)
 
@@ -215,8 +215,8 @@ Partial Public Class RCDesign
 
         K = x.value / d.value
 
-        ' Continuing the example, K = 131/450 = 0.291, so Ir = 8*942*450^2*0.709*0.903, about
-        ' 9.77e8.
+        ' Continuing the example, K = 136/450 = 0.302, so Ir = 8*942*450^2*0.698*0.899, about
+        ' 9.58e8.
         Ir.value = m * Ast.value * d.value ^ 2 * (1 - K) * (1 - K / 3)
 
         If WriteToFile Then
@@ -269,13 +269,13 @@ Partial Public Class RCDesign
 
         Dim x As Length
 
-        x.value = Math.Round(d.value * Math.Sqrt(m * ((Pt + Pc) ^ 2) + _
+        x.value = Math.Round(d.value * Math.Sqrt(m ^ 2 * ((Pt + Pc) ^ 2) + _
                      2 * m * ((Pc * dc.value / d.value) + Pt)) - _
                      m * d.value * (Pt + Pc), 0)
         x.UnitString = dc.UnitString
 
         If WriteToFile Then
-            Dim strFormula As String = "=" & d.value & "* Sqrt(" & m & "* (" & Pt & "+" & Pc & ") ^ 2 + 2 *" & m & "* (" & Pc & "*" & dc.value & "/" & d.value & "+" & Pt & ")) -" & m & "*" & d.value & "* (" & Pt & "+" & Pc & ")"
+            Dim strFormula As String = "=" & d.value & "* Sqrt(" & m & "^ 2 * (" & Pt & "+" & Pc & ") ^ 2 + 2 *" & m & "* (" & Pc & "*" & dc.value & "/" & d.value & "+" & Pt & ")) -" & m & "*" & d.value & "* (" & Pt & "+" & Pc & ")"
             WriteHtmlRow("Depth of NA with Prov Steel", strFormula, "Xu", _
                         Math.Round(x.value), x.UnitString, _
                         "")

@@ -100,7 +100,7 @@ Public Class JobTests
         p.L = mm(16000)
         RCDesign.BeamDesign(p, p.tblSteelMain, p.tSteelTies, True)
         Dim html As String = File.ReadAllText(dir & "BEAM B1 DESIGN IS 456.html")
-        Assert.Contains("IIf(3181053657.6<3617578125,", html)
+        Assert.Contains("IIf(3036004982.4<3617578125,", html)
         Assert.DoesNotContain("NaN", html)
     End Sub
 

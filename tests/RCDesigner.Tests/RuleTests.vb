@@ -91,4 +91,19 @@ Public Class RuleTests
         Assert.Equal("S1", p.tSteelTies(0).Sec)
     End Sub
 
+    ' IS 456 Annex C: the cracked neutral axis of a singly reinforced section,
+    ' x = (-m As + Sqrt((m As)^2 + 2 b m As d)) / b; 300 x 450, As 1350, m = 8 gives 148.
+    <Fact>
+    Public Sub CrackedInertiaTakesTheNeutralAxisOfTheCrackedSection()
+        Dim Igr, Ir As MomentOfInertia
+        Dim Es, Ec As Stress
+        Dim Ast, Asc As Area
+        Es.value = 200000 : Ec.value = 25000 : Ast.value = 1350
+        RCDesign.MomentsOfInteriaCrackedSection(Igr, Ir, Es, Ec, mm(300), mm(450), mm(50), Asc, Ast, DefineSystemSI(), DefineSystemSI(), False)
+        Dim mAs As Double = 8 * 1350
+        Dim K As Double = Math.Round((-mAs + Math.Sqrt(mAs ^ 2 + 2 * 300 * mAs * 450)) / 300) / 450
+        Assert.Equal(148 / 450, K, 9)
+        Assert.Equal(mAs * 450 ^ 2 * (1 - K) * (1 - K / 3), Ir.value, 3)
+    End Sub
+
 End Class
