@@ -1905,7 +1905,7 @@ namespace MelnoNix
             PArr[8, 1] = 0.97;
 
             PArr[9, 0] = 1.4;
-            PArr[9, 1] = 0.1;
+            PArr[9, 1] = 1;
 
             Sum1 = System.Math.Round(M1.value + M2.value / (MF1.value + MF2.value), 1);
 

@@ -393,7 +393,7 @@ Partial Public Class RCDesign
         modiFactorIgrMsAndIr(6, 0) = 1.1 : modiFactorIgrMsAndIr(6, 1) = 0.73
         modiFactorIgrMsAndIr(7, 0) = 1.2 : modiFactorIgrMsAndIr(7, 1) = 0.91
         modiFactorIgrMsAndIr(8, 0) = 1.3 : modiFactorIgrMsAndIr(8, 1) = 0.97
-        modiFactorIgrMsAndIr(9, 0) = 1.4 : modiFactorIgrMsAndIr(9, 1) = 0.1
+        modiFactorIgrMsAndIr(9, 0) = 1.4 : modiFactorIgrMsAndIr(9, 1) = 1.0
 
         ' The ratio is rounded to one decimal, the step of the table. MF1 + MF2 must not be zero.
         MRR = Round((M1.value + M2.value) / (MF1.value + MF2.value), 1)

@@ -91,6 +91,15 @@ Public Class RuleTests
         Assert.Equal("S1", p.tSteelTies(0).Sec)
     End Sub
 
+    ' IS 456 C-2.1, Table 25: k1 rises with k2 = (M1 + M2) / (MF1 + MF2) to 1 at 1.4 and above,
+    ' so Ieff is then the mean of the end values, (100 + 100) / 2.
+    <Fact>
+    Public Sub ContinuousBeamInertiaTakesK1OfOneAtAMomentRatioOf14()
+        Dim M1, M2, MF1, MF2 As Moment
+        M1.value = 70 : M2.value = 70 : MF1.value = 50 : MF2.value = 50
+        Assert.Equal(100, RCDesign.ModificationFactorsForIgrMsIr(100, 100, 200, M1, M2, MF1, MF2), 9)
+    End Sub
+
     ' IS 456 Annex C: the cracked neutral axis of a singly reinforced section,
     ' x = (-m As + Sqrt((m As)^2 + 2 b m As d)) / b; 300 x 450, As 1350, m = 8 gives 148.
     <Fact>
