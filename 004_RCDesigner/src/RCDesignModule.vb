@@ -439,7 +439,7 @@ Partial Public Class RCDesign
 
         'Concrete and steel volume weights
         wc.Value = 25 : wc = ConvertWeight(wc.Value, ForceUnits.kN, LengthUnits.m, ForceUnits.kN, LengthUnits.m, inSys, outSys)
-        ws.Value = 785 : ws = ConvertWeight(ws.Value, ForceUnits.kN, LengthUnits.m, ForceUnits.kN, LengthUnits.m, inSys, outSys)
+        ws.Value = 78.5 : ws = ConvertWeight(ws.Value, ForceUnits.kN, LengthUnits.m, ForceUnits.kN, LengthUnits.m, inSys, outSys)
 
         ptMin.Value = 0.8
         ptMin = ConvertPercentage(ptMin.Value, NumberUnits.uni, NumberUnits.uni)

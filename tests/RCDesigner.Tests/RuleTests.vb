@@ -91,6 +91,20 @@ Public Class RuleTests
         Assert.Equal("S1", p.tSteelTies(0).Sec)
     End Sub
 
+    ' Steel weighs 78.5 kN/m3 beside the 25 of concrete, in the same unit.
+    <Fact>
+    Public Sub ParameterAssignmentsGiveSteelItsUnitWeightInKNPerCubicMetre()
+        Dim minSp, maxSp, dc, bDia, s_bar, Sv, minSv, bf, limitL, wcr As Length
+        Dim elong, ptMin, ptMax As Percentage
+        Dim fck, fy, Ec, Es, fys As Stress
+        Dim AsMin, Ast As Area
+        Dim wc, ws As Weight
+        Dim gc, gs, gl, creep As Double
+        RCDesign.ParameterAssignments(mm(300), mm(450), gc, gs, gl, minSp, maxSp, dc, bDia, elong, fck, fy, Ec, Es, AsMin, Ast, ptMin, ptMax, wc, ws, fys, s_bar, Sv, minSv, bf, limitL, creep, wcr, DefineSystemSI(), DefineSystemSI())
+        Assert.Equal(25, wc.value)
+        Assert.Equal(78.5, ws.value)
+    End Sub
+
     ' IS 456 C-2.1, Table 25: k1 rises with k2 = (M1 + M2) / (MF1 + MF2) to 1 at 1.4 and above,
     ' so Ieff is then the mean of the end values, (100 + 100) / 2.
     <Fact>
