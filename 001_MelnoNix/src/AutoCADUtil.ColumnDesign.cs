@@ -108,7 +108,7 @@ namespace MelnoNix
                 colProps.ptMin = UnitSystems.ConvertPercentage(drColSpec.LsMnSteel, (NumberUnits)(NumberUnits.pct), (NumberUnits)(NumberUnits.pct));
                 colProps.wc = UnitSystems.ConvertWeight(drGen.Density, (ForceUnits)(ForceUnits.kN), (LengthUnits)(LengthUnits.m), (ForceUnits)(ForceUnits.kN), (LengthUnits)(LengthUnits.m), colProps.inSys, colProps.outSys);
                 // The steel unit weight is fixed rather than read from the general options.
-                colProps.ws = UnitSystems.ConvertWeight(785, (ForceUnits)(ForceUnits.kN), (LengthUnits)(LengthUnits.m), (ForceUnits)(ForceUnits.kN), (LengthUnits)(LengthUnits.m), colProps.inSys, colProps.outSys);
+                colProps.ws = UnitSystems.ConvertWeight(78.5, (ForceUnits)(ForceUnits.kN), (LengthUnits)(LengthUnits.m), (ForceUnits)(ForceUnits.kN), (LengthUnits)(LengthUnits.m), colProps.inSys, colProps.outSys);
                 colProps.fys = UnitSystems.ConvertStress(Convert.ToDouble(drColMem.GOSSec.ToString().Replace("Fe", "")), (ForceUnits)(ForceUnits.N), (LengthUnits)(LengthUnits.mm), (ForceUnits)(ForceUnits.N), (LengthUnits)(LengthUnits.mm), colProps.inSys, colProps.outSys);
                 // The tie bar: the user's (TieRf) or the specification's least tie diameter.
                 colProps.s_bar = UnitSystems.ConvertLength(spacing, (LengthUnits)(LengthUnits.mm), (LengthUnits)(LengthUnits.mm), colProps.inSys, colProps.outSys);

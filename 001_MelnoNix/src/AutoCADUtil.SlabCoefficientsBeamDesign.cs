@@ -329,7 +329,7 @@ namespace MelnoNix
                 inputs.elong = GARDENIA.UnitSystems.ConvertPercentage(15, NumberUnits.uni, NumberUnits.uni); //Convert to percentage
                 inputs.wc = GARDENIA.UnitSystems.ConvertWeight(drGen.Density, ForceUnits.kN, LengthUnits.m, 
                     ForceUnits.kN, LengthUnits.m, inputs.inSys, inputs.outSys); //Convert to kN/m3
-                inputs.ws = GARDENIA.UnitSystems.ConvertWeight(785, ForceUnits.kN, LengthUnits.m, 
+                inputs.ws = GARDENIA.UnitSystems.ConvertWeight(78.5, ForceUnits.kN, LengthUnits.m, 
                     ForceUnits.kN, LengthUnits.m, inputs.inSys, inputs.outSys);// Wt of steel kN/m3
                 inputs.fys = GARDENIA.UnitSystems.ConvertStress(Convert.ToDouble(drBmMem.GOSSec.ToString().Replace("Fe", "")), 
                     ForceUnits.N, LengthUnits.mm, ForceUnits.N, LengthUnits.mm, inputs.inSys, inputs.outSys); //Fe to N/mm2

@@ -160,7 +160,7 @@ namespace MelnoNix
                     op_StairCase.maxSp = UnitSystems.ConvertLength(oC.LsMxSpcing, (LengthUnits)oUC.L_MaxSpacing, LengthUnits.mm);
                     op_StairCase.elong = UnitSystems.ConvertPercentage(15, NumberUnits.uni, NumberUnits.uni);
                     op_StairCase.wc = UnitSystems.ConvertWeight(oGeneral.Density, ForceUnits.kN, LengthUnits.m, ForceUnits.kN, LengthUnits.m, op_StairCase.inSys, op_StairCase.outSys);
-                    op_StairCase.ws = UnitSystems.ConvertWeight(785, ForceUnits.kN, LengthUnits.m, ForceUnits.kN, LengthUnits.m, op_StairCase.inSys, op_StairCase.outSys);
+                    op_StairCase.ws = UnitSystems.ConvertWeight(78.5, ForceUnits.kN, LengthUnits.m, ForceUnits.kN, LengthUnits.m, op_StairCase.inSys, op_StairCase.outSys);
                     op_StairCase.fys = UnitSystems.ConvertStress(Convert.ToDouble(oGeneral.GrdSteel), ForceUnits.N, LengthUnits.mm, ForceUnits.N, LengthUnits.mm, op_StairCase.inSys, op_StairCase.outSys);
                     op_StairCase.dBarDia = UnitSystems.ConvertLength(10, LengthUnits.mm, LengthUnits.mm, op_StairCase.inSys, op_StairCase.outSys);
                     // Both bar spacings start at the maximum spacing. The design call takes

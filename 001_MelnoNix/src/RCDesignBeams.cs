@@ -175,7 +175,7 @@ namespace MelnoNix
                     GARDENIA.UnitSystems.LengthUnits.m, GARDENIA.UnitSystems.ForceUnits.Tf, GARDENIA.UnitSystems.LengthUnits.m,
                     inSys, outSys); // 'unit wt conc
 
-                ESteelWt.value = 785; // 'unit wt steel
+                ESteelWt.value = 78.5; // 'unit wt steel
                 ESteelWt = GARDENIA.UnitSystems.ConvertWeight(ESteelWt.value, GARDENIA.UnitSystems.ForceUnits.Tf,
                     GARDENIA.UnitSystems.LengthUnits.m, GARDENIA.UnitSystems.ForceUnits.Tf, GARDENIA.UnitSystems.LengthUnits.m,
                     inSys, outSys); // 'unit wt steel

@@ -28,6 +28,18 @@ namespace MelnoNix.Tests
         }
 
         [Fact]
+        public void ColumnReportGivesSteelItsUnitWeightInKNPerCubicMetre()
+        {
+            WithColumn("M25", "Fe415", 400, (main, cm, dir) =>
+            {
+                DesignInOwnWindow(cm);
+                // Steel weighs 78.5 kN/m3, beside the concrete's 25 in the same unit.
+                string html = File.ReadAllText(dir + "COLUMN " + cm.CMID + " DESIGN IS 13920.html");
+                Assert.Contains("<TD>Weight of Steel</TD><TD>ws</TD><TD>=</TD><TD>78.50</TD>", html);
+            });
+        }
+
+        [Fact]
         public void ColumnWhoseDesignFailsIsNotReportedAsWritten()
         {
             // A member imported without its section sizes cannot be designed: the window says so
