@@ -97,7 +97,7 @@ Partial Public Class RCDesign
       Dim OKpo As Integer
       FramingBeamData(Joint.A, Direction.Left, b1, D1, SteelPctA, CLR)
       FramingBeamData(Joint.B, Direction.Left, b2, D2, SteelPctB, CLR)
-      Call DuctileChecksColumns(oRCD, LultBF, DimTLf, DimLf, D1, D2, FoYmin, oRCD.fck, oRCD.fc, oRCD.fy, oRCD.elong, OKpo, WriteToFile)
+      Call DuctileChecksColumns(oRCD, LultBF, DimTLf, DimLf, D1, D2, FoYmin, oRCD.fck, oRCD.fc, oRCD.fy, oRCD.elong, oRCD.NrOfFloors, WriteToFile)
       Dim TempUnsuppLength, TempUnsuppLengthL As Length
       TempUnsuppLength.value = LultBF.value - (D1.value + D2.value) / 2
 

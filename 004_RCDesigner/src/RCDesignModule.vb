@@ -344,9 +344,6 @@ Partial Public Class RCDesign
             End If
         End If
 
-        ' The concrete grade check always runs with 2 floors, whatever NrOfFloors was passed in.
-        NrOfFloors = 2
-
         PassFail = sqMinfck(fck, NrOfFloors)
 
         If (WriteToFile = True) Then

@@ -179,6 +179,20 @@ Public Class JobTests
         Assert.Contains("= If(40000>", html)
     End Sub
 
+    ' IS 13920 5.2: a building of more than three storeys needs at least M20, so a column of M15
+    ' in a ten-storey building fails the concrete grade check.
+    <Fact>
+    Public Sub ColumnDesignChecksTheConcreteGradeForItsStoreyCount()
+        Dim dir As String = NewDir()
+        Dim p As RCDesignProperties = ColumnInputs(dir)
+        p.NrOfFloors = 10 : p.fck = Nmm2(15)
+        Dim bars As Object = Nothing, coords As Object = Nothing, hoops As String = Nothing, stg As String = Nothing
+        RCDesign.ColumnDesign13920(p, bars, coords, stg, p.tSteelTies, hoops)
+
+        Dim html As String = File.ReadAllText(dir & "COLUMN C1 DESIGN IS 13920.html")
+        Assert.Contains("<TD>Concrete grade FAIL</TD><TD>Since more than = 10</TD>", html)
+    End Sub
+
     <Fact>
     Public Sub ColumnDesignReportsMidHeightTiesAndConfiningBarAdequacy()
         Dim dir As String = NewDir()
