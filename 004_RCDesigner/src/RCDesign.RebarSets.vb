@@ -270,9 +270,9 @@ Partial Public Class RCDesign
             For j = 0 To UBound(RebarCoords, 2)
                 If RebarCoords(2, j) = rb2(i) Then
                     LNDSS(1, i) = LNDSS(1, i) + 1
+                    LNDSS(2, i) = RebarCoords(3, j)
                 End If
             Next
-            LNDSS(2, i) = RebarCoords(3, i)
 
             ' Layers within k1 × d take their strain from epsilonOne. The others scale linearly
             ' with their distance past k1 × d.

@@ -221,6 +221,9 @@ Public Class JobTests
         ' 20 bars of 12 (1.88 %) give Puz 2,026,800 N and a biaxial factor of 1.022 under 1100 kN,
         ' so the steel goes up to 2.39 %.
         Assert.Equal("4-16&Phi;+20-12&Phi;", stg)
+        ' On the way 4-20 + 8-16 is tried: its layers 91 mm deep hold two bars of 16 each, 2 x 201 mm2.
+        Dim html As String = File.ReadAllText(dir & "COLUMN C1 DESIGN IS 13920.html")
+        Assert.Matches("<TD>=2\*201\*\([^<]*</TD>(<TD>[^<]*</TD>){4}<TD>Lvl= 91\|", html)
     End Sub
 
     <Fact>
