@@ -839,7 +839,7 @@ Partial Public Class RCDesign
     ''' Signed-peak search over a flat x,y array using the 10-decimal rounded comparison. The array
     ''' length must be even, since each step reads Coords(i + 1).
     ''' </summary>
-    Public Shared Function MaxYwithX(ByVal Coords As Double(), ByVal Loc As Double, ByVal nextLoc As Double) As Double
+    Public Shared Function MaxYwithX(ByVal Coords As Double(), ByRef Loc As Double, ByVal nextLoc As Double) As Double
 
         Dim _maxY As Double
 

@@ -310,6 +310,19 @@ Public Class JobTests
         Assert.Contains("<TD>End Support Beam Width</TD><TD> </TD><TD>=</TD><TD>0.23</TD>", html)
     End Sub
 
+    ' The stair spans 5.63 m between its supports; the moment diagram labels its peak at mid-span.
+    <Fact>
+    Public Sub StairCaseReportLabelsTheMomentPeakWhereItLies()
+        Dim dir As String = NewDir()
+        Dim p As RCDesignProperties = StairInputs(dir)
+        Dim dt As Length = mm(8), brv As Length = mm(8)
+        Dim mainSp As Double, distSp As Double, flag As Boolean
+        RCDesign.DesignStairCaseHTML(p, p.SCaseMainBars, p.SCaseDistBars, dt, mainSp, brv, distSp, flag)
+
+        Dim html As String = File.ReadAllText(dir & "1S DESIGN.html")
+        Assert.Contains("context.fillText('2.815 ',", html)
+    End Sub
+
     <Fact>
     Public Sub BeamAnalysisGivesReactionsShearMomentDeflection()
         ' 10 kN/m over a 4 m pinned beam, 1 m x 0.15 m, E = 25e6 kN/m2.
