@@ -7,8 +7,8 @@ Imports UnitSystems.Imperial.String
 Partial Public Class RCDesign
 
     ''' <summary>
-    ''' Writes Isolines points as X,Y pairs, one more when the degree span is not a multiple of
-    ''' Isolines; angles are in radians.
+    ''' Writes Isolines + 1 points as X,Y pairs, from StartAngle to EndAngle, one more when the
+    ''' degree span is not a multiple of Isolines; angles are in radians.
     ''' </summary>
     Public Shared Sub ArcAlgorithm(ByVal Centre() As Double, ByVal radius As Double, ByVal Isolines As Integer, ByVal StartAngle As Double, ByVal EndAngle As Double, ByRef LocusPoints() As Double)
 
@@ -31,7 +31,7 @@ Partial Public Class RCDesign
         End If
 
         'if arc is found to have more than one line segment,determines the range of the interpolation
-        For i = 0 To Isolines - 1
+        For i = 0 To Isolines
 
             'Reallocate array so as to accommodate the new number of locus points
             'But the first time 0 = 0, the array retains the initial size
@@ -48,8 +48,8 @@ Partial Public Class RCDesign
             If remainder = 0 Then
                 StartAng = StartAng + angleIncrement
             Else
-                ' With a remainder, the second-to-last pass steps by it instead of angleIncrement,
-                ' which sets only the last point's spacing.
+                ' With a remainder, pass Isolines - 2 steps by it instead of angleIncrement, which
+                ' sets only the spacing of the last point but one.
                 If i = Isolines - 2 Then
                     StartAng = StartAng + remainder
                 Else

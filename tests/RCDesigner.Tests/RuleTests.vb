@@ -31,6 +31,16 @@ Public Class RuleTests
         Assert.Equal(0.09 * 100 * 300 * 25 / 415 * 7 / 9, Ash.value, 6)
     End Sub
 
+    ' A quarter circle in 6 isolines: 7 points 15 degrees apart, the last at the end angle.
+    <Fact>
+    Public Sub ArcEndsAtItsEndAngle()
+        Dim pts() As Double = Nothing
+        RCDesign.ArcAlgorithm(New Double() {0, 0}, 1, 6, 0, Math.PI / 2, pts)
+        Assert.Equal(14, pts.Length)
+        Assert.Equal(0, pts(12), 9)
+        Assert.Equal(1, pts(13), 9)
+    End Sub
+
     <Fact>
     Public Sub ShearsSortByChainage()
         Dim list As New List(Of Shears)
