@@ -606,6 +606,7 @@ Partial Public Class RCDesign
         WriteLine("      });")
         WriteLine("      drawRect(myRectangle, context);")
         WriteLine("")
+        WriteLine("    </script>")
     End Sub
     ''' <summary>
     ''' The selector is a bare div, so these rules apply to every div on the page, including those

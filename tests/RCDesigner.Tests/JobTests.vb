@@ -323,6 +323,17 @@ Public Class JobTests
         Assert.Contains("context.fillText('2.815 ',", html)
     End Sub
 
+    ' The start/stop animation writes a whole script, closed by its end tag.
+    <Fact>
+    Public Sub AnimationStartStopClosesItsScript()
+        Dim dir As String = NewDir()
+        RCDesign.CreateHTML("A", dir)
+        RCDesign.OpenHTML("A", dir)
+        Call New RCDesign().ContextAnimationStartStop()
+        RCDesign.CloseHTMLFile()
+        Assert.EndsWith("</script>", File.ReadAllText(dir & "A.html").TrimEnd())
+    End Sub
+
     <Fact>
     Public Sub BeamAnalysisGivesReactionsShearMomentDeflection()
         ' 10 kN/m over a 4 m pinned beam, 1 m x 0.15 m, E = 25e6 kN/m2.
