@@ -60,6 +60,7 @@ Partial Public Class RCDesign
         For k = 0 To (N1 - 1) * 2 Step 2
             BentPoly(0) = plncolpoints.Coordinates(k)
             BentPoly(1) = plncolpoints.Coordinates(k + 1)
+            plncolpoints.AddVertex(IJ + k \ 2, BentPoly)
         Next k
 
         'Now plot the bent ones

@@ -462,6 +462,20 @@ Public Class JobTests
         Assert.EndsWith("EOF", stair.TrimEnd())
     End Sub
 
+    ' A tie in a 400 x 400 outline (in the stand-in drawing) runs round all four sides: after the
+    ' fourth corner it comes back to the first one, at (72, 36), and goes round it again to its hook.
+    <Fact>
+    Public Sub TieRunsRoundAllFourSidesBeforeItsEndHook()
+        Dim app As New Autodesk.AutoCAD.Interop.AcadApplication()
+        Dim outline As Object = app.ActiveDocument.ModelSpace.AddLightWeightPolyline(New Double() {0, 0, 400, 0, 400, 400, 0, 400})
+        outline.Closed = True
+        RCDesign.DrawTiesToPolygonalColumns3DMade2D(outline, 8, 10, 135)
+        Dim tie As Double() = DirectCast(app.ActiveDocument.ModelSpace.Item(1), Autodesk.AutoCAD.Interop.Common.AcadLWPolyline).Coordinates
+        Assert.Equal(31, tie.Length \ 2)
+        Assert.Equal(72, tie(46), 6)
+        Assert.Equal(36, tie(47), 6)
+    End Sub
+
     Private Shared Function CountOf(ByVal text As String, ByVal entity As String) As Integer
         Return text.Split(New String() {vbLf}, StringSplitOptions.None).Count(Function(l) l.Trim() = entity)
     End Function
