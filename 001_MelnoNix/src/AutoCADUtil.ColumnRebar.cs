@@ -425,12 +425,13 @@ namespace MelnoNix
                     #region Pattern 3
                     if (drBar.ColBarPositionsRow.CTID == 1) //Near Face
                     {
-                        // The loop body runs only when Nr is divisible by 4, and breakCri is never
-                        // set true, so it executes at most once. Other bar counts place nothing in
-                        // this branch.
+                        // The loop body runs only when Nr is even, and breakCri is never set true,
+                        // so it executes at most once. Odd bar counts place nothing in this
+                        // branch, as their last bar would go to DistributeBarsTwoSides as zero
+                        // bars a side, on which it never ends.
                         do
                         {
-                            if (Nr % 4 == 0)
+                            if (Nr % 2 == 0)
                             {
                                 LWCap = 0;
                                 if (isLRShort == true)
