@@ -193,6 +193,10 @@ namespace MelnoNix
                         acBottomPoly = (AcadLWPolyline)acEntity;
                         double[] oX2017 = (double[])acBottomPoly.Coordinates;
 
+                        // Each pick starts its outline afresh, so a retry after a missed point
+                        // does not add the outline again.
+                        coords = "";
+                        Bulges = "";
                         int j = 0;
                         for (int i = 0; i < oX2017.Length; i++)
                         {

@@ -78,6 +78,22 @@ namespace MelnoNix.Tests
         }
 
         [Fact]
+        public void SlantedColumnPickedAgainAfterAMissedPointKeepsOneOutline()
+        {
+            Program.CurrentFloor = ground.ID.ToString();
+            SetOnScreenWindow();
+            PEWizard.Show = (text, caption, buttons, icon) => buttons == System.Windows.Forms.MessageBoxButtons.RetryCancel ? System.Windows.Forms.DialogResult.Retry : System.Windows.Forms.DialogResult.OK;
+            // The outline and its bottom point, a top point not picked (a distance given), Retry,
+            // then the outline and both points again.
+            AcadLWPolyline square = Outline(4.8, 0.8, 5.2, 0.8, 5.2, 1.2, 4.8, 1.2);
+            AcadPicks.AddEntity(square); AcadPicks.AddPoint(5, 1); AcadPicks.AddDistance(1);
+            AcadPicks.AddEntity(square); AcadPicks.AddPoint(5, 1); AcadPicks.AddPoint(5.5, 1);
+            Menu("Members > Add Column > Slanted Columns");
+            BuildingDBase.PLINERow pl = ground.GetCOLRows().Single().PLINERow;
+            Assert.Equal(new[] { "4.8;0.8;5.2;0.8;5.2;1.2;4.8;1.2;", "0;0;0;0;" }, new[] { pl.Vtx, pl.Blg });
+        }
+
+        [Fact]
         public void WholeBuildingExtrudesTheMembersOfEveryStorey()
         {
             AddColumn(ground, "C1", 0);
