@@ -210,7 +210,7 @@ namespace MelnoNix
                                     // rlLen is the wall length left after the opening: wall length
                                     // minus offset minus opening length.
                                     double rlLen = Math.Round(opLineW.L - avg - ctrLen, 4);
-                                    ProESTMDI.ME.dsbuildingDBase.Opening.AddOpeningRow(opLineW, opArcW, avg, YOffsetValue,
+                                    ProESTMDI.ME.dsbuildingDBase.Opening.AddOpeningRow(opLineW, null, avg, YOffsetValue,
                                         opLineW.View, ctrLen, Convert.ToDouble(opLineW.ID), OHeight, rlLen);
                                     // The temporary selection rectangle is removed once the
                                     // opening row is stored.
@@ -268,7 +268,7 @@ namespace MelnoNix
                                     // here.
                                     double rlLen = Math.Round(opArcW.L - avg, 4);
                                     double rlLen2 = 0;
-                                    ProESTMDI.ME.dsbuildingDBase.Opening.AddOpeningRow(opLineW, opArcW, avg,  YOffsetValue,
+                                    ProESTMDI.ME.dsbuildingDBase.Opening.AddOpeningRow(null, opArcW, avg,  YOffsetValue,
                                     opArcW.View, ctrLen, Convert.ToDouble(opArcW.ID), OHeight, rlLen);
                                     acadPolyLine.Delete();
                                 }

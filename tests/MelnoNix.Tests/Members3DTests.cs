@@ -530,6 +530,25 @@ namespace MelnoNix.Tests
         }
 
         [Fact]
+        public void OpeningsOnLineAndArcWallsPickedTogetherEachBelongToTheirOwnWallOnly()
+        {
+            Program.CurrentFloor = ground.ID.ToString();
+            SetOnScreenWindow();
+            Acad.ActiveDocument.Layers.Add("AEC_IntWallCL");
+            Acad.ActiveDocument.ModelSpace.AddLine(new double[] { 0, -20, 0 }, new double[] { 20, -20, 0 }).Layer = "AEC_IntWallCL";
+            Acad.ActiveDocument.ModelSpace.AddArc(new double[] { 0, 0, 0 }, 10, 0, Math.PI / 2).Layer = "AEC_IntWallCL";
+            // Three opening lines: on the line wall, across the arc wall from 30 to 40 degrees,
+            // on the line wall again.
+            AcadPicks.AddEntity(Acad.ActiveDocument.ModelSpace.AddLine(new double[] { 5, -20, 0 }, new double[] { 8, -20, 0 }));
+            AcadPicks.AddEntity(Acad.ActiveDocument.ModelSpace.AddLine(new double[] { 10 * Math.Cos(Math.PI / 6), 5, 0 }, new double[] { 10 * Math.Cos(Math.PI * 2 / 9), 10 * Math.Sin(Math.PI * 2 / 9), 0 }));
+            AcadPicks.AddEntity(Acad.ActiveDocument.ModelSpace.AddLine(new double[] { 12, -20, 0 }, new double[] { 14, -20, 0 }));
+            int question = 0;
+            PEWizard.Show = (text, caption, buttons, icon) => buttons == MessageBoxButtons.YesNo ? (question++ == 0 ? DialogResult.Yes : DialogResult.No) : DialogResult.OK;
+            MenuAnsweringDialogs("Members > Add > Openings");
+            Assert.Equal(new[] { "line", "arc", "line" }, ds.Opening.Select(o => o.ARCRow == null ? "line" : o.LINERow == null ? "arc" : "both"));
+        }
+
+        [Fact]
         public void AnExternalArcWallIsCutByItsOwnOpeningAndNotByTheInternalWallOfTheSameId()
         {
             Program.CurrentFloor = ground.ID.ToString();
