@@ -401,9 +401,9 @@ namespace MelnoNix
         }
 
         /// <summary>
-        /// Draws the slab cross-section for the current floor. Each panel that has a right
-        /// neighbour advances the insertion point by one support-to-support span and draws bars
-        /// there.
+        /// Draws the cross-section of the given slab of the current floor. Each panel that has a
+        /// right neighbour advances the insertion point by one support-to-support span and draws
+        /// bars there.
         /// </summary>
         public static void SlabCrossSection(ReportMode _reportmode, BuildingDBase.SLABRow drSlabRow)
         {
@@ -486,9 +486,12 @@ namespace MelnoNix
 
             for (int i = 0; i < drFD.GetSLABRows().Length; i++)
             {
+                // Of the floor's slabs only the given one is drawn, once.
+                if (drFD.GetSLABRows()[i] != drSlabRow)
+                    continue;
                 UCS[0] = UCSaLbl[0];
-                // Each outer pass moves down by four times the beam width found in the previous
-                // pass.
+                // The pass moves down by four times the beam width found in a previous drawn
+                // pass; the one slab drawn has none before it, so it stays at the picked point.
                 UCS[1] = UCSaLbl[1] - (4 * CLWidth);
 
                 for (int j = 0; j < drSlabRow.GetSlabPitsRows().Length; j++)
