@@ -405,12 +405,14 @@ namespace MelnoNix
             double[] p2 = new double[3];
             double[] ip = new double[3];
             string BlkName = "BS2D";
-            // The block name includes every section coordinate at 3 decimals, so sections of the
-            // same shape share one block definition and any other shape gets its own.
+            // The block name includes every section coordinate and the stirrup height the block
+            // holds, at 3 decimals, so sections of the same shape and stirrup height share one
+            // block definition and any other gets its own.
             foreach (double c in BeamCS_Coords)
             {
                 BlkName = BlkName + c.ToString("#0.000");
             }
+            BlkName = BlkName + (Height - 2 * CoverMain - StirrupBarDia).ToString("#0.000");
 
             Autodesk.AutoCAD.Interop.Common.AcadLine acadLine;
             Autodesk.AutoCAD.Interop.Common.AcadBlock acadBlock;

@@ -22,11 +22,13 @@ namespace MelnoNix
                 AcadLine oAcadLine;
                 double[] insertionPt = new double[3], tempPt = new double[3], UCSMax = new double[3];
 
-                // The block name is built from every section vertex, so sections with the same
-                // coordinates to three decimals share one block definition.
+                // The block name is built from every section vertex and the stirrup height the
+                // block holds, so sections with the same coordinates and stirrup height to three
+                // decimals share one block definition.
                 string BlockName = "BS2D";
                 foreach (double temp in val)
                     BlockName += temp.ToString("#0.000");
+                BlockName += (Height - 2 * CoverMain - StirrupBarDia).ToString("#0.000");
 
                 try
                 {
