@@ -342,8 +342,8 @@ namespace MelnoNix
                     ///Place Rebars Blocks Refrences
                     op_StairCase.RotationAngle = angle;
                     // The rotation and the axis along which bars are spread both depend on the
-                    // rounded angle. At 90 degrees the bars are spread along X; in every other
-                    // case they are spread along Y.
+                    // rounded angle. At 90 and 270 degrees the bars are spread along X; in every
+                    // other case they are spread along Y.
                     if (angle == 0)
                     {
                         if (IsFlight2 == false)
@@ -414,14 +414,14 @@ namespace MelnoNix
                         {
                             for (int i = 0; i < op_StairCase.WaistWidth.value / (op_StairCase.mBarSpacing.value / 1000); i++)
                             {
-                                ProESTPlus.AECDXFWriter.WriteDXF_BlockRefrence(b1, new double[3] { drStairCase.LINERow.StartPoint[0], (drStairCase.LINERow.StartPoint[1] + (op_StairCase.dc.value / 1000) - (op_StairCase.WaistWidth.value / 2) + (i * op_StairCase.mBarSpacing.value / 1000)), drStairCase.LF }, 270, 1, 1, 1, LayerName);
+                                ProESTPlus.AECDXFWriter.WriteDXF_BlockRefrence(b1, new double[3] { drStairCase.LINERow.StartPoint[0] + (op_StairCase.dc.value / 1000) - (op_StairCase.WaistWidth.value / 2) + (i * op_StairCase.mBarSpacing.value / 1000), drStairCase.LINERow.StartPoint[1], drStairCase.LF }, 270, 1, 1, 1, LayerName);
                             }
                         }
                         else
                         {
                             for (int i = 0; i < op_StairCase.WaistWidth.value / (op_StairCase.mBarSpacing.value / 1000); i++)
                             {
-                                ProESTPlus.AECDXFWriter.WriteDXF_BlockRefrence(b1, new double[3] { drStairCase.LINERow.StartPoint[0], (drStairCase.LINERow.StartPoint[1] + (op_StairCase.dc.value / 1000) - (op_StairCase.WaistWidth.value / 2) + (i * op_StairCase.mBarSpacing.value / 1000)), drStairCase.LF }, 270, 1, 1, 1, LayerName);
+                                ProESTPlus.AECDXFWriter.WriteDXF_BlockRefrence(b1, new double[3] { drStairCase.LINERow.StartPoint[0] + (op_StairCase.dc.value / 1000) - (op_StairCase.WaistWidth.value / 2) + (i * op_StairCase.mBarSpacing.value / 1000), drStairCase.LINERow.StartPoint[1], drStairCase.LF }, 270, 1, 1, 1, LayerName);
                             }
                         }
                     }
