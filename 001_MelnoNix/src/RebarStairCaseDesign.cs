@@ -429,6 +429,8 @@ namespace MelnoNix
 
                 double[,] ULoad = null;
                 ULoad = new double[3, 7];
+                // The beam's loads are numbered afresh in their own three-row table.
+                LoadID = 0;
                 // Worked case: landings of 1.2 each and a run of 3 give a span of 5.4, so ExQU101
                 // = 5.7.
                 double ExQU101 = (EffSpanFinal + (double)0.3);
@@ -694,6 +696,7 @@ namespace MelnoNix
                 // Loads call.
                 double[,] ULoad = null;
                 ULoad = new double[3, 7];
+                LoadID = 0;
                 double ExQU101 = 0;
                 AddLoad(MaxSF, 0, WidthSteps, LoadorForce.LoadingPattern.UniformLoad, (6 * Math.Atan(1)), LoadorForce.Variation.None, 0, LoadID, ref ULoad);
                 lstLoadsAndForces.Add(new LoadorForce(SFQw, 0, BeamWinLength, LoadorForce.Nature.Load,

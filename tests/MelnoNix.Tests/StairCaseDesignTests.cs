@@ -51,6 +51,49 @@ namespace MelnoNix.Tests
             }
         }
 
+        // Design > Staircase on one flight rising 1.5 m over the given run, between landings of
+        // the given length: the supporting beams' report.
+        private static string DesignFlight(double run, double landing, double waist, double width)
+        {
+            string dir = Path.Combine(Path.GetTempPath(), "stair" + Guid.NewGuid().ToString("N")) + Path.DirectorySeparatorChar;
+            Directory.CreateDirectory(dir);
+            var ask = PEWizard.Show;
+            PEWizard.Show = (m, c, b, i) => DialogResult.No;
+            try
+            {
+                using (var main = new ProESTMDI())
+                {
+                    main.SavePath = dir.Replace("/", "\\") + "p.3rb";
+                    var db = main.dsbuildingDBase;
+                    var fd = db.FD.NewFDRow(); fd.FN = "GF"; db.FD.AddFDRow(fd);
+                    var line = db.LINE.NewLINERow();
+                    line.SX = 0; line.SY = 0; line.EX = run; line.EY = 0;
+                    db.LINE.Rows.Add(line);
+                    var flight = db.StairCase.NewStairCaseRow();
+                    flight.LINERow = line; flight.FDRow = fd;
+                    flight.LF = 0; flight.LT = 1.5; flight.LW = landing; flight.FW = landing;
+                    flight.NoOfSteps = 10; flight.R = 0.15; flight.T = 0.3; flight.WSW = width; flight.WST = waist;
+                    db.StairCase.Rows.Add(flight);
+                    MainMenu.Click(main, "Design > Staircase");
+                }
+                return File.ReadAllText(dir + "BBS Files/Stair Case Supporting Beams1.html");
+            }
+            finally
+            {
+                PEWizard.Show = ask;
+                Directory.Delete(dir, true);
+            }
+        }
+
+        [Fact]
+        public void SupportingBeamReportListsTheThreeLoadsTheBeamIsDesignedFor()
+        {
+            string html = DesignFlight(3, 1, 0.2, 1.2);
+            // The flight's three loads, then the beam's three: its 3.45 kN/m among them.
+            Assert.Equal(6, html.Split(new[] { "Load No: " }, StringSplitOptions.None).Length - 1);
+            Assert.Contains("<td style='vertical-align: top;'>w</td><td colspan='2' style='vertical-align: top;'>=</td><td style='vertical-align: top;'>3.45</td>", html);
+        }
+
         [Fact]
         public void SecondFlightDesignedByTheSameDesignerCarriesOnlyItsOwnLoads()
         {
