@@ -1632,7 +1632,9 @@ namespace MelnoNix
                 var k2 = 0d;
                 var multF = 0d;
                 var ldLimit = 0d;
-                var crMRedF = 0d;
+                // Creep deflection is worked out on the whole service moment, taken as permanent,
+                // so its factor on the moment constant is 1.
+                var crMRedF = 1d;
                 double ldR = 0;
                 string txtTemp;
                 var Mrr = default(GARDENIA.UnitSystems.Moment);

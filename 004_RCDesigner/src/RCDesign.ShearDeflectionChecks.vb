@@ -215,7 +215,9 @@ Partial Public Class RCDesign
         Dim modFactor3 As Double
         Dim Pt As Double
         Dim dr As Double
-        Dim fcu1 As Double
+        ' Creep deflection is worked out on the whole service moment, taken as permanent, so its
+        ' factor on the moment constant is 1.
+        Dim fcu1 As Double = 1
         Dim fsr As GARDENIA.UnitSystems.Stress
         Dim Igr, Itr, Ir, Ieff As GARDENIA.UnitSystems.MomentOfInertia
         Dim Mr As GARDENIA.UnitSystems.Moment

@@ -95,6 +95,16 @@ namespace MelnoNix.Tests
         }
 
         [Fact]
+        public void SupportingBeamOverItsSpanDepthLimitHasACreepDeflection()
+        {
+            // A 6 m run between 1.5 m landings, 300 waist, 1 m wide: the 9.3 m beam is over its
+            // span/depth limit, so its deflections are worked out, creep among them.
+            string html = DesignFlight(6, 1.5, 0.3, 1.0);
+            Assert.Contains("Net Deflection acc", html);
+            Assert.DoesNotContain("Net Deflection acc</td><td style='vertical-align: top;'>=0-0</td>", html);
+        }
+
+        [Fact]
         public void SecondFlightDesignedByTheSameDesignerCarriesOnlyItsOwnLoads()
         {
             using (var main = new ProESTMDI())

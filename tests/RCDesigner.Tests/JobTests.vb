@@ -104,6 +104,18 @@ Public Class JobTests
         Assert.DoesNotContain("NaN", html)
     End Sub
 
+    ' The same 16 m beam: its creep deflection is worked out on the service moment, so it is not nought.
+    <Fact>
+    Public Sub BeamDesignReportsACreepDeflectionOverTheSpanDepthLimit()
+        Dim dir As String = NewDir()
+        Dim p As RCDesignProperties = BeamInputs(dir)
+        p.L = mm(16000)
+        RCDesign.BeamDesign(p, p.tblSteelMain, p.tSteelTies, True)
+        Dim html As String = File.ReadAllText(dir & "BEAM B1 DESIGN IS 456.html")
+        Assert.Contains("<TD>Net Deflection acc</TD>", html)
+        Assert.DoesNotContain("<TD>Net Deflection acc</TD><TD>=0-0</TD>", html)
+    End Sub
+
     ' 600 kN at the support gives 600000 / (300 x 467) = 4.28 N/mm2, over tc,max 3.1 for M25: with
     ' the report too, the section is recorded as FAIL only, with no stirrups designed.
     <Fact>
