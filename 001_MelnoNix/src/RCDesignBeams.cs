@@ -251,9 +251,9 @@ namespace MelnoNix
                 else if ((SC1 == RebarBeamAnalysis.Support.Fixed) | (SC2 == RebarBeamAnalysis.Support.Fixed))
                     BeamTy = BeamType.ContinuousOneEnd;
 
-                eLength.value = 0.1;
-                eLength = GARDENIA.UnitSystems.ConvertLength(eLength.value, GARDENIA.UnitSystems.LengthUnits.m,
-                    GARDENIA.UnitSystems.LengthUnits.m, inSys, outSys);
+                // The analysis takes its e as the modulus of elasticity: the concrete's, which the
+                // moment constant below multiplies back into the elastic deflection.
+                eLength.value = EMcon.value;
 
                 // The analysis fills the shear, moment and deflection lists as flat x, y pairs (x
                 // at even index, y at odd index). MaxOrdinate and MaxYwithXAbs rely on that

@@ -98,8 +98,10 @@ namespace MelnoNix.Tests
         public void SupportingBeamOverItsSpanDepthLimitHasACreepDeflection()
         {
             // A 6 m run between 1.5 m landings, 300 waist, 1 m wide: the 9.3 m beam is over its
-            // span/depth limit, so its deflections are worked out, creep among them.
+            // span/depth limit, so its deflections are worked out, creep among them. Its elastic
+            // deflection is worked out with the concrete's modulus, 25000 N/mm2.
             string html = DesignFlight(6, 1.5, 0.3, 1.0);
+            Assert.Contains("colspan='2'>24.48 mm occurs at 4.65", html);
             Assert.Contains("Net Deflection acc", html);
             Assert.DoesNotContain("Net Deflection acc</td><td style='vertical-align: top;'>=0-0</td>", html);
         }
