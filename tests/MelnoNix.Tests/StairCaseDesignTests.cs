@@ -10,50 +10,20 @@ namespace MelnoNix.Tests
         [Fact]
         public void FlightReportHoldsEffectiveDepthAndTheSteelItNeeds()
         {
-            string dir = Path.Combine(Path.GetTempPath(), "stair" + Guid.NewGuid().ToString("N")) + Path.DirectorySeparatorChar;
-            Directory.CreateDirectory(dir);
-            var ask = PEWizard.Show;
-            PEWizard.Show = (m, c, b, i) => DialogResult.No;
-            try
-            {
-                using (var main = new ProESTMDI())
-                {
-                    main.SavePath = dir.Replace("/", "\\") + "p.3rb";
-                    var db = main.dsbuildingDBase;
-                    var fd = db.FD.NewFDRow(); fd.FN = "GF"; db.FD.AddFDRow(fd);
-                    // Two flights rising 1.5 m over 3 m, 1 and 1.2 m landings, 200 waist.
-                    for (int k = 0; k < 2; k++)
-                    {
-                        var line = db.LINE.NewLINERow();
-                        line.SX = 0; line.SY = 3 * k; line.EX = 3; line.EY = 3 * k;
-                        db.LINE.Rows.Add(line);
-                        var flight = db.StairCase.NewStairCaseRow();
-                        flight.LINERow = line; flight.FDRow = fd;
-                        flight.LF = 0; flight.LT = 1.5; flight.LW = 1; flight.FW = 1.2;
-                        flight.NoOfSteps = 10; flight.R = 0.15; flight.T = 0.3; flight.WSW = 1.2; flight.WST = 0.2;
-                        db.StairCase.Rows.Add(flight);
-                    }
-                    MainMenu.Click(main, "Design > Staircase");
-                }
-                string html = File.ReadAllText(dir + "BBS Files/Stair Case Supporting Beams1.html");
-                // d = 200 - 20 cover - 12 / 2.
-                Assert.Contains("=200-20-12/2</td><td style='vertical-align: top;'>D</td><td colspan='2' style='vertical-align: top;'>=</td><td style='vertical-align: top;'>174</td>", html);
-                // About 1087 mm2 per m (0.625 % of 1000 x 174): 12 mm bars at 1000 / (1087 / 113) = 104, to 100.
-                Assert.Contains("Ast = (pt * B * D) / 100", html);
-                Assert.Contains("Spacing Required: #12@100c/c", html);
-                // The supporting beam is designed over the span its loads lie on: 1 + 3 + 1.2 + 0.3 = 5.5 m.
-                Assert.Contains("Member UnitSystems.Length</td><td style='vertical-align: top;'>L</td><td colspan='2' style='vertical-align: top;'>=</td><td style='vertical-align: top;'>5.5</td>", html);
-            }
-            finally
-            {
-                PEWizard.Show = ask;
-                Directory.Delete(dir, true);
-            }
+            // Two flights rising 1.5 m over 3 m, 1 and 1.2 m landings, 200 waist.
+            string html = DesignFlights(2, 3, 1, 1.2, 0.2, 1.2);
+            // d = 200 - 20 cover - 12 / 2.
+            Assert.Contains("=200-20-12/2</td><td style='vertical-align: top;'>D</td><td colspan='2' style='vertical-align: top;'>=</td><td style='vertical-align: top;'>174</td>", html);
+            // About 1087 mm2 per m (0.625 % of 1000 x 174): 12 mm bars at 1000 / (1087 / 113) = 104, to 100.
+            Assert.Contains("Ast = (pt * B * D) / 100", html);
+            Assert.Contains("Spacing Required: #12@100c/c", html);
+            // The supporting beam is designed over the span its loads lie on: 1 + 3 + 1.2 + 0.3 = 5.5 m.
+            Assert.Contains("Member UnitSystems.Length</td><td style='vertical-align: top;'>L</td><td colspan='2' style='vertical-align: top;'>=</td><td style='vertical-align: top;'>5.5</td>", html);
         }
 
-        // Design > Staircase on one flight rising 1.5 m over the given run, between landings of
-        // the given length: the supporting beams' report.
-        private static string DesignFlight(double run, double landing, double waist, double width)
+        // Design > Staircase on the given count of flights, 3 m apart, each rising 1.5 m over the
+        // given run between its start and end landings: the supporting beams' report.
+        private static string DesignFlights(int count, double run, double startLanding, double endLanding, double waist, double width)
         {
             string dir = Path.Combine(Path.GetTempPath(), "stair" + Guid.NewGuid().ToString("N")) + Path.DirectorySeparatorChar;
             Directory.CreateDirectory(dir);
@@ -66,14 +36,17 @@ namespace MelnoNix.Tests
                     main.SavePath = dir.Replace("/", "\\") + "p.3rb";
                     var db = main.dsbuildingDBase;
                     var fd = db.FD.NewFDRow(); fd.FN = "GF"; db.FD.AddFDRow(fd);
-                    var line = db.LINE.NewLINERow();
-                    line.SX = 0; line.SY = 0; line.EX = run; line.EY = 0;
-                    db.LINE.Rows.Add(line);
-                    var flight = db.StairCase.NewStairCaseRow();
-                    flight.LINERow = line; flight.FDRow = fd;
-                    flight.LF = 0; flight.LT = 1.5; flight.LW = landing; flight.FW = landing;
-                    flight.NoOfSteps = 10; flight.R = 0.15; flight.T = 0.3; flight.WSW = width; flight.WST = waist;
-                    db.StairCase.Rows.Add(flight);
+                    for (int k = 0; k < count; k++)
+                    {
+                        var line = db.LINE.NewLINERow();
+                        line.SX = 0; line.SY = 3 * k; line.EX = run; line.EY = 3 * k;
+                        db.LINE.Rows.Add(line);
+                        var flight = db.StairCase.NewStairCaseRow();
+                        flight.LINERow = line; flight.FDRow = fd;
+                        flight.LF = 0; flight.LT = 1.5; flight.LW = startLanding; flight.FW = endLanding;
+                        flight.NoOfSteps = 10; flight.R = 0.15; flight.T = 0.3; flight.WSW = width; flight.WST = waist;
+                        db.StairCase.Rows.Add(flight);
+                    }
                     MainMenu.Click(main, "Design > Staircase");
                 }
                 return File.ReadAllText(dir + "BBS Files/Stair Case Supporting Beams1.html");
@@ -88,7 +61,7 @@ namespace MelnoNix.Tests
         [Fact]
         public void SupportingBeamReportListsTheThreeLoadsTheBeamIsDesignedFor()
         {
-            string html = DesignFlight(3, 1, 0.2, 1.2);
+            string html = DesignFlights(1, 3, 1, 1, 0.2, 1.2);
             // The flight's three loads, then the beam's three: its 3.45 kN/m among them.
             Assert.Equal(6, html.Split(new[] { "Load No: " }, StringSplitOptions.None).Length - 1);
             Assert.Contains("<td style='vertical-align: top;'>w</td><td colspan='2' style='vertical-align: top;'>=</td><td style='vertical-align: top;'>3.45</td>", html);
@@ -100,7 +73,7 @@ namespace MelnoNix.Tests
             // A 6 m run between 1.5 m landings, 300 waist, 1 m wide: the 9.3 m beam is over its
             // span/depth limit, so its deflections are worked out, creep among them. Its elastic
             // deflection is worked out with the concrete's modulus, 25000 N/mm2.
-            string html = DesignFlight(6, 1.5, 0.3, 1.0);
+            string html = DesignFlights(1, 6, 1.5, 1.5, 0.3, 1.0);
             Assert.Contains("colspan='2'>24.48 mm occurs at 4.65", html);
             Assert.Contains("Net Deflection acc", html);
             Assert.DoesNotContain("Net Deflection acc</td><td style='vertical-align: top;'>=0-0</td>", html);

@@ -310,28 +310,27 @@ Public Class JobTests
         Assert.True(File.Exists(dir & "1S DESIGN.html"))
     End Sub
 
-    <Fact>
-    Public Sub StairCaseReportShowsTheEndSupportBeamWidthInFull()
+    ' The staircase report of the worked stair.
+    Private Shared Function StairCaseReport() As String
         Dim dir As String = NewDir()
         Dim p As RCDesignProperties = StairInputs(dir)
         Dim dt As Length = mm(8), brv As Length = mm(8)
         Dim mainSp As Double, distSp As Double, flag As Boolean
         RCDesign.DesignStairCaseHTML(p, p.SCaseMainBars, p.SCaseDistBars, dt, mainSp, brv, distSp, flag)
 
-        Dim html As String = File.ReadAllText(dir & "1S DESIGN.html")
+        Return File.ReadAllText(dir & "1S DESIGN.html")
+    End Function
+
+    <Fact>
+    Public Sub StairCaseReportShowsTheEndSupportBeamWidthInFull()
+        Dim html As String = StairCaseReport()
         Assert.Contains("<TD>End Support Beam Width</TD><TD> </TD><TD>=</TD><TD>0.23</TD>", html)
     End Sub
 
     ' The stair spans 5.63 m between its supports; the moment diagram labels its peak at mid-span.
     <Fact>
     Public Sub StairCaseReportLabelsTheMomentPeakWhereItLies()
-        Dim dir As String = NewDir()
-        Dim p As RCDesignProperties = StairInputs(dir)
-        Dim dt As Length = mm(8), brv As Length = mm(8)
-        Dim mainSp As Double, distSp As Double, flag As Boolean
-        RCDesign.DesignStairCaseHTML(p, p.SCaseMainBars, p.SCaseDistBars, dt, mainSp, brv, distSp, flag)
-
-        Dim html As String = File.ReadAllText(dir & "1S DESIGN.html")
+        Dim html As String = StairCaseReport()
         Assert.Contains("context.fillText('2.815 ',", html)
     End Sub
 
