@@ -427,11 +427,13 @@ namespace MelnoNix
 
                         List<double> SLocation = new List<double>();
 
+                        BuildingDBase.BeamShearDesignResultsRow drShear = drFinal.BeamMemberRow.GetBeamShearDesignResultsRows()[0];
                         SLocation.Add(0);
-                        SLocation.Add(0.5);
-                        SLocation.Add(0.7);
-                        // Stirrup zones run from 0 to 0.5 and from 0.7 to the beam length in
-                        // millimetres. Only the first pair and the last pair are counted.
+                        SLocation.Add(drShear.SResultAt);
+                        SLocation.Add(drShear.EResultAt);
+                        // Stirrup zones run from 0 to the shear design's SResultAt and from its
+                        // EResultAt to the beam length in millimetres. Only the first pair and the
+                        // last pair are counted.
                         SLocation.Add(drFinal.BeamMemberRow.BEAMRow.L * 1000);
 
                         Bar1 = SLocation[0]/1000 * SF;
@@ -446,6 +448,7 @@ namespace MelnoNix
                         // Count per zone is span / spacing rounded, plus one for the bar at the
                         // start of the zone; for example a span of 600 at 150 gives 4 + 1 = 5.
                         NumbersOfBars = (int)Math.Round((Bar2 - Bar1) / BarSpacing, 0) + 1;
+                        TorBarsStart = Bar2;
 
                         // C
                         Bar1 = SLocation[SLocation.Count-2]/1000 * SF;
@@ -454,11 +457,12 @@ namespace MelnoNix
                         string[] SRParts2nd = SR2nd.Split(new string[] { "#", "@" }, StringSplitOptions.RemoveEmptyEntries);
                         BarSpacing = Convert.ToDouble(SRParts2nd[2])/1000 * SF;
                         NumbersOfBars = NumbersOfBars + (int)Math.Round((Bar2 - Bar1) / BarSpacing, 0) + 1;
+                        TorBarsEnd = Bar1;
 
                         // tor bars
                         BarSpacing = MinimumStirrupDiaAndSpacing((Height - CoverMain - 0.5 * MainBarDia) / SF * 1000)/1000 * SF;
-                        // TorBarsStart and TorBarsEnd are both 0 here, so this term always adds
-                        // exactly 1.
+                        // The middle zone runs from the end of the first zone to the start of the
+                        // last.
                         NumbersOfBars = NumbersOfBars + (int)Math.Round((TorBarsEnd - TorBarsStart) / BarSpacing, 0) + 1;
 
                         // stirrup

@@ -58,10 +58,11 @@ namespace MelnoNix
                 try
                 {
                     List<double> BeamStirrRange = new List<double>();
-                    // Zone bounds are in millimetres: start zone 0 to 0.5, end zone 0.7 to the
-                    // beam length converted from metres. Each is divided by 1000 and scaled by SF
-                    // before use.
-                    BeamStirrRange.Add(0); BeamStirrRange.Add(0.5); BeamStirrRange.Add(0.7); BeamStirrRange.Add(drFinal.BeamMemberRow.BEAMRow.L * 1000);
+                    // Zone bounds are in millimetres: start zone 0 to the shear design's
+                    // SResultAt, end zone its EResultAt to the beam length converted from metres.
+                    // Each is divided by 1000 and scaled by SF before use.
+                    BuildingDBase.BeamShearDesignResultsRow drShear = drFinal.BeamMemberRow.GetBeamShearDesignResultsRows()[0];
+                    BeamStirrRange.Add(0); BeamStirrRange.Add(drShear.SResultAt); BeamStirrRange.Add(drShear.EResultAt); BeamStirrRange.Add(drFinal.BeamMemberRow.BEAMRow.L * 1000);
                     try
                     {
                         string[] strSplit = null;

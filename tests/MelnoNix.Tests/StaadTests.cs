@@ -172,8 +172,8 @@ namespace MelnoNix.Tests
             Assert.Equal(new[] { "12", "4", "21.609" }, rows[0].Skip(4).Take(3));
             Assert.Equal(new[] { "12", "3", "13.510" }, rows[1].Skip(4).Take(3));
             // 80 kN less the concrete's share leaves some 35 kN for two legs of 8 mm, about 440 mm
-            // apart: the beam options' most, 300, governs. The schedule counts one stirrup in its
-            // first zone, 5000 / 300 = 17, + 1 in the last and one more: 20 of 1.22 m at 0.39 kg/m
+            // apart: the beam options' most, 300, governs. The schedule counts 838 / 300 = 3, + 1
+            // in each end zone and 3324 / 300 = 11, + 1 between them: 20 of 1.22 m at 0.39 kg/m
             // = 9.516 kg.
             Assert.Equal(new[] { "8", "20", "9.516" }, rows[3].Skip(4).Take(3));
         }
