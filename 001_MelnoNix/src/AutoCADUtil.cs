@@ -389,7 +389,7 @@ namespace MelnoNix
             }
             catch
             {
-
+                throw;
             }
         }
 

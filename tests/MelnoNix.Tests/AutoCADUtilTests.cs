@@ -115,6 +115,19 @@ namespace MelnoNix.Tests
         }
 
         [Fact]
+        public void AddBeamOnAStoreyNoLongerInTheTableLogsItsError()
+        {
+            Program.CurrentFloor = (floor.ID + 1).ToString();
+            UserDraws(() => OnScratchPad(acad.ActiveDocument.ModelSpace.AddLine(new double[] { 0, 0, 0 }, new double[] { 3, 4, 0 })));
+
+            MainMenu.Click(form, "Members > Add > Beam");
+
+            // The line's row is made, its beam row cannot be: the job is told and logs it.
+            Assert.Empty(form.dsbuildingDBase.BEAM);
+            Assert.Contains("Method Name : tsmMembersAddBeam_Click", File.ReadAllText(ErrorSystem.LogPath));
+        }
+
+        [Fact]
         public void DrawExtraWallsMovesTheWallsOffTheScratchPadWithLineAndWallRows()
         {
             BuildingDBase ds = form.dsbuildingDBase;
