@@ -47,10 +47,11 @@ namespace MelnoNix
             aTemp.Sort();
 
             // Each sorted value is matched back to every entry with the same trimmed value. If two
-            // entries share a value, that value appears twice in the sorted list, so each of those
-            // entries is output twice.
+            // entries share a value, that value appears twice in the sorted list, so it is matched
+            // back only the first time and each of those entries is output once.
             for (int ii = 0; ii < htTable.Count; ++ii)
             {
+                if (ii > 0 && aTemp[ii].Trim() == aTemp[ii - 1].Trim()) continue;
                 foreach (DictionaryEntry DE in htTable)
                 {
                     if (aTemp[ii].ToString().Trim() == DE.Value.ToString().Trim())

@@ -128,6 +128,14 @@ namespace MelnoNix.Tests
         }
 
         [Fact]
+        public void ValueSortingGivesEachEntryOnceWhenTwoShareAValue()
+        {
+            var table = new System.Collections.Hashtable { { "B1", "3" }, { "B2", "3" }, { "B3", "1" } };
+            List<AEC_AcadSort> sorted = AutoCADUtil.AECValueSorting(table);
+            Assert.Equal(new[] { "1", "3", "3" }, sorted.Select(e => e.Value));
+        }
+
+        [Fact]
         public void DrawExtraWallsMovesTheWallsOffTheScratchPadWithLineAndWallRows()
         {
             BuildingDBase ds = form.dsbuildingDBase;
