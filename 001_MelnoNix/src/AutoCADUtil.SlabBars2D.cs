@@ -357,7 +357,7 @@ namespace MelnoNix
 				dy2 = BackSupWidth / 2 + L3 + L2 / 2;
 				dy = FrontSupWidth / 2 + L1 + L / 2;
 
-				DrawSalbCrankBar2D(Ly, thk,Lx, BackSupWidth, FrontSupWidth, L2, L, dx, dy2, dy,  objBlkREF, BarBlockName, drSlbpit.IsFrontContinuity, drSlbpit.IsBackContinuity, false, reportMode, drSlbpit.SPN, drSlbpit.SPID, drSlbpit.SLABRow.SN, drSlbpit.FDRow.FN, MaxLength);
+				DrawSalbCrankBar2D(Ly, thk,Lx, FrontSupWidth, BackSupWidth, L2, L, dx, dy2, dy,  objBlkREF, BarBlockName, drSlbpit.IsFrontContinuity, drSlbpit.IsBackContinuity, false, reportMode, drSlbpit.SPN, drSlbpit.SPID, drSlbpit.SLABRow.SN, drSlbpit.FDRow.FN, MaxLength);
 				
 				double[] lbl_RightBarf = { SlabCoords[2], SlabCoords[3], 0 };
 				double[] lbl_RightBarb = { SlabCoords[6], SlabCoords[7], 0 };
