@@ -23,9 +23,9 @@ namespace MelnoNix
         public void SetScale(float EX, float EY)
         {
             // The range test uses the scale before the step is applied, so a step can carry ScaleX
-            // past 10 or below 0.07; the next call then subtracts EX and EY instead of adding
-            // them.
-            if (ScaleX < 10.0f && ScaleX > 0.07)
+            // past 10 or below 0.07; from there a step back towards the range is added as asked,
+            // and one further out is subtracted, which turns it back.
+            if ((ScaleX < 10.0f || EX < 0) && (ScaleX > 0.07 || EX > 0))
             {
                 ScaleX = ScaleX + EX;
                 ScaleY = ScaleY + EY;

@@ -79,6 +79,16 @@ namespace MelnoNix.Tests
         }
 
         [Fact]
+        public void ZoomingBackFromAScalePast10TakesTheStepBack()
+        {
+            var df = new DrawingFunctions();
+            df.SetScale(5, 5);
+            df.SetScale(5, 5); // 11, past 10
+            df.SetScale(-5, -5);
+            Assert.Equal(6f, df.ScaleX);
+        }
+
+        [Fact]
         public void TriangulationIsDelaunayAndTrimsBeyondAnOutline()
         {
             // An L-shaped slab: the hull triangle over the notch must go once the outline,
