@@ -117,9 +117,10 @@ namespace MelnoNix
             // below also compares z.
             pline.Elevation = drValley.LF;
             // Each exploded segment is cast to AcadLine. A segment of any other type throws, and
-            // the outer catch then skips everything that follows, including the cleanup.
+            // the outer catch then removes what was made and passes the failure on.
             objValue = pline.Explode();
             objArray = (object[]) objValue;
+            ArrayList list7 = new ArrayList();
             try
             {
                 ArrayList list5 = new ArrayList();
@@ -127,7 +128,6 @@ namespace MelnoNix
                 AcadLine[] lines = new AcadLine[] { null, null, null };
                 object obj3 = null;
                 object[] objArray3 = null;
-                ArrayList list7 = new ArrayList();
                 foreach (object obj4 in objArray)
                 {
                     int num5;
@@ -472,8 +472,24 @@ namespace MelnoNix
                 }
                 pline.Delete();
             }
-            catch
+            catch (Exception)
             {
+                // The faces, slope lines, outline pieces and outline made so far are removed, A
+                // and V are left as they were, and the failure goes on to the caller.
+                foreach (AcadEntity region in list7)
+                {
+                    region.Delete();
+                }
+                foreach (AcadLine line16 in list4)
+                {
+                    line16.Delete();
+                }
+                foreach (AcadEntity segment in objArray)
+                {
+                    segment.Delete();
+                }
+                pline.Delete();
+                throw;
             }
         }
 

@@ -143,6 +143,17 @@ namespace MelnoNix.Tests
         }
 
         [Fact]
+        public void RoofWithAnArcedSideIsNotSaidExtrudedAndLeavesOnlyItsRidge()
+        {
+            GableRoof("Roof1").PLINERow.Blg = "0;0;0.2;0;";
+            SetOnScreenWindow();
+            // 3D Model > Roofs > Roof on an outline whose back side is an arc, which no face takes.
+            Menu("3D Model > Roofs > Roof");
+            Assert.DoesNotContain("extrudes all Roofs", said);
+            Assert.Equal(new[] { "AcDbLine" }, Acad.ActiveDocument.ModelSpace.Cast<AcadEntity>().Select(e => e.ObjectName));
+        }
+
+        [Fact]
         public void AddRoofItemExtrudesOnlyTheRoofsNamedAddRoof()
         {
             BuildingDBase.RoofVallyRow other = GableRoof("Roof1"), added = GableRoof("Add Roof");
