@@ -151,9 +151,6 @@ namespace MelnoNix
                                     LSD, RSD);
                             }
                         }
-                        // m keeps only the bar count of the last layer, and arrBlockCoords and ptS
-                        // keep only its position. The single distribute call after the loop draws
-                        // only that layer.
                         m = BarsInThisRun;
                     }
                     else
@@ -203,6 +200,9 @@ namespace MelnoNix
                         dRightSW = dRightSW - MainBarDia;
                         m = BarsInThisRun;
                     }
+                    // Each layer's bars are spread from arrBlockCoords to ptS along aecLine using
+                    // the shared block.
+                    DistributeBarsBetweenTwoPoints_DXF(arrBlockCoords, ptS, m, BlockName, aecLine);
                     BarsToDistribute = BarsToDistribute - BarsInThisRun;
 
                     availableGroups++;
@@ -225,8 +225,6 @@ namespace MelnoNix
                 }
 
 
-                // Bars are spread from arrBlockCoords to ptS along aecLine using the shared block.
-                DistributeBarsBetweenTwoPoints_DXF(arrBlockCoords, ptS, m, BlockName, aecLine);
             }
             catch { }
         }
