@@ -472,7 +472,7 @@ namespace MelnoNix
                                                     // The start point text is built only if the point
                                                     // lies inside the boundary. A line outside leaves
                                                     // l1r empty and is not stored.
-                                                    if (TerrainLib.MathFunctions.PointInsidePolygon(ImportFromDXF.BoundaryPoint, l1, false) == true) //Start Point
+                                                    if (TerrainLib.MathFunctions.PointInsidePolygon(ScaledBoundary(), l1, false) == true) //Start Point
                                                     {
                                                         for (int i = 0; i < l1.Length; i++)
                                                         {
@@ -497,7 +497,7 @@ namespace MelnoNix
                                                     {
                                                         l2[1] = ImportFromDXF.BasePoint[1] + (Convert.ToDouble(Result[1], CultureInfo.InvariantCulture) - ImportFromDXF.BasePoint[1]) * ImportFromDXF.Scalling;
                                                     }
-                                                    if (TerrainLib.MathFunctions.PointInsidePolygon(ImportFromDXF.BoundaryPoint, l2, false) == true) //End Point
+                                                    if (TerrainLib.MathFunctions.PointInsidePolygon(ScaledBoundary(), l2, false) == true) //End Point
                                                     {
                                                         for (int i = 0; i < l2.Length; i++)
                                                         {
@@ -598,7 +598,7 @@ namespace MelnoNix
                     }
                     // The centre is recorded only if it lies inside the boundary. Otherwise p1r
                     // stays empty and no row is written.
-                    if (TerrainLib.MathFunctions.PointInsidePolygon(ImportFromDXF.BoundaryPoint, p1, false) == true)
+                    if (TerrainLib.MathFunctions.PointInsidePolygon(ScaledBoundary(), p1, false) == true)
                     {
                         for (int i = 0; i < p1.Length; i++)
                         {
@@ -646,6 +646,14 @@ namespace MelnoNix
         /// </summary>
         private static Hashtable htForReduceDuplicates = new Hashtable();
         /// <summary>
+        /// The boundary read on browsing, scaled about the base point as the points read on import
+        /// are, so that each point is tested against the boundary at its own scale.
+        /// </summary>
+        private static double[] ScaledBoundary()
+        {
+            return ImportFromDXF.BoundaryPoint.Select((v, i) => ImportFromDXF.BasePoint[i % 2] + (v - ImportFromDXF.BasePoint[i % 2]) * ImportFromDXF.Scalling).ToArray();
+        }
+        /// <summary>
         /// Collects the vertices of one polyline, starting at its first VERTEX, and returns with
         /// the window on SEQEND. Only vertices inside the boundary add to the coordinate text,
         /// which reads "x1;y1;x2;y2;".
@@ -681,7 +689,7 @@ namespace MelnoNix
                     {
                         p1[1] = ImportFromDXF.BasePoint[1] + (Convert.ToDouble(Result[1], CultureInfo.InvariantCulture) - ImportFromDXF.BasePoint[1]) * ImportFromDXF.Scalling;
                     }
-                    if (TerrainLib.MathFunctions.PointInsidePolygon(ImportFromDXF.BoundaryPoint, p1, false) == true)
+                    if (TerrainLib.MathFunctions.PointInsidePolygon(ScaledBoundary(), p1, false) == true)
                     {
                         for (int i = 0; i < p1.Length; i++)
                         {

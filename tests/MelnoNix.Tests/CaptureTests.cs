@@ -217,6 +217,34 @@ namespace MelnoNix.Tests
         }
 
         [Fact]
+        public void ADxfImportedAtTwiceItsSizeKeepsTheStaircaseLineInsideItsBoundary()
+        {
+            // A 10 x 8 site on layer BOUNDARY and a staircase line inside it from 6,1 to 8,1.
+            var dxf = new List<string> { "0", "SECTION", "2", "ENTITIES", "0", "POLYLINE", "8", "BOUNDARY", "66", "1" };
+            foreach (string[] v in new[] { new[] { "0.0", "0.0" }, new[] { "10.0", "0.0" }, new[] { "10.0", "8.0" }, new[] { "0.0", "8.0" } })
+                dxf.AddRange(new[] { "0", "VERTEX", "8", "BOUNDARY", "10", v[0], "20", v[1], "30", "0.0" });
+            dxf.AddRange(new[] { "0", "SEQEND", "0", "LINE", "8", "STAIR", "10", "6.0", "20", "1.0", "11", "8.0", "21", "1.0", "0", "ENDSEC", "0", "EOF" });
+            string path = Path.Combine(Path.GetTempPath(), "melnonix_scaled" + Guid.NewGuid().ToString("N") + ".dxf");
+            File.WriteAllLines(path, dxf);
+            ImportFromDXF.BasePoint = new double[] { 0, 0, 0 };
+            ImportFromDXF.StaircaseLayerName = "STAIR";
+            ImportFromDXF.Scalling = 2;
+            try
+            {
+                Assert.True(DxfReader.Read(path, true));
+                Assert.True(DxfReader.Read(path, false));
+            }
+            finally
+            {
+                File.Delete(path);
+                ImportFromDXF.StaircaseLayerName = "None";
+                ImportFromDXF.Scalling = 1;
+            }
+            // Scale 2 about the base point: 12,2 to 16,2, inside the site at the same scale.
+            Assert.Equal(new[] { "12;2;0;", "16;2;0;" }, ImportFromDXF.dtTotalLines.Rows.Cast<System.Data.DataRow>().SelectMany(r => new[] { r[0].ToString(), r[1].ToString() }));
+        }
+
+        [Fact]
         public void AStoreyAddedInTheStoreysGridStandsOnTheCapturedOneAndCopyUpFillsItAtItsLevels()
         {
             WithMainWindow(mdi =>
