@@ -250,7 +250,7 @@ namespace MelnoNix
             PL = objACAD.ActiveDocument.ModelSpace.AddLightWeightPolyline(PL1);
             PL.Closed = true;
         }
-        public static void ConvertPolylineToRegion(ref IAcadApplication objACAD, AcadLWPolyline PL, AcadRegion reg)
+        public static void ConvertPolylineToRegion(ref IAcadApplication objACAD, AcadLWPolyline PL, ref AcadRegion reg)
         {
             Autodesk.AutoCAD.Interop.Common.AcadEntity Thepl = default(Autodesk.AutoCAD.Interop.Common.AcadEntity);
             object ret;
@@ -263,7 +263,7 @@ namespace MelnoNix
             }
             Thepl = (Autodesk.AutoCAD.Interop.Common.AcadEntity)PL;
             ret = objACAD.ActiveDocument.ModelSpace.AddRegion(Thepl);
-            reg = (AcadRegion)ret;
+            reg = (AcadRegion)((object[])ret)[0];
         }
         /// <summary>
         /// Adds the revolved volume of one stored profile to VolRailing; the profile is rebuilt

@@ -223,6 +223,17 @@ namespace MelnoNix.Tests
         }
 
         [Fact]
+        public void ConvertPolylineToRegionHandsBackTheRegionOfTheOutline()
+        {
+            AcadLWPolyline pl = acad.ActiveDocument.ModelSpace.AddLightWeightPolyline(new double[] { 0, 0, 4, 0, 4, 3, 0, 3 });
+            pl.Closed = true;
+            AcadRegion region = null;
+            IAcadApplication app = acad;
+            AutoCADUtil.ConvertPolylineToRegion(ref app, pl, ref region);
+            Assert.Equal(12, region.Area, 6);
+        }
+
+        [Fact]
         public void ColumnsWithoutTheirColDataOnAReferenceLineFailTheBeamsStepAloud()
         {
             AcadModelSpace ms = acad.ActiveDocument.ModelSpace;
