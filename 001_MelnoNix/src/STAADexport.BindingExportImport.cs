@@ -12,9 +12,8 @@ namespace MelnoNix
     {
         #region Data Binding
         /// <summary>
-        /// This copies the combo unit IDs and textbox values into the option rows. The empty catch
-        /// means the first unparsable or null value stops the copy, leaving the remaining fields
-        /// unchanged with no message.
+        /// This copies the combo unit IDs and textbox values into the option rows. The first
+        /// unparsable or null value stops the copy, and its error goes to the caller.
         /// </summary>
         private void BindValues()
         {
@@ -78,7 +77,7 @@ namespace MelnoNix
                 drBeams.fck1 = Convert.ToDouble(Stressfck1.value.ToString());
                 drBeams.fy = Convert.ToDouble(Stressfy.value.ToString());
             }
-            catch { }
+            catch { throw; }
         }
 
         private void BindTerrainCategories(ComboBox cmbName)
