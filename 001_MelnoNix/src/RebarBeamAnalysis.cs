@@ -1155,7 +1155,7 @@ namespace MelnoNix
                     CaseDescription = "Both Ends Fixed";
 
                 }
-                else if (S1 == Support.Pinned && S2 == Support.Pinned || S1 == Support.Simple && S2 == Support.Simple)
+                else if ((S1 == Support.Pinned || S1 == Support.Simple) && (S2 == Support.Pinned || S2 == Support.Simple))
                 {
                     CaseDescription = "Both Ends Pinned";
                 }

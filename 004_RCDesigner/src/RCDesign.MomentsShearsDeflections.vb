@@ -312,15 +312,15 @@ Partial Public Class RCDesign
                 Next f
             End If
 
-            ' Combinations not listed, such as pinned with simple or a free end against a pinned
-            ' one, leave this empty. No deflection case then matches and every deflection stays 0.
+            ' Combinations not listed, such as a free end against a pinned one, leave this empty.
+            ' No deflection case then matches and every deflection stays 0.
             Dim EndCondition As String = ""
 
 
             ' End Condition determination.....
             If S1 = Support.Fixed AndAlso S2 = Support.Fixed Then
                 EndCondition = "Both Ends Fixed"
-            ElseIf (S1 = Support.Pinned AndAlso S2 = Support.Pinned) OrElse (S1 = Support.Simple AndAlso S2 = Support.Simple) Then
+            ElseIf (S1 = Support.Pinned OrElse S1 = Support.Simple) AndAlso (S2 = Support.Pinned OrElse S2 = Support.Simple) Then
                 EndCondition = "Both Ends Pinned"
             ElseIf S1 = Support.Fixed AndAlso (S2 = Support.Pinned OrElse S2 = Support.Simple) Then
                 EndCondition = "Home End Fixed"

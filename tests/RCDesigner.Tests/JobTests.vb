@@ -372,6 +372,20 @@ Public Class JobTests
     End Sub
 
     <Fact>
+    Public Sub BeamAnalysisDeflectsABeamPinnedAtOneEndAndSimplySupportedAtTheOther()
+        ' The same beam and load, pinned at the home end and simple at the far end: 4.74 mm.
+        Dim loads As New List(Of LoadorForce)
+        loads.Add(New LoadorForce(10, 0, 4, LoadorForce.Nature.Load, LoadorForce.LoadingPattern.UniformLoad, 2 * Math.Atan(1), LoadorForce.Variation.None, 0))
+        Dim r1, r2, maxDf As Double
+        Dim sf As New List(Of Double), bm As New List(Of Double), df As New List(Of Double)
+        RCDesign.BeamAnalysis(4, 1, 0.15, 25000000.0, loads, RCDesign.Support.Pinned, RCDesign.Support.Simple, r1, r2, sf, bm, df, False)
+        For i As Integer = 1 To df.Count - 1 Step 2
+            maxDf = Math.Max(maxDf, Math.Abs(df(i)))
+        Next
+        Assert.InRange(maxDf, 0.00474 * 0.99, 0.00474 * 1.01)
+    End Sub
+
+    <Fact>
     Public Sub BeamAnalysisPutsTheCantileverReactionAtItsFixedFarEnd()
         ' 10 kN/m over a 4 m cantilever, free at the home end: the fixed far end takes all 40 kN
         ' and the shear starts from zero at the free end.
