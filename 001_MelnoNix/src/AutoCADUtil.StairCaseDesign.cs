@@ -374,15 +374,15 @@ namespace MelnoNix
                         {
                             for (int i = 0; i < op_StairCase.WaistWidth.value / (op_StairCase.mBarSpacing.value / 1000); i++)
                             {
-                                ProESTPlus.AECDXFWriter.WriteDXF_BlockRefrence(b1, new double[3] { drStairCase.LINERow.StartPoint[0], (drStairCase.LINERow.StartPoint[1] + (op_StairCase.dc.value / 1000) - (op_StairCase.WaistWidth.value / 2) + (i * op_StairCase.mBarSpacing.value / 1000)), drStairCase.LF }, 270, 1, 1, 1, LayerName);
+                                ProESTPlus.AECDXFWriter.WriteDXF_BlockRefrence(b1, new double[3] { drStairCase.LINERow.StartPoint[0], (drStairCase.LINERow.StartPoint[1] + (op_StairCase.dc.value / 1000) - (op_StairCase.WaistWidth.value / 2) + (i * op_StairCase.mBarSpacing.value / 1000)), drStairCase.LF }, 90, 1, 1, 1, LayerName);
                             }
                         }
                         else
                         {
                             for (int i = 0; i < op_StairCase.WaistWidth.value / (op_StairCase.mBarSpacing.value / 1000); i++)
                             {
-                                // Only the second flight at 180 degrees is rotated by 90. Every
-                                // other case except 90 degrees uses 270.
+                                // At 180 degrees both flights are rotated by 90, as the solid
+                                // is. Every other case except 90 degrees uses 270.
                                 ProESTPlus.AECDXFWriter.WriteDXF_BlockRefrence(b1, new double[3] { drStairCase.LINERow.StartPoint[0], (drStairCase.LINERow.StartPoint[1] + (op_StairCase.dc.value / 1000) - (op_StairCase.WaistWidth.value / 2) + (i * op_StairCase.mBarSpacing.value / 1000)), drStairCase.LF }, 90, 1, 1, 1, LayerName);
                             }
                         }
