@@ -1356,7 +1356,7 @@ namespace MelnoNix
                         Vs.value = Vua.value - Vus.value * b.value * de.value;
 
                         //'now calculate the area of shear reinforcement
-                        DesignShearReinforcement(Vs, fys, de, s_bar, Sv, minSv, Legs, IsBentUp);
+                        DesignShearReinforcement(Vs, fys, de, s_bar, ref Sv, minSv, ref Legs, IsBentUp);
 
                         if (WriteToFile == true)
                         {
@@ -1377,8 +1377,8 @@ namespace MelnoNix
 
 
         public static void DesignShearReinforcement(GARDENIA.UnitSystems.Stress Vus, // 'shear, force/unit area
-            GARDENIA.UnitSystems.Stress fys, GARDENIA.UnitSystems.Length de, GARDENIA.UnitSystems.Length s_bar, GARDENIA.UnitSystems.Length Sv, GARDENIA.UnitSystems.Length minSv,
-                int Legs, bool IsBentUp) // 'smallest allowable spacing
+            GARDENIA.UnitSystems.Stress fys, GARDENIA.UnitSystems.Length de, GARDENIA.UnitSystems.Length s_bar, ref GARDENIA.UnitSystems.Length Sv, GARDENIA.UnitSystems.Length minSv,
+                ref int Legs, bool IsBentUp) // 'smallest allowable spacing
         {
             try
             {
@@ -1391,8 +1391,8 @@ namespace MelnoNix
                     // Stirrup area is the number of legs times one bar area. For example, 2 * π *
                     // 8² / 4 = 100.5 mm².
                     AREa.value = (Legs * 4 * Math.Atan(1)) * Math.Pow(s_bar.value, 2) / 4;
-                    // Sv = 0.87 fy * Asv * d / Vs.
-                    Sv.value = 0.87 * fys.value * AREa.value * de.value / Vus.value;
+                    // Sv = 0.87 fy * Asv * d / Vs, no wider than the spacing passed in.
+                    Sv.value = Math.Min(Sv.value, 0.87 * fys.value * AREa.value * de.value / Vus.value);
 
                     if (Sv.value < minSv.value)
                     {

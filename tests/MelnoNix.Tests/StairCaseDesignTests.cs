@@ -80,6 +80,15 @@ namespace MelnoNix.Tests
         }
 
         [Fact]
+        public void SupportingBeamOverItsConcreteShearStrengthHasTheStirrupSpacingWorkedOutForIt()
+        {
+            // The 9.3 m beam's Vu 108379 is over tc 0.646 x 250 x 370: stirrups for the 48624
+            // left, two 8 mm legs at 0.87 x 250 x 100.5 x 370 / 48624 = 166, not the 450 set first.
+            string html = DesignFlights(1, 6, 1.5, 1.5, 0.3, 1.0);
+            Assert.Contains("Stirrups Provided</td><td style='vertical-align: top;'>#8@166 mm c/c", html);
+        }
+
+        [Fact]
         public void SecondFlightDesignedByTheSameDesignerCarriesOnlyItsOwnLoads()
         {
             using (var main = new ProESTMDI())
