@@ -697,7 +697,7 @@ namespace MelnoNix
                 double[,] ULoad = null;
                 ULoad = new double[3, 7];
                 LoadID = 0;
-                double ExQU101 = 0;
+                double ExQU101 = (EffSpanFinal + (double)0.3);
                 AddLoad(MaxSF, 0, WidthSteps, LoadorForce.LoadingPattern.UniformLoad, (6 * Math.Atan(1)), LoadorForce.Variation.None, 0, LoadID, ref ULoad);
                 lstLoadsAndForces.Add(new LoadorForce(SFQw, 0, BeamWinLength, LoadorForce.Nature.Load,
                                                          LoadorForce.LoadingPattern.UniformLoad, (6 * Math.Atan(1)),
@@ -717,7 +717,7 @@ namespace MelnoNix
                                                          LoadorForce.Variation.None, .5));
 
                 LoadID += 1;
-                GARDENIA.UnitSystems.Length DesignLength = default(GARDENIA.UnitSystems.Length);
+                GARDENIA.UnitSystems.Length DesignLength = GARDENIA.UnitSystems.ConvertLength(ExQU101, GARDENIA.UnitSystems.LengthUnits.m, GARDENIA.UnitSystems.LengthUnits.m);
                 RCDesignBeams.BeamDesign(DesignLength, lstLoadsAndForces, (RebarBeamAnalysis.Support)FSupport, (RebarBeamAnalysis.Support)LSupport);
             }
             catch

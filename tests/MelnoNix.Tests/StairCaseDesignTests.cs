@@ -68,6 +68,49 @@ namespace MelnoNix.Tests
         }
 
         [Fact]
+        public void SupportingBeamAfterTheSlabReportsLoadsIsDesignedOverTheSpanItsLoadsLieOn()
+        {
+            // 1 + 3 + 1 + 0.3 = 5.3 m, as in the whole staircase report, not a beam of no length.
+            string html = SlabReportSection(AutoCADUtil.SCType.Loads);
+            Assert.Contains("Member UnitSystems.Length</td><td style='vertical-align: top;'>L</td><td colspan='2' style='vertical-align: top;'>=</td><td style='vertical-align: top;'>5.3</td>", html);
+        }
+
+        // One section of the slab report of a 3 m flight rising 1.5 m between 1 m landings, 200
+        // waist, 1.2 m wide, written by a fresh designer into the report open for it.
+        private static string SlabReportSection(AutoCADUtil.SCType section)
+        {
+            string dir = Path.Combine(Path.GetTempPath(), "stair" + Guid.NewGuid().ToString("N")) + Path.DirectorySeparatorChar;
+            Directory.CreateDirectory(dir);
+            var ask = PEWizard.Show;
+            PEWizard.Show = (m, c, b, i) => DialogResult.No;
+            try
+            {
+                using (var main = new ProESTMDI())
+                {
+                    main.SavePath = dir.Replace("/", "\\") + "p.3rb";
+                    var db = main.dsbuildingDBase;
+                    var line = db.LINE.NewLINERow();
+                    line.SX = 0; line.SY = 0; line.EX = 3; line.EY = 0;
+                    db.LINE.Rows.Add(line);
+                    var flight = db.StairCase.NewStairCaseRow();
+                    flight.LINERow = line;
+                    flight.LF = 0; flight.LT = 1.5; flight.LW = 1; flight.FW = 1;
+                    flight.NoOfSteps = 10; flight.R = 0.15; flight.T = 0.3; flight.WSW = 1.2; flight.WST = 0.2;
+                    db.StairCase.Rows.Add(flight);
+                    HTMLUtil.HTMLFileOpenToWriteForDesigns("Slab", HTMLUtil.FCBSType.StairCase);
+                    new RebarStairCaseDesign().DesignStairCaseSlabHTML(flight, AutoCADUtil.ReportMode.CAD3D, section);
+                    HTMLUtil.HTMLFileClose();
+                }
+                return File.ReadAllText(dir + "BBS Files/Slab.html");
+            }
+            finally
+            {
+                PEWizard.Show = ask;
+                Directory.Delete(dir, true);
+            }
+        }
+
+        [Fact]
         public void SupportingBeamOverItsSpanDepthLimitHasACreepDeflection()
         {
             // A 6 m run between 1.5 m landings, 300 waist, 1 m wide: the 9.3 m beam is over its
