@@ -18,7 +18,8 @@ namespace MelnoNix
     {
         /// <summary>
         /// Shared by all design calls on one instance. StairCaseDesign and DesignStairCaseHTML clear
-        /// it before adding a flight's loads; DesignStairCaseSlabHTML appends without clearing.
+        /// it before adding a flight's loads; DesignStairCaseSlabHTML appends them without clearing
+        /// and clears it only before its supporting beam's loads.
         /// </summary>
         List<LoadorForce> lstLoadsAndForces = new List<LoadorForce>();
         /// <summary>
@@ -693,26 +694,27 @@ namespace MelnoNix
                     }
                 }
                 // Runs whatever the SCType. FSupport and LSupport stay 0 unless this call was a
-                // Loads call.
+                // Loads call. The beam design below sees only the three loads added here.
+                lstLoadsAndForces.Clear();
                 double[,] ULoad = null;
                 ULoad = new double[3, 7];
                 LoadID = 0;
                 double ExQU101 = (EffSpanFinal + (double)0.3);
                 AddLoad(MaxSF, 0, WidthSteps, LoadorForce.LoadingPattern.UniformLoad, (6 * Math.Atan(1)), LoadorForce.Variation.None, 0, LoadID, ref ULoad);
-                lstLoadsAndForces.Add(new LoadorForce(SFQw, 0, BeamWinLength, LoadorForce.Nature.Load,
+                lstLoadsAndForces.Add(new LoadorForce(MaxSF, 0, WidthSteps, LoadorForce.Nature.Load,
                                                          LoadorForce.LoadingPattern.UniformLoad, (6 * Math.Atan(1)),
                                                          LoadorForce.Variation.None, .5));
 
                 LoadID += 1;
                 AddLoad(Mu, ExQU101 - WidthSteps, WidthSteps, LoadorForce.LoadingPattern.UniformLoad, (6 * Math.Atan(1)), LoadorForce.Variation.None, 0, LoadID, ref ULoad);
-                lstLoadsAndForces.Add(new LoadorForce(SFQw, 0, BeamWinLength, LoadorForce.Nature.Load,
+                lstLoadsAndForces.Add(new LoadorForce(Mu, ExQU101 - WidthSteps, WidthSteps, LoadorForce.Nature.Load,
                                                          LoadorForce.LoadingPattern.UniformLoad, (6 * Math.Atan(1)),
                                                          LoadorForce.Variation.None, .5));
 
                 LoadID += 1;
                 double dGavd = 3.45;
                 AddLoad(dGavd, WidthSteps, ExQU101 - WidthSteps, LoadorForce.LoadingPattern.UniformLoad, (6 * Math.Atan(1)), LoadorForce.Variation.None, 0, LoadID, ref ULoad);
-                lstLoadsAndForces.Add(new LoadorForce(SFQw, 0, BeamWinLength, LoadorForce.Nature.Load,
+                lstLoadsAndForces.Add(new LoadorForce(dGavd, WidthSteps, ExQU101 - WidthSteps, LoadorForce.Nature.Load,
                                                          LoadorForce.LoadingPattern.UniformLoad, (6 * Math.Atan(1)),
                                                          LoadorForce.Variation.None, .5));
 

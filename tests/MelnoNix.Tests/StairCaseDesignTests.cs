@@ -68,11 +68,15 @@ namespace MelnoNix.Tests
         }
 
         [Fact]
-        public void SupportingBeamAfterTheSlabReportsLoadsIsDesignedOverTheSpanItsLoadsLieOn()
+        public void SupportingBeamAfterTheSlabReportsLoadsCarriesTheFlightsReactionsAndItsOwnLoadOverItsSpan()
         {
-            // 1 + 3 + 1 + 0.3 = 5.3 m, as in the whole staircase report, not a beam of no length.
+            // 1 + 3 + 1 + 0.3 = 5.3 m, as in the whole staircase report, not a beam of no length;
+            // the flight's 26.197 kN reactions over the first and last 1.2 m of it and 3.45 kN/m
+            // over the rest, not the flight's loads and three copies of its landing load.
             string html = SlabReportSection(AutoCADUtil.SCType.Loads);
             Assert.Contains("Member UnitSystems.Length</td><td style='vertical-align: top;'>L</td><td colspan='2' style='vertical-align: top;'>=</td><td style='vertical-align: top;'>5.3</td>", html);
+            Assert.Contains("<td style='vertical-align: top;'>R1</td><td colspan='2' style='vertical-align: top;'>=</td><td style='vertical-align: top;'>36.908</td>", html);
+            Assert.Contains("<td style='vertical-align: top;'>R2</td><td colspan='2' style='vertical-align: top;'>=</td><td style='vertical-align: top;'>40.111</td>", html);
         }
 
         // One section of the slab report of a 3 m flight rising 1.5 m between 1 m landings, 200
