@@ -201,16 +201,23 @@ namespace MelnoNix.Tests
             }
         }
 
-        [Fact]
-        public void BrowsingADxfKeepsEachBoundaryCornerAtZeroInItsOwnSlot()
+        // A DXF file of a 10 x 8 site from the origin on layer BOUNDARY, then a line on the given
+        // layer from x1,1 to x2,1.
+        private static string SiteDxf(string layer, string x1, string x2)
         {
-            // A 10 x 8 site from the origin on layer BOUNDARY, then a line on another layer.
             var dxf = new List<string> { "0", "SECTION", "2", "ENTITIES", "0", "POLYLINE", "8", "BOUNDARY", "66", "1" };
             foreach (string[] v in new[] { new[] { "0.0", "0.0" }, new[] { "10.0", "0.0" }, new[] { "10.0", "8.0" }, new[] { "0.0", "8.0" } })
                 dxf.AddRange(new[] { "0", "VERTEX", "8", "BOUNDARY", "10", v[0], "20", v[1], "30", "0.0" });
-            dxf.AddRange(new[] { "0", "SEQEND", "0", "LINE", "8", "WALL", "10", "1.0", "20", "1.0", "11", "2.0", "21", "1.0", "0", "ENDSEC", "0", "EOF" });
-            string path = Path.Combine(Path.GetTempPath(), "melnonix_boundary" + Guid.NewGuid().ToString("N") + ".dxf");
+            dxf.AddRange(new[] { "0", "SEQEND", "0", "LINE", "8", layer, "10", x1, "20", "1.0", "11", x2, "21", "1.0", "0", "ENDSEC", "0", "EOF" });
+            string path = Path.Combine(Path.GetTempPath(), "melnonix_site" + Guid.NewGuid().ToString("N") + ".dxf");
             File.WriteAllLines(path, dxf);
+            return path;
+        }
+
+        [Fact]
+        public void BrowsingADxfKeepsEachBoundaryCornerAtZeroInItsOwnSlot()
+        {
+            string path = SiteDxf("WALL", "1.0", "2.0");
             Assert.True(DxfReader.Read(path, true));
             File.Delete(path);
             Assert.Equal(new double[] { 0, 0, 10, 0, 10, 8, 0, 8 }, ImportFromDXF.BoundaryPoint);
@@ -219,13 +226,8 @@ namespace MelnoNix.Tests
         [Fact]
         public void ADxfImportedAtTwiceItsSizeKeepsTheStaircaseLineInsideItsBoundary()
         {
-            // A 10 x 8 site on layer BOUNDARY and a staircase line inside it from 6,1 to 8,1.
-            var dxf = new List<string> { "0", "SECTION", "2", "ENTITIES", "0", "POLYLINE", "8", "BOUNDARY", "66", "1" };
-            foreach (string[] v in new[] { new[] { "0.0", "0.0" }, new[] { "10.0", "0.0" }, new[] { "10.0", "8.0" }, new[] { "0.0", "8.0" } })
-                dxf.AddRange(new[] { "0", "VERTEX", "8", "BOUNDARY", "10", v[0], "20", v[1], "30", "0.0" });
-            dxf.AddRange(new[] { "0", "SEQEND", "0", "LINE", "8", "STAIR", "10", "6.0", "20", "1.0", "11", "8.0", "21", "1.0", "0", "ENDSEC", "0", "EOF" });
-            string path = Path.Combine(Path.GetTempPath(), "melnonix_scaled" + Guid.NewGuid().ToString("N") + ".dxf");
-            File.WriteAllLines(path, dxf);
+            // A staircase line inside the site from 6,1 to 8,1.
+            string path = SiteDxf("STAIR", "6.0", "8.0");
             ImportFromDXF.BasePoint = new double[] { 0, 0, 0 };
             ImportFromDXF.StaircaseLayerName = "STAIR";
             ImportFromDXF.Scalling = 2;

@@ -25,37 +25,7 @@ namespace MelnoNix.Tests
         // given run between its start and end landings: the supporting beams' report.
         private static string DesignFlights(int count, double run, double startLanding, double endLanding, double waist, double width)
         {
-            string dir = Path.Combine(Path.GetTempPath(), "stair" + Guid.NewGuid().ToString("N")) + Path.DirectorySeparatorChar;
-            Directory.CreateDirectory(dir);
-            var ask = PEWizard.Show;
-            PEWizard.Show = (m, c, b, i) => DialogResult.No;
-            try
-            {
-                using (var main = new ProESTMDI())
-                {
-                    main.SavePath = dir.Replace("/", "\\") + "p.3rb";
-                    var db = main.dsbuildingDBase;
-                    var fd = db.FD.NewFDRow(); fd.FN = "GF"; db.FD.AddFDRow(fd);
-                    for (int k = 0; k < count; k++)
-                    {
-                        var line = db.LINE.NewLINERow();
-                        line.SX = 0; line.SY = 3 * k; line.EX = run; line.EY = 3 * k;
-                        db.LINE.Rows.Add(line);
-                        var flight = db.StairCase.NewStairCaseRow();
-                        flight.LINERow = line; flight.FDRow = fd;
-                        flight.LF = 0; flight.LT = 1.5; flight.LW = startLanding; flight.FW = endLanding;
-                        flight.NoOfSteps = 10; flight.R = 0.15; flight.T = 0.3; flight.WSW = width; flight.WST = waist;
-                        db.StairCase.Rows.Add(flight);
-                    }
-                    MainMenu.Click(main, "Design > Staircase");
-                }
-                return File.ReadAllText(dir + "BBS Files/Stair Case Supporting Beams1.html");
-            }
-            finally
-            {
-                PEWizard.Show = ask;
-                Directory.Delete(dir, true);
-            }
+            return StairProject(count, run, startLanding, endLanding, waist, width, (main, flight) => MainMenu.Click(main, "Design > Staircase"), "Stair Case Supporting Beams1.html");
         }
 
         [Fact]
@@ -83,6 +53,19 @@ namespace MelnoNix.Tests
         // waist, 1.2 m wide, written by a fresh designer into the report open for it.
         private static string SlabReportSection(AutoCADUtil.SCType section)
         {
+            return StairProject(1, 3, 1, 1, 0.2, 1.2, (main, flight) =>
+            {
+                HTMLUtil.HTMLFileOpenToWriteForDesigns("Slab", HTMLUtil.FCBSType.StairCase);
+                new RebarStairCaseDesign().DesignStairCaseSlabHTML(flight, AutoCADUtil.ReportMode.CAD3D, section);
+                HTMLUtil.HTMLFileClose();
+            }, "Slab.html");
+        }
+
+        // A new project in its own folder with the given count of flights on GF, 3 m apart, each
+        // rising 1.5 m over the given run between its start and end landings; the job runs on it
+        // and its last flight, and the named report of its BBS folder is returned.
+        private static string StairProject(int count, double run, double startLanding, double endLanding, double waist, double width, Action<ProESTMDI, BuildingDBase.StairCaseRow> job, string report)
+        {
             string dir = Path.Combine(Path.GetTempPath(), "stair" + Guid.NewGuid().ToString("N")) + Path.DirectorySeparatorChar;
             Directory.CreateDirectory(dir);
             var ask = PEWizard.Show;
@@ -93,19 +76,22 @@ namespace MelnoNix.Tests
                 {
                     main.SavePath = dir.Replace("/", "\\") + "p.3rb";
                     var db = main.dsbuildingDBase;
-                    var line = db.LINE.NewLINERow();
-                    line.SX = 0; line.SY = 0; line.EX = 3; line.EY = 0;
-                    db.LINE.Rows.Add(line);
-                    var flight = db.StairCase.NewStairCaseRow();
-                    flight.LINERow = line;
-                    flight.LF = 0; flight.LT = 1.5; flight.LW = 1; flight.FW = 1;
-                    flight.NoOfSteps = 10; flight.R = 0.15; flight.T = 0.3; flight.WSW = 1.2; flight.WST = 0.2;
-                    db.StairCase.Rows.Add(flight);
-                    HTMLUtil.HTMLFileOpenToWriteForDesigns("Slab", HTMLUtil.FCBSType.StairCase);
-                    new RebarStairCaseDesign().DesignStairCaseSlabHTML(flight, AutoCADUtil.ReportMode.CAD3D, section);
-                    HTMLUtil.HTMLFileClose();
+                    var fd = db.FD.NewFDRow(); fd.FN = "GF"; db.FD.AddFDRow(fd);
+                    BuildingDBase.StairCaseRow flight = null;
+                    for (int k = 0; k < count; k++)
+                    {
+                        var line = db.LINE.NewLINERow();
+                        line.SX = 0; line.SY = 3 * k; line.EX = run; line.EY = 3 * k;
+                        db.LINE.Rows.Add(line);
+                        flight = db.StairCase.NewStairCaseRow();
+                        flight.LINERow = line; flight.FDRow = fd;
+                        flight.LF = 0; flight.LT = 1.5; flight.LW = startLanding; flight.FW = endLanding;
+                        flight.NoOfSteps = 10; flight.R = 0.15; flight.T = 0.3; flight.WSW = width; flight.WST = waist;
+                        db.StairCase.Rows.Add(flight);
+                    }
+                    job(main, flight);
                 }
-                return File.ReadAllText(dir + "BBS Files/Slab.html");
+                return File.ReadAllText(dir + "BBS Files/" + report);
             }
             finally
             {
